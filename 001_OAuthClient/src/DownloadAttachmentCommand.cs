@@ -1,0 +1,72 @@
+using System;
+using System.IO;
+namespace OAuthClient
+{
+	internal class DownloadAttachmentCommand : DataServiceConnector, IOperation, IAttachmentHandler
+	{
+		public void Execute(IRequestContext context)
+		{
+			Settings = context;
+			ValidateAuthSettings(true);
+			string baseUrl = "https://quickbooks.api.intuit.com";
+			if (!StringHelper.dr(Settings.nS("baseurl")))
+			{
+				baseUrl = Settings.nS("baseurl");
+			}
+			else
+			{
+				if (!StringHelper.dr(Settings.nS("usesandbox")) && StringHelper.Q(Settings.nS("usesandbox"),false))
+				{
+					baseUrl = "https://sandbox-quickbooks.api.intuit.com";
+				}
+			}
+			bool useOAuth=true;
+			if (!StringHelper.dr(Settings.nS("useoauth")))
+			{
+				useOAuth = StringHelper.Q(Settings.nS("useoauth"),useOAuth);
+			}
+			string realmId = Settings.nS("realmid");
+			string attachmentId = Settings.nS("AttachmentId");
+			string downloadFolder = Settings.nS("DownloadFolder");
+			string companyUrl = baseUrl + "/v3/company/" + realmId;
+			ResultRow connectionRow = Settings.nf();
+			HttpSession session = new HttpSession(connectionRow,GetConnectionId(Settings));
+			string query = StringHelper.dB("SELECT * FROM Attachable WHERE Id = '" + (attachmentId ?? "").Replace("\\","\\\\").Replace("'","\\'") + "'").Replace("*","%2A").Replace("%3d","%3D");
+			string queryUrl = companyUrl + "/query?query=" + query;
+			if (useOAuth)
+			{
+				string authorization = OAuthUtility.BuildSignedRequest(RequestClient,"GET",queryUrl);
+				session.AddHeader("Authorization",authorization);
+			}
+			session.SetOption("application/json");
+			string response = session.GetFromUrl(queryUrl);
+			ResponseProcessor processor = new ResponseProcessor(context);
+			processor.G(this);
+			processor.Q(false);
+			processor.H("json");
+			processor.f(response,"/json/QueryResponse/Attachable");
+			session = new HttpSession(connectionRow);
+			session.GetFromUrl(downloadUri);
+			string localFileName = Path.GetFileName(fileName ?? "");
+			StringHelper.G(Settings,session.GetResponseBytes(),downloadFolder + localFileName);
+			Settings.xR("FileName",localFileName);
+			context.np();
+		}
+		private string fileName = "";
+		private string downloadUri = "";
+		public string Describe()
+		{
+			string description = null;
+			return description;
+		}
+		public void ReadAttachmentInfo(IRequestContext context)
+		{
+			ResultRow row = context.nq();
+			fileName = row.ch("FileName");
+			downloadUri = row.ch("TempDownloadUri");
+		}
+		public void HandleResponse(ParameterList<ResultRow> rows)
+		{
+		}
+	}
+}

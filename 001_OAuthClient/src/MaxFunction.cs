@@ -1,0 +1,32 @@
+namespace OAuthClient
+{
+	internal sealed class MaxFunction : AggregateFunctionBase
+	{
+		public MaxFunction() : base("MAX", -99)
+		{
+		}
+
+		public override object Evaluate(object[] a)
+		{
+			object b;
+			bool c = a == null || !(a.Length > 0);
+			if (!c)
+			{
+				// Passes the row value through; empty input gives null.
+				b = a[0];
+			}
+			else
+			{
+				b = null;
+			}
+
+			return b;
+		}
+
+		public override bool IsEvaluatedOnServer()
+		{
+			bool a = false;
+			return a;
+		}
+	}
+}

@@ -1,0 +1,346 @@
+using System;
+using System.Text;
+using System.Data;
+using System.Data.Common;
+
+namespace OAuthClient
+{
+	/// <summary>
+	/// Builds the connection settings for the accounting service from a connection's properties.
+	/// Values the user set explicitly take priority over values saved under the "_persist_" keys.
+	/// </summary>
+	class OAuthConnectionBuilder
+	{
+		public static string AuthUrlKey = "AuthUrl";
+		public static string BaseUrlKey = "BaseUrl";
+		public static string CompanyIdKey = "CompanyID";
+		public static string CountryCodeKey = "CountryCode";
+		public static string HideLineTotalsKey = "UseOAuth";
+		public static string UseOAuthKey = "UseOAuth";
+		public static string UseSandboxKey = "UseSandbox";
+		public static string OAuthVersionKey = "OAuthVersion";
+
+		public static void ApplyOAuthSettings(ResultRow b, BaseDataConnection c)
+		{
+			bool flag = c.GetConnectionProperty(OAuthVersionKey).Equals("1.0");
+			bool flag2 = c.GetBoolConnectionProperty(UseSandboxKey, false);
+			string str = "ENCRYPTED_CLIENT_SECRET_PLACEHOLDER";
+			string str2 = "ENCRYPTED_SANDBOX_CLIENT_SECRET_PLACEHOLDER";
+			byte[] bytes = Encoding.UTF8.GetBytes("ENCRYPTION_KEY_PLACEHOLDER");
+			string str3 = "CLIENT_ID_PLACEHOLDER";
+			string e = "SANDBOX_CLIENT_ID_PLACEHOLDER";
+			// The match is on the lowercased value, so case doesn't matter. "excel" is tested
+			// first, so a value containing both words gets the excel credentials.
+			string text = c.GetConnectionStringBuilder().U().ToLower();
+			bool flag3 = text.Contains("excel");
+			if (flag3)
+			{
+				str = "EXCEL_ENCRYPTED_CLIENT_SECRET_PLACEHOLDER";
+				str2 = "EXCEL_ENCRYPTED_SANDBOX_CLIENT_SECRET_PLACEHOLDER";
+				str3 = "EXCEL_CLIENT_ID_PLACEHOLDER";
+				e = "EXCEL_SANDBOX_CLIENT_ID_PLACEHOLDER";
+			}
+			else
+			{
+				flag3 = text.Contains("sync");
+				if (flag3)
+				{
+					str = "SYNC_ENCRYPTED_CLIENT_SECRET_PLACEHOLDER";
+					str2 = "SYNC_ENCRYPTED_SANDBOX_CLIENT_SECRET_PLACEHOLDER";
+					str3 = "SYNC_CLIENT_ID_PLACEHOLDER";
+					e = "SYNC_SANDBOX_CLIENT_ID_PLACEHOLDER";
+				}
+			}
+			string text2 = null;
+			string str4 = null;
+			try
+			{
+				// Sandbox mode picks the sandbox secret and client id. Otherwise the regular pair
+				// is used.
+				bool flag4 = flag2;
+				if (flag4)
+				{
+					text2 = StringHelper.mg(AesHelper.Decrypt(StringHelper.mg(bytes), str2));
+					str4 = e;
+				}
+				else
+				{
+					text2 = StringHelper.mg(AesHelper.Decrypt(StringHelper.mg(bytes), str));
+					str4 = str3;
+				}
+			}
+			catch (Exception e4)
+			{
+				throw new CacheException("", StringHelper.ma(e4));
+			}
+			ConnectionHelpers.ApplyConnectionProperties(b, c);
+			b.Kl("usehttpkeepalive", "false");
+			// This is sent on every connection, whatever the user set.
+			b.Kl("SSLEnabledProtocols", "0xFC0");
+			bool flag5 = !StringHelper.dr(c.GetConnectionProperty("oauthclientid"));
+			if (flag5)
+			{
+				b.Kl("oauth_client_id", c.GetConnectionProperty("oauthclientid"));
+			}
+			bool flag6 = !StringHelper.dr(c.GetConnectionProperty("oauthclientsecret"));
+			if (flag6)
+			{
+				b.Kl("oauth_client_secret", c.GetConnectionProperty("oauthclientsecret"));
+			}
+			// The built-in app credentials are used when the user gave neither a client id nor a
+			// secret, or gave an id equal to the built-in one. Either way a user-supplied secret
+			// is then overwritten, and the OAuth 1.0 flag is forced on.
+			bool flag7 = (StringHelper.dr(c.GetConnectionProperty("oauthclientid")) && StringHelper.dr(c.GetConnectionProperty("oauthclientsecret"))) || str4.Equals(c.GetConnectionProperty("oauthclientid"));
+			if (flag7)
+			{
+				b.Kl("oauth_client_id", str4);
+				b.Kl("oauth_client_secret", text2);
+				b.Kl("IsEvdeFenOAuth", "true");
+				flag = true;
+			}
+			// This must come after the credential choice above, because that choice can change the
+			// flag.
+			b.Kl("UseOAuth1", string.Concat(flag));
+			bool flag8 = !StringHelper.dr(c.GetConnectionProperty("OAuthLaunchBrowserCmd"));
+			if (flag8)
+			{
+				b.Kl("launch_browser_cmd", c.GetConnectionProperty("OAuthLaunchBrowserCmd"));
+			}
+			bool flag9 = !StringHelper.dr(c.GetConnectionProperty("callbackurl"));
+			if (flag9)
+			{
+				b.Kl("callbackurl", c.GetConnectionProperty("callbackurl"));
+			}
+			bool flag10 = !StringHelper.dr(c.GetConnectionProperty("scope"));
+			if (flag10)
+			{
+				b.Kl("scope", c.GetConnectionProperty("scope"));
+			}
+			string text3 = GetCompanyId(c).Trim();
+			bool flag11 = !StringHelper.dr(text3);
+			if (flag11)
+			{
+				// The same id is written under both names.
+				b.Kl("companyid", text3);
+				b.Kl("realmid", text3);
+			}
+			// This is the page size used when the PageSize property is not given.
+			string text4 = "500";
+			bool flag12 = !StringHelper.dr(c.GetConnectionProperty("PageSize"));
+			if (flag12)
+			{
+				text4 = c.GetConnectionProperty("PageSize");
+			}
+			b.Kl("chuncksize", text4);
+			bool flag13 = !StringHelper.dr(c.GetConnectionProperty("RecordToFile"));
+			if (flag13)
+			{
+				b.Kl("recordtofile", c.GetConnectionProperty("RecordToFile"));
+			}
+			bool flag14 = !StringHelper.dr(c.GetConnectionProperty(HideLineTotalsKey));
+			if (flag14)
+			{
+				b.Kl("hidelinetotals", c.GetConnectionProperty(HideLineTotalsKey));
+			}
+			// Always written, with "false" when sandbox is off or unset.
+			bool flag15 = flag2;
+			if (flag15)
+			{
+				b.Kl("usesandbox", "true");
+			}
+			else
+			{
+				b.Kl("usesandbox", "false");
+			}
+			bool flag16 = !StringHelper.dr(c.GetConnectionProperty(AuthUrlKey));
+			if (flag16)
+			{
+				b.Kl("auth_url", c.GetConnectionProperty(AuthUrlKey));
+			}
+			else
+			{
+				// The default address follows the flag, so it may have been forced to the 1.0
+				// address by the built-in credential choice.
+				b.Kl("auth_url", flag ? "https://appcenter.intuit.com/Connect/Begin" : "https://appcenter.intuit.com/connect/oauth2");
+			}
+			bool flag17 = flag;
+			if (flag17)
+			{
+				string text5 = GetAccessTokenSecret(c);
+				string text6 = GetAccessToken(c);
+				// OAuth 1.0 needs a token and a token secret together. If either is missing,
+				// neither one is written.
+				bool flag18 = !StringHelper.dr(text6) && !StringHelper.dr(text5);
+				if (flag18)
+				{
+					b.Kl("secret_key", text5);
+					// Writing the tokens back to the "_persist_" keys lets the getters fall back
+					// to them on a later call when the connection string leaves them out.
+					c.SetConnectionProperty("_persist_oauthaccesstokensecret", text5);
+					b.Kl("token", text6);
+					c.SetConnectionProperty("_persist_oauthaccesstoken", text6);
+				}
+			}
+			else
+			{
+				string text6 = GetAccessToken(c);
+				bool flag19 = !StringHelper.dr(text6);
+				if (flag19)
+				{
+					b.Kl("token", text6);
+					c.SetConnectionProperty("_persist_oauthaccesstoken", text6);
+				}
+			}
+			string text7 = GetRefreshToken(c);
+			bool flag20 = !StringHelper.dr(text7);
+			if (flag20)
+			{
+				b.Kl("OAuthRefreshToken", text7);
+				c.SetConnectionProperty("_persist_oauthrefreshtoken", text7);
+			}
+			bool flag21 = !StringHelper.dr(c.GetConnectionProperty("UseManagedSecurityAPI"));
+			if (flag21)
+			{
+				b.Kl("usemanagedsecurityapi", c.GetConnectionProperty("UseManagedSecurityAPI"));
+			}
+			bool flag22 = !StringHelper.dr(c.GetConnectionProperty("authscheme"));
+			if (flag22)
+			{
+				b.Kl("authscheme", c.GetConnectionProperty("authscheme"));
+			}
+			bool flag23 = !StringHelper.dr(c.GetConnectionProperty("user"));
+			if (flag23)
+			{
+				b.Kl("user", c.GetConnectionProperty("user"));
+			}
+			bool flag24 = !StringHelper.dr(c.GetConnectionProperty("password"));
+			if (flag24)
+			{
+				b.Kl("password", c.GetConnectionProperty("password"));
+			}
+			bool flag25 = !StringHelper.dr(c.GetConnectionProperty(BaseUrlKey));
+			if (flag25)
+			{
+				b.Kl("baseurl", c.GetConnectionProperty(BaseUrlKey));
+			}
+			// An explicit value is passed through as given. Without one, "false" is written only
+			// when a base URL was given; otherwise the key is not set at all.
+			bool flag26 = !StringHelper.dr(c.GetConnectionProperty(UseOAuthKey));
+			if (flag26)
+			{
+				b.Kl("useoauth", c.GetConnectionProperty(UseOAuthKey));
+			}
+			else
+			{
+				bool flag27 = !StringHelper.dr(c.GetConnectionProperty(BaseUrlKey));
+				if (flag27)
+				{
+					b.Kl("useoauth", "false");
+				}
+			}
+		}
+
+		public static string GetCompanyId(BaseDataConnection b)
+		{
+			string text = "";
+			string text2 = b.GetConnectionProperty("_persist_companyid");
+			string text3 = b.GetConnectionProperty(CompanyIdKey);
+			// An entered company id must agree with the stored one, since stored tokens belong to
+			// that company. For example, stored "123" and entered "456" throws. Entered empty with
+			// stored "123" returns "123".
+			bool flag = !StringHelper.dr(text2) && !StringHelper.dr(text3) && !text3.Equals(text2);
+			if (flag)
+			{
+				throw
+					SettingsLookup.CreateService(
+						"Authentication",
+						"The stored OAuth Access Token matches company id {0}, but company id {1} was entered in the connection string.",
+						new object[]
+						{
+							text2,
+							text3
+						});
+			}
+			bool flag2 = !StringHelper.dr(text3);
+			if (flag2)
+			{
+				text = text3;
+			}
+			else
+			{
+				bool flag3 = !StringHelper.dr(text2);
+				if (flag3)
+				{
+					text = text2;
+				}
+			}
+			return text;
+		}
+
+		/// <summary>
+		/// The explicit property wins over the persisted one. If neither is set, the result is "".
+		/// </summary>
+		public static string GetAccessToken(BaseDataConnection b)
+		{
+			string result = "";
+			bool flag = !StringHelper.dr(b.GetConnectionProperty("oauthaccesstoken"));
+			if (flag)
+			{
+				result = b.GetConnectionProperty("oauthaccesstoken");
+			}
+			else
+			{
+				bool flag2 = !StringHelper.dr(b.GetConnectionProperty("_persist_oauthaccesstoken"));
+				if (flag2)
+				{
+					result = b.GetConnectionProperty("_persist_oauthaccesstoken");
+				}
+			}
+			return result;
+		}
+
+		/// <summary>
+		/// Same precedence as the access token: explicit first, then persisted, else "".
+		/// </summary>
+		public static string GetRefreshToken(BaseDataConnection b)
+		{
+			string result = "";
+			bool flag = !StringHelper.dr(b.GetConnectionProperty("oauthrefreshtoken"));
+			if (flag)
+			{
+				result = b.GetConnectionProperty("oauthrefreshtoken");
+			}
+			else
+			{
+				bool flag2 = !StringHelper.dr(b.GetConnectionProperty("_persist_oauthrefreshtoken"));
+				if (flag2)
+				{
+					result = b.GetConnectionProperty("_persist_oauthrefreshtoken");
+				}
+			}
+			return result;
+		}
+
+		/// <summary>
+		/// Same precedence: explicit first, then persisted, else "".
+		/// </summary>
+		public static string GetAccessTokenSecret(BaseDataConnection b)
+		{
+			string result = "";
+			bool flag = !StringHelper.dr(b.GetConnectionProperty("oauthaccesstokensecret"));
+			if (flag)
+			{
+				result = b.GetConnectionProperty("oauthaccesstokensecret");
+			}
+			else
+			{
+				bool flag2 = !StringHelper.dr(b.GetConnectionProperty("_persist_oauthaccesstokensecret"));
+				if (flag2)
+				{
+					result = b.GetConnectionProperty("_persist_oauthaccesstokensecret");
+				}
+			}
+			return result;
+		}
+	}
+}

@@ -1,0 +1,585 @@
+using System;
+using System.IO;
+using System.Security;
+
+namespace OAuthClient {
+  // A resource for executing and generating schema of a report
+  internal class ReportSchemaBuilder : OperationBase, IOperation {
+    public void R(IRequestContext pTable) {
+      pProperties = pTable.ng();
+      pResource = pTable;
+      StringHelper.a(pProperties, FaultPaths.ErrorMessagePaths, FaultPaths.ErrorCodePaths);
+      OAuthConnectionBuilder.ApplyOAuthSettings(pProperties, (BaseDataConnection)pTable.nf("connection"));
+
+      String reportName = pTable.nS("ReportName");
+      String reportDescription = pTable.nS("ReportDescription");
+      String reportType = pTable.nS("ReportType");
+
+      // use report type if report name is empty
+      if (StringHelper.dr(reportName)) {
+        reportName = reportType;
+      }
+
+      // use default description
+      if (StringHelper.dr(reportDescription)) {
+        reportDescription = "The QuickBooks report " + reportType;
+      }
+
+      // get connection specific parameters
+      ConnectionService langService = (ConnectionService)pTable.nR("language.service");
+      ResultRow connectionInfo = langService.Oq("_connection");
+
+      // set schema location
+      String schemaLocation = connectionInfo.ch("location");
+      if (StringHelper.dr(schemaLocation)) {
+        throw SettingsLookup.CreateService("500", "Please set the Location connection string property. The Location is the folder where schema files are created and it must be specified to define new schemas.", new object[0]);
+      }
+
+      // continue to set schema location
+      String rsdFileName = reportName + ".rsd";
+      if (rsdFileName.IndexOfAny(Path.GetInvalidFileNameChars()) >= 0 || Path.GetFileName(rsdFileName) != rsdFileName) {
+        throw SettingsLookup.CreateService("500", "The report name must be a valid file name without folder separators.", new object[0]);
+      }
+      schemaLocation += rsdFileName;
+
+      // get inputs from a SQL statement
+      String account = StringHelper.dr(pTable.nS("Account")) ? "" : pTable.nS("Account");
+      String accountType = StringHelper.dr(pTable.nS("AccountType")) ? "" : pTable.nS("AccountType");
+      String accountingMethod = StringHelper.dr(pTable.nS("AccountingMethod")) ? "" : pTable.nS("AccountingMethod");
+      String agingMethod = StringHelper.dr(pTable.nS("AgingMethod")) ? "" : pTable.nS("AgingMethod");
+      String agingPeriod = StringHelper.dr(pTable.nS("AgingPeriod")) ? "" : pTable.nS("AgingPeriod");
+      String APPaid = StringHelper.dr(pTable.nS("APPaid")) ? "" : pTable.nS("APPaid");
+      String ARPaid = StringHelper.dr(pTable.nS("ARPaid")) ? "" : pTable.nS("ARPaid");
+      String bothAmount = StringHelper.dr(pTable.nS("BothAmount")) ? "" : pTable.nS("BothAmount");
+      String class_ = StringHelper.dr(pTable.nS("Class")) ? "" : pTable.nS("Class");
+      String cleared = StringHelper.dr(pTable.nS("Cleared")) ? "" : pTable.nS("Cleared");
+      String columns = StringHelper.dr(pTable.nS("Columns")) ? "" : pTable.nS("Columns");
+      String createDateMacro = StringHelper.dr(pTable.nS("CreateDateMacro")) ? "" : pTable.nS("CreateDateMacro");
+      String customer = StringHelper.dr(pTable.nS("Customer")) ? "" : pTable.nS("Customer");
+      String dateMacro = StringHelper.dr(pTable.nS("DateMacro")) ? "" : pTable.nS("DateMacro");
+      String department = StringHelper.dr(pTable.nS("Department")) ? "" : pTable.nS("Department");
+      String docNum = StringHelper.dr(pTable.nS("DocNum")) ? "" : pTable.nS("DocNum");
+      String dueDateMacro = StringHelper.dr(pTable.nS("DueDateMacro")) ? "" : pTable.nS("DueDateMacro");
+      String employee = StringHelper.dr(pTable.nS("Employee")) ? "" : pTable.nS("Employee");
+      String endCreateDate = StringHelper.dr(pTable.nS("EndCreateDate")) ? "" : pTable.nS("EndCreateDate");
+      String endDate = StringHelper.dr(pTable.nS("EndDate")) ? "" : pTable.nS("EndDate");
+      String endDueDate = StringHelper.dr(pTable.nS("EndDueDate")) ? "" : pTable.nS("EndDueDate");
+      String endModDate = StringHelper.dr(pTable.nS("EndModDate")) ? "" : pTable.nS("EndModDate");
+      String groupBy = StringHelper.dr(pTable.nS("GroupBy")) ? "" : pTable.nS("GroupBy");
+      String item = StringHelper.dr(pTable.nS("Item")) ? "" : pTable.nS("Item");
+      String memo = StringHelper.dr(pTable.nS("Memo")) ? "" : pTable.nS("Memo");
+      String modDateMacro = StringHelper.dr(pTable.nS("ModDateMacro")) ? "" : pTable.nS("ModDateMacro");
+      String numPeriods = StringHelper.dr(pTable.nS("NumPeriods")) ? "" : pTable.nS("NumPeriods");
+      String pastDue = StringHelper.dr(pTable.nS("PastDue")) ? "" : pTable.nS("PastDue");
+      String paymentMethod = StringHelper.dr(pTable.nS("PaymentMethod")) ? "" : pTable.nS("PaymentMethod");
+      String printed = StringHelper.dr(pTable.nS("Printed")) ? "" : pTable.nS("Printed");
+      String reportDate = StringHelper.dr(pTable.nS("ReportDate")) ? "" : pTable.nS("ReportDate");
+      String shipVia = StringHelper.dr(pTable.nS("ShipVia")) ? "" : pTable.nS("ShipVia");
+      String sortBy = StringHelper.dr(pTable.nS("SortBy")) ? "" : pTable.nS("SortBy");
+      String sortOrder = StringHelper.dr(pTable.nS("SortOrder")) ? "" : pTable.nS("SortOrder");
+      String sourceAccount = StringHelper.dr(pTable.nS("SourceAccount")) ? "" : pTable.nS("SourceAccount");
+      String sourceAccountType = StringHelper.dr(pTable.nS("SourceAccountType")) ? "" : pTable.nS("SourceAccountType");
+      String startCreateDate = StringHelper.dr(pTable.nS("StartCreateDate")) ? "" : pTable.nS("StartCreateDate");
+      String startDate = StringHelper.dr(pTable.nS("StartDate")) ? "" : pTable.nS("StartDate");
+      String startDueDate = StringHelper.dr(pTable.nS("StartDueDate")) ? "" : pTable.nS("StartDueDate");
+      String startModDate = StringHelper.dr(pTable.nS("StartModDate")) ? "" : pTable.nS("StartModDate");
+      String summarizeColumnsBy = StringHelper.dr(pTable.nS("SummarizeColumnsBy")) ? "" : pTable.nS("SummarizeColumnsBy");
+      String term = StringHelper.dr(pTable.nS("Term")) ? "" : pTable.nS("Term");
+      String transactionType = StringHelper.dr(pTable.nS("TransactionType")) ? "" : pTable.nS("TransactionType");
+      String vendor = StringHelper.dr(pTable.nS("Vendor")) ? "" : pTable.nS("Vendor");
+   
+
+      // fix date format
+      if (!StringHelper.dr(endCreateDate)) {
+        endCreateDate = KeyGenerator.M(endCreateDate, false, true).N("yyyy-MM-dd");
+      }
+      if (!StringHelper.dr(endDate)) {
+        endDate = KeyGenerator.M(endDate, false, true).N("yyyy-MM-dd");
+      }
+      if (!StringHelper.dr(endDueDate)) {
+        endDueDate = KeyGenerator.M(endDueDate, false, true).N("yyyy-MM-dd");
+      }
+      if (!StringHelper.dr(endModDate)) {
+        endModDate = KeyGenerator.M(endModDate, false, true).N("yyyy-MM-dd");
+      }
+      if (!StringHelper.dr(startCreateDate)) {
+        startCreateDate = KeyGenerator.M(startCreateDate, false, true).N("yyyy-MM-dd");
+      }
+      if (!StringHelper.dr(startDate)) {
+        startDate = KeyGenerator.M(startDate, false, true).N("yyyy-MM-dd");
+      }
+      if (!StringHelper.dr(startDueDate)) {
+        startDueDate = KeyGenerator.M(startDueDate, false, true).N("yyyy-MM-dd");
+      }
+      if (!StringHelper.dr(startModDate)) {
+        startModDate = KeyGenerator.M(startModDate, false, true).N("yyyy-MM-dd");
+      }
+
+      // set SQL language inputs
+      if (!StringHelper.dr(account)) pProperties.Kl("Account", account);
+      if (!StringHelper.dr(accountType)) pProperties.Kl("AccountType", accountType);
+      if (!StringHelper.dr(accountingMethod)) pProperties.Kl("AccountingMethod", accountingMethod);
+      if (!StringHelper.dr(agingMethod)) pProperties.Kl("AgingMethod", agingMethod);
+      if (!StringHelper.dr(agingPeriod)) pProperties.Kl("AgingPeriod", agingPeriod);
+      if (!StringHelper.dr(APPaid)) pProperties.Kl("APPaid", APPaid);
+      if (!StringHelper.dr(ARPaid)) pProperties.Kl("ARPaid", ARPaid);
+      if (!StringHelper.dr(bothAmount)) pProperties.Kl("BothAmount", bothAmount);
+      if (!StringHelper.dr(class_)) pProperties.Kl("Class", class_);
+      if (!StringHelper.dr(cleared)) pProperties.Kl("Cleared", cleared);
+      if (!StringHelper.dr(columns)) pProperties.Kl("Columns", columns);
+      if (!StringHelper.dr(createDateMacro)) pProperties.Kl("CreateDateMacro", createDateMacro);
+      if (!StringHelper.dr(customer)) pProperties.Kl("Customer", customer);
+      if (!StringHelper.dr(dateMacro)) pProperties.Kl("DateMacro", dateMacro);
+      if (!StringHelper.dr(department)) pProperties.Kl("Department", department);
+      if (!StringHelper.dr(docNum)) pProperties.Kl("DocNum", docNum);
+      if (!StringHelper.dr(dueDateMacro)) pProperties.Kl("DueDateMacro", dueDateMacro);
+      if (!StringHelper.dr(employee)) pProperties.Kl("Employee", employee);
+      if (!StringHelper.dr(endCreateDate)) pProperties.Kl("EndCreateDate", endCreateDate);
+      if (!StringHelper.dr(endDate)) pProperties.Kl("EndDate", endDate);
+      if (!StringHelper.dr(endDueDate)) pProperties.Kl("EndDueDate", endDueDate);
+      if (!StringHelper.dr(endModDate)) pProperties.Kl("EndModDate", endModDate);
+      if (!StringHelper.dr(groupBy)) pProperties.Kl("GroupBy", groupBy);
+      if (!StringHelper.dr(item)) pProperties.Kl("Item", item);
+      if (!StringHelper.dr(memo)) pProperties.Kl("Memo", memo);
+      if (!StringHelper.dr(modDateMacro)) pProperties.Kl("ModDateMacro", modDateMacro);
+      if (!StringHelper.dr(numPeriods)) pProperties.Kl("NumPeriods", numPeriods);
+      if (!StringHelper.dr(pastDue)) pProperties.Kl("PastDue", pastDue);
+      if (!StringHelper.dr(paymentMethod)) pProperties.Kl("PaymentMethod", paymentMethod);
+      if (!StringHelper.dr(printed)) pProperties.Kl("Printed", printed);
+      if (!StringHelper.dr(reportDate)) pProperties.Kl("ReportDate", reportDate);
+      if (!StringHelper.dr(shipVia)) pProperties.Kl("ShipVia", shipVia);
+      if (!StringHelper.dr(sortBy)) pProperties.Kl("SortBy", sortBy);
+      if (!StringHelper.dr(sortOrder)) pProperties.Kl("SortOrder", sortOrder);
+      if (!StringHelper.dr(sourceAccount)) pProperties.Kl("SourceAccount", sourceAccount);
+      if (!StringHelper.dr(sourceAccountType)) pProperties.Kl("SourceAccountType", sourceAccountType);
+      if (!StringHelper.dr(startCreateDate)) pProperties.Kl("StartCreateDate", startCreateDate);
+      if (!StringHelper.dr(startDate)) pProperties.Kl("StartDate", startDate);
+      if (!StringHelper.dr(startDueDate)) pProperties.Kl("StartDueDate", startDueDate);
+      if (!StringHelper.dr(startModDate)) pProperties.Kl("StartModDate", startModDate);
+      if (!StringHelper.dr(summarizeColumnsBy)) pProperties.Kl("SummarizeColumnsBy", summarizeColumnsBy);
+      if (!StringHelper.dr(term)) pProperties.Kl("Term", term);
+      if (!StringHelper.dr(transactionType)) pProperties.Kl("TransactionType", transactionType);
+      if (!StringHelper.dr(vendor)) pProperties.Kl("Vendor", vendor);
+
+      // set operation specific inputs and outputs
+      pProperties.Kl("reporttype", pResource.nS("ReportType"));
+      pProperties.Kl("PushType", "columns");
+
+      ResultRow[] columnsResult = ((IRequestHandler)pTable).xg(new QuickBooksReport(), pProperties);
+      if (columnsResult == null || columnsResult.Length == 0)
+        throw SettingsLookup.CreateService("500", "A problem was encountered while creating the report schema. Unable to retrieve column metadata.", new object[0]);
+
+      // create the new schema file
+      SchemaXmlBuilder schema = new SchemaXmlBuilder();
+      schema.cV("");
+
+      // create the info section
+      schema.cV("  <rsb:info title=\"" + SecurityElement.Escape(reportName) + "\" description=\"" + SecurityElement.Escape(reportDescription) + ".\">\r\n");
+
+      // create attributes from columns
+      String attribute = "    ";
+      NodeList<String> columnNames = new NodeList<String>();
+      for (int i = 0; i < columnsResult[0].ci("columnname"); i++) {
+        string colName = columnsResult[0].KD("columnname", i).ToString();
+        string colType = columnsResult[0].KD("columntype", i).ToString();
+
+        colName = GetUniqueName(columnNames, colName);
+        columnNames.Add(colName);
+        string type = "string";
+
+        if (colType.Equals("Money"))
+          type = "double";
+        string colNameXml = SecurityElement.Escape(colName);
+        string colTypeXml = SecurityElement.Escape(colType);
+        schema.cV(attribute + "<attr name=\"" + colNameXml + "\" xs:type=\"" + type + "\" readonly=\"true\" desc=\"A column for " + colNameXml + " containing " + colTypeXml + " data.\" />\r\n");
+      }
+      schema.cV("\r\n");
+
+
+      #region Create Input Definitions for Summary Reports
+
+      if ((reportType.Equals("AgedPayables")
+  || reportType.Equals("AgedReceivables")
+  || reportType.Equals("BalanceSheet")
+  || reportType.Equals("CashFlow")
+  || reportType.Equals("ClassSales")
+  || reportType.Equals("CustomerBalance")
+  || reportType.Equals("CustomerIncome")
+  || reportType.Equals("CustomerSales")
+  || reportType.Equals("DepartmentSales")
+  || reportType.Equals("ItemSales")
+  || reportType.Equals("InventoryValuationSummary")
+  || reportType.Equals("ProfitAndLoss")
+  || reportType.Equals("TrialBalance")
+  || reportType.Equals("VendorBalance")
+  || reportType.Equals("VendorExpenses"))) {
+        //DateMacro
+        schema.cV(CreateInput(attribute + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
+        if (reportType.Equals("BalanceSheet")
+  || reportType.Equals("CashFlow")
+  || reportType.Equals("ClassSales")
+  || reportType.Equals("CustomerIncome")
+  || reportType.Equals("CustomerSales")
+  || reportType.Equals("DepartmentSales")
+  || reportType.Equals("ItemSales")
+  || reportType.Equals("ProfitAndLoss")
+  || reportType.Equals("TrialBalance")
+  || reportType.Equals("VendorExpenses")) {
+          //StartDate
+          schema.cV(CreateInput(attribute + "<input name=\"StartDate\"                  desc=\"The startdate of the report. StartDate must be less than EndDate.\" {0}/>\r\n", startDate));
+          //EndDate
+          schema.cV(CreateInput(attribute + "<input name=\"EndDate\"                    desc=\"The enddate of the report. EndDate must be greater than StartDate.\" {0}/>\r\n", endDate));
+        }
+        if (reportType.Equals("AgedPayables")
+    || reportType.Equals("AgedReceivables")
+    || reportType.Equals("CustomerBalance")
+    || reportType.Equals("InventoryValuationSummary")
+    || reportType.Equals("VendorBalance")) {
+          //ReportDate
+          schema.cV(CreateInput(attribute + "<input name=\"ReportDate\"                 desc=\"Start date to use for the report.\" {0}/>\r\n", reportDate));
+        }
+        if (reportType.Equals("BalanceSheet")
+    || reportType.Equals("ClassSales")
+    || reportType.Equals("CustomerBalance")
+    || reportType.Equals("CustomerIncome")
+    || reportType.Equals("CustomerSales")
+    || reportType.Equals("DepartmentSales")
+    || reportType.Equals("ItemSales")
+    || reportType.Equals("ProfitAndLoss")
+    || reportType.Equals("TrialBalance")
+    || reportType.Equals("VendorBalance")) {
+          //AccountingMethod
+          schema.cV(CreateInput(attribute + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
+        }
+        if (reportType.Equals("AgedPayables")
+    || reportType.Equals("AgedReceivables")
+    || reportType.Equals("BalanceSheet")
+    || reportType.Equals("CashFlow")
+    || reportType.Equals("ClassSales")
+    || reportType.Equals("CustomerIncome")
+    || reportType.Equals("DepartmentSales")
+    || reportType.Equals("ItemSales")
+    || reportType.Equals("ProfitAndLoss")
+    || reportType.Equals("VendorExpenses")) {
+          //Customer
+          schema.cV(CreateInput(attribute + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list of one or more Customer IDs.\" {0}/>\r\n", customer));
+          //Department
+          schema.cV(CreateInput(attribute + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list of one or more Department IDs.\" {0}/>\r\n", department));
+        }
+        if (reportType.Equals("AgedPayables")
+    || reportType.Equals("BalanceSheet")
+    || reportType.Equals("CashFlow")
+    || reportType.Equals("CustomerBalance")
+    || reportType.Equals("CustomerIncome")
+    || reportType.Equals("ProfitAndLoss")
+    || reportType.Equals("VendorBalance")
+    || reportType.Equals("VendorExpenses")) {
+          //Vendor
+          schema.cV(CreateInput(attribute + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list of one or more Vendor IDs.\" {0}/>\r\n", vendor));
+        }
+        if (reportType.Equals("BalanceSheet")
+    || reportType.Equals("CashFlow")
+    || reportType.Equals("ClassSales")
+    || reportType.Equals("CustomerIncome")
+    || reportType.Equals("DepartmentSales")
+    || reportType.Equals("ItemSales")
+    || reportType.Equals("ProfitAndLoss")
+    || reportType.Equals("VendorExpenses")) {
+          //Class
+          schema.cV(CreateInput(attribute + "<input name=\"Class\"                      desc=\"Filters report contents to include information for specified classes if so configured in the company file. This is a comma separated list of one or more Class IDs.\" {0}/>\r\n", class_));
+        }
+        if (reportType.Equals("AgedPayables")
+    || reportType.Equals("BalanceSheet")
+    || reportType.Equals("CashFlow")
+    || reportType.Equals("ClassSales")
+    || reportType.Equals("CustomerBalance")
+    || reportType.Equals("CustomerIncome")
+    || reportType.Equals("DepartmentSales")
+    || reportType.Equals("ItemSales")
+    || reportType.Equals("InventoryValuationSummary")
+    || reportType.Equals("ProfitAndLoss")) {
+          //Item
+          schema.cV(CreateInput(attribute + "<input name=\"Item\"                       desc=\"Filters report contents to include information for specified items. This is a comma separated list of one or more Item IDs.\" {0}/>\r\n", item));
+        }
+        if (reportType.Equals("CustomerIncome")) {
+          //Term
+          schema.cV(CreateInput(attribute + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list of one or more Term IDs.\" {0}/>\r\n", term));
+        }
+        if (reportType.Equals("ItemSales")) {
+          //StartDueDate
+          schema.cV(CreateInput(attribute + "<input name=\"StartDueDate\"               desc=\"The startdate of which receivables are due. StartDueDate must be less than EndDueDate.\" {0}/>\r\n", startDueDate));
+          //EndDueDate
+          schema.cV(CreateInput(attribute + "<input name=\"EndDueDate\"                 desc=\"The enddate in which receivables are due. EndDueDate must be greater than StartDueDate.\" {0}/>\r\n", endDueDate));
+        }
+        if (reportType.Equals("AgedPayables")
+    || reportType.Equals("AgedReceivables")) {
+          //AgingMethod
+          schema.cV(CreateInput(attribute + "<input name=\"AgingMethod\"                desc=\"The date upon which aging is determined.\" values=\"Report_Date,Current\" {0}/>\r\n", agingMethod));
+          //NumPeriods
+          schema.cV(CreateInput(attribute + "<input name=\"NumPeriods\"                 desc=\"The number of periods to be shown in the report.\" {0}/>\r\n", numPeriods));
+        }
+        if (reportType.Equals("CustomerBalance")) {
+          //ARPaid
+          schema.cV(CreateInput(attribute + "<input name=\"ARPaid\"                     desc=\"The accounts receivable paid status.\" values=\"All,Paid,Unpaid\" {0}/>\r\n", ARPaid));
+        }
+        if (reportType.Equals("VendorBalance")) {
+          //APPaid
+          schema.cV(CreateInput(attribute + "<input name=\"APPaid\"                     desc=\"The status of the balance.\" values=\"Paid,Unpaid,All\"  {0}/>\r\n", APPaid));
+        }
+      }
+    #endregion
+      #region Create Input Definitions for Detail Reports
+      else {
+        if (reportType.Equals("AgedPayableDetail")
+  || reportType.Equals("AgedReceivableDetail")
+  || reportType.Equals("VendorBalanceDetail")
+  || reportType.Equals("CustomerBalanceDetail")) {
+          //StartDueDate
+          schema.cV(CreateInput(attribute + "<input name=\"StartDueDate\"               desc=\"The startdate of which receivables are due. StartDueDate must be less than EndDueDate.\" {0}/>\r\n", startDueDate));
+          //EndDueDate
+          schema.cV(CreateInput(attribute + "<input name=\"EndDueDate\"                 desc=\"The enddate in which receivables are due. EndDueDate must be greater than StartDueDate.\" {0}/>\r\n", endDueDate));
+          //ReportDate
+          schema.cV(CreateInput(attribute + "<input name=\"ReportDate\"                 desc=\"Start date to use for the report.\" {0}/>\r\n", reportDate));
+          if (reportType.Equals("VendorBalanceDetail")) {
+            //AccountingMethod
+            schema.cV(CreateInput(attribute + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
+            //APPaid
+            schema.cV(CreateInput(attribute + "<input name=\"APPaid\"                     desc=\"The status of the balance.\" values=\"Paid,Unpaid,All\"  {0}/>\r\n", APPaid));
+            //DateMacro
+            schema.cV(CreateInput(attribute + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
+            //Department
+            schema.cV(CreateInput(attribute + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list of one or more Department IDs.\" {0}/>\r\n", department));
+            //DueDateMacro
+            schema.cV(CreateInput(attribute + "<input name=\"DueDateMacro\"               desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dueDateMacro));
+            //SortBy
+            schema.cV(CreateInput(attribute + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
+            //SortOrder
+            schema.cV(CreateInput(attribute + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
+            //Term
+            schema.cV(CreateInput(attribute + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list of one or more Term IDs.\" {0}/>\r\n", term));
+            //Vendor
+            schema.cV(CreateInput(attribute + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list of one or more Vendor IDs.\" {0}/>\r\n", vendor));
+          }
+          else if (reportType.Equals("CustomerBalanceDetail")) {
+            //AgingMethod
+            schema.cV(CreateInput(attribute + "<input name=\"AgingMethod\"                desc=\"The date upon which aging is determined.\" values=\"Report_Date,Current\" {0}/>\r\n", agingMethod));
+            //ARPaid
+            schema.cV(CreateInput(attribute + "<input name=\"ARPaid\"                     desc=\"The accounts receivable paid status.\" values=\"All,Paid,Unpaid\" {0}/>\r\n", ARPaid));
+            //Customer
+            schema.cV(CreateInput(attribute + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list of one or more Customer IDs.\" {0}/>\r\n", customer));
+            //Department
+            schema.cV(CreateInput(attribute + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list of one or more Department IDs.\" {0}/>\r\n", department));
+            //ShipVia
+            schema.cV(CreateInput(attribute + "<input name=\"ShipVia\"                    desc=\"Filter by the shipping method as specified in Invoice's ShipMethodRef. This is the name of the shipping method.\" {0}/>\r\n", shipVia));
+            //SortBy
+            schema.cV(CreateInput(attribute + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
+            //SortOrder
+            schema.cV(CreateInput(attribute + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
+            //Term
+            schema.cV(CreateInput(attribute + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list of one or more Term IDs.\" {0}/>\r\n", term));
+          }
+          else if (reportType.Equals("AgedReceivableDetail")) {
+            //AgingPeriod
+            schema.cV(CreateInput(attribute + "<input name=\"AgingPeriod\"                desc=\"The number of days in the aging period.\" {0}/>\r\n", agingPeriod));
+            //AgingMethod
+            schema.cV(CreateInput(attribute + "<input name=\"AgingMethod\"                desc=\"The date upon which aging is determined.\" values=\"Report_Date,Current\" {0}/>\r\n", agingMethod));
+            //Customer
+            schema.cV(CreateInput(attribute + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list of one or more Customer IDs.\" {0}/>\r\n", customer));
+            //NumPeriods
+            schema.cV(CreateInput(attribute + "<input name=\"NumPeriods\"                 desc=\"The number of periods to be shown in the report.\" {0}/>\r\n", numPeriods));
+            //PastDue
+            schema.cV(CreateInput(attribute + "<input name=\"PastDue\"                    desc=\"Filters report contents based on minimum days past due.\" {0}/>\r\n", pastDue));
+            //ShipVia
+            schema.cV(CreateInput(attribute + "<input name=\"ShipVia\"                    desc=\"Filter by the shipping method as specified in Invoice's ShipMethodRef. This is the name of the shipping method.\" {0}/>\r\n", shipVia));
+            //Term
+            schema.cV(CreateInput(attribute + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list of one or more Term IDs.\" {0}/>\r\n", term));
+          }
+          else if (reportType.Equals("AgedPayableDetail")) {
+            //AccountingMethod
+            schema.cV(CreateInput(attribute + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
+            //AgingPeriod
+            schema.cV(CreateInput(attribute + "<input name=\"AgingPeriod\"                desc=\"The number of days in the aging period.\" {0}/>\r\n", agingPeriod));
+            //NumPeriods
+            schema.cV(CreateInput(attribute + "<input name=\"NumPeriods\"                 desc=\"The number of periods to be shown in the report.\" {0}/>\r\n", numPeriods));
+            //PastDue
+            schema.cV(CreateInput(attribute + "<input name=\"PastDue\"                    desc=\"Filters report contents based on minimum days past due.\" {0}/>\r\n", pastDue));
+            //ShipVia
+            schema.cV(CreateInput(attribute + "<input name=\"ShipVia\"                    desc=\"Filter by the shipping method as specified in Invoice's ShipMethodRef. This is the name of the shipping method.\" {0}/>\r\n", shipVia));
+            //Term
+            schema.cV(CreateInput(attribute + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list of one or more Term IDs.\" {0}/>\r\n", term));
+            //Vendor
+            schema.cV(CreateInput(attribute + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list of one or more Vendor IDs.\" {0}/>\r\n", vendor));
+          }
+        }
+
+        if (reportType.Equals("ProfitAndLossDetail")
+  || reportType.Equals("GeneralLedger")
+  || reportType.Equals("TransactionList")) {
+          //StartDate
+          schema.cV(CreateInput(attribute + "<input name=\"StartDate\"                  desc=\"The startdate of the report. StartDate must be less than EndDate.\" {0}/>\r\n", startDate));
+          //EndDate
+          schema.cV(CreateInput(attribute + "<input name=\"EndDate\"                    desc=\"The enddate of the report. EndDate must be greater than StartDate.\" {0}/>\r\n", endDate));
+          //DateMacro
+          schema.cV(CreateInput(attribute + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
+          //AccountingMethod
+          schema.cV(CreateInput(attribute + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
+          //SourceAccountType
+          schema.cV(CreateInput(attribute + "<input name=\"SourceAccountType\"          desc=\"Account type from which transactions are included in the report. This is a comma separated list and may include: Bank,AccountsReceivable,OtherCurrentAsset,FixedAsset,OtherAsset,AccountsPayable,CreditCard,OtherCurrentLiability,LongTermLiability,Equity,Income,CostOfGoodsSold,Expense,OtherIncome,OtherExpense," +
+  "NonPosting.\" {0}/>\r\n", sourceAccountType));
+          //SortBy
+          schema.cV(CreateInput(attribute + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
+          //SortOrder
+          schema.cV(CreateInput(attribute + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
+          //Customer
+          schema.cV(CreateInput(attribute + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list of one or more Customer IDs.\" {0}/>\r\n", customer));
+          //Vendor
+          schema.cV(CreateInput(attribute + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list of one or more Vendor IDs.\" {0}/>\r\n", vendor));
+          //Class
+          schema.cV(CreateInput(attribute + "<input name=\"Class\"                      desc=\"Filters report contents to include information for specified classes if so configured in the company file. This is a comma separated list of one or more Class IDs.\" {0}/>\r\n", class_));
+          //Department
+          schema.cV(CreateInput(attribute + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list of one or more Department IDs.\" {0}/>\r\n", department));
+
+          if (reportType.Equals("ProfitAndLossDetail")) {
+            //Account
+            schema.cV(CreateInput(attribute + "<input name=\"Account\"                    desc=\"Filters report contents to include information for specified accounts. This is a comma separated list of one or more Item IDs.\" {0}/>\r\n", account));
+            //AccountType
+            schema.cV(CreateInput(attribute + "<input name=\"AccountType\"                desc=\"Account type from which transactions are included in the report. This is a comma separated list including: Bank, AccountsReceivable, OtherCurrentAsset, FixedAsset, OtherAsset, AccountsPayable, CreditCard, OtherCurrentLiability, LongTermLiability, Equity, Income, CostOfGoodsSold, Expense, OtherIncome, OtherExpense, NonPosting.\" {0}/>\r\n", accountType));
+            //Employee
+            schema.cV(CreateInput(attribute + "<input name=\"Employee\"                   desc=\"Filters report contents to include information for specified employees. This is a comma separated list of one or more Item IDs.\" {0}/>\r\n", employee));
+            //PaymentMethod
+            schema.cV(CreateInput(attribute + "<input name=\"PaymentMethod\"              desc=\"Filter report contents based on payment method. This is a comma separated list including: Cash, Check, Dinners Club, AmericanExpress, Discover, MasterCard, Visa.\" {0}/>\r\n", paymentMethod));
+          }
+
+          else if (reportType.Equals("GeneralLedger")) {
+            //Account
+            schema.cV(CreateInput(attribute + "<input name=\"Account\"                    desc=\"Filters report contents to include information for specified accounts. This is a comma separated list of one or more Item IDs.\" {0}/>\r\n", account));
+            //AccountType
+            schema.cV(CreateInput(attribute + "<input name=\"AccountType\"                desc=\"Account type from which transactions are included in the report. This is a comma separated list including: Bank, AccountsReceivable, OtherCurrentAsset, FixedAsset, OtherAsset, AccountsPayable, CreditCard, OtherCurrentLiability, LongTermLiability, Equity, Income, CostOfGoodsSold, Expense, OtherIncome, OtherExpense, NonPosting.\" {0}/>\r\n", accountType));
+            //SourceAccount
+            schema.cV(CreateInput(attribute + "<input name=\"SourceAccount\"              desc=\"Filters report contents to include information for specified accounts. This is a comma separated list of one or more Account IDs.\" {0}/>\r\n", sourceAccount));
+          }
+          else if (reportType.Equals("TransactionList")) {
+            //APPaid
+            schema.cV(CreateInput(attribute + "<input name=\"APPaid\"                     desc=\"The status of the balance.\" values=\"Paid,Unpaid,All\"  {0}/>\r\n", APPaid));
+            //ARPaid
+            schema.cV(CreateInput(attribute + "<input name=\"ARPaid\"                     desc=\"The accounts receivable paid status.\" values=\"All,Paid,Unpaid\" {0}/>\r\n", ARPaid));
+            //BothAmount
+            schema.cV(CreateInput(attribute + "<input name=\"BothAmount\"                 desc=\"Filters report contents to include information for specified transaction amount.\" {0}/>\r\n", bothAmount));
+            //Cleared
+            schema.cV(CreateInput(attribute + "<input name=\"Cleared\"                    desc=\"Filters report contents to include information for specified check status.\" values=\"Cleared,Uncleared,Reconciled,Deposited\" {0}/>\r\n", cleared));
+            //CreateDateMacro
+            schema.cV(CreateInput(attribute + "<input name=\"CreateDateMacro\"            desc=\"A predefined account create date range. Use this if you want the report to cover a standard date range when accounts were created. Otherwise, use the StartCreateDate and EndCreateDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", createDateMacro));
+            //DocNum
+            schema.cV(CreateInput(attribute + "<input name=\"DocNum\"                     desc=\"Filters report contents to include information for specified transaction number, as found in the docnum parameter of the transaction object\" {0}/>\r\n", docNum));
+            //DueDateMacro
+            schema.cV(CreateInput(attribute + "<input name=\"DueDateMacro\"               desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dueDateMacro));
+            //GroupBy
+            schema.cV(CreateInput(attribute + "<input name=\"GroupBy\"                    desc=\"The field in the transaction by which to group results.\" values=\"Name, Account, Transaction Type, Customer, Vendor, Employee, Location, Payment Method, Day, Week, Month, Quarter, Year, None\" {0}/>\r\n", groupBy));
+            //Item
+            schema.cV(CreateInput(attribute + "<input name=\"Item\"                       desc=\"Filters report contents to include information for specified items. This is a comma separated list of one or more Item IDs.\" {0}/>\r\n", item));
+            //Memo
+            schema.cV(CreateInput(attribute + "<input name=\"Memo\"                       desc=\"Filters report contents to include information for specified memo. One or more comma separated memo IDs\" {0}/>\r\n", memo));
+            //ModDateMacro
+            schema.cV(CreateInput(attribute + "<input name=\"ModDateMacro\"               desc=\"A predefined report account modification date range. Use if you want the report to cover a standard report date range when accounts were modified; otherwise, use the StartModDate and EndModDate to cover an explicit report date range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", modDateMacro));
+            //PaymentMethod
+            schema.cV(CreateInput(attribute + "<input name=\"PaymentMethod\"              desc=\"Filter report contents based on payment method. This is a comma separated list including: Cash, Check, Dinners Club, AmericanExpress, Discover, MasterCard, Visa.\" {0}/>\r\n", paymentMethod));
+            //Printed
+            schema.cV(CreateInput(attribute + "<input name=\"Printed\"                    desc=\"Filters report contents based on whether checks are printed or not.\" values=\"All,Printed,To_be_printed\" {0}/>\r\n", printed));
+            //StartCreateDate
+            schema.cV(CreateInput(attribute + "<input name=\"StartCreateDate\"            desc=\"The startcreatedate of account creation to include in the report. StartCreateDate must be less than EndCreateDate.\" {0}/>\r\n", startCreateDate));
+            //EndCreateDate
+            schema.cV(CreateInput(attribute + "<input name=\"EndCreateDate\"              desc=\"The endcreatedate account creation to include in the report. EndCreateDate must be greater than StartCreateDate.\" {0}/>\r\n", endCreateDate));
+            //StartDueDate
+            schema.cV(CreateInput(attribute + "<input name=\"StartDueDate\"               desc=\"The startdate of which receivables are due. StartDueDate must be less than EndDueDate.\" {0}/>\r\n", startDueDate));
+            //EndDueDate
+            schema.cV(CreateInput(attribute + "<input name=\"EndDueDate\"                 desc=\"The enddate in which receivables are due. EndDueDate must be greater than StartDueDate.\" {0}/>\r\n", endDueDate));
+            //StartModDate
+            schema.cV(CreateInput(attribute + "<input name=\"StartModDate\"               desc=\"The startdate of which accounts were modified. StartModDate must be less than EndModDate.\" {0}/>\r\n", startModDate));
+            //EndModDate
+            schema.cV(CreateInput(attribute + "<input name=\"EndModDate\"                 desc=\"The enddate of which accounts were modified. EndModDate must be greater than StartModDate.\" {0}/>\r\n", endModDate));
+            //Term
+            schema.cV(CreateInput(attribute + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list of one or more Term IDs.\" {0}/>\r\n", term));
+            //TransactionType
+            schema.cV(CreateInput(attribute + "<input name=\"TransactionType\"            desc=\"Filters report based on transaction type.\" values=\"CreditCardCharge,Check,Invoice,ReceivePayment,JournalEntry,Bill,CreditCardCredit,VendorCredit,Credit,BillPaymentCheck,BillPaymentCreditCard,Charge,Transfer,Deposit,Statement,BillableCharge,TimeActivity,CashPurchase,SalesReceipt,CreditMemo,CreditRefund,Estimate,InventoryQuantityAdjustment,PurchaseOrder,GlobalTaxPayment,GlobalTaxAdjustment,Service Tax Refund,Service Tax Gross Adjustment,Service Tax Reversal,Service Tax Defer,Service Tax Partial Utilisation\" {0}/>\r\n", transactionType));
+          }
+        }
+      }
+      #endregion
+      // start the rest of schema
+      schema.cV("\r\n");
+      schema.cV("  </rsb:info>\r\n");
+      schema.cV("\r\n");
+      schema.cV("  <!-- Table specific information -->\r\n");
+      schema.cV("  <rsb:set attr=\"reporttype\" value=\"" + SecurityElement.Escape(reportType) + "\"/>\r\n");
+      schema.cV("\r\n");
+      schema.cV("<!-- Operation definitions -->\r\n");
+      schema.cV("<rsb:script method=\"GET\">\r\n");
+      schema.cV("\r\n");
+      if (!StringHelper.dr(columns)) {
+        schema.cV("  <rsb:set attr=\"_input.Columns\" value=\"" + SecurityElement.Escape(columns) + "\"/>\r\n");
+      }
+      if (!StringHelper.dr(summarizeColumnsBy)) {
+        schema.cV("  <rsb:set attr=\"_input.SummarizeColumnsBy\" value=\"" + SecurityElement.Escape(summarizeColumnsBy) + "\"/>\r\n");
+      }
+      schema.cV("  <rsb:call op=\"quickbooksonlineadoOnlineExecuteReport\">\r\n");
+      int count = 0;
+      for (int i = 0; i < columnsResult[0].ci("columnname"); i++) {
+        schema.cV("    <rsb:set attr=\"" + SecurityElement.Escape(columnsResult[0].KD("columnname", i).ToString()) + "\" value=\"[ColumnValue" + (count + 1) + " | def()]\" />\r\n");
+        count++;
+      }
+      schema.cV("    <rsb:push />\r\n");
+      schema.cV("  </rsb:call>\r\n");
+      schema.cV("</rsb:script>\r\n");
+
+      schema.cV("\r\n");
+      schema.cV("</rsb:script>");
+
+      // write schema to file
+      StringHelper.s(pTable, schema.ToString(), rsdFileName, false);
+
+      // return success and the number of columns
+      pTable.xR("result", "success");
+      pTable.xR("schemafile", schemaLocation);
+      pTable.xR("columns", columnsResult[0].ci("columnname") + "");
+      pTable.xf("Schema: " + reportName + ".rsd", "The schema " + schemaLocation + " was created.");
+    }
+
+    private string GetUniqueName(NodeList<String> list, string name) {
+      string lowerName = name.ToLower();
+      string postfix = "";
+      int number = 1;
+
+      // continue when the column name already exists
+      while (list.Contains(lowerName + postfix)) {
+        number++;
+        postfix = number + "";
+      }
+      return name + postfix;
+    }
+
+    #region IOperation Members
+
+    public string A() {
+      SchemaXmlBuilder sb = new SchemaXmlBuilder();
+      sb.cV("<rsb:info                     desc='Searches for an entity in QuickBooks given an object type and entity name.'>");
+      sb.cV("<input name='reportname'      desc='The name of the report to execute.' />");
+      sb.cV("<input name='reporttype'      desc='The type of the report to execute.' />");
+      sb.cV("<input name='*'               desc='Inputs may vary for various operations.' />");
+      sb.cV("<output name='*'              desc='Entities may be returned with many values.' />");
+      sb.cV("</rsb:info>");
+      string strret = sb.ToString();
+      return strret;
+    }
+
+    #endregion
+    private string CreateInput(string input, String value) {
+      if (!StringHelper.dr(value)) {
+        input = String.Format(input, "default=\"" + SecurityElement.Escape(value) + "\"");
+      }
+      else {
+        input = String.Format(input, "");
+      }
+      return input;
+    }
+  }
+}

@@ -1,0 +1,6 @@
+''' <summary>
+''' Holds no code, and the designer adds no controls to this form.
+''' </summary>
+Public Class FrmIATCountryCodes
+
+End Class

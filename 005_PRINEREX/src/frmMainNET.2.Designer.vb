@@ -1,0 +1,57 @@
+Partial Class frmMainNET
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents ImportToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MatchingToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SitesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReportsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TransmitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ControlPanelToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TransactionsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TransactionsCTXEDIToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CustomersEmpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ACHFileIncludingReturnFilesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReturnFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ACHFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PeriodListToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ColumnMappingTemplateImportToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CustomImportMenuSetupToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents ReconciliationToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection1ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection2ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection3ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection4ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection5ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection6ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection7ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection8ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection9ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection10ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection11ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection12ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection13ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection14ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection15ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection16ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection17ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection18ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection19ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Selection20ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UltraButton1 As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents ReportsToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TransmitToBankToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReTransmitAFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EmailToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MarkUnmarkToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SendToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SetupEmailToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TransmitOptionsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator16 As System.Windows.Forms.ToolStripSeparator
+End Class

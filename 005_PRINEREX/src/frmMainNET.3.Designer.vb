@@ -1,0 +1,53 @@
+Partial Class frmMainNET
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents HelpTopicsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UserManualToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EnterLicenseCodesToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OrderingInformationToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LicenseAgreementEULAToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ManualMatchingToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SystemMatchingAutomaticTransactionMatchingToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator17 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents UnmatchRecordsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator18 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MatchHistoricalRecordsToTheReserveToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AddEditSitesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator19 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SiteSetupToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpProvider1 As System.Windows.Forms.HelpProvider
+    Friend WithEvents mnuFileACHSetup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuImportBank As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuImportGLData As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClassicReportingToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReconciliationReportToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StPeriodOutOfBalanceWizardToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UltraDesktopAlertMAIN As Infragistics.Win.Misc.UltraDesktopAlert
+    Friend WithEvents CP2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CP2TestToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GLENNToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents JOHNToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SplitContainer2 As System.Windows.Forms.SplitContainer
+    Friend WithEvents UGAlert As Infragistics.Win.Misc.UltraDesktopAlert
+    Friend WithEvents UGALERTOPENToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UGALERTCLOSEToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReportingGridVersionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ABANumbersToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MatchingOptionsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BackupRestoreToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RestoreToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AUTOREPORTToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SSHGENToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SSHTRANSMITToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DownloadAndUpdateToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ManualUpdateToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClassicHelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents JKSecurityToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SecurityAdministrationToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ChangeUserPasswordToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TestshowToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ConsolidateToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UnimportableNotificationToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExportUnimportableToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,60 @@
+Partial Class frmQuickBooksOnline
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents UltraTabPageControl9 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents SplitContainer8 As System.Windows.Forms.SplitContainer
+    Friend WithEvents PictureBox5 As System.Windows.Forms.PictureBox
+    Friend WithEvents SplitContainer9 As System.Windows.Forms.SplitContainer
+    Friend WithEvents ToolStrip4 As System.Windows.Forms.ToolStrip
+    Friend WithEvents btnProfilesPrint As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton10 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnProfilesAdd As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnProfilesEdit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnProfilesRefresh2 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnProfilesRefreshUnused As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnProfilesExcel As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SplitContainer10 As System.Windows.Forms.SplitContainer
+    Friend WithEvents ugProfiles4 As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents UltraFormattedLinkLabel1 As Infragistics.Win.FormattedLinkLabel.UltraFormattedLinkLabel
+    Friend WithEvents UltraLabel3 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblProfilesSubText As System.Windows.Forms.Label
+    Friend WithEvents UltraTabPageControl10 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraPanel3 As Infragistics.Win.Misc.UltraPanel
+    Friend WithEvents lblACHFileSetup As System.Windows.Forms.Label
+    Friend WithEvents PictureBox6 As System.Windows.Forms.PictureBox
+    Friend WithEvents UltraLabel5 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraGroupBox2 As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents cmdACHFileSetup As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents lblImmediateDestination As System.Windows.Forms.Label
+    Friend WithEvents lblACHFileSetupInside As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents lblOriginID As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents txtImmediateOriginName As System.Windows.Forms.TextBox
+    Friend WithEvents txtImmediateOriginNumber As System.Windows.Forms.TextBox
+    Friend WithEvents txtDestination As System.Windows.Forms.TextBox
+    Friend WithEvents txtImmediateDestination As System.Windows.Forms.TextBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents UltraTabPageControl11 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraPanel4 As Infragistics.Win.Misc.UltraPanel
+    Friend WithEvents lblMultAccts As System.Windows.Forms.Label
+    Friend WithEvents UltraLabel6 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents PictureBox7 As System.Windows.Forms.PictureBox
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents lblHeaderMoreInfoOriginID As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents lblHeaderMoreInfoABA As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents lblMissingHeaderInfo As Infragistics.Win.FormattedLinkLabel.UltraFormattedLinkLabel
+    Friend WithEvents lblDoNotUseSampleAccount_ProfilesTab As Infragistics.Win.FormattedLinkLabel.UltraFormattedLinkLabel
+    Friend WithEvents lblDoNotUseSampleAccount_Setup As Infragistics.Win.FormattedLinkLabel.UltraFormattedLinkLabel
+    Friend WithEvents lblDoNOTusethisaccount As Infragistics.Win.FormattedLinkLabel.UltraFormattedLinkLabel
+    Friend WithEvents lblDisplayScrollBarsinAcctListing As Infragistics.Win.FormattedLinkLabel.UltraFormattedLinkLabel
+    Friend WithEvents cmdEncryptTest As Infragistics.Win.Misc.UltraButton
+
+    Public Event frmTransmitNET2 As frmTransmitNET2eventhandler
+End Class

@@ -1,0 +1,25 @@
+using System;
+using System.Security.Cryptography.X509Certificates;
+
+namespace App.Records
+{
+    /// <summary>
+    /// Thin named wrappers over the shared text-encoding helpers.
+    /// </summary>
+    sealed class EncodingHelper
+    {
+
+        public static byte[] GetBytes(String text, String encoding)
+        {
+
+            return EncodingHelper2.rd(text, encoding);
+        }
+
+        public static String GetString(byte[] data, String encoding)
+        {
+            return EncodingHelper2.rm(data, encoding);
+        }
+
+    }
+
+}
