@@ -446,9 +446,9 @@ namespace App.Records
                 // The exchange hash follows the negotiated method: SHA-256 only for the SHA-256
                 // group exchange, SHA-1 for every other one.
                 if (negotiatedKexAlgorithm.Equals(SshAlgorithms.DhGroupExchangeSha256))
-                    all = CryptoHelper.g("SHA256");
+                    exchangeHashAlgorithm = CryptoHelper.g("SHA256");
                 else
-                    all = CryptoHelper.g("SHA1");
+                    exchangeHashAlgorithm = CryptoHelper.g("SHA1");
             }
             catch (CryptographicException ex)
             {

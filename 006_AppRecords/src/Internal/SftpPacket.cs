@@ -1,0 +1,108 @@
+using System;
+using System.Text;
+
+namespace App.Records {
+  /// <summary>
+  /// The SSH wire buffer (RFC 4251 data types): written forward, read forward from a position.
+  /// Despite its name it carries every SSH message (key exchange, authentication, channels) and the
+  /// SFTP packets inside channel data. The short names are those the transport calls.
+  /// </summary>
+  internal sealed class SftpPacket {
+    private byte[] buf;
+    private int count;
+    private int pos;
+
+    public SftpPacket() { buf = new byte[256]; }
+
+    public SftpPacket(byte[] data) { buf = data ?? new byte[0]; count = buf.Length; }
+
+    private void Ensure(int extra) {
+      if (count + extra <= buf.Length) return;
+      byte[] n = new byte[Math.Max(buf.Length * 2, count + extra)];
+      Array.Copy(buf, n, count);
+      buf = n;
+    }
+
+    private void Need(int n) {
+      if (pos + n > count || n < 0) throw new ProductException(1015, "SSH packet is shorter than its fields.");
+    }
+
+    // ---- writing ----
+    /// <summary>Writes a uint32.</summary>
+    public void rm(int value) { Ensure(4); EncodingHelper2.c((uint)value, buf, count, 4); count += 4; }
+    public void WriteInt(int value) { rm(value); }
+    public void WriteLong(long value) { Ensure(8); EncodingHelper2.c(value, buf, count, 8); count += 8; }
+    /// <summary>Writes a byte.</summary>
+    public void rP(byte value) { Ensure(1); buf[count++] = value; }
+    public void rv(byte value) { rP(value); }
+    public void WriteByte(byte value) { rP(value); }
+    /// <summary>Writes a boolean.</summary>
+    public void rk(bool value) { rP((byte)(value ? 1 : 0)); }
+    public void WriteBoolean(bool value) { rk(value); }
+    /// <summary>Writes raw bytes.</summary>
+    public void ru(byte[] data) { if (data != null) r(data, 0, data.Length); }
+    public void WriteRaw(byte[] data) { ru(data); }
+    /// <summary>Writes count raw bytes from offset.</summary>
+    public void r(byte[] data, int offset, int length) { Ensure(length); Array.Copy(data, offset, buf, count, length); count += length; }
+    /// <summary>Writes an SSH string from bytes (length, then bytes).</summary>
+    public void rL(byte[] data) { if (data == null) data = ProtocolConstants.ow; rm(data.Length); ru(data); }
+    public void WriteBlob(byte[] data) { rL(data); }
+    /// <summary>Writes an SSH string from part of an array.</summary>
+    public void u(byte[] data, int offset, int length) { rm(length); r(data, offset, length); }
+    /// <summary>Writes an SSH string in UTF-8.</summary>
+    public void rf(string text) { rL(Encoding.UTF8.GetBytes(text ?? "")); }
+    public void WriteString(string text) { rf(text); }
+    /// <summary>Writes an SSH string in the given charset.</summary>
+    public void s(string text, string charset) { rL(EncodingHelper2.rd(text ?? "", charset)); }
+    /// <summary>Writes count random bytes (the KEXINIT cookie).</summary>
+    public void rc(int length) { ru(CryptoHelper.f(length)); }
+
+    // ---- whole buffer ----
+    /// <summary>Length written.</summary>
+    public int rf() { return count; }
+    /// <summary>The backing array (may be longer than rf()).</summary>
+    public byte[] rb() { return buf; }
+    /// <summary>A copy of all bytes written.</summary>
+    public byte[] rs() { return EncodingHelper2.d(buf, 0, count); }
+    public byte[] ToArray() { return rs(); }
+    /// <summary>A copy of the bytes from offset to the end.</summary>
+    public byte[] rH(int offset) { return EncodingHelper2.d(buf, offset, count - offset); }
+    /// <summary>A copy of length bytes from offset.</summary>
+    public byte[] L(int offset, int length) { return EncodingHelper2.d(buf, offset, length); }
+    /// <summary>Copies length bytes from offset into dest at destOffset.</summary>
+    public void u(int offset, int length, byte[] dest, int destOffset) { Array.Copy(buf, offset, dest, destOffset, length); }
+    /// <summary>The byte at an absolute index.</summary>
+    public int y(int index) { return buf[index]; }
+
+    // ---- reading ----
+    /// <summary>Read position.</summary>
+    public int rL() { return pos; }
+    /// <summary>Steps over the message type byte.</summary>
+    public void ra() { Need(1); pos++; }
+    /// <summary>Skips bytes.</summary>
+    public void rb(int length) { Need(length); pos += length; }
+    public int Remaining() { return count - pos; }
+    public byte ReadByte() { Need(1); return buf[pos++]; }
+    /// <summary>Reads a uint32 as int.</summary>
+    public int rt() { return (int)rQ(4); }
+    public int ReadInt() { return rt(); }
+    /// <summary>Reads length bytes as an unsigned big-endian number.</summary>
+    public long rQ(int length) { Need(length); long v = EncodingHelper2.t(buf, pos, length); pos += length; return v; }
+    public long ReadLong() { return rQ(8); }
+    /// <summary>Reads a boolean.</summary>
+    public bool re() { return ReadByte() != 0; }
+    public bool ReadBoolean() { return re(); }
+    /// <summary>Reads an SSH string as bytes.</summary>
+    public byte[] rO() { int n = rt(); Need(n); byte[] r = EncodingHelper2.d(buf, pos, n); pos += n; return r; }
+    public byte[] ReadBlob() { return rO(); }
+    public byte[] ReadBytes() { return rO(); }
+    public byte[] ReadMpint() { return rO(); }
+    /// <summary>Reads an SSH string as UTF-8 text.</summary>
+    public string rj() { return Encoding.UTF8.GetString(rO()); }
+    public string ReadString() { return rj(); }
+    /// <summary>Reads an SSH string in the given charset.</summary>
+    public string re(string charset) { return EncodingHelper2.rm(rO(), charset); }
+    /// <summary>Reads count raw bytes.</summary>
+    public byte[] ReadRaw(int length) { Need(length); byte[] r = EncodingHelper2.d(buf, pos, length); pos += length; return r; }
+  }
+}
