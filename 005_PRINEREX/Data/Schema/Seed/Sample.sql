@@ -1,0 +1,23 @@
+-- Seed rows of the Sample account (applied after Schema.sql to the catalog 'Sample' and to Data\Sample.brd):
+-- the single settings rows, the current period, an administrator role and a few bank and GL transactions.
+INSERT INTO [tblPersistent] ([Text1]) VALUES ('Sample');
+INSERT INTO [tblPersistent2] ([fldPers2Long1]) VALUES (0);
+INSERT INTO [tblPersistent3] ([Name]) VALUES ('Sample');
+INSERT INTO [tblACH] ([fldCompanyName], [fldImmediateDestination], [fldDestination], [fldImmediateOriginName], [fldOriginatingDFI])
+VALUES ('SAMPLE COMPANY', '091000019', 'SAMPLE BANK', 'SAMPLE COMPANY', '09100001');
+INSERT INTO [tbllngperiod] ([fldlngperiod], [fldMonth]) VALUES (1, '2024-01-31 00:00:00');
+INSERT INTO [tblPeriods] ([Period], [Month], [Reconciled]) VALUES (1, '2024-01-31 00:00:00', 'No');
+INSERT INTO [tblAuditCounter] ([Audit]) VALUES (2);
+INSERT INTO [tblDisableFeature] ([fldRole], [Description], [fldGroupName], [fldGroupNumber]) VALUES ('Administrator', 'All features', 'Administrators', 1);
+INSERT INTO [tblDisableFeature] ([fldRole], [Description], [fldGroupName], [fldGroupNumber], [disablefeature3], [disablefeature5]) VALUES ('Clerk', 'No deletions or settings', 'Clerks', 2, 1, 1);
+INSERT INTO [tblMasterBoth] ([BankorGL], [Date], [CheckNumber], [Amount], [Description], [RecordType], [Audit], [Period], [PeriodMatch], [fldStatus], [ImportNo], [Site], [SiteAN], [dtPeriod])
+VALUES ('B', '2024-01-03 00:00:00', 1001, -250.00, 'Check 1001 Office Supply Co', 'Check', 1, 1, 1, 'Matched', 1, 1, 'MAIN', '2024-01-31 00:00:00'),
+       ('G', '2024-01-02 00:00:00', 1001, -250.00, 'Office Supply Co', 'Check', 1, 1, 1, 'Matched', 2, 1, 'MAIN', '2024-01-31 00:00:00'),
+       ('B', '2024-01-05 00:00:00', 0, 1200.00, 'Deposit', 'Deposit', 2, 1, 1, 'Matched', 1, 1, 'MAIN', '2024-01-31 00:00:00'),
+       ('G', '2024-01-05 00:00:00', 0, 1200.00, 'Customer deposit', 'Deposit', 2, 1, 1, 'Matched', 2, 1, 'MAIN', '2024-01-31 00:00:00'),
+       ('B', '2024-01-10 00:00:00', 1002, -75.50, 'Check 1002 City Utilities', 'Check', 0, 1, 0, 'Unmatched', 1, 2, 'WEST', '2024-01-31 00:00:00'),
+       ('G', '2024-01-12 00:00:00', 1003, -410.00, 'Rent', 'Check', 0, 1, 0, 'Unmatched', 2, 1, 'MAIN', '2024-01-31 00:00:00'),
+       ('B', '2024-01-20 00:00:00', 0, -12.00, 'Service charge', 'Bank Fee', 0, 1, 0, 'Unmatched', 1, 1, 'MAIN', '2024-01-31 00:00:00');
+INSERT INTO [tblImportLogBank] ([importno], [Date], [FileName], [ImportCount], [ImportAmount]) VALUES (1, '2024-01-31 00:00:00', 'bank.csv', 4, 862.50), (2, '2024-01-31 00:00:00', 'gl.csv', 3, 540.00);
+INSERT INTO [tblACHCEV] ([Description], [ACH_Routing_ABA], [ACH_Account], [ACH_CheckingorSavings], [ACH_PersonalorCorporate], [fldActive], [fldInternalStatus], [fldtaxformat], [fldRecurringAmount], [fldCEV_type])
+VALUES ('Sample Vendor', '091000019', '123456789', 'Checking', 'Corporate', 1, 0, 0, 100.00, 'Vendor');
