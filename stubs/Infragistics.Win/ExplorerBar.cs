@@ -6,6 +6,7 @@ using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
+using System.Linq;
 using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinExplorerBar
@@ -247,7 +248,7 @@ namespace Infragistics.Win.UltraWinExplorerBar
         {
             _dirty = false;
             _content.SuspendLayout();
-            foreach (Control c in _content.Controls) c.Dispose();
+            foreach (var c in _content.Controls.Cast<Control>().ToArray()) c.Dispose();
             _content.Controls.Clear();
             var bottom = new List<Control>();
             var selected = SelectedGroup;
@@ -267,7 +268,7 @@ namespace Infragistics.Win.UltraWinExplorerBar
                     if (group.Expanded) top.Add(MakeItemsPanel(group));
                 }
             }
-            // Docked controls lay out from the last added: add the bottom headers, then the top ones in reverse.
+            // Docked controls lay out from the last added inwards: the last added of each edge sits outermost.
             for (int i = 0; i < bottom.Count; i++) { bottom[i].Dock = DockStyle.Bottom; _content.Controls.Add(bottom[i]); }
             for (int i = top.Count - 1; i >= 0; i--)
             {

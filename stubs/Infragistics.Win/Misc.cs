@@ -70,11 +70,18 @@ namespace Infragistics.Win.Misc
                 Image = new Bitmap(Image, _imageSize);
         }
 
+        private Color _restBack, _restFore;
+        private Image _restImage;
+        private bool _saved;
+
+        /// <summary>Enters or leaves the hot/pressed state: what the button showed before comes back on leaving.</summary>
         private void SetState(ref bool flag, bool value, AppearanceHolder holder)
         {
-            if (flag == value || holder.Peek == null) { flag = value; return; }
+            if (flag == value) return;
             flag = value;
-            if (!value) { ResetBackColor(); ResetForeColor(); Image = null; }
+            if (value && holder.Peek == null) return;
+            if (value && !_saved) { _restBack = BackColor; _restFore = ForeColor; _restImage = Image; _saved = true; }
+            if (!_hotNow && !_pressedNow) { if (_saved) { BackColor = _restBack; ForeColor = _restFore; Image = _restImage; _saved = false; } return; }
             ApplyAppearances();
         }
 

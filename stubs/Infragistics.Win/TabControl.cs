@@ -156,7 +156,15 @@ namespace Infragistics.Win.UltraWinTabControl
         public UltraTab ActiveTab { get => _selected; set => SelectedTab = value; }
 
         public void BeginInit() => _initDepth++;
-        public void EndInit() { if (--_initDepth <= 0) { _initDepth = 0; TabsChanged(); } }
+        public void EndInit()
+        {
+            if (--_initDepth > 0) return;
+            _initDepth = 0;
+            // The first visible tab is selected as the form is built, without a SelectedTabChanged.
+            if (_selected == null || _selected.Control != this || !_selected.Visible)
+                _selected = Tabs.FirstOrDefault(t => t.Visible);
+            TabsChanged();
+        }
 
         private bool LeftTabs => _orientation == TabOrientation.LeftTop || _orientation == TabOrientation.LeftBottom;
 

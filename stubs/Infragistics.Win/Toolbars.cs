@@ -6,6 +6,7 @@ using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
+using System.Linq;
 using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinToolbars
@@ -489,7 +490,7 @@ namespace Infragistics.Win.UltraWinToolbars
         {
             if (_manager == null || _position != DockedPosition.Top) return;
             SuspendLayout();
-            foreach (Control c in Controls) c.Dispose();
+            foreach (var c in Controls.Cast<Control>().ToArray()) c.Dispose();
             Controls.Clear();
             _fileButton = null;
             var ribbon = _manager.Ribbon;
