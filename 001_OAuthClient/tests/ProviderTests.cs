@@ -1,0 +1,100 @@
+using System;
+using System.Data;
+using System.Data.CData.QuickBooksOnline;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Net.Sockets;
+using QuickBooksOnlineStandIn;
+using Xunit;
+
+namespace OAuthClient.Tests
+{
+	/// <summary>Starts the QuickBooks Online stand-in on a free 127.0.0.1 port with its data file.</summary>
+	public sealed class StandIn : IDisposable
+	{
+		public readonly int Port;
+		private readonly Server server;
+
+		public StandIn()
+		{
+			TcpListener probe = new TcpListener(IPAddress.Loopback, 0);
+			probe.Start();
+			Port = ((IPEndPoint)probe.LocalEndpoint).Port;
+			probe.Stop();
+			server = new Server(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "QuickBooksOnline.data.json"));
+			server.Start(Port);
+		}
+
+		public void Dispose() { server.Stop(); }
+	}
+
+	public class ProviderTests : IClassFixture<StandIn>
+	{
+		private readonly StandIn standIn;
+
+		public ProviderTests(StandIn standIn) { this.standIn = standIn; }
+
+		/// <summary>The connection settings the program builds, with the stand-in's address as the setting Other.</summary>
+		private string ConnectionString(string accessToken)
+		{
+			QuickBooksOnlineConnectionStringBuilder builder = new QuickBooksOnlineConnectionStringBuilder();
+			builder.OAuthClientId = "YOUR_OAUTH_CLIENT_ID";
+			builder.OAuthClientSecret = "YOUR_OAUTH_CLIENT_SECRET";
+			builder.OAuthVersion = "1.0";
+			builder.Offline = false;
+			builder.OAuthAccessToken = accessToken;
+			builder.OAuthAccessTokenSecret = "StandInAccessTokenSecret01";
+			builder.CompanyId = "123146096291789";
+			builder.Other = "BaseUrl=http://127.0.0.1:" + standIn.Port;
+			return builder.ToString();
+		}
+
+		[Fact]
+		public void ListsTheBankAccounts()
+		{
+			DataTable accounts = new DataTable();
+			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(ConnectionString("qyprdStandInAccessToken01")))
+			using (QuickBooksOnlineDataAdapter adapter = new QuickBooksOnlineDataAdapter("SELECT * FROM Accounts", connection))
+				adapter.Fill(accounts);
+
+			string[] banks = accounts.Rows.Cast<DataRow>().Where(r => (string)r["AccountType"] == "Bank").Select(r => r["Name"] + "=" + r["Id"]).ToArray();
+			Assert.Equal(new[] { "Checking=35", "Savings=36" }, banks);
+		}
+
+		[Fact]
+		public void ReadsPurchasesOfADateRangeForAnAccount()
+		{
+			// The program writes the dates as Visual Basic turns a Date into text, and the account as a parameter.
+			DateTime startDate = new DateTime(2026, 12, 1), endDate = new DateTime(2026, 12, 31);
+			string sql = "SELECT * FROM Purchases WHERE (TxnDate >= '" + startDate.ToString("M/d/yyyy") + "' and TxnDate <= '" + endDate.ToString("M/d/yyyy") + "') AND (AccountRef = @AccountRef)";
+			DataTable purchases = new DataTable();
+			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(ConnectionString("qyprdStandInAccessToken01")))
+			using (QuickBooksOnlineDataAdapter adapter = new QuickBooksOnlineDataAdapter(sql, connection))
+			{
+				adapter.SelectCommand.Parameters.Add(new QuickBooksOnlineParameter("@AccountRef", "35"));
+				adapter.Fill(purchases);
+			}
+
+			Assert.Equal(new[] { "102", "103" }, purchases.Rows.Cast<DataRow>().Select(r => (string)r["Id"]).OrderBy(s => s).ToArray());
+			DataRow rent = purchases.Rows.Cast<DataRow>().Single(r => (string)r["Id"] == "102");
+			Assert.Equal(900.00m, rent["TotalAmt"]);
+			Assert.Equal(new DateTime(2026, 12, 3), rent["TxnDate"]);
+			Assert.Equal("Main Street Properties", rent["EntityRef_Name"]);
+			Assert.Equal("Checking", rent["AccountRef_Name"]);
+		}
+
+		[Fact]
+		public void ReportsTheErrorTheServiceReturns()
+		{
+			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(ConnectionString("qyprdRevokedToken")))
+			using (QuickBooksOnlineDataAdapter adapter = new QuickBooksOnlineDataAdapter("SELECT * FROM Accounts", connection))
+			{
+				QuickBooksOnlineException error = Assert.Throws<QuickBooksOnlineException>(() => adapter.Fill(new DataTable()));
+				Assert.Equal("3200", error.Code);
+				Assert.Contains("AuthenticationFailed", error.Message);
+				Assert.Contains("The OAuth token is not valid.", error.Message);
+			}
+		}
+	}
+}
