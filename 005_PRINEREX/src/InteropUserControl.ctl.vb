@@ -237,7 +237,7 @@ Partial Public Class InteropUserControl
                     ' This report deletes nothing here; it only raises CEV and exits.
                     Case "Users-Accounts"
 
-37910:                  RaiseEvent CEV(0, "SHOWFIDELITYRELATIONSHIPS", "")
+37910:                  RaiseEvent CEVEvent(0, "SHOWFIDELITYRELATIONSHIPS", "")
 37915:                  Exit Sub
 
 
@@ -1090,7 +1090,7 @@ zdeletelogsection:
                                         Else
 
 40630:                                      If stgtext = "FENVIVIKMASTER" Then
-40635:                                          RaiseEvent CEV(ImportNumberToDelete, "DELETEIMPORT321", "")
+40635:                                          RaiseEvent CEVEvent(ImportNumberToDelete, "DELETEIMPORT321", "")
                                             End If
                                         End If
 

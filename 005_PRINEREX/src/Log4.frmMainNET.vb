@@ -157,7 +157,7 @@ Partial Public Class frmMainNET
     ''' values. No transaction wraps the statements, so a failure partway leaves the earlier ones
     ''' applied.
     ''' </summary>
-    Private Sub frmSQLConfigurationEventHandler(ByVal intSQLDatabase As Integer, ByVal strSQLServer As String, ByVal strSQLUserID As String, ByVal strSQLPwd As String, ByVal bolIsMSDE As Boolean, ByVal bolIsSQLAuth As Boolean) Handles frmSQLConfigurationNET2.frmSQLConfigurationEvent2
+    Private Sub frmSQLConfigurationEventHandler(ByVal intSQLDatabase As Integer, ByVal strSQLServer As String, ByVal strSQLUserID As String, ByVal strSQLPwd As String, ByVal bolIsMSDE As Boolean, ByVal bolIsSQLAuth As Boolean) Handles frmSQLConfigurationNET2.frmSQLConfigurationNET
         Dim strSQL As String
         Dim strPassword2 As String
         Dim cmdSQL As System.Data.OleDb.OleDbCommand
@@ -234,7 +234,7 @@ Partial Public Class frmMainNET
 
     ''' <summary>
     ''' Shows the configuration form modally. The settings are saved through its
-    ''' frmSQLConfigurationEvent2 event while the dialog is open, not after it returns.
+    ''' frmSQLConfigurationNET event while the dialog is open, not after it returns.
     ''' </summary>
     Public Sub StartSQLMigration()
 51480:  Try

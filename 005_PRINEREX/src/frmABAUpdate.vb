@@ -9,10 +9,10 @@ Imports System.IO
 ''' by intDatabase.
 ''' </summary>
 Public Class frmABAUpdate
-    Dim cnnaba As New OleDbConnection
-    Dim cmdaba As New OleDbCommand
-    Dim daaba As New OleDbDataAdapter
-    Dim cmdbld As New OleDbCommandBuilder
+    Dim cnnaba As OleDbConnection = JetObject(Of OleDbConnection)()
+    Dim cmdaba As OleDbCommand = JetObject(Of OleDbCommand)()
+    Dim daaba As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
+    Dim cmdbld As OleDbCommandBuilder = JetObject(Of OleDbCommandBuilder)()
 
     Dim cnnabasql As New SqlClient.SqlConnection
     Dim cmdabasql As New SqlClient.SqlCommand

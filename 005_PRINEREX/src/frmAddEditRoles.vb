@@ -11,7 +11,7 @@ Public Class frmAddEditRoles
     Dim strDataRoleName As String
 
     Dim cmdGetMaxGroupNumber As New SqlCommand
-    Dim cmdGetMaxGroupNumberBRD As New OleDbCommand
+    Dim cmdGetMaxGroupNumberBRD As OleDbCommand = JetObject(Of OleDbCommand)()
     ''' <summary>
     ''' A zero maximum is treated as an error. Otherwise the new role gets max + 1, for example max
     ''' 7 gives group number 8.

@@ -6,8 +6,8 @@ Public Class frmAddEditUsers
     Dim cmdGetListofRoles As New SqlCommand
     Dim daGetListofRoles As New SqlDataAdapter
     Dim dsGetListofRoles As New DataSet
-    Dim cmdGetListofRolesBRD As New OleDbCommand
-    Dim daGetListofRolesBRD As New OleDbDataAdapter
+    Dim cmdGetListofRolesBRD As OleDbCommand = JetObject(Of OleDbCommand)()
+    Dim daGetListofRolesBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
     Dim lngGroupNumber As Long
     Private Sub Label1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 

@@ -1,9 +1,9 @@
 Public Class frmBackupRestore
-    Dim cnnGetAccountListing As New OleDb.OleDbConnection()
-    Dim cmdGetAccountListing As New OleDb.OleDbCommand
-    Dim daGetAccountListing As New OleDb.OleDbDataAdapter
+    Dim cnnGetAccountListing As OleDb.OleDbConnection = JetObject(Of OleDb.OleDbConnection)()
+    Dim cmdGetAccountListing As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
+    Dim daGetAccountListing As OleDb.OleDbDataAdapter = JetObject(Of OleDb.OleDbDataAdapter)()
     Dim dsGetAccountListing As New DataSet
-    Dim cmdGetSqlExpressName As New OleDb.OleDbCommand
+    Dim cmdGetSqlExpressName As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
     Dim strSqlExpressName As String
     Dim cnnSqlExpressBackup As New SqlClient.SqlConnection
     Dim cmdSqlExpressBackup As New SqlClient.SqlCommand

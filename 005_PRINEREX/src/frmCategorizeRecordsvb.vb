@@ -17,9 +17,9 @@ Public Class frmCategorizeRecordsvb
     ''' </summary>
     Public Event frmcategorizerecordsvb As frmcategorizerecordsvbeventhandler
     Private cmdBankMaxOrder As New SqlCommand
-    Private cmdBankMaxOrderBRD As New OleDbCommand
+    Private cmdBankMaxOrderBRD As OleDbCommand = JetObject(Of OleDbCommand)()
     Private cmdGLMaxOrder As New SqlCommand
-    Private cmdGLMaxOrderBRD As New OleDbCommand
+    Private cmdGLMaxOrderBRD As OleDbCommand = JetObject(Of OleDbCommand)()
     ''' <summary>
     ''' Column list shared by both loaders. Load must set it before the first LoadBankCCGrid or
     ''' LoadGLCCGrid call, or the query would start at the WHERE clause. Every column named in the
@@ -36,20 +36,20 @@ Public Class frmCategorizeRecordsvb
     ''' state to the same row it was read from.
     ''' </summary>
     Dim rsttblPersistent2CategoryType As New ADODB.Recordset
-    Private cmdBankCatBRD As New OleDbCommand
-    Private daBankCatBRD As New OleDbDataAdapter
+    Private cmdBankCatBRD As OleDbCommand = JetObject(Of OleDbCommand)()
+    Private daBankCatBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
     Private dsBankCat As New DataSet
-    Private cmdGLCatBRD As New OleDbCommand
-    Private daGLCatBRD As New OleDbDataAdapter
+    Private cmdGLCatBRD As OleDbCommand = JetObject(Of OleDbCommand)()
+    Private daGLCatBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
     Private dsGLCat As New DataSet
-    Private cmdCCCatTypesBRD As New OleDbCommand
-    Private daCCCatTypesBRD As New OleDbDataAdapter
+    Private cmdCCCatTypesBRD As OleDbCommand = JetObject(Of OleDbCommand)()
+    Private daCCCatTypesBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
     Private dsCCCatTypes As New DataSet
     ''' <summary>
     ''' The command builders are recreated after every fill, so they always match the adapter's
     ''' current select text.
     ''' </summary>
-    Private cmdBuilderBankBRD As New OleDbCommandBuilder
+    Private cmdBuilderBankBRD As OleDbCommandBuilder = JetObject(Of OleDbCommandBuilder)()
     Private cmdBankCat As New SqlCommand
     Private cmdGLCat As New SqlCommand
     Private cmdCCCatTypes As New SqlCommand
@@ -57,7 +57,7 @@ Public Class frmCategorizeRecordsvb
     Private daGLCat As New SqlDataAdapter
     Private daCCCatTypes As New SqlDataAdapter
     Private cmdBuilderBank As New SqlCommandBuilder
-    Private cmdBuilderGLBRD As New OleDbCommandBuilder
+    Private cmdBuilderGLBRD As OleDbCommandBuilder = JetObject(Of OleDbCommandBuilder)()
     Private cmdBuilderGL As New SqlCommandBuilder
     ''' <summary>
     ''' Saves the rules on/off checkbox to fldPers2bool49 every time the form closes, then tells the

@@ -12,8 +12,8 @@ Public Class frmChangePassword
     Dim daTSPWDUpdate As New SqlClient.SqlDataAdapter
     Dim dsTSPWDUpdate As New DataSet
 
-    Dim cmdTSPWDUpdateBRD As New OleDbCommand
-    Dim daTSPWDUpdateBRD As New OleDbDataAdapter
+    Dim cmdTSPWDUpdateBRD As OleDbCommand = JetObject(Of OleDbCommand)()
+    Dim daTSPWDUpdateBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
 
     'variable for userid 
     Dim strTSUserNameUpdate As String

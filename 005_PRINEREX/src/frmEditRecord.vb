@@ -10,20 +10,20 @@ Public Class frmEditRecord
     ''' cmdEditRecordBRD serves as the SELECT for daEditRecordBRD in Load and as the command that
     ''' carries the UPDATE in Save.
     ''' </summary>
-    Dim cmdEditRecordBRD As New OleDb.OleDbCommand
+    Dim cmdEditRecordBRD As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
     Dim daEditRecord As New SqlClient.SqlDataAdapter
-    Dim daEditRecordBRD As New OleDb.OleDbDataAdapter
+    Dim daEditRecordBRD As OleDb.OleDbDataAdapter = JetObject(Of OleDb.OleDbDataAdapter)()
     Dim dsEditRecord As New DataSet
     Dim cmdbuilderEdit As New SqlClient.SqlCommandBuilder
-    Dim cmdbuilderEditBRD As New OleDb.OleDbCommandBuilder
+    Dim cmdbuilderEditBRD As OleDb.OleDbCommandBuilder = JetObject(Of OleDb.OleDbCommandBuilder)()
 
     Dim cmdCheckPeriodDate As New SqlClient.SqlCommand
-    Dim cmdCheckPeriodDateBRD As New OleDb.OleDbCommand
+    Dim cmdCheckPeriodDateBRD As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
 
     Dim cmdGetCCList As New SqlClient.SqlCommand
     Dim daGetCCList As New SqlClient.SqlDataAdapter
-    Dim cmdGetCCListBRD As New OleDb.OleDbCommand
-    Dim daGetCCListBRD As New OleDb.OleDbDataAdapter
+    Dim cmdGetCCListBRD As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
+    Dim daGetCCListBRD As OleDb.OleDbDataAdapter = JetObject(Of OleDb.OleDbDataAdapter)()
     Dim dsGetCCList As New DataSet
     Dim lngnewPeriodNum As Long
     Dim dtperiodedit As Date

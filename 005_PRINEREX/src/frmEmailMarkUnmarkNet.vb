@@ -74,8 +74,8 @@ Partial Public Class frmEmailMarkUnmarkNet
     Dim daEmailMarkUnmark As New SqlDataAdapter
     Dim dsEmailMarkUnmark As New DataSet
     ' Data Grid BRD
-    Dim cmdEmailMarkUnmarkBRD As New OleDbCommand
-    Dim daEmailMarkUnmarkBRD As New OleDbDataAdapter
+    Dim cmdEmailMarkUnmarkBRD As OleDbCommand = JetObject(Of OleDbCommand)()
+    Dim daEmailMarkUnmarkBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
 
 
     ''' <summary>
@@ -83,7 +83,7 @@ Partial Public Class frmEmailMarkUnmarkNet
     ''' for joins or SELECTs without a key column.
     ''' </summary>
     Dim cmdbuilderEmailMarkUnmark As New SqlCommandBuilder
-    Dim cmdbuilderEmailMarkUnmarkBRD As New OleDbCommandBuilder
+    Dim cmdbuilderEmailMarkUnmarkBRD As OleDbCommandBuilder = JetObject(Of OleDbCommandBuilder)()
    
     ''' <summary>
     ''' Until assigned, these DateTime fields hold DateTime.MinValue, not Nothing. A range built

@@ -11,13 +11,13 @@ Imports System.IO
 Public Class frmHomeACH
     Dim rstchecktrialdays As New Recordset
     Dim inttrialuses As Integer
-    Dim commandbrdimport As New OleDb.OleDbCommand
+    Dim commandbrdimport As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
     Dim commandsqlimport As New SqlClient.SqlCommand
-    Dim dabrdimport As New OleDbDataAdapter
+    Dim dabrdimport As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
     Dim dasqlimport As New SqlDataAdapter
-    Dim commandbrdtransmit As New OleDb.OleDbCommand
+    Dim commandbrdtransmit As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
     Dim commandsqltransmit As New SqlClient.SqlCommand
-    Dim dabrdtransmit As New OleDbDataAdapter
+    Dim dabrdtransmit As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
     Dim dasqltransmit As New SqlDataAdapter
     Dim dstransmit As New DataSet
     Dim bolcontinuewithitems As Boolean

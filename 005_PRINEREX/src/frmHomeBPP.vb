@@ -17,13 +17,13 @@ Public Class frmHomeBPP
     ''' One command and adapter pair per provider. intDatabase 1 reads through OleDb on cnnhomebrd
     ''' and 2 through SqlClient on cnnhome; any other value skips both queries.
     ''' </summary>
-    Private cmdbppbrdimport As New OleDbCommand
+    Private cmdbppbrdimport As OleDbCommand = JetObject(Of OleDbCommand)()
     Private cmdbppsqlimport As New SqlCommand
-    Private cmdbppbrdtransmit As New OleDbCommand
+    Private cmdbppbrdtransmit As OleDbCommand = JetObject(Of OleDbCommand)()
     Private cmdbppsqltransmit As New SqlCommand
-    Private dabppbrdimport As New OleDbDataAdapter
+    Private dabppbrdimport As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
     Private dabppsqlimport As New SqlDataAdapter
-    Private dabppbrdtransmit As New OleDbDataAdapter
+    Private dabppbrdtransmit As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
     Private dabppsqltransmit As New SqlDataAdapter
     ''' <summary>
     ''' These DataSets are reused on every call. Fill with no table name writes into the table

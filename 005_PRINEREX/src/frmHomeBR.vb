@@ -15,12 +15,12 @@ Public Class frmHomeBR
     Public Event frmTransmitNET2 As frmTransmitNET2eventhandler
 
     'BR BD
-    Dim cmdBRbrdbankimport As New OleDbCommand
-    Dim cmdBRbrdglimport As New OleDbCommand
+    Dim cmdBRbrdbankimport As OleDbCommand = JetObject(Of OleDbCommand)()
+    Dim cmdBRbrdglimport As OleDbCommand = JetObject(Of OleDbCommand)()
     Dim cmdBRsqlbankimport As New SqlCommand
     Dim cmdBRsqlglimport As New SqlCommand
-    Dim dabrbrdbankimport As New OleDbDataAdapter
-    Dim dabrbrdglimport As New OleDbDataAdapter
+    Dim dabrbrdbankimport As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
+    Dim dabrbrdglimport As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
     Dim dabrsqlbankimport As New SqlDataAdapter
     Dim dabrsqlglimport As New SqlDataAdapter
     Dim dsbrbankimport As New DataSet

@@ -10,7 +10,7 @@ Imports System.Data
 ''' </summary>
 Public Class frmLoadUserReport
 
-    Dim commandrpt As New OleDbCommand
+    Dim commandrpt As OleDbCommand = JetObject(Of OleDbCommand)()
     Dim sqlcommandrpt As New SqlCommand
     Dim rstCheckReportName As New ADODB.Recordset
     Dim dareports As New SqlDataAdapter
@@ -18,7 +18,7 @@ Public Class frmLoadUserReport
     ''' Used both by the list fill on opening and by Button1, which must clear it before refilling.
     ''' </summary>
     Dim dsreports As New DataSet
-    Dim daolereports As New OleDbDataAdapter
+    Dim daolereports As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
     Dim strreportname As String
     Dim strreportname2 As String
     Dim strrpt1 As String

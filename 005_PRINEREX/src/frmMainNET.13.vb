@@ -21,10 +21,10 @@ Partial Public Class frmMainNET
   ''' </summary>
   Public Sub frmTransmit2(ByVal lngsourceseqNET As Integer, ByVal stractionfromNET As String, ByVal strNETreportname As String) Handles frmtransmitNET2.frmTransmitNET2, frmwelcome2.frmTransmitNET2, _
       frmhomeACH2.frmTransmitNET2, frmhomebr2.frmTransmitNET2, frmhomebpp2.frmTransmitNET2, frmabaupdate2.frmTransmitNET2, _
-      frmmatchingoptions2.g, frmManualMatchingNET2.d, frmReconciliationNET2.h, frmVideo2.frmVideoEvent, _
-      frmSites2.frmTransmitNET2, frmSSH2a.l, frmServicePackUpdate2.frmTransmitNET2, frmSecurity2.j, _
-      frmChangePassword2.b, frmEmailMarkUnmarkNet2.c, frmcategorizerecordsvb5.frmcategorizerecordsvb, _
-      frmCategoryTypes5.a, frmOptionsNet30.frmTransmitNET2
+      frmmatchingoptions2.frmMatchingOptions, frmManualMatchingNET2.frmManualMatchingNET, frmReconciliationNET2.frmReconciliationNET, frmVideo2.frmVideoEvent, _
+      frmSites2.frmTransmitNET2, frmSSH2a.frmSSH2, frmServicePackUpdate2.frmTransmitNET2, frmSecurity2.frmSecurity, _
+      frmChangePassword2.frmChangePassword, frmEmailMarkUnmarkNet2.frmEmailMarkUnmarkNet, frmcategorizerecordsvb5.frmcategorizerecordsvb, _
+      frmCategoryTypes5.frmCategoryTypes, frmOptionsNet30.frmTransmitNET2
 
     '=========================================================================
     '================ ACTIONS FROM BREASYSTEPS LINK BUTTON ===================

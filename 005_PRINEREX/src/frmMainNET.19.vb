@@ -27,13 +27,13 @@ Partial Public Class frmMainNET
             Dim strFileUniqueTime As String
             Dim cmdImportDef1 As New SqlClient.SqlCommand
             Dim dadImportDef1 As New SqlClient.SqlDataAdapter
-            Dim cmdOLEDB1 As New OleDb.OleDbCommand
-            Dim dadOLEDB1 As New OleDb.OleDbDataAdapter
+            Dim cmdOLEDB1 As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
+            Dim dadOLEDB1 As OleDb.OleDbDataAdapter = JetObject(Of OleDb.OleDbDataAdapter)()
             Dim rsPersistent As New DataSet
             Dim dtrPersistent As DataRow
             Dim strLayoutPath As String
             Dim intExportOption As Integer
-            Dim cmdOLEDBImportID As New OleDb.OleDbCommand
+            Dim cmdOLEDBImportID As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
             Dim cmdSQLImportID As New SqlClient.SqlCommand
             Dim eventargs As New EventArgs
             Dim intGlobalActiveMenu As Integer
@@ -219,11 +219,11 @@ Partial Public Class frmMainNET
             Dim strFileDirectory As String
             Dim strGridLayoutPath As String
             Dim strFileUniqueType As String
-            Dim cmdAutoreportExport1 As New OleDb.OleDbCommand
-            Dim cmdAutoreportExport3 As New OleDb.OleDbCommand
+            Dim cmdAutoreportExport1 As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
+            Dim cmdAutoreportExport3 As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
             Dim cmdAutoreportExportMain1 As New SqlClient.SqlCommand
             Dim cmdAutoreportExportMain As New SqlClient.SqlCommand
-            Dim dadAutoreportExport2 As New OleDb.OleDbDataAdapter
+            Dim dadAutoreportExport2 As OleDb.OleDbDataAdapter = JetObject(Of OleDb.OleDbDataAdapter)()
             Dim dadAutoreportExportMain2 As New SqlClient.SqlDataAdapter
             Dim rstAutoexport2 As New DataSet
             Dim rstAutoExportMain1 As New DataSet

@@ -113,13 +113,13 @@ Partial Friend Class frmManualMatchingNET
     ''' Each grid has its own adapter, command and builder for both OleDb and SqlClient, so the bank
     ''' and GL grids can load and save separately.
     ''' </summary>
-    Dim daBankManMatchingBRD As New OleDbDataAdapter
-    Dim daGLManMatchingBRD As New OleDbDataAdapter
+    Dim daBankManMatchingBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
+    Dim daGLManMatchingBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
 
     Dim daBankManMatching As New SqlDataAdapter
     Dim daGLManMatching As New SqlDataAdapter
-    Dim cmdBankManMatchingBRD As New OleDbCommand
-    Dim cmdGLManMatchingBRD As New OleDbCommand
+    Dim cmdBankManMatchingBRD As OleDbCommand = JetObject(Of OleDbCommand)()
+    Dim cmdGLManMatchingBRD As OleDbCommand = JetObject(Of OleDbCommand)()
 
     Dim cmdBankManMatching As New SqlCommand
     Dim cmdGLManMatching As New SqlCommand
@@ -139,8 +139,8 @@ Partial Friend Class frmManualMatchingNET
     Dim intBankSelectedRowCounter As Integer
     Dim intGLSelectedRowCounter As Integer
     Dim dblGLSelectedRowAmounts As Decimal
-    Dim cmdbuilderBankManMatchingBRD As New OleDbCommandBuilder
-    Dim cmdbuilderGLManMatchingBRD As New OleDbCommandBuilder
+    Dim cmdbuilderBankManMatchingBRD As OleDbCommandBuilder = JetObject(Of OleDbCommandBuilder)()
+    Dim cmdbuilderGLManMatchingBRD As OleDbCommandBuilder = JetObject(Of OleDbCommandBuilder)()
     Dim dbEarliestPeriodBank As Double
     Dim dbLatestPeriodBank As Double
     Dim dbEarliestPeriodGL As Double
@@ -150,7 +150,7 @@ Partial Friend Class frmManualMatchingNET
     Dim dbLatestPeriodBOTH As Double
     Dim dbMaxPeriodBank As Double
     Dim dbMaxPeriodGL As Double
-    Dim cmdtblAuditCounterBRD As New OleDbCommand
+    Dim cmdtblAuditCounterBRD As OleDbCommand = JetObject(Of OleDbCommand)()
     Dim cmdtblAuditCounter As New SqlCommand
     Dim dblLastAudit As Double
     Dim intManMatchCounter As Integer

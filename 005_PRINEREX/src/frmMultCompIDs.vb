@@ -23,17 +23,17 @@ Public Class frmMultCompIDs
     ''' There are two parallel sets of data objects. OleDb is for intDatabase 1 and SqlClient is for
     ''' 2, and both fill the same DataSets.
     ''' </summary>
-    Private cmdBankCatBRD As New OleDbCommand
-    Private daBankCatBRD As New OleDbDataAdapter
+    Private cmdBankCatBRD As OleDbCommand = JetObject(Of OleDbCommand)()
+    Private daBankCatBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
     Private dsBankCat As New DataSet
-    Private cmdGLCatBRD As New OleDbCommand
-    Private daGLCatBRD As New OleDbDataAdapter
+    Private cmdGLCatBRD As OleDbCommand = JetObject(Of OleDbCommand)()
+    Private daGLCatBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
     Private dsGLCat As New DataSet
-    Private cmdCCCatTypesBRD As New OleDbCommand
-    Private daCCCatTypesBRD As New OleDbDataAdapter
+    Private cmdCCCatTypesBRD As OleDbCommand = JetObject(Of OleDbCommand)()
+    Private daCCCatTypesBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
     Private dsCCCatTypes As New DataSet
 
-    Private cmdBuilderBankBRD As New OleDbCommandBuilder
+    Private cmdBuilderBankBRD As OleDbCommandBuilder = JetObject(Of OleDbCommandBuilder)()
 
     Private cmdBankCat As New SqlCommand
     Private cmdGLCat As New SqlCommand
@@ -43,7 +43,7 @@ Public Class frmMultCompIDs
     Private daCCCatTypes As New SqlDataAdapter
     Private cmdBuilderBank As New SqlCommandBuilder
 
-    Private cmdBuilderGLBRD As New OleDbCommandBuilder
+    Private cmdBuilderGLBRD As OleDbCommandBuilder = JetObject(Of OleDbCommandBuilder)()
     Private cmdBuilderGL As New SqlCommandBuilder
 
     ''' <summary>

@@ -24,9 +24,9 @@ Partial Public Class frmQuickBooksOnline
 
     'Required by the Windows Form Designer
 
-    Private commandbrd12 As New System.Data.OleDb.OleDbCommand()
+    Private commandbrd12 As System.Data.OleDb.OleDbCommand = JetObject(Of System.Data.OleDb.OleDbCommand)()
     Private command12 As New SqlClient.SqlCommand()
-    Private daRecordsbrd12 As New System.Data.OleDb.OleDbDataAdapter()
+    Private daRecordsbrd12 As System.Data.OleDb.OleDbDataAdapter = JetObject(Of System.Data.OleDb.OleDbDataAdapter)()
     Private dtableRecords12 As New System.Data.DataTable()
     Private daRecords12 As New SqlClient.SqlDataAdapter()
     Private commandProfilesSQL As New System.Data.SqlClient.SqlCommand()

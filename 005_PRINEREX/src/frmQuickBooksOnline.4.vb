@@ -82,8 +82,8 @@ Partial Public Class frmQuickBooksOnline
             Else
             End If
 
-            Dim cmd5 As New OleDbCommand
-            Dim cmd5a As New OleDbCommand
+            Dim cmd5 As OleDbCommand = JetObject(Of OleDbCommand)()
+            Dim cmd5a As OleDbCommand = JetObject(Of OleDbCommand)()
 
             ' Rows flagged PriorInvalid or NotOnFile_Invalid are marked DoNotImport only in mode
             ' 3, before the form closes. The two updates run separately, so an error after the

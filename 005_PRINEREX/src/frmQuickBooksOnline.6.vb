@@ -136,8 +136,8 @@ Partial Public Class frmQuickBooksOnline
 
                 'Load the active profiles
                 Dim objProfileBuilder As OleDb.OleDbCommandBuilder
-                Dim commandProfile As New OleDb.OleDbCommand
-                Dim daQBOEProfile As New OleDb.OleDbDataAdapter
+                Dim commandProfile As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
+                Dim daQBOEProfile As OleDb.OleDbDataAdapter = JetObject(Of OleDb.OleDbDataAdapter)()
                 Dim daQBOEProfileSS As New SqlClient.SqlDataAdapter
 
                 ' Only active profiles are loaded. A name whose only profile is inactive

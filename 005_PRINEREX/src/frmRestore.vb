@@ -7,14 +7,14 @@ Imports nsoftware.IPWorksZip
 ''' it, and attaching it. A database that already exists is detached first.
 ''' </summary>
 Public Class frmRestore
-    Private cnngetaccountlisting2 As New OleDb.OleDbConnection
-    Private cmdGetAccountListing2 As New OleDb.OleDbCommand
-    Private daGetAccountListing2 As New OleDb.OleDbDataAdapter
+    Private cnngetaccountlisting2 As OleDb.OleDbConnection = JetObject(Of OleDb.OleDbConnection)()
+    Private cmdGetAccountListing2 As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
+    Private daGetAccountListing2 As OleDb.OleDbDataAdapter = JetObject(Of OleDb.OleDbDataAdapter)()
     Private dsGetAccountListing2 As New DataSet
     Private cnnSQLExpressRestore As New SqlClient.SqlConnection
     Private cmdSQLExpressRestore As New SqlClient.SqlCommand
     Private daSQLExpressRestore As New SqlClient.SqlDataAdapter
-    Private cmdGetSQLInstancename As New OleDb.OleDbCommand
+    Private cmdGetSQLInstancename As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
     Private strSQLInstanceName As String
     Private strSQLDBToRestore As String
     Private strMDFFiletoRestore As String

@@ -78,15 +78,15 @@ Partial Public Class frmSecurity
     ''' </summary>
     Dim cmdSecurity As New SqlClient.SqlCommand
     Dim daSecurity As New SqlClient.SqlDataAdapter
-    Dim cmdSecurityBRD As New OleDbCommand
-    Dim daSecurityBRD As New OleDbDataAdapter
+    Dim cmdSecurityBRD As OleDbCommand = JetObject(Of OleDbCommand)()
+    Dim daSecurityBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
     Dim dsSecurity As New DataSet
     ''' <summary>
     ''' A command builder derives insert, update and delete commands from its adapter's select. That
     ''' select must return the table's key column, or saving the DataSet changes will fail.
     ''' </summary>
     Dim cmdbuildersecurity As New SqlClient.SqlCommandBuilder
-    Dim cmdbuildersecuritybrd As New OleDbCommandBuilder
+    Dim cmdbuildersecuritybrd As OleDbCommandBuilder = JetObject(Of OleDbCommandBuilder)()
     Dim intgridsecuritylayout As Integer
     ''' <summary>
     ''' Both editor forms are built once, when this form's fields are initialized before
@@ -97,11 +97,11 @@ Partial Public Class frmSecurity
     Dim frmUser2 As New frmAddEditUsers
     Dim cmdSecurityFeatures As New SqlClient.SqlCommand
     Dim daSecurityFeatures As New SqlClient.SqlDataAdapter
-    Dim cmdSecurityFeaturesBRD As New OleDbCommand
-    Dim daSecurityFeaturesBRD As New OleDbDataAdapter
+    Dim cmdSecurityFeaturesBRD As OleDbCommand = JetObject(Of OleDbCommand)()
+    Dim daSecurityFeaturesBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
     Dim dsSecurityFeatures As New DataSet
     Dim cmdbuilderfeatures As New SqlClient.SqlCommandBuilder
-    Dim cmdbuilderfeaturesBRD As New OleDbCommandBuilder
+    Dim cmdbuilderfeaturesBRD As OleDbCommandBuilder = JetObject(Of OleDbCommandBuilder)()
     ''' <summary>
     ''' New on an enum gives its default, DialogResult.None, until a prompt's result is stored here.
     ''' </summary>
@@ -113,9 +113,9 @@ Partial Public Class frmSecurity
     Dim lngUserSourceSeq As Long
     Dim cmdturnonsecurity As New SqlClient.SqlCommand
     Dim daturnonsecurity As New SqlClient.SqlDataAdapter
-    Dim cmdturnonsecurityBRD As New OleDbCommand
-    Dim daturnonsecurityBRD As New OleDbDataAdapter
-    Dim cmdbuilderturnonsecurityBRD As New OleDbCommandBuilder
+    Dim cmdturnonsecurityBRD As OleDbCommand = JetObject(Of OleDbCommand)()
+    Dim daturnonsecurityBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
+    Dim cmdbuilderturnonsecurityBRD As OleDbCommandBuilder = JetObject(Of OleDbCommandBuilder)()
     Dim dsturnonsecurity As New DataSet
     ''' <summary>
     ''' These flags start as False, so security, deletion recording and storing Windows information
@@ -131,10 +131,10 @@ Partial Public Class frmSecurity
     ''' </summary>
     Dim cmdCheckRoleNameChange As New SqlClient.SqlCommand
     Dim daCheckRoleNameChange As New SqlClient.SqlDataAdapter
-    Dim cmdCheckRoleNameChangeBRD As New OleDbCommand
-    Dim daCheckRoleNameChangeBRD As New OleDbDataAdapter
+    Dim cmdCheckRoleNameChangeBRD As OleDbCommand = JetObject(Of OleDbCommand)()
+    Dim daCheckRoleNameChangeBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
 
-    Dim cmdbuildercheckrolenamebrd As New OleDbCommandBuilder
+    Dim cmdbuildercheckrolenamebrd As OleDbCommandBuilder = JetObject(Of OleDbCommandBuilder)()
     Dim cmdbuildercheckrolename As New SqlClient.SqlCommandBuilder
     Dim dsCheckRoleNameChange As New DataSet
     Dim bolUpdateExistingUsersRole As Boolean
@@ -157,8 +157,8 @@ Partial Public Class frmSecurity
     Dim daCheckForUsersRole As New SqlClient.SqlDataAdapter
     Dim dsCheckForUsersRole As New DataSet
     Dim cmdGetGroupNumber As New SqlClient.SqlCommand
-    Dim daCheckForUsersRoleBRD As New OleDbDataAdapter
-    Dim cmdGetGroupNumberBRD As New OleDbCommand
+    Dim daCheckForUsersRoleBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
+    Dim cmdGetGroupNumberBRD As OleDbCommand = JetObject(Of OleDbCommand)()
 
     ''' <summary>
     ''' InitializeComponent has to run before any control on the form is touched. Code added here

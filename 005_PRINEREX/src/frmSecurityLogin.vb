@@ -6,8 +6,8 @@ Public Class frmSecurityLogin
     Dim strpassword As String
     Dim cmdCheckLogin As New SqlCommand
     Dim daCheckLogin As New SqlDataAdapter
-    Dim cmdCheckLoginBRD As New OleDbCommand
-    Dim daCheckLoginBRD As New OleDbDataAdapter
+    Dim cmdCheckLoginBRD As OleDbCommand = JetObject(Of OleDbCommand)()
+    Dim daCheckLoginBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
     Dim dsCheckLogin As New DataSet
     Dim bolusermatches As Boolean = False
     Dim bolpwdmatches As Boolean = False

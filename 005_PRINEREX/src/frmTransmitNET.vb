@@ -9,9 +9,9 @@ Imports Infragistics.Win.UltraWinGrid
 ''' through the events declared below.
 ''' </summary>
 Public Class frmTransmitNET
-    Dim datransmitbrd As New OleDb.OleDbDataAdapter
+    Dim datransmitbrd As OleDb.OleDbDataAdapter = JetObject(Of OleDb.OleDbDataAdapter)()
     Dim datransmitsql As New SqlDataAdapter
-    Dim cmdtransmitbrd As New OleDb.OleDbCommand
+    Dim cmdtransmitbrd As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
     Dim cmdtransmitsql As New SqlCommand
 
     Dim dstransmitbrd As New DataSet
@@ -19,16 +19,16 @@ Public Class frmTransmitNET
 
     Dim dsACHgridinfo As New DataSet
 
-    Dim daimportbrd As New OleDb.OleDbDataAdapter
-    Dim cmdimportbrd As New OleDb.OleDbCommand
+    Dim daimportbrd As OleDb.OleDbDataAdapter = JetObject(Of OleDb.OleDbDataAdapter)()
+    Dim cmdimportbrd As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
     Dim dsimportbrd As New DataSet
 
-    Dim damanualbrd As New OleDb.OleDbDataAdapter
-    Dim cmdmanualbrd As New OleDb.OleDbCommand
+    Dim damanualbrd As OleDb.OleDbDataAdapter = JetObject(Of OleDb.OleDbDataAdapter)()
+    Dim cmdmanualbrd As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
     Dim dsmanualbrd As New DataSet
 
-    Dim cmdmanualall As New OleDb.OleDbCommand
-    Dim damanualall As New OleDb.OleDbDataAdapter
+    Dim cmdmanualall As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
+    Dim damanualall As OleDb.OleDbDataAdapter = JetObject(Of OleDb.OleDbDataAdapter)()
     Dim dsmanualall As New DataSet
 
     Dim daimportsql As New SqlDataAdapter
@@ -43,8 +43,8 @@ Public Class frmTransmitNET
     Dim cmdmanualallsql As New SqlCommand
     Dim dsmanualallsql As New DataSet
 
-    Dim cmdBPPtransmitbrd As New OleDb.OleDbCommand
-    Dim dabpptransmitbrd As New OleDb.OleDbDataAdapter
+    Dim cmdBPPtransmitbrd As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
+    Dim dabpptransmitbrd As OleDb.OleDbDataAdapter = JetObject(Of OleDb.OleDbDataAdapter)()
     Dim dsbpptransmit As New DataSet
     Dim cmdbpptransmitsql As New SqlCommand
     Dim dabpptransmitsql As New SqlDataAdapter
@@ -55,7 +55,7 @@ Public Class frmTransmitNET
     Dim dtbppmindate As Date
     Dim dtbppmaxdate As Date
 
-    Dim cmdGetTransmitFile As New OleDb.OleDbCommand
+    Dim cmdGetTransmitFile As OleDb.OleDbCommand = JetObject(Of OleDb.OleDbCommand)()
     Dim cmdGetTransmitFileSQL As New SqlCommand
 
     ''' <summary>

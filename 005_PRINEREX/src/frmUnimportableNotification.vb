@@ -17,15 +17,15 @@ Public Class frmUnimportableNotification
     ''' <summary>
     ''' OleDb objects used when intDatabase is 1. The SqlClient set below is used when it is 2.
     ''' </summary>
-    Private cmdGetUserLayoutsBRD As OleDbCommand = New OleDbCommand
-    Private daGetUserLayoutsBRD As OleDbDataAdapter = New OleDbDataAdapter
-    Private cmdGettblPersistent2InfoBRD As OleDbCommand = New OleDbCommand
+    Private cmdGetUserLayoutsBRD As OleDbCommand = JetObject(Of OleDbCommand)()
+    Private daGetUserLayoutsBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
+    Private cmdGettblPersistent2InfoBRD As OleDbCommand = JetObject(Of OleDbCommand)()
     ''' <summary>
     ''' Load replaces this with a builder bound to daGettblPersistent2InfoBRD, which derives the
     ''' UPDATE used by Save.
     ''' </summary>
-    Private cbtblpersistent2builderbrd As OleDbCommandBuilder = New OleDbCommandBuilder
-    Private daGettblPersistent2InfoBRD As OleDbDataAdapter = New OleDbDataAdapter
+    Private cbtblpersistent2builderbrd As OleDbCommandBuilder = JetObject(Of OleDbCommandBuilder)()
+    Private daGettblPersistent2InfoBRD As OleDbDataAdapter = JetObject(Of OleDbDataAdapter)()
 
     Private cmdGetUserLayouts As SqlCommand = New SqlCommand
     Private daGetUserLayouts As SqlDataAdapter = New SqlDataAdapter

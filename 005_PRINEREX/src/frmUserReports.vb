@@ -10,7 +10,7 @@ Public Class frmUserReports
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
-5:      Dim objcommand As New System.Data.Oledb.Oledbcommand
+5:      Dim objcommand As System.Data.Oledb.Oledbcommand = JetObject(Of System.Data.Oledb.Oledbcommand)()
 10:     Dim sqlcommand As New System.Data.SqlClient.SqlCommand
 15:     Dim objADORecordset As New ADODB.Recordset
 20:     Dim objSQLDataAdapter As New SqlClient.SqlDataAdapter
