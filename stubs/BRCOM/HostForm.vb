@@ -1,18 +1,92 @@
 'Stand-in for BRCOM.exe, the host program (a VB6 program that is not in the tree) that created PRINEREX's
 'main screen in its window, called its public methods and answered its commands. It does the host's part and
-'no more: the host's own work is not rebuilt, each command it receives is shown in its status line and log.
+'no more: it opens the account it is given (as an unlicensed copy: the licence stays in force), switches
+'accounts, refreshes the account list and exits when the program asks; the host's own work (imports, new
+'accounts, file creation...) is not rebuilt: each such command is shown in its status line and log.
+Imports System.Configuration
+
 Public Class HostForm
     Inherits Form
 
     Private ReadOnly status As New StatusStrip()
     Private ReadOnly statusText As New ToolStripStatusLabel()
+    Private WithEvents main As PRINEREX.frmMainNET
+
+    'Where the accounts live: the folder holds accounts.brd and Data\<account>.brd.
+    Private ReadOnly folder As String
+    Private ReadOnly accountsBrd As String
+    Private ReadOnly role As String
+    Private ReadOnly commandTimeout As Integer
+    Private account As String
 
     Public Sub New()
         Text = "BRCOM"
-        ClientSize = New Size(1024, 700)
+        ClientSize = New Size(1280, 860)
         status.Items.Add(statusText)
         Controls.Add(status)
         Report("BRCOM started")
+
+        'The account and folder come from the command line (BRCOM.exe [account] [folder]) or from BRCOM.exe.config.
+        Dim args = Environment.GetCommandLineArgs()
+        account = If(args.Length > 1, args(1), Setting("Account", "Sample"))
+        folder = If(args.Length > 2, args(2), Setting("Folder", Application.StartupPath))
+        If Not folder.EndsWith("\") AndAlso Not folder.EndsWith("/") Then folder &= "\"
+        accountsBrd = folder & "accounts.brd"
+        role = Setting("Role", "Administrator")
+        commandTimeout = CInt(Setting("CommandTimeout", "30"))
+
+        main = New PRINEREX.frmMainNET() With {.Dock = DockStyle.Fill}
+        Controls.Add(main)
+        main.BringToFront()
+    End Sub
+
+    Private Shared Function Setting(name As String, fallback As String) As String
+        Dim value = ConfigurationManager.AppSettings(name)
+        Return If(String.IsNullOrEmpty(value), fallback, value)
+    End Function
+
+    Protected Overrides Sub OnLoad(e As EventArgs)
+        MyBase.OnLoad(e)
+        OpenAccount(account)
+    End Sub
+
+    'The host's order: connections for the account, the licence (unlicensed), the account loaded, the user's role,
+    'then the list of accounts, which puts up the first screen.
+    Private Sub OpenAccount(name As String)
+        account = name
+        Dim brbaf As Integer = 2
+        Dim achOrPosPay As Boolean = True
+        Dim cnn As New ADODB.Connection()
+        cnn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & accountsBrd & ";")
+        Dim rst As New ADODB.Recordset()
+        rst.Open("SELECT * FROM tblSystemPersistent", cnn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
+        If Not rst.EOF Then
+            If Not IsDBNull(rst.Fields("fldsystembrbafsetting").Value) Then brbaf = rst.Fields("fldsystembrbafsetting").Value
+            If Not IsDBNull(rst.Fields("fldTransmittingwithACHorPosPay").Value) Then achOrPosPay = rst.Fields("fldTransmittingwithACHorPosPay").Value
+        End If
+        rst.Close()
+        cnn.Close()
+
+        Text = "BRCOM - " & name
+        main.frmMaingetconnections(name, folder, accountsBrd, brbaf, achOrPosPay, commandTimeout)
+        main.PassLicenseInfo(False, 0, 0, 0, 0, 0, "", "", 0, 0)
+        main.PassAccountLoaded(True, -1)
+        main.VB6UACVariables(role)
+        main.PopulateAccounts(accountsBrd)
+        Report("Account opened: " & name)
+    End Sub
+
+    Private Sub main_frmMainEvent2(number As Integer, command As String, text As String) Handles main.frmMainEvent2
+        Report("Command received: " & command & " (" & number & ", " & text & ")")
+        Select Case UCase(command)
+            Case "SWITCHACCOUNTS", "SWITCHACCOUNTSACH", "SWITCHACCOUNTSBPP", "SWITCHACCOUNTSBR"
+                OpenAccount(text)
+            Case "REFRESHACCOUNTS", "MNUFILEOPENSELECTACCOUNT", "MNUFILENEWACCOUNT", "MNUFILEDELETEACCOUNT"
+                main.RefreshListofAccounts()
+            Case "MNUFILEEXIT"
+                main.frmMainKillEverything()
+                Close()
+        End Select
     End Sub
 
     'Shows a line in the status line and appends it to BRCOM.log beside the program.

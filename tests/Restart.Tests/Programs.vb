@@ -12,6 +12,10 @@ Public Class Programs
         For Each p In programs
             File.Copy(Path.Combine(BuiltDir, p), Path.Combine(dir, p))
         Next
+        'The libraries that the host loads.
+        For Each dll In Directory.GetFiles(BuiltDir, "*.dll")
+            File.Copy(dll, Path.Combine(dir, Path.GetFileName(dll)))
+        Next
         Return dir
     End Function
 
@@ -84,6 +88,8 @@ Public Class Programs
             File.WriteAllText(Path.Combine(dir, "PRINEREX" & ext), "old")
             File.WriteAllText(Path.Combine(reports, "PRINEREX_201401" & ext), "new")
         Next
+        'The new library is the real one, which the restarted host loads.
+        File.Copy(Path.Combine(BuiltDir, "PRINEREX.dll"), Path.Combine(reports, "PRINEREX_201401.dll"), True)
         File.WriteAllText(Path.Combine(dir, "daldalix_email.exe"), "old")
         File.WriteAllText(Path.Combine(reports, "daldalix_email_201401.exe"), "new")
         Try
@@ -91,7 +97,7 @@ Public Class Programs
             Assert.True(AnswerWindow("Update Complete", 60), "the update did not complete")
             Assert.True(update.WaitForExit(60000), "FinishUpdateNET did not close itself")
             For Each f In {"PRINEREX.dll", "PRINEREX.xml", "PRINEREX.pdb", "PRINEREX.tlb", "daldalix_email.exe"}
-                Assert.Equal("new", File.ReadAllText(Path.Combine(dir, f)))
+                Assert.Equal(File.ReadAllBytes(Path.Combine(reports, Path.GetFileNameWithoutExtension(f) & "_201401" & Path.GetExtension(f))), File.ReadAllBytes(Path.Combine(dir, f)))
                 Assert.Equal("old", File.ReadAllText(Path.Combine(dir, Path.GetFileNameWithoutExtension(f) & "_orig" & Path.GetExtension(f))))
             Next
             Assert.True(File.Exists(Path.Combine(dir, "BRCOM_orig.exe")))
