@@ -48,41 +48,50 @@ Public Class HostForm
     Protected Overrides Sub OnLoad(e As EventArgs)
         MyBase.OnLoad(e)
         OpenAccount(account)
+        main.PopulateAccounts(accountsBrd)
     End Sub
 
-    'The host's order: connections for the account, the licence (unlicensed), the account loaded, the user's role,
-    'then the list of accounts, which puts up the first screen.
-    Private Sub OpenAccount(name As String)
+    'The host's order: connections for the account, the licence (unlicensed), the account loaded, the user's role.
+    'The mode (1 bank reconciliation, 2 ACH or positive pay, 3 both) and the ACH flag come from accounts.brd
+    'unless the command names them.
+    Private Sub OpenAccount(name As String, Optional brbaf As Integer = 0, Optional achOrPosPay As Boolean? = Nothing)
         account = name
-        Dim brbaf As Integer = 2
-        Dim achOrPosPay As Boolean = True
-        Dim cnn As New ADODB.Connection()
-        cnn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & accountsBrd & ";")
-        Dim rst As New ADODB.Recordset()
-        rst.Open("SELECT * FROM tblSystemPersistent", cnn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
-        If Not rst.EOF Then
-            If Not IsDBNull(rst.Fields("fldsystembrbafsetting").Value) Then brbaf = rst.Fields("fldsystembrbafsetting").Value
-            If Not IsDBNull(rst.Fields("fldTransmittingwithACHorPosPay").Value) Then achOrPosPay = rst.Fields("fldTransmittingwithACHorPosPay").Value
+        If brbaf = 0 OrElse achOrPosPay Is Nothing Then
+            Dim cnn As New ADODB.Connection()
+            cnn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & accountsBrd & ";")
+            Dim rst As New ADODB.Recordset()
+            rst.Open("SELECT * FROM tblSystemPersistent", cnn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
+            If brbaf = 0 Then brbaf = rst.Fields("fldsystembrbafsetting").Value
+            If achOrPosPay Is Nothing Then achOrPosPay = CBool(rst.Fields("fldTransmittingwithACHorPosPay").Value)
+            rst.Close()
+            cnn.Close()
         End If
-        rst.Close()
-        cnn.Close()
 
         Text = "BRCOM - " & name
-        main.frmMaingetconnections(name, folder, accountsBrd, brbaf, achOrPosPay, commandTimeout)
+        main.frmMaingetconnections(name, folder, accountsBrd, brbaf, achOrPosPay.Value, commandTimeout)
         main.PassLicenseInfo(False, 0, 0, 0, 0, 0, "", "", 0, 0)
         main.PassAccountLoaded(True, -1)
         main.VB6UACVariables(role)
-        main.PopulateAccounts(accountsBrd)
         Report("Account opened: " & name)
+    End Sub
+
+    'A switch of account shows the account's home screen for its mode.
+    Private Sub SwitchAccount(name As String, brbaf As Integer, achOrPosPay As Boolean?)
+        OpenAccount(name, brbaf, achOrPosPay)
+        Select Case brbaf
+            Case 1 : main.BREASYSTEPS()
+            Case 2 : If achOrPosPay Then main.ACHEASYSteps() Else main.BPPEASYSTEPS()
+            Case 3 : main.BRBPPEASYSTEPS()
+        End Select
     End Sub
 
     Private Sub main_frmMainEvent2(number As Integer, command As String, text As String) Handles main.frmMainEvent2
         Report("Command received: " & command & " (" & number & ", " & text & ")")
         Select Case UCase(command)
-            Case "SWITCHACCOUNTS", "SWITCHACCOUNTSACH", "SWITCHACCOUNTSBPP", "SWITCHACCOUNTSBR"
-                OpenAccount(text)
-            Case "REFRESHACCOUNTS", "MNUFILEOPENSELECTACCOUNT", "MNUFILENEWACCOUNT", "MNUFILEDELETEACCOUNT"
-                main.RefreshListofAccounts()
+            Case "SWITCHACCOUNTS" : SwitchAccount(text, 0, Nothing)
+            Case "SWITCHACCOUNTSACH" : SwitchAccount(text, 2, True)
+            Case "SWITCHACCOUNTSBPP" : SwitchAccount(text, 2, False)
+            Case "SWITCHACCOUNTSBR" : SwitchAccount(text, 1, False)
             Case "MNUFILEEXIT"
                 main.frmMainKillEverything()
                 Close()

@@ -47,7 +47,7 @@ namespace DevComponents.DotNetBar.Metro
         public MetroTilePanel()
         {
             Items = new SubItemsCollection(this);
-            Items.Changed += (s, e) => RebuildTiles();
+            Items.Changed += OnItemsChanged;
             AutoScroll = true;
             BackColor = StyleManager.CurrentMetro.CanvasColor;
         }
@@ -58,6 +58,8 @@ namespace DevComponents.DotNetBar.Metro
         /// <summary>The licence key the program passes; kept as given (this stand-in has no licensing of its own).</summary>
         public string LicenseKey { get; set; } = "";
 
+        private void OnItemsChanged(object sender, EventArgs e) => RebuildTiles();
+
         private void RebuildTiles()
         {
             SuspendLayout();
@@ -65,6 +67,9 @@ namespace DevComponents.DotNetBar.Metro
             var outer = new FlowLayoutPanel { AutoSize = true, FlowDirection = FlowDirection.LeftToRight, WrapContents = false, Location = new Point(0, 0), BackColor = Color.Transparent };
             foreach (var item in Items)
             {
+                // A container's tiles are often added after the container itself: lay out again when they are.
+                item.SubItems.Changed -= OnItemsChanged;
+                item.SubItems.Changed += OnItemsChanged;
                 if (item is ItemContainer group) outer.Controls.Add(BuildGroup(group));
                 else if (item is MetroTileItem tile) outer.Controls.Add(new TileControl(tile));
             }

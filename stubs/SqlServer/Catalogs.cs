@@ -24,7 +24,12 @@ namespace SqlServerStandIn
             SqlFunctions.Register();
         }
 
-        public string FileOf(string name) => Path.Combine(DataFolder, name + ".mdf");
+        /// <summary>The catalog's file. Catalog names are not case-sensitive, as in SQL Server: an existing file whose
+        /// name differs only in case is that catalog.</summary>
+        public string FileOf(string name) => FindIgnoringCase(DataFolder, name + ".mdf") ?? Path.Combine(DataFolder, name + ".mdf");
+
+        static string FindIgnoringCase(string folder, string fileName) =>
+            Directory.Exists(folder) ? Directory.GetFiles(folder).FirstOrDefault(f => Path.GetFileName(f).Equals(fileName, StringComparison.OrdinalIgnoreCase)) : null;
         string DetachedList => Path.Combine(DataFolder, "detached.txt");
         string LoginList => Path.Combine(DataFolder, "logins.txt");
 
@@ -81,10 +86,10 @@ namespace SqlServerStandIn
 
         void Build(SqliteConnection conn, string name)
         {
-            var scripts = new List<string> { Path.Combine(SchemaFolder, "Schema.sql"), Path.Combine(SchemaFolder, "Seed", name + ".sql") };
+            var scripts = new List<string> { Path.Combine(SchemaFolder, "Schema.sql"), FindIgnoringCase(Path.Combine(SchemaFolder, "Seed"), name + ".sql") };
             using (var tx = conn.BeginTransaction())
             {
-                foreach (var s in scripts.Where(File.Exists))
+                foreach (var s in scripts.Where(f => f != null && File.Exists(f)))
                     using (var c = conn.CreateCommand()) { c.CommandText = File.ReadAllText(s); c.ExecuteNonQuery(); }
                 tx.Commit();
             }
