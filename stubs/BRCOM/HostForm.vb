@@ -19,18 +19,21 @@ Public Class HostForm
     Private ReadOnly commandTimeout As Integer
     Private account As String
 
+    'The account and folder come from the command line (BRCOM.exe [account] [folder]) or from BRCOM.exe.config.
     Public Sub New()
+        Me.New(Argument(1, Setting("Account", "Sample")), Argument(2, Setting("Folder", Application.StartupPath)))
+    End Sub
+
+    Public Sub New(account As String, folder As String)
         Text = "BRCOM"
         ClientSize = New Size(1280, 860)
         status.Items.Add(statusText)
         Controls.Add(status)
         Report("BRCOM started")
 
-        'The account and folder come from the command line (BRCOM.exe [account] [folder]) or from BRCOM.exe.config.
-        Dim args = Environment.GetCommandLineArgs()
-        account = If(args.Length > 1, args(1), Setting("Account", "Sample"))
-        folder = If(args.Length > 2, args(2), Setting("Folder", Application.StartupPath))
+        Me.account = account
         If Not folder.EndsWith("\") AndAlso Not folder.EndsWith("/") Then folder &= "\"
+        Me.folder = folder
         accountsBrd = folder & "accounts.brd"
         role = Setting("Role", "Administrator")
         commandTimeout = CInt(Setting("CommandTimeout", "30"))
@@ -39,6 +42,11 @@ Public Class HostForm
         Controls.Add(main)
         main.BringToFront()
     End Sub
+
+    Private Shared Function Argument(index As Integer, fallback As String) As String
+        Dim args = Environment.GetCommandLineArgs()
+        Return If(args.Length > index, args(index), fallback)
+    End Function
 
     Private Shared Function Setting(name As String, fallback As String) As String
         Dim value = ConfigurationManager.AppSettings(name)
