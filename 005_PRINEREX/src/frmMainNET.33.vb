@@ -24,9 +24,9 @@ Partial Public Class frmMainNET
             grp.Key = "Bank Reconciliation"
             grp.Text = straccountname
             For Each it As String() In New String()() {
-                    New String() {"BRHOME", "Home"}, New String() {"BRIMPORTBANK", "Import Bank"},
-                    New String() {"BRIMPORTGL", "Import GL"}, New String() {"BRMATCHING", "Matching"},
-                    New String() {"BRUNMATCHED", "Unmatched Records"}, New String() {"BRREPORTS", "Reports"},
+                    New String() {"BRHome", "Home"}, New String() {"BRImportBank", "Import Bank"},
+                    New String() {"BRImportGL", "Import GL"}, New String() {"BRMatchRecords", "Matching"},
+                    New String() {"BRUNMATCHED", "Unmatched Records"}, New String() {"BRReports", "Reports"},
                     New String() {"BRGettingStarted", "Quick Start"}}
                 Dim itm As New UltraExplorerBarItem
                 itm.Key = it(0)

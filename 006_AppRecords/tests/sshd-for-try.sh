@@ -11,7 +11,7 @@ if [ "$1" = "stop" ]; then
   rm -rf "$2"
   exit 0
 fi
-DIR=$(mktemp -d /tmp/prx-sshd-XXXXXX)
+DIR=$(mktemp -d)
 chmod 755 "$DIR"
 mkdir -p "$DIR/home" /run/sshd
 ssh-keygen -q -t rsa -b 2048 -m PEM -N "" -f "$DIR/hostkey"

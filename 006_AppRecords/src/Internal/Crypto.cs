@@ -1,3 +1,4 @@
+// The library's missing crypto helpers (big numbers, hashes, ciphers) that its SSH transport calls, written from their callers.
 using System;
 using System.Globalization;
 using System.Numerics;

@@ -1,3 +1,4 @@
+// The library's missing key-file readers (PEM, OpenSSH, PuTTY, public-key lines, PFX), written from their callers.
 using System;
 using System.Collections.Generic;
 using System.IO;

@@ -1,3 +1,4 @@
+// The library's missing base exception, written from its callers.
 using System;
 
 namespace App.Records {

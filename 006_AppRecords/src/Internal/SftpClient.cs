@@ -1,3 +1,4 @@
+// The SFTP version 3 client that the Sftp component runs on: a session channel on the library's own SSH client, subsystem "sftp".
 using System;
 using System.IO;
 

@@ -1,3 +1,4 @@
+// The SFTP version 3 packets that the SFTP client writes and reads.
 using System;
 using System.Text;
 

@@ -1,3 +1,4 @@
+// The library's missing TCP base of its SSH transport, written from its callers.
 using System;
 using System.Net.Sockets;
 using System.Text;

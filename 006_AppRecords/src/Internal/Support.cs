@@ -1,3 +1,4 @@
+// The library's missing small support types (event interfaces, packet buffer) that its SSH code calls, written from their callers.
 using System;
 using System.IO;
 

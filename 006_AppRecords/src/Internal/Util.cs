@@ -1,3 +1,4 @@
+// The library's missing utility methods that its SSH code calls, written from their callers.
 using System;
 using System.Collections;
 using System.Globalization;

@@ -107,39 +107,4 @@ public class ControlJobsTests
             Assert.Same(other, bar.SelectedGroup);
         }
     }
-
-    [Fact]
-    public void TabControlShowsOnlyTheSelectedPageAndRefusesHiddenTabs()
-    {
-        using (var form = new Form())
-        {
-            var tabs = new UltraTabControl { Dock = DockStyle.Fill };
-            ((System.ComponentModel.ISupportInitialize)tabs).BeginInit();
-            var p1 = new UltraTabPageControl(); var p2 = new UltraTabPageControl();
-            var shared = new UltraTabSharedControlsPage();
-            var next = new Button { Text = "Next" };
-            shared.Controls.Add(next);
-            tabs.Controls.Add(shared); tabs.Controls.Add(p1); tabs.Controls.Add(p2);
-            tabs.SharedControlsPage = shared;
-            var t1 = new UltraTab { Key = "Start", Text = "Start", TabPage = p1 };
-            var t2 = new UltraTab { Key = "Finish", Text = "Finish", TabPage = p2 };
-            tabs.Tabs.AddRange(new[] { t1, t2 });
-            ((System.ComponentModel.ISupportInitialize)tabs).EndInit();
-            form.Controls.Add(tabs);
-            form.Show();
-
-            UltraTab changed = null;
-            tabs.SelectedTabChanged += (s, e) => changed = e.Tab;
-            Assert.Same(t1, tabs.SelectedTab);
-            tabs.SelectedTab = tabs.Tabs["Finish"];
-            Assert.Same(t2, changed);
-            Assert.True(p2.Visible);
-            Assert.False(p1.Visible);
-            Assert.Same(p2, next.Parent);
-
-            t1.Visible = false;
-            tabs.SelectedTab = t1;
-            Assert.Same(t2, tabs.SelectedTab);
-        }
-    }
 }

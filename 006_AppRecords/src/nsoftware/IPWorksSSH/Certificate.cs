@@ -1,3 +1,4 @@
+// The library's public certificate class: a key read from a key file (or store) for SSH public-key logon.
 using System;
 using System.IO;
 using System.Security.Cryptography;

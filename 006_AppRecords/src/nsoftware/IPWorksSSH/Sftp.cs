@@ -1,3 +1,4 @@
+// The library's public SFTP component, which the program's transmit screen uses, built on the library's own SSH client.
 using System;
 using System.ComponentModel;
 using App.Records;
@@ -106,14 +107,13 @@ namespace nsoftware.IPWorksSSH {
   /// </summary>
   [DesignerCategory("Code")]
   public class Sftp : Component, AuthenticationEvents, ConnectionEvents, TransferEvents {
-    private const string AboutText = "IP*Works! SSH V9 [Build 5073]";
     private readonly SftpClient client;
     private readonly Firewall firewall = new Firewall();
     private string sshHost = "", sshUser = "", sshPassword = "", remotePath = "", remoteFile = "", localFile = "";
     private int sshPort = 22;
     private SftpSSHAuthModes authMode = SftpSSHAuthModes.amPassword;
     private Certificate sshCert, acceptServerHostKey;
-    private string runtimeLicense;
+    private string about = "";
 
     public Sftp() { client = new SftpClient(this, null); }
 
@@ -129,21 +129,8 @@ namespace nsoftware.IPWorksSSH {
     public event Sftp_OnDisconnectedHandler OnDisconnected;
     public event Sftp_OnSSHKeyboardInteractiveHandler OnSSHKeyboardInteractive;
 
-    /// <summary>Product and build text; read-only in effect (the designer writes the same text back).</summary>
-    public string About { get { return AboutText; } set { /* fixed product text: a designer write is not stored */ } }
-
-    /// <summary>The runtime licence string, read from the application's .licenses resource when not set.</summary>
-    [Browsable(false)]
-    public string RuntimeLicense {
-      get {
-        if (runtimeLicense == null) {
-          try { runtimeLicense = new DesignLicenseContext().GetSavedLicenseKey(typeof(Sftp), null); }
-          catch (Exception) { runtimeLicense = null; }
-        }
-        return runtimeLicense ?? "";
-      }
-      set { runtimeLicense = value; }
-    }
+    /// <summary>The product text the designer writes.</summary>
+    public string About { get { return about; } set { about = value ?? ""; } }
 
     [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
     public Firewall Firewall { get { return firewall; } }
