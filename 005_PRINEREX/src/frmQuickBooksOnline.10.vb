@@ -190,7 +190,7 @@ Partial Public Class frmQuickBooksOnline
             'grid will not allow me to add a row if a row has been deleted.
             'Rather than trying to figure out the column layout of the grid,
             'we instead simply clear the grid and completely refresh it with new data import
-            daRecordsbrd.Dispose()
+            daRecordsbrd?.Dispose() ' made in the Jet mode only
             dtableRecords.Dispose()
             ugQBOEMain.DataSource = Nothing
 

@@ -232,7 +232,7 @@ Partial Public Class frmQuickBooksOnline
     ''' The same text is also shown from the Profiles tab link, so the two messages need to change
     ''' together.
     ''' </summary>
-    Private Sub lblDoNotUseSampleAccount_Setup_LinkClicked(ByVal sender As System.Object, ByVal e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles lblDoNotUseSampleAccount_Setup.LinkClicked
+    Private Sub lblDoNotUseSampleAccount_Setup_LinkClicked(ByVal sender As System.Object, ByVal e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles lblDoNotUseSampleAccount_Setup.LinkClicked, lblDoNOTusethisaccount.LinkClicked
 5792:   Try
 5794:       MessageBox.Show("As you are in the Sample account, the system has added sample ABA and account numbers to each transaction to save you time in testing." & vbNewLine & vbNewLine & "Do NOT use this sample account to create files for your bank." & vbNewLine & vbNewLine & "Create a new account (File > New Account) for use with your bank – you can then add ABA and account numbers for your customers, employees and vendors.")
 5796:   Catch ex As Exception
@@ -246,6 +246,17 @@ Partial Public Class frmQuickBooksOnline
 5806:   Catch ex As Exception
 5808:       MsgBox(strGlobalErrorString & vbNewLine & "Procedure: " & "PrineRex.frmQuickBooksOnline.lblDoNotUseSampleAccount_ProfilesTab_LinkClicked" & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
 5810:   End Try
+    End Sub
+
+    ''' <summary>The hidden test button: a value survives an encryption round trip through CryptKeeper.</summary>
+    Private Sub cmdEncryptTest_Click(sender As Object, e As EventArgs) Handles cmdEncryptTest.Click
+        Dim strTest As String = "Encrypt test " & Now.ToString("o"), ck As New CryptKeeper
+        MessageBox.Show(If(ck.Decrypt(ck.Encrypt(strTest)) = strTest, "Encryption test passed.", "Encryption test failed."))
+    End Sub
+
+    Private Sub lblDisplayScrollBarsinAcctListing_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles lblDisplayScrollBarsinAcctListing.LinkClicked
+        ListViewBankAccounts.Scrollable = True
+        cmdRefreshList4_Click(Nothing, EventArgs.Empty)
     End Sub
 
 End Class

@@ -577,7 +577,7 @@ SkipSQLServerProfiles:
                         strSQL = Replace(LCase(strSQL), "true", 1)
                 End Select
 
-                commandResetInvalid = New OleDb.OleDbCommand
+                commandResetInvalid = JetObject(Of OleDb.OleDbCommand)()
                 commandResetInvalidSS = New SqlClient.SqlCommand
                 If intDatabase = 1 Then
                     commandResetInvalid.Connection = cnnhomebrd

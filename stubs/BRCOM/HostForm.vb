@@ -100,6 +100,11 @@ Public Class HostForm
             Case "SWITCHACCOUNTSACH" : SwitchAccount(text, 2, True)
             Case "SWITCHACCOUNTSBPP" : SwitchAccount(text, 2, False)
             Case "SWITCHACCOUNTSBR" : SwitchAccount(text, 1, False)
+            Case "MNU_SFTP" 'the host sends the issue file through the program's SFTP transmit (True: it failed)
+                Report("SFTP transmission " & If(CStr(main.SSHTransmit(folder)) = "True", "failed", "done"))
+            Case "QBTEST" 'the host opened the program's QuickBooks Online screen
+                Dim qbo As New PRINEREX.frmQuickBooksOnline()
+                qbo.Show(Me)
             Case "MNUFILEEXIT"
                 main.frmMainKillEverything()
                 Close()

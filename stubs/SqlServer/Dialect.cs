@@ -87,6 +87,11 @@ namespace SqlServerStandIn
             {
                 string table = Regex.Escape(upd.Groups[1].Value.Trim('[', ']'));
                 code = Regex.Replace(code, @"(\bSET\s+|,\s*)\[?" + table + @"\]?\.(?=\[?\w+\]?\s*=)", "$1", I);
+                // ... FROM a INNER JOIN t ON c [WHERE w]: SQLite's FROM may not name t, so c joins the WHERE.
+                var join = Regex.Match(code, @"\bFROM\s+\[?(\w+)\]?\s+INNER\s+JOIN\s+\[?(\w+)\]?\s+ON\s+(.*?)(?:\s+WHERE\s+(.*))?$", I | RegexOptions.Singleline);
+                int at = !join.Success ? 0 : Regex.IsMatch(join.Groups[2].Value, "^" + table + "$", I) ? 1 : Regex.IsMatch(join.Groups[1].Value, "^" + table + "$", I) ? 2 : 0;
+                if (at > 0)
+                    code = code.Substring(0, join.Index) + "FROM " + join.Groups[at].Value + " WHERE (" + join.Groups[3].Value + ")" + (join.Groups[4].Success ? " AND (" + join.Groups[4].Value + ")" : "");
             }
             // Put the literals back; US and ISO day literals become the stored date form, except where
             // CONVERT reads them with its own style.

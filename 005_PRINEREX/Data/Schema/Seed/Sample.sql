@@ -2,7 +2,11 @@
 -- the single settings rows, the current period, an administrator role and a few bank and GL transactions.
 INSERT INTO [tblPersistent] ([Text1]) VALUES ('Sample');
 INSERT INTO [tblPersistent2] ([fldPers2Long1]) VALUES (0);
-INSERT INTO [tblPersistent3] ([Name]) VALUES ('Sample');
+-- The QuickBooks Online settings: the company id, the access token and its secret (each encrypted with the
+-- program's CryptKeeper), the bank account's name and id; the values are those the QuickBooks Online stand-in holds.
+INSERT INTO [tblPersistent3] ([Name], [fldPers3Text42], [fldPers3Text44], [fldPers3Text45], [fldPers3Text46], [fldPers3Text47])
+VALUES ('Sample', '123146096291789', 'XHzVKEIhcve9c1HG2nCN8Pxi+yIDpQSbTYry9J7z7uKc/LY+6KZ+pVtRAYZokfORc7XgFVzqQndJRVdzAPd+a+JF9XrYv+jUIQyf6BKgNNRimLFBkSqKTaNlLzEqjQVO',
+        'VbgJaDdD7tYQ4W86olK/aVAPrROj1jiASVwa1HQR6YYAEp8J8lN0dqJSkaLcDz0qOHXKolOZ6qe5DMdT8QBgFQ4OX0rnelGOmwSyzvwsckspt5E4Ef2wV8HBLVO6+a2v', 'Checking', '35');
 INSERT INTO [tblACH] ([fldCompanyName], [fldImmediateDestination], [fldDestination], [fldImmediateOriginName], [fldOriginatingDFI])
 VALUES ('SAMPLE COMPANY', '091000019', 'SAMPLE BANK', 'SAMPLE COMPANY', '09100001');
 INSERT INTO [tbllngperiod] ([fldlngperiod], [fldMonth]) VALUES (1, '2024-01-31 00:00:00');
@@ -20,4 +24,4 @@ VALUES ('B', '2024-01-03 00:00:00', 1001, -250.00, 'Check 1001 Office Supply Co'
        ('B', '2024-01-20 00:00:00', 0, -12.00, 'Service charge', 'Bank Fee', 0, 1, 0, 'Unmatched', 1, 1, 'MAIN', '2024-01-31 00:00:00');
 INSERT INTO [tblImportLogBank] ([importno], [Date], [FileName], [ImportCount], [ImportAmount]) VALUES (1, '2024-01-31 00:00:00', 'bank.csv', 4, 862.50), (2, '2024-01-31 00:00:00', 'gl.csv', 3, 540.00);
 INSERT INTO [tblACHCEV] ([Description], [ACH_Routing_ABA], [ACH_Account], [ACH_CheckingorSavings], [ACH_PersonalorCorporate], [fldActive], [fldInternalStatus], [fldtaxformat], [fldRecurringAmount], [fldCEV_type])
-VALUES ('Sample Vendor', '091000019', '123456789', 'Checking', 'Corporate', 1, 0, 0, 100.00, 'Vendor');
+VALUES ('Sample Vendor', '091000019', '123456789', '0', '1', 1, 0, 0, 100.00, 3);
