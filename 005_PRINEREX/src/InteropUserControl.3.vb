@@ -48,6 +48,7 @@ Partial Public Class InteropUserControl
         {"Bank Statement Summary", {"tblPeriodStmtBank", "", "", ""}},
         {"GL Statement Summary", {"tblPeriodStmtBank", "", "", ""}},
         {"Re-Transmit a File", {"tblACHLog", "", "", ""}},
+        {"Transmittal Log", {"tblACHLog", "", "ACHLogNo", ""}},
         {"Custom Menus", {"tblCustomImportMenuSelections", "", "fldselection", ""}},
         {"Manage User Layouts", {"tblUserReports", "", "fldreportname", ""}},
         {"Unimportable Records - Range", {"tblHoldingGLUnimported", "", "", ""}},
@@ -253,6 +254,7 @@ Partial Public Class InteropUserControl
                     table = dsRecords.Tables("Table")
             End Select
             UltraGrid1.DataSource = table
+            If File.Exists(AutoLayoutPath(strReport)) Then UltraGrid1.DisplayLayout.LoadFromXml(AutoLayoutPath(strReport))
             strrptnamefrmmainNET = strReport
         Catch ex As Exception
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.InteropUserControl.cmdRun_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & strGlobalErrorStringEnd)

@@ -6,7 +6,7 @@ Partial Public Class InteropUserControl
     Inherits System.Windows.Forms.UserControl
 
 
-    Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
 37210:  Try
 37215:      Dim intSelectedCount As Integer = UltraGrid1.Selected.Rows.Count
 37220:      Dim bolUserNotPurged As Boolean

@@ -25,6 +25,7 @@ Partial Public Class frmMainNET
                 ' it is shown.
                 Case 1
 
+                    frmhomebr2.TopLevel = False
 9220:               SplitContainer1.Panel2.Controls.Add(frmhomebr2)
 9225:               frmhomebr2.BRFILLEXPLORERBAR()
 9230:

@@ -67,7 +67,7 @@ Partial Public Class frmMainNET
     ''' The event is raised before bolisnewaccount is set. Event handlers run synchronously, so the
     ''' host's handler sees the flag's earlier value. PopulateAccounts then runs with the flag set.
     ''' </summary>
-    Private Sub NewAccountToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub NewAccountToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewAccountToolStripMenuItem.Click
 13650:  Try
 13655:      RaiseEvent frmMainEvent2(0, "MNUFILENEWACCOUNT", "")
 13660:      bolisnewaccount = True
@@ -80,7 +80,7 @@ Partial Public Class frmMainNET
     ''' This sets bolisnewaccount to True just as the new-account command does, so both paths reach
     ''' PopulateAccounts in the same state.
     ''' </summary>
-    Private Sub OpenSelectAccountToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OpenSelectAccountToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenSelectAccountToolStripMenuItem.Click
 13685:  Try
 13690:      RaiseEvent frmMainEvent2(0, "MNUFILEOPENSELECTACCOUNT", "")
 13695:      bolisnewaccount = True
@@ -95,7 +95,7 @@ Partial Public Class frmMainNET
     ''' <summary>
     ''' The host is notified first, then the home view is shown.
     ''' </summary>
-    Private Sub GeneralToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GeneralToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GeneralToolStripMenuItem.Click
 13720:  Try
 13725:      RaiseEvent frmMainEvent2(0, "MNUFILEOPTSGENERAL", "") 'this is handled on the form
 13730:      ShowHOME()
@@ -108,7 +108,7 @@ Partial Public Class frmMainNET
     ''' This follows the same order as the general options command: the event is raised, then
     ''' ShowHOME runs.
     ''' </summary>
-    Private Sub TransmitToBankToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TransmitToBankToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TransmitToBankToolStripMenuItem.Click
 13750:  Try
 13755:      RaiseEvent frmMainEvent2(0, "MNUFILEOPTSTRANSMIT", "") 'this is handled on the form
 13760:      ShowHOME()
@@ -121,7 +121,7 @@ Partial Public Class frmMainNET
     ''' Only raises the command to the host. Error messages include Err.Erl, which reports the
     ''' numbered line labels, so those labels are kept.
     ''' </summary>
-    Private Sub MaintenanceToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MaintenanceToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MaintenanceToolStripMenuItem.Click
 13780:  Try
 13785:      RaiseEvent frmMainEvent2(0, "MNUFILEMAINTENANCE", "") 'this is handled on the form
 13790:  Catch ex As Exception
@@ -132,7 +132,7 @@ Partial Public Class frmMainNET
     ''' <summary>
     ''' The report name is assigned before SHOWRPTS is called. No event is raised for this command.
     ''' </summary>
-    Private Sub PeriodsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub PeriodsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PeriodsToolStripMenuItem.Click
 13805:  Try
 13810:      strrptnamefrmmainNET = "PERIODS"
 13815:      SHOWRPTS()
@@ -147,7 +147,7 @@ Partial Public Class frmMainNET
     ''' <summary>
     ''' Only raises the command to the host.
     ''' </summary>
-    Private Sub CreditCardSetupToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CreditCardSetupToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CreditCardSetupToolStripMenuItem.Click
 13835:  Try
 13840:      RaiseEvent frmMainEvent2(0, "MNUFILECREDITCARDSETUP", "") 'this is handled on the form
 13845:  Catch ex As Exception
@@ -158,7 +158,7 @@ Partial Public Class frmMainNET
     ''' <summary>
     ''' Only raises the command to the host.
     ''' </summary>
-    Private Sub ProgramsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ProgramsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProgramsToolStripMenuItem.Click
 13860:  Try
 13865:      RaiseEvent frmMainEvent2(0, "MNUFILEPROGRAMS", "") 'this is handled on the form
 13870:  Catch ex As Exception
@@ -169,7 +169,7 @@ Partial Public Class frmMainNET
     ''' <summary>
     ''' This is handled here by back2welcome. No event is raised to the host.
     ''' </summary>
-    Private Sub WelcomeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub WelcomeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WelcomeToolStripMenuItem.Click
 13885:  Try
 13890:      back2welcome()
 13895:  Catch ex As Exception
@@ -180,7 +180,7 @@ Partial Public Class frmMainNET
     ''' <summary>
     ''' Only raises the command to the host.
     ''' </summary>
-    Private Sub BAIFileConversionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub BAIFileConversionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BAIFileConversionToolStripMenuItem.Click
 13910:  Try
 13915:      RaiseEvent frmMainEvent2(0, "MNUFILEBAIFILECONVERSION", "") 'this is handled on the form
 13920:  Catch ex As Exception
@@ -191,7 +191,7 @@ Partial Public Class frmMainNET
     ''' <summary>
     ''' Only raises the command to the host.
     ''' </summary>
-    Private Sub ACHFileConversionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ACHFileConversionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ACHFileConversionToolStripMenuItem.Click
 13935:  Try
 13940:      RaiseEvent frmMainEvent2(0, "MNUFILEACHFILECONVERSION", "") 'this is handled on the form
 13945:  Catch ex As Exception
@@ -202,7 +202,7 @@ Partial Public Class frmMainNET
     ''' <summary>
     ''' Only raises the command to the host.
     ''' </summary>
-    Private Sub EDIFileConversionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub EDIFileConversionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EDIFileConversionToolStripMenuItem.Click
 13960:  Try
 13965:      RaiseEvent frmMainEvent2(0, "MNUFILEEDIFILECONVERSION", "") 'this is handled on the form
 13970:  Catch ex As Exception
@@ -213,7 +213,7 @@ Partial Public Class frmMainNET
     ''' <summary>
     ''' Only raises the command to the host.
     ''' </summary>
-    Private Sub ArchiveRestoreToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ArchiveRestoreToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ArchiveRestoreToolStripMenuItem.Click
 13985:  Try
 13990:      RaiseEvent frmMainEvent2(0, "MNUFILEARCHIVERESTORE", "") 'this is handled on the form
 13995:  Catch ex As Exception
@@ -224,7 +224,7 @@ Partial Public Class frmMainNET
     ''' <summary>
     ''' The command string here is MNUFILEUPDATESBANKCODES, which differs from the menu item's name.
     ''' </summary>
-    Private Sub PrivateLabelServiceOnlyBankCodesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub PrivateLabelServiceOnlyBankCodesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrivateLabelServiceOnlyBankCodesToolStripMenuItem.Click
 14010:  Try
 14015:      RaiseEvent frmMainEvent2(0, "MNUFILEUPDATESBANKCODES", "") 'this is handled on the form
 14020:  Catch ex As Exception
@@ -235,7 +235,7 @@ Partial Public Class frmMainNET
     ''' <summary>
     ''' Only raises the command to the host.
     ''' </summary>
-    Private Sub EnterLicenseCodesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub EnterLicenseCodesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EnterLicenseCodesToolStripMenuItem.Click
 14035:  Try
 14040:      RaiseEvent frmMainEvent2(0, "MNUFILEENTERLICENSECODES", "") 'this is handled on the form
 14045:  Catch ex As Exception
@@ -247,7 +247,7 @@ Partial Public Class frmMainNET
     ''' This can only be reached while the item is enabled, which excludes intDatabase 2 once
     ''' frmMaingetconnections has run.
     ''' </summary>
-    Private Sub MigrateToSQLSQLExpressToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MigrateToSQLSQLExpressToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MigrateToSQLSQLExpressToolStripMenuItem.Click
 14060:  Try
 14065:      RaiseEvent frmMainEvent2(0, "MNUFILEMIGRATETOSQL", "") 'this is handled on the form
 14070:  Catch ex As Exception

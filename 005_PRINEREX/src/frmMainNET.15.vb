@@ -11,7 +11,7 @@ Partial Public Class frmMainNET
     Inherits System.Windows.Forms.UserControl
 
     '--------------------START FILE MENU----------------------
-    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
 14085:  Try
 14090:      RaiseEvent frmMainEvent2(0, "MNUFILEEXIT", "")
 
@@ -29,7 +29,7 @@ Partial Public Class frmMainNET
     ''' unique, or the reported line number no longer points at a statement. Any exception is shown
     ''' to the user and then swallowed, so the menu click never fails up to the caller.
     ''' </summary>
-    Private Sub AddRecordsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AddRecordsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddRecordsToolStripMenuItem.Click
 14110:  Try
 14115:      RaiseEvent frmMainEvent2(0, "MNUEDITACHADDRECORD", "")
 
@@ -46,7 +46,7 @@ Partial Public Class frmMainNET
     ''' SHOWRPTS takes no argument and works from strrptnamefrmmainNET, so the name must be set
     ''' before the call. fldCTX_EDI_Import switches between the CTX listing and the ACH one.
     ''' </summary>
-    Private Sub EditUntransmittedRecordsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub EditUntransmittedRecordsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditUntransmittedRecordsToolStripMenuItem.Click
 14135:  Try
 14140:      If rsttblPersistent.Fields("fldCTX_EDI_Import").Value = True Then
 14145:          strrptnamefrmmainNET = "Untransmitted CTX Records"
@@ -65,7 +65,7 @@ Partial Public Class frmMainNET
 
     End Sub
 
-    Private Sub AddNewToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AddNewToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddNewToolStripMenuItem.Click
 14185:  Try
 14190:      RaiseEvent frmMainEvent2(0, "MNUEDITACHADDCEV", "")
 
@@ -81,7 +81,7 @@ Partial Public Class frmMainNET
     ''' <summary>
     ''' Same path as the other listings: the report name is set, then SHOWRPTS opens it.
     ''' </summary>
-    Private Sub EditListingToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub EditListingToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditListingToolStripMenuItem.Click
 14210:  Try
 14215:      strrptnamefrmmainNET = "ALLPROFILES"
 14220:      Call SHOWRPTS()
@@ -95,7 +95,7 @@ Partial Public Class frmMainNET
 
     End Sub
 
-    Private Sub EditListingToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub EditListingToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditListingToolStripMenuItem1.Click
 14240:  Try
 14245:      strrptnamefrmmainNET = "TXPGOVT"
 14250:      Call SHOWRPTS()

@@ -208,7 +208,7 @@ Partial Public Class frmMainNET
     ''' The report name is shared state. It must be set before SHOWRPTS runs, and it keeps this
     ''' value after the call.
     ''' </summary>
-    Private Sub EditListingToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub EditListingToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditListingToolStripMenuItem2.Click
 15055:  Try
 15060:      strrptnamefrmmainNET = "MULTORIGACCTS"
 15065:      SHOWRPTS()
@@ -223,7 +223,7 @@ Partial Public Class frmMainNET
         End Try
     End Sub
 
-    Private Sub AddNewToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AddNewToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddNewToolStripMenuItem1.Click
 15085:  Try
 15090:      RaiseEvent frmMainEvent2(0, "MNUEDITTXPADDNEW", "")
 15095:
@@ -237,7 +237,7 @@ Partial Public Class frmMainNET
         End Try
     End Sub
 
-    Private Sub AddNewToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AddNewToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddNewToolStripMenuItem2.Click
 15110:  Try
 15115:      RaiseEvent frmMainEvent2(0, "MNUEDITMULTORIGACCTADDNEW", "")
 15120:

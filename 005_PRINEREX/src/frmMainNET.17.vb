@@ -218,7 +218,7 @@ Partial Public Class frmMainNET
     ''' "MNUEDITTRANSFERSCORPACCTADD" for the corporate transfer account screen. The key must match
     ''' exactly what the host's event handler looks for.
     ''' </summary>
-    Private Sub AddNewToolStripMenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AddNewToolStripMenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddNewToolStripMenuItem3.Click
 15790:  Try
             'open the correct reports selection screen
 15795:      RaiseEvent frmMainEvent2(0, "MNUEDITTRANSFERSCORPACCTADD", "")
@@ -231,7 +231,7 @@ Partial Public Class frmMainNET
     ''' "DELETEIMPORT" stays in that field after the call returns, even when SHOWRPTS fails. Any
     ''' later reader of the field sees whichever delete screen was chosen last.
     ''' </summary>
-    Private Sub DeleteAnEntireImportToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DeleteAnEntireImportToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteAnEntireImportToolStripMenuItem.Click
 15815:  Try
 15820:      strrptnamefrmmainNET = "DELETEIMPORT"
 
@@ -245,7 +245,7 @@ Partial Public Class frmMainNET
     ''' Works like the entire-import handler, but sets "DELETERECORDS". The two handlers share the
     ''' same field, so the last item clicked decides its value.
     ''' </summary>
-    Private Sub DeleteRecordsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DeleteRecordsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteRecordsToolStripMenuItem.Click
 15845:  Try
 15850:      strrptnamefrmmainNET = "DELETERECORDS"
 

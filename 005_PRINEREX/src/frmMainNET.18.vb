@@ -33,7 +33,7 @@ Partial Public Class frmMainNET
     ''' frmMainKillEverything runs first, then frmrpts receives the global connection settings as
     ''' they stand at click time.
     ''' </summary>
-    Private Sub SELDEVELToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SELDEVELToolStripMenuItem.Click
+    Private Sub SELDEVELToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SELDEVELToolStripMenuItem.Click, GLENNToolStripMenuItem.Click
 16560:  Try
 
 16565:      Call frmMainKillEverything()
@@ -50,7 +50,7 @@ Partial Public Class frmMainNET
     End Sub
 
 
-    Public Sub DORDEVANToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DORDEVANToolStripMenuItem.Click
+    Public Sub DORDEVANToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DORDEVANToolStripMenuItem.Click, JOHNToolStripMenuItem.Click
 16590:  Try
 
 16595:      Dim strDordevanFolderPath As String = "C:\aaavb\1000\Reports"

@@ -109,6 +109,8 @@ Partial Public Class frmMainNET
 21330:          frmManualMatchingNET2.TopLevel = False
 21335:          SplitContainer1.Panel2.Controls.Clear()
 21340:          SplitContainer1.Panel2.Controls.Add(frmManualMatchingNET2)
+                frmManualMatchingNET2.Show()
+                frmManualMatchingNET2.Dock = DockStyle.Fill
 21345:          frmManualMatchingNET2.ClearLayouts()
 21350:          frmManualMatchingNET2.RefreshGrids()
 21355:          frmManualMatchingNET2.ResetTotals()

@@ -183,6 +183,8 @@ Partial Public Class frmMainNET
                     frmManualMatchingNET2.TopLevel = False
                     SplitContainer1.Panel2.Controls.Clear()
                     SplitContainer1.Panel2.Controls.Add(frmManualMatchingNET2)
+                    frmManualMatchingNET2.Show()
+                    frmManualMatchingNET2.Dock = DockStyle.Fill
                     frmManualMatchingNET2.ClearLayouts()
                     frmManualMatchingNET2.RefreshGrids()
                     frmManualMatchingNET2.ResetTotals()

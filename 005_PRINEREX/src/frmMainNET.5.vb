@@ -258,7 +258,7 @@ Partial Public Class frmMainNET
     ''' The key comes from ActiveGroup, not from e. If no group is active, reading Key fails and the
     ''' error is shown in a message box.
     ''' </summary>
-    Private Sub UltraExplorerBar1_GroupClick(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinExplorerBar.GroupEventArgs)
+    Private Sub UltraExplorerBar1_GroupClick(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinExplorerBar.GroupEventArgs) Handles UltraExplorerBar1.GroupClick
 565:    Try
 570:        Dim currentGroup As New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarGroup
 

@@ -24,7 +24,7 @@ Partial Public Class frmMainNET
     ''' the item key. Every other group needs a loaded account first. The Erl() in the handler
     ''' reports the last numbered line label reached, so the numeric labels must stay on the lines.
     ''' </summary>
-    Private Sub UltraExplorerBar1_ItemClick(ByVal sender As System.Object, ByVal e As Infragistics.Win.UltraWinExplorerBar.ItemEventArgs)
+    Private Sub UltraExplorerBar1_ItemClick(ByVal sender As System.Object, ByVal e As Infragistics.Win.UltraWinExplorerBar.ItemEventArgs) Handles UltraExplorerBar1.ItemClick
         ' frmVideo2 must already exist. If it is Nothing, the whole click ends in the error
         ' message below and no item opens.
         Try

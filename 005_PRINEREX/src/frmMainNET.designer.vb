@@ -312,7 +312,7 @@ Partial Class frmMainNET
         UltraExplorerBarItem6.Text = "Credits"
         UltraExplorerBarItem7.Key = "ACHTRANS"
         UltraExplorerBarItem7.Text = "Create ACH File"
-        UltraExplorerBarItem8.Key = "ACHREPORTS"
+        UltraExplorerBarItem8.Key = "ACHReports"
         UltraExplorerBarItem8.Text = "Reports"
         UltraExplorerBarItem9.Key = "ACHGettingStarted"
         UltraExplorerBarItem9.Text = "Getting Started"

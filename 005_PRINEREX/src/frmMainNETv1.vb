@@ -25,7 +25,7 @@ Partial Public Class frmMainNET
     'in order to use this variables accross modules, used Module1.blah = blah    to acces
 
 
-    Private Sub EditListingToolStripMenuItem3_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub EditListingToolStripMenuItem3_Click(sender As System.Object, e As System.EventArgs) Handles EditListingToolStripMenuItem3.Click
         Try
 
             ' The report name goes through Module1 rather than an argument, so it must be set
@@ -40,7 +40,7 @@ Partial Public Class frmMainNET
         End Try
     End Sub
 
-    Private Sub MakeATransferToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub MakeATransferToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles MakeATransferToolStripMenuItem.Click
         Try
             'call vb6 code in frmTransferEditListing2.frm
             RaiseEvent frmMainEvent2(0, "MNUEDITTRANSFERMAKETRANSFER", "")

@@ -11,7 +11,7 @@ Partial Public Class frmOptionsNET3
 
     '*******************************************************************************************************************************
     '*******************************************************************************************************************************
-    Private Sub Form1_Load(sender As Object, e As System.EventArgs)
+    Private Sub Form1_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         ' Styles every left-pane button, then opens the general page with ultraButton_Popular
         ' highlighted, as ultraButton_Popular_Click does. Every control in the left pane's first
         ' child must be an UltraButton, because the For Each casts each one to the type of _myob.

@@ -100,9 +100,9 @@ Partial Public Class frmOptionsNET3
     End Sub
 
     ''' <summary>
-    ''' There is no Handles clause, so this runs only if it is attached to Resize with AddHandler.
+    ''' Runs on every Resize of the form.
     ''' </summary>
-    Private Sub frmOptionsNET3_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmOptionsNET3_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
 
         ' The 210 offset leaves room for the side buttons on the left.
         Me.UltraPanel_RightPane.Width = Me.Width - 210

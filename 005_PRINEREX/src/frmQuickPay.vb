@@ -225,6 +225,12 @@ Public Class frmQuickPay
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "PRINEREX.frmQuickPay.ugQuickPay_InitializeLayout " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
         End Try
     End Sub
+    ''' <summary>Creates the entries intDays business days ahead, as UltraButton1_Click does for the date chosen on the form.</summary>
+    Public Sub CreateQuickPayEntries(ByVal intDays As Integer)
+        intQuickPayDays = intDays
+        AddQuickPayTransactions()
+    End Sub
+
     Public Sub AddQuickPayTransactions()
         Try
             Try

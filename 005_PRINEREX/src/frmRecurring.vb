@@ -1476,6 +1476,28 @@ Public Class frmRecurring
     ''' fldRecurringAmount and fldCEVCurrency1, which the next load splits again. A DBNull in a
     ''' compared cell throws, and the Catch skips the Update, so nothing is saved.
     ''' </summary>
+    ''' <summary>
+    ''' Creates the entries of the listed profiles (by sourceseq) intDays business days ahead for group intGroup, as
+    ''' cmdCreateRecurringEntries_Click does for the date and group chosen on the form; for a pre-note the amounts are
+    ''' cleared first, so each entry has the zero amount of a pre-note.
+    ''' </summary>
+    Public Sub CreateRecurringEntries(ByVal intDays As Integer, ByVal intGroup As Integer, ByVal sourceseqs As ICollection(Of Long), ByVal bolPreNote As Boolean)
+        intRecurDays = intDays
+        intRecurGroup = intGroup
+        ugRecurring.Selected.Rows.Clear()
+        For Each row As UltraWinGrid.UltraGridRow In ugRecurring.Rows
+            If sourceseqs.Contains(CLng(row.Cells("sourceseq").Value)) Then
+                If bolPreNote Then
+                    For Each col As String In {"fldCEVCurrency2", "fldCEVCurrency3", "fldCEVCurrency4", "fldCEVCurrency5"}
+                        row.Cells(col).Value = 0
+                    Next
+                End If
+                ugRecurring.Selected.Rows.Add(row)
+            End If
+        Next
+        AddRecurringTransactions()
+    End Sub
+
     Public Sub RecurSaveRecords()
         Dim recurRow As UltraWinGrid.UltraGridRow
         Try

@@ -39,6 +39,8 @@ Public Class frmSSHTransmit2
     Sub TransmitNow()
 
 25:     Try
+            ' The form is one instance shown again for each transmission: a success shown before must not stay.
+            lblSuccess.Visible = False
 30:         Dim rst As Recordset
 35:         Dim rsttrans As Recordset
 40:         Dim strRemoteFileName As String

@@ -162,7 +162,7 @@ Public Class frmVideo
 210:
             WebBrowser1.Stop()
 215:
-            WebBrowser1.Url = Nothing
+            If WebBrowser1.Url IsNot Nothing Then WebBrowser1.Url = Nothing
 
 220:
         Catch ex As Exception

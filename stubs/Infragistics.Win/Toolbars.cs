@@ -197,7 +197,8 @@ namespace Infragistics.Win.UltraWinToolbars
 
         public void AddRange(ToolBase[] tools) { foreach (var t in tools) Add(t); }
         public void Remove(ToolBase tool) { if (_tools.Remove(tool)) { tool.Manager = null; _manager.Refresh(); } }
-        public void Clear() { foreach (var t in _tools) t.Manager = null; _tools.Clear(); _manager.Refresh(); }
+        // Removing the root tools removes their placements too (the quick access toolbar's among them).
+        public void Clear() { foreach (var t in _tools) t.Manager = null; _tools.Clear(); _manager.Ribbon.QuickAccessToolbar.Tools.Clear(); _manager.Refresh(); }
         public IEnumerator<ToolBase> GetEnumerator() => _tools.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => _tools.GetEnumerator();
     }

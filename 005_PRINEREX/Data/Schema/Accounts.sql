@@ -41,7 +41,7 @@ CREATE TABLE [tblSystemPersistent] (
   [fldsystembrbafsetting] int DEFAULT 0,
   [fldTransmittingwithACHorPosPay] bit NOT NULL DEFAULT 0,
   [Name] nvarchar(255) COLLATE NOCASE,
-  [SystemCustomCode] nvarchar(255) COLLATE NOCASE
+  [SystemCustomCode] int DEFAULT 0
 );
 
 -- Seed: SQL Server mode (fldintdatabase = 2) against the SQL Server stand-in on this machine; no licence is set.

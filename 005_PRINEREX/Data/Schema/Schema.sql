@@ -723,21 +723,21 @@ CREATE TABLE [tblPeriodStmtBank] (
 
 CREATE TABLE [tblPersistent] (
   [sourceseq] integer PRIMARY KEY AUTOINCREMENT,
-  [CustomCode] nvarchar(255) COLLATE NOCASE,
-  [fldCTX_EDI_Import] nvarchar(255) COLLATE NOCASE,
-  [fldManyToManyMatching] nvarchar(255) COLLATE NOCASE,
-  [fldOnSite] nvarchar(255) COLLATE NOCASE,
+  [CustomCode] int DEFAULT 0,
+  [fldCTX_EDI_Import] bit NOT NULL DEFAULT 0,
+  [fldManyToManyMatching] int DEFAULT 0,
+  [fldOnSite] bit NOT NULL DEFAULT 0,
   [fldPGPDefaultHotkey903Plus] nvarchar(255) COLLATE NOCASE,
   [fldRunATMPass1ChecktoCheck] nvarchar(255) COLLATE NOCASE,
   [fldRunATMPass2VoidtoIssue] nvarchar(255) COLLATE NOCASE,
   [fldRunATMPass3ANonChecks] nvarchar(255) COLLATE NOCASE,
   [fldRunATMPass3CCOnly] nvarchar(255) COLLATE NOCASE,
-  [fldrunatmreportwindow] nvarchar(255) COLLATE NOCASE,
+  [fldrunatmreportwindow] bit NOT NULL DEFAULT 0,
   [fldSiteAN_orNUM] int DEFAULT 0,
-  [fldText1MatchingRoutine] nvarchar(255) COLLATE NOCASE,
-  [ForensicGL] nvarchar(255) COLLATE NOCASE,
+  [fldText1MatchingRoutine] int DEFAULT 0,
+  [ForensicGL] bit NOT NULL DEFAULT 0,
   [ManualRounding] nvarchar(255) COLLATE NOCASE,
-  [MatchingDaysEarliestNonChecks] nvarchar(255) COLLATE NOCASE,
+  [MatchingDaysEarliestNonChecks] int DEFAULT 0,
   [MatchingDaysLatestNonChecks] nvarchar(255) COLLATE NOCASE,
   [PosPayDefIssueFileName] nvarchar(255) COLLATE NOCASE,
   [PosPayTransmitMethod] nvarchar(255) COLLATE NOCASE,
@@ -754,7 +754,7 @@ CREATE TABLE [tblPersistent2] (
   [fldAllowDomainIDandPassword] nvarchar(255) COLLATE NOCASE,
   [fldDisableRecordDeletions] nvarchar(255) COLLATE NOCASE,
   [fldEmail_ACH_Recipients_Active] bit NOT NULL DEFAULT 0,
-  [fldEmail_ACH_Recipients_Send_Only_Processed] nvarchar(255) COLLATE NOCASE,
+  [fldEmail_ACH_Recipients_Send_Only_Processed] bit NOT NULL DEFAULT 0,
   [fldPers2bool23] bit NOT NULL DEFAULT 0,
   [fldPers2bool24] bit NOT NULL DEFAULT 0,
   [fldPers2bool25] bit NOT NULL DEFAULT 0,
@@ -772,8 +772,8 @@ CREATE TABLE [tblPersistent2] (
   [fldPers2bool6] bit NOT NULL DEFAULT 0,
   [fldPers2bool7] bit NOT NULL DEFAULT 0,
   [fldPers2bool9] bit NOT NULL DEFAULT 0,
-  [fldPers2Curr3] nvarchar(255) COLLATE NOCASE,
-  [fldPers2Curr4] nvarchar(255) COLLATE NOCASE,
+  [fldPers2Curr3] money DEFAULT 0,
+  [fldPers2Curr4] money DEFAULT 0,
   [fldPers2Long1] int DEFAULT 0,
   [fldPers2Long11] int DEFAULT 0,
   [fldPers2Text16] nvarchar(255) COLLATE NOCASE,
@@ -787,7 +787,7 @@ CREATE TABLE [tblPersistent2] (
   [fldReportBasis] nvarchar(255) COLLATE NOCASE,
   [fldreportName] nvarchar(255) COLLATE NOCASE,
   [fldRequireDesktopLogin] nvarchar(255) COLLATE NOCASE,
-  [fldSkipMatchingSQLStmts] nvarchar(255) COLLATE NOCASE
+  [fldSkipMatchingSQLStmts] bit NOT NULL DEFAULT 0
 );
 
 CREATE TABLE [tblPersistent3] (

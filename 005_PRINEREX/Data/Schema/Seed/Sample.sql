@@ -11,8 +11,11 @@ INSERT INTO [tblACH] ([fldCompanyName], [fldImmediateDestination], [fldDestinati
 VALUES ('SAMPLE COMPANY', '091000019', 'SAMPLE BANK', 'SAMPLE COMPANY', '09100001');
 INSERT INTO [tbllngperiod] ([fldlngperiod], [fldMonth]) VALUES (1, '2024-01-31 00:00:00');
 INSERT INTO [tblPeriods] ([Period], [Month], [Reconciled]) VALUES (1, '2024-01-31 00:00:00', 'No');
-INSERT INTO [tblAuditCounter] ([Audit]) VALUES (2);
-INSERT INTO [tblDisableFeature] ([fldRole], [Description], [fldGroupName], [fldGroupNumber]) VALUES ('Administrator', 'All features', 'Administrators', 1);
+-- The next audit (match) number: 1 and 2 are used by the matched rows below.
+INSERT INTO [tblAuditCounter] ([Audit]) VALUES (3);
+INSERT INTO [tblDisableFeature] ([fldRole], [Description], [fldGroupName], [fldGroupNumber]) VALUES ('Administrator', 'All features', 'Admin', 1);
+-- The default administrator of the Admin role (the security screen's own default user and password).
+INSERT INTO [ztblPPSampleData] ([UserNumber], [fldUser], [fldPassword], [fldRole], [fldGroup]) VALUES (1, 'Admin', 'password', 'Admin', 1);
 INSERT INTO [tblDisableFeature] ([fldRole], [Description], [fldGroupName], [fldGroupNumber], [disablefeature3], [disablefeature5]) VALUES ('Clerk', 'No deletions or settings', 'Clerks', 2, 1, 1);
 INSERT INTO [tblMasterBoth] ([BankorGL], [Date], [CheckNumber], [Amount], [Description], [RecordType], [Audit], [Period], [PeriodMatch], [fldStatus], [ImportNo], [Site], [SiteAN], [dtPeriod])
 VALUES ('B', '2024-01-03 00:00:00', 1001, -250.00, 'Check 1001 Office Supply Co', 'Check', 1, 1, 1, 'Matched', 1, 1, 'MAIN', '2024-01-31 00:00:00'),
@@ -21,7 +24,13 @@ VALUES ('B', '2024-01-03 00:00:00', 1001, -250.00, 'Check 1001 Office Supply Co'
        ('G', '2024-01-05 00:00:00', 0, 1200.00, 'Customer deposit', 'Deposit', 2, 1, 1, 'Matched', 2, 1, 'MAIN', '2024-01-31 00:00:00'),
        ('B', '2024-01-10 00:00:00', 1002, -75.50, 'Check 1002 City Utilities', 'Check', 0, 1, 0, 'Unmatched', 1, 2, 'WEST', '2024-01-31 00:00:00'),
        ('G', '2024-01-12 00:00:00', 1003, -410.00, 'Rent', 'Check', 0, 1, 0, 'Unmatched', 2, 1, 'MAIN', '2024-01-31 00:00:00'),
-       ('B', '2024-01-20 00:00:00', 0, -12.00, 'Service charge', 'Bank Fee', 0, 1, 0, 'Unmatched', 1, 1, 'MAIN', '2024-01-31 00:00:00');
+       ('B', '2024-01-20 00:00:00', 0, -12.00, 'Service charge', 'Bank Fee', 0, 1, 0, 'Unmatched', 1, 1, 'MAIN', '2024-01-31 00:00:00'),
+       ('G', '2024-01-09 00:00:00', 1002, -75.50, 'City Utilities', 'Check', 0, 1, 0, 'Unmatched', 2, 2, 'WEST', '2024-01-31 00:00:00');
 INSERT INTO [tblImportLogBank] ([importno], [Date], [FileName], [ImportCount], [ImportAmount]) VALUES (1, '2024-01-31 00:00:00', 'bank.csv', 4, 862.50), (2, '2024-01-31 00:00:00', 'gl.csv', 3, 540.00);
 INSERT INTO [tblACHCEV] ([Description], [ACH_Routing_ABA], [ACH_Account], [ACH_CheckingorSavings], [ACH_PersonalorCorporate], [fldActive], [fldInternalStatus], [fldtaxformat], [fldRecurringAmount], [fldCEV_type])
 VALUES ('Sample Vendor', '091000019', '123456789', '0', '1', 1, 0, 0, 100.00, 3);
+-- Untransmitted ACH records (as Quick Pay and an import write them), for the ACH grid and the Create ACH File page.
+INSERT INTO [tblMasterBoth] ([BankorGL], [fldOrigin], [Date], [Amount], [ImportNo], [ImportMaster], [fldStatus], [RecordType], [Period], [dtPeriod], [ACH_Account], [ACH_Routing_ABA], [ACH_CheckingorSavings], [CHK_SAV], [Description], [Class_3_Letters], [fldACHDescription], [ACH_Status], [ACH_Log], [Text10], [ACH_PersonalorCorporate])
+VALUES ('g', 'G/L', '2024-01-25 00:00:00', 100.00, 3, 0, 'Unmatched', '2', 1, '2024-01-31 00:00:00', '123456789', '091000019', '0', '22', 'Sample Vendor', 'PPD', 'PAYMENT', '1', 0, 'Untransmitted', '1'),
+       ('g', 'G/L', '2024-01-25 00:00:00', 250.00, 4, 3, 'Unmatched', '2', 1, '2024-01-31 00:00:00', '555666777', '091000019', '0', '22', 'Jane Employee', 'PPD', 'PAYROLL', '1', 0, 'Untransmitted', '0'),
+       ('g', 'G/L', '2024-01-26 00:00:00', -80.00, 4, 3, 'Unmatched', '2', 1, '2024-01-31 00:00:00', '888999000', '091000019', '0', '27', 'Acme Customer', 'PPD', 'COLLECTION', '1', 0, 'Untransmitted', '1');
