@@ -1356,63 +1356,63 @@ namespace OAuthClient
 
   internal sealed class NoOpRequestHandler : PushHandlerBase, IPushListener
   {
-    public void VisitIntString(int type, string name)
+    public void OnConnected(int type, string name)
     {
     }
 
-    public void VisitStringIntString(string s, int value, string t)
+    public void OnConnectionStatus(string s, int value, string t)
     {
     }
 
-    public void VisitIntText(int type, string name)
+    public void OnDisconnected(int type, string name)
     {
     }
 
-    public void VisitInt(int type)
+    public void OnEndTransfer(int type)
     {
     }
 
-    public void VisitIntNamed(int type, string name)
+    public void OnError(int type, string name)
     {
     }
 
-    public void VisitStringPair(string name, string value)
+    public void OnHeader(string name, string value)
     {
     }
 
-    public void VisitIntTextPair(int type, string name, string text)
+    public void OnLog(int type, string name, string text)
     {
     }
 
-    public void VisitStringFlags(string name, bool[] flags)
+    public void OnRedirect(string name, bool[] flags)
     {
     }
 
-    public void VisitSixFields(string name, string value, string d, string e, string f, bool combined)
+    public void OnSetCookie(string name, string value, string d, string e, string f, bool combined)
     {
     }
 
     /// <summary>
     /// flags[0] is the only output of this otherwise empty listener.
     /// </summary>
-    public void VisitBytes(byte[] data, string name, string type, string key, bool[] flags)
+    public void OnSSLServerAuthentication(byte[] data, string name, string type, string key, bool[] flags)
     {
       flags[0] = true;
     }
 
-    public void VisitString(string text)
+    public void OnMessage(string text)
     {
     }
 
-    public void VisitIntOnly(int value)
+    public void OnStartTransfer(int value)
     {
     }
 
-    public void VisitStringIntPair(string s, int length, string t)
+    public void OnStatus(string s, int length, string t)
     {
     }
 
-    public void VisitNumbers(int type, long num, int num2, byte[] bytes)
+    public void OnTransfer(int type, long num, int num2, byte[] bytes)
     {
     }
   }

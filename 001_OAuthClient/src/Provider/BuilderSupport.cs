@@ -11,7 +11,7 @@ using System.Windows.Forms;
 namespace OAuthClient
 {
 	/// <summary>A growable character buffer: G() its length, F(i) the character at i, cV appends, k sets the length.</summary>
-	class SchemaXmlBuilder
+	partial class SchemaXmlBuilder
 	{
 		private readonly StringBuilder text = new StringBuilder();
 		public int G() { return text.Length; }
@@ -24,13 +24,13 @@ namespace OAuthClient
 		public string Substring(int start, int end) { return text.ToString(start, end - start); }
 	}
 
-	static class StringHelper2
+	static partial class StringHelper2
 	{
 		/// <summary>The text of the buffer from start up to, not including, end.</summary>
 		public static string v(SchemaXmlBuilder buffer, int start, int end) { return buffer.Substring(start, end); }
 	}
 
-	static class StringHelper
+	static partial class StringHelper
 	{
 		/// <summary>The normalized form of a connection-string key: lower case, culture-free.</summary>
 		public static string dK(string key) { return key == null ? null : key.ToLowerInvariant(); }

@@ -1,0 +1,495 @@
+// Types that the part's own OAuth, HTTP and callback classes (OAuthRequest, OAuthUtility,
+// OAuthCallbackListener, OAuthMessages, JwtBuilder, HttpSession) call and that are missing from
+// the part, written from those callers with only the members they use. Several classes are
+// called through two or three naming layers (machine-renamed members such as StringList.X()
+// for the count and k(i) for an item); each name is given the meaning its uses show.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Net.Sockets;
+using System.Runtime.Serialization.Json;
+using System.Security.Cryptography;
+using System.Security.Cryptography.X509Certificates;
+using System.Text;
+using System.Threading;
+using System.Xml;
+
+namespace OAuthClient
+{
+	// ---- errors
+
+	/// <summary>An error with a code (the kind of error) and a message.</summary>
+	class CacheException : Exception
+	{
+		public readonly string Code;
+		public CacheException(string code, string message) : this(code, message, null) { }
+		public CacheException(string code, string message, Exception inner) : base(message, inner) { Code = code; }
+	}
+
+	/// <summary>A failed operation: a message, or the exception that caused it.</summary>
+	class OperationNotFoundException : Exception
+	{
+		public OperationNotFoundException(string message) : base(message) { }
+		public OperationNotFoundException(Exception inner) : base(inner.Message, inner) { }
+	}
+
+	/// <summary>An error the service answered that may be retried; also the retry rule of the error scanner
+	/// (the path and value that mark such an answer, how often and how long to wait).</summary>
+	class QueryError : Exception
+	{
+		public readonly string Code;
+		public string Path, Value, MatchMode = "EQUALS";
+		public int MaxRetries = -1, WaitTime = -1;
+		public QueryError(string code) : this(code, code) { }
+		public QueryError(string code, string message) : base(message) { Code = code; }
+		public void SetPath(string path) { Path = path; }
+		public void SetValue(string value) { Value = value; }
+		public void SetMaxRetries(int count) { MaxRetries = count; }
+		public void SetWaitTime(int seconds) { WaitTime = seconds; }
+		public void SetMatchMode(string mode) { MatchMode = mode; }
+	}
+
+	static class ErrorFactory
+	{
+		public static CacheException Create(string code, string message) { return new CacheException(code, message); }
+	}
+
+	/// <summary>The message table of a component: a translation of an English message for a language.</summary>
+	abstract class MessageResourcesBase
+	{
+	}
+
+	/// <summary>Formats a component's messages: in the language of the current culture when the component
+	/// translates to it (Q is the language that its table holds), else in English.</summary>
+	static class ResourceFormatter
+	{
+		public const string Q = "ja";
+
+		private static string Text(OAuthMessages messages, string message)
+		{
+			return messages.Translate(CultureInfo.CurrentUICulture.TwoLetterISOLanguageName, message);
+		}
+
+		public static string g(OAuthMessages messages, string message, object[] args)
+		{
+			string text = Text(messages, message);
+			return args == null || args.Length == 0 ? text : string.Format(CultureInfo.InvariantCulture, text, args);
+		}
+
+		public static CacheException F(OAuthMessages messages, string code, string message, object[] args)
+		{
+			return new CacheException(code, g(messages, message, args));
+		}
+	}
+
+	// ---- collections
+
+	/// <summary>A forward iterator over keys, called by three naming layers.</summary>
+	class KeyIterator
+	{
+		private readonly IList keys;
+		private int next;
+		public KeyIterator(IEnumerable keys) { this.keys = new ArrayList(keys.Cast<object>().ToList()); }
+		public bool HasNext() { return next < keys.Count; }
+		public object Next() { return keys[next++]; }
+		public bool cR() { return HasNext(); }
+		public object cV() { return Next(); }
+		private object current;
+		public bool MoveNext() { if (!HasNext()) return false; current = Next(); return true; }
+		public object Current() { return current; }
+	}
+
+	/// <summary>A list of strings or entries: X() the count, k(i) the item at i, H(value, i) sets it.</summary>
+	class StringList : ArrayList
+	{
+		public int X() { return Count; }
+		public object k(int index) { return this[index]; }
+		public void H(object value, int index) { this[index] = value; }
+	}
+
+	class NodeList<T> : List<T>
+	{
+		public int GetCount() { return Count; }
+		public T GetAt(int index) { return this[index]; }
+		public void SetAt(T value, int index) { this[index] = value; }
+	}
+
+	/// <summary>A map that keeps the order in which keys were first put.</summary>
+	class ProviderParameter
+	{
+		private readonly List<object> order = new List<object>();
+		private readonly Dictionary<object, object> values = new Dictionary<object, object>();
+
+		public void Put(object key, object value) { if (!values.ContainsKey(key)) order.Add(key); values[key] = value; }
+		public void H(object key, object value) { Put(key, value); }
+		public object Get(object key) { object v; return values.TryGetValue(key, out v) ? v : null; }
+		public object d(object key) { return Get(key); }
+		public bool ContainsKey(object key) { return values.ContainsKey(key); }
+		public void Remove(object key) { if (values.Remove(key)) order.Remove(key); }
+		public void Clear() { order.Clear(); values.Clear(); }
+		public int GetCount() { return order.Count; }
+		public int W() { return order.Count; }
+		public int Size() { return order.Count; }
+		public KeyIterator GetKeys() { return new KeyIterator(order); }
+		public KeyIterator B() { return GetKeys(); }
+	}
+
+	class CacheDictionary<K, V> where V : class
+	{
+		private readonly Dictionary<K, V> values = new Dictionary<K, V>();
+		public void Put(K key, V value) { values[key] = value; }
+		public void P(K key, V value) { values[key] = value; }
+		public V Get(K key) { V v; return values.TryGetValue(key, out v) ? v : null; }
+		public V k(K key) { return Get(key); }
+		public bool ContainsKey(K key) { return values.ContainsKey(key); }
+		public void Remove(K key) { values.Remove(key); }
+		public KeyIterator GetKeys() { return new KeyIterator(values.Keys.ToList()); }
+	}
+
+	/// <summary>Settings of a request by name (case-insensitive); a name may hold several values.</summary>
+	class ResultRow
+	{
+		private readonly Dictionary<string, List<string>> values = new Dictionary<string, List<string>>(StringComparer.OrdinalIgnoreCase);
+
+		public string GetValue(string name) { List<string> v; return values.TryGetValue(name, out v) && v.Count > 0 ? v[0] : null; }
+		public int GetCount(string name) { List<string> v; return values.TryGetValue(name, out v) ? v.Count : 0; }
+		public string GetValueAt(string name, int index) { List<string> v; return values.TryGetValue(name, out v) && index < v.Count ? v[index] : null; }
+		/// <summary>Sets the single value of a setting.</summary>
+		public void Kl(string name, string value) { values[name] = new List<string> { value }; }
+		public void Add(string name, string value) { List<string> v; if (!values.TryGetValue(name, out v)) values[name] = v = new List<string>(); v.Add(value); }
+		public IEnumerable<string> Names() { return values.Keys; }
+	}
+
+	// ---- text helpers
+
+	static partial class StringHelper
+	{
+		public static bool IsNullOrEmpty(string s) { return string.IsNullOrEmpty(s); }
+		public static bool dr(string s) { return string.IsNullOrEmpty(s); }
+		public static string DefaultIfNull(string s, string fallback) { return s ?? fallback; }
+		public static string DefaultIfEmpty(string s, string fallback) { return string.IsNullOrEmpty(s) ? fallback : s; }
+		public static string sh(string s, string fallback) { return DefaultIfEmpty(s, fallback); }
+		public static bool EqualsIgnoreCase(string a, string b) { return string.Equals(a, b, StringComparison.OrdinalIgnoreCase); }
+		public static string Format(string format, string[] args) { return string.Format(CultureInfo.InvariantCulture, format, args); }
+		public static string Replace(string s, string from, string to) { return s.Replace(from, to); }
+		public static string X(string s, string from, string to) { return s.Replace(from, to); }
+		public static string RegexReplace(string s, string pattern, string replacement) { return System.Text.RegularExpressions.Regex.Replace(s ?? "", pattern, replacement); }
+		public static string[] Split(string s, string separator) { return (s ?? "").Split(new[] { separator }, StringSplitOptions.None); }
+		public static string[] sM(string s, string separator) { return s == null ? null : Split(s, separator); }
+		public static string[] sg(string s, char separator) { return s.Split(separator); }
+		public static string[] SplitTrimmed(string s, bool dropEmpty, string separator)
+		{
+			return Split(s, separator).Select(p => p.Trim()).Where(p => !dropEmpty || p.Length > 0).ToArray();
+		}
+		public static string[] SplitLines(string s, bool dropEmpty, string separator, bool trim)
+		{
+			return Split(s, separator).Select(p => trim ? p.Trim() : p).Where(p => !dropEmpty || p.Length > 0).ToArray();
+		}
+		public static NodeList<string> ToList(string[] items) { NodeList<string> list = new NodeList<string>(); list.AddRange(items); return list; }
+		public static bool ParseBool(string s, bool fallback) { bool b; return s != null && bool.TryParse(s.Trim(), out b) ? b : fallback; }
+		public static bool ToBoolean(string s, bool fallback) { return ParseBool(s, fallback); }
+		public static int ParseInt(string s, int fallback) { int i; return int.TryParse(s, NumberStyles.Integer, CultureInfo.InvariantCulture, out i) ? i : fallback; }
+		public static int ToInt32(string s, int fallback) { return ParseInt(s, fallback); }
+		public static int v(string s, int fallback) { return ParseInt(s, fallback); }
+		public static int ToInt(string s) { return int.Parse(s.Trim(), CultureInfo.InvariantCulture); }
+		public static string GetMessage(Exception e) { return e.Message; }
+		public static bool IsTestMode() { return false; }
+
+		/// <summary>The certificate store type of a name (as the SSLClientCertType setting gives it); -1 when unknown.</summary>
+		public static int ParseCertType(string name)
+		{
+			string[] names = { "USER", "MACHINE", "PFXFILE", "PFXBLOB", "JKSFILE", "JKSBLOB", "PEMKEY_FILE", "PEMKEY_BLOB", "PUBLIC_KEY_FILE", "PUBLIC_KEY_BLOB", "SSHPUBLIC_KEY_BLOB", "P7BFILE", "P7BBLOB", "SSHPUBLIC_KEY_FILE", "PPKFILE", "PPKBLOB", "XMLFILE", "XMLBLOB" };
+			if (string.IsNullOrEmpty(name)) return 0;
+			return Array.IndexOf(names, name.Trim().ToUpperInvariant());
+		}
+
+		// encodings
+		public static byte[] GetBytes(string s, string charset) { return s == null ? null : Encoding.GetEncoding(charset).GetBytes(s); }
+		public static string DecodeBytes(byte[] data, string charset) { return data == null ? null : Encoding.GetEncoding(charset).GetString(data); }
+		public static string Nh(byte[] data, string charset) { return DecodeBytes(data, charset); }
+		public static string BytesToString(byte[] data) { return data == null ? null : Encoding.UTF8.GetString(data); }
+		public static byte[] StringToBytes(string s) { return s == null ? null : Encoding.UTF8.GetBytes(s); }
+		public static byte[] my(string s) { return Encoding.UTF8.GetBytes(s ?? ""); }
+		public static string mg(byte[] data) { return Encoding.UTF8.GetString(data); }
+		public static string Base64Encode(byte[] data) { return Convert.ToBase64String(data); }
+		public static string mc(byte[] data) { return Convert.ToBase64String(data); }
+		public static string mP(string s) { return Convert.ToBase64String(Encoding.UTF8.GetBytes(s)); }
+		/// <summary>Base64url without padding, of text and of bytes (the parts of a JSON web token).</summary>
+		public static string mi(string s) { return mH(Encoding.UTF8.GetBytes(s)); }
+		public static string mH(byte[] data) { return Convert.ToBase64String(data).TrimEnd('=').Replace('+', '-').Replace('/', '_'); }
+		/// <summary>A string as the content of a JSON string literal.</summary>
+		public static string se(string s, bool unused)
+		{
+			StringBuilder sb = new StringBuilder();
+			foreach (char c in s)
+			{
+				if (c == '"' || c == '\\') sb.Append('\\').Append(c);
+				else if (c < ' ') sb.Append("\\u").Append(((int)c).ToString("x4"));
+				else sb.Append(c);
+			}
+			return sb.ToString();
+		}
+
+		// URL encoding
+		public static string UrlEncode(string s) { return OAuthUtility.UrlEncode(s ?? ""); }
+		public static string dB(string s) { return UrlEncode(s); }
+		public static string sP(string s, bool strict) { return strict ? OAuthUtility.UrlEncode(s ?? "") : Uri.EscapeDataString(s ?? ""); }
+		public static string UrlDecode(string s) { return s == null ? null : Uri.UnescapeDataString(s.Replace('+', ' ')); }
+		public static string dy(string s) { return UrlDecode(s); }
+		public static string Unescape(string s) { return UrlDecode(s); }
+
+		/// <summary>A fresh nonce: 32 hexadecimal characters from a cryptographic random source.</summary>
+		public static string B()
+		{
+			byte[] b = new byte[16];
+			using (RandomNumberGenerator r = RandomNumberGenerator.Create()) r.GetBytes(b);
+			return string.Concat(b.Select(x => x.ToString("x2")));
+		}
+
+		// dates
+		public static DateTime Now() { return DateTime.Now; }
+		public static DateTime AddInterval(DateTime date, int seconds) { return date.AddSeconds(seconds); }
+		public static int CompareDates(DateTime a, DateTime b) { return a.CompareTo(b); }
+
+		// files
+		public static byte[] ReadAllBytes(FileContentReader reader) { return reader.ReadAll(); }
+		public static string ReadFile(string path) { return File.ReadAllText(path); }
+		public static void WriteFile(string text, string path) { File.WriteAllText(path, text); }
+		public static void DeleteFile(string path) { if (File.Exists(path)) File.Delete(path); }
+
+		// settings and properties
+		/// <summary>Copies the settings of a request context into a request's own settings.</summary>
+		public static void Dv(ResultRow from, ResultRow to, bool replace)
+		{
+			if (from == null || to == null) return;
+			foreach (string name in from.Names().ToList())
+				if (replace || to.GetCount(name) == 0)
+					for (int i = 0; i < from.GetCount(name); i++)
+						if (i == 0) to.Kl(name, from.GetValueAt(name, 0)); else to.Add(name, from.GetValueAt(name, i));
+		}
+
+		/// <summary>The properties whose names match a pattern "prefix*", by the rest of their names.</summary>
+		public static ProviderParameter SelectByPattern(ProviderParameter properties, string pattern)
+		{
+			string prefix = pattern.TrimEnd('*');
+			ProviderParameter selected = new ProviderParameter();
+			KeyIterator keys = properties.GetKeys();
+			while (keys.HasNext())
+			{
+				string key = (string)keys.Next();
+				if (key.StartsWith(prefix, StringComparison.OrdinalIgnoreCase)) selected.Put(key.Substring(prefix.Length), properties.Get(key));
+			}
+			return selected;
+		}
+	}
+
+	static partial class StringHelper2
+	{
+		/// <summary>Java-style substrings: from start, or from start up to (not including) end.</summary>
+		public static string Substring(string s, int start) { return s.Substring(start); }
+		public static string Substring(string s, int start, int end) { return s.Substring(start, end - start); }
+		public static string a(string s, int start, int end) { return s.Substring(start, end - start); }
+		public static string P(string s, int start) { return s.Substring(start); }
+		public static string[] Split(string s, string separator) { return StringHelper.Split(s, separator); }
+		public static bool EqualsIgnoreCase(string a, string b) { return StringHelper.EqualsIgnoreCase(a, b); }
+		/// <summary>The character of a buffer at an index, as text.</summary>
+		public static string W(SchemaXmlBuilder buffer, int index) { return buffer.F(index).ToString(); }
+	}
+
+	static class NameComparer
+	{
+		/// <summary>Names compare equal whatever their case.</summary>
+		public static bool AreEqual(string a, string b) { return string.Equals(a, b, StringComparison.OrdinalIgnoreCase); }
+	}
+
+	static class Timer2
+	{
+		public static void W(byte[] source, int sourceIndex, byte[] target, int targetIndex, int length) { Array.Copy(source, sourceIndex, target, targetIndex, length); }
+	}
+
+	// ---- files and logging
+
+	class FileHelper
+	{
+		private readonly string path;
+		public FileHelper(string path) { this.path = path; }
+		public bool Exists() { return File.Exists(path); }
+	}
+
+	class FileContentReader
+	{
+		private readonly string path;
+		public FileContentReader(string path) { this.path = path; }
+		public byte[] ReadAll() { return File.ReadAllBytes(path); }
+	}
+
+	/// <summary>Appends timestamped lines to a log file, one writer per file.</summary>
+	class LogWriter
+	{
+		private static readonly Dictionary<string, LogWriter> writers = new Dictionary<string, LogWriter>(StringComparer.OrdinalIgnoreCase);
+		private readonly string path;
+		private LogWriter(string path) { this.path = path; }
+
+		public static LogWriter Get(string path)
+		{
+			lock (writers)
+			{
+				LogWriter w;
+				if (!writers.TryGetValue(path, out w)) writers[path] = w = new LogWriter(path);
+				return w;
+			}
+		}
+
+		public void Write(int level, string text)
+		{
+			lock (this) File.AppendAllText(path, DateTime.Now.ToString("s", CultureInfo.InvariantCulture) + " [" + level + "] " + text + Environment.NewLine);
+		}
+		public void Log(int level, string text) { Write(level, text); }
+		public void WriteFormat(int level, string format, string[] args) { Write(level, string.Format(CultureInfo.InvariantCulture, format, args)); }
+	}
+
+	// ---- XML and JSON readers
+
+	/// <summary>Reads an XML document by paths: "/" the document, "/a/b" elements by name, "[n]" or "a[n]" the
+	/// n-th (child) element; then the current element's name, prefix, text, attributes and children.</summary>
+	class ValueMap
+	{
+		protected XmlDocument doc;
+		protected XmlNode current;
+		private string path = "/";
+		private readonly Dictionary<string, string> config = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+
+		public string Config(string setting)
+		{
+			int eq = setting.IndexOf('=');
+			if (eq < 0) { string v; return config.TryGetValue(setting, out v) ? v : ""; }
+			config[setting.Substring(0, eq)] = setting.Substring(eq + 1);
+			return "";
+		}
+
+		public void SetInput(string text) { doc = new XmlDocument(); doc.LoadXml(text); SetXPath("/"); }
+		public void SetXPath(string xpath)
+		{
+			XmlNode node = doc;
+			foreach (string step in xpath.Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries))
+			{
+				int bracket = step.IndexOf('[');
+				string name = bracket < 0 ? step : step.Substring(0, bracket);
+				int index = bracket < 0 ? 1 : int.Parse(step.Substring(bracket + 1, step.IndexOf(']') - bracket - 1), CultureInfo.InvariantCulture);
+				List<XmlElement> matches = node.ChildNodes.OfType<XmlElement>().Where(e => name.Length == 0 || e.Name == name || e.LocalName == name).ToList();
+				if (index < 1 || index > matches.Count) throw new OperationNotFoundException("No element at " + xpath + ".");
+				node = matches[index - 1];
+			}
+			current = node;
+			path = xpath.TrimEnd('/');
+			if (path.Length == 0) path = "";
+		}
+		public string GetXPath() { return path.Length == 0 ? "/" : path; }
+
+		private XmlElement Element { get { return current as XmlElement; } }
+		public string GetElementName() { return Element == null ? "" : Element.LocalName; }
+		public string GetPrefix() { return Element == null ? "" : Element.Prefix; }
+		public int GetChildCount() { return current.ChildNodes.OfType<XmlElement>().Count(); }
+		public string GetChildName(int i) { return current.ChildNodes.OfType<XmlElement>().ElementAt(i).LocalName; }
+		public string GetChildText(int i) { return TextOf(current.ChildNodes.OfType<XmlElement>().ElementAt(i)); }
+		public string GetText() { return TextOf(current); }
+		private static string TextOf(XmlNode node) { return node.ChildNodes.OfType<XmlElement>().Any() ? "" : node.InnerText; }
+		private List<XmlAttribute> Attributes() { return Element == null ? new List<XmlAttribute>() : Element.Attributes.OfType<XmlAttribute>().Where(a => a.Prefix != "xmlns" && a.Name != "xmlns").ToList(); }
+		public int GetAttributeCount() { return Attributes().Count; }
+		public string GetAttributeName(int i) { return Attributes()[i].LocalName; }
+		public string GetAttributePrefix(int i) { return Attributes()[i].Prefix; }
+		public string GetAttributeValue(int i) { return Attributes()[i].Value; }
+
+		// the second naming layer: r() resets, H(bool) keeps whitespace, yp sets the input, yn the path,
+		// H() counts the children, v(i) and z(i) give a child's name and text
+		public void r() { doc = null; current = null; path = "/"; }
+		public void H(bool preserveWhitespace) { config["PreserveWhitespace"] = preserveWhitespace ? "true" : "false"; }
+		public void yp(string text) { SetInput(text); }
+		public void yn(string xpath) { SetXPath(xpath); }
+		public int H() { return GetChildCount(); }
+		public string v(int i) { return GetChildName(i); }
+		public string z(int i) { return GetChildText(i); }
+	}
+
+	/// <summary>Reads a JSON document by the same paths as ValueMap: "/" is the top value; an object's
+	/// properties and an array's items are its children.</summary>
+	class QueryStringParser : ValueMap
+	{
+		public new void SetInput(string json)
+		{
+			using (XmlDictionaryReader reader = JsonReaderWriterFactory.CreateJsonReader(Encoding.UTF8.GetBytes(json), XmlDictionaryReaderQuotas.Max))
+			{
+				doc = new XmlDocument();
+				doc.Load(reader);
+			}
+			SetXPath("/");
+		}
+		public new void SetXPath(string xpath) { base.SetXPath(xpath == "/" || xpath.Length == 0 ? "/[1]" : "/[1]" + (xpath.StartsWith("/") ? xpath : "/" + xpath)); }
+		public new string GetXPath() { string p = base.GetXPath(); return p == "/[1]" ? "/" : p.Substring(3); }
+		public new string GetElementName() { XmlElement e = current as XmlElement; return e == null || e == doc.DocumentElement || e.LocalName == "item" ? "" : (e.HasAttribute("item") ? e.GetAttribute("item") : e.LocalName); }
+
+		// the second naming layer: c() resets, M(bool) keeps whitespace, q sets the input, s the path,
+		// U() counts the children, B(i) and L(i) give a child's name and text
+		public void c() { r(); }
+		public void M(bool preserveWhitespace) { H(preserveWhitespace); }
+		public void q(string json) { SetInput(json); }
+		public void s(string xpath) { SetXPath(xpath); }
+		public int U() { return GetChildCount(); }
+		public string B(int i) { return GetChildName(i); }
+		public string L(int i) { return GetChildText(i); }
+	}
+
+	/// <summary>The error text of a failed request: the messages and code that the error paths find in the
+	/// answer ("/A/B/C" an element's text, "/A/B@attr" an attribute, by local names), else the transport's message.</summary>
+	static class FaultParser
+	{
+		public static string BuildMessage(string response, string contentType, string defaultCode, string message,
+			NodeList<string> messagePaths, NodeList<string> codePaths, NodeList<QueryError> retries)
+		{
+			string code = Code(response, codePaths) ?? defaultCode;
+			List<string> messages = new List<string>();
+			foreach (string path in messagePaths ?? new NodeList<string>())
+				foreach (string text in Select(response, path))
+					if (text.Length > 0 && !messages.Contains(text)) messages.Add(text);
+			if (messages.Count == 0) return message;
+			return string.Join(": ", messages);
+		}
+
+		/// <summary>The first code at the code paths, or null.</summary>
+		public static string Code(string response, IEnumerable<string> codePaths)
+		{
+			return (codePaths ?? new string[0]).SelectMany(p => Select(response, p)).FirstOrDefault(t => t.Length > 0);
+		}
+
+		public static IEnumerable<string> Select(string response, string path)
+		{
+			XmlDocument doc = new XmlDocument();
+			try { doc.LoadXml(response ?? ""); }
+			catch (XmlException) { return new string[0]; }
+			string attribute = path.Contains("@") ? path.Substring(path.IndexOf('@') + 1) : null;
+			string[] steps = (attribute == null ? path : path.Substring(0, path.IndexOf('@'))).Trim('/').Split('/');
+			IEnumerable<XmlElement> level = doc.DocumentElement.LocalName == steps[0] ? new[] { doc.DocumentElement } : new XmlElement[0];
+			foreach (string step in steps.Skip(1))
+				level = level.SelectMany(e => e.ChildNodes.OfType<XmlElement>().Where(c => c.LocalName == step)).ToList();
+			return level.Select(e => attribute == null ? e.InnerText : e.GetAttribute(attribute)).ToList();
+		}
+	}
+}
+
+namespace OAuthClient
+{
+	/// <summary>The readable naming layer of the buffer (Append, GetLength) and o(start, end), which removes a range.</summary>
+	partial class SchemaXmlBuilder
+	{
+		public SchemaXmlBuilder Append(string value) { return cV(value); }
+		public SchemaXmlBuilder Append(char value) { return cV(value); }
+		public SchemaXmlBuilder Append(object value) { return cV(Convert.ToString(value, CultureInfo.InvariantCulture)); }
+		public SchemaXmlBuilder cV(object value) { return cV(Convert.ToString(value, CultureInfo.InvariantCulture)); }
+		public int GetLength() { return G(); }
+		public void o(int start, int end) { string all = ToString(); k(0); cV(all.Remove(start, end - start)); }
+	}
+}
