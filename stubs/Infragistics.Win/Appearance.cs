@@ -22,7 +22,6 @@ namespace Infragistics.Win
         public DefaultableBoolean Underline { get => _underline; set { _underline = value; OnChanged(); } }
         public DefaultableBoolean Strikeout { get => _strikeout; set { _strikeout = value; OnChanged(); } }
         public string BoldAsString { get => _bold.ToString(); set => Bold = ParseBool(value); }
-        public string ItalicAsString { get => _italic.ToString(); set => Italic = ParseBool(value); }
         public string UnderlineAsString { get => _underline.ToString(); set => Underline = ParseBool(value); }
 
         /// <summary>True when any font attribute is set.</summary>

@@ -99,7 +99,6 @@ namespace Infragistics.Win.Misc
         public UltraLabel() { _appearance = new AppearanceHolder(() => _appearance.Peek?.ApplyTo(this, ImageList)); }
         public Appearance Appearance { get => _appearance.Appearance; set => _appearance.Appearance = value; }
         public DefaultableBoolean UseOsThemes { get; set; }
-        public UIElementBorderStyle BorderStyleOuter { get; set; }
         /// <summary>Space between the border and the text, as a width/height pair.</summary>
         public Size InnerBorderPadding { get => _innerBorderPadding; set { _innerBorderPadding = value; Padding = new Padding(value.Width, value.Height, value.Width, value.Height); } }
         protected override void OnParentChanged(EventArgs e) { base.OnParentChanged(e); _appearance.Peek?.ApplyTo(this, ImageList); }
@@ -195,7 +194,6 @@ namespace Infragistics.Win.Misc
         public UltraDesktopAlert(IContainer container) { container?.Add(this); }
 
         public Appearance Appearance { get; set; } = new Appearance();
-        public Appearance CaptionAppearance { get; set; } = new Appearance();
         public Appearance CaptionHotTrackAppearance { get; set; } = new Appearance();
         public Appearance TextHotTrackAppearance { get; set; } = new Appearance();
         public Appearance FooterTextAppearance { get; set; } = new Appearance();
@@ -207,7 +205,6 @@ namespace Infragistics.Win.Misc
         public DefaultableBoolean CloseButtonVisible { get; set; }
         public Size ImageSize { get; set; } = new Size(32, 32);
 
-        public event EventHandler DesktopAlertClosed;
 
         public void BeginInit() { }
         public void EndInit() { }
@@ -220,7 +217,7 @@ namespace Infragistics.Win.Misc
             var form = BuildWindow(info);
             var result = new UltraDesktopAlertWindowInfo(info, form);
             _open.Add(result);
-            form.FormClosed += (s, e) => { _open.Remove(result); DesktopAlertClosed?.Invoke(this, EventArgs.Empty); };
+            form.FormClosed += (s, e) => { _open.Remove(result); };
             if (AutoClose != DefaultableBoolean.False)
             {
                 var timer = new Timer { Interval = Math.Max(1, AutoCloseDelay) };
@@ -295,7 +292,6 @@ namespace Infragistics.Win.Misc
         public UltraPopupControlContainer(IContainer container) { container?.Add(this); }
 
         public Control PopupControl { get; set; }
-        public bool IsDisplayed => _dropDown != null && _dropDown.Visible;
 
         public event EventHandler Opening;
         public event EventHandler Opened;

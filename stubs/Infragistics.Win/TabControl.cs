@@ -153,7 +153,6 @@ namespace Infragistics.Win.UltraWinTabControl
             }
         }
 
-        public UltraTab ActiveTab { get => _selected; set => SelectedTab = value; }
 
         public void BeginInit() => _initDepth++;
         public void EndInit()

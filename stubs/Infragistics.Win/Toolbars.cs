@@ -59,8 +59,6 @@ namespace Infragistics.Win.UltraWinToolbars
     {
         private RibbonToolSize _size;
         public RibbonToolSize PreferredSizeOnRibbon { get => _size; set { _size = value; OnChanged(); } }
-        public RibbonToolSize MinimumSizeOnRibbon { get; set; }
-        public bool IsFirstInGroup { get; set; }
     }
 
     public abstract class ToolBase
@@ -79,7 +77,6 @@ namespace Infragistics.Win.UltraWinToolbars
         public string Key { get; }
         /// <summary>The root tool this placement was made from (null for a root tool).</summary>
         public ToolBase RootTool { get; private set; }
-        public bool IsRootTool => RootTool == null;
         public SharedProps SharedProps => RootTool?.SharedProps ?? _shared;
         public InstanceProps InstanceProps => _instance;
         public object Tag { get; set; }
@@ -229,7 +226,6 @@ namespace Infragistics.Win.UltraWinToolbars
             return instance;
         }
 
-        public void AddToolRange(string[] keys) { foreach (var k in keys) AddTool(k); }
         public void Remove(ToolBase tool) { if (_tools.Remove(tool)) _manager()?.Refresh(); }
         public void Clear() { _tools.Clear(); _manager()?.Refresh(); }
         public IEnumerator<ToolBase> GetEnumerator() => _tools.GetEnumerator();

@@ -64,7 +64,6 @@ namespace Infragistics.Win
 
     public abstract class GlyphInfoBase
     {
-        public Size GlyphSize { get; protected set; } = new Size(13, 13);
     }
 
     public sealed class RadioButtonGlyphInfo : GlyphInfoBase
