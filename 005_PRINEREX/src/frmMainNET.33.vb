@@ -199,7 +199,7 @@ Partial Public Class frmMainNET
             AddRibbonGroup(reportsTab, "Lists", 0, {T("ProfileViewTXP", "Tax Agencies"), T("MultOrigView", "Origination Accounts"), T("ABANumbersByBank", "ABA Numbers by Bank"), T("ABANumbersByNumber", "ABA Numbers by Number")})
             AddRibbonGroup(reportsTab, "Layout", 0, {T("DisplayMainMenu", "Main Menu"), T("LeftShortcutBar", "Shortcut Bar"), T("HideRibonBar", "Hide Ribbon Bar")})
 
-            AddRibbonGroup(setupTab, "Settings", 2, {T("ACHSetup", "ACH Setup"), T("AppOptions", "Options"), T("TransmitToBank", "Transmission"), T("SFTP", "SFTP Setup"), T("MultOrigAdd", "Add Origination Account"), T("ProfileAddTXP", "Add Tax Agency")})
+            AddRibbonGroup(setupTab, "Settings", 2, {T("ACHSetup", "ACH Setup"), T("AppOptions", "Options"), T("TransmitToBank", "Transmission"), T("SFTP", "SFTP"), T("MultOrigAdd", "Add Origination Account"), T("ProfileAddTXP", "Add Tax Agency")})
             AddRibbonGroup(setupTab, "Security", 1, {T("SecurityAdmin", "Security Administration"), T("ChangeUserPWD", "Change Password")})
             AddRibbonGroup(setupTab, "Email", 0, {T("EmailSetup", "Email Setup"), T("EmailMark", "Mark / Unmark"), T("EmailSend", "Send Emails")})
             AddRibbonGroup(setupTab, "Maintenance", 0, {T("AppBackup", "Backup"), T("AppRestore", "Restore"), T("AppFix", "Fix"), T("AppClone", "Upsize / Copy Account"), T("EncryptFile", "Encrypt a File")})

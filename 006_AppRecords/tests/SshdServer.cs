@@ -13,7 +13,7 @@ namespace AppRecords.Tests {
   /// Needs root (useradd, chpasswd, sshd); the user is removed again on Dispose.
   /// </summary>
   public sealed class SshdServer : IDisposable {
-    public const string User = "prxsftptest";
+    public const string User = "prxsftp006";
     public const string Password = "Bank-Test-55";
     public const string KeyPassphrase = "key-pass-7";
 

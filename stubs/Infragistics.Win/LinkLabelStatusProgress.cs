@@ -94,6 +94,7 @@ namespace Infragistics.Win.FormattedLinkLabel
         }
 
         /// <summary>Raises LinkClicked for the first link, as a click on it does.</summary>
+        public void PerformLinkClick() { if (Links.Count > 0) OnLinkClicked(new LinkLabelLinkClickedEventArgs(Links[0])); }
     }
 }
 
