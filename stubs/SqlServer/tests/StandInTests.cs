@@ -94,10 +94,11 @@ public sealed class StandInTests : IDisposable
     {
         using (var c = Open())
         {
+            int rows = Convert.ToInt32(new SqlCommand("SELECT COUNT(*) FROM tblMasterBoth", c).ExecuteScalar());
             var tx = c.BeginTransaction();
-            Assert.Equal(7, new SqlCommand("DELETE FROM tblMasterBoth", c, tx).ExecuteNonQuery());
+            Assert.Equal(rows, new SqlCommand("DELETE FROM tblMasterBoth", c, tx).ExecuteNonQuery());
             tx.Rollback();
-            Assert.Equal(7, Convert.ToInt32(new SqlCommand("SELECT COUNT(*) FROM tblMasterBoth", c).ExecuteScalar()));
+            Assert.Equal(rows, Convert.ToInt32(new SqlCommand("SELECT COUNT(*) FROM tblMasterBoth", c).ExecuteScalar()));
         }
     }
 
@@ -106,6 +107,8 @@ public sealed class StandInTests : IDisposable
     {
         using (var c = Open())
         {
+            // What stays unmatched, and the partners of the import's matched rows, which become unmatched.
+            int expected = Convert.ToInt32(new SqlCommand("SELECT COUNT(*) FROM tblMasterBoth WHERE ImportNo <> 1 AND ((Audit = 0 AND fldStatus = 'Unmatched') OR Audit IN (SELECT Audit FROM tblMasterBoth WHERE ImportNo = 1 AND Audit <> 0))", c).ExecuteScalar());
             var cmd = new SqlCommand { Connection = c, CommandType = CommandType.StoredProcedure };
             foreach (var sp in new[] { "sp_netSP1", "sp_netsp2", "sp_netsp3", "sp_netsp4", "sp_netsp5", "sp_netsp6" })
             {
@@ -118,7 +121,7 @@ public sealed class StandInTests : IDisposable
             cmd.CommandText = "SELECT COUNT(*) FROM tblMasterBoth WHERE ImportNo = 1";
             Assert.Equal(0, Convert.ToInt32(cmd.ExecuteScalar()));
             cmd.CommandText = "SELECT COUNT(*) FROM tblMasterBoth WHERE Audit = 0 AND fldStatus = 'Unmatched'";
-            Assert.Equal(3, Convert.ToInt32(cmd.ExecuteScalar()));  // the two GL partners and the unmatched GL rent
+            Assert.Equal(expected, Convert.ToInt32(cmd.ExecuteScalar()));
         }
     }
 
@@ -138,7 +141,8 @@ public sealed class StandInTests : IDisposable
     [Fact]
     public void DetachedCatalogIsGoneUntilAttached()
     {
-        using (var c = Open()) { }
+        int rows;
+        using (var c = Open()) rows = Convert.ToInt32(new SqlCommand("SELECT COUNT(*) FROM tblMasterBoth", c).ExecuteScalar());
         using (var c = Open("master"))
         {
             var files = new SqlCommand("Select Name, filename from sysdatabases where Name = @dbname", c);
@@ -155,6 +159,6 @@ public sealed class StandInTests : IDisposable
             attach.Parameters.AddWithValue("@filename2", mdf.Replace(".mdf", "_log.ldf"));
             attach.ExecuteNonQuery();
         }
-        using (var c = Open()) Assert.Equal(7, Convert.ToInt32(new SqlCommand("SELECT COUNT(*) FROM tblMasterBoth", c).ExecuteScalar()));
+        using (var c = Open()) Assert.Equal(rows, Convert.ToInt32(new SqlCommand("SELECT COUNT(*) FROM tblMasterBoth", c).ExecuteScalar()));
     }
 }
