@@ -29,7 +29,7 @@ Public Class frmBackupRestore
         Try
 
             interrorlinenum = 10
-            If cnnGetAccountListing.State <> ConnectionState.Closed Then
+            If cnnGetAccountListing IsNot Nothing AndAlso cnnGetAccountListing.State <> ConnectionState.Closed Then
                 interrorlinenum = 15
                 cnnGetAccountListing.Close()
                 interrorlinenum = 20
@@ -61,6 +61,18 @@ Public Class frmBackupRestore
             interrorlinenum = 65
 
             interrorlinenum = 70
+            If cnnGetAccountListing Is Nothing Then
+                ' Where no Jet provider exists (Mono), the same accounts.brd query runs through the program's ADO connection.
+                Dim rstAccounts As New ADODB.Recordset
+                rstAccounts.Open("Select Name from AccountMaster Where Name <> 'Sample'", cnnAccounts, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
+                dsGetAccountListing.Tables.Add().Columns.Add("Name")
+                Do Until rstAccounts.EOF
+                    dsGetAccountListing.Tables(0).Rows.Add(rstAccounts.Fields("Name").Value)
+                    rstAccounts.MoveNext()
+                Loop
+                rstAccounts.Close()
+                strSqlExpressName = rsttblSystemPersistent.Fields("fldSQLServerName").Value & ""
+            Else
             ' Opens the Jet accounts database. The connection stays open after Load, because the
             ' next query reuses it and FormClosing closes it.
             cnnGetAccountListing.ConnectionString = "provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & straccountsbrd & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
@@ -78,6 +90,7 @@ Public Class frmBackupRestore
             interrorlinenum = 100
             daGetAccountListing.Fill(dsGetAccountListing)
             interrorlinenum = 105
+            End If
 
             ' Adds an unbound check column. Its default of False means every account starts
             ' unchecked, and UltraButton2_Click reads it by the name "Backup".
@@ -90,6 +103,7 @@ Public Class frmBackupRestore
             UltraGrid1.DataSource = dsGetAccountListing
 
             interrorlinenum = 125
+            If cnnGetAccountListing Is Nothing Then Exit Sub
             cmdGetSqlExpressName.Connection = cnnGetAccountListing
             interrorlinenum = 130
             cmdGetSqlExpressName.CommandText = "Select fldSqlServerName from tblsystempersistent"

@@ -43,7 +43,7 @@ Partial Public Class frmMainNET
 13560:      If cnnAccounts.State <> ADODB.ObjectStateEnum.adStateClosed Then
 13565:          cnnAccounts.Close()
 13570:      End If
-13575:      If cnnhomebrd.State <> ConnectionState.Closed Then
+13575:      If cnnhomebrd IsNot Nothing AndAlso cnnhomebrd.State <> ConnectionState.Closed Then
 13580:          cnnhomebrd.Close()
 13585:      End If
 13590:      If cnnhome.State <> ConnectionState.Closed Then

@@ -36,7 +36,7 @@ Public Class frmRestore
         Dim intFileNum As Integer = 5
         Try
             intFileNum = 10
-            If cnngetaccountlisting2.State <> ConnectionState.Closed Then
+            If cnngetaccountlisting2 IsNot Nothing AndAlso cnngetaccountlisting2.State <> ConnectionState.Closed Then
                 intFileNum = 15
                 cnngetaccountlisting2.Close()
                 intFileNum = 20
@@ -64,6 +64,8 @@ Public Class frmRestore
             intFileNum = 65
             lblReminder.Visible = False
             intFileNum = 70
+            ' Where no Jet provider exists (Mono), the server name is the same accounts.brd field, as read at start.
+            If cnngetaccountlisting2 Is Nothing Then strSQLInstanceName = rsttblSystemPersistent.Fields("fldSQLServerName").Value & "" : Exit Sub
             ' The Jet 4.0 OLE DB provider is available only to 32-bit processes, so this form can
             ' open the file only in a 32-bit process.
             cnngetaccountlisting2.ConnectionString = "provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + straccountsbrd + ";Jet OLEDB:Database Password=<DATABASE_PASSWORD>;"
@@ -310,7 +312,7 @@ Public Class frmRestore
             intFileNum = 565
             ' The connections are closed and disposed before Me.Close, so frmRestore_FormClosing
             ' finds them already closed.
-            If cnngetaccountlisting2.State = ConnectionState.Open Then
+            If cnngetaccountlisting2 IsNot Nothing AndAlso cnngetaccountlisting2.State = ConnectionState.Open Then
                 intFileNum = 570
                 cnngetaccountlisting2.Close()
                 intFileNum = 575

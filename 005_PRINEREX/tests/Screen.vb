@@ -6,6 +6,9 @@ Public NotInheritable Class Screen
     Implements IDisposable
 
     Public ReadOnly Messages As New List(Of String)
+    'What a person answers: a message box whose text starts with the key gets that button ("OK", "Yes"...) instead of
+    'being closed; an input box (a plain form with a prompt, a text box and OK) whose prompt starts with it gets that text.
+    Public ReadOnly Answers As New Dictionary(Of String, String)
     Private WithEvents watcher As New Timer With {.Interval = 100}
 
     Public Sub New()
@@ -17,7 +20,16 @@ Public NotInheritable Class Screen
             If f.GetType().FullName.Contains("MessageBox") Then
                 Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                 Messages.Add(If(text Is Nothing, f.Text, CStr(text.GetValue(f))))
-                f.Close()
+                Dim answer = Answers.FirstOrDefault(Function(x) Messages.Last().StartsWith(x.Key))
+                If answer.Key Is Nothing Then f.Close() Else f.DialogResult = CType([Enum].Parse(GetType(DialogResult), answer.Value), DialogResult)
+            ElseIf f.GetType() Is GetType(Form) AndAlso f.Controls.OfType(Of TextBox)().Count = 1 AndAlso f.Controls.OfType(Of Label)().Any() Then
+                Dim prompt = f.Controls.OfType(Of Label)().First().Text
+                Dim answer = Answers.FirstOrDefault(Function(x) prompt.StartsWith(x.Key))
+                If answer.Key IsNot Nothing Then
+                    Messages.Add(prompt)
+                    f.Controls.OfType(Of TextBox)().Single().Text = answer.Value
+                    f.Controls.OfType(Of Button)().First(Function(x) x.Text = "OK").PerformClick()
+                End If
             End If
         Next
     End Sub

@@ -120,7 +120,8 @@ namespace DevComponents.DotNetBar.Metro
             Cursor = Cursors.Hand;
             SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.OptimizedDoubleBuffer | ControlStyles.UserPaint | ControlStyles.ResizeRedraw, true);
             AccessibleName = Regex.Replace(item.Text.Replace("<br/>", " "), "<[^>]+>", "").Trim();
-            item.Changed += (s, e) => Invalidate();
+            // The designer may set the item's text after the tile is made: the name follows the text.
+            item.Changed += (s, e) => { AccessibleName = Regex.Replace(item.Text.Replace("<br/>", " "), "<[^>]+>", "").Trim(); Invalidate(); };
         }
 
         protected override void OnClick(EventArgs e) { base.OnClick(e); _item.RaiseClick(); }

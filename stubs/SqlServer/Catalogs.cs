@@ -120,8 +120,10 @@ namespace SqlServerStandIn
         {
             lock (gate)
             {
-                if (Exists(name)) throw new SqlError(1801, 16, "Database '" + name + "' already exists. Choose a different database name.");
                 string from = Path.GetFullPath(dataFile.Replace('\\', '/')), to = FileOf(name);
+                // A data file put into the data folder counts as attached here; attaching that very file registers it again.
+                if (Exists(name) && !string.Equals(from, Path.GetFullPath(to), StringComparison.Ordinal))
+                    throw new SqlError(1801, 16, "Database '" + name + "' already exists. Choose a different database name.");
                 if (!File.Exists(from))
                     throw new SqlError(5120, 16, "Unable to open the physical file \"" + dataFile + "\". Operating system error 2: \"2(The system cannot find the file specified.)\".");
                 if (!string.Equals(from, Path.GetFullPath(to), StringComparison.Ordinal)) File.Copy(from, to, true);
