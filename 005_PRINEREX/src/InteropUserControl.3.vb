@@ -52,8 +52,8 @@ Partial Public Class InteropUserControl
         {"Custom Menus", {"tblCustomImportMenuSelections", "", "fldselection", ""}},
         {"Manage User Layouts", {"tblUserReports", "", "fldreportname", ""}},
         {"Unimportable Records - Range", {"tblHoldingGLUnimported", "", "", ""}},
-        {"ABA Numbers (by Bank Name)", {"tblABANumbers2", "", "", ""}},
-        {"ABA Numbers (by ABA Number)", {"tblABANumbers2", "", "", ""}}}
+        {"ABA Numbers (by Bank Name)", {"tblABANumbers2", "", "fldBankName, fldABANumber", ""}},
+        {"ABA Numbers (by ABA Number)", {"tblABANumbers2", "", "fldABANumber", ""}}}
 
     Private Shared ReadOnly PeriodChoices As String() = {"All Periods", "Current Period Ending", "Last Month", "Last 3 Months", "<Select date below>"}
 

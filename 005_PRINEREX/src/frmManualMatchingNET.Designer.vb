@@ -203,19 +203,19 @@ Partial Class frmManualMatchingNET
         Me.SplitContainer2.Panel1.Controls.Add(Me.BankToolStrip)
         Me.SplitContainer2.Panel2.Controls.Add(Me.ugGLGrid)
         Me.SplitContainer2.Panel2.Controls.Add(Me.GLToolStrip)
-        'SplitContainer1: the commands panel above the grids
+        'SplitContainer1: the grids above the commands panel (Load leaves the bottom 80 px to the commands)
         Me.SplitContainer1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SplitContainer1.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.SplitContainer1.Name = "SplitContainer1"
-        Me.SplitContainer1.Panel1.Controls.Add(Me.Panel1)
-        Me.SplitContainer1.Panel2.Controls.Add(Me.SplitContainer2)
-        Me.SplitContainer1.FixedPanel = System.Windows.Forms.FixedPanel.Panel1
+        Me.SplitContainer1.Panel2.Controls.Add(Me.Panel1)
+        Me.SplitContainer1.Panel1.Controls.Add(Me.SplitContainer2)
+        Me.SplitContainer1.FixedPanel = System.Windows.Forms.FixedPanel.Panel2
         'frmManualMatchingNET
         Me.ClientSize = New System.Drawing.Size(1000, 600)
         Me.Controls.Add(Me.SplitContainer1)
         Me.Name = "frmManualMatchingNET"
         Me.Text = "Manual Matching"
-        Me.SplitContainer1.SplitterDistance = 96
+        Me.SplitContainer1.SplitterDistance = 520
         Me.SplitContainer2.SplitterDistance = 495
         Me.ResumeLayout(False)
     End Sub

@@ -10,7 +10,7 @@ VALUES ('Sample', '123146096291789', 'XHzVKEIhcve9c1HG2nCN8Pxi+yIDpQSbTYry9J7z7u
 INSERT INTO [tblACH] ([fldCompanyName], [fldImmediateDestination], [fldDestination], [fldImmediateOriginName], [fldOriginatingDFI])
 VALUES ('SAMPLE COMPANY', '091000019', 'SAMPLE BANK', 'SAMPLE COMPANY', '09100001');
 INSERT INTO [tbllngperiod] ([fldlngperiod], [fldMonth]) VALUES (1, '2024-01-31 00:00:00');
-INSERT INTO [tblPeriods] ([Period], [Month], [Reconciled]) VALUES (1, '2024-01-31 00:00:00', 'No');
+INSERT INTO [tblPeriods] ([Period], [Month], [Reconciled]) VALUES (1, '2024-01-31 00:00:00', 'No'), (2, '2024-02-29 00:00:00', 'No');
 -- The next audit (match) number: 1 and 2 are used by the matched rows below.
 INSERT INTO [tblAuditCounter] ([Audit]) VALUES (3);
 INSERT INTO [tblDisableFeature] ([fldRole], [Description], [fldGroupName], [fldGroupNumber]) VALUES ('Administrator', 'All features', 'Admin', 1);
@@ -34,3 +34,17 @@ INSERT INTO [tblMasterBoth] ([BankorGL], [fldOrigin], [Date], [Amount], [ImportN
 VALUES ('g', 'G/L', '2024-01-25 00:00:00', 100.00, 3, 0, 'Unmatched', '2', 1, '2024-01-31 00:00:00', '123456789', '091000019', '0', '22', 'Sample Vendor', 'PPD', 'PAYMENT', '1', 0, 'Untransmitted', '1'),
        ('g', 'G/L', '2024-01-25 00:00:00', 250.00, 4, 3, 'Unmatched', '2', 1, '2024-01-31 00:00:00', '555666777', '091000019', '0', '22', 'Jane Employee', 'PPD', 'PAYROLL', '1', 0, 'Untransmitted', '0'),
        ('g', 'G/L', '2024-01-26 00:00:00', -80.00, 4, 3, 'Unmatched', '2', 1, '2024-01-31 00:00:00', '888999000', '091000019', '0', '27', 'Acme Customer', 'PPD', 'COLLECTION', '1', 0, 'Untransmitted', '1');
+-- A few lines of the routing-number listing (as an ABA update leaves them) for the ABA reports.
+INSERT INTO [tblABANumbers2] ([fldABANumber], [fldOfficeCode], [fldServicingFRB], [fldRecordType], [fldChangeDate], [fldNewABANumber], [fldBankName], [fldAddress], [fldCity], [fldState], [fldZip], [fldZipExtension], [fldPhoneAreaCode], [fldPhonePrefix], [fldPhoneSuffix], [fldStatusCode])
+VALUES ('091000019', 'O', '091000080', '1', '010124', '000000000', 'SAMPLE BANK', '100 MAIN STREET', 'MINNEAPOLIS', 'MN', '55401', '0000', '612', '555', '0100', '1'),
+       ('011000015', 'O', '011000015', '0', '010124', '000000000', 'FEDERAL RESERVE BANK', '600 ATLANTIC AVENUE', 'BOSTON', 'MA', '02210', '0000', '617', '555', '0200', '1'),
+       ('021000021', 'O', '021001208', '1', '010124', '000000000', 'CITY TRUST BANK', '270 PARK AVENUE', 'NEW YORK', 'NY', '10017', '0000', '212', '555', '0300', '1');
+-- Payment notices by email (as the host's Email Setup leaves them): on, sent through Outlook, with the message
+-- templates for payments and for credits/collections; two payees of the ACH records have an address and are on hold.
+UPDATE [tblPersistent2] SET [fldEmail_ACH_Recipients_Active] = 1, [fldEmail_ACH_Recipients_Send_Only_Processed] = 1,
+  [fldEmail_ACH_Recipients_From] = 'payables@sample.example', [fldEmail_ACH_Recipients_From_Display] = 'Sample Company',
+  [fldEmail_ACH_Recipients_Subject] = 'Payment notice', [emailMailServer] = 'Outlook',
+  [fldEmail_ACH_Recipients_Message] = 'Dear [NAME], a payment of [AMOUNT] will be deposited on [DATE] to your account ending [ACCOUNT_LAST4].',
+  [fldEmail_ACH_Recipients_Message_CREDIT] = 'Dear [NAME], [AMOUNT] will be collected on [DATE] from your account ending [ACCOUNT_LAST4].';
+UPDATE [tblMasterBoth] SET [Text3] = 'vendor@sample.example', [Email_Status] = 2 WHERE [Description] = 'Sample Vendor';
+UPDATE [tblMasterBoth] SET [Text3] = 'jane@sample.example; payroll@sample.example', [Email_Status] = 2 WHERE [Description] = 'Jane Employee';
