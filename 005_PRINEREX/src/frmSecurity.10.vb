@@ -117,6 +117,10 @@ Partial Public Class frmSecurity
                     cmdturnonsecurity.Parameters.Clear()
                     If rdNoSecurity.Checked = True Then
                         cmdturnonsecurity.CommandText = "update tblpersistent2 set fldRequireDesktopLogin = 0, fldDisableRecordDeletions = 0, fldAllowDomainIDandPassword = 0 "
+                        ' As in the Jet branch, the session stops using security at once.
+                        bolUsingWindowsAuth = False
+                        bolUsingAccountSecurity = False
+                        bolUsingUACSecurity = False
 
                     ElseIf rdAccountPrompt.Checked = True Then
                         cmdturnonsecurity.CommandText = "update tblpersistent2 set fldRequireDesktopLogin = 0, fldDisableRecordDeletions = 1, fldAllowDomainIDandPassword = 0 "

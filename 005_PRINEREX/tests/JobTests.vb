@@ -1,0 +1,262 @@
+'The program's main jobs on the Sample account in SQL Server mode, each through the code its click reaches
+'(the host stand-in opens the account; a welcome tile switches to a home; a ribbon tool, button or menu does the job).
+Public Class JobTests
+
+    Private Shared Function OpenHome(host As BRCOM.HostForm, tile As String) As PRINEREX.frmMainNET
+        host.Show()
+        Screen.Pump(1500)
+        Click(FindTile(Screen.Find(Of PRINEREX.frmWelcomeNET)(host), tile))
+        Screen.Pump(1500)
+        Return Screen.Find(Of PRINEREX.frmMainNET)(host)
+    End Function
+
+    <Fact>
+    Public Sub TheAchTileOpensTheAchHomeWithItsExplorerBars()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenHome(host, "ACH Universal")
+            Dim bar = DirectCast(Named(main, "UltraExplorerBar1"), Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)
+            Assert.Equal("SAMPLE", bar.Groups("ACH").Text)
+            Assert.True(bar.Groups("ACH").Items.Exists("ADDRECORD"))
+            Dim home = Screen.Find(Of PRINEREX.frmHomeACH)(host)
+            Assert.True(home.Visible)
+            'An unlicensed copy: the home shows the trial group, not the last import and file.
+            Dim homeBar = DirectCast(Named(home, "ACHEXPLORERBAR"), Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)
+            Assert.True(homeBar.Groups.Exists("TRIALUSES"))
+            Assert.False(homeBar.Groups.Exists("LASTIMPORTED"))
+            Assert.Empty(screen.Messages)
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheProfilesRibbonListsTheProfilesAndLeavesAddingOneToTheHost()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenHome(host, "ACH Universal")
+            ClickTool(main, "ProfileViewALL")
+            Assert.Equal(account.Query("SELECT * FROM tblACHCEV WHERE fldtaxformat = 0").Rows.Count, GridRows(host).Rows.Count)
+            ClickTool(main, "ProfileViewV")
+            Assert.Equal("Sample Vendor", GridRows(host).Rows(0)("Description"))
+            ClickTool(main, "ProfileAddALL")
+            Assert.Equal("Command received: MNUEDITACHADDCEV (0, )", StatusOf(host))
+            Assert.Empty(screen.Messages)
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditOrDeleteRecordsListsTheUntransmittedAchRecords()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenHome(host, "ACH Universal")
+            ClickTool(main, "Edit or Delete Records")
+            Dim rows = GridRows(host)
+            Assert.Equal(account.Query("SELECT * FROM tblMasterBoth WHERE ACH_Status = '1' AND ACH_Log = 0").Rows.Count, rows.Rows.Count)
+            Assert.Equal(3, rows.Rows.Count)
+            Assert.Empty(screen.Messages)
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheCreateAchFilePageTotalsThePendingRecordsAndAsksTheHostForTheFile()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            OpenHome(host, "ACH Universal")
+            Click(Named(Screen.Find(Of PRINEREX.frmHomeACH)(host), "cmdACHCREATEFILE"))
+            Screen.Pump(1000)
+            Dim page = Screen.Find(Of PRINEREX.frmTransmitNET)(host)
+            Dim totals = DirectCast(Screen.Find(Of Infragistics.Win.UltraWinGrid.UltraGrid)(page).DataSource, DataTable).Select("fldDesc = 'Totals'")(0)
+            Assert.Equal(3, CInt(totals("TotalCount")))
+            Assert.Equal(270D, CDec(totals("TotalAmount")))
+            Click(Named(page, "UltraButton1"))
+            Screen.Pump(300)
+            Assert.Equal("Command received: CREATEACHFILE (0, )", StatusOf(host))
+            Assert.Empty(screen.Messages)
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ThePositivePayHomeAndItsReports()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenHome(host, "Bank Positive Pay")
+            Assert.True(Screen.Find(Of PRINEREX.frmHomeBPP)(host).Visible)
+            ClickTool(main, "Edit or Delete RecordsBPP")
+            Assert.Equal(account.Query("SELECT * FROM tblMasterBoth WHERE PosPayLog = 0 AND BankorGL = 'G' AND CheckNumber > 0").Rows.Count, GridRows(host).Rows.Count)
+            ClickTool(main, "ImportLogs")
+            Assert.Equal(2, GridRows(host).Rows.Count)
+            ClickTool(main, "TransmittalLogs")
+            Assert.Equal(0, GridRows(host).Rows.Count)
+            Assert.Empty(screen.Messages)
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ManualMatchingMatchesABankCheckToItsGlCheck()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenHome(host, "Bank Rec")
+            Assert.True(Screen.Find(Of PRINEREX.frmHomeBR)(host).Visible)
+            ClickTool(main, "MatchingWindowALL")
+            Dim matching = OfType(host, "frmManualMatchingNET")
+            Dim bank = DirectCast(Named(matching, "ugBankGrid"), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim gl = DirectCast(Named(matching, "ugGLGrid"), Infragistics.Win.UltraWinGrid.UltraGrid)
+            bank.Selected.Rows.Add(CheckRow(bank, 1002))
+            gl.Selected.Rows.Add(CheckRow(gl, 1002))
+            Screen.Pump(200)
+            Click(Named(matching, "cmdMatchBanktoGL"))
+            Screen.Pump(300)
+            Dim matched = account.Query("SELECT Audit, fldStatus FROM tblMasterBoth WHERE CheckNumber = 1002")
+            Assert.Equal(2, matched.Rows.Count)
+            For Each r As DataRow In matched.Rows
+                Assert.Equal(3, CInt(r("Audit")))
+                Assert.Equal("Matched", r("fldStatus"))
+            Next
+            Assert.Equal(4, CInt(account.Query("SELECT Audit FROM tblAuditCounter").Rows(0)(0)))
+            Assert.Empty(screen.Messages)
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SecurityTurnsOnRolesAndAddsOne()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenHome(host, "ACH Universal")
+            WhenShown("frmSecurityLogin", Sub(f)
+                                              Named(f, "UsernameTextBox").Text = "Admin"
+                                              Named(f, "PasswordTextBox").Text = "password"
+                                              Click(Named(f, "OK"))
+                                          End Sub)
+            WhenShown("frmSecurity", Sub(f)
+                                         DirectCast(Named(f, "rdUACPrompt"), RadioButton).Checked = True
+                                         Click(Named(f, "cmdEnableSecurity"))
+                                         Dim tabs = DirectCast(Named(f, "UltraTabControl1"), Infragistics.Win.UltraWinTabControl.UltraTabControl)
+                                         tabs.SelectedTab = tabs.Tabs("Roles")
+                                         WhenShown("frmAddEditRoles", Sub(r)
+                                                                          Named(r, "txtRole").Text = "Reviewers"
+                                                                          Click(Named(r, "cmdSave"))
+                                                                      End Sub)
+                                         Click(Named(f, "cmdAddRole"))
+                                         'Security off again, as the account was (the program keeps the mode in shared state).
+                                         DirectCast(Named(f, "rdNoSecurity"), RadioButton).Checked = True
+                                         Click(Named(f, "cmdEnableSecurity"))
+                                         f.Close()
+                                     End Sub)
+            ClickTool(main, "SecurityAdmin")
+            Assert.Equal(1, account.Query("SELECT * FROM tblDisableFeature WHERE fldGroupName = 'Reviewers'").Rows.Count)
+            Assert.Equal(3, account.Query("SELECT * FROM tblDisableFeature WHERE fldGroupName = 'Users'").Rows(0)("fldGroupNumber"))
+            Assert.Equal("Update successful", screen.Messages(0))
+            Assert.True(screen.Messages.Skip(1).All(Function(m) m.Contains("password") OrElse m = "Update successful"))
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheOptionsDialogSwitchesItsPages()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenHome(host, "ACH Universal")
+            Dim page As Control = Nothing
+            WhenShown("frmOptionsNET3", Sub(f)
+                                            Click(Named(f, "ultraButton_Advanced"))
+                                            page = Named(f, "UltraPanel_RightPane").Controls(0).Controls(0)
+                                            Click(Named(f, "ultraButton_OK"))
+                                        End Sub)
+            ClickTool(main, "AppOptions")
+            Assert.Equal("panel_Security", page.Name)
+            Assert.Empty(screen.Messages)
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ThePeriodsListAndTheHostsChangeOfPeriod()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenHome(host, "ACH Universal")
+            DirectCast(Member(main, "PeriodsToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+            Screen.Pump(300)
+            Assert.Equal(2, GridRows(host).Rows.Count)
+            main.VB6UpdatePeriod(2)
+            Dim rpts = Screen.Find(Of PRINEREX.InteropUserControl)(host)
+            Assert.Equal("Change Current Period - " & New Date(2024, 2, 29).ToString("MM/dd/yyyy"), DirectCast(Member(rpts, "DtpToolStripMenuItem"), ToolStripItem).Text)
+            Assert.Empty(screen.Messages)
+            host.Close()
+        End Using
+    End Sub
+
+    'A Friend member of the program's screens (the designer's controls and components).
+    Private Shared Function Member(owner As Object, name As String) As Object
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim p = owner.GetType().GetProperty(name, flags)
+        If p IsNot Nothing Then Return p.GetValue(owner)
+        Return owner.GetType().GetField(name, flags).GetValue(owner)
+    End Function
+
+    'Clicks a ribbon tool as a person does.
+    Private Shared Sub ClickTool(main As PRINEREX.frmMainNET, key As String)
+        Dim manager = DirectCast(Member(main, "UltraToolbarsManager1"), Infragistics.Win.UltraWinToolbars.UltraToolbarsManager)
+        manager.PerformToolClick(manager.Tools(key))
+        Screen.Pump(500)
+    End Sub
+
+    'The rows the report grid shows.
+    Private Shared Function GridRows(host As Control) As DataTable
+        Dim grid = Screen.Find(Of Infragistics.Win.UltraWinGrid.UltraGrid)(Screen.Find(Of PRINEREX.InteropUserControl)(host))
+        Return DirectCast(grid.DataSource, DataTable)
+    End Function
+
+    Private Shared Function CheckRow(grid As Infragistics.Win.UltraWinGrid.UltraGrid, check As Integer) As Infragistics.Win.UltraWinGrid.UltraGridRow
+        Return grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow)().First(Function(r) CInt(r.Cells("CheckNumber").Value) = check)
+    End Function
+
+    Private Shared Function StatusOf(host As Control) As String
+        Return host.Controls.OfType(Of StatusStrip)().Single().Items(0).Text
+    End Function
+
+    'A control of the screen by its designer name.
+    Private Shared Function Named(root As Control, name As String) As Control
+        Return root.Controls.Find(name, True).FirstOrDefault()
+    End Function
+
+    'A screen of the program whose class is Friend, by its class name.
+    Private Shared Function OfType(root As Control, typeName As String) As Control
+        If root.GetType().Name = typeName Then Return root
+        For Each c As Control In root.Controls
+            Dim found = OfType(c, typeName)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    'Does what a person does in a dialog of that class once it shows (a dialog holds its caller until it closes).
+    Private Shared Sub WhenShown(typeName As String, action As Action(Of Form))
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = typeName AndAlso x.Visible)
+                               If f Is Nothing Then Exit Sub
+                               t.Stop()
+                               Screen.Pump(200)
+                               action(f)
+                           End Sub
+        t.Start()
+    End Sub
+
+    Private Shared Sub Click(c As Control)
+        c.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    Private Shared Function FindTile(root As Control, title As String) As Control
+        If root.AccessibleName IsNot Nothing AndAlso root.AccessibleName.StartsWith(title) Then Return root
+        For Each c As Control In root.Controls
+            Dim found = FindTile(c, title)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+End Class
