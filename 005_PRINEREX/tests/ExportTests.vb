@@ -17,7 +17,8 @@ Public Class ExportTests
             host.Show()
             Screen.Pump(1500)
             Dim welcome = Screen.Find(Of PRINEREX.frmWelcomeNET)(host)
-            Click(FindTile(welcome, "ACH Universal"))
+            Screen.Click(Screen.FindTile(welcome, "ACH Universal"))
+            Screen.Pump(500)
             Screen.Pump(1500)
             Dim main = Screen.Find(Of PRINEREX.frmMainNET)(host)
 
@@ -28,14 +29,14 @@ Public Class ExportTests
                                              Dim qp = Application.OpenForms.OfType(Of PRINEREX.frmQuickPay)().FirstOrDefault()
                                              If qp Is Nothing Then Return
                                              If grid Is Nothing Then
-                                                 grid = Field(Of UltraGrid)(qp, "ugQuickPay")
-                                                 Field(Of ToolStripButton)(qp, "btnQPExportExcel").PerformClick()
+                                                 grid = CType(Screen.Member(qp, "ugQuickPay"), UltraGrid)
+                                                 CType(Screen.Member(qp, "btnQPExportExcel"), ToolStripButton).PerformClick()
                                              ElseIf screen.Messages.Count > 0 Then
                                                  qp.Close()
                                              End If
                                          End Sub
                 clicker.Start()
-                Dim manager = Field(Of Infragistics.Win.UltraWinToolbars.UltraToolbarsManager)(main, "UltraToolbarsManager1")
+                Dim manager = CType(Screen.Member(main, "UltraToolbarsManager1"), Infragistics.Win.UltraWinToolbars.UltraToolbarsManager)
                 manager.PerformToolClick(manager.Tools("QuickPay"))
             End Using
             Assert.Equal("Data Successfully Exported", screen.Messages(0))
@@ -55,15 +56,16 @@ Public Class ExportTests
             Dim qbo As New PRINEREX.frmQuickBooksOnline()
             qbo.Show()
             Screen.Pump(500)
-            Field(Of Object)(qbo, "dtQBOEStart").Value = New Date(2026, 12, 1)
-            Field(Of Object)(qbo, "dtQBOEEnd").Value = New Date(2026, 12, 31)
-            Click(Field(Of Control)(qbo, "cmdViewTransactions"))
+            CType(Screen.Member(qbo, "dtQBOEStart"), Object).Value = New Date(2026, 12, 1)
+            CType(Screen.Member(qbo, "dtQBOEEnd"), Object).Value = New Date(2026, 12, 31)
+            Screen.Click(CType(Screen.Member(qbo, "cmdViewTransactions"), Control))
+            Screen.Pump(500)
             screen.Messages.Clear()
-            Field(Of ToolStripButton)(qbo, "cmdExportExcel").PerformClick()
+            CType(Screen.Member(qbo, "cmdExportExcel"), ToolStripButton).PerformClick()
             Screen.Pump(300)
             Dim file = Directory.GetFiles(Path.Combine(account.Folder, "Reports"), "QuickBooks_Online_Listing_*.xlsx").Single()
             Assert.StartsWith("File exported to: ", screen.Messages(0))
-            AssertSheetShows(file, Field(Of UltraGrid)(qbo, "ugQBOEMain"), "Carlos Ruiz")
+            AssertSheetShows(file, CType(Screen.Member(qbo, "ugQBOEMain"), UltraGrid), "Carlos Ruiz")
             qbo.Close()
             host.Close()
         End Using
@@ -100,23 +102,4 @@ Public Class ExportTests
         Assert.True(seen, someText & " is in the sheet")
     End Sub
 
-    Private Shared Function Field(Of T)(owner As Object, name As String) As T
-        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
-        Dim f = If(owner.GetType().GetField("_" & name, flags), owner.GetType().GetField(name, flags))
-        Return DirectCast(f.GetValue(owner), T)
-    End Function
-
-    Private Shared Sub Click(c As Control)
-        c.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
-        Screen.Pump(500)
-    End Sub
-
-    Private Shared Function FindTile(root As Control, title As String) As Control
-        If root.AccessibleName IsNot Nothing AndAlso root.AccessibleName.StartsWith(title) Then Return root
-        For Each c As Control In root.Controls
-            Dim found = FindTile(c, title)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
 End Class

@@ -5,7 +5,7 @@ Public Class JobTests
     Private Shared Function OpenHome(host As BRCOM.HostForm, tile As String) As PRINEREX.frmMainNET
         host.Show()
         Screen.Pump(1500)
-        Click(FindTile(Screen.Find(Of PRINEREX.frmWelcomeNET)(host), tile))
+        Screen.Click(Screen.FindTile(Screen.Find(Of PRINEREX.frmWelcomeNET)(host), tile))
         Screen.Pump(1500)
         Return Screen.Find(Of PRINEREX.frmMainNET)(host)
     End Function
@@ -34,12 +34,12 @@ Public Class JobTests
         Using account As New TestAccount(), screen As New Screen()
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim main = OpenHome(host, "ACH Universal")
-            ClickTool(main, "ProfileViewALL")
+            Screen.ClickTool(main, "ProfileViewALL")
             Assert.Equal(account.Query("SELECT * FROM tblACHCEV WHERE fldtaxformat = 0").Rows.Count, GridRows(host).Rows.Count)
-            ClickTool(main, "ProfileViewV")
+            Screen.ClickTool(main, "ProfileViewV")
             Assert.Equal("Sample Vendor", GridRows(host).Rows(0)("Description"))
-            ClickTool(main, "ProfileAddALL")
-            Assert.Equal("Command received: MNUEDITACHADDCEV (0, )", StatusOf(host))
+            Screen.ClickTool(main, "ProfileAddALL")
+            Assert.Equal("Command received: MNUEDITACHADDCEV (0, )", Screen.Status(host))
             Assert.Empty(screen.Messages)
             host.Close()
         End Using
@@ -50,7 +50,7 @@ Public Class JobTests
         Using account As New TestAccount(), screen As New Screen()
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim main = OpenHome(host, "ACH Universal")
-            ClickTool(main, "Edit or Delete Records")
+            Screen.ClickTool(main, "Edit or Delete Records")
             Dim rows = GridRows(host)
             Assert.Equal(account.Query("SELECT * FROM tblMasterBoth WHERE ACH_Status = '1' AND ACH_Log = 0").Rows.Count, rows.Rows.Count)
             Assert.Equal(3, rows.Rows.Count)
@@ -64,15 +64,15 @@ Public Class JobTests
         Using account As New TestAccount(), screen As New Screen()
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             OpenHome(host, "ACH Universal")
-            Click(Named(Screen.Find(Of PRINEREX.frmHomeACH)(host), "cmdACHCREATEFILE"))
+            Screen.Click(Named(Screen.Find(Of PRINEREX.frmHomeACH)(host), "cmdACHCREATEFILE"))
             Screen.Pump(1000)
             Dim page = Screen.Find(Of PRINEREX.frmTransmitNET)(host)
             Dim totals = DirectCast(Screen.Find(Of Infragistics.Win.UltraWinGrid.UltraGrid)(page).DataSource, DataTable).Select("fldDesc = 'Totals'")(0)
             Assert.Equal(3, CInt(totals("TotalCount")))
             Assert.Equal(270D, CDec(totals("TotalAmount")))
-            Click(Named(page, "UltraButton1"))
+            Screen.Click(Named(page, "UltraButton1"))
             Screen.Pump(300)
-            Assert.Equal("Command received: CREATEACHFILE (0, )", StatusOf(host))
+            Assert.Equal("Command received: CREATEACHFILE (0, )", Screen.Status(host))
             Assert.Empty(screen.Messages)
             host.Close()
         End Using
@@ -84,11 +84,11 @@ Public Class JobTests
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim main = OpenHome(host, "Bank Positive Pay")
             Assert.True(Screen.Find(Of PRINEREX.frmHomeBPP)(host).Visible)
-            ClickTool(main, "Edit or Delete RecordsBPP")
+            Screen.ClickTool(main, "Edit or Delete RecordsBPP")
             Assert.Equal(account.Query("SELECT * FROM tblMasterBoth WHERE PosPayLog = 0 AND BankorGL = 'G' AND CheckNumber > 0").Rows.Count, GridRows(host).Rows.Count)
-            ClickTool(main, "ImportLogs")
+            Screen.ClickTool(main, "ImportLogs")
             Assert.Equal(2, GridRows(host).Rows.Count)
-            ClickTool(main, "TransmittalLogs")
+            Screen.ClickTool(main, "TransmittalLogs")
             Assert.Equal(0, GridRows(host).Rows.Count)
             Assert.Empty(screen.Messages)
             host.Close()
@@ -101,14 +101,14 @@ Public Class JobTests
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim main = OpenHome(host, "Bank Rec")
             Assert.True(Screen.Find(Of PRINEREX.frmHomeBR)(host).Visible)
-            ClickTool(main, "MatchingWindowALL")
+            Screen.ClickTool(main, "MatchingWindowALL")
             Dim matching = OfType(host, "frmManualMatchingNET")
             Dim bank = DirectCast(Named(matching, "ugBankGrid"), Infragistics.Win.UltraWinGrid.UltraGrid)
             Dim gl = DirectCast(Named(matching, "ugGLGrid"), Infragistics.Win.UltraWinGrid.UltraGrid)
             bank.Selected.Rows.Add(CheckRow(bank, 1002))
             gl.Selected.Rows.Add(CheckRow(gl, 1002))
             Screen.Pump(200)
-            Click(Named(matching, "cmdMatchBanktoGL"))
+            Screen.Click(Named(matching, "cmdMatchBanktoGL"))
             Screen.Pump(300)
             Dim matched = account.Query("SELECT Audit, fldStatus FROM tblMasterBoth WHERE CheckNumber = 1002")
             Assert.Equal(2, matched.Rows.Count)
@@ -127,27 +127,27 @@ Public Class JobTests
         Using account As New TestAccount(), screen As New Screen()
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim main = OpenHome(host, "ACH Universal")
-            WhenShown("frmSecurityLogin", Sub(f)
+            Screen.WhenShown("frmSecurityLogin", Sub(f)
                                               Named(f, "UsernameTextBox").Text = "Admin"
                                               Named(f, "PasswordTextBox").Text = "password"
-                                              Click(Named(f, "OK"))
+                                              Screen.Click(Named(f, "OK"))
                                           End Sub)
-            WhenShown("frmSecurity", Sub(f)
+            Screen.WhenShown("frmSecurity", Sub(f)
                                          DirectCast(Named(f, "rdUACPrompt"), RadioButton).Checked = True
-                                         Click(Named(f, "cmdEnableSecurity"))
+                                         Screen.Click(Named(f, "cmdEnableSecurity"))
                                          Dim tabs = DirectCast(Named(f, "UltraTabControl1"), Infragistics.Win.UltraWinTabControl.UltraTabControl)
                                          tabs.SelectedTab = tabs.Tabs("Roles")
-                                         WhenShown("frmAddEditRoles", Sub(r)
+                                         Screen.WhenShown("frmAddEditRoles", Sub(r)
                                                                           Named(r, "txtRole").Text = "Reviewers"
-                                                                          Click(Named(r, "cmdSave"))
+                                                                          Screen.Click(Named(r, "cmdSave"))
                                                                       End Sub)
-                                         Click(Named(f, "cmdAddRole"))
+                                         Screen.Click(Named(f, "cmdAddRole"))
                                          'Security off again, as the account was (the program keeps the mode in shared state).
                                          DirectCast(Named(f, "rdNoSecurity"), RadioButton).Checked = True
-                                         Click(Named(f, "cmdEnableSecurity"))
+                                         Screen.Click(Named(f, "cmdEnableSecurity"))
                                          f.Close()
                                      End Sub)
-            ClickTool(main, "SecurityAdmin")
+            Screen.ClickTool(main, "SecurityAdmin")
             Assert.Equal(1, account.Query("SELECT * FROM tblDisableFeature WHERE fldGroupName = 'Reviewers'").Rows.Count)
             Assert.Equal(3, account.Query("SELECT * FROM tblDisableFeature WHERE fldGroupName = 'Users'").Rows(0)("fldGroupNumber"))
             Assert.Equal("Update successful", screen.Messages(0))
@@ -162,12 +162,12 @@ Public Class JobTests
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim main = OpenHome(host, "ACH Universal")
             Dim page As Control = Nothing
-            WhenShown("frmOptionsNET3", Sub(f)
-                                            Click(Named(f, "ultraButton_Advanced"))
+            Screen.WhenShown("frmOptionsNET3", Sub(f)
+                                            Screen.Click(Named(f, "ultraButton_Advanced"))
                                             page = Named(f, "UltraPanel_RightPane").Controls(0).Controls(0)
-                                            Click(Named(f, "ultraButton_OK"))
+                                            Screen.Click(Named(f, "ultraButton_OK"))
                                         End Sub)
-            ClickTool(main, "AppOptions")
+            Screen.ClickTool(main, "AppOptions")
             Assert.Equal("panel_Security", page.Name)
             Assert.Empty(screen.Messages)
             host.Close()
@@ -179,30 +179,15 @@ Public Class JobTests
         Using account As New TestAccount(), screen As New Screen()
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim main = OpenHome(host, "ACH Universal")
-            DirectCast(Member(main, "PeriodsToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+            DirectCast(Screen.Member(main, "PeriodsToolStripMenuItem"), ToolStripMenuItem).PerformClick()
             Screen.Pump(300)
             Assert.Equal(2, GridRows(host).Rows.Count)
             main.VB6UpdatePeriod(2)
             Dim rpts = Screen.Find(Of PRINEREX.InteropUserControl)(host)
-            Assert.Equal("Change Current Period - " & New Date(2024, 2, 29).ToString("MM/dd/yyyy"), DirectCast(Member(rpts, "DtpToolStripMenuItem"), ToolStripItem).Text)
+            Assert.Equal("Change Current Period - " & New Date(2024, 2, 29).ToString("MM/dd/yyyy"), DirectCast(Screen.Member(rpts, "DtpToolStripMenuItem"), ToolStripItem).Text)
             Assert.Empty(screen.Messages)
             host.Close()
         End Using
-    End Sub
-
-    'A Friend member of the program's screens (the designer's controls and components).
-    Private Shared Function Member(owner As Object, name As String) As Object
-        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
-        Dim p = owner.GetType().GetProperty(name, flags)
-        If p IsNot Nothing Then Return p.GetValue(owner)
-        Return owner.GetType().GetField(name, flags).GetValue(owner)
-    End Function
-
-    'Clicks a ribbon tool as a person does.
-    Private Shared Sub ClickTool(main As PRINEREX.frmMainNET, key As String)
-        Dim manager = DirectCast(Member(main, "UltraToolbarsManager1"), Infragistics.Win.UltraWinToolbars.UltraToolbarsManager)
-        manager.PerformToolClick(manager.Tools(key))
-        Screen.Pump(500)
     End Sub
 
     'The rows the report grid shows.
@@ -213,10 +198,6 @@ Public Class JobTests
 
     Private Shared Function CheckRow(grid As Infragistics.Win.UltraWinGrid.UltraGrid, check As Integer) As Infragistics.Win.UltraWinGrid.UltraGridRow
         Return grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow)().First(Function(r) CInt(r.Cells("CheckNumber").Value) = check)
-    End Function
-
-    Private Shared Function StatusOf(host As Control) As String
-        Return host.Controls.OfType(Of StatusStrip)().Single().Items(0).Text
     End Function
 
     'A control of the screen by its designer name.
@@ -234,29 +215,5 @@ Public Class JobTests
         Return Nothing
     End Function
 
-    'Does what a person does in a dialog of that class once it shows (a dialog holds its caller until it closes).
-    Private Shared Sub WhenShown(typeName As String, action As Action(Of Form))
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = typeName AndAlso x.Visible)
-                               If f Is Nothing Then Exit Sub
-                               t.Stop()
-                               Screen.Pump(200)
-                               action(f)
-                           End Sub
-        t.Start()
-    End Sub
 
-    Private Shared Sub Click(c As Control)
-        c.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
-    End Sub
-
-    Private Shared Function FindTile(root As Control, title As String) As Control
-        If root.AccessibleName IsNot Nothing AndAlso root.AccessibleName.StartsWith(title) Then Return root
-        For Each c As Control In root.Controls
-            Dim found = FindTile(c, title)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
 End Class

@@ -47,18 +47,13 @@ Public Class QuickBooksOnlineTests
         Return qbo
     End Function
 
-    Private Shared Function Field(Of T)(form As Form, name As String) As T
-        Return DirectCast(form.GetType().GetField("_" & name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form), T)
-    End Function
-
     Private Shared Sub Click(form As Form, name As String)
-        Dim button = Field(Of Control)(form, name)
-        button.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(button, {EventArgs.Empty})
+        Screen.Click(Screen.Member(form, name))
         Screen.Pump(300)
     End Sub
 
     Private Shared Function BankAccounts(form As Form) As String()
-        Return Field(Of ListView)(form, "ListViewBankAccounts").Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(0).Text & "=" & i.SubItems(1).Text).ToArray()
+        Return CType(Screen.Member(form, "ListViewBankAccounts"), ListView).Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(0).Text & "=" & i.SubItems(1).Text).ToArray()
     End Function
 
     <Fact>
@@ -76,8 +71,8 @@ Public Class QuickBooksOnlineTests
     Public Sub ViewTransactionsDownloadsTheDateRangeOfTheSavedAccount()
         Using account As New TestAccount(), screen As New Screen()
             Dim qbo = OpenScreen(account)
-            Field(Of Object)(qbo, "dtQBOEStart").Value = New Date(2026, 12, 1)
-            Field(Of Object)(qbo, "dtQBOEEnd").Value = New Date(2026, 12, 31)
+            CType(Screen.Member(qbo, "dtQBOEStart"), Object).Value = New Date(2026, 12, 1)
+            CType(Screen.Member(qbo, "dtQBOEEnd"), Object).Value = New Date(2026, 12, 31)
             Click(qbo, "cmdViewTransactions")
             Dim rows = account.Query("SELECT Text7, AmountUse FROM tblHoldingGLIntegration ORDER BY Text7").Rows.Cast(Of DataRow)().
                 Select(Function(r) r("Text7") & " " & CDec(r("AmountUse")).ToString("0.00", Globalization.CultureInfo.InvariantCulture)).ToArray()
@@ -107,11 +102,11 @@ Public Class QuickBooksOnlineTests
         Using account As New TestAccount(), screen As New Screen()
             Dim qbo = OpenScreen(account)
             Click(qbo, "cmdEncryptTest")
-            Field(Of Infragistics.Win.FormattedLinkLabel.UltraFormattedLinkLabel)(qbo, "lblDisplayScrollBarsinAcctListing").PerformLinkClick()
+            CType(Screen.Member(qbo, "lblDisplayScrollBarsinAcctListing"), Infragistics.Win.FormattedLinkLabel.UltraFormattedLinkLabel).PerformLinkClick()
             Screen.Pump(300)
-            Assert.True(Field(Of ListView)(qbo, "ListViewBankAccounts").Scrollable)
+            Assert.True(CType(Screen.Member(qbo, "ListViewBankAccounts"), ListView).Scrollable)
             Assert.Equal({"Checking=35", "Savings=36"}, BankAccounts(qbo))
-            Field(Of Infragistics.Win.FormattedLinkLabel.UltraFormattedLinkLabel)(qbo, "lblDoNOTusethisaccount").PerformLinkClick()
+            CType(Screen.Member(qbo, "lblDoNOTusethisaccount"), Infragistics.Win.FormattedLinkLabel.UltraFormattedLinkLabel).PerformLinkClick()
             Screen.Pump(300)
             Assert.Equal(2, screen.Messages.Count)
             Assert.Equal("Encryption test passed.", screen.Messages(0))

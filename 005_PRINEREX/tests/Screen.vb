@@ -52,6 +52,54 @@ Public NotInheritable Class Screen
         Return Nothing
     End Function
 
+    'A Friend member of the program's screens (the designer's controls and components), by its name.
+    Public Shared Function Member(owner As Object, name As String) As Object
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim p = owner.GetType().GetProperty(name, flags)
+        If p IsNot Nothing Then Return p.GetValue(owner)
+        Return If(owner.GetType().GetField(name, flags), owner.GetType().GetField("_" & name, flags)).GetValue(owner)
+    End Function
+
+    'Clicks a control (a button, a tile) as a person does.
+    Public Shared Sub Click(c As Object)
+        c.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    'Clicks a ribbon tool of the main screen as a person does.
+    Public Shared Sub ClickTool(main As PRINEREX.frmMainNET, key As String)
+        Dim manager = DirectCast(Member(main, "UltraToolbarsManager1"), Infragistics.Win.UltraWinToolbars.UltraToolbarsManager)
+        manager.PerformToolClick(manager.Tools(key))
+        Pump(1000)
+    End Sub
+
+    'A tile of the welcome screen, by the start of its text.
+    Public Shared Function FindTile(root As Control, title As String) As Control
+        If root.AccessibleName IsNot Nothing AndAlso root.AccessibleName.StartsWith(title) Then Return root
+        For Each c As Control In root.Controls
+            Dim found = FindTile(c, title)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    'Does what a person does in a dialog of that class once it shows (a dialog holds its caller until it closes).
+    Public Shared Sub WhenShown(typeName As String, action As Action(Of Form))
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = typeName AndAlso x.Visible)
+                               If f Is Nothing Then Exit Sub
+                               t.Stop()
+                               Pump(200)
+                               action(f)
+                           End Sub
+        t.Start()
+    End Sub
+
+    'The host stand-in's status line.
+    Public Shared Function Status(host As Control) As String
+        Return host.Controls.OfType(Of StatusStrip)().Single().Items(0).Text
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         watcher.Stop()
     End Sub

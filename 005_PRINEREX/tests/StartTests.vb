@@ -12,7 +12,7 @@ Public Class StartTests
             Assert.True(welcome.Visible)
 
             'The ACH tile sends SWITCHACCOUNTSACH for the Sample account through the host and back.
-            Dim tile = FindTile(welcome, "ACH Universal")
+            Dim tile = Screen.FindTile(welcome, "ACH Universal")
             tile.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tile, {EventArgs.Empty})
             Screen.Pump(2000)
             Dim status = host.Controls.OfType(Of StatusStrip)().Single().Items(0).Text
@@ -25,12 +25,4 @@ Public Class StartTests
         End Using
     End Sub
 
-    Private Shared Function FindTile(root As Control, title As String) As Control
-        If root.AccessibleName IsNot Nothing AndAlso root.AccessibleName.StartsWith(title) Then Return root
-        For Each c As Control In root.Controls
-            Dim found = FindTile(c, title)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
 End Class

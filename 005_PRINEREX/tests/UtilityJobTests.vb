@@ -12,48 +12,11 @@ Public Class UtilityJobTests
         Return main
     End Function
 
-    Private Shared Function Member(owner As Object, name As String) As Object
-        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
-        Dim p = owner.GetType().GetProperty(name, flags)
-        If p IsNot Nothing Then Return p.GetValue(owner)
-        Return owner.GetType().GetField(name, flags).GetValue(owner)
-    End Function
-
-    Private Shared Sub ClickTool(main As PRINEREX.frmMainNET, key As String)
-        Dim manager = DirectCast(Member(main, "UltraToolbarsManager1"), Infragistics.Win.UltraWinToolbars.UltraToolbarsManager)
-        manager.PerformToolClick(manager.Tools(key))
-        Screen.Pump(1000)
-    End Sub
-
-    Private Shared Sub Click(c As Object)
-        c.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
-    End Sub
-
     Private Shared Sub ClickTile(host As Control, title As String)
-        Click(FindTile(Screen.Find(Of PRINEREX.frmWelcomeNET)(host), title))
+        Screen.Click(Screen.FindTile(Screen.Find(Of PRINEREX.frmWelcomeNET)(host), title))
         Screen.Pump(1500)
     End Sub
 
-    Private Shared Function FindTile(root As Control, title As String) As Control
-        If root.AccessibleName IsNot Nothing AndAlso root.AccessibleName.StartsWith(title) Then Return root
-        For Each c As Control In root.Controls
-            Dim found = FindTile(c, title)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
-
-    'Does what a person does in a dialog of that class once it shows (a dialog holds the caller until it closes).
-    Private Shared Sub WhenShown(typeName As String, action As Action(Of Form))
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = typeName AndAlso x.Visible)
-                               If f Is Nothing Then Exit Sub
-                               t.Stop()
-                               action(f)
-                           End Sub
-        t.Start()
-    End Sub
 
     <Fact>
     Public Sub TheUtilityTilesReachTheHostAndTheAbaListingListsTheRoutingNumbers()
@@ -69,12 +32,12 @@ Public Class UtilityJobTests
             Assert.Equal({"011000015", "021000021", "091000019"}, rows.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("fldABANumber"))).ToArray())
 
             'ACH-2-Excel and ACH-Merge are the host's own converters, BAI-2-Excel is on the welcome ribbon.
-            ClickTool(main, "BackToWelcome")
+            Screen.ClickTool(main, "BackToWelcome")
             ClickTile(host, "ACH-2-Excel")
-            ClickTool(main, "BackToWelcome")
+            Screen.ClickTool(main, "BackToWelcome")
             ClickTile(host, "ACH-Merge")
-            ClickTool(main, "BackToWelcome")
-            ClickTool(main, "BAIMain")
+            Screen.ClickTool(main, "BackToWelcome")
+            Screen.ClickTool(main, "BAIMain")
             Assert.Equal({"SWITCHACCOUNTSACH", "SWITCHACCOUNTSACH", "MNUFILEACHFILECONVERSION", "SWITCHACCOUNTSACH", "MNUFILEACHMERGE", "SWITCHACCOUNTSBPP", "MNUFILEBAIFILECONVERSION"}, commands.ToArray())
             Assert.Single(screen.Messages)
             Assert.StartsWith("For future reference:  You can access ACH-2-Excel", screen.Messages(0))
@@ -94,16 +57,16 @@ Public Class UtilityJobTests
                 screen.Answers("You are about to update 2 record(s) to be marked Send") = "OK"
 
                 'Mark / Unmark: both payees on hold are marked Send, then the emails are created.
-                WhenShown("frmEmailMarkUnmarkNet", Sub(f)
-                                                       Dim grid = DirectCast(Member(f, "UltraGrid1"), Infragistics.Win.UltraWinGrid.UltraGrid)
+                Screen.WhenShown("frmEmailMarkUnmarkNet", Sub(f)
+                                                       Dim grid = DirectCast(Screen.Member(f, "UltraGrid1"), Infragistics.Win.UltraWinGrid.UltraGrid)
                                                        For Each r In grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow)()
                                                            grid.Selected.Rows.Add(r)
                                                        Next
-                                                       DirectCast(Member(f, "btnMarkSend"), ToolStripButton).PerformClick()
-                                                       Click(Member(f, "cmdCreate"))
+                                                       DirectCast(Screen.Member(f, "btnMarkSend"), ToolStripButton).PerformClick()
+                                                       Screen.Click(Screen.Member(f, "cmdCreate"))
                                                        f.Close()
                                                    End Sub)
-                ClickTool(main, "EmailMark")
+                Screen.ClickTool(main, "EmailMark")
 
                 Dim rows = account.Query("SELECT Description, Email_Status, Email_Log FROM tblMasterBoth WHERE Text3 IS NOT NULL ORDER BY Description")
                 Assert.Equal({"3", "3"}, rows.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Email_Status"))).ToArray())
@@ -141,11 +104,11 @@ Public Class UtilityJobTests
             screen.Answers("Please enter the password") = "pw"
             screen.Answers("Completing the Restore process") = "OK"
             'File > Restore Database: the backup file chosen, then Restore.
-            WhenShown("frmRestore", Sub(f)
+            Screen.WhenShown("frmRestore", Sub(f)
                                         f.GetType().GetField("strSQLZipBackup", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, zip)
-                                        Click(Member(f, "UltraButton1"))
+                                        Screen.Click(Screen.Member(f, "UltraButton1"))
                                     End Sub)
-            DirectCast(Member(main, "RestoreDatabaseToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+            DirectCast(Screen.Member(main, "RestoreDatabaseToolStripMenuItem"), ToolStripMenuItem).PerformClick()
 
             Dim restored As New DataTable()
             Using c As New SqlClient.SqlConnection("Data Source=127.0.0.1," & account.Port & ";Initial Catalog=Acme;User ID=sa;Password=pw;Pooling=false")
@@ -167,11 +130,11 @@ Public Class UtilityJobTests
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim main = Start(host, New List(Of String))
             ClickTile(host, "Bank Rec")
-            WhenShown("frmMatchingOptions", Sub(f)
-                                                Click(Member(f, "cmdChecktoCheck"))
-                                                Click(Member(f, "cmdSaveandClose"))
+            Screen.WhenShown("frmMatchingOptions", Sub(f)
+                                                Screen.Click(Screen.Member(f, "cmdChecktoCheck"))
+                                                Screen.Click(Screen.Member(f, "cmdSaveandClose"))
                                             End Sub)
-            ClickTool(main, "MatchingRules")
+            Screen.ClickTool(main, "MatchingRules")
             Dim settings = account.Query("SELECT fldRunATMPass1ChecktoCheck, fldRunATMPass2VoidtoIssue FROM tblPersistent")
             Assert.True(CBool(settings.Rows(0)(0)))
             Assert.False(CBool(settings.Rows(0)(1)))
@@ -186,7 +149,7 @@ Public Class UtilityJobTests
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim main = Start(host, New List(Of String))
             ClickTile(host, "Bank Rec")
-            ClickTool(main, "HideRibonBar")
+            Screen.ClickTool(main, "HideRibonBar")
             Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(account.Folder, "accounts.brd"))
                 c.Open()
                 Using cmd = c.CreateCommand()
@@ -208,7 +171,7 @@ Public Class UtilityJobTests
             ClickTile(host, "ACH Universal")
             commands.Clear()
             For Each item In {"TransactionsToolStripMenuItem", "TransactionsCTXEDIToolStripMenuItem", "PeriodListToolStripMenuItem"}
-                DirectCast(Member(main, item), ToolStripMenuItem).PerformClick()
+                DirectCast(Screen.Member(main, item), ToolStripMenuItem).PerformClick()
             Next
             Assert.Equal({"MNUIMPORTTRANSACTIONS", "MNUIMPORTTRANSACTIONSCTX", "MNUIMPORTPERIODLIST"}, commands.ToArray())
             Assert.Empty(screen.Messages)

@@ -4,40 +4,10 @@ Imports System.Reflection
 'host, a sidebar item.
 Public Class WiringTests
 
-    'A Friend control of the program's screens, as the designer names it.
-    Private Shared Function Member(Of T)(owner As Object, name As String) As T
-        Return CType(owner.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(owner), T)
-    End Function
-
-    Private Shared Function Status(host As Form) As String
-        Return host.Controls.OfType(Of StatusStrip)().Single().Items(0).Text
-    End Function
-
-    'Answers each message box with OK (what a person confirming does) and records its text.
-    Private NotInheritable Class Confirmer
-        Implements IDisposable
-        Public ReadOnly Messages As New List(Of String)
-        Private WithEvents watcher As New Timer With {.Interval = 100}
-        Public Sub New()
-            watcher.Start()
-        End Sub
-        Private Sub watcher_Tick(sender As Object, e As EventArgs) Handles watcher.Tick
-            For Each f In Application.OpenForms.Cast(Of Form)().ToList()
-                If f.GetType().FullName.Contains("MessageBox") Then
-                    Dim text = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                    Messages.Add(If(text Is Nothing, f.Text, CStr(text.GetValue(f))))
-                    f.DialogResult = DialogResult.OK
-                End If
-            Next
-        End Sub
-        Public Sub Dispose() Implements IDisposable.Dispose
-            watcher.Stop()
-        End Sub
-    End Class
-
     <Fact>
     Public Sub ARecurringDayItemAddsTheSelectedProfilesEntriesForThatDay()
-        Using account As New TestAccount(), answers As New Confirmer()
+        Using account As New TestAccount(), answers As New Screen()
+            answers.Answers("") = "OK"
             'A period that holds the effective date (the Sample account's periods are past).
             account.Query("INSERT INTO tblPeriods (Period, Month, Reconciled) VALUES (2, '2099-12-31 00:00:00', 'No')")
             Dim seq = CLng(account.Query("SELECT sourceseq FROM tblACHCEV WHERE Description = 'Sample Vendor'").Rows(0)(0))
@@ -49,12 +19,12 @@ Public Class WiringTests
             main.SHOWRPTS()
             Screen.Pump(500)
             Dim grid = Screen.Find(Of PRINEREX.InteropUserControl)(host)
-            Dim ug = Member(Of Infragistics.Win.UltraWinGrid.UltraGrid)(grid, "UltraGrid1")
+            Dim ug = CType(Screen.Member(grid, "UltraGrid1"), Infragistics.Win.UltraWinGrid.UltraGrid)
             For Each row As Infragistics.Win.UltraWinGrid.UltraGridRow In ug.Rows
                 If CLng(row.Cells("sourceseq").Value) = seq Then ug.Selected.Rows.Add(row)
             Next
 
-            Member(Of ToolStripMenuItem)(grid, "mnuRecurGroup1TwoDaysToolStripMenuItem").PerformClick()
+            CType(Screen.Member(grid, "mnuRecurGroup1TwoDaysToolStripMenuItem"), ToolStripMenuItem).PerformClick()
             Screen.Pump(500)
 
             Dim rows = account.Query("SELECT Amount, [Date], ACH_Status, Text10 FROM tblMasterBoth WHERE ACHCEV_Lookup = '" & seq & "'")
@@ -69,7 +39,8 @@ Public Class WiringTests
 
     <Fact>
     Public Sub AChildScreensCommandReachesTheHost()
-        Using account As New TestAccount(), answers As New Confirmer()
+        Using account As New TestAccount(), answers As New Screen()
+            answers.Answers("") = "OK"
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             host.Show()
             Screen.Pump(1500)
@@ -80,13 +51,13 @@ Public Class WiringTests
                                          Dim options = Application.OpenForms.OfType(Of PRINEREX.frmMatchingOptions)().FirstOrDefault()
                                          If options IsNot Nothing AndAlso options.Visible Then
                                              clicker.Stop()
-                                             Member(Of Button)(options, "cmdSaveandClose").PerformClick()
+                                             CType(Screen.Member(options, "cmdSaveandClose"), Button).PerformClick()
                                          End If
                                      End Sub
             clicker.Start()
             main.ShowBankRecOptions()
             Screen.Pump(300)
-            Assert.Equal("Command received: REFRESHP2 (0, )", Status(host))
+            Assert.Equal("Command received: REFRESHP2 (0, )", Screen.Status(host))
             host.Close()
         End Using
     End Sub
@@ -100,7 +71,7 @@ Public Class WiringTests
             Dim main = Screen.Find(Of PRINEREX.frmMainNET)(host)
             main.ACHEASYSteps()
             Screen.Pump(500)
-            Dim bar = Member(Of Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)(main, "UltraExplorerBar1")
+            Dim bar = CType(Screen.Member(main, "UltraExplorerBar1"), Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)
             Dim item = bar.Groups.Cast(Of Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarGroup)().SelectMany(Function(g) g.Items.Cast(Of Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem)()).First(Function(i) i.Key = "UNTRANS")
             bar.PerformItemClick(item)
             Screen.Pump(500)
@@ -108,7 +79,7 @@ Public Class WiringTests
             Dim grid = Screen.Find(Of PRINEREX.InteropUserControl)(host)
             Assert.NotNull(grid)
             Assert.True(grid.Visible)
-            Assert.Equal("Untransmitted ACH Records", Member(Of ComboBox)(grid, "Combo1").Text)
+            Assert.Equal("Untransmitted ACH Records", CType(Screen.Member(grid, "Combo1"), ComboBox).Text)
             host.Close()
         End Using
     End Sub
