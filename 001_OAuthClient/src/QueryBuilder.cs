@@ -285,7 +285,7 @@ namespace OAuthClient
               b.Append(", ");
             }
 
-            b.Append(f.GetExtraInfo("other:selectname") + " " + (c.GetOrder() == EvdeFen.Sql.SqlOrderType.ASC ? "ASC" : "DESC"));
+            b.Append(f.GetExtraInfo("other:selectname") + " " + (c.GetOrder() == EvdeFen.Sql.SortOrder.Asc ? "ASC" : "DESC"));
           }
         }
       }
@@ -323,8 +323,7 @@ namespace OAuthClient
         SchemaXmlBuilder h = new SchemaXmlBuilder();
         SchemaXmlBuilder i = new SchemaXmlBuilder();
 
-        // Only AND is handled. Any other logical operator leaves the output empty and the result
-        // false, so the caller still counts it as translated.
+        // Only AND is handled. Any other logical operator is left untranslated (the result is true).
         if (f.GetLogicOp() == EvdeFen.Sql.SqlLogicalOperator.And)
         {
           bool j = BuildCriteria(a, h, f.GetLeft());
@@ -350,6 +349,10 @@ namespace OAuthClient
             // whole branch as skipped.
             d = true;
           }
+        }
+        else
+        {
+          d = true;
         }
       }
       else if (c is EvdeFen.Sql.SqlCriteria)
@@ -382,7 +385,8 @@ namespace OAuthClient
 
         string t = "=";
         t = ToOperator(n, s.Text);
-        if (t.Equals("skipcriteria"))
+        // A NULL value (IS NULL) has no text to send.
+        if (t.Equals("skipcriteria") || s.Kind == ConnectionHelpers.OperandKind.Null)
         {
           d = true;
         }

@@ -85,6 +85,25 @@ namespace OAuthClient.Tests
 		}
 
 		[Fact]
+		public void SendsTheServiceTheDatesAsIsoAndOnlyTheConditionsItFilters()
+		{
+			// QueryBuilder writes the program's VB date text as yyyy-MM-dd and leaves AccountRef, which the
+			// service does not filter on, to the provider's own filtering.
+			string log = Path.GetTempFileName();
+			string sql = "SELECT * FROM Purchases WHERE (TxnDate >= '12/1/2026' and TxnDate <= '12/31/2026') AND (AccountRef = @AccountRef)";
+			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(ConnectionString("qyprdStandInAccessToken01") + ";Logfile=" + log + ";Verbosity=2"))
+			using (QuickBooksOnlineDataAdapter adapter = new QuickBooksOnlineDataAdapter(sql, connection))
+			{
+				adapter.SelectCommand.Parameters.Add(new QuickBooksOnlineParameter("@AccountRef", "35"));
+				adapter.Fill(new DataTable());
+			}
+
+			string sent = File.ReadAllLines(log).Where(l => l.Contains("GET ") && l.Contains("/query?")).Select(l => Uri.UnescapeDataString(l.Replace('+', ' '))).First();
+			File.Delete(log);
+			Assert.Contains("query=SELECT * FROM Purchase WHERE TxnDate >= '2026-12-01' AND TxnDate <= '2026-12-31' STARTPOSITION 1 MAXRESULTS 500", sent);
+		}
+
+		[Fact]
 		public void ReportsTheErrorTheServiceReturns()
 		{
 			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(ConnectionString("qyprdRevokedToken")))

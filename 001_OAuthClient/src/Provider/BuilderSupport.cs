@@ -43,6 +43,11 @@ namespace OAuthClient
 			return string.Format(CultureInfo.InvariantCulture, format, args);
 		}
 
+		public static string v(string format, object[] args) { return Format(format, args); }
+
+		/// <summary>An error of the provider's engine: the code names where it arose.</summary>
+		public static CacheException CreateException(string code, string format, object[] args) { return new CacheException(code, Format(format, args)); }
+
 		/// <summary>An error in a connection string: the code names its kind, the message is formatted with args.</summary>
 		public static ArgumentException Q(string code, string format, params object[] args)
 		{

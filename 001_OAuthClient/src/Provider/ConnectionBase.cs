@@ -89,7 +89,7 @@ namespace OAuthClient
 					table.Columns.Add("TABLE_NAME"); table.Columns.Add("COLUMN_NAME"); table.Columns.Add("DATA_TYPE"); table.Columns.Add("IS_KEY", typeof(bool));
 					foreach (TableInfo t in Definitions.Tables(engine.GetLocation()))
 						if (filter == null || string.Equals(filter, t.Name, StringComparison.OrdinalIgnoreCase))
-							foreach (ColumnInfo c in t.Columns) table.Rows.Add(t.Name, c.GetColumnName(), c.GetDataType().Name, c.GetIsKey());
+							foreach (ColumnInfo c in t.Columns) table.Rows.Add(t.Name, c.GetColumnName(), c.DataType.Name, c.GetIsKey());
 					return table;
 				case "procedures":
 					table.Columns.Add("PROCEDURE_NAME"); table.Columns.Add("DESCRIPTION");

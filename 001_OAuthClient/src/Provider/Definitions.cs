@@ -45,6 +45,25 @@ namespace OAuthClient
 			}
 		}
 
+		/// <summary>The type code QueryBuilder formats a column's values by: 3 bool, 5 date, 6 datetime, 7 decimal,
+		/// 12 long, 16 string.</summary>
+		internal static int ParseTypeCode(string name)
+		{
+			switch ((name ?? "string").ToLowerInvariant())
+			{
+				case "bool": return 3;
+				case "date": return 5;
+				case "datetime": return 6;
+				case "decimal": return 7;
+				case "int": return 12;
+				default: return 16;
+			}
+		}
+
+		/// <summary>The editions a column is offered in: every country code the connection accepts
+		/// (QuickBooksOnlineConnectionStringBuilder.CountryCode).</summary>
+		private const string AllCountries = "US,AU,CA,IN,UK";
+
 		private static string Attr(XmlElement e, string name) { return e.HasAttribute(name) ? e.GetAttribute(name) : null; }
 
 		private static TableInfo ReadTable(XmlElement e)
@@ -53,9 +72,24 @@ namespace OAuthClient
 			table.IsReport = e.HasAttribute("report");
 			foreach (XmlElement c in e.GetElementsByTagName("column"))
 			{
-				ColumnInfo column = new ColumnInfo(Attr(c, "name"), Attr(c, "name")) { DataType = ParseType(Attr(c, "type")), IsKey = Attr(c, "key") == "true", TableName = table.Name };
-				column.SetExtraInfo("path", Attr(c, "path") ?? Attr(c, "name"));
-				if (c.HasAttribute("filter")) column.SetExtraInfo("filter", Attr(c, "filter"));
+				ColumnInfo column = new ColumnInfo(Attr(c, "name"), Attr(c, "name"))
+				{
+					DataType = ParseType(Attr(c, "type")), DataTypeCode = ParseTypeCode(Attr(c, "type")), DataTypeName = Attr(c, "type") ?? "string",
+					IsKey = Attr(c, "key") == "true", TableName = table.Name, Ordinal = table.Columns.Count
+				};
+				string path = Attr(c, "path") ?? Attr(c, "name");
+				column.SetExtraInfo("path", path);
+				// QueryBuilder's names for the column: the entity's field it selects and sorts by (the path's
+				// elements joined by '.', an attribute selects its element), and the field the service filters
+				// on; filterable fields are the ones it sorts by.
+				column.SetExtraInfo("other:selectname", string.Join(".", path.Split('/').Where(step => !step.StartsWith("@"))));
+				column.SetExtraInfo("other:countrycode", AllCountries);
+				if (c.HasAttribute("filter"))
+				{
+					column.SetExtraInfo("other:filtername", Attr(c, "filter"));
+					column.SetExtraInfo("other:whereclause", "true");
+					column.SetExtraInfo("other:orderby", "true");
+				}
 				table.Columns.Add(column);
 			}
 			foreach (XmlElement p in e.GetElementsByTagName("param"))

@@ -1,9 +1,10 @@
 // The engine behind QuickBooksOnlineConnection (its "engine" field), written from the
 // connection's calls: connection properties, session state, transactions and logging; plus
 // statement execution: a SELECT on a table reads the table's entity from the service's query
-// endpoint (conditions on filterable columns are sent with the query, the whole WHERE is applied
-// to the rows), a SELECT on a report reads the report endpoint, and the procedures create a report
-// definition or obtain an OAuth 1.0 access token.
+// endpoint (QueryBuilder translates the select list, the conditions on filterable columns and the
+// ORDER BY into the service's query; the whole WHERE and ORDER BY are applied to the rows), a SELECT
+// on a report reads the report endpoint, and the procedures create a report definition or obtain an
+// OAuth 1.0 access token.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -127,14 +128,15 @@ namespace OAuthClient
 		{
 			SqlStatement st = query.Parser.GetStatement();
 			Log(2, "Execute", query.Text);
-			ListResultSet result = st.Type == StatementType.EXEC ? ExecuteProcedure(st, parameters) : ExecuteSelect(st, parameters);
+			st.BindParameters(parameters);
+			ListResultSet result = st.Type == StatementType.EXEC ? ExecuteProcedure(st, parameters) : ExecuteSelect(query.Parser.GetSelect());
 			LastResult = new Hashtable(StringComparer.OrdinalIgnoreCase);
 			if (result.RowCount == 1)
 				for (int i = 0; i < result.Columns.Length; i++) LastResult[result.Columns[i].GetColumnName()] = result.Rows[0][i];
 			return result;
 		}
 
-		private ListResultSet ExecuteSelect(SqlStatement st, QueryParameterCollection parameters)
+		private ListResultSet ExecuteSelect(SqlQueryStatement st)
 		{
 			TableInfo table = Definitions.FindTable(st.Table.Name, GetLocation());
 			if (table == null) throw new QuickBooksOnlineException("The table " + st.Table.Name + " does not exist.", null, null);
@@ -144,38 +146,50 @@ namespace OAuthClient
 			else
 			{
 				QboClient client = NewClient();
-				string where = Pushdown(table, st.Where, parameters);
+				// The service's query is built as ObjectSearchOperation built it: QueryBuilder translates the
+				// select list, the criteria on filterable columns and the ORDER BY; a page at a time.
+				QueryBuilder builder = new QueryBuilder();
+				builder.SetMetadata(new ColumnInfoList(table.Columns.ToArray()));
+				string country = GetConnectionProperty("CountryCode");
+				builder.SetCountryCode(string.IsNullOrEmpty(country) ? "US" : country);
+				builder.BuildQueryParts(st);
+				string select = builder.GetSelectColumns(), where = builder.GetWhereClause(), order = builder.GetOrderClause();
+				// The rows are also filtered, sorted and projected here, which needs the columns the WHERE and
+				// ORDER BY name; QueryBuilder's select list names only the select list's, so it is sent only
+				// when the statement has neither (an empty list selects everything, as in ObjectSearchOperation).
+				if (select.Length == 0 || st.GetCriteria() != null || st.GetOrderBy().Count > 0) select = "*";
 				int pageSize;
 				if (!int.TryParse(GetConnectionProperty("Pagesize"), out pageSize) || pageSize <= 0) pageSize = 500;
 				rows = new List<object[]>();
 				for (int start = 1; ; start += pageSize)
 				{
-					string qboQuery = "SELECT * FROM " + table.Entity + (where.Length > 0 ? " WHERE " + where : "") + " STARTPOSITION " + start + " MAXRESULTS " + pageSize;
+					string qboQuery = "SELECT " + select + " FROM " + table.Entity + (where.Length > 0 ? " WHERE " + where : "") + (order.Length > 0 ? " ORDERBY " + order : "")
+						+ " STARTPOSITION " + start + " MAXRESULTS " + pageSize;
 					List<XmlElement> page = client.Query(qboQuery, table.Entity);
 					foreach (XmlElement entity in page) rows.Add(Flatten(table, entity));
 					if (page.Count < pageSize) break;
 				}
 			}
 			// The whole WHERE is applied here, so conditions the service cannot take still filter.
-			if (st.Where != null) rows = rows.Where(r => Matches(table, r, st.Where, parameters)).ToList();
-			foreach (SqlOrderSpec order in Enumerable.Reverse(st.OrderBy))
+			if (st.GetCriteria() != null) rows = rows.Where(r => Matches(table, r, st.GetCriteria())).ToList();
+			foreach (SqlOrderSpec order in Enumerable.Reverse(st.GetOrderBy()))
 			{
-				int index = ColumnIndex(table, order.Column);
+				int index = ColumnIndex(table, ((SqlColumn)order.GetExpr()).GetColumnName());
 				Comparison<object[]> compare = (a, b) => CompareValues(a[index], b[index]);
-				rows = (order.Descending ? rows.OrderByDescending(r => r, Comparer<object[]>.Create(compare)) : rows.OrderBy(r => r, Comparer<object[]>.Create(compare))).ToList();
+				rows = (order.GetOrder() == SortOrder.Desc ? rows.OrderByDescending(r => r, Comparer<object[]>.Create(compare)) : rows.OrderBy(r => r, Comparer<object[]>.Create(compare))).ToList();
 			}
-			return Project(table, st.Columns, rows);
+			return Project(table, st.GetColumns(), rows);
 		}
 
 		private static ListResultSet Project(TableInfo table, List<SqlColumn> wanted, List<object[]> rows)
 		{
-			if (wanted.Count == 1 && wanted[0].IsWildcard) return new ListResultSet(table.Columns.ToArray(), rows, -1);
+			if (wanted.Count == 1 && wanted[0] is SqlWildcardColumn) return new ListResultSet(table.Columns.ToArray(), rows, -1);
 			List<int> indexes = new List<int>();
 			foreach (SqlColumn c in wanted)
 			{
-				if (c is SqlFormulaColumn) throw new QuickBooksOnlineException("Functions are not supported in the select list: " + c.Name + ".", null, null);
-				if (c.IsWildcard) indexes.AddRange(Enumerable.Range(0, table.Columns.Count));
-				else indexes.Add(ColumnIndex(table, c.Name));
+				if (c is SqlFormulaColumn) throw new QuickBooksOnlineException("Functions are not supported in the select list: " + c.GetColumnName() + ".", null, null);
+				if (c is SqlWildcardColumn) indexes.AddRange(Enumerable.Range(0, table.Columns.Count));
+				else indexes.Add(ColumnIndex(table, c.GetColumnName()));
 			}
 			ColumnInfo[] columns = indexes.Select(i => table.Columns[i]).ToArray();
 			return new ListResultSet(columns, rows.Select(r => indexes.Select(i => r[i]).ToArray()).ToList(), -1);
@@ -188,57 +202,34 @@ namespace OAuthClient
 			return index;
 		}
 
-		/// <summary>The conditions of an AND chain whose columns the service filters, in its query syntax.</summary>
-		private static string Pushdown(TableInfo table, SqlConditionNode where, QueryParameterCollection parameters)
+		private static bool Matches(TableInfo table, object[] row, SqlConditionNode node)
 		{
-			List<string> parts = new List<string>();
-			Stack<SqlConditionNode> pending = new Stack<SqlConditionNode>();
-			if (where != null) pending.Push(where);
-			List<SqlConditionNode> comparisons = new List<SqlConditionNode>();
-			while (pending.Count > 0)
+			if (node is SqlCondition)
 			{
-				SqlConditionNode node = pending.Pop();
-				if (node.Operator == "AND") { pending.Push(node.Right); pending.Push(node.Left); }
-				else if (node.IsComparison) comparisons.Add(node);
+				SqlCondition c = (SqlCondition)node;
+				return c.GetLogicOp() == SqlLogicalOperator.And
+					? Matches(table, row, (SqlConditionNode)c.GetLeft()) && Matches(table, row, (SqlConditionNode)c.GetRight())
+					: Matches(table, row, (SqlConditionNode)c.GetLeft()) || Matches(table, row, (SqlConditionNode)c.GetRight());
 			}
-			foreach (SqlConditionNode c in comparisons)
-			{
-				ColumnInfo column = table.Columns[ColumnIndex(table, c.Column)];
-				string field = column.GetExtraInfo("filter");
-				if (string.IsNullOrEmpty(field) || c.Operator == "LIKE" || c.Operator.StartsWith("IS")) continue;
-				object value = ConvertValue(c.Operand.Evaluate(parameters), column.GetDataType());
-				if (value == null) continue;
-				string text = value is DateTime ? ((DateTime)value).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
-					: Convert.ToString(value, CultureInfo.InvariantCulture);
-				parts.Add(field + " " + (c.Operator == "<>" ? "!=" : c.Operator) + " '" + text.Replace("\\", "\\\\").Replace("'", "\\'") + "'");
-			}
-			return string.Join(" AND ", parts);
-		}
-
-		private static bool Matches(TableInfo table, object[] row, SqlConditionNode node, QueryParameterCollection parameters)
-		{
-			switch (node.Operator)
-			{
-				case "AND": return Matches(table, row, node.Left, parameters) && Matches(table, row, node.Right, parameters);
-				case "OR": return Matches(table, row, node.Left, parameters) || Matches(table, row, node.Right, parameters);
-				case "NOT": return !Matches(table, row, node.Left, parameters);
-			}
-			int index = ColumnIndex(table, node.Column);
+			if (node is SqlConditionNot) return !Matches(table, row, ((SqlConditionNot)node).GetCondition());
+			SqlCriteria criteria = (SqlCriteria)node;
+			int index = ColumnIndex(table, ((SqlColumn)criteria.GetLeft()).GetColumnName());
 			object actual = row[index];
-			if (node.Operator == "IS") return actual == null;
-			if (node.Operator == "IS NOT") return actual != null;
-			object expected = ConvertValue(node.Operand.Evaluate(parameters), table.Columns[index].GetDataType());
+			ComparisonType op = criteria.GetOperator();
+			if (op == ComparisonType.IS) return actual == null;
+			if (op == ComparisonType.IS_NOT) return actual != null;
+			object expected = criteria.GetRight() is SqlValueExpression ? ConvertValue(criteria.GetRight().Evaluate().Value, table.Columns[index].DataType) : null;
 			if (actual == null || expected == null) return false;
-			if (node.Operator == "LIKE")
+			if (op == ComparisonType.LIKE)
 				return Regex.IsMatch(Convert.ToString(actual, CultureInfo.InvariantCulture), "^" + Regex.Escape(expected.ToString()).Replace("%", ".*").Replace("_", ".") + "$", RegexOptions.IgnoreCase);
 			int cmp = CompareValues(actual, expected);
-			switch (node.Operator)
+			switch (op)
 			{
-				case "=": return cmp == 0;
-				case "<>": return cmp != 0;
-				case "<": return cmp < 0;
-				case "<=": return cmp <= 0;
-				case ">": return cmp > 0;
+				case ComparisonType.EQUAL: return cmp == 0;
+				case ComparisonType.NOT_EQUAL: return cmp != 0;
+				case ComparisonType.SMALLER: return cmp < 0;
+				case ComparisonType.SMALLER_EQUAL: return cmp <= 0;
+				case ComparisonType.BIGGER: return cmp > 0;
 				default: return cmp >= 0;
 			}
 		}
@@ -286,7 +277,7 @@ namespace OAuthClient
 					if (step.StartsWith("@")) { node = ((XmlElement)node).GetAttributeNode(step.Substring(1)); break; }
 					node = node.ChildNodes.OfType<XmlElement>().FirstOrDefault(e => e.LocalName == step);
 				}
-				row[i] = node == null ? null : ConvertValue(node is XmlElement ? node.InnerText : node.Value, column.GetDataType());
+				row[i] = node == null ? null : ConvertValue(node is XmlElement ? node.InnerText : node.Value, column.DataType);
 			}
 			return row;
 		}
@@ -302,7 +293,7 @@ namespace OAuthClient
 			{
 				object value = null;
 				KeyValuePair<string, SqlExpression> arg = st.Arguments.FirstOrDefault(a => string.Equals(a.Key, p.Name, StringComparison.OrdinalIgnoreCase));
-				if (arg.Value != null) value = arg.Value.Evaluate(parameters);
+				if (arg.Value != null) value = arg.Value is SqlValueExpression ? arg.Value.Evaluate().Value : null;
 				else parameters.TryGet(p.Name, out value);
 				value = ConvertValue(value ?? p.DefaultValue, p.DataType);
 				if (value == null && p.Required) throw new QuickBooksOnlineException("The procedure " + proc.Name + " needs the input " + p.Name + ".", null, null);

@@ -188,7 +188,7 @@ namespace System.Data.CData.QuickBooksOnline
 		}
 
 		public override string GetName(int ordinal) { return columns[ordinal].GetColumnName(); }
-		public override Type GetFieldType(int ordinal) { return columns[ordinal].GetDataType(); }
+		public override Type GetFieldType(int ordinal) { return columns[ordinal].DataType; }
 		public override string GetDataTypeName(int ordinal) { return GetFieldType(ordinal).Name; }
 
 		public override int GetOrdinal(string name)
@@ -257,7 +257,7 @@ namespace System.Data.CData.QuickBooksOnline
 			schema.Columns.Add(SchemaTableColumn.BaseColumnName, typeof(string));
 			schema.Columns.Add(SchemaTableColumn.BaseTableName, typeof(string));
 			for (int i = 0; i < columns.Length; i++)
-				schema.Rows.Add(columns[i].GetColumnName(), i, -1, columns[i].GetDataType(), true, false, false, columns[i].GetColumnName(), columns[i].GetTableName());
+				schema.Rows.Add(columns[i].GetColumnName(), i, -1, columns[i].DataType, true, false, false, columns[i].GetColumnName(), columns[i].GetTableName());
 			return schema;
 		}
 	}

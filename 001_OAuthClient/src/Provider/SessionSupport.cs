@@ -138,12 +138,12 @@ namespace OAuthClient
 		public KeyIterator B() { return GetKeys(); }
 	}
 
-	class CacheDictionary<K, V> where V : class
+	class CacheDictionary<K, V>
 	{
 		private readonly Dictionary<K, V> values = new Dictionary<K, V>();
 		public void Put(K key, V value) { values[key] = value; }
 		public void P(K key, V value) { values[key] = value; }
-		public V Get(K key) { V v; return values.TryGetValue(key, out v) ? v : null; }
+		public V Get(K key) { V v; return values.TryGetValue(key, out v) ? v : default(V); }
 		public V k(K key) { return Get(key); }
 		public bool ContainsKey(K key) { return values.ContainsKey(key); }
 		public void Remove(K key) { values.Remove(key); }

@@ -1,7 +1,8 @@
-// The SQL parser and metadata types that SqlCommon.cs and the connection name, written from their
-// callers: a parser for the statements the provider runs (SELECT columns FROM table [WHERE ...]
-// [ORDER BY ...], EXEC[UTE] procedure [name = value, ...]), the query and parameter holders, and
-// the column, table and procedure descriptions read from the definition files.
+// The SQL parser and metadata types that SqlCommon.cs, QueryBuilder and the connection name, written
+// from their callers: a parser for the statements the provider runs (SELECT columns FROM table [WHERE ...]
+// [ORDER BY ...], EXEC[UTE] procedure [name = value, ...]) into the syntax tree QueryBuilder reads
+// (SqlQueryStatement, SqlGeneralColumn, SqlCondition, SqlCriteria, SqlValueExpression...), the query and
+// parameter holders, and the column, table and procedure descriptions read from the definition files.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -13,6 +14,29 @@ namespace OAuthClient
 	/// <summary>A list of values in the order they were added.</summary>
 	public class ParameterList<T> : List<T>
 	{
+		/// <summary>The number of values.</summary>
+		public new int Count() { return base.Count; }
+		public int N() { return base.Count; }
+		public T Get(int index) { return this[index]; }
+		public T Kt(int index) { return this[index]; }
+		public void I(ParameterList<T> other) { AddRange(other); }
+		public void v(Comparison<T> comparison) { Sort(comparison); }
+		public T[] r() { return ToArray(); }
+		/// <summary>The values as an array; the element type is T's.</summary>
+		public T[] y(Type elementType) { return ToArray(); }
+		public ItemEnumerator<T> GetItems() { return new ItemEnumerator<T>(this); }
+		public ItemEnumerator<T> GetItemEnumerator() { return GetItems(); }
+		public ItemEnumerator<T> G() { return GetItems(); }
+	}
+
+	/// <summary>Walks a list's values: MoveNext, then Current.</summary>
+	public sealed class ItemEnumerator<T> : IDisposable
+	{
+		private List<T>.Enumerator inner;
+		public ItemEnumerator(List<T> list) { inner = list.GetEnumerator(); }
+		public bool MoveNext() { return inner.MoveNext(); }
+		public T Current { get { return inner.Current; } }
+		public void Dispose() { inner.Dispose(); }
 	}
 }
 
@@ -20,7 +44,7 @@ namespace EvdeFen.Sql
 {
 	public enum DataAccessOptions { Default, EnhancedQuery }
 
-	public enum StatementType { SELECT, EXEC }
+	public enum StatementType { SELECT, EXEC, INSERT, UPDATE, UPSERT }
 
 	/// <summary>Provider-wide options keyed by DbOptions, as set by OnlineOperations.</summary>
 	public class DbOption
@@ -45,29 +69,54 @@ namespace EvdeFen.Sql
 		}
 	}
 
-	/// <summary>A column of a table or of a result: its name, .NET type, key flag and the extra
-	/// information of its definition (path in the entity, filterable on the server).</summary>
+	/// <summary>A column of a table or of a result: its name, types, flags and the extra information of its
+	/// definition (path in the entity, and the "other:*" entries QueryBuilder reads: selectname, filtername,
+	/// whereclause, orderby, countrycode).</summary>
 	public class ColumnInfo
 	{
 		private readonly Dictionary<string, string> extra = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
 		private readonly string name;
 		private readonly string alias;
 
-		public ColumnInfo(string name, string alias) { this.name = name; this.alias = alias ?? name; DataType = typeof(string); }
+		public ColumnInfo(string name, string alias) { this.name = name; this.alias = alias ?? name; DataType = typeof(string); DataTypeCode = 16; DataTypeName = "string"; IsNullable = true; Ordinal = -1; }
 
+		/// <summary>The .NET type of the column's values.</summary>
 		public Type DataType { get; set; }
+		/// <summary>The type code (3 bool, 5 date, 6 datetime, 7 decimal, 12 long, 16 string).</summary>
+		public int DataTypeCode { get; set; }
+		public string DataTypeName { get; set; }
 		public bool IsKey { get; set; }
+		public bool IsReadonly { get; set; }
+		public bool IsHidden { get; set; }
+		public bool IsNullable { get; set; }
+		public bool IsDbGenerated { get; set; }
+		public bool IsOwnedByDB { get; set; }
+		public int Ordinal { get; set; }
 		public string TableName { get; set; }
+		public string CatalogName { get; set; }
+		public string SchemaName { get; set; }
 
 		public string GetColumnName() { return name; }
 		public string GetAlias() { return alias; }
-		public Type GetDataType() { return DataType; }
+		public string GetColumnAlias() { return alias; }
+		public int GetDataType() { return DataTypeCode; }
+		public string GetDataTypeName() { return DataTypeName; }
 		public bool GetIsKey() { return IsKey; }
+		public bool GetIsReadonly() { return IsReadonly; }
+		public bool GetIsHidden() { return IsHidden; }
+		public bool GetIsNullable() { return IsNullable; }
+		public bool GetIsDbGenerated() { return IsDbGenerated; }
+		public bool GetIsOwnedByDB() { return IsOwnedByDB; }
+		public int GetOrdinal() { return Ordinal; }
 		public string GetTableName() { return TableName; }
+		/// <summary>Statements give tables no aliases, so a column's table alias is its table's name.</summary>
+		public string GetTableAlias() { return TableName; }
+		public string GetCatalogName() { return CatalogName; }
+		public string GetSchemaName() { return SchemaName; }
 		public string GetExtraInfo(string key) { string v; return extra.TryGetValue(key, out v) ? v : null; }
 		public void SetExtraInfo(string key, string value) { extra[key] = value; }
+		public string[] ListExtraInfoNames() { return new List<string>(extra.Keys).ToArray(); }
 	}
-
 	public class TableInfo
 	{
 		public TableInfo(string name, string entity, string description) { Name = name; Entity = entity; Description = description; Columns = new List<ColumnInfo>(); }
@@ -139,84 +188,187 @@ namespace EvdeFen.Sql
 		public SqlParser Parser { get; private set; }
 	}
 
-	/// <summary>A literal value of a statement.</summary>
+	/// <summary>A literal value of a statement, or a parameter's value.</summary>
 	public class SqlValue
 	{
-		public SqlValue(object value) { Value = value; }
+		public SqlValue(object value) { Value = value is DBNull ? null : value; }
 		public object Value { get; private set; }
+
+		public SqlValueType GetValueType()
+		{
+			if (Value == null) return SqlValueType.NULL;
+			if (Value is string) return SqlValueType.STRING;
+			if (Value is bool) return SqlValueType.BOOLEAN;
+			if (Value is DateTime) return SqlValueType.DATETIME;
+			if (Value is byte[]) return SqlValueType.BINARY;
+			return Value is IConvertible && Type.GetTypeCode(Value.GetType()) >= TypeCode.SByte && Type.GetTypeCode(Value.GetType()) <= TypeCode.Decimal ? SqlValueType.NUMBER : SqlValueType.UNKNOWN;
+		}
+
+		/// <summary>The value as text (dates as yyyy-MM-ddTHH:mm:ss, booleans as true/false), or defaultValue for NULL.</summary>
+		public string GetValueAsString(string defaultValue)
+		{
+			if (Value == null) return defaultValue;
+			if (Value is DateTime) return ((DateTime)Value).ToString("yyyy-MM-dd'T'HH:mm:ss", CultureInfo.InvariantCulture);
+			if (Value is bool) return (bool)Value ? "true" : "false";
+			return Convert.ToString(Value, CultureInfo.InvariantCulture);
+		}
+
 		public override string ToString() { return Value == null ? "NULL" : Convert.ToString(Value, CultureInfo.InvariantCulture); }
 	}
 
-	/// <summary>A value, a parameter or a column reference in a statement.</summary>
-	public class SqlExpression
+	/// <summary>A node of a statement's syntax tree.</summary>
+	public abstract class SqlExpression
 	{
-		public SqlValue Value { get; set; }
-		public string ParameterName { get; set; }
-		public string ColumnName { get; set; }
+		/// <summary>The node's value; only values and bound parameters have one without a row.</summary>
+		public virtual SqlValue Evaluate() { throw new InvalidOperationException(GetType().Name + " has no value outside a row."); }
+	}
 
-		/// <summary>The value, with a parameter looked up among the command's parameters.</summary>
-		public object Evaluate(QueryParameterCollection parameters)
+	/// <summary>A literal, or a parameter (@name) whose value the command binds before it runs.</summary>
+	public class SqlValueExpression : SqlExpression
+	{
+		private SqlValue value;
+		private readonly string parameterName;
+
+		public SqlValueExpression(SqlValue value) { this.value = value; }
+		public SqlValueExpression(string parameterName, bool parameter) { this.parameterName = parameterName; }
+
+		public bool IsParameter() { return parameterName != null; }
+		public string GetParameterName() { return parameterName; }
+		/// <summary>Binds a parameter to its value (null when the command gives none).</summary>
+		public void UpdateValue(SqlValue bound) { value = bound; }
+
+		public override SqlValue Evaluate()
 		{
-			if (ParameterName != null)
-			{
-				object value;
-				if (parameters == null || !parameters.TryGet(ParameterName, out value))
-					throw new ArgumentException("No value was given for the parameter " + ParameterName + ".");
-				return value is DBNull ? null : value;
-			}
-			return Value == null ? null : Value.Value;
+			if (value == null) throw new ArgumentException("No value was given for the parameter " + parameterName + ".");
+			return value;
 		}
 	}
 
-	public class SqlColumn
+	/// <summary>A parenthesised list of values, as the right side of IN.</summary>
+	public class SqlExpressionList : SqlExpression
 	{
-		public SqlColumn(string name) { Name = name; }
-		public string Name { get; private set; }
-		public bool IsWildcard { get { return Name == "*"; } }
+		private readonly SqlExpression[] items;
+		public SqlExpressionList(SqlExpression[] items) { this.items = items; }
+		public SqlExpression[] GetExprList() { return items; }
+	}
+
+	/// <summary>A column of a select list or a column reference in a condition.</summary>
+	public abstract class SqlColumn : SqlExpression
+	{
+		private readonly string name;
+		protected SqlColumn(string name) { this.name = name; }
+		public string GetColumnName() { return name; }
+		/// <summary>Statements give columns no aliases, so a column's alias is its name.</summary>
+		public string GetAlias() { return name; }
+		/// <summary>The value assigned to the column by an INSERT or UPDATE; the parser reads neither, so null.</summary>
+		public SqlExpression GetValueExpr() { return null; }
+	}
+
+	/// <summary>A plain column.</summary>
+	public class SqlGeneralColumn : SqlColumn
+	{
+		public SqlGeneralColumn(string name) : base(name) { }
+	}
+
+	/// <summary>The * of a select list.</summary>
+	public class SqlWildcardColumn : SqlColumn
+	{
+		public SqlWildcardColumn() : base("*") { }
 	}
 
 	/// <summary>A column computed by a function, name(arguments).</summary>
 	public class SqlFormulaColumn : SqlColumn
 	{
-		public SqlFormulaColumn(string function, List<SqlExpression> parameters) : base(function) { Parameters = parameters; }
-		public List<SqlExpression> Parameters { get; private set; }
+		private readonly List<SqlExpression> parameters;
+		public SqlFormulaColumn(string function, List<SqlExpression> parameters) : base(function) { this.parameters = parameters; }
+		public List<SqlExpression> GetParameters() { return parameters; }
 	}
 
 	public class SqlTable
 	{
 		public SqlTable(string name) { Name = name; }
 		public string Name { get; private set; }
+		public string GetName() { return Name; }
 	}
 
-	/// <summary>A WHERE condition: AND / OR / NOT of children, or a comparison of a column with a value.</summary>
-	public class SqlConditionNode
+	/// <summary>A WHERE condition: a logical operation, a NOT or a comparison.</summary>
+	public abstract class SqlConditionNode : SqlExpression
 	{
-		public string Operator { get; set; }
-		public SqlConditionNode Left { get; set; }
-		public SqlConditionNode Right { get; set; }
-		public string Column { get; set; }
-		public SqlExpression Operand { get; set; }
-		public bool IsComparison { get { return Column != null; } }
+	}
+
+	/// <summary>Two conditions joined by AND or OR.</summary>
+	public class SqlCondition : SqlConditionNode
+	{
+		private readonly SqlConditionNode left, right;
+		private readonly SqlLogicalOperator logicOp;
+		public SqlCondition(SqlConditionNode left, SqlLogicalOperator logicOp, SqlConditionNode right) { this.left = left; this.logicOp = logicOp; this.right = right; }
+		public SqlExpression GetLeft() { return left; }
+		public SqlExpression GetRight() { return right; }
+		public SqlLogicalOperator GetLogicOp() { return logicOp; }
+	}
+
+	/// <summary>NOT condition.</summary>
+	public class SqlConditionNot : SqlConditionNode
+	{
+		private readonly SqlConditionNode condition;
+		public SqlConditionNot(SqlConditionNode condition) { this.condition = condition; }
+		public SqlConditionNode GetCondition() { return condition; }
+	}
+
+	/// <summary>A comparison: left operator right (a column with a value, another column, or NULL for IS).</summary>
+	public class SqlCriteria : SqlConditionNode
+	{
+		private readonly SqlExpression left, right;
+		private readonly ComparisonType op;
+		public SqlCriteria(SqlExpression left, ComparisonType op, SqlExpression right) { this.left = left; this.op = op; this.right = right; }
+		public SqlExpression GetLeft() { return left; }
+		public SqlExpression GetRight() { return right; }
+		public ComparisonType GetOperator() { return op; }
 	}
 
 	public class SqlOrderSpec
 	{
-		public SqlOrderSpec(string column, bool descending) { Column = column; Descending = descending; }
-		public string Column { get; private set; }
-		public bool Descending { get; private set; }
+		private readonly SqlExpression expr;
+		private readonly SortOrder order;
+		public SqlOrderSpec(SqlExpression expr, SortOrder order) { this.expr = expr; this.order = order; }
+		public SqlExpression GetExpr() { return expr; }
+		public SortOrder GetOrder() { return order; }
 	}
 
+	/// <summary>A statement: its kind, table, columns and the parameters it names.</summary>
 	public class SqlStatement
 	{
+		private readonly List<SqlColumn> columns = new List<SqlColumn>();
+		private readonly List<SqlValueExpression> parameterList = new List<SqlValueExpression>();
+
 		public StatementType Type { get; set; }
 		public SqlTable Table { get; set; }
-		public List<SqlColumn> Columns = new List<SqlColumn>();
-		public SqlConditionNode Where { get; set; }
-		public List<SqlOrderSpec> OrderBy = new List<SqlOrderSpec>();
 		/// <summary>The named inputs of an EXEC statement.</summary>
 		public List<KeyValuePair<string, SqlExpression>> Arguments = new List<KeyValuePair<string, SqlExpression>>();
+
+		public List<SqlColumn> GetColumns() { return columns; }
+		public string GetTableName() { return Table == null ? null : Table.Name; }
+		public List<SqlValueExpression> GetParameterList() { return parameterList; }
+
+		/// <summary>Binds each parameter of the statement to the command's value of that name.</summary>
+		public void BindParameters(QueryParameterCollection parameters)
+		{
+			foreach (SqlValueExpression p in parameterList)
+			{
+				object value;
+				p.UpdateValue(parameters != null && parameters.TryGet(p.GetParameterName(), out value) ? new SqlValue(value) : null);
+			}
+		}
 	}
 
+	/// <summary>A SELECT: select list, table, WHERE criteria and ORDER BY.</summary>
+	public class SqlQueryStatement : SqlStatement
+	{
+		private readonly List<SqlOrderSpec> orderBy = new List<SqlOrderSpec>();
+		public SqlConditionNode Criteria { get; set; }
+		public SqlConditionNode GetCriteria() { return Criteria; }
+		public List<SqlOrderSpec> GetOrderBy() { return orderBy; }
+	}
 	/// <summary>Splits and parses one statement.</summary>
 	public class SqlParser
 	{
@@ -242,6 +394,10 @@ namespace EvdeFen.Sql
 		}
 
 		public SqlStatement GetStatement() { return statement; }
+		/// <summary>The SELECT statement, or null for an EXEC.</summary>
+		public SqlQueryStatement GetSelect() { return statement as SqlQueryStatement; }
+		/// <summary>The EXEC statement, or null for a SELECT.</summary>
+		public SqlStatement GetExec() { return statement.Type == StatementType.EXEC ? statement : null; }
 		public StatementType GetStatementType() { return statement.Type; }
 		public string GetOriginal() { return original; }
 		public bool IsStoredProcedure() { return statement.Type == StatementType.EXEC; }
@@ -301,7 +457,7 @@ namespace EvdeFen.Sql
 
 		private SqlStatement ParseSelect()
 		{
-			SqlStatement st = new SqlStatement { Type = StatementType.SELECT };
+			SqlQueryStatement st = new SqlQueryStatement { Type = StatementType.SELECT };
 			Expect("SELECT");
 			do
 			{
@@ -310,17 +466,17 @@ namespace EvdeFen.Sql
 				{
 					Next();
 					List<SqlExpression> args = new List<SqlExpression>();
-					while (Peek() != ")") { args.Add(ParseOperand()); if (Peek() == ",") Next(); }
+					while (Peek() != ")") { args.Add(ParseOperand(st)); if (Peek() == ",") Next(); }
 					Next();
-					st.Columns.Add(new SqlFormulaColumn(name, args));
+					st.GetColumns().Add(new SqlFormulaColumn(name, args));
 				}
-				else st.Columns.Add(new SqlColumn(Unquote(name)));
+				else st.GetColumns().Add(name == "*" ? (SqlColumn)new SqlWildcardColumn() : new SqlGeneralColumn(Unquote(name)));
 				if (Peek() == ",") { Next(); continue; }
 				break;
 			} while (true);
 			Expect("FROM");
 			st.Table = new SqlTable(Unquote(Next()));
-			if (Peek() != null && Is(Peek(), "WHERE")) { Next(); st.Where = ParseOr(); }
+			if (Peek() != null && Is(Peek(), "WHERE")) { Next(); st.Criteria = ParseOr(st); }
 			if (Peek() != null && Is(Peek(), "ORDER"))
 			{
 				Next(); Expect("BY");
@@ -329,7 +485,7 @@ namespace EvdeFen.Sql
 					string column = Unquote(Next());
 					bool desc = false;
 					if (Peek() != null && (Is(Peek(), "ASC") || Is(Peek(), "DESC"))) desc = Is(Next(), "DESC");
-					st.OrderBy.Add(new SqlOrderSpec(column, desc));
+					st.GetOrderBy().Add(new SqlOrderSpec(new SqlGeneralColumn(column), desc ? SortOrder.Desc : SortOrder.Asc));
 					if (Peek() == ",") { Next(); continue; }
 					break;
 				} while (true);
@@ -337,51 +493,63 @@ namespace EvdeFen.Sql
 			return st;
 		}
 
-		private SqlConditionNode ParseOr()
+		private SqlConditionNode ParseOr(SqlStatement st)
 		{
-			SqlConditionNode left = ParseAnd();
-			while (Peek() != null && Is(Peek(), "OR")) { Next(); left = new SqlConditionNode { Operator = "OR", Left = left, Right = ParseAnd() }; }
+			SqlConditionNode left = ParseAnd(st);
+			while (Peek() != null && Is(Peek(), "OR")) { Next(); left = new SqlCondition(left, SqlLogicalOperator.Or, ParseAnd(st)); }
 			return left;
 		}
 
-		private SqlConditionNode ParseAnd()
+		private SqlConditionNode ParseAnd(SqlStatement st)
 		{
-			SqlConditionNode left = ParseNot();
-			while (Peek() != null && Is(Peek(), "AND")) { Next(); left = new SqlConditionNode { Operator = "AND", Left = left, Right = ParseNot() }; }
+			SqlConditionNode left = ParseNot(st);
+			while (Peek() != null && Is(Peek(), "AND")) { Next(); left = new SqlCondition(left, SqlLogicalOperator.And, ParseNot(st)); }
 			return left;
 		}
 
-		private SqlConditionNode ParseNot()
+		private SqlConditionNode ParseNot(SqlStatement st)
 		{
-			if (Peek() != null && Is(Peek(), "NOT")) { Next(); return new SqlConditionNode { Operator = "NOT", Left = ParseNot() }; }
-			if (Peek() == "(") { Next(); SqlConditionNode inner = ParseOr(); if (Next() != ")") throw Error("Expected )"); return inner; }
-			string column = Unquote(Next());
+			if (Peek() != null && Is(Peek(), "NOT")) { Next(); return new SqlConditionNot(ParseNot(st)); }
+			if (Peek() == "(") { Next(); SqlConditionNode inner = ParseOr(st); if (Next() != ")") throw Error("Expected )"); return inner; }
+			SqlGeneralColumn column = new SqlGeneralColumn(Unquote(Next()));
 			string op = Next();
 			if (Is(op, "IS"))
 			{
 				bool negate = Peek() != null && Is(Peek(), "NOT");
 				if (negate) Next();
 				Expect("NULL");
-				return new SqlConditionNode { Column = column, Operator = negate ? "IS NOT" : "IS", Operand = new SqlExpression { Value = new SqlValue(null) } };
+				return new SqlCriteria(column, negate ? ComparisonType.IS_NOT : ComparisonType.IS, new SqlValueExpression(new SqlValue(null)));
 			}
-			if (Is(op, "LIKE")) op = "LIKE";
-			else if (op == "!=") op = "<>";
-			else if (op != "=" && op != "<>" && op != "<" && op != "<=" && op != ">" && op != ">=") throw Error("Unsupported operator '" + op + "'");
-			return new SqlConditionNode { Column = column, Operator = op, Operand = ParseOperand() };
+			ComparisonType type;
+			if (Is(op, "LIKE")) type = ComparisonType.LIKE;
+			else if (op == "!=" || op == "<>") type = ComparisonType.NOT_EQUAL;
+			else if (op == "=") type = ComparisonType.EQUAL;
+			else if (op == "<") type = ComparisonType.SMALLER;
+			else if (op == "<=") type = ComparisonType.SMALLER_EQUAL;
+			else if (op == ">") type = ComparisonType.BIGGER;
+			else if (op == ">=") type = ComparisonType.BIGGER_EQUAL;
+			else throw Error("Unsupported operator '" + op + "'");
+			return new SqlCriteria(column, type, ParseOperand(st));
 		}
 
-		private SqlExpression ParseOperand()
+		/// <summary>A literal, a parameter (added to the statement's parameter list) or a column reference.</summary>
+		private SqlExpression ParseOperand(SqlStatement st)
 		{
 			string t = Next();
-			if (t.StartsWith("'")) return new SqlExpression { Value = new SqlValue(t.Substring(1)) };
-			if (t.StartsWith("@") || t.StartsWith(":")) return new SqlExpression { ParameterName = t.Substring(1) };
+			if (t.StartsWith("'")) return new SqlValueExpression(new SqlValue(t.Substring(1)));
+			if (t.StartsWith("@") || t.StartsWith(":"))
+			{
+				SqlValueExpression parameter = new SqlValueExpression(t.Substring(1), true);
+				st.GetParameterList().Add(parameter);
+				return parameter;
+			}
 			if (t == "-" ) t = "-" + Next();
 			decimal number;
-			if (decimal.TryParse(t, NumberStyles.Number, CultureInfo.InvariantCulture, out number)) return new SqlExpression { Value = new SqlValue(number) };
-			if (Is(t, "NULL")) return new SqlExpression { Value = new SqlValue(null) };
-			if (Is(t, "TRUE") || Is(t, "FALSE")) return new SqlExpression { Value = new SqlValue(Is(t, "TRUE")) };
-			if (t == "*") return new SqlExpression { ColumnName = "*" };
-			return new SqlExpression { ColumnName = Unquote(t) };
+			if (decimal.TryParse(t, NumberStyles.Number, CultureInfo.InvariantCulture, out number)) return new SqlValueExpression(new SqlValue(number));
+			if (Is(t, "NULL")) return new SqlValueExpression(new SqlValue(null));
+			if (Is(t, "TRUE") || Is(t, "FALSE")) return new SqlValueExpression(new SqlValue(Is(t, "TRUE")));
+			if (t == "*") return new SqlWildcardColumn();
+			return new SqlGeneralColumn(Unquote(t));
 		}
 
 		private SqlStatement ParseExec()
@@ -392,7 +560,7 @@ namespace EvdeFen.Sql
 			{
 				string name = Next();
 				if (name == ",") continue;
-				if (Peek() == "=") { Next(); st.Arguments.Add(new KeyValuePair<string, SqlExpression>(QueryParameterCollection.Normalize(name), ParseOperand())); }
+				if (Peek() == "=") { Next(); st.Arguments.Add(new KeyValuePair<string, SqlExpression>(QueryParameterCollection.Normalize(name), ParseOperand(st))); }
 				else throw Error("Expected name = value");
 			}
 			return st;
