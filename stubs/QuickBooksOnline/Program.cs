@@ -255,11 +255,11 @@ namespace QuickBooksOnlineStandIn
 		}
 
 		private static readonly Regex QueryPattern = new Regex(
-			@"^\s*SELECT\s+(?<what>\*|COUNT\(\*\))\s+FROM\s+(?<entity>\w+)(\s+WHERE\s+(?<where>.*?))?(\s+ORDERBY\s+(?<order>[\w.]+)(\s+(?<dir>ASC|DESC))?)?(\s+STARTPOSITION\s+(?<start>\d+))?(\s+MAXRESULTS\s+(?<max>\d+))?\s*$",
+			@"^\s*SELECT\s+(?<what>\*|COUNT\(\*\)|[\w.]+(\s*,\s*[\w.]+)*)\s+FROM\s+(?<entity>\w+)(\s+WHERE\s+(?<where>.*?))?(\s+ORDERBY\s+(?<order>[\w.]+)(\s+(?<dir>ASC|DESC))?)?(\s+STARTPOSITION\s+(?<start>\d+))?(\s+MAXRESULTS\s+(?<max>\d+))?\s*$",
 			RegexOptions.IgnoreCase | RegexOptions.Singleline);
-		private static readonly Regex ConditionPattern = new Regex(@"^\s*(?<field>[\w.]+)\s*(?<op>>=|<=|!=|=|<|>|\bLIKE\b|\bIN\b)\s*(?<value>'(?:[^'\\]|\\.)*'|\((?:[^)])*\))\s*", RegexOptions.IgnoreCase);
+		private static readonly Regex ConditionPattern = new Regex(@"^\s*(?<field>[\w.]+)\s*(?<op>>=|<=|!=|=|<|>|\bLIKE\b|\bIN\b)\s*(?<value>'(?:[^'\\]|\\.)*'|\((?:[^)])*\)|true|false|-?[\d.]+)\s*", RegexOptions.IgnoreCase);
 
-		private static string Unquote(string s) { return Regex.Replace(s.Trim().Substring(1, s.Trim().Length - 2), @"\\(.)", "$1"); }
+		private static string Unquote(string s) { s = s.Trim(); return s.StartsWith("'") ? Regex.Replace(s.Substring(1, s.Length - 2), @"\\(.)", "$1") : s; }
 
 		private string Query(string text)
 		{
@@ -306,7 +306,14 @@ namespace QuickBooksOnlineStandIn
 				if (m.Groups["dir"].Value.ToUpperInvariant() == "DESC") all.Reverse();
 			}
 			StringBuilder xml = new StringBuilder("<?xml version=\"1.0\" encoding=\"UTF-8\" standalone=\"yes\"?><IntuitResponse xmlns=\"" + Ns + "\"><QueryResponse");
-			if (m.Groups["what"].Value != "*") return xml.Append(" totalCount=\"" + all.Count + "\"/></IntuitResponse>").ToString();
+			string what = m.Groups["what"].Value;
+			if (what.StartsWith("COUNT", StringComparison.OrdinalIgnoreCase)) return xml.Append(" totalCount=\"" + all.Count + "\"/></IntuitResponse>").ToString();
+			// A select list keeps the fields it names (by their first part) and the Id.
+			if (what != "*")
+			{
+				HashSet<string> fields = new HashSet<string>(what.Split(',').Select(f => f.Trim().Split('.')[0]), StringComparer.OrdinalIgnoreCase) { "Id" };
+				all = all.Select(e => e.Where(p => fields.Contains(p.Key)).ToDictionary(p => p.Key, p => p.Value)).ToList();
+			}
 			int start = m.Groups["start"].Success ? Math.Max(1, int.Parse(m.Groups["start"].Value)) : 1;
 			int max = m.Groups["max"].Success ? Math.Min(1000, int.Parse(m.Groups["max"].Value)) : 100;
 			List<Dictionary<string, object>> page = all.Skip(start - 1).Take(max).ToList();
