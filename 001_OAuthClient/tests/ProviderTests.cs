@@ -85,6 +85,29 @@ namespace OAuthClient.Tests
 		}
 
 		[Fact]
+		public void ReadsTheTransactionListReportByItsColumnTitles()
+		{
+			DataTable report = new DataTable();
+			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(ConnectionString("qyprdStandInAccessToken01")))
+			{
+				QuickBooksOnlineCommand create = new QuickBooksOnlineCommand("CreateTransactionListReport", connection) { CommandType = CommandType.StoredProcedure };
+				create.Parameters.Add(new QuickBooksOnlineParameter("@ReportName", "TransactionListReport"));
+				create.Parameters.Add(new QuickBooksOnlineParameter("@StartDate", new DateTime(2026, 12, 1)));
+				create.Parameters.Add(new QuickBooksOnlineParameter("@EndDate", new DateTime(2026, 12, 31)));
+				connection.Open();
+				create.ExecuteNonQuery();
+				using (QuickBooksOnlineDataAdapter adapter = new QuickBooksOnlineDataAdapter("SELECT * FROM TransactionListReport", connection))
+					adapter.Fill(report);
+			}
+
+			Assert.Equal(new[] { "Date", "Transaction_Type", "Num", "Posting", "Name", "Memo_Description", "Account", "Amount" }, report.Columns.Cast<DataColumn>().Select(c => c.ColumnName).ToArray());
+			// A card purchase has no number: its empty value reads as "" and the columns after it keep their places.
+			DataRow lunch = report.Rows.Cast<DataRow>().Single(r => (string)r["Name"] == "Corner Cafe");
+			Assert.Equal(new object[] { "2026-12-06", "Expense", "", "Yes", "Corner Cafe", "Lunch meeting", "Visa", "-37.72" }, lunch.ItemArray);
+			Assert.DoesNotContain(report.Rows.Cast<DataRow>(), r => (string)r["Date"] == "2026-11-28");
+		}
+
+		[Fact]
 		public void ReportsTheErrorTheServiceReturns()
 		{
 			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(ConnectionString("qyprdRevokedToken")))

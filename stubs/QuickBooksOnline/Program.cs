@@ -378,6 +378,8 @@ namespace QuickBooksOnlineStandIn
 			}
 		}
 
+		/// <summary>The report document: the service answers a report with the Report element at the root, not
+		/// wrapped in IntuitResponse as query answers and faults are.</summary>
 		private string Report(string report, List<KeyValuePair<string, string>> query)
 		{
 			if (report != "TransactionList") throw new FaultException(400, "ValidationFault", "2020", "Unsupported report", "The stand-in serves the TransactionList report only, not " + report + ".");
@@ -392,7 +394,7 @@ namespace QuickBooksOnlineStandIn
 				.OrderBy(r => r[0], StringComparer.Ordinal).ThenBy(r => r[9], StringComparer.Ordinal).ToList();
 			string[] titles = { "Date", "Transaction Type", "Num", "Posting", "Name", "Memo/Description", "Account", "Amount" };
 			string[] types = { "tx_date", "txn_type", "doc_num", "is_no_post", "name", "memo", "account_name", "subt_nat_amount" };
-			StringBuilder xml = new StringBuilder("<?xml version=\"1.0\" encoding=\"UTF-8\" standalone=\"yes\"?><IntuitResponse xmlns=\"" + Ns + "\"><Report><Header><ReportName>TransactionList</ReportName>");
+			StringBuilder xml = new StringBuilder("<?xml version=\"1.0\" encoding=\"UTF-8\" standalone=\"yes\"?><Report xmlns=\"" + Ns + "\"><Header><ReportName>TransactionList</ReportName>");
 			if (start != null) xml.Append("<StartPeriod>" + start + "</StartPeriod>");
 			if (end != null) xml.Append("<EndPeriod>" + end + "</EndPeriod>");
 			xml.Append("<Currency>USD</Currency></Header><Columns>");
@@ -404,7 +406,7 @@ namespace QuickBooksOnlineStandIn
 				for (int i = 0; i < titles.Length; i++) xml.Append("<ColData value=\"" + Esc(r[i]) + "\"" + (i == 1 ? " id=\"" + Esc(r[9]) + "\"" : i == 6 ? " id=\"" + Esc(r[8]) + "\"" : "") + "/>");
 				xml.Append("</Row>");
 			}
-			return xml.Append("</Rows></Report></IntuitResponse>").ToString();
+			return xml.Append("</Rows></Report>").ToString();
 		}
 	}
 }

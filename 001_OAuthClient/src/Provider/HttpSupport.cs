@@ -497,17 +497,85 @@ namespace OAuthClient
 		public string ContentType() { return S("ContentType"); }
 	}
 
-	/// <summary>The context an operation runs in: its settings (nf: the context's, ng: a request's own copy),
-	/// named properties and the outputs it commits.</summary>
+	/// <summary>The context an operation runs in: its settings (nf, also called GetEnvironment: the context's;
+	/// ng: a request's own copy), which are also its inputs by name (GetInput, also called GetOption; a name
+	/// may hold several values: GetOptionCount, GetIndexedOption); named properties and the outputs it commits
+	/// (the OAuth operations); the rows it pushes (SetOutput sets a value of the current row, a name ending in
+	/// "#" adds one more value under the name without it; Push ends the row).</summary>
 	interface IRequestContext
 	{
 		ResultRow nf();
+		ResultRow GetEnvironment();
 		ResultRow ng();
+		string GetInput(string name);
+		string GetOption(string name);
+		int GetOptionCount(string name);
+		string GetIndexedOption(string name, int index);
 		string GetProperty(string name);
 		void SetProperty(string name, string value);
 		ProviderParameter GetProperties();
 		void SetStatus(string status, string message);
 		void Commit();
+		void SetOutput(string name, string value);
+		void Push();
+	}
+
+	/// <summary>An operation run in a request context.</summary>
+	interface IOperation
+	{
+		void Execute(IRequestContext context);
+	}
+
+	/// <summary>The OAuth settings of a request context (DataServiceConnector, AuthorizeCommand, OAuthConnector):
+	/// the client's id and secret (oauth_client_id, oauth_client_secret), the access token and its secret
+	/// (token, secret_key), the version (useoauth1: 1.0, else 2.0) and the log. SendRequest signs a request
+	/// with them through OAuthRequest (OAuthUtility.BuildSignedRequest: OAuth 1.0a HMAC-SHA1, or the OAuth 2.0
+	/// bearer token) and sends it through the HttpSession.</summary>
+	class OAuthSettingsLoader : OAuthSettings
+	{
+		public OAuthSettingsLoader(IRequestContext context) : base(context)
+		{
+			Set("OAuthVersion", StringHelper.ToBool(context.GetOption("useoauth1"), false) ? "1.0" : "2.0");
+			Set("ClientId", context.GetOption("oauth_client_id"));
+			Set("ClientSecret", context.GetOption("oauth_client_secret"));
+			Set("AccessToken", context.GetOption("token"));
+			Set("SecretKey", context.GetOption("secret_key"));
+			Set("LogFile", context.GetOption("logfile"));
+			Set("Verbosity", context.GetOption("verbosity"));
+		}
+
+		/// <summary>Sends a request and returns the answer's text: the query's pairs (values already encoded)
+		/// follow the URL, the Authorization header is signed when useOAuth; GET reads, another method posts
+		/// the body (of the content type SessionId). edition (qbedition) names the company's edition, which the
+		/// service's v3 addresses do not carry, so it is not sent. A failed request raises a CacheException
+		/// with the code of the service's fault (FaultPaths), else the code the session gave.</summary>
+		public string SendRequest(HttpSession session, string method, string url, ProviderParameter query, string edition, string body, bool useOAuth)
+		{
+			StringBuilder address = new StringBuilder(url);
+			char separator = url.Contains("?") ? '&' : '?';
+			KeyIterator keys = query == null ? new KeyIterator(new object[0]) : query.GetKeys();
+			while (keys.HasNext())
+			{
+				object key = keys.Next();
+				address.Append(separator).Append(key).Append('=').Append(query.Get(key));
+				separator = '&';
+			}
+			string target = address.ToString();
+			if (useOAuth) session.SetAuthorization(OAuthUtility.BuildSignedRequest(this, method, target));
+			session.AddHeader("Accept", "application/xml");
+			try
+			{
+				if (string.Equals(method, "GET", StringComparison.OrdinalIgnoreCase)) return session.GetFromUrl(target);
+				session.SetHeader(SessionId());
+				session.SetRequestBody(System.Text.Encoding.UTF8.GetBytes(body ?? ""));
+				return session.PostToUrl(target);
+			}
+			catch (Exception e) when (e is OperationNotFoundException || e is CacheException || e is QueryError)
+			{
+				string code = FaultParser.Code(session.ReadResponseText(), FaultPaths.ErrorCodePaths) ?? (e as CacheException)?.Code ?? (e as QueryError)?.Code;
+				throw new CacheException(code, e.Message, e);
+			}
+		}
 	}
 
 	// ---- signers

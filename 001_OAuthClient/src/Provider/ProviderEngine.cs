@@ -317,24 +317,39 @@ namespace OAuthClient
 			return new ListResultSet(outputs, new List<object[]> { row }, 1);
 		}
 
-		/// <summary>Writes the definition of a report table: the report it reads and the query parameters the
-		/// inputs give, to Location when it is set (else it is kept for this process).</summary>
+		/// <summary>Writes the definition of a report table: the report it reads, the inputs of QuickBooksReport
+		/// that the procedure's inputs give (param: the name QuickBooksReport reads), and the report's columns as
+		/// QuickBooksReport names them (path: the output of a row that holds the column's value); to Location
+		/// when it is set (else it is kept for this process).</summary>
 		private Dictionary<string, object> CreateReport(SpInfo proc, Dictionary<string, object> inputs)
 		{
 			string name = Convert.ToString(inputs["ReportName"], CultureInfo.InvariantCulture);
+			List<KeyValuePair<string, string>> reportInputs = new List<KeyValuePair<string, string>>();
+			foreach (SpParameterInfo p in proc.Parameters.Where(p => p.ServiceName != null))
+			{
+				object value = inputs[p.Name];
+				if (value == null) continue;
+				reportInputs.Add(new KeyValuePair<string, string>(p.ServiceName, value is DateTime ? ((DateTime)value).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture) : Convert.ToString(value, CultureInfo.InvariantCulture)));
+			}
+			List<string> columns = NewClient().ReportColumns(proc.Report, reportInputs);
 			XmlDocument doc = new XmlDocument();
 			XmlElement root = doc.CreateElement("table");
 			root.SetAttribute("name", name);
 			root.SetAttribute("report", proc.Report);
 			doc.AppendChild(root);
-			foreach (SpParameterInfo p in proc.Parameters.Where(p => p.ServiceName != null))
+			foreach (KeyValuePair<string, string> input in reportInputs)
 			{
-				object value = inputs[p.Name];
-				if (value == null) continue;
 				XmlElement param = doc.CreateElement("param");
-				param.SetAttribute("name", p.ServiceName);
-				param.SetAttribute("value", value is DateTime ? ((DateTime)value).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture) : Convert.ToString(value, CultureInfo.InvariantCulture));
+				param.SetAttribute("name", input.Key);
+				param.SetAttribute("value", input.Value);
 				root.AppendChild(param);
+			}
+			for (int i = 0; i < columns.Count; i++)
+			{
+				XmlElement column = doc.CreateElement("column");
+				column.SetAttribute("name", columns[i]);
+				column.SetAttribute("path", "ColumnValue" + (i + 1));
+				root.AppendChild(column);
 			}
 			string file = Definitions.SaveReport(GetLocation(), name, doc);
 			Log(2, "CreateReport", "Report table " + name + (file == null ? " kept in memory." : " written to " + file + "."));

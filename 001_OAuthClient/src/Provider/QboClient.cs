@@ -1,10 +1,14 @@
-// The provider's HTTP side, run through the part's own classes: OAuthRequest signs each request
-// (OAuth 1.0a HMAC-SHA1) or gives the OAuth 2.0 bearer token, HttpSession sends it and reads the
-// service's Fault documents by FaultPaths, and OAuthUtility runs the OAuth 1.0 authorization of
-// GetOAuthAccessToken (request token, the user's consent in a browser, OAuthCallbackListener on
-// CallbackURL, access token). This file builds the query and report addresses and reads their
-// answers. Addresses come from settings (BaseUrl, AuthUrl, OAuthRequestTokenUrl,
-// OAuthAccessTokenUrl, OAuthLaunchBrowserCmd; see ProviderEngine.Setting).
+// The provider's HTTP side, run through the part's own classes. A query or report statement runs in a
+// RequestContext whose settings row holds the connection's settings under the names the part reads
+// (realmid, baseurl, usesandbox, useoauth1, oauth_client_id, oauth_client_secret, token, secret_key,
+// and HttpSession's timeout, error paths and log): a query is sent by DataServiceConnector.SendRequest,
+// a report is run by QuickBooksReport (which pushes its rows into the context). Both sign and send
+// through OAuthSettingsLoader: OAuthRequest signs each request (OAuth 1.0a HMAC-SHA1) or gives the
+// OAuth 2.0 bearer token, HttpSession sends it and reads the service's Fault documents by FaultPaths.
+// OAuthUtility runs the OAuth 1.0 authorization of GetOAuthAccessToken (request token, the user's
+// consent in a browser, OAuthCallbackListener on CallbackURL, access token). Addresses come from
+// settings (BaseUrl, AuthUrl, OAuthRequestTokenUrl, OAuthAccessTokenUrl, OAuthLaunchBrowserCmd; see
+// ProviderEngine.Setting).
 using System;
 using System.Collections.Generic;
 using System.Data.CData.QuickBooksOnline;
@@ -24,7 +28,6 @@ namespace OAuthClient
 	class QboClient
 	{
 		private readonly ProviderEngine engine;
-		private static readonly Random nonces = new Random();
 
 		public QboClient(ProviderEngine engine) { this.engine = engine; }
 
@@ -38,11 +41,11 @@ namespace OAuthClient
 			return url.TrimEnd('/');
 		}
 
-		private string CompanyUrl()
+		private string Company()
 		{
 			string company = Prop("CompanyId").Trim();
 			if (company.Length == 0) throw new QuickBooksOnlineException("CompanyId is required: set it in the connection string.", null, null);
-			return BaseUrl() + "/v3/company/" + Uri.EscapeDataString(company);
+			return company;
 		}
 
 		private int Timeout()
@@ -61,25 +64,6 @@ namespace OAuthClient
 				throw new QuickBooksOnlineException("OAuthClientId and OAuthClientSecret are required: set them in the connection string.", null, "Authentication");
 		}
 
-		/// <summary>The Authorization header of a request: OAuthRequest signs it with the client and token
-		/// secrets (OAuth 1.0a, HMAC-SHA1), or gives the bearer token (OAuth 2.0).</summary>
-		private string AuthorizationFor(string method, string url)
-		{
-			OAuthRequest request = new OAuthRequest(null);
-			request.OAuthVersion(Prop("OAuthVersion") == "2.0" ? "2.0" : "1.0");
-			request.AccessToken(Prop("OAuthAccessToken"));
-			if (Prop("OAuthVersion") != "2.0")
-			{
-				RequireClient();
-				if (Prop("OAuthAccessToken").Length == 0 || Prop("OAuthAccessTokenSecret").Length == 0)
-					throw new QuickBooksOnlineException("OAuthAccessToken and OAuthAccessTokenSecret are required: run GetOAuthAccessToken first.", null, "Authentication");
-				request.ClientId(ClientId());
-				request.ClientSecret(ClientSecret());
-				request.TokenSecret(Prop("OAuthAccessTokenSecret"));
-			}
-			return request.BuildAuthorization(method, url);
-		}
-
 		/// <summary>The settings of HttpSession: timeout, the service's error paths (FaultPaths) and the log.</summary>
 		private ResultRow SessionSettings()
 		{
@@ -95,80 +79,90 @@ namespace OAuthClient
 			return settings;
 		}
 
-		// ---- HTTP
-
-		/// <summary>Sends a GET through HttpSession and returns the body; an error status or a Fault document
-		/// becomes a QuickBooksOnlineException with the messages and code the fault paths find.</summary>
-		private string Get(string url)
+		/// <summary>The settings row of a statement: HttpSession's settings and the connection's, by the names
+		/// DataServiceConnector, OAuthSettingsLoader and QuickBooksReport read (OAuthVersion 2.0 sends the
+		/// access token as a bearer token, else the request is signed with OAuth 1.0a).</summary>
+		private ResultRow ConnectionSettings()
 		{
-			engine.Log(2, "HTTP", "GET " + url);
-			HttpSession session = new HttpSession(SessionSettings());
-			session.SetAuthorization(AuthorizationFor("GET", url));
-			session.AddHeader("Accept", "application/xml");
-			string text;
-			try { text = session.GetFromUrl(url); }
-			catch (OperationNotFoundException e) { throw Failure(e.Message, session.ReadResponseText(), e); }
-			catch (CacheException e) { throw Failure(e.Message, session.ReadResponseText(), e); }
-			finally { session.Close(); }
-			engine.Log(3, "HTTP", text);
-			if (text != null && text.Contains("<Fault"))
-				throw Failure(FaultParser.BuildMessage(text, null, null, "The service returned a fault.", Paths(FaultPaths.ErrorMessagePaths), Paths(FaultPaths.ErrorCodePaths), null), text, null);
-			return text;
+			ResultRow settings = SessionSettings();
+			settings.Kl("realmid", Company());
+			string baseUrl = engine.Setting("BaseUrl");
+			if (!string.IsNullOrEmpty(baseUrl)) settings.Kl("baseurl", baseUrl.TrimEnd('/'));
+			settings.Kl("usesandbox", string.Equals(Prop("UseSandbox"), "true", StringComparison.OrdinalIgnoreCase) ? "true" : "false");
+			settings.Kl("useoauth1", Prop("OAuthVersion") == "2.0" ? "false" : "true");
+			settings.Kl("oauth_client_id", ClientId());
+			settings.Kl("oauth_client_secret", ClientSecret());
+			settings.Kl("token", Prop("OAuthAccessToken"));
+			settings.Kl("secret_key", Prop("OAuthAccessTokenSecret"));
+			return settings;
 		}
 
-		private static NodeList<string> Paths(string[] paths) { NodeList<string> list = new NodeList<string>(); list.AddRange(paths); return list; }
-
-		private QuickBooksOnlineException Failure(string message, string response, Exception inner)
+		/// <summary>A failure of the part's classes as the provider's error, with the service's fault code.</summary>
+		private QuickBooksOnlineException Failure(Exception e)
 		{
-			engine.Log(3, "HTTP", response ?? "");
-			return new QuickBooksOnlineException(message, inner, FaultParser.Code(response, FaultPaths.ErrorCodePaths) ?? (inner as CacheException)?.Code);
-		}
-
-		private static XmlDocument Load(string xml) { XmlDocument doc = new XmlDocument(); doc.LoadXml(xml); return doc; }
-
-		private static string Child(XmlElement e, string localName)
-		{
-			XmlElement child = e.ChildNodes.OfType<XmlElement>().FirstOrDefault(c => c.LocalName == localName);
-			return child == null ? null : child.InnerText;
+			engine.Log(1, "HTTP", e.Message);
+			return new QuickBooksOnlineException(e.Message, e, (e as CacheException)?.Code);
 		}
 
 		// ---- query and report endpoints
 
-		/// <summary>The entity elements the query returns.</summary>
+		/// <summary>The entity elements the query returns, read through DataServiceConnector.SendRequest.</summary>
 		public List<XmlElement> Query(string query, string entity)
 		{
-			string url = CompanyUrl() + "/query?query=" + OAuthUtility.UrlEncode(query) + "&minorversion=8";
-			XmlDocument doc = Load(Get(url));
+			RequestContext context = new RequestContext(ConnectionSettings());
+			DataServiceConnector connector = new DataServiceConnector { Settings = context };
+			string url = BaseUrl() + "/v3/company/" + StringHelper.FormatPathValue(context.GetInput("realmid")) + "/query";
+			ProviderParameter parameters = new ProviderParameter();
+			parameters.Add("query", OAuthUtility.UrlEncode(query));
+			parameters.Add("minorversion", "8");
+			engine.Log(2, "HTTP", "GET " + url + " " + query);
+			string text;
+			HttpSession session = new HttpSession(context.GetEnvironment(), DataServiceConnector.GetConnectionId(context));
+			try
+			{
+				connector.ValidateAuthSettings(true);
+				text = connector.SendRequest(session, "GET", url, parameters, context.GetInput("qbedition"), "", connector.UseOAuth);
+			}
+			catch (CacheException e) { throw Failure(e); }
+			catch (OperationNotFoundException e) { throw Failure(e); }
+			finally { session.Close(); }
+			engine.Log(3, "HTTP", text);
+			XmlDocument doc = new XmlDocument();
+			doc.LoadXml(text);
 			XmlElement queryResponse = doc.DocumentElement.ChildNodes.OfType<XmlElement>().FirstOrDefault(e => e.LocalName == "QueryResponse");
 			if (queryResponse == null) throw new QuickBooksOnlineException("The service's answer holds no QueryResponse.", null, null);
 			return queryResponse.ChildNodes.OfType<XmlElement>().Where(e => e.LocalName == entity).ToList();
 		}
 
-		/// <summary>Reads a report table: its columns (named from the column titles) are set on the table, its data rows returned.</summary>
+		/// <summary>Runs QuickBooksReport on a report with the inputs given (by the names it reads) and the
+		/// connection's settings; returns the rows it pushed.</summary>
+		private List<ResultRow> RunReport(string report, IEnumerable<KeyValuePair<string, string>> inputs, string pushType)
+		{
+			ResultRow settings = ConnectionSettings();
+			settings.Kl("reporttype", report);
+			foreach (KeyValuePair<string, string> input in inputs) settings.Kl(input.Key, input.Value);
+			settings.Kl("PushType", pushType);
+			RequestContext context = new RequestContext(settings);
+			engine.Log(2, "Report", report + " (" + pushType + ") " + string.Join(", ", inputs.Select(i => i.Key + "=" + i.Value)));
+			try { new QuickBooksReport().Execute(context); }
+			catch (CacheException e) { throw Failure(e); }
+			catch (OperationNotFoundException e) { throw Failure(e); }
+			return context.Pushed;
+		}
+
+		/// <summary>The names of a report's columns (QuickBooksReport's column push), in the order of its row values.</summary>
+		public List<string> ReportColumns(string report, IEnumerable<KeyValuePair<string, string>> inputs)
+		{
+			ResultRow schema = RunReport(report, inputs, "columns").FirstOrDefault() ?? new ResultRow();
+			return Enumerable.Range(0, schema.GetCount("columnname")).Select(i => schema.GetValueAt("columnname", i)).ToList();
+		}
+
+		/// <summary>Reads a report table: each row QuickBooksReport pushes gives each column the value its path
+		/// names (ColumnValue1, ColumnValue2...); a value the row does not hold reads as "".</summary>
 		public List<object[]> Report(TableInfo table)
 		{
-			string url = CompanyUrl() + "/reports/" + Uri.EscapeDataString(table.Entity) + "?"
-				+ string.Join("", table.ReportParameters.Select(p => OAuthUtility.UrlEncode(p.Key) + "=" + OAuthUtility.UrlEncode(p.Value) + "&")) + "minorversion=8";
-			XmlDocument doc = Load(Get(url));
-			XmlElement report = doc.GetElementsByTagName("Report", "*").OfType<XmlElement>().FirstOrDefault() ?? doc.DocumentElement;
-			table.Columns.Clear();
-			XmlElement columns = report.ChildNodes.OfType<XmlElement>().FirstOrDefault(e => e.LocalName == "Columns");
-			foreach (XmlElement column in columns == null ? new XmlElement[0] : columns.ChildNodes.OfType<XmlElement>().Where(e => e.LocalName == "Column"))
-			{
-				string name = Regex.Replace(Child(column, "ColTitle") ?? "", "[^A-Za-z0-9]+", "_").Trim('_');
-				if (name.Length == 0) name = "Column" + (table.Columns.Count + 1);
-				table.Columns.Add(new ColumnInfo(name, name) { TableName = table.Name });
-			}
-			List<object[]> rows = new List<object[]>();
-			foreach (XmlElement row in report.GetElementsByTagName("Row", "*").OfType<XmlElement>())
-			{
-				List<XmlElement> data = row.ChildNodes.OfType<XmlElement>().Where(e => e.LocalName == "ColData").ToList();
-				if (data.Count == 0) continue;
-				object[] values = new object[table.Columns.Count];
-				for (int i = 0; i < values.Length && i < data.Count; i++) values[i] = data[i].GetAttribute("value");
-				rows.Add(values);
-			}
-			return rows;
+			return RunReport(table.Entity, table.ReportParameters, "rows")
+				.Select(row => table.Columns.Select(c => (object)(row.GetValue(c.GetExtraInfo("path")) ?? "")).ToArray()).ToList();
 		}
 
 		// ---- GetOAuthAccessToken (OAuth 1.0a, AuthMode APP)
@@ -220,19 +214,26 @@ namespace OAuthClient
 		}
 	}
 
-	/// <summary>The context of the provider's OAuth operation: its settings, properties set while it runs,
-	/// a status, and the properties it commits as its outputs.</summary>
+	/// <summary>The context of the provider's operations: its settings (also its inputs), properties set while
+	/// it runs, a status, the properties it commits as its outputs (the OAuth operation), and the rows it pushes.</summary>
 	class RequestContext : IRequestContext
 	{
 		private readonly ResultRow settings;
 		private readonly ProviderParameter properties = new ProviderParameter();
 		private readonly Dictionary<string, string> committed = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
 		private string status = "OK", statusMessage = "";
+		private ResultRow output = new ResultRow();
+		internal readonly List<ResultRow> Pushed = new List<ResultRow>();
 
 		public RequestContext(ResultRow settings) { this.settings = settings; }
 
 		public ResultRow nf() { return settings; }
+		public ResultRow GetEnvironment() { return settings; }
 		public ResultRow ng() { return new ResultRow(); }
+		public string GetInput(string name) { return settings.GetValue(name); }
+		public string GetOption(string name) { return GetInput(name); }
+		public int GetOptionCount(string name) { return settings.GetCount(name); }
+		public string GetIndexedOption(string name, int index) { return settings.GetValueAt(name, index); }
 		public string GetProperty(string name) { return properties.Get(name) as string; }
 		public void SetProperty(string name, string value) { properties.Put(name, value); }
 		public ProviderParameter GetProperties() { return properties; }
@@ -247,5 +248,13 @@ namespace OAuthClient
 		}
 
 		public string Committed(string name) { string v; return committed.TryGetValue(name, out v) ? v : null; }
+
+		public void SetOutput(string name, string value)
+		{
+			if (name.EndsWith("#")) output.Add(name.Substring(0, name.Length - 1), value);
+			else output.Kl(name, value);
+		}
+
+		public void Push() { Pushed.Add(output); output = new ResultRow(); }
 	}
 }

@@ -111,11 +111,29 @@ namespace OAuthClient
 		public void H(object value, int index) { this[index] = value; }
 	}
 
+	/// <summary>A list called through several naming layers: Count()/Size()/GetCount() the count, Get/GetAt/ItemAt
+	/// the item at an index, Last() the last item; InsertAt(index, item) and Insert(item, index) insert,
+	/// Remove(index) removes at an index.</summary>
 	class NodeList<T> : List<T>
 	{
-		public int GetCount() { return Count; }
+		public int GetCount() { return base.Count; }
+		public new int Count() { return base.Count; }
+		public int Size() { return base.Count; }
 		public T GetAt(int index) { return this[index]; }
+		public T Get(int index) { return this[index]; }
+		public T ItemAt(int index) { return this[index]; }
+		public T Last() { return this[base.Count - 1]; }
 		public void SetAt(T value, int index) { this[index] = value; }
+		public void InsertAt(int index, T item) { base.Insert(index, item); }
+		public void Insert(T item, int index) { base.Insert(index, item); }
+		public void Remove(int index) { RemoveAt(index); }
+	}
+
+	/// <summary>A list read by index: Count() the count, Get(i) the item at i.</summary>
+	class ItemList<T> : List<T>
+	{
+		public new int Count() { return base.Count; }
+		public T Get(int index) { return this[index]; }
 	}
 
 	/// <summary>A map that keeps the order in which keys were first put.</summary>
@@ -125,6 +143,7 @@ namespace OAuthClient
 		private readonly Dictionary<object, object> values = new Dictionary<object, object>();
 
 		public void Put(object key, object value) { if (!values.ContainsKey(key)) order.Add(key); values[key] = value; }
+		public void Add(object key, object value) { Put(key, value); }
 		public void H(object key, object value) { Put(key, value); }
 		public object Get(object key) { object v; return values.TryGetValue(key, out v) ? v : null; }
 		public object d(object key) { return Get(key); }
@@ -191,6 +210,23 @@ namespace OAuthClient
 		}
 		public static NodeList<string> ToList(string[] items) { NodeList<string> list = new NodeList<string>(); list.AddRange(items); return list; }
 		public static bool ParseBool(string s, bool fallback) { bool b; return s != null && bool.TryParse(s.Trim(), out b) ? b : fallback; }
+		public static bool ToBool(string s, bool fallback) { return ParseBool(s, fallback); }
+		public static bool IsEmpty(string s) { return string.IsNullOrEmpty(s); }
+		/// <summary>The paths of a list (error paths) as a NodeList.</summary>
+		public static NodeList<string> ToPathList(string[] items) { return ToList(items); }
+		/// <summary>The parts of a path split at the separator, trimmed; empty parts dropped when dropEmpty.</summary>
+		public static string[] SplitPath(string s, bool dropEmpty, string separator) { return SplitTrimmed(s, dropEmpty, separator); }
+		public static string[] SplitChars(string s, bool dropEmpty, char separator) { return (s ?? "").Split(separator).Where(p => !dropEmpty || p.Length > 0).ToArray(); }
+		/// <summary>An element's text without the surrounding whitespace of its layout.</summary>
+		public static string TrimText(string s) { return (s ?? "").Trim(); }
+		/// <summary>A value read from an answer, without surrounding whitespace ("" for none).</summary>
+		public static string CleanValue(string s) { return (s ?? "").Trim(); }
+		/// <summary>A title as a column name: each run of characters other than letters and digits becomes "_",
+		/// none at either end ("Memo/Description" gives Memo_Description).</summary>
+		public static string ToColumnName(string s) { return System.Text.RegularExpressions.Regex.Replace(s ?? "", "[^A-Za-z0-9]+", "_").Trim('_'); }
+		/// <summary>A value as one segment of a URL's path.</summary>
+		public static string FormatPathValue(string s) { return Uri.EscapeDataString(s ?? ""); }
+		public static string XmlEncode(string s) { return System.Security.SecurityElement.Escape(s ?? ""); }
 		public static bool ToBoolean(string s, bool fallback) { return ParseBool(s, fallback); }
 		public static int ParseInt(string s, int fallback) { int i; return int.TryParse(s, NumberStyles.Integer, CultureInfo.InvariantCulture, out i) ? i : fallback; }
 		public static int ToInt32(string s, int fallback) { return ParseInt(s, fallback); }
@@ -291,6 +327,7 @@ namespace OAuthClient
 	{
 		/// <summary>Java-style substrings: from start, or from start up to (not including) end.</summary>
 		public static string Substring(string s, int start) { return s.Substring(start); }
+		public static string SubstringFrom(string s, int start) { return s.Substring(start); }
 		public static string Substring(string s, int start, int end) { return s.Substring(start, end - start); }
 		public static string a(string s, int start, int end) { return s.Substring(start, end - start); }
 		public static string P(string s, int start) { return s.Substring(start); }
@@ -413,6 +450,84 @@ namespace OAuthClient
 		public int H() { return GetChildCount(); }
 		public string v(int i) { return GetChildName(i); }
 		public string z(int i) { return GetChildText(i); }
+
+		// the event reader (IntuitResponseParser): SetHandler, SetValidate, SetNamespaces, then Parse(text) walks
+		// the document and reports each element's start and end, its text and namespace declarations to the
+		// handler; while a start or end is reported, GetAttribute, AttributeCount, GetAttributeName(i) and
+		// GetAttributeValue(i) read that element's attributes
+		private IResponseHandler handler;
+		private bool validate, namespaces;
+
+		public void SetHandler(IResponseHandler value) { handler = value; }
+		/// <summary>Whether the document's DTD is read and the document checked against it.</summary>
+		public void SetValidate(bool value) { validate = value; }
+		/// <summary>Whether elements are reported by namespace and local name (else by their names as written).</summary>
+		public void SetNamespaces(bool value) { namespaces = value; }
+
+		public void Parse(string text)
+		{
+			XmlDocument document = new XmlDocument();
+			document.PreserveWhitespace = Config("PreserveWhitespace") == "true";
+			XmlReaderSettings settings = new XmlReaderSettings { DtdProcessing = validate ? DtdProcessing.Parse : DtdProcessing.Ignore, ValidationType = validate ? ValidationType.DTD : ValidationType.None };
+			try
+			{
+				using (XmlReader reader = XmlReader.Create(new StringReader(text ?? ""), settings)) document.Load(reader);
+			}
+			catch (XmlException e)
+			{
+				handler.OnError(e.LineNumber, e.Message);
+				throw new CacheException("xml", e.Message, e);
+			}
+			doc = document;
+			Walk(document);
+		}
+
+		private void Walk(XmlNode node)
+		{
+			foreach (XmlNode child in node.ChildNodes)
+			{
+				switch (child.NodeType)
+				{
+					case XmlNodeType.Element:
+						XmlElement e = (XmlElement)child;
+						string uri = namespaces ? e.NamespaceURI : "", local = namespaces ? e.LocalName : e.Name;
+						current = e;
+						if (namespaces)
+							foreach (XmlAttribute a in e.Attributes)
+								if (a.Prefix == "xmlns" || a.Name == "xmlns") handler.OnNamespace(a.Prefix == "xmlns" ? a.LocalName : "", a.Value);
+						handler.OnStartElement(uri, local, e.Name, GetAttributeCount() > 0);
+						Walk(e);
+						current = e;
+						handler.OnEndElement(uri, local, e.Name, GetAttributeCount() > 0);
+						break;
+					case XmlNodeType.Text:
+					case XmlNodeType.CDATA:
+						handler.HandleText(child.Value);
+						break;
+					case XmlNodeType.Whitespace:
+					case XmlNodeType.SignificantWhitespace:
+						handler.OnWhitespace(child.Value);
+						break;
+				}
+			}
+		}
+
+		/// <summary>The value of the element's attribute, "" when it has none of that name.</summary>
+		public string GetAttribute(string name) { return Element == null ? "" : Element.GetAttribute(name); }
+		public int AttributeCount() { return GetAttributeCount(); }
+	}
+
+	/// <summary>The handler of ValueMap's event reader: an element's start (namespace, local name, name as
+	/// written, whether it has attributes) and end, text, whitespace kept by PreserveWhitespace, namespace
+	/// declarations, and an error in the document (line, message).</summary>
+	interface IResponseHandler
+	{
+		void OnStartElement(string uri, string localName, string qualifiedName, bool hasAttributes);
+		void OnEndElement(string uri, string localName, string qualifiedName, bool hasAttributes);
+		void HandleText(string text);
+		void OnWhitespace(string text);
+		void OnNamespace(string prefix, string uri);
+		void OnError(int line, string message);
 	}
 
 	/// <summary>Reads a JSON document by the same paths as ValueMap: "/" is the top value; an object's
@@ -457,6 +572,13 @@ namespace OAuthClient
 					if (text.Length > 0 && !messages.Contains(text)) messages.Add(text);
 			if (messages.Count == 0) return message;
 			return string.Join(": ", messages);
+		}
+
+		/// <summary>The same as BuildMessage: "" when no message path finds a message and the message given is "".</summary>
+		public static string GetErrorMessage(string response, string contentType, string defaultCode, string message,
+			NodeList<string> messagePaths, NodeList<string> codePaths, NodeList<QueryError> retries)
+		{
+			return BuildMessage(response, contentType, defaultCode, message, messagePaths, codePaths, retries);
 		}
 
 		/// <summary>The first code at the code paths, or null.</summary>
