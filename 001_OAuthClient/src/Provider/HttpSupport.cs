@@ -1,7 +1,9 @@
 // The HTTP client, the callback server, the OAuth settings, the request context and the signers
 // that the part's own HttpSession, OAuthRequest, OAuthUtility, OAuthCallbackListener and JwtBuilder
-// call and that are missing from the part; written from those callers with only the members
-// they use, on HttpWebRequest, TcpListener and System.Security.Cryptography.
+// call, and the operation, request context and OAuth sender (OAuthSettingsLoader) that its
+// QuickBooksReport and DataServiceConnector call, all missing from the part; written from those
+// callers with only the members they use, on HttpWebRequest, TcpListener and
+// System.Security.Cryptography.
 using System;
 using System.Collections.Generic;
 using System.Globalization;

@@ -1,6 +1,7 @@
 // Types that the part's own OAuth, HTTP and callback classes (OAuthRequest, OAuthUtility,
-// OAuthCallbackListener, OAuthMessages, JwtBuilder, HttpSession) call and that are missing from
-// the part, written from those callers with only the members they use. Several classes are
+// OAuthCallbackListener, OAuthMessages, JwtBuilder, HttpSession) and its report and data-service
+// classes (QuickBooksReport, DataServiceConnector, IntuitResponseParser) call and that are missing
+// from the part, written from those callers with only the members they use. Several classes are
 // called through two or three naming layers (machine-renamed members such as StringList.X()
 // for the count and k(i) for an item); each name is given the meaning its uses show.
 using System;
