@@ -2,7 +2,6 @@
 // with a list of clickable items. Clicking an item makes it the ActiveItem and raises ItemClick; clicking a group
 // header makes it the ActiveGroup (selecting or expanding it) and raises GroupClick.
 using System;
-using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
@@ -88,25 +87,21 @@ namespace Infragistics.Win.UltraWinExplorerBar
         public override string ToString() => Text ?? Key ?? "";
     }
 
-    public class UltraExplorerBarItemsCollection : IEnumerable<UltraExplorerBarItem>
+    /// <summary>A group's items by key (ignoring case; a missing key throws); adding or removing one rebuilds the bar.</summary>
+    public class UltraExplorerBarItemsCollection : KeyedItemCollection<UltraExplorerBarItem>
     {
-        private readonly List<UltraExplorerBarItem> _items = new List<UltraExplorerBarItem>();
         private readonly UltraExplorerBarGroup _group;
-        internal UltraExplorerBarItemsCollection(UltraExplorerBarGroup group) { _group = group; }
+        internal UltraExplorerBarItemsCollection(UltraExplorerBarGroup group)
+            : base(i => i.Key, key => new ArgumentException("No item has the key '" + key + "'.", nameof(key))) { _group = group; }
 
-        public int Count => _items.Count;
-        public UltraExplorerBarItem this[int index] => _items[index];
-        public UltraExplorerBarItem this[string key] => _items.Find(i => string.Equals(i.Key, key, StringComparison.OrdinalIgnoreCase))
-            ?? throw new ArgumentException("No item has the key '" + key + "'.", nameof(key));
-        public bool Exists(string key) => _items.Exists(i => string.Equals(i.Key, key, StringComparison.OrdinalIgnoreCase));
-        public int IndexOf(UltraExplorerBarItem item) => _items.IndexOf(item);
-        public UltraExplorerBarItem Add(UltraExplorerBarItem item) { item.Group = _group; _items.Add(item); _group.Changed(); return item; }
+        public UltraExplorerBarItem this[string key] => ItemOf(key);
+        public bool Exists(string key) => Find(key) != null;
+        public UltraExplorerBarItem Add(UltraExplorerBarItem item) => AddItem(item);
         public UltraExplorerBarItem Add(string key, string text) => Add(new UltraExplorerBarItem(key, text));
-        public void AddRange(UltraExplorerBarItem[] items) { foreach (var i in items) { i.Group = _group; _items.Add(i); } _group.Changed(); }
-        public void Remove(UltraExplorerBarItem item) { if (_items.Remove(item)) { item.Group = null; _group.Changed(); } }
-        public void Clear() { foreach (var i in _items) i.Group = null; _items.Clear(); _group.Changed(); }
-        public IEnumerator<UltraExplorerBarItem> GetEnumerator() => _items.GetEnumerator();
-        IEnumerator IEnumerable.GetEnumerator() => _items.GetEnumerator();
+        public void AddRange(UltraExplorerBarItem[] items) => AddItems(items);
+        protected override void OnAdd(UltraExplorerBarItem item) => item.Group = _group;
+        protected override void OnRemove(UltraExplorerBarItem item) => item.Group = null;
+        protected override void OnChanged() => _group.Changed();
     }
 
     public class UltraExplorerBarGroup
@@ -132,26 +127,22 @@ namespace Infragistics.Win.UltraWinExplorerBar
         public override string ToString() => Text ?? Key ?? "";
     }
 
-    public class UltraExplorerBarGroupsCollection : IEnumerable<UltraExplorerBarGroup>
+    /// <summary>The bar's groups by key (ignoring case; a missing key throws); adding or removing one rebuilds the bar.</summary>
+    public class UltraExplorerBarGroupsCollection : KeyedItemCollection<UltraExplorerBarGroup>
     {
-        private readonly List<UltraExplorerBarGroup> _groups = new List<UltraExplorerBarGroup>();
         private readonly UltraExplorerBar _bar;
-        internal UltraExplorerBarGroupsCollection(UltraExplorerBar bar) { _bar = bar; }
+        internal UltraExplorerBarGroupsCollection(UltraExplorerBar bar)
+            : base(g => g.Key, key => new ArgumentException("No group has the key '" + key + "'.", nameof(key))) { _bar = bar; }
 
-        public int Count => _groups.Count;
-        public UltraExplorerBarGroup this[int index] => _groups[index];
-        public UltraExplorerBarGroup this[string key] => _groups.Find(g => string.Equals(g.Key, key, StringComparison.OrdinalIgnoreCase))
-            ?? throw new ArgumentException("No group has the key '" + key + "'.", nameof(key));
-        public bool Exists(string key) => _groups.Exists(g => string.Equals(g.Key, key, StringComparison.OrdinalIgnoreCase));
-        public int IndexOf(UltraExplorerBarGroup group) => _groups.IndexOf(group);
-        public UltraExplorerBarGroup Add(UltraExplorerBarGroup group) { group.ExplorerBar = _bar; _groups.Add(group); _bar.Rebuild(); return group; }
+        public UltraExplorerBarGroup this[string key] => ItemOf(key);
+        public bool Exists(string key) => Find(key) != null;
+        public UltraExplorerBarGroup Add(UltraExplorerBarGroup group) => AddItem(group);
         public UltraExplorerBarGroup Add(string key, string text) => Add(new UltraExplorerBarGroup(key, text));
         public UltraExplorerBarGroup Add(string key) => Add(new UltraExplorerBarGroup(key, key));
-        public void AddRange(UltraExplorerBarGroup[] groups) { foreach (var g in groups) { g.ExplorerBar = _bar; _groups.Add(g); } _bar.Rebuild(); }
-        public void Remove(UltraExplorerBarGroup group) { if (_groups.Remove(group)) { group.ExplorerBar = null; _bar.Rebuild(); } }
-        public void Clear() { foreach (var g in _groups) g.ExplorerBar = null; _groups.Clear(); _bar.Rebuild(); }
-        public IEnumerator<UltraExplorerBarGroup> GetEnumerator() => _groups.GetEnumerator();
-        IEnumerator IEnumerable.GetEnumerator() => _groups.GetEnumerator();
+        public void AddRange(UltraExplorerBarGroup[] groups) => AddItems(groups);
+        protected override void OnAdd(UltraExplorerBarGroup group) => group.ExplorerBar = _bar;
+        protected override void OnRemove(UltraExplorerBarGroup group) => group.ExplorerBar = null;
+        protected override void OnChanged() => _bar.Rebuild();
     }
 
     public class UltraExplorerBar : Control, ISupportInitialize

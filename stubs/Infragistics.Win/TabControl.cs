@@ -58,27 +58,22 @@ namespace Infragistics.Win.UltraWinTabControl
         public override string ToString() => Text ?? Key ?? "";
     }
 
-    public class UltraTabsCollection : IEnumerable<UltraTab>
+    /// <summary>The control's tabs by key (ignoring case; a missing key throws); adding or removing one updates the control.</summary>
+    public class UltraTabsCollection : KeyedItemCollection<UltraTab>
     {
-        private readonly List<UltraTab> _tabs = new List<UltraTab>();
         private readonly UltraTabControl _owner;
-        internal UltraTabsCollection(UltraTabControl owner) { _owner = owner; }
+        internal UltraTabsCollection(UltraTabControl owner)
+            : base(t => t.Key, key => new ArgumentException("No tab has the key '" + key + "'.", nameof(key))) { _owner = owner; }
 
-        public int Count => _tabs.Count;
-        public UltraTab this[int index] => _tabs[index];
-        public UltraTab this[string key] => _tabs.Find(t => string.Equals(t.Key, key, StringComparison.OrdinalIgnoreCase))
-            ?? throw new ArgumentException("No tab has the key '" + key + "'.", nameof(key));
-        public bool Exists(string key) => _tabs.Exists(t => string.Equals(t.Key, key, StringComparison.OrdinalIgnoreCase));
-        public int IndexOf(UltraTab tab) => _tabs.IndexOf(tab);
-
-        public UltraTab Add(UltraTab tab) { tab.Control = _owner; _tabs.Add(tab); _owner.TabsChanged(); return tab; }
+        public UltraTab this[string key] => ItemOf(key);
+        public bool Exists(string key) => Find(key) != null;
+        public UltraTab Add(UltraTab tab) => AddItem(tab);
         public UltraTab Add(string key, string text) => Add(new UltraTab(key, text));
         public UltraTab Add(string key) => Add(new UltraTab(key, key));
-        public void AddRange(UltraTab[] tabs) { foreach (var t in tabs) { t.Control = _owner; _tabs.Add(t); } _owner.TabsChanged(); }
-        public void Remove(UltraTab tab) { if (_tabs.Remove(tab)) { tab.Control = null; _owner.TabsChanged(); } }
-        public void Clear() { foreach (var t in _tabs) t.Control = null; _tabs.Clear(); _owner.TabsChanged(); }
-        public IEnumerator<UltraTab> GetEnumerator() => _tabs.GetEnumerator();
-        IEnumerator IEnumerable.GetEnumerator() => _tabs.GetEnumerator();
+        public void AddRange(UltraTab[] tabs) => AddItems(tabs);
+        protected override void OnAdd(UltraTab tab) => tab.Control = _owner;
+        protected override void OnRemove(UltraTab tab) => tab.Control = null;
+        protected override void OnChanged() => _owner.TabsChanged();
     }
 
     /// <summary>The controls shown on every tab (moved onto the selected tab's page).</summary>

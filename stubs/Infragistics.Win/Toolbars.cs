@@ -2,7 +2,6 @@
 // (tabs, groups, tools, quick access toolbar and the 2010 application menu), shown with Windows Forms tool strips
 // in its top dock area. Clicking a tool raises ToolClick with the tool (and, for a list tool, the clicked item).
 using System;
-using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
@@ -125,17 +124,13 @@ namespace Infragistics.Win.UltraWinToolbars
         public override string ToString() => Text;
     }
 
-    public class ListToolItemsCollection : IEnumerable<ListToolItem>
+    /// <summary>A list tool's items by key (ignoring case); a missing key gives Nothing.</summary>
+    public class ListToolItemsCollection : KeyedItemCollection<ListToolItem>
     {
-        private readonly List<ListToolItem> _items = new List<ListToolItem>();
-        public int Count => _items.Count;
-        public ListToolItem this[int index] => _items[index];
-        public ListToolItem this[string key] => _items.Find(i => string.Equals(i.Key, key, StringComparison.OrdinalIgnoreCase));
-        public ListToolItem Add(string key, string text) { var i = new ListToolItem(key, text); _items.Add(i); return i; }
+        public ListToolItemsCollection() : base(i => i.Key) { }
+        public ListToolItem this[string key] => ItemOf(key);
+        public ListToolItem Add(string key, string text) => AddItem(new ListToolItem(key, text));
         public ListToolItem Add(string key) => Add(key, key);
-        public void Clear() => _items.Clear();
-        public IEnumerator<ListToolItem> GetEnumerator() => _items.GetEnumerator();
-        IEnumerator IEnumerable.GetEnumerator() => _items.GetEnumerator();
     }
 
     public class ListTool : ToolBase
@@ -168,51 +163,43 @@ namespace Infragistics.Win.UltraWinToolbars
         protected override ToolBase CreateBlank(string key) => new PopupMenuTool(key);
     }
 
-    /// <summary>The manager's own tools (root tools), which other collections place by key.</summary>
-    public class RootToolsCollection : IEnumerable<ToolBase>
+    /// <summary>The manager's own tools (root tools), which other collections place by key (ignoring case; a missing key throws).</summary>
+    public class RootToolsCollection : KeyedItemCollection<ToolBase>
     {
-        private readonly List<ToolBase> _tools = new List<ToolBase>();
         private readonly UltraToolbarsManager _manager;
-        internal RootToolsCollection(UltraToolbarsManager manager) { _manager = manager; }
+        internal RootToolsCollection(UltraToolbarsManager manager)
+            : base(t => t.Key, key => new KeyNotFoundException("No tool has the key '" + key + "'.")) { _manager = manager; }
 
-        public int Count => _tools.Count;
-        public ToolBase this[int index] => _tools[index];
-        public ToolBase this[string key] => Find(key) ?? throw new KeyNotFoundException("No tool has the key '" + key + "'.");
+        public ToolBase this[string key] => ItemOf(key);
         public bool Exists(string key) => Find(key) != null;
-        internal ToolBase Find(string key) => _tools.Find(t => string.Equals(t.Key, key, StringComparison.OrdinalIgnoreCase));
 
         /// <summary>Adds a root tool; a key may be used once only.</summary>
         public int Add(ToolBase tool)
         {
             if (tool == null) throw new ArgumentNullException(nameof(tool));
             if (Exists(tool.Key)) throw new ArgumentException("A tool with the key '" + tool.Key + "' already exists.", nameof(tool));
-            tool.Manager = _manager;
-            _tools.Add(tool);
-            _manager.Refresh();
-            return _tools.Count - 1;
+            AddItem(tool);
+            return Count - 1;
         }
 
         public void AddRange(ToolBase[] tools) { foreach (var t in tools) Add(t); }
-        public void Remove(ToolBase tool) { if (_tools.Remove(tool)) { tool.Manager = null; _manager.Refresh(); } }
         // Removing the root tools removes their placements too (the quick access toolbar's among them).
-        public void Clear() { foreach (var t in _tools) t.Manager = null; _tools.Clear(); _manager.Ribbon.QuickAccessToolbar.Tools.Clear(); _manager.Refresh(); }
-        public IEnumerator<ToolBase> GetEnumerator() => _tools.GetEnumerator();
-        IEnumerator IEnumerable.GetEnumerator() => _tools.GetEnumerator();
+        public override void Clear() { base.Clear(); _manager.Ribbon.QuickAccessToolbar.Tools.Clear(); }
+        protected override void OnAdd(ToolBase tool) => tool.Manager = _manager;
+        protected override void OnRemove(ToolBase tool) => tool.Manager = null;
+        protected override void OnChanged() => _manager.Refresh();
     }
 
-    /// <summary>Placements of root tools on a group, menu or toolbar.</summary>
-    public class ToolsCollection : IEnumerable<ToolBase>
+    /// <summary>Placements of root tools on a group, menu or toolbar, by key (ignoring case; a missing key throws).</summary>
+    public class ToolsCollection : KeyedItemCollection<ToolBase>
     {
-        private readonly List<ToolBase> _tools = new List<ToolBase>();
         private readonly Func<UltraToolbarsManager> _manager;
-        internal ToolsCollection(Func<UltraToolbarsManager> manager) { _manager = manager; }
+        internal ToolsCollection(Func<UltraToolbarsManager> manager)
+            : base(t => t.Key, key => new KeyNotFoundException("No tool has the key '" + key + "'.")) { _manager = manager; }
         internal UltraToolbarsManager ResolveManager() => _manager();
 
-        public int Count => _tools.Count;
-        public ToolBase this[int index] => _tools[index];
-        public ToolBase this[string key] => _tools.Find(t => string.Equals(t.Key, key, StringComparison.OrdinalIgnoreCase))
-            ?? throw new KeyNotFoundException("No tool has the key '" + key + "'.");
-        public bool Exists(string key) => _tools.Exists(t => string.Equals(t.Key, key, StringComparison.OrdinalIgnoreCase));
+        public ToolBase this[string key] => ItemOf(key);
+        public bool Exists(string key) => Find(key) != null;
 
         /// <summary>Places the manager's root tool of that key here and returns the placement.</summary>
         public ToolBase AddTool(string key)
@@ -221,15 +208,10 @@ namespace Infragistics.Win.UltraWinToolbars
             var root = manager.Tools.Find(key) ?? throw new KeyNotFoundException("The toolbars manager has no tool with the key '" + key + "'.");
             var instance = root.CreateInstance();
             instance.OwnerCollection = this;
-            _tools.Add(instance);
-            manager.Refresh();
-            return instance;
+            return AddItem(instance);
         }
 
-        public void Remove(ToolBase tool) { if (_tools.Remove(tool)) _manager()?.Refresh(); }
-        public void Clear() { _tools.Clear(); _manager()?.Refresh(); }
-        public IEnumerator<ToolBase> GetEnumerator() => _tools.GetEnumerator();
-        IEnumerator IEnumerable.GetEnumerator() => _tools.GetEnumerator();
+        protected override void OnChanged() => _manager()?.Refresh();
     }
 
     public class RibbonGroup
@@ -245,20 +227,17 @@ namespace Infragistics.Win.UltraWinToolbars
         public RibbonTab Tab { get; internal set; }
     }
 
-    public class RibbonGroupCollection : IEnumerable<RibbonGroup>
+    /// <summary>A ribbon tab's groups by key (ignoring case; a missing key throws).</summary>
+    public class RibbonGroupCollection : KeyedItemCollection<RibbonGroup>
     {
-        private readonly List<RibbonGroup> _groups = new List<RibbonGroup>();
         private readonly RibbonTab _tab;
-        internal RibbonGroupCollection(RibbonTab tab) { _tab = tab; }
-        public int Count => _groups.Count;
-        public RibbonGroup this[int index] => _groups[index];
-        public RibbonGroup this[string key] => _groups.Find(g => string.Equals(g.Key, key, StringComparison.OrdinalIgnoreCase))
-            ?? throw new KeyNotFoundException("No group has the key '" + key + "'.");
-        public RibbonGroup Add(RibbonGroup group) { group.Tab = _tab; _groups.Add(group); _tab.Ribbon?.Manager?.Refresh(); return group; }
+        internal RibbonGroupCollection(RibbonTab tab)
+            : base(g => g.Key, key => new KeyNotFoundException("No group has the key '" + key + "'.")) { _tab = tab; }
+        public RibbonGroup this[string key] => ItemOf(key);
+        public RibbonGroup Add(RibbonGroup group) => AddItem(group);
         public RibbonGroup Add(string key) => Add(new RibbonGroup(key));
-        public void Clear() { _groups.Clear(); _tab.Ribbon?.Manager?.Refresh(); }
-        public IEnumerator<RibbonGroup> GetEnumerator() => _groups.GetEnumerator();
-        IEnumerator IEnumerable.GetEnumerator() => _groups.GetEnumerator();
+        protected override void OnAdd(RibbonGroup group) => group.Tab = _tab;
+        protected override void OnChanged() => _tab.Ribbon?.Manager?.Refresh();
     }
 
     public class RibbonTab
@@ -274,22 +253,19 @@ namespace Infragistics.Win.UltraWinToolbars
         public Ribbon Ribbon { get; internal set; }
     }
 
-    public class RibbonTabCollection : IEnumerable<RibbonTab>
+    /// <summary>The ribbon's tabs by key (ignoring case; a missing key throws).</summary>
+    public class RibbonTabCollection : KeyedItemCollection<RibbonTab>
     {
-        private readonly List<RibbonTab> _tabs = new List<RibbonTab>();
         private readonly Ribbon _ribbon;
-        internal RibbonTabCollection(Ribbon ribbon) { _ribbon = ribbon; }
-        public int Count => _tabs.Count;
-        public RibbonTab this[int index] => _tabs[index];
-        public RibbonTab this[string key] => _tabs.Find(t => string.Equals(t.Key, key, StringComparison.OrdinalIgnoreCase))
-            ?? throw new KeyNotFoundException("No tab has the key '" + key + "'.");
-        public bool Exists(string key) => _tabs.Exists(t => string.Equals(t.Key, key, StringComparison.OrdinalIgnoreCase));
-        public int IndexOf(RibbonTab tab) => _tabs.IndexOf(tab);
-        public RibbonTab Add(RibbonTab tab) { tab.Ribbon = _ribbon; _tabs.Add(tab); _ribbon.Manager?.Refresh(); return tab; }
+        internal RibbonTabCollection(Ribbon ribbon)
+            : base(t => t.Key, key => new KeyNotFoundException("No tab has the key '" + key + "'.")) { _ribbon = ribbon; }
+        public RibbonTab this[string key] => ItemOf(key);
+        public bool Exists(string key) => Find(key) != null;
+        public RibbonTab Add(RibbonTab tab) => AddItem(tab);
         public RibbonTab Add(string key) => Add(new RibbonTab(key));
-        public void Clear() { foreach (var t in _tabs) t.Ribbon = null; _tabs.Clear(); _ribbon.Manager?.Refresh(); }
-        public IEnumerator<RibbonTab> GetEnumerator() => _tabs.GetEnumerator();
-        IEnumerator IEnumerable.GetEnumerator() => _tabs.GetEnumerator();
+        protected override void OnAdd(RibbonTab tab) => tab.Ribbon = _ribbon;
+        protected override void OnRemove(RibbonTab tab) => tab.Ribbon = null;
+        protected override void OnChanged() => _ribbon.Manager?.Refresh();
     }
 
     public class RibbonQuickAccessToolbar

@@ -2,7 +2,6 @@
 // IValueList (Infragistics Windows Forms core): data value to display text lists used by grid columns,
 // combo editors and option sets.
 using System;
-using System.Collections;
 using System.Collections.Generic;
 
 namespace Infragistics.Win
@@ -40,38 +39,30 @@ namespace Infragistics.Win
         }
     }
 
-    public class ValueListItemsCollection : IEnumerable<ValueListItem>
+    /// <summary>A value list's items in order (they have no keys); each change raises Changed.</summary>
+    public class ValueListItemsCollection : KeyedItemCollection<ValueListItem>
     {
-        private readonly List<ValueListItem> _items = new List<ValueListItem>();
         /// <summary>Raised after the items change (owners refresh what they show).</summary>
         public event EventHandler Changed;
 
-        public int Count => _items.Count;
-        public ValueListItem this[int index] => _items[index];
-
-        public ValueListItem Add(ValueListItem item) { _items.Add(item); OnChanged(); return item; }
+        public ValueListItem Add(ValueListItem item) => AddItem(item);
         public ValueListItem Add(object dataValue) => dataValue is ValueListItem v ? Add(v) : Add(new ValueListItem(dataValue));
         public ValueListItem Add(object dataValue, string displayText) => Add(new ValueListItem(dataValue, displayText));
-        public void AddRange(ValueListItem[] items) { _items.AddRange(items); OnChanged(); }
-        public void Insert(int index, ValueListItem item) { _items.Insert(index, item); OnChanged(); }
-        public void Remove(ValueListItem item) { if (_items.Remove(item)) OnChanged(); }
-        public void RemoveAt(int index) { _items.RemoveAt(index); OnChanged(); }
-        public void Clear() { _items.Clear(); OnChanged(); }
-        public int IndexOf(ValueListItem item) => _items.IndexOf(item);
+        public void AddRange(ValueListItem[] items) => AddItems(items ?? throw new ArgumentNullException(nameof(items)));
+        public void Insert(int index, ValueListItem item) => InsertItem(index, item);
+        public void RemoveAt(int index) => RemoveItemAt(index);
 
         /// <summary>True when the list holds the item, or an item whose data value equals the given value.</summary>
         public bool Contains(object itemOrValue)
         {
-            if (itemOrValue is ValueListItem item) return _items.Contains(item);
+            if (itemOrValue is ValueListItem item) return ContainsItem(item);
             return IndexOfValue(itemOrValue) >= 0;
         }
 
-        public int IndexOfValue(object dataValue) => _items.FindIndex(i => ValueListItem.SameValue(i.DataValue, dataValue));
-        public int IndexOfText(string text) => _items.FindIndex(i => string.Equals(i.DisplayText, text, StringComparison.OrdinalIgnoreCase));
+        public int IndexOfValue(object dataValue) => FindIndex(i => ValueListItem.SameValue(i.DataValue, dataValue));
+        public int IndexOfText(string text) => FindIndex(i => string.Equals(i.DisplayText, text, StringComparison.OrdinalIgnoreCase));
 
-        public IEnumerator<ValueListItem> GetEnumerator() => _items.GetEnumerator();
-        IEnumerator IEnumerable.GetEnumerator() => _items.GetEnumerator();
-        private void OnChanged() => Changed?.Invoke(this, EventArgs.Empty);
+        protected override void OnChanged() => Changed?.Invoke(this, EventArgs.Empty);
     }
 
     public class ValueList : IValueList
@@ -95,18 +86,14 @@ namespace Infragistics.Win
         }
     }
 
-    public class ValueListsCollection : IEnumerable<ValueList>
+    /// <summary>Value lists by key (ignoring case); a missing key gives Nothing.</summary>
+    public class ValueListsCollection : KeyedItemCollection<ValueList>
     {
-        private readonly List<ValueList> _lists = new List<ValueList>();
-        public int Count => _lists.Count;
-        public ValueList this[int index] => _lists[index];
-        public ValueList this[string key] => _lists.Find(l => string.Equals(l.Key, key, StringComparison.OrdinalIgnoreCase));
-        public ValueList Add() => Add(new ValueList("ValueList" + (_lists.Count + 1)));
+        public ValueListsCollection() : base(l => l.Key) { }
+        public ValueList this[string key] => ItemOf(key);
+        public ValueList Add() => Add(new ValueList("ValueList" + (Count + 1)));
         public ValueList Add(string key) => Add(new ValueList(key));
-        public ValueList Add(ValueList list) { _lists.Add(list); return list; }
-        public bool Exists(string key) => this[key] != null;
-        public void Clear() => _lists.Clear();
-        public IEnumerator<ValueList> GetEnumerator() => _lists.GetEnumerator();
-        IEnumerator IEnumerable.GetEnumerator() => _lists.GetEnumerator();
+        public ValueList Add(ValueList list) => AddItem(list);
+        public bool Exists(string key) => Find(key) != null;
     }
 }
