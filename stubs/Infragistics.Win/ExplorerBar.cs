@@ -14,8 +14,9 @@ namespace Infragistics.Win.UltraWinExplorerBar
     public enum UltraExplorerBarStyle { ExplorerBar = 0, Listbar = 1, Toolbox = 2, OutlookNavigationPane = 3, VisualStudio2005Toolbox = 4 }
     /// <summary>View styles; the program casts 4 (Office 2003).</summary>
     public enum UltraExplorerBarViewStyle { Default = 0, XPExplorerBar = 1, XP = 2, Office2000 = 3, Office2003 = 4, VisualStudio2005 = 5, Office2007 = 6, VisualStudio2005Toolbox = 7 }
-    /// <summary>Group styles; the program casts 2 (small images with text) and 4 (small images).</summary>
-    public enum GroupStyle { Default = 0, LargeImagesWithText = 1, SmallImagesWithText = 2, LargeImages = 3, SmallImages = 4, LargeImagesWithTextBelow = 5, ControlContainer = 6 }
+    /// <summary>Group styles. The program casts 2 where its other copy of the same accounts group names SmallImages, and
+    /// 4 for the groups whose items are text ("Select on the right", MaxLines 2, no image space): small images with text.</summary>
+    public enum GroupStyle { Default = 0, LargeImages = 1, SmallImages = 2, LargeImagesWithText = 3, SmallImagesWithText = 4, LargeImagesWithTextBelow = 5, ControlContainer = 6 }
     /// <summary>Item hot-track styles; the program casts 3 (highlight the whole item).</summary>
     public enum ItemHotTrackStyle { Default = 0, None = 1, HighlightText = 2, HighlightEntireItem = 3 }
     /// <summary>Navigation pane expansion; the program casts 0.</summary>
