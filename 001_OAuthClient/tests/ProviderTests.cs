@@ -127,6 +127,40 @@ namespace OAuthClient.Tests
 		}
 
 		[Fact]
+		public void GetsAnAccessTokenThroughTheConsentInABrowser()
+		{
+			// The "browser" follows the stand-in's consent page to the callback, which the provider listens on.
+			TcpListener probe = new TcpListener(IPAddress.Loopback, 0);
+			probe.Start();
+			int callbackPort = ((IPEndPoint)probe.LocalEndpoint).Port;
+			probe.Stop();
+			string service = "http://127.0.0.1:" + standIn.Port;
+			string settings = ConnectionString("") + ";Other=\"BaseUrl=" + service + "\nAuthUrl=" + service + "/Connect/Begin\nOAuthRequestTokenUrl=" + service + "/oauth/v1/get_request_token\nOAuthAccessTokenUrl=" + service
+				+ "/oauth/v1/get_access_token\nOAuthLaunchBrowserCmd=curl -s -L -o /dev/null\nOAuthCallbackTimeout=30\"";
+			string token, secret;
+			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(settings))
+			{
+				QuickBooksOnlineCommand command = new QuickBooksOnlineCommand("GetOAuthAccessToken", connection) { CommandType = CommandType.StoredProcedure };
+				command.Parameters.Add(new QuickBooksOnlineParameter("@AuthMode", "APP"));
+				command.Parameters.Add(new QuickBooksOnlineParameter("@CallbackURL", "http://127.0.0.1:" + callbackPort + "/"));
+				using (QuickBooksOnlineDataReader reader = command.ExecuteReader())
+				{
+					Assert.True(reader.Read());
+					token = (string)reader["OAuthAccessToken"];
+					secret = (string)reader["OAuthAccessTokenSecret"];
+				}
+			}
+
+			// The new token and secret read the company.
+			QuickBooksOnlineConnectionStringBuilder builder = new QuickBooksOnlineConnectionStringBuilder(ConnectionString(token)) { OAuthAccessTokenSecret = secret };
+			DataTable accounts = new DataTable();
+			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(builder.ToString()))
+			using (QuickBooksOnlineDataAdapter adapter = new QuickBooksOnlineDataAdapter("SELECT * FROM Accounts", connection))
+				adapter.Fill(accounts);
+			Assert.Contains(accounts.Rows.Cast<DataRow>(), r => (string)r["Name"] == "Checking");
+		}
+
+		[Fact]
 		public void ReportsTheErrorTheServiceReturns()
 		{
 			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(ConnectionString("qyprdRevokedToken")))

@@ -222,6 +222,23 @@ namespace OAuthClient
 		public static string GetRuntimeKey(int product, Type type, ref int daysLeft) { return RSA.GetRuntimeKey(product, type, ref daysLeft); }
 	}
 
+	/// <summary>The licence check AuthorizeCommand makes before it runs (W, then NO), read as a check because it
+	/// is a bare condition and a call on the context that can only stop the operation; the part has no other
+	/// caller to say more. It follows the connection's own rule: no check under the Mono runtime, else the key
+	/// given (null: none) is validated as QuickBooksOnlineConnection validates its runtime key.</summary>
+	static partial class StringHelper
+	{
+		/// <summary>Whether licences are checked in this process.</summary>
+		public static bool W() { return Type.GetType("Mono.Runtime") == null; }
+
+		/// <summary>Validates the runtime licence key for an operation; fails without a valid one.</summary>
+		public static void NO(IRequestContext context, string runtimeKey)
+		{
+			int daysLeft = -1;
+			RSA.Validate(1, typeof(QuickBooksOnlineConnection), runtimeKey, ref daysLeft);
+		}
+	}
+
 	/// <summary>A run-time licence context that remembers the keys saved into it.</summary>
 	class NetLicenseContext : LicenseContext
 	{

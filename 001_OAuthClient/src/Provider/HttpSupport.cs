@@ -1,9 +1,9 @@
 // The HTTP client, the callback server, the OAuth settings, the request context and the signers
 // that the part's own HttpSession, OAuthRequest, OAuthUtility, OAuthCallbackListener and JwtBuilder
-// call, and the operation, request context and OAuth sender (OAuthSettingsLoader) that its
-// QuickBooksReport and DataServiceConnector call, all missing from the part; written from those
-// callers with only the members they use, on HttpWebRequest, TcpListener and
-// System.Security.Cryptography.
+// call, and the operation, request context, listener layers and OAuth sender (OAuthSettingsLoader)
+// that its QuickBooksReport, QueryEntityCommand, PushHandler, AuthorizeCommand and DataServiceConnector
+// call, all missing from the part; written from those callers with only the members they use, on
+// HttpWebRequest, TcpListener and System.Security.Cryptography.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -20,7 +20,12 @@ namespace OAuthClient
 {
 	// ---- events of an HTTP exchange
 
-	/// <summary>The events an HTTP exchange raises to its listener.</summary>
+	/// <summary>The events an HTTP exchange raises to its listener, under the two names the part gives them:
+	/// HttpSession calls the On* names, PushHandler implements the Receive* names. Pairs by meaning: Connected
+	/// = ReceiveCode, ConnectionStatus = ReceiveNamedCode, Disconnected = ReceiveMessage, EndTransfer =
+	/// ReceiveFlag, Error = ReceiveFlagMessage, Log = ReceiveMessageDetail, Header = ReceiveText, Redirect =
+	/// ReceiveBoolArray, SSLServerAuthentication = ReceiveBinary, Message = ReceiveTextOnly, SetCookie =
+	/// ReceiveRecord, StartTransfer = ReceiveCount, Status = ReceiveNamedValue, Transfer = ReceiveChunk.</summary>
 	interface IPushListener
 	{
 		void OnConnected(int code, string description);
@@ -37,16 +42,66 @@ namespace OAuthClient
 		void OnMessage(string message);
 		void OnSSLServerAuthentication(byte[] certEncoded, string certSubject, string certIssuer, string status, bool[] accept);
 		void OnLog(int level, string message, string logType);
+
+		void ReceiveCode(int code, string text);
+		void ReceiveNamedCode(string name, int code, string text);
+		void ReceiveMessage(int code, string message);
+		void ReceiveFlag(int flag);
+		void ReceiveFlagMessage(int flag, string message);
+		void ReceiveMessageDetail(int code, string message, string detail);
+		void ReceiveText(string name, string value);
+		void ReceiveBoolArray(string name, bool[] values);
+		void ReceiveBinary(byte[] data, string name, string type, string encoding, bool[] flags);
+		void ReceiveTextOnly(string text);
+		void ReceiveRecord(string first, string second, string third, string fourth, string fifth, bool flag);
+		void ReceiveCount(int count);
+		void ReceiveNamedValue(string name, int code, string value);
+		void ReceiveChunk(int kind, long position, int length, byte[] data);
 	}
 
-	/// <summary>The base of a listener; a cookie event called through it reaches the listener's own handler.</summary>
-	abstract class PushHandlerBase
+	/// <summary>The base of a listener: it joins the two names of each event. A listener that implements the
+	/// On* names (HttpSession's EventForwarder) receives the Receive* calls through them, and one that implements
+	/// the Receive* names (PushHandler) receives HttpSession's On* calls through them. A cookie event called on
+	/// the base reaches the listener's own handler.</summary>
+	abstract class PushHandlerBase : IPushListener
 	{
 		public void OnSetCookie(string name, string value, string expires, string domain, string path, bool secure)
 		{
 			IPushListener self = this as IPushListener;
 			if (self != null) self.OnSetCookie(name, value, expires, domain, path, secure);
 		}
+
+		private IPushListener Self { get { return this; } }
+
+		void IPushListener.OnConnected(int code, string description) { Self.ReceiveCode(code, description); }
+		void IPushListener.OnConnectionStatus(string connectionEvent, int code, string description) { Self.ReceiveNamedCode(connectionEvent, code, description); }
+		void IPushListener.OnDisconnected(int code, string description) { Self.ReceiveMessage(code, description); }
+		void IPushListener.OnEndTransfer(int direction) { Self.ReceiveFlag(direction); }
+		void IPushListener.OnError(int code, string description) { Self.ReceiveFlagMessage(code, description); }
+		void IPushListener.OnHeader(string field, string value) { Self.ReceiveText(field, value); }
+		void IPushListener.OnRedirect(string location, bool[] accept) { Self.ReceiveBoolArray(location, accept); }
+		void IPushListener.OnSetCookie(string name, string value, string expires, string domain, string path, bool secure) { Self.ReceiveRecord(name, value, expires, domain, path, secure); }
+		void IPushListener.OnStatus(string version, int code, string description) { Self.ReceiveNamedValue(version, code, description); }
+		void IPushListener.OnStartTransfer(int direction) { Self.ReceiveCount(direction); }
+		void IPushListener.OnTransfer(int direction, long bytesTransferred, int percentDone, byte[] text) { Self.ReceiveChunk(direction, bytesTransferred, percentDone, text); }
+		void IPushListener.OnMessage(string message) { Self.ReceiveTextOnly(message); }
+		void IPushListener.OnSSLServerAuthentication(byte[] certEncoded, string certSubject, string certIssuer, string status, bool[] accept) { Self.ReceiveBinary(certEncoded, certSubject, certIssuer, status, accept); }
+		void IPushListener.OnLog(int level, string message, string logType) { Self.ReceiveMessageDetail(level, message, logType); }
+
+		void IPushListener.ReceiveCode(int code, string text) { Self.OnConnected(code, text); }
+		void IPushListener.ReceiveNamedCode(string name, int code, string text) { Self.OnConnectionStatus(name, code, text); }
+		void IPushListener.ReceiveMessage(int code, string message) { Self.OnDisconnected(code, message); }
+		void IPushListener.ReceiveFlag(int flag) { Self.OnEndTransfer(flag); }
+		void IPushListener.ReceiveFlagMessage(int flag, string message) { Self.OnError(flag, message); }
+		void IPushListener.ReceiveMessageDetail(int code, string message, string detail) { Self.OnLog(code, message, detail); }
+		void IPushListener.ReceiveText(string name, string value) { Self.OnHeader(name, value); }
+		void IPushListener.ReceiveBoolArray(string name, bool[] values) { Self.OnRedirect(name, values); }
+		void IPushListener.ReceiveBinary(byte[] data, string name, string type, string encoding, bool[] flags) { Self.OnSSLServerAuthentication(data, name, type, encoding, flags); }
+		void IPushListener.ReceiveTextOnly(string text) { Self.OnMessage(text); }
+		void IPushListener.ReceiveRecord(string first, string second, string third, string fourth, string fifth, bool flag) { Self.OnSetCookie(first, second, third, fourth, fifth, flag); }
+		void IPushListener.ReceiveCount(int count) { Self.OnStartTransfer(count); }
+		void IPushListener.ReceiveNamedValue(string name, int code, string value) { Self.OnStatus(name, code, value); }
+		void IPushListener.ReceiveChunk(int kind, long position, int length, byte[] data) { Self.OnTransfer(kind, position, length, data); }
 	}
 
 	/// <summary>Checks a server's certificate against the SSLCert setting: "*" accepts any, a file or
@@ -246,11 +301,25 @@ namespace OAuthClient
 					}
 				responseHeaders = headers.ToString();
 				if (listener != null) listener.OnStatus(version, code, response.StatusDescription);
+				// The body is read in chunks, each raised to the listener as a transfer (direction 1: received).
 				using (MemoryStream buffer = new MemoryStream())
 				{
+					if (listener != null) listener.OnStartTransfer(1);
 					Stream stream = response.GetResponseStream();
-					if (stream != null) using (stream) stream.CopyTo(buffer);
+					if (stream != null)
+						using (stream)
+						{
+							byte[] chunk = new byte[8192];
+							long length = response.ContentLength;
+							int n;
+							while ((n = stream.Read(chunk, 0, chunk.Length)) > 0)
+							{
+								buffer.Write(chunk, 0, n);
+								if (listener != null) listener.OnTransfer(1, buffer.Length, length > 0 ? (int)(buffer.Length * 100 / length) : -1, chunk.Take(n).ToArray());
+							}
+						}
 					responseBody = buffer.ToArray();
+					if (listener != null) listener.OnEndTransfer(1);
 				}
 				if (!request.KeepAlive) connected = 0;
 				if (code >= 400)
@@ -456,7 +525,9 @@ namespace OAuthClient
 		public bool HasMoreRows() { return B("HasMoreRows"); }
 		public bool UseSsl() { return B("UseSsl"); }
 		public string AuthSuccessMessage() { return S("AuthSuccessMessage"); }
+		public void AuthSuccessMessage(string value) { Set("AuthSuccessMessage", value); }
 		public string AuthFailureMessage() { return S("AuthFailureMessage"); }
+		public void AuthFailureMessage(string value) { Set("AuthFailureMessage", value); }
 		public ProviderParameter ExtraParameters() { return M("ExtraParameters"); }
 		public void ExtraParameters(ProviderParameter value) { Set("ExtraParameters", value); }
 		public ProviderParameter QueryParameters() { return M("QueryParameters"); }
@@ -503,9 +574,15 @@ namespace OAuthClient
 	/// ng: a request's own copy), which are also its inputs by name (GetInput, also called GetOption; a name
 	/// may hold several values: GetOptionCount, GetIndexedOption); named properties and the outputs it commits
 	/// (the OAuth operations); the rows it pushes (SetOutput sets a value of the current row, a name ending in
-	/// "#" adds one more value under the name without it; Push ends the row).</summary>
+	/// "#" adds one more value under the name without it; Push ends the row). The operations also call these by
+	/// their short names: nS GetInput, nb GetOptionCount, xV GetIndexedOption, xR SetOutput, np Push.</summary>
 	interface IRequestContext
 	{
+		string nS(string name);
+		int nb(string name);
+		string xV(string name, int index);
+		void xR(string name, string value);
+		void np();
 		ResultRow nf();
 		ResultRow GetEnvironment();
 		ResultRow ng();
@@ -544,14 +621,21 @@ namespace OAuthClient
 			Set("SecretKey", context.GetOption("secret_key"));
 			Set("LogFile", context.GetOption("logfile"));
 			Set("Verbosity", context.GetOption("verbosity"));
+			// The authorization's addresses (AuthorizeCommand): the service's request-token, consent and
+			// access-token addresses, the browser command and the seconds to wait for the callback.
+			Set("RequestTokenUrl", context.GetOption("request_token_url"));
+			Set("AccessTokenUrl", context.GetOption("access_token_url"));
+			Set("AuthorizationUrl", context.GetOption("auth_url"));
+			Set("Signature", context.GetOption("launch_browser_cmd"));
+			if (!string.IsNullOrEmpty(context.GetOption("callback_timeout"))) Set("RequestTimeout", StringHelper.ParseInt(context.GetOption("callback_timeout"), 300));
 		}
 
-		/// <summary>Sends a request and returns the answer's text: the query's pairs (values already encoded)
-		/// follow the URL, the Authorization header is signed when useOAuth; GET reads, another method posts
-		/// the body (of the content type SessionId). edition (qbedition) names the company's edition, which the
-		/// service's v3 addresses do not carry, so it is not sent. A failed request raises a CacheException
-		/// with the code of the service's fault (FaultPaths), else the code the session gave.</summary>
-		public string SendRequest(HttpSession session, string method, string url, ProviderParameter query, string edition, string body, bool useOAuth)
+		/// <summary>Readies a request on the session without sending it: the query's pairs (values already
+		/// encoded) follow the URL, the Authorization header is signed when useOAuth, the answer is asked for as
+		/// XML, and a method other than GET carries the body (of the content type SessionId). edition (qbedition)
+		/// names the company's edition, which the service's v3 addresses do not carry, so it is not sent.
+		/// Returns the address.</summary>
+		public string PrepareRequest(HttpSession session, string method, string url, ProviderParameter query, string edition, string body, bool useOAuth)
 		{
 			StringBuilder address = new StringBuilder(url);
 			char separator = url.Contains("?") ? '&' : '?';
@@ -565,11 +649,24 @@ namespace OAuthClient
 			string target = address.ToString();
 			if (useOAuth) session.SetAuthorization(OAuthUtility.BuildSignedRequest(this, method, target));
 			session.AddHeader("Accept", "application/xml");
+			session.SetRequestUrl(target);
+			if (!string.Equals(method, "GET", StringComparison.OrdinalIgnoreCase))
+			{
+				session.SetHeader(SessionId());
+				session.SetRequestBody(System.Text.Encoding.UTF8.GetBytes(body ?? ""));
+			}
+			return target;
+		}
+
+		/// <summary>Sends a request readied by PrepareRequest and returns the answer's text: GET reads, another
+		/// method posts. A failed request raises a CacheException with the code of the service's fault
+		/// (FaultPaths), else the code the session gave.</summary>
+		public string SendRequest(HttpSession session, string method, string url, ProviderParameter query, string edition, string body, bool useOAuth)
+		{
+			string target = PrepareRequest(session, method, url, query, edition, body, useOAuth);
 			try
 			{
 				if (string.Equals(method, "GET", StringComparison.OrdinalIgnoreCase)) return session.GetFromUrl(target);
-				session.SetHeader(SessionId());
-				session.SetRequestBody(System.Text.Encoding.UTF8.GetBytes(body ?? ""));
 				return session.PostToUrl(target);
 			}
 			catch (Exception e) when (e is OperationNotFoundException || e is CacheException || e is QueryError)

@@ -165,8 +165,8 @@ namespace OAuthClient
 				{
 					string qboQuery = "SELECT " + select + " FROM " + table.Entity + (where.Length > 0 ? " WHERE " + where : "") + (order.Length > 0 ? " ORDERBY " + order : "")
 						+ " STARTPOSITION " + start + " MAXRESULTS " + pageSize;
-					List<XmlElement> page = client.Query(qboQuery, table.Entity);
-					foreach (XmlElement entity in page) rows.Add(Flatten(table, entity));
+					List<ResultRow> page = client.Query(qboQuery, table.Entity);
+					foreach (ResultRow entity in page) rows.Add(Flatten(table, entity));
 					if (page.Count < pageSize) break;
 				}
 			}
@@ -262,22 +262,16 @@ namespace OAuthClient
 			return Convert.ChangeType(text, type, CultureInfo.InvariantCulture);
 		}
 
-		/// <summary>The table's row from an entity element: each column's path ("A/B" an element's text,
-		/// "A/@b" an attribute), read by local names so the service's namespace does not matter.</summary>
-		private static object[] Flatten(TableInfo table, XmlElement entity)
+		/// <summary>The table's row from an entity's pushed outputs: each column reads the output its path names
+		/// flattened as QueryResponseParser names it ("A/B" is A_B, "A/@b" is A_b; names match whatever their case).</summary>
+		private static object[] Flatten(TableInfo table, ResultRow entity)
 		{
 			object[] row = new object[table.Columns.Count];
 			for (int i = 0; i < row.Length; i++)
 			{
 				ColumnInfo column = table.Columns[i];
-				XmlNode node = entity;
-				foreach (string step in (column.GetExtraInfo("path") ?? column.GetColumnName()).Split('/'))
-				{
-					if (node == null) break;
-					if (step.StartsWith("@")) { node = ((XmlElement)node).GetAttributeNode(step.Substring(1)); break; }
-					node = node.ChildNodes.OfType<XmlElement>().FirstOrDefault(e => e.LocalName == step);
-				}
-				row[i] = node == null ? null : ConvertValue(node is XmlElement ? node.InnerText : node.Value, column.DataType);
+				string output = (column.GetExtraInfo("path") ?? column.GetColumnName()).Replace("/@", "_").Replace('/', '_');
+				row[i] = ConvertValue(entity.GetValue(output), column.DataType);
 			}
 			return row;
 		}

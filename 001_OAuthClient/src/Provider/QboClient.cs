@@ -1,14 +1,14 @@
 // The provider's HTTP side, run through the part's own classes. A query or report statement runs in a
 // RequestContext whose settings row holds the connection's settings under the names the part reads
 // (realmid, baseurl, usesandbox, useoauth1, oauth_client_id, oauth_client_secret, token, secret_key,
-// and HttpSession's timeout, error paths and log): a query is sent by DataServiceConnector.SendRequest,
-// a report is run by QuickBooksReport (which pushes its rows into the context). Both sign and send
-// through OAuthSettingsLoader: OAuthRequest signs each request (OAuth 1.0a HMAC-SHA1) or gives the
-// OAuth 2.0 bearer token, HttpSession sends it and reads the service's Fault documents by FaultPaths.
-// OAuthUtility runs the OAuth 1.0 authorization of GetOAuthAccessToken (request token, the user's
-// consent in a browser, OAuthCallbackListener on CallbackURL, access token). Addresses come from
-// settings (BaseUrl, AuthUrl, OAuthRequestTokenUrl, OAuthAccessTokenUrl, OAuthLaunchBrowserCmd; see
-// ProviderEngine.Setting).
+// and HttpSession's timeout, error paths and log): a query is run by QueryEntityCommand (its PushHandler
+// pushes the entities into the context), a report by QuickBooksReport (which pushes its rows into the
+// context). Both sign and send through OAuthSettingsLoader: OAuthRequest signs each request (OAuth 1.0a
+// HMAC-SHA1) or gives the OAuth 2.0 bearer token, HttpSession sends it and reads the service's Fault
+// documents by FaultPaths. AuthorizeCommand runs GetOAuthAccessToken through OAuthUtility's OAuth 1.0
+// authorization (request token, the user's consent in a browser, OAuthCallbackListener on CallbackURL,
+// access token). Addresses come from settings (BaseUrl, AuthUrl, OAuthRequestTokenUrl,
+// OAuthAccessTokenUrl, OAuthLaunchBrowserCmd; see ProviderEngine.Setting).
 using System;
 using System.Collections.Generic;
 using System.Data.CData.QuickBooksOnline;
@@ -57,13 +57,6 @@ namespace OAuthClient
 		private string ClientId() { return Prop("OAuthClientId"); }
 		private string ClientSecret() { return Prop("OAuthClientSecret"); }
 
-		/// <summary>The client's own credentials; the built-in application credentials are not available.</summary>
-		private void RequireClient()
-		{
-			if (ClientId().Length == 0 || ClientSecret().Length == 0)
-				throw new QuickBooksOnlineException("OAuthClientId and OAuthClientSecret are required: set them in the connection string.", null, "Authentication");
-		}
-
 		/// <summary>The settings of HttpSession: timeout, the service's error paths (FaultPaths) and the log.</summary>
 		private ResultRow SessionSettings()
 		{
@@ -106,32 +99,29 @@ namespace OAuthClient
 
 		// ---- query and report endpoints
 
-		/// <summary>The entity elements the query returns, read through DataServiceConnector.SendRequest.</summary>
-		public List<XmlElement> Query(string query, string entity)
+		/// <summary>The entities the query returns, run through the part's QueryEntityCommand: it sends the query
+		/// and its PushHandler reads the answer as it arrives, pushing each entity as a row of outputs named by
+		/// the flattened path (QueryResponseParser).</summary>
+		public List<ResultRow> Query(string query, string entity)
 		{
-			RequestContext context = new RequestContext(ConnectionSettings());
-			DataServiceConnector connector = new DataServiceConnector { Settings = context };
-			string url = BaseUrl() + "/v3/company/" + StringHelper.FormatPathValue(context.GetInput("realmid")) + "/query";
-			ProviderParameter parameters = new ProviderParameter();
-			parameters.Add("query", OAuthUtility.UrlEncode(query));
-			parameters.Add("minorversion", "8");
-			engine.Log(2, "HTTP", "GET " + url + " " + query);
-			string text;
-			HttpSession session = new HttpSession(context.GetEnvironment(), DataServiceConnector.GetConnectionId(context));
-			try
-			{
-				connector.ValidateAuthSettings(true);
-				text = connector.SendRequest(session, "GET", url, parameters, context.GetInput("qbedition"), "", connector.UseOAuth);
-			}
-			catch (CacheException e) { throw Failure(e); }
-			catch (OperationNotFoundException e) { throw Failure(e); }
-			finally { session.Close(); }
-			engine.Log(3, "HTTP", text);
-			XmlDocument doc = new XmlDocument();
-			doc.LoadXml(text);
-			XmlElement queryResponse = doc.DocumentElement.ChildNodes.OfType<XmlElement>().FirstOrDefault(e => e.LocalName == "QueryResponse");
-			if (queryResponse == null) throw new QuickBooksOnlineException("The service's answer holds no QueryResponse.", null, null);
-			return queryResponse.ChildNodes.OfType<XmlElement>().Where(e => e.LocalName == entity).ToList();
+			ResultRow settings = ConnectionSettings();
+			settings.Kl("entityname", entity);
+			settings.Kl("query", query);
+			settings.Kl("xpath", "/" + entity);
+			RequestContext context = new RequestContext(settings);
+			engine.Log(2, "HTTP", "GET " + BaseUrl() + "/v3/company/" + StringHelper.FormatPathValue(context.GetInput("realmid")) + "/query " + query);
+			try { new QueryEntityCommand().Execute(context); }
+			catch (CacheException e) { throw Failure(e, context); }
+			catch (OperationNotFoundException e) { throw Failure(e, context); }
+			catch (QueryError e) { throw Failure(e, context); }
+			return context.Pushed;
+		}
+
+		/// <summary>A failed query: the service's fault code, which QueryResponseParser keeps in the context.</summary>
+		private QuickBooksOnlineException Failure(Exception e, RequestContext context)
+		{
+			engine.Log(1, "HTTP", e.Message);
+			return new QuickBooksOnlineException(e.Message, e, context.GetProperty("faultcode") ?? (e as CacheException)?.Code ?? (e as QueryError)?.Code);
 		}
 
 		/// <summary>Runs QuickBooksReport on a report with the inputs given (by the names it reads) and the
@@ -167,45 +157,39 @@ namespace OAuthClient
 
 		// ---- GetOAuthAccessToken (OAuth 1.0a, AuthMode APP)
 
-		/// <summary>Runs the part's own OAuth 1.0 authorization (OAuthUtility.Authorize): a request token, the
-		/// consent page in a browser, the callback caught by OAuthCallbackListener on CallbackURL, the access token.</summary>
+		/// <summary>Runs the part's AuthorizeCommand: with AuthMode APP, OAuthUtility's OAuth 1.0 authorization (a
+		/// request token, the consent page in a browser, the callback caught by OAuthCallbackListener on CallbackURL,
+		/// the access token). The addresses come from settings (AuthUrl, OAuthRequestTokenUrl, OAuthAccessTokenUrl,
+		/// OAuthLaunchBrowserCmd, OAuthCallbackTimeout).</summary>
 		public Dictionary<string, object> GetAccessToken(Dictionary<string, object> inputs)
 		{
-			string mode = Convert.ToString(inputs.ContainsKey("AuthMode") ? inputs["AuthMode"] : "APP", CultureInfo.InvariantCulture);
-			if (!string.Equals(mode, "APP", StringComparison.OrdinalIgnoreCase))
-				throw new QuickBooksOnlineException("AuthMode " + mode + " is not supported; use APP.", null, null);
-			RequireClient();
+			ResultRow settings = SessionSettings();
+			settings.Kl("useoauth1", Prop("OAuthVersion") == "2.0" ? "false" : "true");
+			settings.Kl("oauth_client_id", ClientId());
+			settings.Kl("oauth_client_secret", ClientSecret());
+			settings.Kl("companyid", Prop("CompanyId"));
+			settings.Kl("authmode", Convert.ToString(inputs.ContainsKey("AuthMode") ? inputs["AuthMode"] : null, CultureInfo.InvariantCulture));
 			string callback = inputs.ContainsKey("CallbackURL") && inputs["CallbackURL"] != null ? (string)inputs["CallbackURL"] : Prop("CallbackURL");
-			if (string.IsNullOrEmpty(callback)) callback = "http://localhost:33333";
-			int wait;
-			if (!int.TryParse(engine.Setting("OAuthCallbackTimeout"), out wait) || wait <= 0) wait = 300;
-
-			RequestContext context = new RequestContext(SessionSettings());
-			OAuthSettings settings = new OAuthSettings(context);
-			settings.Set("OAuthVersion", "1.0");
-			settings.Set("ClientId", ClientId());
-			settings.Set("ClientSecret", ClientSecret());
-			settings.Set("CallbackUrl", callback);
-			settings.Set("RequestTokenUrl", engine.Setting("OAuthRequestTokenUrl") ?? "https://oauth.intuit.com/oauth/v1/get_request_token");
-			settings.Set("AccessTokenUrl", engine.Setting("OAuthAccessTokenUrl") ?? "https://oauth.intuit.com/oauth/v1/get_access_token");
-			settings.Set("AuthorizationUrl", engine.Setting("AuthUrl") ?? "https://appcenter.intuit.com/Connect/Begin");
-			settings.Set("Signature", engine.Setting("OAuthLaunchBrowserCmd") ?? "");
-			settings.Set("RequestTimeout", wait);
-			settings.Set("AuthSuccessMessage", "Authorization complete.");
-			settings.Set("AuthFailureMessage", "Authorization was not given.");
-			settings.Set("LogFile", Prop("Logfile"));
-			engine.Log(1, "OAuth", "Authorizing through " + settings.AuthorizationUrl() + ", callback " + callback);
-			try { OAuthUtility.Authorize(settings, context, false, 1); }
+			settings.Kl("callbackurl", callback);
+			settings.Kl("request_token_url", engine.Setting("OAuthRequestTokenUrl") ?? "https://oauth.intuit.com/oauth/v1/get_request_token");
+			settings.Kl("access_token_url", engine.Setting("OAuthAccessTokenUrl") ?? "https://oauth.intuit.com/oauth/v1/get_access_token");
+			settings.Kl("auth_url", engine.Setting("AuthUrl") ?? "https://appcenter.intuit.com/Connect/Begin");
+			settings.Kl("launch_browser_cmd", engine.Setting("OAuthLaunchBrowserCmd") ?? "");
+			settings.Kl("callback_timeout", engine.Setting("OAuthCallbackTimeout") ?? "");
+			settings.Kl("logfile", Prop("Logfile"));
+			RequestContext context = new RequestContext(settings);
+			engine.Log(1, "OAuth", "Authorizing through " + settings.GetValue("auth_url") + ", callback " + (string.IsNullOrEmpty(callback) ? "http://localhost:33333" : callback));
+			try { new AuthorizeCommand().Execute(context); }
 			catch (CacheException e) { throw new QuickBooksOnlineException(e.Message, e, "Authentication"); }
 			catch (OperationNotFoundException e) { throw new QuickBooksOnlineException(e.Message, e, "Authentication"); }
 
-			string token = context.Committed("token"), secret = context.Committed("token_secret");
+			ResultRow output = context.Pushed.FirstOrDefault() ?? new ResultRow();
+			string token = output.GetValue("oauthaccesstoken"), secret = output.GetValue("oauthaccesstokensecret"), realm = output.GetValue("companyid");
 			if (string.IsNullOrEmpty(token) || string.IsNullOrEmpty(secret))
 				throw new QuickBooksOnlineException("The service gave no access token.", null, "Authentication");
 			// The rest of this connection's statements use the new token.
 			engine.SetConnectionProperty("OAuthAccessToken", token);
 			engine.SetConnectionProperty("OAuthAccessTokenSecret", secret);
-			string realm = settings.QueryParameters().Get("realmId") as string;
 			if (!string.IsNullOrEmpty(realm)) engine.SetConnectionProperty("CompanyId", realm);
 			return new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase)
 			{
@@ -231,6 +215,11 @@ namespace OAuthClient
 		public ResultRow GetEnvironment() { return settings; }
 		public ResultRow ng() { return new ResultRow(); }
 		public string GetInput(string name) { return settings.GetValue(name); }
+		public string nS(string name) { return GetInput(name); }
+		public int nb(string name) { return GetOptionCount(name); }
+		public string xV(string name, int index) { return GetIndexedOption(name, index); }
+		public void xR(string name, string value) { SetOutput(name, value); }
+		public void np() { Push(); }
 		public string GetOption(string name) { return GetInput(name); }
 		public int GetOptionCount(string name) { return settings.GetCount(name); }
 		public string GetIndexedOption(string name, int index) { return settings.GetValueAt(name, index); }
