@@ -53,6 +53,8 @@ namespace OAuthClient
 			}
 			string text2 = null;
 			string str4 = null;
+			// The built-in secret is decrypted only when the built-in credentials are chosen (see flag7 below).
+			bool builtIn = (StringHelper.dr(c.GetConnectionProperty("oauthclientid")) && StringHelper.dr(c.GetConnectionProperty("oauthclientsecret"))) || (flag2 ? e : str3).Equals(c.GetConnectionProperty("oauthclientid"));
 			try
 			{
 				// Sandbox mode picks the sandbox secret and client id. Otherwise the regular pair
@@ -60,12 +62,12 @@ namespace OAuthClient
 				bool flag4 = flag2;
 				if (flag4)
 				{
-					text2 = StringHelper.mg(AesHelper.Decrypt(StringHelper.mg(bytes), str2));
+					text2 = builtIn ? StringHelper.mg(AesHelper.Decrypt(StringHelper.mg(bytes), str2)) : null;
 					str4 = e;
 				}
 				else
 				{
-					text2 = StringHelper.mg(AesHelper.Decrypt(StringHelper.mg(bytes), str));
+					text2 = builtIn ? StringHelper.mg(AesHelper.Decrypt(StringHelper.mg(bytes), str)) : null;
 					str4 = str3;
 				}
 			}

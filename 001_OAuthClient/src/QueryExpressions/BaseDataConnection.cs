@@ -7,7 +7,7 @@ using System.Text.RegularExpressions;
 
 using EvdeFen.Sql;
 
-namespace QueryExpressions {
+namespace OAuthClient {
 	/// <summary>
 	/// The base for a provider connection. It holds the connection properties, opens and closes the
 	/// data access, and serves catalog, schema, table, view, column, index and procedure metadata
