@@ -90,13 +90,6 @@ namespace OAuthClient
 			return settings;
 		}
 
-		/// <summary>A failure of the part's classes as the provider's error, with the service's fault code.</summary>
-		private QuickBooksOnlineException Failure(Exception e)
-		{
-			engine.Log(1, "HTTP", e.Message);
-			return new QuickBooksOnlineException(e.Message, e, (e as CacheException)?.Code);
-		}
-
 		// ---- query and report endpoints
 
 		/// <summary>The entities the query returns, run through the part's QueryEntityCommand: it sends the query
@@ -117,7 +110,8 @@ namespace OAuthClient
 			return context.Pushed;
 		}
 
-		/// <summary>A failed query: the service's fault code, which QueryResponseParser keeps in the context.</summary>
+		/// <summary>A failure of the part's classes as the provider's error, with the service's fault code (of a
+		/// query, QueryResponseParser keeps it in the context).</summary>
 		private QuickBooksOnlineException Failure(Exception e, RequestContext context)
 		{
 			engine.Log(1, "HTTP", e.Message);
@@ -135,8 +129,8 @@ namespace OAuthClient
 			RequestContext context = new RequestContext(settings);
 			engine.Log(2, "Report", report + " (" + pushType + ") " + string.Join(", ", inputs.Select(i => i.Key + "=" + i.Value)));
 			try { new QuickBooksReport().Execute(context); }
-			catch (CacheException e) { throw Failure(e); }
-			catch (OperationNotFoundException e) { throw Failure(e); }
+			catch (CacheException e) { throw Failure(e, context); }
+			catch (OperationNotFoundException e) { throw Failure(e, context); }
 			return context.Pushed;
 		}
 
@@ -199,12 +193,11 @@ namespace OAuthClient
 	}
 
 	/// <summary>The context of the provider's operations: its settings (also its inputs), properties set while
-	/// it runs, a status, the properties it commits as its outputs (the OAuth operation), and the rows it pushes.</summary>
+	/// it runs, a status, and the rows it pushes.</summary>
 	class RequestContext : IRequestContext
 	{
 		private readonly ResultRow settings;
 		private readonly ProviderParameter properties = new ProviderParameter();
-		private readonly Dictionary<string, string> committed = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
 		private string status = "OK", statusMessage = "";
 		private ResultRow output = new ResultRow();
 		internal readonly List<ResultRow> Pushed = new List<ResultRow>();
@@ -228,15 +221,11 @@ namespace OAuthClient
 		public ProviderParameter GetProperties() { return properties; }
 		public void SetStatus(string value, string message) { status = value; statusMessage = message; }
 
-		/// <summary>Makes the properties set so far the outputs, unless the operation reported an error.</summary>
+		/// <summary>Ends the operation's step; an error it reported is raised (its outputs are pushed rows).</summary>
 		public void Commit()
 		{
 			if (status == "ERROR") throw new OperationNotFoundException("The operation failed" + (statusMessage.Length > 0 ? ": " + statusMessage : "."));
-			KeyIterator keys = properties.GetKeys();
-			while (keys.HasNext()) { string key = (string)keys.Next(); committed[key] = properties.Get(key) as string; }
 		}
-
-		public string Committed(string name) { string v; return committed.TryGetValue(name, out v) ? v : null; }
 
 		public void SetOutput(string name, string value)
 		{

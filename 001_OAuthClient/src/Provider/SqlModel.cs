@@ -25,7 +25,6 @@ namespace OAuthClient
 		/// <summary>The values as an array; the element type is T's.</summary>
 		public T[] y(Type elementType) { return ToArray(); }
 		public ItemEnumerator<T> GetItems() { return new ItemEnumerator<T>(this); }
-		public ItemEnumerator<T> GetItemEnumerator() { return GetItems(); }
 		public ItemEnumerator<T> G() { return GetItems(); }
 	}
 
@@ -232,7 +231,6 @@ namespace EvdeFen.Sql
 		public SqlValueExpression(SqlValue value) { this.value = value; }
 		public SqlValueExpression(string parameterName, bool parameter) { this.parameterName = parameterName; }
 
-		public bool IsParameter() { return parameterName != null; }
 		public string GetParameterName() { return parameterName; }
 		/// <summary>Binds a parameter to its value (null when the command gives none).</summary>
 		public void UpdateValue(SqlValue bound) { value = bound; }
@@ -259,7 +257,6 @@ namespace EvdeFen.Sql
 		protected SqlColumn(string name) { this.name = name; }
 		public string GetColumnName() { return name; }
 		/// <summary>Statements give columns no aliases, so a column's alias is its name.</summary>
-		public string GetAlias() { return name; }
 		/// <summary>The value assigned to the column by an INSERT or UPDATE; the parser reads neither, so null.</summary>
 		public SqlExpression GetValueExpr() { return null; }
 	}
@@ -288,7 +285,6 @@ namespace EvdeFen.Sql
 	{
 		public SqlTable(string name) { Name = name; }
 		public string Name { get; private set; }
-		public string GetName() { return Name; }
 	}
 
 	/// <summary>A WHERE condition: a logical operation, a NOT or a comparison.</summary>
@@ -347,7 +343,6 @@ namespace EvdeFen.Sql
 		public List<KeyValuePair<string, SqlExpression>> Arguments = new List<KeyValuePair<string, SqlExpression>>();
 
 		public List<SqlColumn> GetColumns() { return columns; }
-		public string GetTableName() { return Table == null ? null : Table.Name; }
 		public List<SqlValueExpression> GetParameterList() { return parameterList; }
 
 		/// <summary>Binds each parameter of the statement to the command's value of that name.</summary>
@@ -397,7 +392,6 @@ namespace EvdeFen.Sql
 		/// <summary>The SELECT statement, or null for an EXEC.</summary>
 		public SqlQueryStatement GetSelect() { return statement as SqlQueryStatement; }
 		/// <summary>The EXEC statement, or null for a SELECT.</summary>
-		public SqlStatement GetExec() { return statement.Type == StatementType.EXEC ? statement : null; }
 		public StatementType GetStatementType() { return statement.Type; }
 		public string GetOriginal() { return original; }
 		public bool IsStoredProcedure() { return statement.Type == StatementType.EXEC; }
