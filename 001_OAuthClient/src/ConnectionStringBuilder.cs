@@ -4,7 +4,7 @@ namespace OAuthClient
 	using System.Text.RegularExpressions;
 	
 	#pragma warning disable 0168, 1591
-	class ConnectionStringBuilder
+	partial class ConnectionStringBuilder
 	{
 		private SchemaXmlBuilder builder = new SchemaXmlBuilder();
 		/// <summary>

@@ -25,7 +25,7 @@ namespace OAuthClient {
 			// not carry over.
 			ContextValues = request.CreateContext();
 			StringHelper.SetFaultPaths(ContextValues, FaultPaths.ErrorMessagePaths, FaultPaths.ErrorCodePaths);
-			OAuthConnectionBuilder.ApplyOAuthSettings(ContextValues, (BaseDataConnection)request.GetInput("connection"));
+			OAuthConnectionBuilder.ApplyOAuthSettings(ContextValues, (BaseDataConnection)request.GetObject("connection"));
 			// grant_type defaults to "code" and is lowercased, so "Refresh" and "refresh" are
 			// treated the same.
 			string grantType = StringHelper.DefaultIfEmpty(RequestValues.GetString("grant_type"), "code").ToLower();

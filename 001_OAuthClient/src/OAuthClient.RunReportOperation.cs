@@ -19,7 +19,7 @@ namespace OAuthClient {
 			ContextValues = request.CreateContext();
 			RequestValues = request;
 			StringHelper.SetFaultPaths(ContextValues, FaultPaths.ErrorMessagePaths, FaultPaths.ErrorCodePaths);
-			OAuthConnectionBuilder.ApplyOAuthSettings(ContextValues, (BaseDataConnection)request.GetInput("connection"));									
+			OAuthConnectionBuilder.ApplyOAuthSettings(ContextValues, (BaseDataConnection)request.GetObject("connection"));									
 			// Date inputs are first held in locals and only normalised after all the other filters
 			// are copied. An empty value leaves the parameter unset rather than sending a blank
 			// date.

@@ -427,7 +427,7 @@ namespace OAuthClient {
         }
     }
 
-    internal class ColumnFlagChecks {
+    internal partial class ColumnFlagChecks {
         public static bool HasFlagTwo(int value)
         {
             bool result = (value & 2) > 0;

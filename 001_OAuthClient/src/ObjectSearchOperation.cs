@@ -30,7 +30,7 @@ namespace OAuthClient
       string c = b.GetSelect().GetTableName();
 
       QueryBuilder e = new QueryBuilder();
-      e.SetMetadata(OperationBase.GetTableMetadata(a, c));
+      e.SetMetadata(OperationBase.GetTableDefinition(a, c));
       e.SetCountryCode(this.connection.GetConnectionProperty(OAuthConnectionBuilder.CountryCodeKey));
       e.BuildQueryParts(b.GetSelect());
       if (b != null && b.GetStatement() != null)
@@ -45,7 +45,7 @@ namespace OAuthClient
       {
 
         string j = a.GetInput().Get("includecolumns");
-        j = ResolveIncludeColumns(a, this, j, c);
+        j = BuildIncludeColumns(a, this, j, c);
         this.contextValues.Set("includecolumns", j);
 
         // With "*", transactions and entities keep "*"; child tables or line items add "Line.*".
@@ -256,7 +256,7 @@ namespace OAuthClient
     /// <param name="a"></param>
     public void Run(ResultRow a)
     {
-      WriteSchema(true, a, this.countColumns);
+      ApplyRecordCount(true, a, this.countColumns);
     }
   }
 }

@@ -7,7 +7,7 @@ namespace OAuthClient
 	/// Shared state and setup for the provider's operations. Fields are filled by Initialize and
 	/// read by the derived operations.
 	/// </summary>
-	internal class OperationBase
+	internal partial class OperationBase
 	{
 		protected internal NodeList<ResultRow> Rows = new NodeList<ResultRow>();
 		protected internal BaseDataConnection Connection = null;

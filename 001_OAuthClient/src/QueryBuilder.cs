@@ -386,7 +386,7 @@ namespace OAuthClient
         string t = "=";
         t = ToOperator(n, s.Text);
         // A NULL value (IS NULL) has no text to send.
-        if (t.Equals("skipcriteria") || s.Kind == ConnectionHelpers.OperandKind.Null)
+        if (t.Equals("skipcriteria") || s.Kind == ConnectionHelpers.ValueKind.Null)
         {
           d = true;
         }
@@ -402,7 +402,7 @@ namespace OAuthClient
 
         // At least one operand must be a column whose metadata allows filtering. Two literals, or
         // a column without that flag, are left out.
-        if (!((p.Kind == ConnectionHelpers.OperandKind.Column && StringHelper.ToBool(p.Column.GetExtraInfo("other:whereclause"), false)) || (s.Kind == ConnectionHelpers.OperandKind.Column && StringHelper.ToBool(s.Column.GetExtraInfo("other:whereclause"), false))))
+        if (!((p.Kind == ConnectionHelpers.ValueKind.Column && StringHelper.ToBool(p.Column.GetExtraInfo("other:whereclause"), false)) || (s.Kind == ConnectionHelpers.ValueKind.Column && StringHelper.ToBool(s.Column.GetExtraInfo("other:whereclause"), false))))
         {
           d = true;
         }
@@ -410,7 +410,7 @@ namespace OAuthClient
         if (!d)
         {
           // Put the column on the left side.
-          if (s.Kind == ConnectionHelpers.OperandKind.Column)
+          if (s.Kind == ConnectionHelpers.ValueKind.Column)
           {
             CriteriaOperand u = p;
             p = s;
@@ -424,7 +424,7 @@ namespace OAuthClient
           string z = "";
 
           // IN operator requires opposite SqlExpressionList
-          if (t.Equals("IN") && p.Kind == ConnectionHelpers.OperandKind.Column && s.Values != null)
+          if (t.Equals("IN") && p.Kind == ConnectionHelpers.ValueKind.Column && s.Values != null)
           {
             SchemaXmlBuilder ac = new SchemaXmlBuilder();
             for (int ae = 0; ae < s.Values.Count(); ae++)
@@ -462,11 +462,11 @@ namespace OAuthClient
       int c = 16; // string default
 
       // A parameter on the value side keeps the string default (16), so its value is quoted.
-      if (b.Kind == ConnectionHelpers.OperandKind.Parameter)
+      if (b.Kind == ConnectionHelpers.ValueKind.Parameter)
       {
         // Keep the string default.
       }
-      else if (a.Kind == ConnectionHelpers.OperandKind.Column)
+      else if (a.Kind == ConnectionHelpers.ValueKind.Column)
       {
         c = a.Column.GetDataType();
       }
@@ -558,7 +558,7 @@ namespace OAuthClient
     private CriteriaOperand NormalizeColumn(EvdeFen.Sql.SqlGeneralColumn a)
     {
       CriteriaOperand b = new CriteriaOperand();
-      b.Kind = ConnectionHelpers.OperandKind.Column;
+      b.Kind = ConnectionHelpers.ValueKind.Column;
       EvdeFen.Sql.ColumnInfo c = ConnectionHelpers.FindColumn(a.GetColumnName(), metadata);
       b.Column = c;
       if (c != null)

@@ -56,7 +56,7 @@ namespace OAuthClient
 			if(StringHelper.IsNullOrEmpty(name) == false && results != null && results.Count() > 0) {
 				// The name is compared with itself, so for any non-empty name this condition
 				// always holds.
-				if(!(name != null && name.Equals("") == false && TextHelper.EqualsIgnoreCase(name, name) == false)) {
+				if(!(name != null && name.Equals("") == false && StringHelper.EqualsIgnoreCase(name, name) == false)) {
 					int verbosity = connection.GetIntConnectionProperty("Verbosity", 1);
 					string logFile = connection.GetLogFile();
 					// Logs only at verbosity 5 or higher and when a log file is configured.

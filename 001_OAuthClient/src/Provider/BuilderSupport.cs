@@ -36,7 +36,7 @@ namespace OAuthClient
 		public static string dK(string key) { return key == null ? null : key.ToLowerInvariant(); }
 	}
 
-	static class CacheErrors
+	static partial class CacheErrors
 	{
 		public static string Format(string format, object[] args)
 		{

@@ -194,7 +194,7 @@ namespace OAuthClient
 
 	/// <summary>Stands in for the OnlineOperations class of OnlineUpdateOperation.cs (out of the build):
 	/// the provider-wide options the connection reads.</summary>
-	static class OnlineOperations
+	static partial class OnlineOperations
 	{
 		public static DbOptionBuilder OptionBuilder = new DbOptionBuilder();
 	}

@@ -70,6 +70,7 @@ namespace OAuthClient
 		{
 			TableInfo table = new TableInfo(Attr(e, "name"), Attr(e, "entity") ?? Attr(e, "report"), Attr(e, "description"));
 			table.IsReport = e.HasAttribute("report");
+			table.ObjectType = Attr(e, "objecttype");
 			foreach (XmlElement c in e.GetElementsByTagName("column"))
 			{
 				ColumnInfo column = new ColumnInfo(Attr(c, "name"), Attr(c, "name"))
@@ -84,6 +85,8 @@ namespace OAuthClient
 				// on; filterable fields are the ones it sorts by.
 				column.SetExtraInfo("other:selectname", string.Join(".", path.Split('/').Where(step => !step.StartsWith("@"))));
 				column.SetExtraInfo("other:countrycode", AllCountries);
+				// How the service gives the value (ObjectSearchOperation's include list): an attribute ("attr"), else an element.
+				column.SetExtraInfo("other:datasourcedatatype", path.Contains("@") ? "attr" : "element");
 				if (c.HasAttribute("filter"))
 				{
 					column.SetExtraInfo("other:filtername", Attr(c, "filter"));

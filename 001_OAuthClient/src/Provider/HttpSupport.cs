@@ -576,7 +576,7 @@ namespace OAuthClient
 	/// (the OAuth operations); the rows it pushes (SetOutput sets a value of the current row, a name ending in
 	/// "#" adds one more value under the name without it; Push ends the row). The operations also call these by
 	/// their short names: nS GetInput, nb GetOptionCount, xV GetIndexedOption, xR SetOutput, np Push.</summary>
-	interface IRequestContext
+	partial interface IRequestContext
 	{
 		string nS(string name);
 		int nb(string name);

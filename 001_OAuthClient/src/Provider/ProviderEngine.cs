@@ -1,10 +1,10 @@
 // The engine behind QuickBooksOnlineConnection (its "engine" field), written from the
 // connection's calls: connection properties, session state, transactions and logging; plus
-// statement execution: a SELECT on a table reads the table's entity from the service's query
-// endpoint (QueryBuilder translates the select list, the conditions on filterable columns and the
-// ORDER BY into the service's query; the whole WHERE and ORDER BY are applied to the rows), a SELECT
-// on a report reads the report endpoint, and the procedures create a report definition or obtain an
-// OAuth 1.0 access token.
+// statement execution: a SELECT on a table reads the table's entities through ObjectSearchOperation
+// (QueryBuilder translates the select list, the conditions on filterable columns and the ORDER BY into
+// the service's query; the whole WHERE and ORDER BY are applied to the rows here), a SELECT on a report
+// reads the report through RunReportOperation, GetOAuthAccessToken runs OAuthTokenOperation (see
+// OperationJoin.cs), and CreateTransactionListReport creates a report definition.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -19,7 +19,7 @@ using EvdeFen.Sql;
 
 namespace OAuthClient
 {
-	class ProviderEngine : IDataConnection, ILogger, IFunctionResolver
+	partial class ProviderEngine : IDataConnection, ILogger, IFunctionResolver
 	{
 		private readonly Dictionary<string, string> properties = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
 		private ProviderConnectionBase listener;
@@ -45,6 +45,8 @@ namespace OAuthClient
 			if (!connected) return;
 			connected = false;
 			inTransaction = false;
+			if (dataConnection != null) dataConnection.Close();
+			dataConnection = null;
 			// Properties taken from the connection string are read again at the next Open.
 			properties.Clear();
 			((EnginePool)ProviderConnectionBase.dbFactory).Untrack(this);
@@ -129,47 +131,20 @@ namespace OAuthClient
 			SqlStatement st = query.Parser.GetStatement();
 			Log(2, "Execute", query.Text);
 			st.BindParameters(parameters);
-			ListResultSet result = st.Type == StatementType.EXEC ? ExecuteProcedure(st, parameters) : ExecuteSelect(query.Parser.GetSelect());
+			ListResultSet result = st.Type == StatementType.EXEC ? ExecuteProcedure(st, parameters) : ExecuteSelect(query.Parser);
 			LastResult = new Hashtable(StringComparer.OrdinalIgnoreCase);
 			if (result.RowCount == 1)
 				for (int i = 0; i < result.Columns.Length; i++) LastResult[result.Columns[i].GetColumnName()] = result.Rows[0][i];
 			return result;
 		}
 
-		private ListResultSet ExecuteSelect(SqlQueryStatement st)
+		private ListResultSet ExecuteSelect(SqlParser parser)
 		{
+			SqlQueryStatement st = parser.GetSelect();
 			TableInfo table = Definitions.FindTable(st.Table.Name, GetLocation());
 			if (table == null) throw new QuickBooksOnlineException("The table " + st.Table.Name + " does not exist.", null, null);
-			List<object[]> rows;
-			if (table.IsReport)
-				rows = NewClient().Report(table);
-			else
-			{
-				QboClient client = NewClient();
-				// The service's query is built as ObjectSearchOperation built it: QueryBuilder translates the
-				// select list, the criteria on filterable columns and the ORDER BY; a page at a time.
-				QueryBuilder builder = new QueryBuilder();
-				builder.SetMetadata(new ColumnInfoList(table.Columns.ToArray()));
-				string country = GetConnectionProperty("CountryCode");
-				builder.SetCountryCode(string.IsNullOrEmpty(country) ? "US" : country);
-				builder.BuildQueryParts(st);
-				string select = builder.GetSelectColumns(), where = builder.GetWhereClause(), order = builder.GetOrderClause();
-				// The rows are also filtered, sorted and projected here, which needs the columns the WHERE and
-				// ORDER BY name; QueryBuilder's select list names only the select list's, so it is sent only
-				// when the statement has neither (an empty list selects everything, as in ObjectSearchOperation).
-				if (select.Length == 0 || st.GetCriteria() != null || st.GetOrderBy().Count > 0) select = "*";
-				int pageSize;
-				if (!int.TryParse(GetConnectionProperty("Pagesize"), out pageSize) || pageSize <= 0) pageSize = 500;
-				rows = new List<object[]>();
-				for (int start = 1; ; start += pageSize)
-				{
-					string qboQuery = "SELECT " + select + " FROM " + table.Entity + (where.Length > 0 ? " WHERE " + where : "") + (order.Length > 0 ? " ORDERBY " + order : "")
-						+ " STARTPOSITION " + start + " MAXRESULTS " + pageSize;
-					List<ResultRow> page = client.Query(qboQuery, table.Entity);
-					foreach (ResultRow entity in page) rows.Add(Flatten(table, entity));
-					if (page.Count < pageSize) break;
-				}
-			}
+			// A report is read by RunReportOperation, a table's entities by ObjectSearchOperation (see OperationJoin.cs).
+			List<object[]> rows = table.IsReport ? RunReport(table) : Search(table, parser);
 			// The whole WHERE is applied here, so conditions the service cannot take still filter.
 			if (st.GetCriteria() != null) rows = rows.Where(r => Matches(table, r, st.GetCriteria())).ToList();
 			foreach (SqlOrderSpec order in Enumerable.Reverse(st.GetOrderBy()))
@@ -262,20 +237,6 @@ namespace OAuthClient
 			return Convert.ChangeType(text, type, CultureInfo.InvariantCulture);
 		}
 
-		/// <summary>The table's row from an entity's pushed outputs: each column reads the output its path names
-		/// flattened as QueryResponseParser names it ("A/B" is A_B, "A/@b" is A_b; names match whatever their case).</summary>
-		private static object[] Flatten(TableInfo table, ResultRow entity)
-		{
-			object[] row = new object[table.Columns.Count];
-			for (int i = 0; i < row.Length; i++)
-			{
-				ColumnInfo column = table.Columns[i];
-				string output = (column.GetExtraInfo("path") ?? column.GetColumnName()).Replace("/@", "_").Replace('/', '_');
-				row[i] = ConvertValue(entity.GetValue(output), column.DataType);
-			}
-			return row;
-		}
-
 		// ---- procedures
 
 		private ListResultSet ExecuteProcedure(SqlStatement st, QueryParameterCollection parameters)
@@ -295,7 +256,7 @@ namespace OAuthClient
 			}
 			ColumnInfo[] outputs = proc.Parameters.Where(p => p.IsOutput).Select(p => new ColumnInfo(p.Name, p.Name) { DataType = p.DataType, TableName = proc.Name }).ToArray();
 			Dictionary<string, object> result;
-			if (proc.Operation == "oauth") result = NewClient().GetAccessToken(inputs);
+			if (proc.Operation == "oauth") result = GetAccessToken(inputs);
 			else if (proc.Operation == "createreport") result = CreateReport(proc, inputs);
 			else throw new QuickBooksOnlineException("The procedure " + proc.Name + " has an unknown operation " + proc.Operation + ".", null, null);
 			object[] row = outputs.Select(c => { object v; return result.TryGetValue(c.GetColumnName(), out v) ? v : null; }).ToArray();

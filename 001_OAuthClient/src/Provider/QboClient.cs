@@ -1,14 +1,13 @@
-// The provider's HTTP side, run through the part's own classes. A query or report statement runs in a
-// RequestContext whose settings row holds the connection's settings under the names the part reads
-// (realmid, baseurl, usesandbox, useoauth1, oauth_client_id, oauth_client_secret, token, secret_key,
-// and HttpSession's timeout, error paths and log): a query is run by QueryEntityCommand (its PushHandler
-// pushes the entities into the context), a report by QuickBooksReport (which pushes its rows into the
-// context). Both sign and send through OAuthSettingsLoader: OAuthRequest signs each request (OAuth 1.0a
-// HMAC-SHA1) or gives the OAuth 2.0 bearer token, HttpSession sends it and reads the service's Fault
-// documents by FaultPaths. AuthorizeCommand runs GetOAuthAccessToken through OAuthUtility's OAuth 1.0
-// authorization (request token, the user's consent in a browser, OAuthCallbackListener on CallbackURL,
-// access token). Addresses come from settings (BaseUrl, AuthUrl, OAuthRequestTokenUrl,
-// OAuthAccessTokenUrl, OAuthLaunchBrowserCmd; see ProviderEngine.Setting).
+// The provider's HTTP side, run through the part's own classes, and the settings its operations run with
+// (Provider/OperationJoin.cs). A statement runs in a RequestContext whose settings row holds the
+// connection's settings under the names the part reads (realmid, baseurl, usesandbox, useoauth1,
+// oauth_client_id, oauth_client_secret, token, secret_key, and HttpSession's timeout, error paths and log).
+// Here: the connection test's query, run by QueryEntityCommand (its PushHandler pushes the entities into the
+// context), and a report's column names, read by QuickBooksReport for CreateTransactionListReport. Both sign
+// and send through OAuthSettingsLoader: OAuthRequest signs each request (OAuth 1.0a HMAC-SHA1) or gives the
+// OAuth 2.0 bearer token, HttpSession sends it and reads the service's Fault documents by FaultPaths.
+// Addresses come from settings (BaseUrl, AuthUrl, OAuthRequestTokenUrl, OAuthAccessTokenUrl,
+// OAuthLaunchBrowserCmd; see ProviderEngine.Setting).
 using System;
 using System.Collections.Generic;
 using System.Data.CData.QuickBooksOnline;
@@ -58,7 +57,7 @@ namespace OAuthClient
 		private string ClientSecret() { return Prop("OAuthClientSecret"); }
 
 		/// <summary>The settings of HttpSession: timeout, the service's error paths (FaultPaths) and the log.</summary>
-		private ResultRow SessionSettings()
+		internal ResultRow SessionSettings()
 		{
 			ResultRow settings = new ResultRow();
 			settings.Kl("timeout", Timeout().ToString(CultureInfo.InvariantCulture));
@@ -75,7 +74,7 @@ namespace OAuthClient
 		/// <summary>The settings row of a statement: HttpSession's settings and the connection's, by the names
 		/// DataServiceConnector, OAuthSettingsLoader and QuickBooksReport read (OAuthVersion 2.0 sends the
 		/// access token as a bearer token, else the request is signed with OAuth 1.0a).</summary>
-		private ResultRow ConnectionSettings()
+		internal ResultRow ConnectionSettings()
 		{
 			ResultRow settings = SessionSettings();
 			settings.Kl("realmid", Company());
@@ -112,7 +111,7 @@ namespace OAuthClient
 
 		/// <summary>A failure of the part's classes as the provider's error, with the service's fault code (of a
 		/// query, QueryResponseParser keeps it in the context).</summary>
-		private QuickBooksOnlineException Failure(Exception e, RequestContext context)
+		internal QuickBooksOnlineException Failure(Exception e, RequestContext context)
 		{
 			engine.Log(1, "HTTP", e.Message);
 			return new QuickBooksOnlineException(e.Message, e, context.GetProperty("faultcode") ?? (e as CacheException)?.Code ?? (e as QueryError)?.Code);
@@ -140,61 +139,11 @@ namespace OAuthClient
 			ResultRow schema = RunReport(report, inputs, "columns").FirstOrDefault() ?? new ResultRow();
 			return Enumerable.Range(0, schema.GetCount("columnname")).Select(i => schema.GetValueAt("columnname", i)).ToList();
 		}
-
-		/// <summary>Reads a report table: each row QuickBooksReport pushes gives each column the value its path
-		/// names (ColumnValue1, ColumnValue2...); a value the row does not hold reads as "".</summary>
-		public List<object[]> Report(TableInfo table)
-		{
-			return RunReport(table.Entity, table.ReportParameters, "rows")
-				.Select(row => table.Columns.Select(c => (object)(row.GetValue(c.GetExtraInfo("path")) ?? "")).ToArray()).ToList();
-		}
-
-		// ---- GetOAuthAccessToken (OAuth 1.0a, AuthMode APP)
-
-		/// <summary>Runs the part's AuthorizeCommand: with AuthMode APP, OAuthUtility's OAuth 1.0 authorization (a
-		/// request token, the consent page in a browser, the callback caught by OAuthCallbackListener on CallbackURL,
-		/// the access token). The addresses come from settings (AuthUrl, OAuthRequestTokenUrl, OAuthAccessTokenUrl,
-		/// OAuthLaunchBrowserCmd, OAuthCallbackTimeout).</summary>
-		public Dictionary<string, object> GetAccessToken(Dictionary<string, object> inputs)
-		{
-			ResultRow settings = SessionSettings();
-			settings.Kl("useoauth1", Prop("OAuthVersion") == "2.0" ? "false" : "true");
-			settings.Kl("oauth_client_id", ClientId());
-			settings.Kl("oauth_client_secret", ClientSecret());
-			settings.Kl("companyid", Prop("CompanyId"));
-			settings.Kl("authmode", Convert.ToString(inputs.ContainsKey("AuthMode") ? inputs["AuthMode"] : null, CultureInfo.InvariantCulture));
-			string callback = inputs.ContainsKey("CallbackURL") && inputs["CallbackURL"] != null ? (string)inputs["CallbackURL"] : Prop("CallbackURL");
-			settings.Kl("callbackurl", callback);
-			settings.Kl("request_token_url", engine.Setting("OAuthRequestTokenUrl") ?? "https://oauth.intuit.com/oauth/v1/get_request_token");
-			settings.Kl("access_token_url", engine.Setting("OAuthAccessTokenUrl") ?? "https://oauth.intuit.com/oauth/v1/get_access_token");
-			settings.Kl("auth_url", engine.Setting("AuthUrl") ?? "https://appcenter.intuit.com/Connect/Begin");
-			settings.Kl("launch_browser_cmd", engine.Setting("OAuthLaunchBrowserCmd") ?? "");
-			settings.Kl("callback_timeout", engine.Setting("OAuthCallbackTimeout") ?? "");
-			settings.Kl("logfile", Prop("Logfile"));
-			RequestContext context = new RequestContext(settings);
-			engine.Log(1, "OAuth", "Authorizing through " + settings.GetValue("auth_url") + ", callback " + (string.IsNullOrEmpty(callback) ? "http://localhost:33333" : callback));
-			try { new AuthorizeCommand().Execute(context); }
-			catch (CacheException e) { throw new QuickBooksOnlineException(e.Message, e, "Authentication"); }
-			catch (OperationNotFoundException e) { throw new QuickBooksOnlineException(e.Message, e, "Authentication"); }
-
-			ResultRow output = context.Pushed.FirstOrDefault() ?? new ResultRow();
-			string token = output.GetValue("oauthaccesstoken"), secret = output.GetValue("oauthaccesstokensecret"), realm = output.GetValue("companyid");
-			if (string.IsNullOrEmpty(token) || string.IsNullOrEmpty(secret))
-				throw new QuickBooksOnlineException("The service gave no access token.", null, "Authentication");
-			// The rest of this connection's statements use the new token.
-			engine.SetConnectionProperty("OAuthAccessToken", token);
-			engine.SetConnectionProperty("OAuthAccessTokenSecret", secret);
-			if (!string.IsNullOrEmpty(realm)) engine.SetConnectionProperty("CompanyId", realm);
-			return new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase)
-			{
-				{ "OAuthAccessToken", token }, { "OAuthAccessTokenSecret", secret }, { "CompanyId", realm }
-			};
-		}
 	}
 
 	/// <summary>The context of the provider's operations: its settings (also its inputs), properties set while
 	/// it runs, a status, and the rows it pushes.</summary>
-	class RequestContext : IRequestContext
+	partial class RequestContext : IRequestContext
 	{
 		private readonly ResultRow settings;
 		private readonly ProviderParameter properties = new ProviderParameter();
@@ -227,11 +176,7 @@ namespace OAuthClient
 			if (status == "ERROR") throw new OperationNotFoundException("The operation failed" + (statusMessage.Length > 0 ? ": " + statusMessage : "."));
 		}
 
-		public void SetOutput(string name, string value)
-		{
-			if (name.EndsWith("#")) output.Add(name.Substring(0, name.Length - 1), value);
-			else output.Kl(name, value);
-		}
+		public void SetOutput(string name, string value) { output.SetProperty(name, value); }
 
 		public void Push() { Pushed.Add(output); output = new ResultRow(); }
 	}

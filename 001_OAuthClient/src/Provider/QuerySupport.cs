@@ -1,8 +1,8 @@
 // Types that QueryBuilder, ColumnInfoList and ColumnListBase call and that are missing from the
 // build, written from those callers with only the members they use: the operands QueryBuilder
-// reads a criterion into (ValueWriter, CriteriaOperand), the date reader of its value formatting
-// (KeyGenerator), the three members of ConnectionHelpers it calls (ConnectionHelpers.cs stays out
-// of the build, see OAuthClient.csproj), and small text, error and list helpers.
+// reads a criterion into (ValueWriter, CriteriaOperand) and their kind (ConnectionHelpers.ValueKind;
+// ConnectionHelpers.FindColumn, AppendValue and AppendExpressionList fill them), the date reader of
+// its value formatting (KeyGenerator), and small text, error and list helpers.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -21,75 +21,29 @@ namespace EvdeFen.Sql
 	/// <summary>Holds the conditions of name filters (ColumnListBase.Filter).</summary>
 	public static class SqlCollection
 	{
-		public enum Condition { EqualsTo, Contains, StartsWith, EndsWith }
+		/// <summary>The values are the filter modes of table name patterns: 1 a name, 2 name%, 3 %name, 4 %name%.</summary>
+		public enum Condition { EqualsTo = 1, StartsWith = 2, EndsWith = 3, Contains = 4 }
 	}
 }
 
 namespace OAuthClient
 {
-	/// <summary>The members of ConnectionHelpers that QueryBuilder calls, as ConnectionHelpers.cs has them
-	/// (FindColumn, AppendValue, AppendExpressionList), and the kind of an operand. ConnectionHelpers.cs
-	/// itself is out of the build; these go when it comes in (its ValueKind is OperandKind).</summary>
+	/// <summary>The kind of an operand, which ConnectionHelpers.AppendValue and AppendExpressionList write
+	/// and QueryBuilder reads.</summary>
 	internal partial class ConnectionHelpers
 	{
 		/// <summary>What a criterion's operand holds.</summary>
-		public enum OperandKind { Null, String, DateTime, Number, Boolean, List, Column, Parameter }
-
-		/// <summary>The column of that name, or null when there are no columns; an unknown name is an error.</summary>
-		public static ColumnInfo FindColumn(string columnName, ColumnInfoList columns)
-		{
-			ColumnInfo returnValue = null;
-			try
-			{
-				if (columns != null && !columns.IsEmpty()) returnValue = columns.GetColumnByName(columnName);
-			}
-			catch (Exception)
-			{
-				throw CacheErrors.CreateException("SQLParser", "Unrecognized column [{0}] in query for table [{1}].", new object[] { columnName, columns.GetTableNameAt(0) });
-			}
-			return returnValue;
-		}
-
-		/// <summary>Writes a value's text and kind.</summary>
-		public static ValueWriter AppendValue(SqlValueExpression expression, ValueWriter writer)
-		{
-			SqlValue val = expression.Evaluate();
-			if (val.GetValueType() == SqlValueType.STRING) writer.SetValueType(OperandKind.String);
-			if (val.GetValueType() == SqlValueType.DATETIME) writer.SetValueType(OperandKind.DateTime);
-			else if (val.GetValueType() == SqlValueType.NUMBER) writer.SetValueType(OperandKind.Number);
-			else if (val.GetValueType() == SqlValueType.BOOLEAN) writer.SetValueType(OperandKind.Boolean);
-			writer.SetValue(val.GetValueAsString((string)null));
-			if (val.GetValueType() == SqlValueType.NULL)
-			{
-				writer.SetValueType(OperandKind.Null);
-				writer.SetValue(null);
-			}
-			return writer;
-		}
-
-		/// <summary>Writes the texts of a list's values; values that cannot be evaluated are left out.</summary>
-		public static ValueWriter AppendExpressionList(SqlExpressionList list, ValueWriter writer)
-		{
-			ParameterList<string> strings = new ParameterList<string>();
-			foreach (SqlExpression expr in list.GetExprList())
-			{
-				try { strings.Add(expr.Evaluate().GetValueAsString("")); }
-				catch (Exception) { }
-			}
-			writer.SetValues(strings);
-			writer.SetValueType(OperandKind.List);
-			return writer;
-		}
+		public enum ValueKind { Null, String, DateTime, Number, Boolean, List, Column, Parameter }
 	}
 
 	/// <summary>Receives an operand's kind, text and, for a list, its values.</summary>
 	class ValueWriter
 	{
-		public ConnectionHelpers.OperandKind Kind;
+		public ConnectionHelpers.ValueKind Kind;
 		public string Text;
 		public ParameterList<string> Values;
 
-		public void SetValueType(ConnectionHelpers.OperandKind kind) { Kind = kind; }
+		public void SetValueType(ConnectionHelpers.ValueKind kind) { Kind = kind; }
 		public void SetValue(string text) { Text = text; }
 		public void SetValues(ParameterList<string> values) { Values = values; }
 	}
@@ -107,7 +61,7 @@ namespace OAuthClient
 		private readonly DateTime value;
 		private readonly bool hasTime;
 
-		private KeyGenerator(DateTime value, bool hasTime) { this.value = value; this.hasTime = hasTime; }
+		protected KeyGenerator(DateTime value, bool hasTime) { this.value = value; this.hasTime = hasTime; }
 
 		/// <param name="utc">A time without a zone is UTC (else local time).</param>
 		/// <param name="lenient">Besides the ISO forms, accept the provider's and the caller's culture's forms
@@ -130,22 +84,6 @@ namespace OAuthClient
 		public string Format(string pattern) { return value.ToString(pattern, CultureInfo.InvariantCulture); }
 	}
 
-	/// <summary>The date formatters of the operations' base that QueryBuilder's INSERT and UPDATE part calls.
-	/// OperationBase.cs is out of the build with the script runtime; these two go when it comes in.</summary>
-	class OperationBase
-	{
-		protected internal static string FormatDate(string value)
-		{
-			return string.IsNullOrEmpty(value) ? "" : KeyGenerator.Parse(value, false, true).Format("yyyy-MM-dd");
-		}
-
-		protected internal static string FormatDateTime(string value)
-		{
-			// Pattern with zzz appends the UTC offset, e.g. "+05:00".
-			return string.IsNullOrEmpty(value) ? "" : KeyGenerator.Parse(value, false, true).Format("yyyy-MM-dd'T'HH:mm:sszzz");
-		}
-	}
-
 	/// <summary>Errors of the service operations.</summary>
 	static class SettingsLookup
 	{
@@ -155,8 +93,10 @@ namespace OAuthClient
 		}
 	}
 
-	static class ExceptionMessage
+	partial class ExceptionMessage : Exception
 	{
+		public ExceptionMessage(string message) : base(message) { }
+
 		public static string I(Exception e) { return e.Message; }
 	}
 
@@ -167,7 +107,7 @@ namespace OAuthClient
 		public string Name { get; private set; }
 	}
 
-	static class ColumnInfoFactory
+	static partial class ColumnInfoFactory
 	{
 		/// <summary>The pseudo columns of a table: its definition's columns marked IsPseudoColumn.</summary>
 		public static ParameterList<PseudoColumnInfo> X(string catalog, string tableName)
@@ -230,15 +170,7 @@ namespace OAuthClient
 		public static void Set(this ResultRow row, string name, string value) { row.Kl(name, value); }
 
 		/// <summary>Sets the value at a position of a setting with several values (property#0, property#1...).</summary>
-		public static void SetIndexed(this ResultRow row, string name, string value, int index)
-		{
-			List<string> values = new List<string>();
-			for (int i = 0; i < row.GetCount(name); i++) values.Add(row.GetValueAt(name, i));
-			while (values.Count <= index) values.Add(null);
-			values[index] = value;
-			row.Kl(name, values[0]);
-			for (int i = 1; i < values.Count; i++) row.Add(name, values[i]);
-		}
+		public static void SetIndexed(this ResultRow row, string name, string value, int index) { row.SetIndexedProperty(name, value, index); }
 
 		/// <summary>A value of the operation: a property set while it runs, else its setting of that name.</summary>
 		public static string GetString(this IRequestContext context, string name)

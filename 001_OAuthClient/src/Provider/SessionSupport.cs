@@ -105,7 +105,7 @@ namespace OAuthClient
 	}
 
 	/// <summary>A list of strings or entries: X() the count, k(i) the item at i, H(value, i) sets it.</summary>
-	class StringList : ArrayList
+	partial class StringList : ArrayList
 	{
 		public int X() { return Count; }
 		public object k(int index) { return this[index]; }
@@ -115,7 +115,7 @@ namespace OAuthClient
 	/// <summary>A list called through several naming layers: Count()/Size()/GetCount() the count, Get/GetAt/ItemAt
 	/// the item at an index, Last() the last item; InsertAt(index, item) and Insert(item, index) insert,
 	/// Remove(index) removes at an index.</summary>
-	class NodeList<T> : List<T>
+	partial class NodeList<T> : List<T>
 	{
 		public int GetCount() { return base.Count; }
 		public new int Count() { return base.Count; }
@@ -158,7 +158,7 @@ namespace OAuthClient
 		public KeyIterator B() { return GetKeys(); }
 	}
 
-	class CacheDictionary<K, V>
+	partial class CacheDictionary<K, V>
 	{
 		private readonly Dictionary<K, V> values = new Dictionary<K, V>();
 		public void Put(K key, V value) { values[key] = value; }
@@ -171,7 +171,7 @@ namespace OAuthClient
 	}
 
 	/// <summary>Settings of a request by name (case-insensitive); a name may hold several values.</summary>
-	class ResultRow
+	partial class ResultRow
 	{
 		private readonly Dictionary<string, List<string>> values = new Dictionary<string, List<string>>(StringComparer.OrdinalIgnoreCase);
 
@@ -343,14 +343,14 @@ namespace OAuthClient
 		public static bool AreEqual(string a, string b) { return string.Equals(a, b, StringComparison.OrdinalIgnoreCase); }
 	}
 
-	static class Timer2
+	static partial class Timer2
 	{
 		public static void W(byte[] source, int sourceIndex, byte[] target, int targetIndex, int length) { Array.Copy(source, sourceIndex, target, targetIndex, length); }
 	}
 
 	// ---- files and logging
 
-	class FileHelper
+	partial class FileHelper
 	{
 		private readonly string path;
 		public FileHelper(string path) { this.path = path; }
@@ -365,7 +365,7 @@ namespace OAuthClient
 	}
 
 	/// <summary>Appends timestamped lines to a log file, one writer per file.</summary>
-	class LogWriter
+	partial class LogWriter
 	{
 		private static readonly Dictionary<string, LogWriter> writers = new Dictionary<string, LogWriter>(StringComparer.OrdinalIgnoreCase);
 		private readonly string path;
@@ -383,7 +383,7 @@ namespace OAuthClient
 
 		public void Write(int level, string text)
 		{
-			lock (this) File.AppendAllText(path, DateTime.Now.ToString("s", CultureInfo.InvariantCulture) + " [" + level + "] " + text + Environment.NewLine);
+			Emit(level, DateTime.Now.ToString("s", CultureInfo.InvariantCulture) + " [" + level + "] " + text);
 		}
 		public void Log(int level, string text) { Write(level, text); }
 		public void WriteFormat(int level, string format, string[] args) { Write(level, string.Format(CultureInfo.InvariantCulture, format, args)); }

@@ -25,6 +25,7 @@ namespace OAuthClient
 		/// <summary>The values as an array; the element type is T's.</summary>
 		public T[] y(Type elementType) { return ToArray(); }
 		public ItemEnumerator<T> GetItems() { return new ItemEnumerator<T>(this); }
+		public ItemEnumerator<T> GetItemEnumerator() { return GetItems(); }
 		public ItemEnumerator<T> G() { return GetItems(); }
 	}
 
@@ -41,17 +42,15 @@ namespace OAuthClient
 
 namespace EvdeFen.Sql
 {
-	public enum DataAccessOptions { Default, EnhancedQuery }
-
 	public enum StatementType { SELECT, EXEC, INSERT, UPDATE, UPSERT }
 
 	/// <summary>Provider-wide options keyed by DbOptions, as set by OnlineOperations.</summary>
-	public class DbOption
+	public partial class DbOption
 	{
 		internal readonly Dictionary<DbOptions, object> Values = new Dictionary<DbOptions, object>();
 	}
 
-	public class DbOptionBuilder
+	public partial class DbOptionBuilder
 	{
 		private readonly DbOption option = new DbOption();
 
@@ -71,7 +70,7 @@ namespace EvdeFen.Sql
 	/// <summary>A column of a table or of a result: its name, types, flags and the extra information of its
 	/// definition (path in the entity, and the "other:*" entries QueryBuilder reads: selectname, filtername,
 	/// whereclause, orderby, countrycode).</summary>
-	public class ColumnInfo
+	public partial class ColumnInfo
 	{
 		private readonly Dictionary<string, string> extra = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
 		private readonly string name;
@@ -116,7 +115,7 @@ namespace EvdeFen.Sql
 		public void SetExtraInfo(string key, string value) { extra[key] = value; }
 		public string[] ListExtraInfoNames() { return new List<string>(extra.Keys).ToArray(); }
 	}
-	public class TableInfo
+	public partial class TableInfo
 	{
 		public TableInfo(string name, string entity, string description) { Name = name; Entity = entity; Description = description; Columns = new List<ColumnInfo>(); }
 		public string Name { get; private set; }
@@ -130,7 +129,7 @@ namespace EvdeFen.Sql
 		public string GetName() { return Name; }
 	}
 
-	public class SpParameterInfo
+	public partial class SpParameterInfo
 	{
 		public SpParameterInfo(string name, bool isOutput) { Name = name; IsOutput = isOutput; DataType = typeof(string); }
 		public string Name { get; private set; }
@@ -142,7 +141,7 @@ namespace EvdeFen.Sql
 		public string ServiceName { get; set; }
 	}
 
-	public class SpInfo
+	public partial class SpInfo
 	{
 		public SpInfo(string name, string operation, string description) { Name = name; Operation = operation; Description = description; Parameters = new List<SpParameterInfo>(); }
 		public string Name { get; private set; }
@@ -153,14 +152,14 @@ namespace EvdeFen.Sql
 		public List<SpParameterInfo> Parameters { get; private set; }
 	}
 
-	public class SchemaInfo
+	public partial class SchemaInfo
 	{
 		public SchemaInfo(string catalog, string schema) { Catalog = catalog; Schema = schema; }
 		public string Catalog { get; private set; }
 		public string Schema { get; private set; }
 	}
 
-	public class IndexInfo
+	public partial class IndexInfo
 	{
 		public IndexInfo(string table, string column, bool primaryKey) { Table = table; Column = column; PrimaryKey = primaryKey; }
 		public string Table { get; private set; }
@@ -169,12 +168,14 @@ namespace EvdeFen.Sql
 	}
 
 	/// <summary>A command's parameters by name (without the leading @).</summary>
-	public class QueryParameterCollection
+	public partial class QueryParameterCollection
 	{
 		private readonly Dictionary<string, object> values = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
+		/// <summary>The names in the order they were first added.</summary>
+		private readonly List<string> order = new List<string>();
 
 		public static string Normalize(string name) { return (name ?? "").TrimStart('@', ':', '?'); }
-		public void Add(string name, object value) { values[Normalize(name)] = value; }
+		public void Add(string name, object value) { string key = Normalize(name); if (!values.ContainsKey(key)) order.Add(key); values[key] = value; }
 		public bool TryGet(string name, out object value) { return values.TryGetValue(Normalize(name), out value); }
 		public int Count { get { return values.Count; } }
 	}
@@ -188,7 +189,7 @@ namespace EvdeFen.Sql
 	}
 
 	/// <summary>A literal value of a statement, or a parameter's value.</summary>
-	public class SqlValue
+	public partial class SqlValue
 	{
 		public SqlValue(object value) { Value = value is DBNull ? null : value; }
 		public object Value { get; private set; }
@@ -251,12 +252,11 @@ namespace EvdeFen.Sql
 	}
 
 	/// <summary>A column of a select list or a column reference in a condition.</summary>
-	public abstract class SqlColumn : SqlExpression
+	public abstract partial class SqlColumn : SqlExpression
 	{
 		private readonly string name;
 		protected SqlColumn(string name) { this.name = name; }
 		public string GetColumnName() { return name; }
-		/// <summary>Statements give columns no aliases, so a column's alias is its name.</summary>
 		/// <summary>The value assigned to the column by an INSERT or UPDATE; the parser reads neither, so null.</summary>
 		public SqlExpression GetValueExpr() { return null; }
 	}
@@ -281,7 +281,7 @@ namespace EvdeFen.Sql
 		public List<SqlExpression> GetParameters() { return parameters; }
 	}
 
-	public class SqlTable
+	public partial class SqlTable
 	{
 		public SqlTable(string name) { Name = name; }
 		public string Name { get; private set; }
@@ -332,10 +332,10 @@ namespace EvdeFen.Sql
 	}
 
 	/// <summary>A statement: its kind, table, columns and the parameters it names.</summary>
-	public class SqlStatement
+	public partial class SqlStatement
 	{
 		private readonly List<SqlColumn> columns = new List<SqlColumn>();
-		private readonly List<SqlValueExpression> parameterList = new List<SqlValueExpression>();
+		private readonly SqlCollection<SqlValueExpression> parameterList = new SqlCollection<SqlValueExpression>();
 
 		public StatementType Type { get; set; }
 		public SqlTable Table { get; set; }
@@ -343,7 +343,7 @@ namespace EvdeFen.Sql
 		public List<KeyValuePair<string, SqlExpression>> Arguments = new List<KeyValuePair<string, SqlExpression>>();
 
 		public List<SqlColumn> GetColumns() { return columns; }
-		public List<SqlValueExpression> GetParameterList() { return parameterList; }
+		public SqlCollection<SqlValueExpression> GetParameterList() { return parameterList; }
 
 		/// <summary>Binds each parameter of the statement to the command's value of that name.</summary>
 		public void BindParameters(QueryParameterCollection parameters)
@@ -357,7 +357,7 @@ namespace EvdeFen.Sql
 	}
 
 	/// <summary>A SELECT: select list, table, WHERE criteria and ORDER BY.</summary>
-	public class SqlQueryStatement : SqlStatement
+	public partial class SqlQueryStatement : SqlStatement
 	{
 		private readonly List<SqlOrderSpec> orderBy = new List<SqlOrderSpec>();
 		public SqlConditionNode Criteria { get; set; }
@@ -371,6 +371,8 @@ namespace EvdeFen.Sql
 		private readonly List<string> tokens = new List<string>();
 		private int pos;
 		private readonly SqlStatement statement;
+		/// <summary>The text is a bare procedure name (CommandType.StoredProcedure): a call whose parameters bind by position.</summary>
+		private readonly bool callable;
 
 		/// <param name="storedProcedure">The text is a bare procedure name, as with CommandType.StoredProcedure.</param>
 		public SqlParser(string text, bool storedProcedure)
@@ -381,6 +383,7 @@ namespace EvdeFen.Sql
 			if (storedProcedure && !startsExec)
 			{
 				statement = new SqlStatement { Type = StatementType.EXEC, Table = new SqlTable(Unquote(original.Trim().TrimEnd(';'))) };
+				callable = true;
 				return;
 			}
 			statement = startsExec ? ParseExec() : ParseSelect();
@@ -392,6 +395,10 @@ namespace EvdeFen.Sql
 		/// <summary>The SELECT statement, or null for an EXEC.</summary>
 		public SqlQueryStatement GetSelect() { return statement as SqlQueryStatement; }
 		/// <summary>The EXEC statement, or null for a SELECT.</summary>
+		public SqlStatement GetExec() { return statement.Type == StatementType.EXEC ? statement : null; }
+		/// <summary>The statement of a bare procedure name (CommandType.StoredProcedure), whose parameters bind by
+		/// position; null for a statement's text.</summary>
+		public SqlStatement GetCallable() { return callable ? statement : null; }
 		public StatementType GetStatementType() { return statement.Type; }
 		public string GetOriginal() { return original; }
 		public bool IsStoredProcedure() { return statement.Type == StatementType.EXEC; }

@@ -557,7 +557,7 @@ namespace OAuthClient {
 									columnName = ConvertName(columnName);
 								}
 								// When rebuilt, the index name is set to the column name.
-								IndexInfo i = new IndexInfo(catalogName2, schemaName2, tableName2, columnName, columnName, ii.GetIsprimary(), ii.GetIsUnique(), ii.GetType(), ii.GetExtraInfo(""), ii.GetOrdinal(), null);
+								IndexInfo i = new IndexInfo(catalogName2, schemaName2, tableName2, columnName, columnName, ii.GetIsprimary(), ii.GetIsUnique(), ii.GetType(), ii.GetSortOrder(), ii.GetOrdinal(), null);
 								currentCopy.Add(i);
 							}
 

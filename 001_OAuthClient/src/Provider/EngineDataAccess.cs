@@ -1,0 +1,277 @@
+// The data access the generic engine hands out (BaseDataConnection.CreateDataAccess through
+// OnlineOperations.CreateDataAccess) and the types around it that the engine calls: the metadata
+// cache layer (CachingDataAccess), the default query evaluation, the connection's function registry,
+// the connection's statement-factory type (ConnectionInfo, CacheCommandFactory), the property
+// handler that ConnectionPropertyAccessor implements, and the base of ConnectionProxy (IDataAccessor).
+// The part's own chain (BaseDataAccess, ConnectionProxy, SqlStatementDataAccess, RetryDataAccess,
+// LoggingDataAccess) is not in the build; its end here is the provider's engine (ProviderEngine).
+using System;
+using System.Collections.Generic;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using System.Runtime.CompilerServices;
+using EvdeFen.Sql;
+
+namespace OAuthClient
+{
+	/// <summary>The data-access chain of a connection.</summary>
+	static partial class OnlineOperations
+	{
+		/// <summary>A new data access for the options: the type the driver asks for (option.DataAccessType), else
+		/// the provider's engine. The cache database's access is BaseDataConnection's own (Db2DataAccess).</summary>
+		public static IDataAccess CreateDataAccess(DataAccessOptions option)
+		{
+			if (option != null && option.DataAccessType != null) return (IDataAccess)Activator.CreateInstance(option.DataAccessType);
+			return new EngineDataAccess();
+		}
+	}
+
+	/// <summary>The end of the data-access chain: the provider's engine (ProviderEngine) with the connection's
+	/// properties, read when it is first needed after SetConnection; metadata comes from the definitions,
+	/// statements run against the service (QboClient).</summary>
+	class EngineDataAccess : ProxyIDataAccess
+	{
+		private IDataConnection connection;
+		private ProviderEngine engine;
+
+		public EngineDataAccess() : base(null) { }
+
+		public override void SetConnection(IDataConnection value)
+		{
+			Disconnect();
+			connection = value;
+		}
+
+		/// <summary>The engine, loaded with the connection's string properties. A log file that names a log sink
+		/// (SINKEVENT://) is no file for the engine, which writes its log file itself; it is left out.</summary>
+		private ProviderEngine Engine()
+		{
+			if (engine == null)
+			{
+				ProviderEngine loaded = new ProviderEngine();
+				if (connection != null)
+					foreach (string name in connection.ListConnectionPropertyNames())
+					{
+						string value = connection.GetConnectionProperty(name);
+						if (value != null && !(StringHelper.sN(name, "logfile") && value.StartsWith("SINKEVENT://", StringComparison.OrdinalIgnoreCase)))
+							loaded.SetConnectionProperty(name, value);
+					}
+				engine = loaded;
+			}
+			return engine;
+		}
+
+		public override DbOption GetDbOption() { return OnlineOperations.OptionBuilder.Build(); }
+		public override void Connect() { if (!Engine().IsConnected()) Engine().Connect(); }
+		public override void Disconnect() { if (engine != null) engine.Disconnect(); engine = null; }
+		public override void TestConnection() { Engine().TestConnection(); }
+		public override void BeginTransaction() { Engine().TransBegin(GetIsolationLevel()); }
+		public override void CommitTransaction() { Engine().TransCommit(); }
+		public override void RollbackTransaction() { Engine().TransRollback(); }
+
+		public override string[] GetCatalogs() { return new[] { connection == null ? Engine().GetCatalogName() : connection.GetCatalogName() }; }
+		public override SchemaInfo[] GetSchemas(string catalog) { return new[] { new SchemaInfo(catalog ?? GetCatalogs()[0], connection == null ? Engine().GetSchemaName() : connection.GetSchemaName()) }; }
+		public override TableInfo[] GetTables(string catalog, string schema) { return Engine().GetTables(catalog, schema); }
+		public override TableInfo[] GetViews(string catalog, string schema) { return Engine().GetViews(catalog, schema); }
+		public override ColumnInfo[] GetColumns(string catalog, string schema, string table) { return Engine().GetColumns(catalog, schema, table); }
+		public override SpInfo[] GetProcedures(string catalog, string schema) { return Engine().GetProcedures(catalog, schema); }
+		public override SpParameterInfo[] GetProcedureParameters(string catalog, string schema, string procedure) { return Engine().GetProcedureParameters(catalog, schema, procedure); }
+
+		public override IResultSet ExecuteQuery(SQLQuery sqlQuery, QueryParameterCollection commandParameters, int behavior)
+		{
+			ProviderEngine e = Engine();
+			return e.Execute(sqlQuery, commandParameters ?? new QueryParameterCollection(), e.GetClientConnectionTimeout());
+		}
+	}
+
+	/// <summary>Keeps the metadata answers of the next data access for the connection (catalogs, schemas, tables,
+	/// views, columns, indexes, procedures and their parameters), as long as the connection lives and its cache-key
+	/// properties stay the same.</summary>
+	class CachingDataAccess : ProxyIDataAccess
+	{
+		private static readonly ConditionalWeakTable<BaseDataConnection, Dictionary<string, object>> caches = new ConditionalWeakTable<BaseDataConnection, Dictionary<string, object>>();
+		private readonly BaseDataConnection connection;
+
+		public CachingDataAccess(BaseDataConnection connection, IDataAccess next) : base(next)
+		{
+			this.connection = connection;
+		}
+
+		private T Cached<T>(string what, Func<T> fetch, params string[] args) where T : class
+		{
+			Dictionary<string, object> cache = caches.GetValue(connection, c => new Dictionary<string, object>());
+			string key = connection.GetConnectionString(true) + "\n" + what + "\n" + string.Join("\n", args.Select(a => a == null ? "\u0001" : a.ToLowerInvariant()));
+			lock (cache)
+			{
+				object found;
+				if (cache.TryGetValue(key, out found)) return (T)found;
+			}
+			T value = fetch();
+			if (value != null) lock (cache) cache[key] = value;
+			return value;
+		}
+
+		public override string[] GetCatalogs() { return Cached("catalogs", () => base.GetCatalogs()); }
+		public override SchemaInfo[] GetSchemas(string catalog) { return Cached("schemas", () => base.GetSchemas(catalog), catalog); }
+		public override TableInfo[] GetTables(string catalog, string schema) { return Cached("tables", () => base.GetTables(catalog, schema), catalog, schema); }
+		public override TableInfo[] GetViews(string catalog, string schema) { return Cached("views", () => base.GetViews(catalog, schema), catalog, schema); }
+		public override ColumnInfo[] GetColumns(string catalog, string schema, string table) { return Cached("columns", () => base.GetColumns(catalog, schema, table), catalog, schema, table); }
+		public override IndexInfo[] GetIndexes(string catalog, string schema, string table) { return Cached("indexes", () => base.GetIndexes(catalog, schema, table), catalog, schema, table); }
+		public override SpInfo[] GetProcedures(string catalog, string schema) { return Cached("procedures", () => base.GetProcedures(catalog, schema), catalog, schema); }
+		public override SpParameterInfo[] GetProcedureParameters(string catalog, string schema, string procedure) { return Cached("parameters", () => base.GetProcedureParameters(catalog, schema, procedure), catalog, schema, procedure); }
+	}
+
+	/// <summary>The evaluation used when the options name none: the data source runs every query whole.</summary>
+	class DefaultQueryEvaluation : IQueryEvaluation
+	{
+		private IDataConnection connection;
+
+		public IQueryEvaluationResult CanExecute(SQLQuery query) { return new PartialQueryResult(ResultInfo.Complete, query); }
+		public IDataConnection GetConnection() { return connection; }
+		public void SetConnection(IDataConnection value) { connection = value; }
+	}
+
+	/// <summary>The answer of a query evaluation: how much of the query the source runs, the query it runs, and the
+	/// parts it cannot run.</summary>
+	class PartialQueryResult : IQueryEvaluationResult
+	{
+		private readonly ResultInfo info;
+		private readonly SQLQuery query;
+		private readonly ParameterList<object> unsupported = new ParameterList<object>();
+
+		public PartialQueryResult(ResultInfo info) : this(info, null) { }
+		public PartialQueryResult(ResultInfo info, SQLQuery query) { this.info = info; this.query = query; }
+
+		public ResultInfo GetResultInfo() { return info; }
+		public SQLQuery GetExecutableQuery() { return query; }
+		public ParameterList<object> GetUnsupportedElements() { return unsupported; }
+	}
+
+	/// <summary>The functions of a connection: those registered on it (M), then those registered for the process
+	/// (SQLiteFunction, as QuickBooksOnlineConnection registers them). Once the connection is open, registering
+	/// needs AllowCustomFunctions (H).</summary>
+	class FunctionRegistry : IFunctionResolver
+	{
+		private readonly Dictionary<string, IFunction> functions = new Dictionary<string, IFunction>(StringComparer.OrdinalIgnoreCase);
+		private bool allowCustom = true;
+
+		/// <summary>Whether functions may be registered.</summary>
+		public void H(bool allow) { allowCustom = allow; }
+
+		public void M(IFunction function)
+		{
+			if (function == null) throw new ArgumentNullException("function");
+			if (!allowCustom) throw new CacheException("ConnectionException", "Custom functions are not allowed on this connection: set AllowCustomFunctions to register " + function.GetName() + ".");
+			lock (functions) functions[function.GetName()] = function;
+		}
+
+		public IFunction GetRegisteredFunction(string name)
+		{
+			IFunction f;
+			lock (functions) return name != null && functions.TryGetValue(name, out f) ? f : null;
+		}
+
+		public IFunction ResolveFunction(string name)
+		{
+			IFunction f = GetRegisteredFunction(name);
+			if (f == null && name != null) lock (SQLiteFunction.Functions) SQLiteFunction.Functions.TryGetValue(name, out f);
+			return f;
+		}
+
+		public void Register(IFunction function) { M(function); }
+
+		public bool IsServerSideFunction(string tableName, string functionName)
+		{
+			IFunction f = ResolveFunction(functionName);
+			return f != null && f.IsEvaluatedOnServer();
+		}
+	}
+
+	/// <summary>The statement factory of a connection (BaseDataConnection.BuildConnectionInfo). Its one member in
+	/// the part, l(connection, commandType, sql), makes a DataStatementBase, which is not in this build.</summary>
+	abstract class ConnectionInfo
+	{
+	}
+
+	/// <summary>The statement factory of a pooled connection (see ConnectionInfo).</summary>
+	class CacheCommandFactory : ConnectionInfo
+	{
+	}
+
+	/// <summary>Reads and writes a connection's properties for a script (ConnectionPropertyAccessor): a property's
+	/// value, setting one, the names, and the name of the item the properties appear as.</summary>
+	interface ConnectionPropertyHandler
+	{
+		string ReadProperty(string name);
+		string WriteProperty(string name, string value);
+		string[] ListPropertyNames();
+		string GetConnectionMarker();
+	}
+
+	/// <summary>The names DynamicItem calls a property handler by.</summary>
+	static class ConnectionPropertyHandlerNames
+	{
+		public static string iR(this ConnectionPropertyHandler handler, string name) { return handler.ReadProperty(name); }
+		public static string hx(this ConnectionPropertyHandler handler, string name, string value) { return handler.WriteProperty(name, value); }
+		public static string[] hZ(this ConnectionPropertyHandler handler) { return handler.ListPropertyNames(); }
+		public static string iA(this ConnectionPropertyHandler handler) { return handler.GetConnectionMarker(); }
+	}
+
+	/// <summary>The base of ConnectionProxy (ConnectionProxy.cs, not in this build): a layer of the data-access chain
+	/// over the next one that knows its connection (W), and reads a script's description (y). The provider has no
+	/// script runner; its table and procedure definitions (Definitions) take the scripts' place.</summary>
+	abstract class IDataAccessor : ProxyIDataAccess
+	{
+		protected internal BaseDataConnection W;
+
+		public IDataAccessor(IDataAccess next) : base(next) { }
+
+		public override void SetConnection(IDataConnection connection)
+		{
+			W = connection as BaseDataConnection;
+			base.SetConnection(connection);
+		}
+
+		/// <summary>The description of a table's script (a .rsd, when table) or of a procedure's (a .rsb): a row per
+		/// column or parameter (info:name, info:datatype, info:iskey, info:isreadonly, info:isnullable for a column;
+		/// info:name, info:datatype, info:direction, info:required, info:default for a parameter). A script that no
+		/// definition describes is an error.</summary>
+		public ParameterList<ResultRow> y(string script, bool table)
+		{
+			string name = Path.GetFileNameWithoutExtension(script ?? "");
+			ParameterList<ResultRow> rows = new ParameterList<ResultRow>();
+			if (table)
+			{
+				TableInfo t = Definitions.FindTable(name, W == null ? null : W.GetConnectionProperty("Location"));
+				if (t == null) throw new CacheException("rsb:script", "The script " + script + " does not exist.");
+				foreach (ColumnInfo c in t.Columns)
+				{
+					ResultRow row = new ResultRow();
+					row.Kl("info:name", c.GetColumnName());
+					row.Kl("info:datatype", c.GetDataTypeName());
+					row.Kl("info:iskey", c.GetIsKey() ? "true" : "false");
+					row.Kl("info:isreadonly", c.GetIsReadonly() ? "true" : "false");
+					row.Kl("info:isnullable", c.GetIsNullable() ? "true" : "false");
+					rows.Add(row);
+				}
+			}
+			else
+			{
+				SpInfo p = Definitions.FindProcedure(name);
+				if (p == null) throw new CacheException("rsb:script", "The script " + script + " does not exist.");
+				foreach (SpParameterInfo a in p.Parameters)
+				{
+					ResultRow row = new ResultRow();
+					row.Kl("info:name", a.Name);
+					row.Kl("info:datatype", a.DataType.Name.ToLowerInvariant());
+					row.Kl("info:direction", a.IsOutput ? "output" : "input");
+					row.Kl("info:required", a.Required ? "true" : "false");
+					if (a.DefaultValue != null) row.Kl("info:default", a.DefaultValue);
+					rows.Add(row);
+				}
+			}
+			return rows;
+		}
+	}
+}
