@@ -12,7 +12,7 @@ namespace OAuthClient
 	/// Column metadata list; names are matched by column name, and the By-name accessors throw when
 	/// the name is missing.
 	/// </summary>
-	class ColumnInfoList : ColumnListBase<ColumnInfo>
+	partial class ColumnInfoList : ColumnListBase<ColumnInfo>
 	{
 		public ColumnInfoList(ColumnInfo[] cols) : base(cols)
 		{

@@ -9,7 +9,7 @@ namespace OAuthClient
     /// Test the connection. We try to get some values from the CompanyInfo entity.
     /// </summary>
     /// <param name="a"></param>
-    public void TestConnection(IRequestContext a)
+    public void Execute(IRequestContext a)
     {
       // Output values double as script inputs, so the OAuth settings and error paths are written
       // there before the call.

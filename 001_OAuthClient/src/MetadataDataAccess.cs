@@ -6,7 +6,7 @@ namespace OAuthClient
   /// <summary>
   /// Serves the system metadata tables (sys_*) of a connection.
   /// </summary>
-  internal class MetadataDataAccess : EvdeFen.Sql.ProxyIDataAccess, EvdeFen.Sql.IQueryEvaluation
+  internal partial class MetadataDataAccess : EvdeFen.Sql.ProxyIDataAccess, EvdeFen.Sql.IQueryEvaluation
   {
     private static ParameterList<ResultRow> sqlInfoRows;
     private static ParameterList<ResultRow> optionRows;

@@ -26,7 +26,7 @@ namespace OAuthClient {
 			// All inputs are copied before the OAuth settings are applied, so connection settings
 			// can overwrite inputs that share their names.
 			StringHelper.CopyValues(request.GetInput(), ContextValues, false);
-			OAuthConnectionBuilder.ApplyOAuthSettings(ContextValues, (BaseDataConnection)request.GetInput("connection"));			
+			OAuthConnectionBuilder.ApplyOAuthSettings(ContextValues, (BaseDataConnection)request.GetObject("connection"));			
 			// Outputs are cleared so the procedure returns only its own results.
 			this.Outputs.Clear();	
 			((IRequestHandler)(object)RequestValues).Execute(OperationBase.Operations.Create(operationName), ContextValues);

@@ -46,7 +46,7 @@ namespace OAuthClient
 		/// </summary>
 		private int mappedCount = 1;
 		private ParameterCollection cParams = new ParameterCollection();
-		private LookupTable<string, ColumnInfoList> schemaCache = new LookupTable<string, ColumnInfoList>();
+		private CacheDictionary<string, ColumnInfoList> schemaCache = new CacheDictionary<string, ColumnInfoList>();
 
 		#endregion
 

@@ -5,7 +5,7 @@ using System.Security;
 namespace OAuthClient {
   // A resource for executing and generating schema of a report
   internal class ReportSchemaBuilder : OperationBase, IOperation {
-    public void R(IRequestContext pTable) {
+    public void Execute(IRequestContext pTable) {
       pProperties = pTable.ng();
       pResource = pTable;
       StringHelper.a(pProperties, FaultPaths.ErrorMessagePaths, FaultPaths.ErrorCodePaths);
@@ -171,7 +171,7 @@ namespace OAuthClient {
 
       // create the new schema file
       SchemaXmlBuilder schema = new SchemaXmlBuilder();
-      schema.cV("");
+      schema.cV("<rsb:script xmlns:rsb=\"urn:schemas-report-script\" xmlns:xs=\"http://www.w3.org/2001/XMLSchema\">\r\n");
 
       // create the info section
       schema.cV("  <rsb:info title=\"" + SecurityElement.Escape(reportName) + "\" description=\"" + SecurityElement.Escape(reportDescription) + ".\">\r\n");

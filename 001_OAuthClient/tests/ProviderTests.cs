@@ -106,8 +106,12 @@ namespace OAuthClient.Tests
 		[Fact]
 		public void ReadsTheTransactionListReportByItsColumnTitles()
 		{
+			// The report table's schema goes to the connection's Location, a folder the program names with a
+			// trailing backslash.
+			string location = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"));
+			Directory.CreateDirectory(location);
 			DataTable report = new DataTable();
-			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(ConnectionString("qyprdStandInAccessToken01")))
+			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(ConnectionString("qyprdStandInAccessToken01") + ";Location=\"" + location + "\\\""))
 			{
 				QuickBooksOnlineCommand create = new QuickBooksOnlineCommand("CreateTransactionListReport", connection) { CommandType = CommandType.StoredProcedure };
 				create.Parameters.Add(new QuickBooksOnlineParameter("@ReportName", "TransactionListReport"));
@@ -119,6 +123,8 @@ namespace OAuthClient.Tests
 					adapter.Fill(report);
 			}
 
+			Assert.True(File.Exists(Path.Combine(location, "TransactionListReport.rsd")));
+			Directory.Delete(location, true);
 			Assert.Equal(new[] { "Date", "Transaction_Type", "Num", "Posting", "Name", "Memo_Description", "Account", "Amount" }, report.Columns.Cast<DataColumn>().Select(c => c.ColumnName).ToArray());
 			// A card purchase has no number: its empty value reads as "" and the columns after it keep their places.
 			DataRow lunch = report.Rows.Cast<DataRow>().Single(r => (string)r["Name"] == "Corner Cafe");

@@ -1,5 +1,6 @@
 // Reads the table and procedure definitions: the files under Definitions/ (embedded in the
-// assembly), and the report tables that CreateTransactionListReport writes to Location.
+// assembly), and the report tables whose schemas (ReportName.rsd) ReportSchemaBuilder writes to the
+// connection's location when a report procedure (CreateTransactionListReport) runs.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -14,11 +15,11 @@ namespace OAuthClient
 	static class Definitions
 	{
 		private static List<XmlElement> builtIn;
-		private static readonly Dictionary<string, XmlDocument> memoryReports = new Dictionary<string, XmlDocument>(StringComparer.OrdinalIgnoreCase);
+		private static readonly object sync = new object();
 
 		private static List<XmlElement> BuiltIn()
 		{
-			lock (memoryReports)
+			lock (sync)
 			{
 				if (builtIn != null) return builtIn;
 				List<XmlElement> all = new List<XmlElement>();
@@ -100,25 +101,90 @@ namespace OAuthClient
 			return table;
 		}
 
-		/// <summary>The built-in tables and the report tables saved in location (or in memory).</summary>
+		/// <summary>Where a connection's report schemas are: its Location, else its default location (the folder
+		/// ReportSchemaBuilder writes to when Location is not set).</summary>
+		internal static string Location(BaseDataConnection connection)
+		{
+			if (connection == null) return null;
+			string location = connection.GetConnectionProperty("Location");
+			return StringHelper.dr(location) ? new ConnectionPropertyAccessor(connection).ReadProperty("_defaultlocation") : location;
+		}
+
+		/// <summary>The built-in tables and the report tables whose schemas are in location.</summary>
 		internal static List<TableInfo> Tables(string location)
 		{
 			List<TableInfo> tables = BuiltIn().Where(e => e.Name == "table").Select(ReadTable).ToList();
-			lock (memoryReports) tables.AddRange(memoryReports.Values.Select(d => ReadTable(d.DocumentElement)));
 			string folder = Folder(location);
 			if (folder != null && Directory.Exists(folder))
-				foreach (string file in Directory.GetFiles(folder, "*.xml"))
+				foreach (string file in Directory.GetFiles(folder, "*.rsd"))
 				{
-					XmlDocument doc = new XmlDocument();
-					try { doc.Load(file); } catch (XmlException) { continue; }
-					if (doc.DocumentElement.Name == "table" && doc.DocumentElement.HasAttribute("report")) tables.Add(ReadTable(doc.DocumentElement));
+					TableInfo report = ReadReportSchema(file);
+					if (report != null) tables.Add(report);
 				}
 			return tables;
 		}
 
+		/// <summary>The namespace of the schema's xs:type attributes (ReportSchemaBuilder).</summary>
+		private const string XsNamespace = "http://www.w3.org/2001/XMLSchema";
+
+		/// <summary>A report table from the schema ReportSchemaBuilder wrote (ReportName.rsd; the table is named
+		/// after the file): its columns (the info's attr elements, with their xs:type; each reads the value its
+		/// position names in the report's rows, ColumnValue1, ColumnValue2..., as the script's call sets them), the
+		/// report it reads (the set of reporttype) and the report's inputs (the info's inputs that have a default,
+		/// and the script's _input settings). Null for a file that is not such a schema.</summary>
+		internal static TableInfo ReadReportSchema(string file)
+		{
+			XmlDocument doc = new XmlDocument();
+			try { doc.Load(file); }
+			catch (XmlException) { return null; }
+			catch (IOException) { return null; }
+			XmlElement root = doc.DocumentElement;
+			XmlElement info = Children(root, "info").FirstOrDefault();
+			XmlElement type = Children(root, "set").FirstOrDefault(e => string.Equals(Attr(e, "attr"), "reporttype", StringComparison.OrdinalIgnoreCase));
+			if (root.LocalName != "script" || info == null || type == null) return null;
+
+			TableInfo table = new TableInfo(Path.GetFileNameWithoutExtension(file), Attr(type, "value"), Attr(info, "description"));
+			table.IsReport = true;
+			XmlElement script = Children(root, "script").FirstOrDefault();
+			XmlElement call = script == null ? null : Children(script, "call").FirstOrDefault();
+			List<XmlElement> outputs = call == null ? new List<XmlElement>() : Children(call, "set").ToList();
+			foreach (XmlElement a in Children(info, "attr"))
+			{
+				string typeName = a.HasAttribute("type", XsNamespace) ? a.GetAttribute("type", XsNamespace) : "string";
+				int index = table.Columns.Count;
+				string path = index < outputs.Count ? ColumnValueName(Attr(outputs[index], "value")) : null;
+				ColumnInfo column = new ColumnInfo(Attr(a, "name"), Attr(a, "name"))
+				{
+					DataType = ParseType(typeName), DataTypeCode = ParseTypeCode(typeName), DataTypeName = typeName,
+					IsReadonly = Attr(a, "readonly") == "true", TableName = table.Name, Ordinal = index
+				};
+				column.SetExtraInfo("path", path ?? "ColumnValue" + (index + 1));
+				table.Columns.Add(column);
+			}
+			foreach (XmlElement input in Children(info, "input").Where(e => e.HasAttribute("default")))
+				table.ReportParameters.Add(new KeyValuePair<string, string>(Attr(input, "name"), Attr(input, "default")));
+			if (script != null)
+				foreach (XmlElement set in Children(script, "set").Where(e => (Attr(e, "attr") ?? "").StartsWith("_input.", StringComparison.OrdinalIgnoreCase)))
+					table.ReportParameters.Add(new KeyValuePair<string, string>(Attr(set, "attr").Substring("_input.".Length), Attr(set, "value")));
+			return table;
+		}
+
+		/// <summary>The child elements of the local name given.</summary>
+		private static IEnumerable<XmlElement> Children(XmlElement parent, string localName)
+		{
+			return parent.ChildNodes.OfType<XmlElement>().Where(e => e.LocalName == localName);
+		}
+
+		/// <summary>The output a value such as "[ColumnValue3 | def()]" reads: ColumnValue3.</summary>
+		private static string ColumnValueName(string value)
+		{
+			if (string.IsNullOrEmpty(value)) return null;
+			string name = value.Trim().TrimStart('[').TrimEnd(']').Split('|')[0].Trim();
+			return name.Length == 0 ? null : name;
+		}
+
 		internal static TableInfo FindTable(string name, string location)
 		{
-			// A report saved in Location wins over one kept in memory, as it is the newer when both exist.
 			return Tables(location).LastOrDefault(t => string.Equals(t.Name, name, StringComparison.OrdinalIgnoreCase));
 		}
 
@@ -146,22 +212,6 @@ namespace OAuthClient
 		private static string Folder(string location)
 		{
 			return string.IsNullOrEmpty(location) ? null : location.Replace('\\', Path.DirectorySeparatorChar);
-		}
-
-		/// <summary>Saves a report table; returns the file written, or null when it is kept in memory.</summary>
-		internal static string SaveReport(string location, string name, XmlDocument doc)
-		{
-			string folder = Folder(location);
-			if (folder == null)
-			{
-				lock (memoryReports) memoryReports[name] = doc;
-				return null;
-			}
-			Directory.CreateDirectory(folder);
-			string file = Path.Combine(folder, name + ".xml");
-			doc.Save(file);
-			lock (memoryReports) memoryReports.Remove(name);
-			return file;
 		}
 	}
 }

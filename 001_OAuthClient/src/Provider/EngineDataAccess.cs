@@ -4,7 +4,7 @@
 // the connection's statement-factory type (ConnectionInfo, CacheCommandFactory), the property
 // handler that ConnectionPropertyAccessor implements, and the base of ConnectionProxy (IDataAccessor).
 // The part's own chain (BaseDataAccess, ConnectionProxy, SqlStatementDataAccess, RetryDataAccess,
-// LoggingDataAccess) is not in the build; its end here is the provider's engine (ProviderEngine).
+// LoggingDataAccess) is in Provider/DataAccessChain.cs; ConnectionProxy runs the definitions' operations.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -15,76 +15,6 @@ using EvdeFen.Sql;
 
 namespace OAuthClient
 {
-	/// <summary>The data-access chain of a connection.</summary>
-	static partial class OnlineOperations
-	{
-		/// <summary>A new data access for the options: the type the driver asks for (option.DataAccessType), else
-		/// the provider's engine. The cache database's access is BaseDataConnection's own (Db2DataAccess).</summary>
-		public static IDataAccess CreateDataAccess(DataAccessOptions option)
-		{
-			if (option != null && option.DataAccessType != null) return (IDataAccess)Activator.CreateInstance(option.DataAccessType);
-			return new EngineDataAccess();
-		}
-	}
-
-	/// <summary>The end of the data-access chain: the provider's engine (ProviderEngine) with the connection's
-	/// properties, read when it is first needed after SetConnection; metadata comes from the definitions,
-	/// statements run against the service (QboClient).</summary>
-	class EngineDataAccess : ProxyIDataAccess
-	{
-		private IDataConnection connection;
-		private ProviderEngine engine;
-
-		public EngineDataAccess() : base(null) { }
-
-		public override void SetConnection(IDataConnection value)
-		{
-			Disconnect();
-			connection = value;
-		}
-
-		/// <summary>The engine, loaded with the connection's string properties. A log file that names a log sink
-		/// (SINKEVENT://) is no file for the engine, which writes its log file itself; it is left out.</summary>
-		private ProviderEngine Engine()
-		{
-			if (engine == null)
-			{
-				ProviderEngine loaded = new ProviderEngine();
-				if (connection != null)
-					foreach (string name in connection.ListConnectionPropertyNames())
-					{
-						string value = connection.GetConnectionProperty(name);
-						if (value != null && !(StringHelper.sN(name, "logfile") && value.StartsWith("SINKEVENT://", StringComparison.OrdinalIgnoreCase)))
-							loaded.SetConnectionProperty(name, value);
-					}
-				engine = loaded;
-			}
-			return engine;
-		}
-
-		public override DbOption GetDbOption() { return OnlineOperations.OptionBuilder.Build(); }
-		public override void Connect() { if (!Engine().IsConnected()) Engine().Connect(); }
-		public override void Disconnect() { if (engine != null) engine.Disconnect(); engine = null; }
-		public override void TestConnection() { Engine().TestConnection(); }
-		public override void BeginTransaction() { Engine().TransBegin(GetIsolationLevel()); }
-		public override void CommitTransaction() { Engine().TransCommit(); }
-		public override void RollbackTransaction() { Engine().TransRollback(); }
-
-		public override string[] GetCatalogs() { return new[] { connection == null ? Engine().GetCatalogName() : connection.GetCatalogName() }; }
-		public override SchemaInfo[] GetSchemas(string catalog) { return new[] { new SchemaInfo(catalog ?? GetCatalogs()[0], connection == null ? Engine().GetSchemaName() : connection.GetSchemaName()) }; }
-		public override TableInfo[] GetTables(string catalog, string schema) { return Engine().GetTables(catalog, schema); }
-		public override TableInfo[] GetViews(string catalog, string schema) { return Engine().GetViews(catalog, schema); }
-		public override ColumnInfo[] GetColumns(string catalog, string schema, string table) { return Engine().GetColumns(catalog, schema, table); }
-		public override SpInfo[] GetProcedures(string catalog, string schema) { return Engine().GetProcedures(catalog, schema); }
-		public override SpParameterInfo[] GetProcedureParameters(string catalog, string schema, string procedure) { return Engine().GetProcedureParameters(catalog, schema, procedure); }
-
-		public override IResultSet ExecuteQuery(SQLQuery sqlQuery, QueryParameterCollection commandParameters, int behavior)
-		{
-			ProviderEngine e = Engine();
-			return e.Execute(sqlQuery, commandParameters ?? new QueryParameterCollection(), e.GetClientConnectionTimeout());
-		}
-	}
-
 	/// <summary>Keeps the metadata answers of the next data access for the connection (catalogs, schemas, tables,
 	/// views, columns, indexes, procedures and their parameters), as long as the connection lives and its cache-key
 	/// properties stay the same.</summary>
@@ -190,12 +120,12 @@ namespace OAuthClient
 
 	/// <summary>The statement factory of a connection (BaseDataConnection.BuildConnectionInfo). Its one member in
 	/// the part, l(connection, commandType, sql), makes a DataStatementBase, which is not in this build.</summary>
-	abstract class ConnectionInfo
+	abstract partial class ConnectionInfo
 	{
 	}
 
 	/// <summary>The statement factory of a pooled connection (see ConnectionInfo).</summary>
-	class CacheCommandFactory : ConnectionInfo
+	partial class CacheCommandFactory : ConnectionInfo
 	{
 	}
 
@@ -218,10 +148,10 @@ namespace OAuthClient
 		public static string iA(this ConnectionPropertyHandler handler) { return handler.GetConnectionMarker(); }
 	}
 
-	/// <summary>The base of ConnectionProxy (ConnectionProxy.cs, not in this build): a layer of the data-access chain
+	/// <summary>The base of ConnectionProxy (ConnectionProxy.cs; its other members in ScriptSupport.cs): a layer of the data-access chain
 	/// over the next one that knows its connection (W), and reads a script's description (y). The provider has no
 	/// script runner; its table and procedure definitions (Definitions) take the scripts' place.</summary>
-	abstract class IDataAccessor : ProxyIDataAccess
+	abstract partial class IDataAccessor : ProxyIDataAccess
 	{
 		protected internal BaseDataConnection W;
 
@@ -243,7 +173,7 @@ namespace OAuthClient
 			ParameterList<ResultRow> rows = new ParameterList<ResultRow>();
 			if (table)
 			{
-				TableInfo t = Definitions.FindTable(name, W == null ? null : W.GetConnectionProperty("Location"));
+				TableInfo t = Definitions.FindTable(name, Definitions.Location(W));
 				if (t == null) throw new CacheException("rsb:script", "The script " + script + " does not exist.");
 				foreach (ColumnInfo c in t.Columns)
 				{
@@ -253,6 +183,12 @@ namespace OAuthClient
 					row.Kl("info:iskey", c.GetIsKey() ? "true" : "false");
 					row.Kl("info:isreadonly", c.GetIsReadonly() ? "true" : "false");
 					row.Kl("info:isnullable", c.GetIsNullable() ? "true" : "false");
+					row.Kl("info:type", "data");
+					if (c.Description != null) row.Kl("info:description", c.Description);
+					// The definition's own entries (path, and QueryBuilder's other:selectname, other:filtername...)
+					// as the script's "other:" options.
+					foreach (string key in c.ListExtraInfoNames())
+						row.Kl(key.StartsWith("other:") ? key : "other:" + key, c.GetExtraInfo(key));
 					rows.Add(row);
 				}
 			}
@@ -266,6 +202,7 @@ namespace OAuthClient
 					row.Kl("info:name", a.Name);
 					row.Kl("info:datatype", a.DataType.Name.ToLowerInvariant());
 					row.Kl("info:direction", a.IsOutput ? "output" : "input");
+					row.Kl("info:type", a.IsOutput ? "output" : "input");
 					row.Kl("info:required", a.Required ? "true" : "false");
 					if (a.DefaultValue != null) row.Kl("info:default", a.DefaultValue);
 					rows.Add(row);

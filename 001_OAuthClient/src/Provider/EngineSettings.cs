@@ -19,7 +19,7 @@ namespace OAuthClient
 	/// (C, v) and how a time of day is written (F). n is the default formatter; v() copies one so that a
 	/// connection can set its own. Type codes are the provider's (Definitions.ParseTypeCode): 3 bool, 5 date,
 	/// 6 datetime, 7 decimal, 12 long, 16 string.</summary>
-	class ValueFormatter
+	partial class ValueFormatter
 	{
 		/// <summary>How a time of day (a TimeSpan) is written: NUMBER as its milliseconds, SPAN as [-][d.]hh:mm:ss[.fffffff].</summary>
 		public enum DateStorageMode { NUMBER, SPAN }

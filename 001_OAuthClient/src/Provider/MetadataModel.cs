@@ -302,9 +302,10 @@ namespace EvdeFen.Sql
 	}
 
 	/// <summary>A list of syntax-tree nodes: Size() the count.</summary>
-	public class SqlCollection<T> : List<T>
+	public partial class SqlCollection<T> : List<T>
 	{
 		public int Size() { return Count; }
+		public T Get(int index) { return this[index]; }
 	}
 
 	/// <summary>A table joined to another.</summary>
@@ -417,7 +418,7 @@ namespace EvdeFen.Sql
 	}
 
 	/// <summary>A SELECT over a list of tables (FROM a, b).</summary>
-	public class SqlSelectStatement : SqlQueryStatement
+	public partial class SqlSelectStatement : SqlQueryStatement
 	{
 		private readonly SqlCollection<SqlTable> tables = new SqlCollection<SqlTable>();
 

@@ -1,4 +1,5 @@
-// The engine's statements run through the part's operations, in a RequestContext whose settings hold the
+// The engine's statements run through the connection's data-access chain (Provider/DataAccessChain.cs), at
+// whose end ConnectionProxy runs the part's operations (Provider/ScriptOperations.cs), in a RequestContext whose settings hold the
 // connection's settings (QboClient.ConnectionSettings) and the table's definition (entityname, objecttype,
 // includecolumns), and whose object inputs hold the connection the operations read the connection's settings
 // and the tables' columns from ("connection", a BaseDataConnection) and the parsed statement ("query"): a
@@ -19,6 +20,17 @@ namespace OAuthClient
 	partial class ProviderEngine
 	{
 		private PooledConnection dataConnection;
+		/// <summary>The engine of each session, so that the end of a session's data-access chain reports a failure of
+		/// the source to the engine that owns it (sourceError).</summary>
+		private static readonly System.Runtime.CompilerServices.ConditionalWeakTable<BaseDataConnection, ProviderEngine> sessions = new System.Runtime.CompilerServices.ConditionalWeakTable<BaseDataConnection, ProviderEngine>();
+
+		/// <summary>The engine whose session the connection is, else null.</summary>
+		internal static ProviderEngine OwnerOf(IDataConnection connection)
+		{
+			ProviderEngine owner;
+			BaseDataConnection session = connection as BaseDataConnection;
+			return session != null && sessions.TryGetValue(session, out owner) ? owner : null;
+		}
 
 		/// <summary>The connection the operations read the connection's settings from (OAuthConnectionBuilder.
 		/// ApplyOAuthSettings, the page size, the country code) and the tables' columns through (ConnectionHelpers.
@@ -27,7 +39,11 @@ namespace OAuthClient
 		/// where this engine signs every request), and the country code US unless one is set.</summary>
 		internal BaseDataConnection DataConnection()
 		{
-			if (dataConnection == null) dataConnection = new PooledConnection("");
+			if (dataConnection == null)
+			{
+				dataConnection = new PooledConnection("");
+				sessions.Add(dataConnection, this);
+			}
 			foreach (KeyValuePair<string, string> p in properties) dataConnection.StoreConnectionProperty(p.Key, p.Value);
 			foreach (string name in new[] { "BaseUrl", "AuthUrl", "OAuthLaunchBrowserCmd" })
 				if (string.IsNullOrEmpty(GetConnectionProperty(name)) && !string.IsNullOrEmpty(Setting(name))) dataConnection.StoreConnectionProperty(name, Setting(name));
@@ -37,120 +53,52 @@ namespace OAuthClient
 			return dataConnection;
 		}
 
-		/// <summary>A context for an operation: the settings given, and the connection as its object input.</summary>
-		private RequestContext OperationContext(ResultRow settings)
+		/// <summary>The rows of a table, as the chain returns them: each column's value by its name, as the
+		/// column's type. The engine then filters, sorts and projects them (Evaluate); so a statement with a
+		/// WHERE or ORDER BY asks the service for every column (see ScriptOperations.Search).</summary>
+		private static List<object[]> ReadRows(TableInfo table, IResultSet result)
 		{
-			RequestContext context = new RequestContext(settings);
-			context.SetObject("connection", DataConnection());
-			return context;
-		}
-
-		/// <summary>The entities of a table, read by ObjectSearchOperation: each row it outputs holds the table's
-		/// values in column order, by the columns' names. The rows are also filtered, sorted and projected here
-		/// (ExecuteSelect), which needs the columns the WHERE and ORDER BY name; so a statement with either asks
-		/// the service for every column (its select list is "*" while the operation runs).</summary>
-		private List<object[]> Search(TableInfo table, SqlParser parser)
-		{
-			QboClient client = NewClient();
-			SqlQueryStatement st = parser.GetSelect();
-			ResultRow settings = client.ConnectionSettings();
-			settings.Kl("entityname", table.Entity);
-			settings.Kl("objecttype", table.ObjectType);
-			// The tables list whole entities, none of their lines: no line key.
-			settings.Kl("linekey", "");
-			List<SqlColumn> selected = new List<SqlColumn>(st.GetColumns());
-			if (st.GetCriteria() != null || st.GetOrderBy().Count > 0)
+			List<object[]> rows = new List<object[]>();
+			if (result == null) return rows;
+			ColumnInfo[] columns = result.GetMetadata();
+			int[] indexes = table.Columns.Select(c => Array.FindIndex(columns, r => string.Equals(r.GetColumnName(), c.GetColumnName(), StringComparison.OrdinalIgnoreCase))).ToArray();
+			try
 			{
-				st.GetColumns().Clear();
-				st.GetColumns().Add(new SqlWildcardColumn());
-			}
-			settings.Kl("includecolumns", string.Join(",", st.GetColumns().Select(c => c.GetColumnName())));
-			RequestContext context = OperationContext(settings);
-			context.SetObject("query", parser);
-			Log(2, "Search", table.Name + " (" + table.Entity + ")");
-			try { new ObjectSearchOperation().Execute(context); }
-			catch (CacheException e) { throw client.Failure(e, context); }
-			catch (OperationNotFoundException e) { throw client.Failure(e, context); }
-			catch (QueryError e) { throw client.Failure(e, context); }
-			finally
-			{
-				st.GetColumns().Clear();
-				st.GetColumns().AddRange(selected);
-			}
-			return context.Pushed.Select(row => Values(table, row)).ToList();
-		}
-
-		/// <summary>A table's row from a row the operation output: each column's value at the position its name
-		/// has in a positional row, else the value of its name, as the column's type (null when the row has none).</summary>
-		private static object[] Values(TableInfo table, ResultRow row)
-		{
-			object[] values = new object[table.Columns.Count];
-			ArrayList positional = row.cO();
-			Hashtable indexes = row.cJ();
-			for (int i = 0; i < values.Length; i++)
-			{
-				string name = table.Columns[i].GetColumnName();
-				object text;
-				if (row.cK() && indexes != null)
+				while (result.Next())
 				{
-					object index = indexes[name.ToLower()];
-					text = index == null || (int)index >= positional.Count ? null : positional[(int)index];
+					object[] values = new object[table.Columns.Count];
+					for (int i = 0; i < values.Length; i++)
+						values[i] = indexes[i] < 0 ? null : ConvertValue(result.GetValue(indexes[i]), table.Columns[i].DataType);
+					rows.Add(values);
 				}
-				else text = row.GetValue(name);
-				values[i] = ConvertValue(text, table.Columns[i].DataType);
 			}
-			return values;
+			finally { result.Close(); }
+			return rows;
 		}
 
-		/// <summary>A report table's rows, read by RunReportOperation with the report's inputs (the table's
-		/// parameters): each column reads the value its path names (ColumnValue1, ColumnValue2...); a value the row
-		/// does not hold reads as "".</summary>
-		private List<object[]> RunReport(TableInfo table)
+		/// <summary>A procedure's outputs, as its definition lists them, from the row the chain returns.
+		/// GetOAuthAccessToken keeps the token, its secret and the company on the chain's connection ("_persist_");
+		/// they become this engine's properties too, for the statements that follow.</summary>
+		private ListResultSet Outputs(SpInfo proc, IResultSet result)
 		{
-			QboClient client = NewClient();
-			ResultRow settings = client.ConnectionSettings();
-			settings.Kl("reporttype", table.Entity);
-			foreach (KeyValuePair<string, string> input in table.ReportParameters) settings.Kl(input.Key, input.Value);
-			RequestContext context = OperationContext(settings);
-			Log(2, "Report", table.Entity + " " + string.Join(", ", table.ReportParameters.Select(i => i.Key + "=" + i.Value)));
-			try { new RunReportOperation().Execute(context); }
-			catch (CacheException e) { throw client.Failure(e, context); }
-			catch (OperationNotFoundException e) { throw client.Failure(e, context); }
-			return context.Pushed.Select(row => table.Columns.Select(c => (object)(row.GetValue(c.GetExtraInfo("path")) ?? "")).ToArray()).ToList();
-		}
-
-		/// <summary>GetOAuthAccessToken through OAuthTokenOperation and the operation qbippAuth (AuthorizeCommand):
-		/// with AuthMode APP, OAuthUtility's OAuth 1.0 authorization (a request token, the consent page in a
-		/// browser, the callback caught by OAuthCallbackListener on CallbackURL, the access token). The addresses
-		/// come from settings (AuthUrl, OAuthRequestTokenUrl, OAuthAccessTokenUrl, OAuthLaunchBrowserCmd,
-		/// OAuthCallbackTimeout). The rest of this connection's statements use the new token.</summary>
-		private Dictionary<string, object> GetAccessToken(Dictionary<string, object> inputs)
-		{
-			ResultRow settings = NewClient().SessionSettings();
-			settings.Kl("operationname", "qbippAuth");
-			settings.Kl("authmode", Convert.ToString(inputs.ContainsKey("AuthMode") ? inputs["AuthMode"] : null, CultureInfo.InvariantCulture));
-			string callback = inputs.ContainsKey("CallbackURL") && inputs["CallbackURL"] != null ? (string)inputs["CallbackURL"] : GetConnectionProperty("CallbackURL");
-			if (!string.IsNullOrEmpty(callback)) settings.Kl("callbackurl", callback);
-			settings.Kl("request_token_url", Setting("OAuthRequestTokenUrl") ?? "https://oauth.intuit.com/oauth/v1/get_request_token");
-			settings.Kl("access_token_url", Setting("OAuthAccessTokenUrl") ?? "https://oauth.intuit.com/oauth/v1/get_access_token");
-			settings.Kl("callback_timeout", Setting("OAuthCallbackTimeout") ?? "");
-			RequestContext context = OperationContext(settings);
-			Log(1, "OAuth", "Authorizing through " + (Setting("AuthUrl") ?? "https://appcenter.intuit.com/Connect/Begin") + ", callback " + (string.IsNullOrEmpty(callback) ? "http://localhost:33333" : callback));
-			try { new OAuthTokenOperation().Execute(context); }
-			catch (CacheException e) { throw new QuickBooksOnlineException(e.Message, e, "Authentication"); }
-			catch (OperationNotFoundException e) { throw new QuickBooksOnlineException(e.Message, e, "Authentication"); }
-
-			ResultRow output = context.Pushed.FirstOrDefault() ?? new ResultRow();
-			string token = output.GetValue("oauthaccesstoken"), secret = output.GetValue("oauthaccesstokensecret"), realm = output.GetValue("companyid");
-			if (string.IsNullOrEmpty(token) || string.IsNullOrEmpty(secret))
-				throw new QuickBooksOnlineException("The service gave no access token.", null, "Authentication");
-			SetConnectionProperty("OAuthAccessToken", token);
-			SetConnectionProperty("OAuthAccessTokenSecret", secret);
-			if (!string.IsNullOrEmpty(realm)) SetConnectionProperty("CompanyId", realm);
-			return new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase)
+			Dictionary<string, object> values = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
+			if (result != null)
 			{
-				{ "OAuthAccessToken", token }, { "OAuthAccessTokenSecret", secret }, { "CompanyId", realm }
-			};
+				ColumnInfo[] columns = result.GetMetadata();
+				if (result.Next())
+					for (int i = 0; i < columns.Length; i++) values[columns[i].GetColumnName()] = result.GetValue(i);
+				result.Close();
+			}
+			if (proc.Operation == "oauth")
+				foreach (string name in new[] { "OAuthAccessToken", "OAuthAccessTokenSecret", "CompanyId" })
+				{
+					object value;
+					if (values.TryGetValue(name, out value) && value != null && Convert.ToString(value, CultureInfo.InvariantCulture).Length > 0)
+						SetConnectionProperty(name, Convert.ToString(value, CultureInfo.InvariantCulture));
+				}
+			ColumnInfo[] outputs = proc.Parameters.Where(p => p.IsOutput).Select(p => new ColumnInfo(p.Name, p.Name) { DataType = p.DataType, TableName = proc.Name }).ToArray();
+			object[] row = outputs.Select(c => { object v; return values.TryGetValue(c.GetColumnName(), out v) ? ConvertValue(v, c.DataType) : null; }).ToArray();
+			return new ListResultSet(outputs, new List<object[]> { row }, 1);
 		}
 	}
 }

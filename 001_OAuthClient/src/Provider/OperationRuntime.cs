@@ -35,7 +35,7 @@ namespace OAuthClient
 	/// ExecuteScript runs a script whose rows go to the operation context given (the first page of a
 	/// search; output is the context's output row at the start, which the operation context writes each row
 	/// into), ExecuteNextPage the same script for a further page.</summary>
-	interface IRequestHandler
+	partial interface IRequestHandler
 	{
 		void Execute(IOperation operation, ResultRow inputs);
 		void ExecuteScript(BuiltInScript script, ResultRow inputs, IOperationContext operationContext, ResultRow output);
@@ -256,7 +256,7 @@ namespace OAuthClient
 
 	/// <summary>The named values of a row (a name may hold several): X() a copy of them, o(values) gives each
 	/// name in values its values.</summary>
-	class DataRowBuffer
+	partial class DataRowBuffer
 	{
 		private readonly Dictionary<string, List<string>> values;
 

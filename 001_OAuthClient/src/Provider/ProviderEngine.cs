@@ -1,10 +1,12 @@
 // The engine behind QuickBooksOnlineConnection (its "engine" field), written from the
 // connection's calls: connection properties, session state, transactions and logging; plus
-// statement execution: a SELECT on a table reads the table's entities through ObjectSearchOperation
-// (QueryBuilder translates the select list, the conditions on filterable columns and the ORDER BY into
-// the service's query; the whole WHERE and ORDER BY are applied to the rows here), a SELECT on a report
-// reads the report through RunReportOperation, GetOAuthAccessToken runs OAuthTokenOperation (see
-// OperationJoin.cs), and CreateTransactionListReport creates a report definition.
+// statement execution: a command's statement runs through the part's statement classes (Execute: the statement
+// factory of the engine's session, DirectStatement, the session's data-access chain), at whose end ConnectionProxy
+// runs the part's operations (ScriptOperations.cs): a SELECT on a table reads the table's entities through
+// ObjectSearchOperation (QueryBuilder translates the select list, the conditions on filterable columns and the
+// ORDER BY into the service's query), a SELECT on a report reads the report through RunReportOperation,
+// GetOAuthAccessToken runs OAuthTokenOperation and CreateTransactionListReport ReportSchemaBuilder. The engine
+// evaluates the rows that come back as the SQL engine would: the whole WHERE, the ORDER BY and the select list.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -66,7 +68,13 @@ namespace OAuthClient
 		public void TransCommit() { inTransaction = false; properties["AutoCommit"] = "true"; }
 		public void TransRollback() { inTransaction = false; properties["AutoCommit"] = "true"; }
 
-		internal string GetLocation() { return GetConnectionProperty("Location"); }
+		/// <summary>The folder of the schemas of report tables: Location, else the connection's default location
+		/// (where ReportSchemaBuilder writes them, ConnectionService).</summary>
+		internal string GetLocation()
+		{
+			string location = GetConnectionProperty("Location");
+			return StringHelper.dr(location) ? Definitions.Location(DataConnection()) : location;
+		}
 
 		// ---- IDataConnection, ILogger, IFunctionResolver
 
@@ -126,25 +134,61 @@ namespace OAuthClient
 
 		// ---- execution
 
+		/// <summary>Runs a command's statement as the part designed it: the statement factory of the engine's session
+		/// (DataConnection(): BuildConnectionInfo, CacheCommandFactory.l) makes its statement (DirectStatement), whose
+		/// Execute prepares it and hands it to the session's data-access chain, at whose end ConnectionProxy runs the
+		/// operation of the table's or procedure's definition (ScriptOperations). The rows it gives back are
+		/// evaluated here, as the SQL engine would (Evaluate). The outputs of a one-row result are kept (LastResult).</summary>
 		public IResultSet Execute(SQLQuery query, QueryParameterCollection parameters, int timeout)
 		{
-			SqlStatement st = query.Parser.GetStatement();
 			Log(2, "Execute", query.Text);
-			st.BindParameters(parameters);
-			ListResultSet result = st.Type == StatementType.EXEC ? ExecuteProcedure(st, parameters) : ExecuteSelect(query.Parser);
 			LastResult = new Hashtable(StringComparer.OrdinalIgnoreCase);
+			parameters = parameters ?? new QueryParameterCollection();
+			BaseDataConnection session = DataConnection();
+			DataStatementBase statement = session.BuildConnectionInfo().l(session, query.Parser.GetCallable() != null ? 4 : 1, query.Text);
+			sourceError = null;
+			IResultSet source;
+			try { source = statement.Execute(parameters); }
+			catch (CacheException e)
+			{
+				// The statement rethrows every failure as a CacheException of its message alone; a failure of the
+				// source is reported as the source gave it (with the service's error code).
+				if (sourceError != null && e.Message == sourceError.Message) throw sourceError;
+				throw new QuickBooksOnlineException(e.Message, e, e.Code);
+			}
+			finally { sourceError = null; }
+			ListResultSet result = Evaluate(query.Parser, parameters, source);
 			if (result.RowCount == 1)
 				for (int i = 0; i < result.Columns.Length; i++) LastResult[result.Columns[i].GetColumnName()] = result.Rows[0][i];
 			return result;
 		}
 
-		private ListResultSet ExecuteSelect(SqlParser parser)
+		/// <summary>The provider's error of the last statement run on the source, while a statement runs (set by
+		/// the end of the chain, ScriptOperations).</summary>
+		internal QuickBooksOnlineException sourceError;
+
+		/// <summary>The statement's result from the rows its source gave: a procedure's outputs (Outputs), or a
+		/// SELECT's table rows (ReadRows) filtered by the whole WHERE, sorted and projected.</summary>
+		private ListResultSet Evaluate(SqlParser parser, QueryParameterCollection parameters, IResultSet source)
 		{
+			SqlStatement statement = parser.GetStatement();
+			statement.BindParameters(parameters);
+			if (statement.Type == StatementType.EXEC)
+			{
+				SpInfo proc = Definitions.FindProcedure(statement.Table.Name);
+				if (proc == null) throw new QuickBooksOnlineException("The procedure " + statement.Table.Name + " does not exist.", null, null);
+				return Outputs(proc, source);
+			}
 			SqlQueryStatement st = parser.GetSelect();
 			TableInfo table = Definitions.FindTable(st.Table.Name, GetLocation());
+			// The connection's own metadata tables (sys_tables...) are described by the rows MetadataDataAccess gives.
+			if (table == null && ColumnInfoFactory.k(st.Table.Name) && source != null)
+			{
+				table = new TableInfo(st.Table.Name, null, null);
+				table.Columns.AddRange(source.GetMetadata().Select(c => new ColumnInfo(c.GetColumnName(), c.GetColumnName()) { DataType = c.DataType ?? typeof(string), TableName = st.Table.Name }));
+			}
 			if (table == null) throw new QuickBooksOnlineException("The table " + st.Table.Name + " does not exist.", null, null);
-			// A report is read by RunReportOperation, a table's entities by ObjectSearchOperation (see OperationJoin.cs).
-			List<object[]> rows = table.IsReport ? RunReport(table) : Search(table, parser);
+			List<object[]> rows = ReadRows(table, source);
 			// The whole WHERE is applied here, so conditions the service cannot take still filter.
 			if (st.GetCriteria() != null) rows = rows.Where(r => Matches(table, r, st.GetCriteria())).ToList();
 			foreach (SqlOrderSpec order in Enumerable.Reverse(st.GetOrderBy()))
@@ -235,71 +279,6 @@ namespace OAuthClient
 			}
 			if (type == typeof(bool)) return text == "1" || string.Equals(text, "true", StringComparison.OrdinalIgnoreCase);
 			return Convert.ChangeType(text, type, CultureInfo.InvariantCulture);
-		}
-
-		// ---- procedures
-
-		private ListResultSet ExecuteProcedure(SqlStatement st, QueryParameterCollection parameters)
-		{
-			SpInfo proc = Definitions.FindProcedure(st.Table.Name);
-			if (proc == null) throw new QuickBooksOnlineException("The procedure " + st.Table.Name + " does not exist.", null, null);
-			Dictionary<string, object> inputs = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
-			foreach (SpParameterInfo p in proc.Parameters.Where(p => !p.IsOutput))
-			{
-				object value = null;
-				KeyValuePair<string, SqlExpression> arg = st.Arguments.FirstOrDefault(a => string.Equals(a.Key, p.Name, StringComparison.OrdinalIgnoreCase));
-				if (arg.Value != null) value = arg.Value is SqlValueExpression ? arg.Value.Evaluate().Value : null;
-				else parameters.TryGet(p.Name, out value);
-				value = ConvertValue(value ?? p.DefaultValue, p.DataType);
-				if (value == null && p.Required) throw new QuickBooksOnlineException("The procedure " + proc.Name + " needs the input " + p.Name + ".", null, null);
-				inputs[p.Name] = value;
-			}
-			ColumnInfo[] outputs = proc.Parameters.Where(p => p.IsOutput).Select(p => new ColumnInfo(p.Name, p.Name) { DataType = p.DataType, TableName = proc.Name }).ToArray();
-			Dictionary<string, object> result;
-			if (proc.Operation == "oauth") result = GetAccessToken(inputs);
-			else if (proc.Operation == "createreport") result = CreateReport(proc, inputs);
-			else throw new QuickBooksOnlineException("The procedure " + proc.Name + " has an unknown operation " + proc.Operation + ".", null, null);
-			object[] row = outputs.Select(c => { object v; return result.TryGetValue(c.GetColumnName(), out v) ? v : null; }).ToArray();
-			return new ListResultSet(outputs, new List<object[]> { row }, 1);
-		}
-
-		/// <summary>Writes the definition of a report table: the report it reads, the inputs of QuickBooksReport
-		/// that the procedure's inputs give (param: the name QuickBooksReport reads), and the report's columns as
-		/// QuickBooksReport names them (path: the output of a row that holds the column's value); to Location
-		/// when it is set (else it is kept for this process).</summary>
-		private Dictionary<string, object> CreateReport(SpInfo proc, Dictionary<string, object> inputs)
-		{
-			string name = Convert.ToString(inputs["ReportName"], CultureInfo.InvariantCulture);
-			List<KeyValuePair<string, string>> reportInputs = new List<KeyValuePair<string, string>>();
-			foreach (SpParameterInfo p in proc.Parameters.Where(p => p.ServiceName != null))
-			{
-				object value = inputs[p.Name];
-				if (value == null) continue;
-				reportInputs.Add(new KeyValuePair<string, string>(p.ServiceName, value is DateTime ? ((DateTime)value).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture) : Convert.ToString(value, CultureInfo.InvariantCulture)));
-			}
-			List<string> columns = NewClient().ReportColumns(proc.Report, reportInputs);
-			XmlDocument doc = new XmlDocument();
-			XmlElement root = doc.CreateElement("table");
-			root.SetAttribute("name", name);
-			root.SetAttribute("report", proc.Report);
-			doc.AppendChild(root);
-			foreach (KeyValuePair<string, string> input in reportInputs)
-			{
-				XmlElement param = doc.CreateElement("param");
-				param.SetAttribute("name", input.Key);
-				param.SetAttribute("value", input.Value);
-				root.AppendChild(param);
-			}
-			for (int i = 0; i < columns.Count; i++)
-			{
-				XmlElement column = doc.CreateElement("column");
-				column.SetAttribute("name", columns[i]);
-				column.SetAttribute("path", "ColumnValue" + (i + 1));
-				root.AppendChild(column);
-			}
-			string file = Definitions.SaveReport(GetLocation(), name, doc);
-			Log(2, "CreateReport", "Report table " + name + (file == null ? " kept in memory." : " written to " + file + "."));
-			return new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase) { { "Success", true }, { "FileName", file } };
 		}
 	}
 

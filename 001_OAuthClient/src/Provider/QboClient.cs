@@ -24,11 +24,13 @@ using EvdeFen.Sql;
 
 namespace OAuthClient
 {
-	class QboClient
+	partial class QboClient
 	{
-		private readonly ProviderEngine engine;
+		/// <summary>Where the client reads the connection's properties and settings, and writes its log: the
+		/// provider's engine, or a connection of the data-access chain (QboClient(BaseDataConnection)).</summary>
+		private readonly IClientSettings engine;
 
-		public QboClient(ProviderEngine engine) { this.engine = engine; }
+		public QboClient(ProviderEngine engine) { this.engine = new EngineClientSettings(engine); }
 
 		private string Prop(string name) { return engine.GetConnectionProperty(name) ?? ""; }
 
@@ -115,29 +117,6 @@ namespace OAuthClient
 		{
 			engine.Log(1, "HTTP", e.Message);
 			return new QuickBooksOnlineException(e.Message, e, context.GetProperty("faultcode") ?? (e as CacheException)?.Code ?? (e as QueryError)?.Code);
-		}
-
-		/// <summary>Runs QuickBooksReport on a report with the inputs given (by the names it reads) and the
-		/// connection's settings; returns the rows it pushed.</summary>
-		private List<ResultRow> RunReport(string report, IEnumerable<KeyValuePair<string, string>> inputs, string pushType)
-		{
-			ResultRow settings = ConnectionSettings();
-			settings.Kl("reporttype", report);
-			foreach (KeyValuePair<string, string> input in inputs) settings.Kl(input.Key, input.Value);
-			settings.Kl("PushType", pushType);
-			RequestContext context = new RequestContext(settings);
-			engine.Log(2, "Report", report + " (" + pushType + ") " + string.Join(", ", inputs.Select(i => i.Key + "=" + i.Value)));
-			try { new QuickBooksReport().Execute(context); }
-			catch (CacheException e) { throw Failure(e, context); }
-			catch (OperationNotFoundException e) { throw Failure(e, context); }
-			return context.Pushed;
-		}
-
-		/// <summary>The names of a report's columns (QuickBooksReport's column push), in the order of its row values.</summary>
-		public List<string> ReportColumns(string report, IEnumerable<KeyValuePair<string, string>> inputs)
-		{
-			ResultRow schema = RunReport(report, inputs, "columns").FirstOrDefault() ?? new ResultRow();
-			return Enumerable.Range(0, schema.GetCount("columnname")).Select(i => schema.GetValueAt("columnname", i)).ToList();
 		}
 	}
 

@@ -11,11 +11,11 @@ namespace EvdeFen.Sql
 {
 	/// <summary>A parameter of a command: its name, its type code (3 boolean, 5 date, 6 datetime, 7 decimal,
 	/// 8 double, 11 int, 12 long, 16 string...) and its value as the command gave it.</summary>
-	public class QueryParameter
+	public partial class QueryParameter
 	{
 		private readonly string name;
 		private readonly int dataType;
-		private readonly object value;
+		private object value;
 
 		/// <summary>A parameter whose type code is its value's.</summary>
 		public QueryParameter(string name, object value) : this(name, TypeCodeOf(value), value) { }

@@ -55,7 +55,7 @@ namespace OAuthClient
 	}
 
 	/// <summary>A date or date-time read from a statement's text.</summary>
-	class KeyGenerator
+	partial class KeyGenerator
 	{
 		private static readonly string[] IsoForms = { "yyyy-MM-dd", "yyyy-MM-ddTHH:mm:ss", "yyyy-MM-ddTHH:mm:ssK", "yyyy-MM-ddTHH:mm:ss.fff", "yyyy-MM-ddTHH:mm:ss.fffK", "yyyy-MM-dd HH:mm:ss" };
 		private readonly DateTime value;

@@ -12,7 +12,7 @@ using OAuthClient;
 namespace OAuthClient
 {
 	/// <summary>A list of values in the order they were added.</summary>
-	public class ParameterList<T> : List<T>
+	public partial class ParameterList<T> : List<T>
 	{
 		/// <summary>The number of values.</summary>
 		public new int Count() { return base.Count; }
@@ -30,7 +30,7 @@ namespace OAuthClient
 	}
 
 	/// <summary>Walks a list's values: MoveNext, then Current.</summary>
-	public sealed class ItemEnumerator<T> : IDisposable
+	public class ItemEnumerator<T> : IDisposable
 	{
 		private List<T>.Enumerator inner;
 		public ItemEnumerator(List<T> list) { inner = list.GetEnumerator(); }
@@ -42,7 +42,7 @@ namespace OAuthClient
 
 namespace EvdeFen.Sql
 {
-	public enum StatementType { SELECT, EXEC, INSERT, UPDATE, UPSERT }
+	public enum StatementType { SELECT, EXEC, INSERT, UPDATE, UPSERT, DELETE, GETDELETED, SP, UNPARSED }
 
 	/// <summary>Provider-wide options keyed by DbOptions, as set by OnlineOperations.</summary>
 	public partial class DbOption
@@ -145,7 +145,7 @@ namespace EvdeFen.Sql
 	{
 		public SpInfo(string name, string operation, string description) { Name = name; Operation = operation; Description = description; Parameters = new List<SpParameterInfo>(); }
 		public string Name { get; private set; }
-		/// <summary>What the procedure does: "oauth" or "createreport".</summary>
+		/// <summary>What the procedure does: "oauth" (OAuthTokenOperation) or "onlinecreatereportschema" (ReportSchemaBuilder).</summary>
 		public string Operation { get; private set; }
 		public string Description { get; private set; }
 		public string Report { get; set; }
@@ -181,7 +181,7 @@ namespace EvdeFen.Sql
 	}
 
 	/// <summary>The text of a command and its parsed statement.</summary>
-	public class SQLQuery
+	public partial class SQLQuery
 	{
 		public SQLQuery(string text, bool storedProcedure) { Text = text; Parser = new SqlParser(text, storedProcedure); }
 		public string Text { get; private set; }
@@ -274,7 +274,7 @@ namespace EvdeFen.Sql
 	}
 
 	/// <summary>A column computed by a function, name(arguments).</summary>
-	public class SqlFormulaColumn : SqlColumn
+	public partial class SqlFormulaColumn : SqlColumn
 	{
 		private readonly List<SqlExpression> parameters;
 		public SqlFormulaColumn(string function, List<SqlExpression> parameters) : base(function) { this.parameters = parameters; }
@@ -288,12 +288,12 @@ namespace EvdeFen.Sql
 	}
 
 	/// <summary>A WHERE condition: a logical operation, a NOT or a comparison.</summary>
-	public abstract class SqlConditionNode : SqlExpression
+	public abstract partial class SqlConditionNode : SqlExpression
 	{
 	}
 
 	/// <summary>Two conditions joined by AND or OR.</summary>
-	public class SqlCondition : SqlConditionNode
+	public partial class SqlCondition : SqlConditionNode
 	{
 		private readonly SqlConditionNode left, right;
 		private readonly SqlLogicalOperator logicOp;
@@ -304,7 +304,7 @@ namespace EvdeFen.Sql
 	}
 
 	/// <summary>NOT condition.</summary>
-	public class SqlConditionNot : SqlConditionNode
+	public partial class SqlConditionNot : SqlConditionNode
 	{
 		private readonly SqlConditionNode condition;
 		public SqlConditionNot(SqlConditionNode condition) { this.condition = condition; }
@@ -312,7 +312,7 @@ namespace EvdeFen.Sql
 	}
 
 	/// <summary>A comparison: left operator right (a column with a value, another column, or NULL for IS).</summary>
-	public class SqlCriteria : SqlConditionNode
+	public partial class SqlCriteria : SqlConditionNode
 	{
 		private readonly SqlExpression left, right;
 		private readonly ComparisonType op;
@@ -334,7 +334,7 @@ namespace EvdeFen.Sql
 	/// <summary>A statement: its kind, table, columns and the parameters it names.</summary>
 	public partial class SqlStatement
 	{
-		private readonly List<SqlColumn> columns = new List<SqlColumn>();
+		private readonly SqlCollection<SqlColumn> columns = new SqlCollection<SqlColumn>();
 		private readonly SqlCollection<SqlValueExpression> parameterList = new SqlCollection<SqlValueExpression>();
 
 		public StatementType Type { get; set; }
@@ -342,7 +342,7 @@ namespace EvdeFen.Sql
 		/// <summary>The named inputs of an EXEC statement.</summary>
 		public List<KeyValuePair<string, SqlExpression>> Arguments = new List<KeyValuePair<string, SqlExpression>>();
 
-		public List<SqlColumn> GetColumns() { return columns; }
+		public SqlCollection<SqlColumn> GetColumns() { return columns; }
 		public SqlCollection<SqlValueExpression> GetParameterList() { return parameterList; }
 
 		/// <summary>Binds each parameter of the statement to the command's value of that name.</summary>
@@ -365,7 +365,7 @@ namespace EvdeFen.Sql
 		public List<SqlOrderSpec> GetOrderBy() { return orderBy; }
 	}
 	/// <summary>Splits and parses one statement.</summary>
-	public class SqlParser
+	public partial class SqlParser
 	{
 		private readonly string original;
 		private readonly List<string> tokens = new List<string>();

@@ -14,7 +14,7 @@ namespace OAuthClient {
 	/// through a per-connection metadata cache. Metadata calls serialise on the shared static
 	/// SyncRoot. The exception is GetColumns, which locks per table name.
 	/// </summary>
-	internal abstract class BaseDataConnection : IDataConnection, CacheLogger {
+	internal abstract partial class BaseDataConnection : IDataConnection, CacheLogger {
 		private IDataAccess _dataAccessCache;
 		private CacheManager2 metadataCache;
 		private FileLogger log;
