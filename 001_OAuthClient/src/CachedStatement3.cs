@@ -183,7 +183,7 @@ namespace OAuthClient
                 // CacheTolerance defaults to 600 and is added to the options value. For example, a
                 // tolerance of 600 with an options value of 0 keeps a copy whose age measure is
                 // 600 or less.
-                n = (cacheTime != null && KeyGenerator.F().F(cacheTime, 3) <= replicateCommand.CacheContext.GetOptions().L() + this.context.GetIntConnectionProperty("CacheTolerance", 600));
+                n = (cacheTime != null && KeyGenerator.F().F(cacheTime, 3) <= replicateCommand.CacheContext.GetOptions().GetClockSkewInterval() + this.context.GetIntConnectionProperty("CacheTolerance", 600));
                 if (!n)
                 {
                     replicateCommand.Replicate(StatementCache.GetOrAdd(this, KeyGenerator.F()));
@@ -235,9 +235,9 @@ namespace OAuthClient
                     SqlColumnMeta metadata2 = new SqlColumnMeta(metadata[i]);
                     column.SetMetadata(metadata2);
                 }
-                bool verbose = holder.Target.GetOptions().U();
-                bool caseInsensitive = holder.Target.GetOptions().P();
-                bool createSequence = holder.Target.GetOptions().N();
+                bool verbose = holder.Target.GetOptions().GetDropExisting();
+                bool caseInsensitive = holder.Target.GetOptions().GetAutoCommit();
+                bool createSequence = holder.Target.GetOptions().GetAlterSchema();
                 // When that option is set, the table is dropped so the cache is rebuilt from
                 // scratch instead of appended to.
                 if (verbose)

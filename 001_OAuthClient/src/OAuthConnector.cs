@@ -3,7 +3,7 @@ using System.Security.Cryptography;
 
 namespace OAuthClient
 {
-   internal class OAuthConnector : IOperation
+   internal partial class OAuthConnector : IOperation
    {
       internal static char[] Separators;
 

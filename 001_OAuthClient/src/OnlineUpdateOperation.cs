@@ -3,7 +3,7 @@ namespace OAuthClient {
 	using System.Windows.Forms;
 	using Microsoft.Win32;
 	using EvdeFen.Sql;
-  using EvdeFen.Util;
+  using EvdeFen.Sql.Util;
 
 	internal partial class OnlineUpdateOperation :OperationBase, IOperation, IOperationContext
 	{
@@ -157,7 +157,7 @@ namespace OAuthClient {
 
 	}
 
-	internal class OperationResolver
+	internal partial class OperationResolver
 	{
 		/// <summary>
 		/// Only names starting with "qbipp" are looked at, and the match is exact and
@@ -180,7 +180,7 @@ namespace OAuthClient {
 				}
 				else if ( P_0.Equals("qbippDeleteObject"))
 				{
-					V_0 = (DeleteObjectCommand) new DeleteObjectCommand();
+					V_0 = (DeleteEntityCommand) new DeleteEntityCommand();
 				}
 				else if ( P_0.Equals("qbippDisconnect"))
 				{

@@ -532,7 +532,7 @@ namespace OAuthClient {
 			this.resolvedCommand = null;
 			// connectionKey is cast to string for the lookup, so a key of another type throws
 			// here.
-			if (OnlineOperations.CachedTypes != null && OnlineOperations.CachedTypes.ContainsKey(this.connectionKey))
+			if (OnlineOperations.CachedTypes != null && OnlineOperations.CachedTypes.ContainsKey((string)this.connectionKey))
 			{
 				this.resolvedCommand = (IOperation)CommandFactory.N(OnlineOperations.CachedTypes.k((string)this.connectionKey));
 			}

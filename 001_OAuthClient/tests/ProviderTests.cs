@@ -63,6 +63,18 @@ namespace OAuthClient.Tests
 		}
 
 		[Fact]
+		public void AnswersTypedSqlOnTheConnectionsOwnTables()
+		{
+			// A query typed in the program's query box may read the provider's own metadata tables.
+			DataTable columns = new DataTable();
+			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(ConnectionString("qyprdStandInAccessToken01")))
+			using (QuickBooksOnlineDataAdapter adapter = new QuickBooksOnlineDataAdapter("SELECT ColumnName FROM sys_tablecolumns WHERE TableName = 'Accounts' AND ColumnName LIKE 'Cur%' ORDER BY ColumnName DESC", connection))
+				adapter.Fill(columns);
+
+			Assert.Equal(new[] { "CurrentBalanceWithSubAccounts", "CurrentBalance", "CurrencyRef_Name", "CurrencyRef" }, columns.Rows.Cast<DataRow>().Select(r => (string)r["ColumnName"]).ToArray());
+		}
+
+		[Fact]
 		public void ReadsPurchasesOfADateRangeForAnAccount()
 		{
 			// The program writes the dates as Visual Basic turns a Date into text, and the account as a parameter.

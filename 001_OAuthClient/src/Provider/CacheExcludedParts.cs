@@ -1,14 +1,14 @@
 // Parts of the cache subsystem's classes whose first-commit files stay out of the build with the cache
-// database (CacheDataAccess.cs, CacheManager.cs, CacheManager2.cs, ReplicateCommand2.cs, ConnectionOptions.cs:
-// see OAuthClient.csproj), holding only the members the statement classes (ReaderStatementBase,
-// CachedStatement3, OAuthClient.cs, CachedResultSet.cs) name, on the branches that run only with caching on
-// (AutoCache, QueryCache, Offline, CACHE statements). The precedent is EngineExcludedParts.cs.
+// database (CacheDataAccess.cs, CacheManager.cs, CacheManager2.cs, ReplicateCommand2.cs: see OAuthClient.csproj),
+// holding only the members the statement classes (ReaderStatementBase, CachedStatement3, OAuthClient.cs,
+// CachedResultSet.cs) name, on the branches that run only with caching on (AutoCache, QueryCache, Offline, CACHE
+// statements). The precedent is EngineExcludedParts.cs.
 // In this build no cache database can be opened: CacheManager2's databases and query cache stay null (as
 // CacheManager2.cs leaves them until its cache members run), and a CacheDataAccess or a replication cannot be
 // made: their constructors fail with the error the cache database gives when none is configured. So the
 // members below are reached by no running code; they fail the same way.
 // When a file comes into the build, mark its class partial and delete its part here (CacheDataAccess,
-// ConnectionOptions, ReplicateCommand2, CacheManager: the whole part; CacheManager2: the four fields).
+// ReplicateCommand2, CacheManager: the whole part; CacheManager2: the four fields).
 using System;
 using System.Data;
 using EvdeFen.Sql;
@@ -55,20 +55,6 @@ namespace OAuthClient
 		public void BeginCache(SqlTable table, SqlStatement statement, ColumnInfo[] columns, bool alterSchema, bool commit) { throw CacheParts.Unavailable(); }
 		public void EndCaching(bool commit) { throw CacheParts.Unavailable(); }
 		public void SaveChanges(IResultSet row) { throw CacheParts.Unavailable(); }
-	}
-
-	/// <summary>The cache's options that CachedStatement3 reads when it tees a result into the cache database
-	/// (ConnectionOptions.cs has no members of these names: U drop the table first, P case-insensitive names,
-	/// N create a sequence). Reached only through CacheDataAccess.GetOptions.</summary>
-	internal partial class ConnectionOptions
-	{
-		internal bool DropTableFirst, CaseInsensitive, CreateSequence;
-		public bool U() { return DropTableFirst; }
-		public bool P() { return CaseInsensitive; }
-		public bool N() { return CreateSequence; }
-		/// <summary>Seconds added to the connection's CacheTolerance before a replicated table is read again.</summary>
-		internal int ToleranceOffset;
-		public int L() { return ToleranceOffset; }
 	}
 
 	/// <summary>The shared query cache (CacheManager.cs). GetInstance finds none in this build (CacheManager2 never

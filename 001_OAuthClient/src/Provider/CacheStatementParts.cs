@@ -19,7 +19,7 @@ namespace OAuthClient
 	}
 
 	/// <summary>A result with no rows that reports how many rows a statement changed.</summary>
-	class CountResultSet : EmptyResultSet
+	partial class CountResultSet : EmptyResultSet
 	{
 		public CountResultSet(int rowsAffected) : base(new ItemList2<ResultRow>(), rowsAffected) { }
 	}

@@ -192,13 +192,6 @@ namespace OAuthClient
 		}
 	}
 
-	/// <summary>Stands in for the OnlineOperations class of OnlineUpdateOperation.cs (out of the build):
-	/// the provider-wide options the connection reads.</summary>
-	static partial class OnlineOperations
-	{
-		public static DbOptionBuilder OptionBuilder = new DbOptionBuilder();
-	}
-
 	// ---- Licensing. Keys come only from the vendor's licence files; none is made here, so every
 	// check that needs one fails (the connection itself passes under Mono by its own rule).
 

@@ -10,23 +10,10 @@ using EvdeFen.Sql;
 
 namespace OAuthClient
 {
-	static partial class OnlineOperations
-	{
-		/// <summary>The chain for the options. A data access type the driver asks for (option.DataAccessType) is
-		/// the chain's base; else the base is the connection's own (BaseDataAccess).</summary>
-		public static IDataAccess CreateDataAccess(DataAccessOptions option)
-		{
-			IDataAccess driver = option != null && option.DataAccessType != null ? (IDataAccess)Activator.CreateInstance(option.DataAccessType) : null;
-			IDataAccess baseAccess = new BaseDataAccess(driver);
-			IDataAccess proxy = new ConnectionProxy(baseAccess);
-			IDataAccess statements = new SqlStatementDataAccess(proxy);
-			if (option == DataAccessOptions.EnhancedQuery) statements = new RetryDataAccess(statements);
-			return new LoggingDataAccess(statements);
-		}
-	}
-
 	/// <summary>The base of the chain: what the connection itself answers (its options, catalog and schema), or the
-	/// driver's data access when one is given. A statement no script runs reaches it and is refused.</summary>
+	/// driver's data access when one is given: CreateDataAccess gives none, so a data access type the driver asks
+	/// for on the connection (its ConnectionStringBuilder's v()) is made when the connection is set. A statement no
+	/// script runs reaches it and is refused.</summary>
 	class BaseDataAccess : ProxyIDataAccess
 	{
 		protected BaseDataConnection connection;
@@ -36,6 +23,8 @@ namespace OAuthClient
 		public override void SetConnection(IDataConnection value)
 		{
 			connection = value as BaseDataConnection;
+			Type driver = _next == null && connection != null ? connection.GetConnectionStringBuilder().v() : null;
+			if (driver != null) _next = (IDataAccess)Activator.CreateInstance(driver);
 			base.SetConnection(value);
 		}
 
@@ -82,7 +71,18 @@ namespace OAuthClient
 			if (sqlQuery == null || sqlQuery.GetQuery() == null || sqlQuery.GetQuery().GetStatement() == null)
 				throw new CacheException("ExecutionException", "The statement was not parsed.");
 			IDataAccess system = MetadataDataAccess.ForStatement(sqlQuery, connection, this);
-			if (system != null) return system.ExecuteQuery(sqlQuery, commandParameters ?? new QueryParameterCollection(), behavior);
+			if (system != null)
+			{
+				// The engine applies the WHERE and ORDER BY to the rows, which needs the columns they name: a statement
+				// with either asks for every column (as ScriptOperations.Search does), and the engine projects.
+				SqlQueryStatement query = sqlQuery.GetQuery().GetSelect();
+				if (query.GetCriteria() != null || query.GetOrderBy().Count > 0)
+				{
+					query.GetColumns().Clear();
+					query.GetColumns().Add(new SqlWildcardColumn());
+				}
+				return system.ExecuteQuery(sqlQuery, commandParameters ?? new QueryParameterCollection(), behavior);
+			}
 			if (StringHelper.dr(IDataAccessor.T(sqlQuery.GetQuery(), sqlQuery.GetCommandType())))
 				throw new CacheException("ExecutionException", "The statement names no table or procedure.");
 			SqlQueryStatement select = sqlQuery.GetQuery().GetSelect();

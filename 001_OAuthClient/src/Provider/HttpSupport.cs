@@ -479,7 +479,7 @@ namespace OAuthClient
 	/// proxy auto-detect, auth scheme, SSL type, server, user, password and port; Issuer the record file;
 	/// Description/Host/Method/Path/BaseUrl the JWT algorithm, issuer, scope, audience and subject; Port/
 	/// UserAgent/Encoding/ContentType the JWT certificate type, path, password and subject.</summary>
-	class OAuthSettings
+	partial class OAuthSettings
 	{
 		private readonly Dictionary<string, object> values = new Dictionary<string, object>();
 		private IRequestContext context;
@@ -610,7 +610,7 @@ namespace OAuthClient
 	/// (token, secret_key), the version (useoauth1: 1.0, else 2.0) and the log. SendRequest signs a request
 	/// with them through OAuthRequest (OAuthUtility.BuildSignedRequest: OAuth 1.0a HMAC-SHA1, or the OAuth 2.0
 	/// bearer token) and sends it through the HttpSession.</summary>
-	class OAuthSettingsLoader : OAuthSettings
+	partial class OAuthSettingsLoader : OAuthSettings
 	{
 		public OAuthSettingsLoader(IRequestContext context) : base(context)
 		{

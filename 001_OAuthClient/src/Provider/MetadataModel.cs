@@ -309,7 +309,7 @@ namespace EvdeFen.Sql
 	}
 
 	/// <summary>A table joined to another.</summary>
-	public class SqlJoin
+	public partial class SqlJoin
 	{
 		private readonly SqlTable table;
 		public SqlJoin(SqlTable table) { this.table = table; }

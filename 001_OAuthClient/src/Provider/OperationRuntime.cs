@@ -2,8 +2,9 @@
 // RunReportOperation) run in, missing from the part and written from their calls: the request context's
 // object inputs and output row under both of its naming layers, the request handler that runs an operation
 // or a built-in script for them (IRequestHandler, implemented by the request context), the callback an
-// operation receives a script's rows through (IOperationContext), the registries of operations and
-// built-in scripts, and the positional form of a row (IRowSource, DataRowBuffer).
+// operation receives a script's rows through (IOperationContext), the registry of built-in scripts (that of
+// operations, OperationResolver, is OnlineUpdateOperation.cs's), and the positional form of a row (IRowSource,
+// DataRowBuffer).
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -110,28 +111,6 @@ namespace OAuthClient
 
 	// ---- operations and scripts by name
 
-	/// <summary>The operations by the names the scripts call them (OperationBase.Factory, also called
-	/// Operations): qbippAuth the OAuth authorization (AuthorizeCommand), qbippGetObject the query of entities
-	/// (QueryEntityCommand). The other names of the part's operation list (OnlineUpdateOperation.cs: add,
-	/// update, delete, disconnect, attachments, PDF, token renewal, authorization URL) name classes that are
-	/// not built, and are not found.</summary>
-	internal class OperationResolver
-	{
-		public IOperation ResolveOperation(string name)
-		{
-			IOperation operation = null;
-			if (name.StartsWith("qbipp"))
-			{
-				if (name.Equals("qbippAuth")) operation = new AuthorizeCommand();
-				else if (name.Equals("qbippGetObject")) operation = new QueryEntityCommand();
-			}
-			if (operation == null) throw new OperationNotFoundException("Unable to resolve an operation for " + name + ".");
-			return operation;
-		}
-
-		public IOperation Create(string name) { return ResolveOperation(name); }
-	}
-
 	/// <summary>The built-in scripts by name (OperationBase.Scripts).</summary>
 	class ScriptRegistry
 	{
@@ -155,6 +134,33 @@ namespace OAuthClient
 
 		public BuiltInScript(string name) { Name = name; }
 
+		/// <summary>The columns of the table the context's query names (none without a query).</summary>
+		public static ColumnInfo[] QueryColumns(RequestContext handler)
+		{
+			SqlParser parser = handler.nf("query") as SqlParser;
+			return parser == null || parser.GetStatement() == null ? new ColumnInfo[0] : OperationBase.GetColumnInfo(handler, parser.GetStatement().GetTableName());
+		}
+
+		/// <summary>A row an operation pushed as a row of the table: the operation's outputs, and the columns'
+		/// values in order, each read from the output its column's path names.</summary>
+		public static ResultRow TableRow(ResultRow pushed, ColumnInfo[] columns)
+		{
+			ResultRow row = new ResultRow();
+			StringHelper.Dv(pushed, row, true);
+			ArrayList values = new ArrayList();
+			Hashtable indexes = new Hashtable();
+			for (int i = 0; i < columns.Length; i++)
+			{
+				string output = (columns[i].GetExtraInfo("path") ?? columns[i].GetColumnName()).Replace("/@", "_").Replace('/', '_');
+				indexes[columns[i].GetColumnName().ToLower()] = i;
+				values.Add(pushed.GetValue(output));
+			}
+			row.cO(columns.Length > 0);
+			row.cc(values);
+			row.cn(indexes);
+			return row;
+		}
+
 		public void Run(RequestContext handler, ResultRow inputs, IOperationContext operationContext)
 		{
 			ResultRow settings = new ResultRow();
@@ -164,25 +170,8 @@ namespace OAuthClient
 			try { OperationBase.Factory.ResolveOperation(Name).Execute(child); }
 			finally { handler.AdoptProperties(child); }
 
-			SqlParser parser = handler.nf("query") as SqlParser;
-			ColumnInfo[] columns = parser == null || parser.GetStatement() == null ? new ColumnInfo[0] : OperationBase.GetColumnInfo(handler, parser.GetStatement().GetTableName());
-			foreach (ResultRow pushed in child.Pushed)
-			{
-				ResultRow row = new ResultRow();
-				StringHelper.Dv(pushed, row, true);
-				ArrayList values = new ArrayList();
-				Hashtable indexes = new Hashtable();
-				for (int i = 0; i < columns.Length; i++)
-				{
-					string output = (columns[i].GetExtraInfo("path") ?? columns[i].GetColumnName()).Replace("/@", "_").Replace('/', '_');
-					indexes[columns[i].GetColumnName().ToLower()] = i;
-					values.Add(pushed.GetValue(output));
-				}
-				row.cO(columns.Length > 0);
-				row.cc(values);
-				row.cn(indexes);
-				operationContext.Run(row);
-			}
+			ColumnInfo[] columns = QueryColumns(handler);
+			foreach (ResultRow pushed in child.Pushed) operationContext.Run(TableRow(pushed, columns));
 
 			int chunk = StringHelper.ToInt(inputs.GetValue("chunksize"), 0);
 			int page = StringHelper.ToInt(inputs.GetValue("page"), 1);

@@ -83,7 +83,7 @@ namespace OAuthClient
 	/// repeated giving more values under one name. With a target row (pushonaggregate) a row is pushed for each
 	/// of the entity's elements of that name instead, with the entity's other values; a detail type (linekey)
 	/// keeps only the target rows whose DetailType is that type.</summary>
-	class QueryResponseParser
+	partial class QueryResponseParser
 	{
 		private readonly IRequestContext context;
 		private ElementReader reader;

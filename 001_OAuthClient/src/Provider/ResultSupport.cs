@@ -48,7 +48,7 @@ namespace OAuthClient
 
 	/// <summary>The result information of a connection's operations (LastResultInfo and temporary
 	/// tables), kept for the statements that read it back.</summary>
-	class ResultInfoStore
+	partial class ResultInfoStore
 	{
 		private readonly BaseDataConnection connection;
 

@@ -161,7 +161,7 @@ namespace OAuthClient
 
 	/// <summary>A script file on disk (an .rsd in Location): X() reads it; E the reader of its info (E.X(): the
 	/// info element's methods, properties, description and other attributes); b its top elements.</summary>
-	class QueryRequest
+	partial class QueryRequest
 	{
 		private readonly string path;
 

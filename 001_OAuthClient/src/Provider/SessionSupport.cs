@@ -393,7 +393,7 @@ namespace OAuthClient
 
 	/// <summary>Reads an XML document by paths: "/" the document, "/a/b" elements by name, "[n]" or "a[n]" the
 	/// n-th (child) element; then the current element's name, prefix, text, attributes and children.</summary>
-	class ValueMap
+	partial class ValueMap
 	{
 		protected XmlDocument doc;
 		protected XmlNode current;

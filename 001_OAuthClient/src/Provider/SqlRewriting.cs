@@ -157,7 +157,7 @@ namespace EvdeFen.Sql
 
 	/// <summary>The transformations of NormalizationOptions a query is to get before it runs (DbOptions.
 	/// NormalizationOptions lists their names).</summary>
-	public class NormalizationOption
+	public partial class NormalizationOption
 	{
 		private readonly List<NormalizationOptions> options = new List<NormalizationOptions>();
 

@@ -275,7 +275,10 @@ namespace EvdeFen.Sql
     ReplicationReplaceInvalidDatesWithNull,
     RetryWaitTime,
     MaximumRequestRetries,
-    JdbcDbUrlPattern
+    JdbcDbUrlPattern,
+    Format,
+    SkipProcedures,
+    AggregateFunctions
     }
 
   /// <summary>
