@@ -73,14 +73,7 @@ namespace OAuthClient
 			IDataAccess system = MetadataDataAccess.ForStatement(sqlQuery, connection, this);
 			if (system != null)
 			{
-				// The engine applies the WHERE and ORDER BY to the rows, which needs the columns they name: a statement
-				// with either asks for every column (as ScriptOperations.Search does), and the engine projects.
-				SqlQueryStatement query = sqlQuery.GetQuery().GetSelect();
-				if (query.GetCriteria() != null || query.GetOrderBy().Count > 0)
-				{
-					query.GetColumns().Clear();
-					query.GetColumns().Add(new SqlWildcardColumn());
-				}
+				ScriptOperations.AskEveryColumnToEvaluate(sqlQuery.GetQuery().GetSelect());
 				return system.ExecuteQuery(sqlQuery, commandParameters ?? new QueryParameterCollection(), behavior);
 			}
 			if (StringHelper.dr(IDataAccessor.T(sqlQuery.GetQuery(), sqlQuery.GetCommandType())))

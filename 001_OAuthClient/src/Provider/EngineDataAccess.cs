@@ -139,15 +139,6 @@ namespace OAuthClient
 		string GetConnectionMarker();
 	}
 
-	/// <summary>The names DynamicItem calls a property handler by.</summary>
-	static class ConnectionPropertyHandlerNames
-	{
-		public static string iR(this ConnectionPropertyHandler handler, string name) { return handler.ReadProperty(name); }
-		public static string hx(this ConnectionPropertyHandler handler, string name, string value) { return handler.WriteProperty(name, value); }
-		public static string[] hZ(this ConnectionPropertyHandler handler) { return handler.ListPropertyNames(); }
-		public static string iA(this ConnectionPropertyHandler handler) { return handler.GetConnectionMarker(); }
-	}
-
 	/// <summary>The base of ConnectionProxy (ConnectionProxy.cs; its other members in ScriptSupport.cs): a layer of the data-access chain
 	/// over the next one that knows its connection (W), and reads a script's description (y). The provider has no
 	/// script runner; its table and procedure definitions (Definitions) take the scripts' place.</summary>

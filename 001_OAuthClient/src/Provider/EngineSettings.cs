@@ -378,33 +378,23 @@ namespace EvdeFen.Sql
 		public override int GetHashCode() { return (int)OptionType; }
 	}
 
-	/// <summary>How the SQL builder writes a statement again: the form of a quoted identifier ("{0}" is the name),
-	/// the prefix of a parameter, and five switches of the builder in the order callers give them (the builder,
-	/// SqlBuilder, is not in this part's build, so they are kept for it as given). SQLite is the default form.</summary>
+	/// <summary>How a statement is written again for the cache database: the form of a quoted identifier ("{0}" is
+	/// the name), the prefix of a parameter, and five switches in the order callers give them. The cache database's
+	/// dialects read them; in this build BaseDataConnection only makes them. SQLite is the default form.</summary>
 	public sealed class RebuildOptions
 	{
 		public static readonly RebuildOptions SQLite = new RebuildOptions("\"{0}\"", "@", true, false, true, false, false);
 
-		private readonly string identifierFormat;
-		private readonly bool[] switches;
-
 		public RebuildOptions(string identifierFormat, string parameterPrefix, bool switch1, bool switch2, bool switch3, bool switch4, bool switch5)
 		{
-			this.identifierFormat = identifierFormat;
+			IdentifierFormat = identifierFormat;
 			ParameterPrefix = parameterPrefix;
-			switches = new[] { switch1, switch2, switch3, switch4, switch5 };
+			Switches = new[] { switch1, switch2, switch3, switch4, switch5 };
 		}
 
+		public string IdentifierFormat { get; private set; }
 		public string ParameterPrefix { get; private set; }
-		/// <summary>The switch at a position (1 to 5) as given.</summary>
-		public bool GetSwitch(int position) { return switches[position - 1]; }
-
-		/// <summary>A name quoted in this form; a closing quote inside the name is doubled.</summary>
-		public string QuoteIdentifier(string name)
-		{
-			string close = identifierFormat.Substring(identifierFormat.IndexOf("{0}", StringComparison.Ordinal) + 3);
-			return string.Format(CultureInfo.InvariantCulture, identifierFormat, close.Length > 0 ? name.Replace(close, close + close) : name);
-		}
+		public bool[] Switches { get; private set; }
 	}
 
 	/// <summary>A snapshot of the provider-wide options (DbOptionBuilder.Build).</summary>

@@ -15,7 +15,6 @@ using System.Globalization;
 using System.IO;
 using System.Linq;
 using System.Text;
-using System.Text.RegularExpressions;
 using System.Xml;
 using EvdeFen.Sql;
 
@@ -117,8 +116,13 @@ namespace OAuthClient
 		internal string Setting(string name)
 		{
 			string value = GetConnectionProperty(name);
-			if (!string.IsNullOrEmpty(value)) return value;
-			foreach (string other in new[] { GetConnectionProperty("Other"), Environment.GetEnvironmentVariable("QBO_OTHER") })
+			return !string.IsNullOrEmpty(value) ? value : OtherSetting(name, GetConnectionProperty("Other"));
+		}
+
+		/// <summary>A setting from the pairs of Other, then from those of the QBO_OTHER environment variable.</summary>
+		internal static string OtherSetting(string name, string otherProperty)
+		{
+			foreach (string other in new[] { otherProperty, Environment.GetEnvironmentVariable("QBO_OTHER") })
 			{
 				if (string.IsNullOrEmpty(other)) continue;
 				foreach (string pair in other.Split(';', '\n', '\r'))
@@ -240,7 +244,7 @@ namespace OAuthClient
 			object expected = criteria.GetRight() is SqlValueExpression ? ConvertValue(criteria.GetRight().Evaluate().Value, table.Columns[index].DataType) : null;
 			if (actual == null || expected == null) return false;
 			if (op == ComparisonType.LIKE)
-				return Regex.IsMatch(Convert.ToString(actual, CultureInfo.InvariantCulture), "^" + Regex.Escape(expected.ToString()).Replace("%", ".*").Replace("_", ".") + "$", RegexOptions.IgnoreCase);
+				return LikeMatcher.IsMatch(Convert.ToString(actual, CultureInfo.InvariantCulture), StringHelper.PrepareLikePattern(expected.ToString()));
 			int cmp = CompareValues(actual, expected);
 			switch (op)
 			{

@@ -53,17 +53,7 @@ namespace OAuthClient
 		public string Setting(string name)
 		{
 			string value = GetConnectionProperty(name);
-			if (!string.IsNullOrEmpty(value)) return value;
-			foreach (string other in new[] { connection.GetConnectionProperty("Other"), Environment.GetEnvironmentVariable("QBO_OTHER") })
-			{
-				if (string.IsNullOrEmpty(other)) continue;
-				foreach (string pair in other.Split(';', '\n', '\r'))
-				{
-					int eq = pair.IndexOf('=');
-					if (eq > 0 && string.Equals(pair.Substring(0, eq).Trim(), name, StringComparison.OrdinalIgnoreCase)) return pair.Substring(eq + 1).Trim();
-				}
-			}
-			return null;
+			return !string.IsNullOrEmpty(value) ? value : ProviderEngine.OtherSetting(name, connection.GetConnectionProperty("Other"));
 		}
 
 		public void Log(int level, string code, string message) { connection.LogMessage("[" + code + "] " + message, level); }
@@ -150,12 +140,7 @@ namespace OAuthClient
 			settings.Kl("objecttype", table.ObjectType);
 			// The tables list whole entities, none of their lines: no line key.
 			settings.Kl("linekey", "");
-			List<SqlColumn> selected = new List<SqlColumn>(st.GetColumns());
-			if (st.GetCriteria() != null || st.GetOrderBy().Count > 0)
-			{
-				st.GetColumns().Clear();
-				st.GetColumns().Add(new SqlWildcardColumn());
-			}
+			List<SqlColumn> selected = AskEveryColumnToEvaluate(st);
 			settings.Kl("includecolumns", string.Join(",", st.GetColumns().Select(c => c.GetColumnName())));
 			RequestContext context = Context(connection, settings, parser);
 			connection.LogMessage("[Search] " + table.Name + " (" + table.Entity + ")", 2);
@@ -169,6 +154,20 @@ namespace OAuthClient
 				st.GetColumns().AddRange(selected);
 			}
 			return context.Pushed;
+		}
+
+		/// <summary>The engine applies a statement's WHERE and ORDER BY to the rows it gets back, which needs the columns
+		/// they name: a statement with either asks its source for every column (*), and the engine projects. Returns
+		/// the select list the statement had.</summary>
+		internal static List<SqlColumn> AskEveryColumnToEvaluate(SqlQueryStatement st)
+		{
+			List<SqlColumn> selected = new List<SqlColumn>(st.GetColumns());
+			if (st.GetCriteria() != null || st.GetOrderBy().Count > 0)
+			{
+				st.GetColumns().Clear();
+				st.GetColumns().Add(new SqlWildcardColumn());
+			}
+			return selected;
 		}
 
 		/// <summary>A report table's rows, read by RunReportOperation with the report's inputs: each column holds
