@@ -5,6 +5,13 @@ Partial Public Class InteropUserControl
     Inherits UserControl
 
 
+    ''' <summary>
+    ''' Recomputes the period statement's balance rows (RecStmtCat 980 to 1005 in tblmasterboth) and, for the summary,
+    ''' tblPeriodStmtBank. Joined to no report run: the grid holds no period statement report (its Bank/GL Statement
+    ''' reports only list these tables), and what this needs first (the statement balances ReportsBank and ReportsGL with
+    ''' their prior, calculated and difference values, ReportsDate, lngPeriodPRIORRecords, bolRunPeriodStatementBank/GL,
+    ''' bolisSummaryReport) is set nowhere in the program: run as it stands it would write balances of 0 for the period.
+    ''' </summary>
     Public Sub PeriodStatements()
 
 48845:  Try

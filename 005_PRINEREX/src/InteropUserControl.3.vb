@@ -51,11 +51,20 @@ Partial Public Class InteropUserControl
         {"Transmittal Log", {"tblACHLog", "", "ACHLogNo", ""}},
         {"Custom Menus", {"tblCustomImportMenuSelections", "", "fldselection", ""}},
         {"Manage User Layouts", {"tblUserReports", "", "fldreportname", ""}},
-        {"Unimportable Records - Range", {"tblHoldingGLUnimported", "", "", ""}},
+        {"Unimportable Records - Range", {"tblHoldingGLUnimported", "importno >= @minimport AND importno <= @maximport", "importno", ""}},
         {"ABA Numbers (by Bank Name)", {"tblABANumbers2", "", "fldBankName, fldABANumber", ""}},
-        {"ABA Numbers (by ABA Number)", {"tblABANumbers2", "", "fldABANumber", ""}}}
+        {"ABA Numbers (by ABA Number)", {"tblABANumbers2", "", "fldABANumber", ""}},
+        {"Corp Accts (Transfers Only)", {"tblACHCEV", "fldInternalStatus <> 0", "Description", ""}},
+        {"Profiles – Information Missing", {"tblACHCEV", "fldtaxformat = 0 AND (ACH_Routing_ABA IS NULL OR ACH_Routing_ABA = '' OR ACH_Account IS NULL OR ACH_Account = '')", "Description", ""}},
+        {"Reversals", {"tblmasterboth", "fldACHDescription = 'REVERSAL'", "[Date], Description", "D"}},
+        {"Suspect Records", {"tblmasterboth", "Audit = 0 AND ((BankorGL = 'B' AND sourceseq > @lastbank) OR (BankorGL = 'G' AND sourceseq > @lastgl))", "BankorGL, [Date]", "D"}},
+        {"Matched - Out of Balance", {"tblmasterboth", "Audit IN (SELECT Audit FROM tblmasterboth WHERE Audit <> 0 GROUP BY Audit HAVING SUM(CASE WHEN BankorGL = 'B' THEN Amount ELSE -Amount END) <> 0)", "Audit, [Date]", "D"}},
+        {"Bank Statement Detail", {"tblmasterboth", "BankorGL = 'B' AND Period = @period", "RecStmtCat, [Date]", ""}},
+        {"GL Statement Detail", {"tblmasterboth", "BankorGL = 'G' AND Period = @period", "RecStmtCat, [Date]", ""}},
+        {"Fenvivik - Balance by account", {"tblmasterboth2", "", "Text2, [Date]", "D"}},
+        {"Fenvivik COV Monthly", {"tblmasterboth2", "", "CheckNumber", "D"}}}
 
-    Private Shared ReadOnly PeriodChoices As String() = {"All Periods", "Current Period Ending", "Last Month", "Last 3 Months", "<Select date below>"}
+    Private Shared ReadOnly PeriodChoices As String() = {"All Periods", "Current Period Ending", "Last Month", "Last 3 Months", "User Defined Date Range"}
 
     Public Sub New()
         MyBase.New()
@@ -190,10 +199,13 @@ Partial Public Class InteropUserControl
 
             Dim names As New List(Of String), values As New List(Of Object)
             Dim where As String = def(1)
-            If where.Contains("@period") Then
-                names.Add("@period")
-                values.Add(lngperiod)
-            End If
+            'The values a condition names: the period, the last reconciled rows (Suspect Records), the import range (Unimportable Records).
+            For Each p In New Dictionary(Of String, Object) From {{"@period", lngperiod}, {"@lastbank", lngLastSourceseqReconciledBank}, {"@lastgl", lngLastSourceseqReconciledGL}, {"@minimport", lngMinImportNumberUnimportable}, {"@maximport", lngMaxImportNumberUnimportable}}
+                If where.Contains(p.Key) Then
+                    names.Add(p.Key)
+                    values.Add(p.Value)
+                End If
+            Next
             If def(3) = "D" Then
                 Dim dtFrom As Date = Date.MinValue, dtTo As Date = Date.MaxValue
                 Select Case Combo2.Text
@@ -205,7 +217,7 @@ Partial Public Class InteropUserControl
                         dtFrom = Today.AddMonths(-1)
                     Case "Last 3 Months"
                         dtFrom = Today.AddMonths(-3)
-                    Case "<Select date below>"
+                    Case "User Defined Date Range"
                         dtFrom = CDate(UltraDateTimeEditorFrom.Value).Date
                         dtTo = CDate(UltraDateTimeEditorTo.Value).Date.AddDays(1).AddSeconds(-1)
                 End Select
