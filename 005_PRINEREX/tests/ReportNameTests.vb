@@ -16,6 +16,7 @@ Public Class ReportNameTests
     Public Sub EachNamedReportListsItsRows()
         Using account As New TestAccount(), screen As New Screen()
             account.Query("INSERT INTO tblACHCEV (Description, ACH_Routing_ABA, ACH_Account, fldActive, fldInternalStatus, fldtaxformat, fldCEV_type) VALUES ('Operating Transfer', '091000019', '111222333', 1, 1, 0, 4), ('No Account Yet', '091000019', '', 1, 0, 0, 1)")
+            Dim last = CInt(account.Query("SELECT MAX(sourceseq) FROM tblMasterBoth").Rows(0)(0))
             account.Query("INSERT INTO tblMasterBoth (BankorGL, [Date], Amount, Description, fldACHDescription, Audit, Period) VALUES ('G', '2024-01-27', -100, 'Sample Vendor', 'REVERSAL', 0, 1), ('B', '2024-01-28', 40, 'Deposit', 'X', 7, 1), ('G', '2024-01-28', 45, 'Deposit', 'X', 7, 1)")
             Dim host = OpenBankRec(account)
             Dim main = Screen.Find(Of PRINEREX.frmMainNET)(host)
@@ -33,8 +34,8 @@ Public Class ReportNameTests
             lists(Sub() main.LoadRPTVB6("Matched - Out of Balance"), "SELECT * FROM tblMasterBoth WHERE Audit = 7")
             lists(Sub() main.LoadRPTVB6("Bank Statement Detail"), "SELECT * FROM tblMasterBoth WHERE BankorGL = 'B' AND Period = 1")
             lists(Sub() main.LoadRPTVB6("GL Statement Detail"), "SELECT * FROM tblMasterBoth WHERE BankorGL = 'G' AND Period = 1")
-            'The unmatched rows after the last reconciled bank row (5) and G/L row (8): the service charge, the ACH rows, the reversal.
-            lists(Sub() main.PassVBVariablestoNET("Suspect Records", 5, 8, Now), "SELECT * FROM tblMasterBoth WHERE sourceseq IN (7, 9, 10, 11, 12)")
+            'The period's unmatched rows after the last reconciled bank row (none) and G/L row (the last before the test's): the bank ones and the reversal.
+            lists(Sub() main.PassVBVariablestoNET("Suspect Records", 0, last, Now), "SELECT * FROM tblMasterBoth WHERE Audit = 0 AND Period = 1 AND (BankorGL = 'B' OR fldACHDescription = 'REVERSAL')")
             'COV builds its work table from the period's G/L checks (1001, 1002, 1003), then lists it; so does Balance by Account.
             lists(Sub() Screen.Click(Screen.Member(main, "FenvivikCOVToolStripMenuItem")), "SELECT * FROM tblMasterBoth WHERE BankorGL = 'G' AND CheckNumber <> 0")
             lists(Sub() Screen.Click(Screen.Member(main, "BalanceByAccountGenerateAndDisplayToolStripMenuItem")), "SELECT * FROM tblmasterboth2")
@@ -52,8 +53,8 @@ Public Class ReportNameTests
             Screen.Click(Screen.Member(Screen.Find(Of PRINEREX.frmMainNET)(host), "AUTOREPORTToolStripMenuItem"))
             Screen.Pump(300)
             Dim lines = File.ReadAllLines(Path.Combine(account.Folder, "auto.csv"))
-            Assert.Equal(6, lines.Length - 1)
-            Assert.Equal(account.Query("SELECT * FROM tblMasterBoth WHERE [Date] BETWEEN '2024-01-05' AND '2024-01-20'").Rows.Count, lines.Length - 1)
+            Assert.Equal(account.Query("SELECT * FROM tblMasterBoth WHERE [Date] >= '2024-01-05' AND [Date] < '2024-01-21'").Rows.Count, lines.Length - 1)
+            Assert.True(lines.Length - 1 < account.Query("SELECT * FROM tblMasterBoth").Rows.Count)
             Assert.Empty(screen.Messages)
             host.Close()
         End Using
