@@ -1,0 +1,31 @@
+// Types that built first-commit files name and no file of the part holds, written from their callers with only
+// the members called: the random source of CryptoRandom.cs, the replication mode of AY.cs (as ReplicateCommand2
+// names it), the stream base and seek modes of StreamWrapper.cs and the query child of FlaggedRowList.cs.
+using System.Security.Cryptography;
+
+namespace OAuthClient
+{
+	/// <summary>The random source of CryptoRandom: H makes the generator named (the one named is "RNG", the system's
+	/// cryptographic generator), q fills count bytes of a buffer from offset with it.</summary>
+	static class CryptoUtilities
+	{
+		public static RandomNumberGenerator H(string name) { return RandomNumberGenerator.Create(); }
+		public static void q(RandomNumberGenerator generator, byte[] buffer, int offset, int count) { generator.GetBytes(buffer, offset, count); }
+	}
+
+	/// <summary>What ReplicatorFactory replicates: a whole table, its columns, or the default (ReplicateCommand2).</summary>
+	enum ReplicationMode { TABLE, COLUMN, Default }
+
+	/// <summary>The base of StreamWrapper.</summary>
+	abstract class StreamBase
+	{
+	}
+
+	/// <summary>Where StreamWrapper.Seek counts from: the current position, the first byte or the last.</summary>
+	enum SeekMode { CURRENT, FIRST, LAST }
+
+	/// <summary>A child of a query's tree (the evaluator's nodes); FlaggedRowList lists them.</summary>
+	interface IQueryChild
+	{
+	}
+}
