@@ -81,7 +81,7 @@ namespace OAuthClient
 							s.SetKey(k);
 							this.ApplyProperties(s, b);
 							s.Open();
-							pool.Add((object) s);
+							pool.Add(s);
 							return s;
 						}
 

@@ -1,7 +1,9 @@
 // Types that built first-commit files name and no file of the part holds, written from their callers with only
 // the members called: the random source of CryptoRandom.cs, the replication mode of AY.cs (as ReplicateCommand2
-// names it), the stream base and seek modes of StreamWrapper.cs and the query child of FlaggedRowList.cs.
+// names it), the stream base and seek modes of StreamWrapper.cs, the query child of FlaggedRowList.cs and the
+// pool's wait and signal of PoolManager.cs.
 using System.Security.Cryptography;
+using System.Threading;
 
 namespace OAuthClient
 {
@@ -27,5 +29,13 @@ namespace OAuthClient
 	/// <summary>A child of a query's tree (the evaluator's nodes); FlaggedRowList lists them.</summary>
 	interface IQueryChild
 	{
+	}
+
+	/// <summary>The pool's wait and signal (PoolManager): U waits on a locked object for at most the milliseconds
+	/// given, v wakes one waiter.</summary>
+	static partial class CommandFactory
+	{
+		public static void U(object target, int milliseconds) { Monitor.Wait(target, milliseconds); }
+		public static void v(object target) { Monitor.Pulse(target); }
 	}
 }

@@ -1,8 +1,8 @@
 // Parts of the cache subsystem's classes whose first-commit files stay out of the build with the cache
 // database (CacheDataAccess.cs, CacheManager.cs, CacheManager2.cs, ReplicateCommand2.cs: see OAuthClient.csproj),
 // holding only the members the statement classes (ReaderStatementBase, CachedStatement3, OAuthClient.cs,
-// CachedResultSet.cs) name, on the branches that run only with caching on (AutoCache, QueryCache, Offline, CACHE
-// statements). The precedent is EngineExcludedParts.cs.
+// CachedResultSet.cs) and Db2DataAccess.cs name, on the branches that run only with caching on (AutoCache,
+// QueryCache, Offline, CACHE statements, a cache query).
 // In this build no cache database can be opened: CacheManager2's databases and query cache stay null (as
 // CacheManager2.cs leaves them until its cache members run), and a CacheDataAccess or a replication cannot be
 // made: their constructors fail with the error the cache database gives when none is configured. So the
@@ -50,6 +50,8 @@ namespace OAuthClient
 		public virtual int ExecuteNonQuery(string sql, QueryParameterCollection parameters) { throw CacheParts.Unavailable(); }
 		public IResultSet ExecuteQuery(SQLQuery query, QueryParameterCollection parameters, int behavior) { throw CacheParts.Unavailable(); }
 		internal ConnectionOptions GetOptions() { throw CacheParts.Unavailable(); }
+		internal void ApplyOptions(ConnectionOptions settings) { throw CacheParts.Unavailable(); }
+		public virtual string NormalizeQuery(SqlParser parser) { throw CacheParts.Unavailable(); }
 		public bool TableExists(SqlTable table) { throw CacheParts.Unavailable(); }
 		public void DropTable(SqlTable table) { throw CacheParts.Unavailable(); }
 		public void BeginCache(SqlTable table, SqlStatement statement, ColumnInfo[] columns, bool alterSchema, bool commit) { throw CacheParts.Unavailable(); }

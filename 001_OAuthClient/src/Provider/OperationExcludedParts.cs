@@ -3,7 +3,7 @@
 // (OperationResolver in OnlineUpdateOperation.cs) names: the class, as an operation. Both read the service's JSON
 // answer through a reader the part does not have (ResponseProcessor, calling them back through IAttachmentHandler),
 // and the upload writes a multipart body (MultipartWriter), also missing. So in this build these operations fail
-// with an error that says so; the program sends neither. The precedent is EngineExcludedParts.cs.
+// with an error that says so; the program sends neither.
 // When a file comes into the build, delete its part here.
 using System;
 
