@@ -1,7 +1,7 @@
 // Types that built first-commit files name and no file of the part holds, written from their callers with only
 // the members called: the random source of CryptoRandom.cs, the replication mode of AY.cs (as ReplicateCommand2
-// names it), the stream base and seek modes of StreamWrapper.cs, the query child of FlaggedRowList.cs and the
-// pool's wait and signal of PoolManager.cs.
+// names it), the stream base and seek modes of StreamWrapper.cs, the query child of FlaggedRowList.cs, the
+// pool's wait and signal of PoolManager.cs and the types CallbackTypes.cs's delegates take.
 using System.Security.Cryptography;
 using System.Threading;
 
@@ -37,5 +37,14 @@ namespace OAuthClient
 	{
 		public static void U(object target, int milliseconds) { Monitor.Wait(target, milliseconds); }
 		public static void v(object target) { Monitor.Pulse(target); }
+	}
+
+	/// <summary>The types that CallbackTypes' delegates take and return.</summary>
+	partial class CallbackTypes
+	{
+		public class ItemState { }
+		public class Record { }
+		public class Context { }
+		public class ItemValue { }
 	}
 }
