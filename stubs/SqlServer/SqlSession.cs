@@ -95,8 +95,15 @@ namespace SqlServerStandIn
             foreach (var s in Dialect.Split(text)) Statement(s, null, w);
         }
 
-        /// <summary>An RPC call: sp_executesql, the system procedures the program calls, or a project procedure.</summary>
+        /// <summary>An RPC call: sp_executesql, the system procedures the program calls, or a project procedure.
+        /// A SET option it sets (SqlClient's SET FMTONLY ON before a schema query) is restored when it returns, as on SQL Server.</summary>
         public void ExecuteRpc(string proc, List<RpcParam> ps, TokenWriter w)
+        {
+            bool fmt = fmtOnly, keys = browse;
+            try { Rpc(proc, ps, w); } finally { fmtOnly = fmt; browse = keys; }
+        }
+
+        void Rpc(string proc, List<RpcParam> ps, TokenWriter w)
         {
             string name = Regex.Replace(proc, @"^(\[?\w+\]?\.)*", m => "").Trim('[', ']');
             var byName = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);

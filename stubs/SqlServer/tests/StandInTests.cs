@@ -79,6 +79,34 @@ public sealed class StandInTests : IDisposable
     }
 
     [Fact]
+    public void CommandBuilderSchemaQueryEndsWithItsStatementAndKeyInfoHoldsTheHiddenKey()
+    {
+        using (var c = Open())
+        {
+            // With a parameter SqlClient sends "SET FMTONLY ON; select" through sp_executesql, and no OFF after it.
+            var da = new SqlDataAdapter("SELECT sourceseq, fldRole, Description FROM tblDisableFeature WHERE fldGroupNumber > @n", c);
+            da.SelectCommand.Parameters.AddWithValue("@n", 0);
+            var builder = new SqlCommandBuilder(da);
+            var ds = new DataSet();
+            da.Fill(ds);
+            ds.Tables[0].Rows[0]["Description"] = "Edited";
+            ds.Tables[0].Rows[1].Delete();
+            Assert.Equal(2, da.Update(ds));
+            Assert.Equal("Edited", new SqlCommand("SELECT Description FROM tblDisableFeature", c).ExecuteScalar());
+
+            // A select that leaves out the key gets it as a hidden key column.
+            da.SelectCommand.CommandText = "SELECT fldRole FROM tblDisableFeature WHERE fldGroupNumber > @n";
+            using (var r = da.SelectCommand.ExecuteReader(CommandBehavior.KeyInfo | CommandBehavior.SchemaOnly))
+            {
+                var key = r.GetSchemaTable().Rows[1];
+                Assert.Equal("sourceseq", key["ColumnName"]);
+                Assert.True((bool)key["IsKey"] && (bool)key["IsHidden"]);
+            }
+            Assert.Equal(1, Convert.ToInt32(new SqlCommand("SELECT COUNT(*) FROM tblDisableFeature", c).ExecuteScalar()));
+        }
+    }
+
+    [Fact]
     public void AlterDatabaseOnAMissingCatalogRaises5011()
     {
         using (var c = Open("master"))
