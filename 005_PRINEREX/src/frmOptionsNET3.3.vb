@@ -156,6 +156,41 @@ Partial Public Class frmOptionsNET3
         RaiseEvent frmTransmitNET2(0, "MNUFILEMAINTENANCE", "")
     End Sub
 
+    ' Like cmdOffset, each button below raises the command of the File menu's or the ribbon's item of its name:
+    ' the host acts on it, but for Name/Location, which the program changes itself (ribbon TaskLocation).
+    Private Sub cmdSEC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSEC.Click
+        RaiseEvent frmTransmitNET2(0, "MNUFILEACHSETUP", "")
+    End Sub
+
+    Private Sub cmdNameLocation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNameLocation.Click
+        RaiseEvent frmTransmitNET2(0, "CHANGELOCATION", "")
+    End Sub
+
+    Private Sub cmdTransmission_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdTransmission.Click
+        RaiseEvent frmTransmitNET2(0, "MNUFILEOPTSTRANSMIT", "")
+    End Sub
+
+    Private Sub cmdAccountsMaintain_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAccountsMaintain.Click
+        RaiseEvent frmTransmitNET2(0, "MNUFILEMAINTENANCE", "")
+    End Sub
+
+    Private Sub cmdDeleteData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDeleteData.Click
+        RaiseEvent frmTransmitNET2(0, "MNUFILEDELETEACCOUNT", "")
+    End Sub
+
+    Private Sub cmdMigratetoSQL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdMigratetoSQL.Click
+        RaiseEvent frmTransmitNET2(0, "MNUFILEMIGRATETOSQL", "")
+    End Sub
+
+    Private Sub cmdMigrateToCitrix_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdMigrateToCitrix.Click
+        RaiseEvent frmTransmitNET2(0, "MNUFILEMIGRATECITRIX", "")
+    End Sub
+
+    ' Maintain of Remote Desktop and Citrix (ribbon Citrix Maint).
+    Private Sub UltraButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UltraButton2.Click
+        RaiseEvent frmTransmitNET2(0, "MNUFILEMANAGECITRIX", "")
+    End Sub
+
 
 #End Region
 End Class

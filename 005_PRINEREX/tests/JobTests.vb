@@ -2,7 +2,7 @@
 '(the host stand-in opens the account; a welcome tile switches to a home; a ribbon tool, button or menu does the job).
 Public Class JobTests
 
-    Private Shared Function OpenHome(host As BRCOM.HostForm, tile As String) As PRINEREX.frmMainNET
+    Friend Shared Function OpenHome(host As BRCOM.HostForm, tile As String) As PRINEREX.frmMainNET
         host.Show()
         Screen.Pump(1500)
         Screen.Click(Screen.FindTile(Screen.Find(Of PRINEREX.frmWelcomeNET)(host), tile))
@@ -16,7 +16,7 @@ Public Class JobTests
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim main = OpenHome(host, "ACH Universal")
             Dim bar = DirectCast(Named(main, "UltraExplorerBar1"), Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)
-            Assert.Equal("SAMPLE", bar.Groups("ACH").Text)
+            Assert.Equal("Sample", bar.Groups("ACH").Text)
             Assert.True(bar.Groups("ACH").Items.Exists("ADDRECORD"))
             Dim home = Screen.Find(Of PRINEREX.frmHomeACH)(host)
             Assert.True(home.Visible)

@@ -61,19 +61,26 @@ Public Class HostForm
 
     'The host's order: connections for the account, the licence (unlicensed), the account loaded, the user's role.
     'The mode (1 bank reconciliation, 2 ACH or positive pay, 3 both) and the ACH flag come from accounts.brd
-    'unless the command names them.
+    'unless the command names them. As on the host's machine, names of accounts ignore case: the account opens
+    'under the name that accounts.brd's AccountMaster holds for it ("SAMPLE" opens "Sample").
     Private Sub OpenAccount(name As String, Optional brbaf As Integer = 0, Optional achOrPosPay As Boolean? = Nothing)
+        Dim cnn As New ADODB.Connection()
+        cnn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & accountsBrd & ";")
+        Dim rst As New ADODB.Recordset()
+        rst.Open("SELECT Name FROM AccountMaster", cnn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
+        Do Until rst.EOF
+            If String.Equals(CStr(rst.Fields("Name").Value), name, StringComparison.OrdinalIgnoreCase) Then name = CStr(rst.Fields("Name").Value)
+            rst.MoveNext()
+        Loop
+        rst.Close()
         account = name
         If brbaf = 0 OrElse achOrPosPay Is Nothing Then
-            Dim cnn As New ADODB.Connection()
-            cnn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & accountsBrd & ";")
-            Dim rst As New ADODB.Recordset()
             rst.Open("SELECT * FROM tblSystemPersistent", cnn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
             If brbaf = 0 Then brbaf = rst.Fields("fldsystembrbafsetting").Value
             If achOrPosPay Is Nothing Then achOrPosPay = CBool(rst.Fields("fldTransmittingwithACHorPosPay").Value)
             rst.Close()
-            cnn.Close()
         End If
+        cnn.Close()
 
         Text = "BRCOM - " & name
         main.frmMaingetconnections(name, folder, accountsBrd, brbaf, achOrPosPay.Value, commandTimeout)
@@ -102,8 +109,11 @@ Public Class HostForm
             Case "SWITCHACCOUNTSBR" : SwitchAccount(text, 1, False)
             Case "MNU_SFTP" 'the host sends the issue file through the program's SFTP transmit (True: it failed)
                 Report("SFTP transmission " & If(CStr(main.SSHTransmit(folder)) = "True", "failed", "done"))
-            Case "QBTEST" 'the host opened the program's QuickBooks Online screen
+            Case "QBTEST" 'the host opened the program's QuickBooks Online screen and answered its commands as the main
+                'screen's; when Process closed it (bolQBOEProcess), the host imported its rows and made the pay file.
                 Dim qbo As New PRINEREX.frmQuickBooksOnline()
+                AddHandler qbo.frmTransmitNET2, AddressOf main_frmMainEvent2
+                AddHandler qbo.FormClosed, Sub() If PRINEREX.Module1.bolQBOEProcess Then Report("QuickBooks Online import: the rows of tblHoldingGLIntegration (mode " & PRINEREX.Module1.intBR1_BPP2_ACH3 & ")")
                 qbo.Show(Me)
             Case "MNUFILEEXIT"
                 main.frmMainKillEverything()
