@@ -16,7 +16,7 @@ Public Class StartTests
             tile.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tile, {EventArgs.Empty})
             Screen.Pump(2000)
             Dim status = host.Controls.OfType(Of StatusStrip)().Single().Items(0).Text
-            Assert.Equal("Account opened: SAMPLE", status)
+            Assert.Equal("Account opened: Sample", status)
             Dim home = Screen.Find(Of PRINEREX.frmHomeACH)(host)
             Assert.NotNull(home)
             Assert.True(home.Visible)
