@@ -48,7 +48,7 @@ Partial Public Class InteropUserControl
             Dim seqs As List(Of Long) = SelectedProfiles()
             Using frm As New frmRecurring
                 frm.LoadRecurringGrid()
-                frm.CreateRecurringEntries(intDays, intGroup, seqs, bolPreNote)
+                frm.CreateRecurringEntries(intDays, intGroup, seqs, bolPreNote, bolPrenoteDebit_or_Credit)
             End Using
             cmdRun_Click(Me, EventArgs.Empty) 'frmRecurring loads its profiles through the report's data set
         Catch ex As Exception
@@ -81,6 +81,121 @@ Partial Public Class InteropUserControl
             frm.ShowDialog()
         End Using
         cmdRun_Click(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' The menus of the report that the ribbon or a menu flagged before opening it (frmMainNET's pre-notes and reversals
+    ''' items): each flag shows its menus on this report, and is spent.
+    ''' </summary>
+    Friend Sub ShowFlaggedMenus()
+        For Each item As ToolStripItem In New ToolStripItem() {mnuPrenotesToolStripMenuItem, sepActionsPRenotes, mnuActionsDebitPreNote, mnuActionsCreditPreNote}
+            item.Visible = bolPreNoteMenuClicked
+        Next
+        For Each item As ToolStripItem In New ToolStripItem() {mnuRecurringToolStripMenuItem, sepActionsRecurring, mnuActionsRecurGroup, mnuActionsRecurGroup2}
+            item.Visible = bolRecurringMenuClicked
+        Next
+        mnuReversalsToolStripMenuItem.Visible = bolShowReversalsRptsMenu
+        bolPreNoteMenuClicked = False
+        bolRecurringMenuClicked = False
+        bolShowReversalsRptsMenu = False
+    End Sub
+
+    ''' <summary>Change dates: frmChangeDates asks the new date, which becomes the date of each selected transaction.</summary>
+    Private Sub ChangeDates_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuChangeDates.Click, btnChangeDates.Click
+        Try
+            If UltraGrid1.Selected.Rows.Count = 0 Then
+                MsgBox("No Records Selected")
+                Exit Sub
+            End If
+            bolChangeDateApplyClicked = False
+            Using frm As New frmChangeDates
+                frm.ShowDialog()
+            End Using
+            If bolChangeDateApplyClicked = False Then Exit Sub
+            For Each row As UltraGridRow In UltraGrid1.Selected.Rows
+                Select Case intDatabase
+                    Case 1
+                        commandbrd.Parameters.Clear()
+                        commandbrd.CommandText = "UPDATE tblmasterboth SET [Date] = ? WHERE sourceseq = ?"
+                        commandbrd.Parameters.AddWithValue("@date", dtNewChangeDate.Date)
+                        commandbrd.Parameters.AddWithValue("@seq", row.Cells("sourceseq").Value)
+                        commandbrd.ExecuteNonQuery()
+                    Case 2
+                        command2.Parameters.Clear()
+                        command2.CommandText = "UPDATE tblmasterboth SET [Date] = @date WHERE sourceseq = @seq"
+                        command2.Parameters.AddWithValue("@date", dtNewChangeDate.Date)
+                        command2.Parameters.AddWithValue("@seq", row.Cells("sourceseq").Value)
+                        command2.ExecuteNonQuery()
+                End Select
+            Next
+            cmdRun_Click(sender, e)
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.InteropUserControl.ChangeDates_Click " & vbCrLf & Err.Description & vbCrLf & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+
+    ''' <summary>Export to Excel (also the ribbon's): the grid as shown, to an .xlsx in the account's Reports folder, then opened.</summary>
+    Private Sub btnExportToExcel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnExportToExcel.Click, ExcelExportToolStripMenuItem.Click
+        Try
+            Dim strFilename As String = If(boluseRemoteReportsDirectories, strRemoteReportsDirectory, strdefaultdir) & "Reports\" & straccountname & "_" & strrptnamefrmmainNET & "_" & Format(Date.Now, "yyyyMMdd_HHmmss") & ".xlsx"
+            UltraGridExcelExporter1.Export(UltraGrid1, strFilename)
+            MessageBox.Show("File exported to: " & strFilename)
+            System.Diagnostics.Process.Start(strFilename)
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.InteropUserControl.btnExportToExcel_Click " & vbCrLf & Err.Description & vbCrLf & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+
+    ''' <summary>Print: the grid's pages in the print preview, from which they print.</summary>
+    Private Sub btnPrintToolStripButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnPrintToolStripButton.Click
+        Try
+            UltraGridPrintDocument1.Header.TextCenter = straccountname & " - " & strrptnamefrmmainNET
+            UltraGridPrintDocument1.Footer.TextLeft = CStr(Date.Now)
+            UltraGridPrintDocument1.Footer.TextRight = Environment.UserName
+            UltraGridPrintDocument1.Grid = UltraGrid1
+            UltraPrintPreviewDialog1.Document = UltraGridPrintDocument1
+            UltraPrintPreviewDialog1.ShowDialog(Me)
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.InteropUserControl.btnPrintToolStripButton_Click " & vbCrLf & Err.Description & vbCrLf & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+
+    ''' <summary>Save User Report: the grid's layout, named and stored with its period by frmUserReports.</summary>
+    Private Sub SaveUserReportToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles SaveUserReportToolStripMenuItem.Click
+        Try
+            Directory.CreateDirectory(strdefaultdir & "UserDefinedReports")
+            strform1reportname = strrptnamefrmmainNET
+            strtemplayoutpath = strdefaultdir & "UserDefinedReports\" & straccountname & "_templayout.xml"
+            UltraGrid1.DisplayLayout.SaveAsXml(strtemplayoutpath)
+            Using frm As New frmUserReports
+                frm.ShowDialog()
+            End Using
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.InteropUserControl.SaveUserReportToolStripMenuItem_Click " & vbCrLf & Err.Description & vbCrLf & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+
+    ''' <summary>Load User Report: the report chosen in frmLoadUserReport runs for its stored period, in its saved layout.</summary>
+    Private Sub LoadUserReportToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles LoadUserReportToolStripMenuItem.Click
+        Try
+            bolisuserlayout = False
+            Using frm As New frmLoadUserReport
+                frm.ShowDialog()
+            End Using
+            If bolisuserlayout = False Then Exit Sub
+            Combo1.Text = struserrpt2
+            If bolloaduserrptdate Then
+                Combo2.SelectedIndex = Combo2.Items.Count - 1 'the dates below
+                UltraDateTimeEditorFrom.Value = datefrom
+                UltraDateTimeEditorTo.Value = dateto
+            Else
+                Combo2.Text = strflddatechoice
+            End If
+            cmdRun_Click(sender, e)
+            UltraGrid1.DisplayLayout.LoadFromXml(strdefaultdir & "UserDefinedReports\" & strComLineParameterAccountName & "_" & struserlayoutname & "_" & struserrpt2 & ".XML")
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.InteropUserControl.LoadUserReportToolStripMenuItem_Click " & vbCrLf & Err.Description & vbCrLf & strGlobalErrorStringEnd)
+        End Try
     End Sub
 
     'The host's jobs, raised as the grid raises its other commands (CEV2 passes them on as frmMainEvent2).

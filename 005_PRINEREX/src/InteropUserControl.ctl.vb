@@ -20,9 +20,9 @@ Partial Public Class InteropUserControl
             Dim command As OleDb.OleDbCommand
             Dim cmdSQl As SqlClient.SqlCommand
             Dim cmd2 As SqlClient.SqlCommand
-37230:      cmdDeleteBrd = New OleDb.OleDbCommand
+37230:      cmdDeleteBrd = JetObject(Of OleDb.OleDbCommand)()
 37235:      cmdDeleteSql = New SqlClient.SqlCommand
-37240:      command = New OleDb.OleDbCommand
+37240:      command = JetObject(Of OleDb.OleDbCommand)()
 37245:      cmdSQl = New SqlClient.SqlCommand
 37250:      cmd2 = New SqlClient.SqlCommand
 37255:      Dim strselect As String
@@ -927,12 +927,14 @@ Partial Public Class InteropUserControl
 
 ' Shared tail for every branch that did not exit on its own: the report checks above only reject,
 ' and the deletion happens here. It is also the GoTo target of the "Import Logs" branch.
-' DeleteSelectedRows removes the rows from the grid first; nothing further runs unless
-' bolUGdelselectedrows is True afterwards. Database work for imports and the final dataset save
-' then also require bolAllowDelete. bolimportlog, cleared at the top of every click, is the only
+' The grid first asks, as it does before it deletes rows: a Yes sets bolUGdelselectedrows and
+' bolAllowDelete, and DeleteSelectedRows removes the rows from the grid; No ends here. Database
+' work for imports and the final dataset save then also require bolAllowDelete. bolimportlog, cleared at the top of every click, is the only
 ' switch between deleting a whole import and saving plain row deletions.
 zdeletelogsection:
-
+            bolUGdelselectedrows = MessageBox.Show("You have selected " & UltraGrid1.Selected.Rows.Count & " row(s) for deletion." & vbCrLf & "Choose Yes to delete the row(s) or No to exit.", "Delete Rows", MessageBoxButtons.YesNo) = DialogResult.Yes
+            bolAllowDelete = bolUGdelselectedrows
+            If bolUGdelselectedrows = False Then Exit Sub
 40205:          UltraGrid1.DeleteSelectedRows()
 
 40210:          If bolUGdelselectedrows = False Then

@@ -15,6 +15,7 @@ Partial Public Class frmMainNET
 7930:   Try
 7935:       SplitContainer1.Panel2.Controls.Clear()
 7940:       frmrpts.mnuReversalsToolStripMenuItem.Visible = False
+            frmrpts.ShowFlaggedMenus()
 7945:       If intSystemBRBAFSetting = 1 Or intSystemBRBAFSetting = 3 Then
 7950:           If rsttblPersistent.Fields("fldrunatmreportwindow").Value = True Then
 

@@ -30,6 +30,7 @@ Public Class frmRecurring
     ''' </summary>
     Dim bolRecurIsCTXIAT As Boolean = False
     Dim bolShowSavePrompt As Boolean = True
+    Dim bolDebitPreNote As Boolean 'a debit pre-note: its zero amount takes the debit code (CreateRecurringEntries)
 
     ''' <summary>
     ''' Rebuilds the grid from the database. Save and Reset both call it, so any unsaved grid edits
@@ -704,7 +705,7 @@ Public Class frmRecurring
 
                         ' ACH_CheckingorSavings 0 and 1 pass through with CHK or SAV. Codes 40 and
                         ' 50 pick one of two codes by the sign of rowcredit2, and zero takes the
-                        ' same code as a negative amount. Any other value is written as "0" with
+                        ' same code as a negative amount, but for a debit pre-note. Any other value is written as "0" with
                         ' CHK.
                         roll3 = dstblachcev.Tables(0).Rows(0).Item("ACH_CheckingorSavings")
                         If roll3 = 0 Then
@@ -715,7 +716,7 @@ Public Class frmRecurring
                             roll3DRCR = "SAV"
                         ElseIf roll3 = 40 Then
                             'Pre-Note
-                            If rowcredit2 > 0 Then
+                            If rowcredit2 > 0 Or bolDebitPreNote Then
                                 roll1CHKSAV = "47"
                             Else
                                 roll1CHKSAV = "42"
@@ -723,7 +724,7 @@ Public Class frmRecurring
                             roll3DRCR = "CHK"
                         ElseIf roll3 = 50 Then
                             'Pre-Note
-                            If rowcredit2 > 0 Then
+                            If rowcredit2 > 0 Or bolDebitPreNote Then
                                 roll1CHKSAV = "55"
                             Else
                                 roll1CHKSAV = "52"
@@ -1030,7 +1031,7 @@ Public Class frmRecurring
                             roll3DRCR = "SAV"
                         ElseIf roll3 = 40 Then
                             'Pre-Note
-                            If rowcredit2 > 0 Then
+                            If rowcredit2 > 0 Or bolDebitPreNote Then
                                 roll1CHKSAV = "47"
                             Else
                                 roll1CHKSAV = "42"
@@ -1038,7 +1039,7 @@ Public Class frmRecurring
                             roll3DRCR = "CHK"
                         ElseIf roll3 = 50 Then
                             'Pre-Note
-                            If rowcredit2 > 0 Then
+                            If rowcredit2 > 0 Or bolDebitPreNote Then
                                 roll1CHKSAV = "55"
                             Else
                                 roll1CHKSAV = "52"
@@ -1470,18 +1471,12 @@ Public Class frmRecurring
     End Sub
 
     ''' <summary>
-    ''' Commits the active row and leaves edit mode so the last typed value reaches the DataSet
-    ''' before Update. Every branch of the loop sets both split columns to 0. fldCEVCurrency2/3, and
-    ''' 4/5 with fldPers2bool34, therefore reach the database as 0, and the amounts that persist are
-    ''' fldRecurringAmount and fldCEVCurrency1, which the next load splits again. A DBNull in a
-    ''' compared cell throws, and the Catch skips the Update, so nothing is saved.
-    ''' </summary>
-    ''' <summary>
     ''' Creates the entries of the listed profiles (by sourceseq) intDays business days ahead for group intGroup, as
     ''' cmdCreateRecurringEntries_Click does for the date and group chosen on the form; for a pre-note the amounts are
-    ''' cleared first, so each entry has the zero amount of a pre-note.
+    ''' cleared first, so each entry has the zero amount of a pre-note, with the debit pre-note's code when bolDebit.
     ''' </summary>
-    Public Sub CreateRecurringEntries(ByVal intDays As Integer, ByVal intGroup As Integer, ByVal sourceseqs As ICollection(Of Long), ByVal bolPreNote As Boolean)
+    Public Sub CreateRecurringEntries(ByVal intDays As Integer, ByVal intGroup As Integer, ByVal sourceseqs As ICollection(Of Long), ByVal bolPreNote As Boolean, ByVal bolDebit As Boolean)
+        bolDebitPreNote = bolPreNote And bolDebit
         intRecurDays = intDays
         intRecurGroup = intGroup
         ugRecurring.Selected.Rows.Clear()
@@ -1498,6 +1493,13 @@ Public Class frmRecurring
         AddRecurringTransactions()
     End Sub
 
+    ''' <summary>
+    ''' Commits the active row and leaves edit mode so the last typed value reaches the DataSet
+    ''' before Update. Every branch of the loop sets both split columns to 0. fldCEVCurrency2/3, and
+    ''' 4/5 with fldPers2bool34, therefore reach the database as 0, and the amounts that persist are
+    ''' fldRecurringAmount and fldCEVCurrency1, which the next load splits again. A DBNull in a
+    ''' compared cell throws, and the Catch skips the Update, so nothing is saved.
+    ''' </summary>
     Public Sub RecurSaveRecords()
         Dim recurRow As UltraWinGrid.UltraGridRow
         Try

@@ -30,8 +30,8 @@ Partial Public Class frmSecurity
 3920:       dsPassCodes = New DataSet
 3925:       daFill = New SqlDataAdapter
 3930:       FillCmd = New SqlCommand
-3935:       daFillBRD = New OleDbDataAdapter
-3940:       FillCmdbrd = New OleDbCommand
+3935:       daFillBRD = JetObject(Of OleDbDataAdapter)()
+3940:       FillCmdbrd = JetObject(Of OleDbCommand)()
 3945:       If UltraGrid1.Selected.Rows.Count = 0 Then
 3950:           Dim strZeroError As String = "Please select a role to delete"
                 MessageBox.Show(strZeroError, "No Role Selected")

@@ -870,7 +870,7 @@ CREATE TABLE [tblTemp] (
 
 CREATE TABLE [tblUserReports] (
   [sourceseq] integer PRIMARY KEY AUTOINCREMENT,
-  [fldAccount] int DEFAULT 0,
+  [fldAccount] nvarchar(255) COLLATE NOCASE,
   [fldAutoReportDateAbsoluteFrom] datetime,
   [fldAutoReportDateAbsoluteTo] datetime,
   [fldAutoReportDateRelativeName] datetime,
@@ -881,9 +881,9 @@ CREATE TABLE [tblUserReports] (
   [fldAutoReportExportFileUniqueOn_Off] nvarchar(255) COLLATE NOCASE,
   [fldAutoReportExportonOff] nvarchar(255) COLLATE NOCASE,
   [fldAutoReportShrinkWrapName] nvarchar(255) COLLATE NOCASE,
-  [fldDateChoice] datetime,
+  [fldDateChoice] nvarchar(255) COLLATE NOCASE,
   [fldDatefrom] datetime,
-  [fldDateRange] datetime,
+  [fldDateRange] bit DEFAULT 0,
   [fldDateto] datetime,
   [fldlayoutpath] nvarchar(255) COLLATE NOCASE,
   [fldReportBasis] nvarchar(255) COLLATE NOCASE,

@@ -1,0 +1,183 @@
+Imports Infragistics.Win.UltraWinGrid
+
+'The report grid's own actions on the Sample account, from the host's start: delete, the flagged menus, debit and
+'credit pre-notes, change dates, export to Excel, print preview, user reports saved and loaded.
+Public Class ReportGridTests
+
+    Private Shared Function OpenAchHome(host As BRCOM.HostForm) As PRINEREX.frmMainNET
+        host.Show()
+        Screen.Pump(1500)
+        Screen.Click(Screen.FindTile(Screen.Find(Of PRINEREX.frmWelcomeNET)(host), "ACH Universal"))
+        Screen.Pump(1500)
+        Return Screen.Find(Of PRINEREX.frmMainNET)(host)
+    End Function
+
+    Private Shared Function Grid(host As Control) As PRINEREX.InteropUserControl
+        Return Screen.Find(Of PRINEREX.InteropUserControl)(host)
+    End Function
+
+    'Selects the grid's rows whose Description starts with the text.
+    Private Shared Function SelectRows(host As Control, description As String) As Integer
+        Dim ug = CType(Screen.Member(Grid(host), "UltraGrid1"), UltraGrid)
+        ug.Selected.Rows.Clear()
+        For Each row As UltraGridRow In ug.Rows
+            If CStr(row.Cells("Description").Value).StartsWith(description) Then ug.Selected.Rows.Add(row)
+        Next
+        Return ug.Selected.Rows.Count
+    End Function
+
+    Private Shared Sub AddAchRows(account As TestAccount, description As String, achLog As Integer)
+        account.Query("INSERT INTO tblMasterBoth (BankorGL, [Date], Amount, Description, ACH_Status, ACH_Log, Period, Audit) VALUES " &
+                      "('g', '2024-01-27 00:00:00', 10, '" & description & " 1', '1', " & achLog & ", 1, 0), ('g', '2024-01-28 00:00:00', 20, '" & description & " 2', '1', " & achLog & ", 1, 0)")
+    End Sub
+
+    Private Shared Sub ClickItem(host As Control, name As String)
+        CType(Screen.Member(Grid(host), name), ToolStripItem).PerformClick()
+        Screen.Pump(500)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteTakesTheSelectedRowsAwayAndKeepsTransmittedOnesInTheDeletedRecords()
+        Using account As New TestAccount(), screen As New Screen()
+            screen.Answers("You have selected") = "Yes"
+            AddAchRows(account, "Mine", 0)
+            AddAchRows(account, "Sent", 5)
+            account.Query("UPDATE tblPersistent SET UFileNameGL = 'ALLOWDELETE45256'")
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenAchHome(host)
+            'Untransmitted rows, on Edit or Delete Records: deleted after the grid's question.
+            Screen.ClickTool(main, "Edit or Delete Records")
+            Assert.Equal(2, SelectRows(host, "Mine"))
+            ClickItem(host, "btnDelete")
+            Assert.Equal(0, account.Query("SELECT * FROM tblMasterBoth WHERE Description LIKE 'Mine%'").Rows.Count)
+            'Transmitted rows, on All Records where the account allows their deletion: copied to TBLDELETEDRECORDS first.
+            CType(Screen.Member(Grid(host), "Combo1"), ComboBox).Text = "All Records"
+            CType(Screen.Member(Grid(host), "Combo2"), ComboBox).Text = "All Periods"
+            Screen.Click(Screen.Member(Grid(host), "cmdRun"))
+            Assert.Equal(2, SelectRows(host, "Sent"))
+            ClickItem(host, "btnDelete")
+            Assert.Equal(0, account.Query("SELECT * FROM tblMasterBoth WHERE Description LIKE 'Sent%'").Rows.Count)
+            Assert.Equal(2, account.Query("SELECT * FROM TBLDELETEDRECORDS WHERE Description LIKE 'Sent%'").Rows.Count)
+            Assert.Contains("2 record(s) have been deleted.", screen.Messages)
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EachFlaggedReportShowsItsMenus()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenAchHome(host)
+            Dim shown = Function(name As String) CType(Screen.Member(Grid(host), name), ToolStripItem).Available
+            Screen.ClickTool(main, "PreNotes")
+            Assert.True(shown("mnuPrenotesToolStripMenuItem") And shown("mnuActionsDebitPreNote") And shown("mnuActionsCreditPreNote"))
+            Assert.False(shown("mnuReversalsToolStripMenuItem") Or shown("mnuQuickPayTransactions") Or shown("mnuRecurringToolStripMenuItem"))
+            Screen.ClickTool(main, "SelectReversal")
+            Assert.True(shown("mnuReversalsToolStripMenuItem"))
+            Assert.False(shown("mnuPrenotesToolStripMenuItem") Or shown("mnuActionsDebitPreNote"))
+            CType(Screen.Member(Grid(host), "Combo1"), ComboBox).Text = "Quick Pay"
+            Screen.Click(Screen.Member(Grid(host), "cmdRun"))
+            Assert.True(shown("mnuQuickPayTransactions"))
+            Assert.Empty(screen.Messages)
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DebitAndCreditPreNotesTakeTheirOwnCodes()
+        Using account As New TestAccount(), screen As New Screen()
+            screen.Answers("") = "OK"
+            account.Query("INSERT INTO tblPeriods (Period, Month, Reconciled) VALUES (2, '2099-12-31 00:00:00', 'No')")
+            account.Query("INSERT INTO tblACHCEV (Description, ACH_Routing_ABA, ACH_Account, ACH_CheckingorSavings, ACH_PersonalorCorporate, fldActive, fldInternalStatus, fldtaxformat, fldRecurringAmount, fldCEV_type) " &
+                          "VALUES ('Prenote Payee', '091000019', '4444', '40', '1', 1, 0, 0, 5, 1)")
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenAchHome(host)
+            Screen.ClickTool(main, "PreNotes")
+            Assert.Equal(1, SelectRows(host, "Prenote Payee"))
+            ClickItem(host, "mnuActionsDebitPreNote")
+            Assert.Equal(1, SelectRows(host, "Prenote Payee"))
+            ClickItem(host, "mnuActionsCreditPreNote")
+            Dim rows = account.Query("SELECT ACH_CheckingorSavings, Amount FROM tblMasterBoth WHERE Description = 'Prenote Payee' ORDER BY sourceseq")
+            Assert.True(rows.Rows.Count = 2, String.Join(" | ", screen.Messages))
+            Assert.Equal("47", CStr(rows.Rows(0)(0)).Trim())
+            Assert.Equal("42", CStr(rows.Rows(1)(0)).Trim())
+            Assert.Equal(0D, CDec(rows.Rows(1)(1)))
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ChangeDatesGivesTheSelectedRowsTheNewDate()
+        Using account As New TestAccount(), screen As New Screen()
+            AddAchRows(account, "Mine", 0)
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenAchHome(host)
+            Screen.ClickTool(main, "Edit or Delete Records")
+            Assert.Equal(2, SelectRows(host, "Mine"))
+            Screen.WhenShown("frmChangeDates", Sub(f)
+                                                   CType(Screen.Member(f, "udtChangeDate"), Object).Value = New Date(2099, 3, 2)
+                                                   Screen.Click(Screen.Member(f, "cmdApplyDates"))
+                                               End Sub)
+            ClickItem(host, "mnuChangeDates")
+            Dim rows = account.Query("SELECT [Date] FROM tblMasterBoth WHERE Description LIKE 'Mine%'")
+            Assert.All(rows.Rows.Cast(Of DataRow)(), Sub(r) Assert.Equal(New Date(2099, 3, 2), CDate(r(0))))
+            Assert.Empty(screen.Messages)
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExportToExcelWritesTheGridsRowsAndPrintShowsThePreview()
+        Using account As New TestAccount(), screen As New Screen()
+            AddAchRows(account, "Mine", 0)
+            Directory.CreateDirectory(Path.Combine(account.Folder, "Reports"))
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenAchHome(host)
+            Screen.ClickTool(main, "Edit or Delete Records")
+            Screen.ClickTool(main, "ExportExcel")
+            Dim file = Directory.GetFiles(Path.Combine(account.Folder, "Reports"), "*.xlsx").Single()
+            Assert.StartsWith("File exported to: ", screen.Messages(0))
+            Dim sheet = NPOI.SS.UserModel.WorkbookFactory.Create(file).GetSheetAt(0)
+            Assert.Equal(5, sheet.LastRowNum)
+            Assert.Contains(Enumerable.Range(1, 5), Function(i) sheet.GetRow(i).Cells.Any(Function(c) c.ToString() = "Mine 2"))
+            Dim preview As Form = Nothing
+            Screen.WhenShown("UltraPrintPreviewDialog", Sub(f)
+                                                            preview = f
+                                                            f.Close()
+                                                        End Sub)
+            ClickItem(host, "btnPrintToolStripButton")
+            Assert.NotNull(preview)
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AUserReportIsSavedAndLoadedWithItsLayout()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenAchHome(host)
+            Screen.ClickTool(main, "Edit or Delete Records")
+            Dim ug = CType(Screen.Member(Grid(host), "UltraGrid1"), UltraGrid)
+            ug.DisplayLayout.Bands(0).Columns("Amount").Hidden = True
+            Screen.WhenShown("frmUserReports", Sub(f)
+                                                   CType(Screen.Member(f, "txtUserReport"), TextBox).Text = "My ACH"
+                                                   CType(Screen.Member(f, "ComboBox1"), ComboBox).Text = "All Periods"
+                                                   Screen.Click(Screen.Member(f, "Button1"))
+                                               End Sub)
+            ClickItem(host, "SaveUserReportToolStripMenuItem")
+            Assert.Equal(1, account.Query("SELECT * FROM tblUserReports WHERE fldReportName = 'My ACH'").Rows.Count)
+            Screen.ClickTool(main, "Past3Months")
+            ug.DisplayLayout.Bands(0).Columns("Amount").Hidden = False
+            Screen.WhenShown("frmLoadUserReport", Sub(f)
+                                                      CType(Screen.Member(f, "ComboBox1"), ComboBox).SelectedItem = "My ACH"
+                                                      Screen.Click(Screen.Member(f, "Button1"))
+                                                  End Sub)
+            ClickItem(host, "LoadUserReportToolStripMenuItem")
+            Assert.Equal("Untransmitted ACH Records", CType(Screen.Member(Grid(host), "Combo1"), ComboBox).Text)
+            Assert.Equal(3, ug.Rows.Count)
+            Assert.True(ug.DisplayLayout.Bands(0).Columns("Amount").Hidden)
+            Assert.Empty(screen.Messages)
+            host.Close()
+        End Using
+    End Sub
+End Class
