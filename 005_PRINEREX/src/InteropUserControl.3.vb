@@ -181,7 +181,7 @@ Partial Public Class InteropUserControl
     Public Sub cmdRun_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdRun.Click
         Try
             Dim strReport As String = Combo1.Text
-            If bolreportdelete Then strReport = "Manage User Layouts"
+            bolreportdelete = strReport = "Manage User Layouts" 'btnDelete_Click then deletes the layouts with their files
             Dim def As String() = Nothing
             If Not ReportDefinitions.TryGetValue(strReport, def) Then
                 MsgBox("The report """ & strReport & """ is not available.", MsgBoxStyle.Information, "Reports")
@@ -265,12 +265,8 @@ Partial Public Class InteropUserControl
 
     ''' <summary>Lists the saved user layouts (tblUserReports) so one can be deleted with the grid's delete button.</summary>
     Public Sub ManageUserRpts(ByVal sender As Object, ByVal e As EventArgs) Handles ManageUserReportsToolStripMenuItem.Click
-        bolreportdelete = True
-        Try
-            cmdRun_Click(sender, e)
-        Finally
-            bolreportdelete = False
-        End Try
+        Combo1.Text = "Manage User Layouts"
+        cmdRun_Click(sender, e)
     End Sub
 
     ''' <summary>Lays the report control out inside frmMainNET: no left strip, the menu, tool bar and report choice on top.</summary>

@@ -59,6 +59,15 @@ Public Class ReportGridTests
             Assert.Equal(0, account.Query("SELECT * FROM tblMasterBoth WHERE Description LIKE 'Sent%'").Rows.Count)
             Assert.Equal(2, account.Query("SELECT * FROM TBLDELETEDRECORDS WHERE Description LIKE 'Sent%'").Rows.Count)
             Assert.Contains("2 record(s) have been deleted.", screen.Messages)
+            'A whole import, on Delete an Import: its rows and its log go, the transmitted one kept in TBLDELETEDRECORDS.
+            account.Query("INSERT INTO tblImportLogBank (importno, [Date], FileName) VALUES (9, '2024-01-31 00:00:00', 'nine.csv')")
+            account.Query("INSERT INTO tblMasterBoth (BankorGL, [Date], Amount, Description, ACH_Status, ACH_Log, ImportNo) VALUES ('g', '2024-01-29 00:00:00', 30, 'Nine 1', '1', 0, 9), ('g', '2024-01-29 00:00:00', 40, 'Nine 2', '1', 5, 9)")
+            Screen.ClickTool(main, "TransDeleteEntireImport")
+            Dim ug = CType(Screen.Member(Grid(host), "UltraGrid1"), UltraGrid)
+            ug.Selected.Rows.Add(ug.Rows.Cast(Of UltraGridRow)().Single(Function(r) CInt(r.Cells("importno").Value) = 9))
+            ClickItem(host, "btnDelete")
+            Assert.Equal(0, account.Query("SELECT * FROM tblMasterBoth WHERE ImportNo = 9").Rows.Count + account.Query("SELECT * FROM tblImportLogBank WHERE importno = 9").Rows.Count)
+            Assert.Equal(1, account.Query("SELECT * FROM TBLDELETEDRECORDS WHERE Description = 'Nine 2'").Rows.Count)
             host.Close()
         End Using
     End Sub
@@ -152,7 +161,7 @@ Public Class ReportGridTests
     End Sub
 
     <Fact>
-    Public Sub AUserReportIsSavedAndLoadedWithItsLayout()
+    Public Sub AUserReportIsSavedLoadedAndDeletedWithItsLayout()
         Using account As New TestAccount(), screen As New Screen()
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim main = OpenAchHome(host)
@@ -177,6 +186,15 @@ Public Class ReportGridTests
             Assert.Equal(3, ug.Rows.Count)
             Assert.True(ug.DisplayLayout.Bands(0).Columns("Amount").Hidden)
             Assert.Empty(screen.Messages)
+            'Deleted from Manage User Reports: the layout's row and its file go.
+            screen.Answers("You have selected") = "Yes"
+            ClickItem(host, "ManageUserReportsToolStripMenuItem")
+            Dim file = CStr(ug.Rows(0).Cells("fldlayoutpath").Value)
+            Assert.True(IO.File.Exists(file))
+            ug.Selected.Rows.Add(ug.Rows(0))
+            ClickItem(host, "btnDelete")
+            Assert.True(account.Query("SELECT * FROM tblUserReports").Rows.Count = 0, String.Join(" | ", screen.Messages))
+            Assert.False(IO.File.Exists(file))
             host.Close()
         End Using
     End Sub

@@ -882,9 +882,9 @@ CREATE TABLE [tblUserReports] (
   [fldAutoReportExportonOff] nvarchar(255) COLLATE NOCASE,
   [fldAutoReportShrinkWrapName] nvarchar(255) COLLATE NOCASE,
   [fldDateChoice] nvarchar(255) COLLATE NOCASE,
-  [fldDatefrom] datetime,
+  [fldDatefrom] nvarchar(255) COLLATE NOCASE,
   [fldDateRange] bit DEFAULT 0,
-  [fldDateto] datetime,
+  [fldDateto] nvarchar(255) COLLATE NOCASE,
   [fldlayoutpath] nvarchar(255) COLLATE NOCASE,
   [fldReportBasis] nvarchar(255) COLLATE NOCASE,
   [fldReportName] nvarchar(255) COLLATE NOCASE
