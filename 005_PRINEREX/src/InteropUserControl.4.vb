@@ -8,6 +8,8 @@ Imports System.IO
 ''' The report grid's Actions, Recurring, Pre-notes, Reversals and Quick Pay menu items and its auto-layout buttons.
 ''' Each hands its job to the screen or host command that does it elsewhere in the program: the recurring and
 ''' Quick Pay day items create the entries through frmRecurring and frmQuickPay, the host's jobs go out as CEVEvent.
+''' Also the grid's change dates (frmChangeDates), export to Excel, print preview and user reports (frmUserReports,
+''' frmLoadUserReport).
 ''' </summary>
 Partial Public Class InteropUserControl
 

@@ -704,9 +704,9 @@ Public Class frmRecurring
                         End Select
 
                         ' ACH_CheckingorSavings 0 and 1 pass through with CHK or SAV. Codes 40 and
-                        ' 50 pick one of two codes by the sign of rowcredit2, and zero takes the
-                        ' same code as a negative amount, but for a debit pre-note. Any other value is written as "0" with
-                        ' CHK.
+                        ' 50 pick one of two codes by the sign of rowcredit2; zero takes the code of
+                        ' a negative amount, but the debit one for a debit pre-note. Any other value
+                        ' is written as "0" with CHK.
                         roll3 = dstblachcev.Tables(0).Rows(0).Item("ACH_CheckingorSavings")
                         If roll3 = 0 Then
                             roll1CHKSAV = "0"
