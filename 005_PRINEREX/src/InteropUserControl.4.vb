@@ -48,6 +48,7 @@ Partial Public Class InteropUserControl
     Private Sub CreateRecurringEntries(ByVal intDays As Integer, ByVal intGroup As Integer, ByVal bolPreNote As Boolean)
         Try
             Dim seqs As List(Of Long) = SelectedProfiles()
+            UltraGrid1.PerformAction(UltraGridAction.ExitEditMode) 'frmRecurring clears the report's data set (dsRecords)
             Using frm As New frmRecurring
                 frm.LoadRecurringGrid()
                 frm.CreateRecurringEntries(intDays, intGroup, seqs, bolPreNote, bolPrenoteDebit_or_Credit)
@@ -142,7 +143,7 @@ Partial Public Class InteropUserControl
             Dim strFilename As String = If(boluseRemoteReportsDirectories, strRemoteReportsDirectory, strdefaultdir) & "Reports\" & straccountname & "_" & strrptnamefrmmainNET & "_" & Format(Date.Now, "yyyyMMdd_HHmmss") & ".xlsx"
             UltraGridExcelExporter1.Export(UltraGrid1, strFilename)
             MessageBox.Show("File exported to: " & strFilename)
-            System.Diagnostics.Process.Start(strFilename)
+            If OpenExcelToolStripMenuItem.Checked Then System.Diagnostics.Process.Start(strFilename)
         Catch ex As Exception
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.InteropUserControl.btnExportToExcel_Click " & vbCrLf & Err.Description & vbCrLf & strGlobalErrorStringEnd)
         End Try

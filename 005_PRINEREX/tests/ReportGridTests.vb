@@ -163,9 +163,11 @@ Public Class ReportGridTests
     <Fact>
     Public Sub AUserReportIsSavedLoadedAndDeletedWithItsLayout()
         Using account As New TestAccount(), screen As New Screen()
+            account.Query("UPDATE tblPersistent2 SET fldPers2bool25 = 1") 'the grid's File menu of user reports
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim main = OpenAchHome(host)
             Screen.ClickTool(main, "Edit or Delete Records")
+            Assert.True(CType(Screen.Member(Grid(host), "ToolStripMenuItem7"), ToolStripItem).Available)
             Dim ug = CType(Screen.Member(Grid(host), "UltraGrid1"), UltraGrid)
             ug.DisplayLayout.Bands(0).Columns("Amount").Hidden = True
             Screen.WhenShown("frmUserReports", Sub(f)
