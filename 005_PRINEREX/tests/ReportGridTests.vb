@@ -200,4 +200,35 @@ Public Class ReportGridTests
             host.Close()
         End Using
     End Sub
+
+    <Fact>
+    Public Sub SecurityDeletesARoleWithoutMembers()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenAchHome(host)
+            Screen.WhenShown("frmSecurityLogin", Sub(f)
+                                                     CType(Screen.Member(f, "UsernameTextBox"), TextBox).Text = "Admin"
+                                                     CType(Screen.Member(f, "PasswordTextBox"), TextBox).Text = "password"
+                                                     Screen.Click(Screen.Member(f, "OK"))
+                                                 End Sub)
+            Screen.WhenShown("frmSecurity", Sub(f)
+                                                'Roles are kept with security on; the account's mode is put back after.
+                                                CType(Screen.Member(f, "rdUACPrompt"), RadioButton).Checked = True
+                                                Screen.Click(Screen.Member(f, "cmdEnableSecurity"))
+                                                Dim tabs = CType(Screen.Member(f, "UltraTabControl1"), Infragistics.Win.UltraWinTabControl.UltraTabControl)
+                                                tabs.SelectedTab = tabs.Tabs("Roles")
+                                                Screen.Pump(300)
+                                                Dim roles = CType(Screen.Member(f, "UltraGrid1"), UltraGrid)
+                                                roles.Selected.Rows.Add(roles.Rows.Cast(Of UltraGridRow)().First(Function(r) CStr(r.Cells("fldGroupName").Value) = "Clerks"))
+                                                Screen.Click(Screen.Member(f, "cmdDeleteRole"))
+                                                CType(Screen.Member(f, "rdNoSecurity"), RadioButton).Checked = True
+                                                Screen.Click(Screen.Member(f, "cmdEnableSecurity"))
+                                                f.Close()
+                                            End Sub)
+            Screen.ClickTool(main, "SecurityAdmin")
+            Assert.True(account.Query("SELECT * FROM tblDisableFeature WHERE fldGroupName = 'Clerks'").Rows.Count = 0, String.Join(" | ", screen.Messages))
+            Assert.True(screen.Messages.All(Function(m) Not m.Contains("error")), String.Join(" | ", screen.Messages))
+            host.Close()
+        End Using
+    End Sub
 End Class
