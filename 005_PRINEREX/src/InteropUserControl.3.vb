@@ -256,7 +256,8 @@ Partial Public Class InteropUserControl
             UltraGrid1.DataSource = table
             If File.Exists(AutoLayoutPath(strReport)) Then UltraGrid1.DisplayLayout.LoadFromXml(AutoLayoutPath(strReport))
             strrptnamefrmmainNET = strReport
-            bolRanReport = True 'btnDelete_Click deletes from the report run
+            bolRanReport = True 'btnDelete_Click deletes from the report run, with the button it shows
+            btnDelete.Visible = True
             mnuQuickPayTransactions.Visible = strReport = "Quick Pay"
         Catch ex As Exception
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.InteropUserControl.cmdRun_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & strGlobalErrorStringEnd)

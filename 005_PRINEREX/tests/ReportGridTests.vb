@@ -1,7 +1,8 @@
 Imports Infragistics.Win.UltraWinGrid
 
-'The report grid's own actions on the Sample account, from the host's start: delete, the flagged menus, debit and
-'credit pre-notes, change dates, export to Excel, print preview, user reports saved and loaded.
+'The report grid's own actions on the Sample account, from the host's start: delete (records, an import, a user
+'layout; a role on the security screen), the flagged menus, debit and credit pre-notes, change dates, export to Excel,
+'print preview, user reports saved and loaded.
 Public Class ReportGridTests
 
     Private Shared Function OpenAchHome(host As BRCOM.HostForm) As PRINEREX.frmMainNET
@@ -48,6 +49,7 @@ Public Class ReportGridTests
             'Untransmitted rows, on Edit or Delete Records: deleted after the grid's question.
             Screen.ClickTool(main, "Edit or Delete Records")
             Assert.Equal(2, SelectRows(host, "Mine"))
+            Assert.True(CType(Screen.Member(Grid(host), "btnDelete"), ToolStripItem).Available)
             ClickItem(host, "btnDelete")
             Assert.Equal(0, account.Query("SELECT * FROM tblMasterBoth WHERE Description LIKE 'Mine%'").Rows.Count)
             'Transmitted rows, on All Records where the account allows their deletion: copied to TBLDELETEDRECORDS first.
