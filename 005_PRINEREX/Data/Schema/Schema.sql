@@ -870,7 +870,7 @@ CREATE TABLE [tblTemp] (
 
 CREATE TABLE [tblUserReports] (
   [sourceseq] integer PRIMARY KEY AUTOINCREMENT,
-  [fldAccount] int DEFAULT 0,
+  [fldAccount] nvarchar(255) COLLATE NOCASE,
   [fldAutoReportDateAbsoluteFrom] datetime,
   [fldAutoReportDateAbsoluteTo] datetime,
   [fldAutoReportDateRelativeName] datetime,
@@ -881,10 +881,10 @@ CREATE TABLE [tblUserReports] (
   [fldAutoReportExportFileUniqueOn_Off] nvarchar(255) COLLATE NOCASE,
   [fldAutoReportExportonOff] nvarchar(255) COLLATE NOCASE,
   [fldAutoReportShrinkWrapName] nvarchar(255) COLLATE NOCASE,
-  [fldDateChoice] datetime,
-  [fldDatefrom] datetime,
-  [fldDateRange] datetime,
-  [fldDateto] datetime,
+  [fldDateChoice] nvarchar(255) COLLATE NOCASE,
+  [fldDatefrom] nvarchar(255) COLLATE NOCASE,
+  [fldDateRange] bit DEFAULT 0,
+  [fldDateto] nvarchar(255) COLLATE NOCASE,
   [fldlayoutpath] nvarchar(255) COLLATE NOCASE,
   [fldReportBasis] nvarchar(255) COLLATE NOCASE,
   [fldReportName] nvarchar(255) COLLATE NOCASE
