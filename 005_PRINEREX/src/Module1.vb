@@ -163,7 +163,7 @@ Public Module Module1
     Public datefrom As Date
     Public dtPeriodMinus3Ending As Date
     Public intGFBankCode As Integer
-    Public strVersionCodedEXE As String
+    Public strVersionCodedEXE As String = "201401"
     Public bolTypesOn_Off As Boolean
     Public cmdtblachcev As OleDbCommand
     Public cmdtblachcevSQL As New SqlCommand

@@ -66,6 +66,9 @@ Public Class frmChangePassword
             strTSNewPWD = txtTSPWDConfirm1.Text
             strTSNewPWDConfirmation = txtTSPWDConfirm2.Text
             intlenpwdcounter = 1
+            'each click looks its user up afresh, as plain SQL (the SQL Server password change leaves the command a procedure)
+            dsTSPWDUpdate.Clear()
+            cmdTSPWDUpdate.CommandType = CommandType.Text
 
             'checking to see that password length is at least 1 character.  Admin users cannot have a blank password
             If Len(txtTSPWDConfirm1.Text) < 1 Then

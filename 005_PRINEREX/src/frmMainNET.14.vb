@@ -13,6 +13,7 @@ Partial Public Class frmMainNET
 
 13490:      frmrpts.GetConnections(straccountnamevb6, strvb6directory, stracctsbrdpath, intvb6brbaf, bolvb6achorpospay, intvb6timeout)
 13495:      straccountnamelabel = straccountnamevb6
+13496:      strComLineParameterAccountName = straccountnamevb6
 13500:      strapppath = Application.StartupPath
 13505:      Select Case intDatabase
                 ' Case 1 leaves the migrate menu item as it is. Any value other than 1 or 2 does
@@ -24,6 +25,9 @@ Partial Public Class frmMainNET
                 Case 2
 13515:              MigrateToSQLSQLExpressToolStripMenuItem.Enabled = False
 13520:      End Select
+            'the security mode frmSecurity saved for the account (tblPersistent2, opened by GetConnections)
+13521:      bolUsingUACSecurity = rsttblPersistent2.Fields("fldRequireDesktopLogin").Value
+13522:      bolUsingAccountSecurity = rsttblPersistent2.Fields("fldDisableRecordDeletions").Value
 13525:  Catch ex As Exception
 13530:      MsgBox(strGlobalErrorString + vbNewLine & "Procedure: PRINEREX.frmMainNET.frmMaingetconnections " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
 13535:  End Try

@@ -242,7 +242,7 @@ Partial Public Class frmQuickBooksOnline
 
                 ' Executing stored procedures
                 Dim cmd As QuickBooksOnlineCommand
-2896:           cmd = New QuickBooksOnlineCommand("EXECUTE CreateTranListReport ReportName = @p1;", conn1)
+2896:           cmd = New QuickBooksOnlineCommand("EXECUTE CreateTransactionListReport ReportName = @p1;", conn1)
 2898:           cmd.CommandType = CommandType.StoredProcedure
 2900:           cmd.Parameters.Add(New QuickBooksOnlineParameter("@p1", "TransactionListReport"))
 2902:           cmd.ExecuteNonQuery()

@@ -233,11 +233,12 @@ Public Class frmSSHTransmit2
 
     ''' <summary>
     ''' Transmission starts from Shown rather than Load, so the form is already on screen when the
-    ''' transfer runs.
+    ''' transfer runs. It runs once Shown has returned: Mono raises Shown again at the next ShowDialog
+    ''' only for a form closed after its Shown (the close after the upload, or during the error box).
     ''' </summary>
     Private Sub frmSSHTransmit2_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
 605:    Try
-610:        TransmitNow()
+610:        BeginInvoke(New MethodInvoker(AddressOf TransmitNow))
 615:    Catch ex As Exception
 620:        MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.SSHTransmit2.frmSSHTransmit2_Shown " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
 625:    End Try

@@ -28,6 +28,7 @@ Public Class frmServicePackUpdate
             If InStr(strSPFileLocation, strCleanVersionEXE, vbTextCompare) = 0 Then
                 lngErl = 45
                 MessageBox.Show("Please select the " & strCleanVersionEXE & ".zip file.", "Invalid File Selected")
+                strSPFileLocation = ""
                 lngErl = 50
                 Exit Sub
             End If

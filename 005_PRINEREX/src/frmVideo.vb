@@ -138,7 +138,7 @@ Public Class frmVideo
             WebBrowser1.Stop()
 
 180:
-            WebBrowser1.Url = Nothing
+            If WebBrowser1.Url IsNot Nothing Then WebBrowser1.Url = Nothing
 185:
             RaiseEvent frmVideoEvent(0, "RETURN_2_QUICK_START", "")
 

@@ -47,7 +47,7 @@ Public Class TransmitTests
         End Using
     End Sub
 
-    Private Shared Function OpenHost(account As TestAccount) As PRINEREX.frmMainNET
+    Friend Shared Function OpenHost(account As TestAccount) As PRINEREX.frmMainNET
         Dim host As New BRCOM.HostForm("Sample", account.Folder)
         host.Show()
         Screen.Pump(1500)
@@ -55,7 +55,7 @@ Public Class TransmitTests
     End Function
 
     'The SFTP setup as frmSSH2 saves it (password logon, the bank's host key, the login folder) and the issue file.
-    Private Shared Sub PointAtBank(account As TestAccount, bank As BankSftpServer, password As String, issueFile As String)
+    Friend Shared Sub PointAtBank(account As TestAccount, bank As BankSftpServer, password As String, issueFile As String)
         Using c As New SqlConnection("Data Source=127.0.0.1," & account.Port & ";Initial Catalog=Sample;User ID=sa;Password=pw;Pooling=false")
             c.Open()
             Using cmd As New SqlCommand("UPDATE tblPersistent3 SET fldPers3Text01 = @host, fldPers3Text02 = @user, fldPers3Text04 = @password, fldPers3Text05 = @key, fldPers3Text06 = '.', fldPers3Long01 = 0, fldPers3Long02 = @port", c)
