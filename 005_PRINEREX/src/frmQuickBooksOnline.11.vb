@@ -288,9 +288,26 @@ Partial Public Class frmQuickBooksOnline
 5280:           bolTestSample = False
 5282:       End If
 
-5284:
-5286:
-5288:
+            ' The downloaded payees that have no profile, and the profiles table the loop adds them to.
+5284:       strSQL = "SELECT DISTINCT Description FROM tblHoldingGLIntegration WHERE Description <> '' AND Description NOT IN (SELECT Description FROM tblACHCEV)"
+5286:       dsAddProfiles = New DataSet
+5288:       If intDatabase = 1 Then
+                commandbrd.CommandText = strSQL
+                daRecordsbrd.SelectCommand = commandbrd
+                daRecordsbrd.Fill(dsAddProfiles)
+                commandbrd.CommandText = "SELECT Description FROM tblACHCEV"
+                dsrecordsbrd = New DataSet
+                daRecordsbrd.Fill(dsrecordsbrd)
+                Dim cbProfilesbrd As New OleDb.OleDbCommandBuilder(daRecordsbrd)
+            Else
+                command2.CommandText = strSQL
+                daRecords.SelectCommand = command2
+                daRecords.Fill(dsAddProfiles)
+                command2.CommandText = "SELECT Description FROM tblACHCEV"
+                dsRecords = New DataSet
+                daRecords.Fill(dsRecords)
+                Dim cbProfiles As New SqlClient.SqlCommandBuilder(daRecords)
+            End If
 5290:       For Each dr As DataRow In dsAddProfiles.Tables("table").Rows
 
                 ' The new row comes from Tables(0) of the dataset for the active database, so its
