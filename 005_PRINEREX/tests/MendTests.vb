@@ -27,7 +27,7 @@ Public Class MendTests
     End Sub
 
     <Fact>
-    Public Sub TwoUsersChangeTheirPasswordsOnceRoleSecurityIsOnAndTheAccountOpenedAgain()
+    Public Sub TwoUsersChangeTheirPasswordsOnceSecurityIsOnAndTheAccountOpenedAgain()
         Using account As New TestAccount(), screen As New Screen()
             account.Query("INSERT INTO ztblPPSampleData (UserNumber, fldUser, fldPassword, fldRole, fldGroup) VALUES (2, 'carol', 'carol1', 'Users', 3)")
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
@@ -46,8 +46,20 @@ Public Class MendTests
             Screen.ClickTool(main, "ChangeUserPWD")
             ChangePassword(main, "Admin", "password", "admin2")
             ChangePassword(main, "carol", "carol1", "carol2")
-            Assert.Equal({"admin2", "carol2"}, account.Query("SELECT fldPassword FROM ztblPPSampleData ORDER BY UserNumber").Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))).ToArray())
-            Assert.Equal({"You do not have security enabled for this account.", "Your password has been updated.", "Your Password has been updated.", "Your Password has been updated."}, screen.Messages.Select(Function(m) m.Split("."c)(0) & ".").ToArray())
+            'The roles are in force: a clerk may not back up.
+            main.VB6UACVariables("Clerks")
+            Using closer As New Timer With {.Interval = 500}
+                AddHandler closer.Tick, Sub() Application.OpenForms.OfType(Of PRINEREX.frmBackupRestore)().ToList().ForEach(Sub(f) f.Close())
+                closer.Start()
+                DirectCast(Screen.Member(main, "BackupRestoreToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+            End Using
+            host.Close()
+            'Account security without roles (the account's own prompt), the account opened again.
+            account.Query("UPDATE tblPersistent2 SET fldRequireDesktopLogin = 0")
+            host = New BRCOM.HostForm("Sample", account.Folder)
+            ChangePassword(OpenHome(host), "carol", "carol2", "carol3")
+            Assert.Equal({"admin2", "carol3"}, account.Query("SELECT fldPassword FROM ztblPPSampleData ORDER BY UserNumber").Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))).ToArray())
+            Assert.Equal({"You do not have security enabled for this account.", "Your password has been updated.", "Your Password has been updated.", "Your Password has been updated.", "You do not have appropriate permissions to run a backup.", "Your Password has been updated."}, screen.Messages.Select(Function(m) m.Split("."c)(0) & ".").ToArray())
             host.Close()
         End Using
     End Sub
