@@ -121,7 +121,9 @@ Public Class MendTests
             Assert.Equal({"http://vendor.example/spbuild201401.txt", "http://www.vendor.example/updates/updates_201401.zip"}, server.Requests.ToArray())
             'Manual: a file that is not the version's zip is refused, and Update Service Pack then installs nothing.
             Dim other = Path.Combine(account.Folder, "updates_209912.zip")
-            IO.Compression.ZipFile.CreateFromDirectory(Path.Combine(account.Folder, "Data"), other)
+            Dim pack = Directory.CreateDirectory(Path.Combine(account.Folder, "pack")).FullName
+            File.WriteAllText(Path.Combine(pack, "BRCOM.exe"), "")
+            IO.Compression.ZipFile.CreateFromDirectory(pack, other)
             Screen.WhenShown("frmServicePackUpdate", Sub(f)
                                                          Dim dialog = Screen.Member(f, "OpenFileDialog1")
                                                          Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
@@ -135,6 +137,7 @@ Public Class MendTests
                                                      End Sub)
             DirectCast(Screen.Member(main, "ManualUpdateToolStripMenuItem1"), ToolStripMenuItem).PerformClick()
             Assert.DoesNotContain("MNUFILEEXIT", commands)
+            Assert.False(File.Exists(Path.Combine(account.Folder, "Reports", "BRCOM.exe")))
             Assert.Equal({"Your service pack is up to date.", "Please select the 201401.zip file.", "The download was interrupted.  Please try again"}, screen.Messages.ToArray())
             host.Close()
         End Using
