@@ -124,6 +124,7 @@ CREATE TABLE [tblCreditCards] (
   [ActiveCC] nvarchar(255) COLLATE NOCASE,
   [fldCatBool01] bit NOT NULL DEFAULT 0,
   [fldCatInt01] int DEFAULT 0,
+  [fldCatInt02] int DEFAULT 0,
   [fldCatInt03] int DEFAULT 0,
   [fldCatInt04] int DEFAULT 0,
   [fldCatInt05] int DEFAULT 0,
@@ -144,10 +145,19 @@ CREATE TABLE [tblCreditCardTypes] (
 
 CREATE TABLE [tblcustomimportmenuselections] (
   [sourceseq] integer PRIMARY KEY AUTOINCREMENT,
-  [fldAutoReportCustom_ShrinkWrap] nvarchar(255) COLLATE NOCASE,
+  [fldAutoReportCustom_ShrinkWrap] bit NOT NULL DEFAULT 0,
   [fldAutoReportCustomName] nvarchar(255) COLLATE NOCASE,
+  [fldAutoReportDateAbsoluteFrom] datetime,
+  [fldAutoReportDateAbsoluteTo] datetime,
+  [fldAutoReportDateRelativeName] nvarchar(255) COLLATE NOCASE,
+  [fldAutoReportDateRelativeorAbsolute] bit NOT NULL DEFAULT 0,
+  [fldAutoReportExportDirectory] nvarchar(255) COLLATE NOCASE,
+  [fldAutoReportExportFileName] nvarchar(255) COLLATE NOCASE,
+  [fldAutoReportExportFileUniqueFormat] nvarchar(255) COLLATE NOCASE,
+  [fldAutoReportExportFileUniqueOn_Off] bit NOT NULL DEFAULT 0,
+  [fldAutoReportExportonOff] int DEFAULT 0,
   [fldAutoReportShrinkWrapName] nvarchar(255) COLLATE NOCASE,
-  [fldselection] nvarchar(255) COLLATE NOCASE
+  [fldselection] int DEFAULT 0
 );
 
 CREATE TABLE [TBLDELETEDRECORDS] (
@@ -301,10 +311,10 @@ CREATE TABLE [tblDisableFeature] (
   [disablefeature16] bit NOT NULL DEFAULT 0,
   [disablefeature17] bit NOT NULL DEFAULT 0,
   [disablefeature18] bit NOT NULL DEFAULT 0,
-  [disablefeature200] bit NOT NULL DEFAULT 0,
-  [disablefeature201] bit NOT NULL DEFAULT 0,
-  [disablefeature202] bit NOT NULL DEFAULT 0,
-  [disablefeature203] bit NOT NULL DEFAULT 0,
+  [disablefeature200] money DEFAULT 0,
+  [disablefeature201] money DEFAULT 0,
+  [disablefeature202] money DEFAULT 0,
+  [disablefeature203] money DEFAULT 0,
   [disablefeature22] bit NOT NULL DEFAULT 0,
   [disablefeature23] bit NOT NULL DEFAULT 0,
   [disablefeature25] bit NOT NULL DEFAULT 0,
@@ -725,7 +735,7 @@ CREATE TABLE [tblPeriods] (
   [fldlastmodify_username] nvarchar(255) COLLATE NOCASE,
   [Month] datetime,
   [Period] int DEFAULT 0,
-  [Reconciled] nvarchar(255) COLLATE NOCASE,
+  [Reconciled] bit NOT NULL DEFAULT 0,
   [recordtype] nvarchar(255) COLLATE NOCASE,
   [Site] int DEFAULT 0,
   [SiteAN] nvarchar(255) COLLATE NOCASE,
@@ -746,6 +756,7 @@ CREATE TABLE [tblPeriodStmtBank] (
 CREATE TABLE [tblPersistent] (
   [sourceseq] integer PRIMARY KEY AUTOINCREMENT,
   [CustomCode] int DEFAULT 0,
+  [emailAttachedFileName] nvarchar(255) COLLATE NOCASE,
   [fldCTX_EDI_Import] bit NOT NULL DEFAULT 0,
   [fldManyToManyMatching] int DEFAULT 0,
   [fldOnSite] bit NOT NULL DEFAULT 0,
@@ -758,7 +769,7 @@ CREATE TABLE [tblPersistent] (
   [fldSiteAN_orNUM] bit NOT NULL DEFAULT 0,
   [fldText1MatchingRoutine] bit NOT NULL DEFAULT 0,
   [ForensicGL] bit NOT NULL DEFAULT 0,
-  [ManualRounding] nvarchar(255) COLLATE NOCASE,
+  [ManualRounding] money DEFAULT 0,
   [MatchingDaysEarliestNonChecks] int DEFAULT 0,
   [MatchingDaysLatestNonChecks] int DEFAULT 0,
   [PosPayDefIssueFileName] nvarchar(255) COLLATE NOCASE,
@@ -871,16 +882,6 @@ CREATE TABLE [tblTemp] (
 CREATE TABLE [tblUserReports] (
   [sourceseq] integer PRIMARY KEY AUTOINCREMENT,
   [fldAccount] int DEFAULT 0,
-  [fldAutoReportDateAbsoluteFrom] datetime,
-  [fldAutoReportDateAbsoluteTo] datetime,
-  [fldAutoReportDateRelativeName] datetime,
-  [fldAutoReportDateRelativeorAbsolute] datetime,
-  [fldAutoReportExportDirectory] nvarchar(255) COLLATE NOCASE,
-  [fldAutoReportExportFileName] nvarchar(255) COLLATE NOCASE,
-  [fldAutoReportExportFileUniqueFormat] nvarchar(255) COLLATE NOCASE,
-  [fldAutoReportExportFileUniqueOn_Off] nvarchar(255) COLLATE NOCASE,
-  [fldAutoReportExportonOff] nvarchar(255) COLLATE NOCASE,
-  [fldAutoReportShrinkWrapName] nvarchar(255) COLLATE NOCASE,
   [fldDateChoice] datetime,
   [fldDatefrom] datetime,
   [fldDateRange] datetime,
@@ -891,13 +892,12 @@ CREATE TABLE [tblUserReports] (
 );
 
 CREATE TABLE [ztblPPSampleData] (
-  [sourceseq] integer PRIMARY KEY AUTOINCREMENT,
+  [UserNumber] integer PRIMARY KEY AUTOINCREMENT,
   [fldAdministrator] nvarchar(255) COLLATE NOCASE,
   [fldEmailAddress] nvarchar(255) COLLATE NOCASE,
   [fldGroup] int DEFAULT 0,
   [fldGroupName] nvarchar(255) COLLATE NOCASE,
   [fldPassword] nvarchar(255) COLLATE NOCASE,
   [fldRole] nvarchar(255) COLLATE NOCASE,
-  [fldUser] nvarchar(255) COLLATE NOCASE,
-  [UserNumber] int DEFAULT 0
+  [fldUser] nvarchar(255) COLLATE NOCASE
 );

@@ -1,7 +1,10 @@
 -- Seed rows of the Sample account (applied after Schema.sql to the catalog 'Sample' and to Data\Sample.brd):
 -- the single settings rows, the current period, an administrator role and a few bank and GL transactions.
-INSERT INTO [tblPersistent] ([Text1]) VALUES ('Sample');
-INSERT INTO [tblPersistent2] ([fldPers2Long1]) VALUES (0);
+-- The transmission settings (as the host's file creation and transmit options leave them): the file's place and
+-- method, its archived copy for email, the out-of-balance (manual rounding) limit, the email recipient and subject.
+INSERT INTO [tblPersistent] ([Text1], [PosPayDefIssueFileName], [PosPayTransmitMethod], [emailAttachedFileName], [ManualRounding])
+VALUES ('Sample', 'PosPay_Sample.txt', 'FTP', 'PosPay_Sample.txt', 1.00);
+INSERT INTO [tblPersistent2] ([fldPers2Long1], [fldPers2Text41], [fldPers2Text42]) VALUES (0, 'bank@sample.example', 'Sample transmission file');
 -- The QuickBooks Online settings: the company id, the access token and its secret (each encrypted with the
 -- program's CryptKeeper), the bank account's name and id; the values are those the QuickBooks Online stand-in holds.
 INSERT INTO [tblPersistent3] ([Name], [fldPers3Text42], [fldPers3Text44], [fldPers3Text45], [fldPers3Text46], [fldPers3Text47])
@@ -10,7 +13,7 @@ VALUES ('Sample', '123146096291789', 'XHzVKEIhcve9c1HG2nCN8Pxi+yIDpQSbTYry9J7z7u
 INSERT INTO [tblACH] ([fldCompanyName], [fldImmediateDestination], [fldDestination], [fldImmediateOriginName], [fldOriginatingDFI])
 VALUES ('SAMPLE COMPANY', '091000019', 'SAMPLE BANK', 'SAMPLE COMPANY', '09100001');
 INSERT INTO [tbllngperiod] ([fldlngperiod], [fldMonth]) VALUES (1, '2024-01-31 00:00:00');
-INSERT INTO [tblPeriods] ([Period], [Month], [Reconciled]) VALUES (1, '2024-01-31 00:00:00', 'No'), (2, '2024-02-29 00:00:00', 'No');
+INSERT INTO [tblPeriods] ([Period], [Month], [Reconciled]) VALUES (1, '2024-01-31 00:00:00', 0), (2, '2024-02-29 00:00:00', 0);
 -- The next audit (match) number: 1 and 2 are used by the matched rows below.
 INSERT INTO [tblAuditCounter] ([Audit]) VALUES (3);
 INSERT INTO [tblDisableFeature] ([fldRole], [Description], [fldGroupName], [fldGroupNumber]) VALUES ('Administrator', 'All features', 'Admin', 1);
@@ -18,14 +21,16 @@ INSERT INTO [tblDisableFeature] ([fldRole], [Description], [fldGroupName], [fldG
 INSERT INTO [ztblPPSampleData] ([UserNumber], [fldUser], [fldPassword], [fldRole], [fldGroup]) VALUES (1, 'Admin', 'password', 'Admin', 1);
 INSERT INTO [tblDisableFeature] ([fldRole], [Description], [fldGroupName], [fldGroupNumber], [disablefeature3], [disablefeature5]) VALUES ('Clerk', 'No deletions or settings', 'Clerks', 2, 1, 1);
 INSERT INTO [tblMasterBoth] ([BankorGL], [Date], [CheckNumber], [Amount], [Description], [RecordType], [Audit], [Period], [PeriodMatch], [fldStatus], [ImportNo], [Site], [SiteAN], [dtPeriod])
-VALUES ('B', '2024-01-03 00:00:00', 1001, -250.00, 'Check 1001 Office Supply Co', 'Check', 1, 1, 1, 'Matched', 1, 1, 'MAIN', '2024-01-31 00:00:00'),
-       ('G', '2024-01-02 00:00:00', 1001, -250.00, 'Office Supply Co', 'Check', 1, 1, 1, 'Matched', 2, 1, 'MAIN', '2024-01-31 00:00:00'),
-       ('B', '2024-01-05 00:00:00', 0, 1200.00, 'Deposit', 'Deposit', 2, 1, 1, 'Matched', 1, 1, 'MAIN', '2024-01-31 00:00:00'),
-       ('G', '2024-01-05 00:00:00', 0, 1200.00, 'Customer deposit', 'Deposit', 2, 1, 1, 'Matched', 2, 1, 'MAIN', '2024-01-31 00:00:00'),
-       ('B', '2024-01-10 00:00:00', 1002, -75.50, 'Check 1002 City Utilities', 'Check', 0, 1, 0, 'Unmatched', 1, 2, 'WEST', '2024-01-31 00:00:00'),
-       ('G', '2024-01-12 00:00:00', 1003, -410.00, 'Rent', 'Check', 0, 1, 0, 'Unmatched', 2, 1, 'MAIN', '2024-01-31 00:00:00'),
-       ('B', '2024-01-20 00:00:00', 0, -12.00, 'Service charge', 'Bank Fee', 0, 1, 0, 'Unmatched', 1, 1, 'MAIN', '2024-01-31 00:00:00'),
-       ('G', '2024-01-09 00:00:00', 1002, -75.50, 'City Utilities', 'Check', 0, 1, 0, 'Unmatched', 2, 2, 'WEST', '2024-01-31 00:00:00');
+VALUES ('B', '2024-01-03 00:00:00', 1001, -250.00, 'Check 1001 Office Supply Co', 1, 1, 1, 1, 'Matched', 1, 1, 'MAIN', '2024-01-31 00:00:00'),
+       ('G', '2024-01-02 00:00:00', 1001, -250.00, 'Office Supply Co', 1, 1, 1, 1, 'Matched', 2, 1, 'MAIN', '2024-01-31 00:00:00'),
+       ('B', '2024-01-05 00:00:00', 0, 1200.00, 'Deposit', 2, 2, 1, 1, 'Matched', 1, 1, 'MAIN', '2024-01-31 00:00:00'),
+       ('G', '2024-01-05 00:00:00', 0, 1200.00, 'Customer deposit', 2, 2, 1, 1, 'Matched', 2, 1, 'MAIN', '2024-01-31 00:00:00'),
+       ('B', '2024-01-10 00:00:00', 1002, -75.50, 'Check 1002 City Utilities', 1, 0, 1, 0, 'Unmatched', 1, 2, 'WEST', '2024-01-31 00:00:00'),
+       ('G', '2024-01-12 00:00:00', 1003, -410.00, 'Rent', 1, 0, 1, 0, 'Unmatched', 2, 1, 'MAIN', '2024-01-31 00:00:00'),
+       ('B', '2024-01-20 00:00:00', 0, -12.00, 'Service charge', 3, 0, 1, 0, 'Unmatched', 1, 1, 'MAIN', '2024-01-31 00:00:00'),
+       ('G', '2024-01-09 00:00:00', 1002, -75.50, 'City Utilities', 1, 0, 1, 0, 'Unmatched', 2, 2, 'WEST', '2024-01-31 00:00:00'),
+       ('B', '2024-01-22 00:00:00', 1004, -120.00, 'Check 1004 Print Shop', 1, 0, 1, 0, 'Unmatched', 1, 1, 'MAIN', '2024-01-31 00:00:00'),
+       ('G', '2024-01-18 00:00:00', 1004, -119.50, 'Print Shop', 1, 0, 1, 0, 'Unmatched', 2, 1, 'MAIN', '2024-01-31 00:00:00');
 INSERT INTO [tblImportLogBank] ([importno], [Date], [FileName], [ImportCount], [ImportAmount]) VALUES (1, '2024-01-31 00:00:00', 'bank.csv', 4, 862.50), (2, '2024-01-31 00:00:00', 'gl.csv', 3, 540.00);
 INSERT INTO [tblACHCEV] ([Description], [ACH_Routing_ABA], [ACH_Account], [ACH_CheckingorSavings], [ACH_PersonalorCorporate], [fldActive], [fldInternalStatus], [fldtaxformat], [fldRecurringAmount], [fldCEV_type])
 VALUES ('Sample Vendor', '091000019', '123456789', '0', '1', 1, 0, 0, 100.00, 3);

@@ -1,0 +1,221 @@
+Imports Infragistics.Win.UltraWinGrid
+
+'Jobs on the Sample account whose SQL names columns, types and seeded values of the shipped schema and seed
+'(005_PRINEREX/Data/Schema), each from the program's start in the host stand-in.
+Public Class SchemaJobTests
+
+    Private Shared Function OpenHome(host As BRCOM.HostForm, tile As String) As PRINEREX.frmMainNET
+        host.Show()
+        Screen.Pump(1500)
+        Screen.Click(Screen.FindTile(Screen.Find(Of PRINEREX.frmWelcomeNET)(host), tile))
+        Screen.Pump(1500)
+        Return Screen.Find(Of PRINEREX.frmMainNET)(host)
+    End Function
+
+    'A control or component of a screen by its designer name.
+    Private Shared Function Named(Of T)(owner As Object, name As String) As T
+        Return DirectCast(Screen.Member(owner, name), T)
+    End Function
+
+    <Fact>
+    Public Sub AForceMatchOfAnOutOfBalancePairWritesItsOffsetRecord()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenHome(host, "Bank Rec")
+            Screen.ClickTool(main, "MatchingWindowALL")
+            Dim matching = FindByType(host, "frmManualMatchingNET")
+            For Each grid In {Named(Of UltraGrid)(matching, "ugBankGrid"), Named(Of UltraGrid)(matching, "ugGLGrid")}
+                grid.Selected.Rows.Add(grid.Rows.Cast(Of UltraGridRow)().First(Function(r) CInt(r.Cells("CheckNumber").Value) = 1004))
+            Next
+            screen.Answers("You are about to create an out of balance match") = "OK"
+            Screen.WhenShown("frmForceMatch", Sub(f) Screen.Click(Screen.Member(f, "cmdOOBSave")))
+            Screen.Click(Screen.Member(matching, "cmdForceMatch"))
+            Screen.Pump(500)
+            'The pair and the offset (bank -120.00 against G/L -119.50) share the next audit number.
+            Dim matched = account.Query("SELECT Amount, RecordType FROM tblMasterBoth WHERE Audit = 3 ORDER BY Amount")
+            Assert.Equal({-120D, -119.5D, -0.5D}, matched.Rows.Cast(Of DataRow)().Select(Function(r) CDec(r("Amount"))).ToArray())
+            Assert.Equal("1", CStr(matched.Rows(2)("RecordType")))
+            Assert.StartsWith("You are about to create an out of balance match", Assert.Single(screen.Messages))
+            host.Close()
+        End Using
+    End Sub
+
+    Private Shared Function FindByType(root As Control, typeName As String) As Control
+        If root.GetType().Name = typeName Then Return root
+        For Each c As Control In root.Controls
+            Dim found = FindByType(c, typeName)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub TwoCategorizeRulesSave()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenHome(host, "Bank Rec")
+            Screen.WhenShown("frmCategorizeRecordsvb", Sub(f)
+                                                        Named(Of ToolStripItem)(f, "mnuAddBankRow").PerformClick()
+                                                        Named(Of ToolStripItem)(f, "mnuAddBankRow").PerformClick()
+                                                        f.Close()
+                                                    End Sub)
+            Screen.ClickTool(main, "Rules")
+            Dim rules = account.Query("SELECT fldCatInt07, fldCatInt02, MerchantOffsetStartGL FROM tblCreditCards ORDER BY fldCatInt07")
+            Assert.Equal({1, 2}, rules.Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("fldCatInt07"))).ToArray())
+            Assert.Empty(screen.Messages)
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheAutomatedReportWritesItsFile()
+        Using account As New TestAccount(), screen As New Screen()
+            'The report setup of menu selection 1 as the host's custom menu setup writes it: Periods, as CSV.
+            account.Query("INSERT INTO tblcustomimportmenuselections (fldselection, fldAutoReportShrinkWrapName, fldAutoReportExportonOff, fldAutoReportExportDirectory, fldAutoReportExportFileName, fldAutoReportDateRelativeorAbsolute, fldAutoReportDateRelativeName) " &
+                          "VALUES (1, 'Periods', 2, '" & account.Folder & "', 'AutoPeriods', 1, 'All Periods')")
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenHome(host, "Bank Rec")
+            Screen.Click(Screen.Member(main, "AUTOREPORTToolStripMenuItem"))
+            Screen.Pump(500)
+            Assert.Contains("2024", File.ReadAllText(Path.Combine(account.Folder, "AutoPeriods.csv")))
+            Assert.Empty(screen.Messages)
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheTransmissionFileIsEmailedAndItsLocationAndReTransmitWork()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim outbox = Path.Combine(account.Folder, "Outbox")
+            Environment.SetEnvironmentVariable("OUTLOOK_OUTBOX", outbox)
+            Try
+                Directory.CreateDirectory(Path.Combine(account.Folder, "Archive"))
+                File.WriteAllText(Path.Combine(account.Folder, "Archive", "PosPay_Sample.txt"), "issue file")
+                Dim host As New BRCOM.HostForm("Sample", account.Folder)
+                Dim main = OpenHome(host, "Bank Positive Pay")
+                main.actionfromvb6TwoStrings("OutlookTransmissionFile", "The file is attached.")
+                Dim mail = File.ReadAllText(Directory.GetFiles(outbox).Single())
+                Assert.Contains("To: bank@sample.example", mail)
+                Assert.Contains("PosPay_Sample.txt (10 bytes)", mail)
+                'Change file location (the home's link) opens the save dialog on the stored file; Re-Transmit lists the sent files.
+                Screen.WhenShown("DialogForm", Sub(f) f.Close())
+                Dim links = Named(Of Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)(Screen.Find(Of PRINEREX.frmHomeBPP)(host), "BPPExplorerBAr")
+                links.PerformItemClick(links.Groups("QUICKLINKS").Items("CHANGELOCATION"))
+                Assert.Equal("PosPay_Sample.txt", Screen.Member(Screen.Member(main, "frmtransmitNET2"), "SaveFileDialog1").FileName)
+                Screen.ClickTool(main, "Retransmit")
+                Assert.Equal("Re-Transmit a File", Screen.Member(Screen.Find(Of PRINEREX.InteropUserControl)(host), "Combo1").Text)
+                Assert.Empty(screen.Messages)
+                host.Close()
+            Finally
+                Environment.SetEnvironmentVariable("OUTLOOK_OUTBOX", Nothing)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UsersAreAddedEditedDeletedAndChangeTheirOwnPasswords()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenHome(host, "Bank Rec")
+            Screen.WhenShown("frmSecurityLogin", Sub(f)
+                                                   Named(Of TextBox)(f, "UsernameTextBox").Text = "Admin"
+                                                   Named(Of TextBox)(f, "PasswordTextBox").Text = "password"
+                                                   Screen.Click(Screen.Member(f, "OK"))
+                                               End Sub)
+            Screen.WhenShown("frmSecurity", Sub(f)
+                                             Named(Of RadioButton)(f, "rdUACPrompt").Checked = True
+                                             Screen.Click(Screen.Member(f, "cmdEnableSecurity"))
+                                             ShowTab(f, "Users")
+                                             For Each name In {"ann", "bob"}
+                                                 AddOrEditUser(f, "cmdAddUser", name, name & "pw1")
+                                             Next
+                                             Dim users = Named(Of UltraGrid)(f, "UltraGrid2")
+                                             For Each job In {"cmdDeleteUser", "cmdEditUser"}
+                                                 users.Selected.Rows.Clear()
+                                                 users.Selected.Rows.Add(users.Rows.Cast(Of UltraGridRow)().First(Function(r) CStr(r.Cells("fldUser").Value) = If(job = "cmdDeleteUser", "bob", "ann")))
+                                                 If job = "cmdDeleteUser" Then Screen.Click(Screen.Member(f, job)) Else AddOrEditUser(f, job, "ann", "annpw2")
+                                             Next
+                                             f.Close()
+                                         End Sub)
+            Screen.ClickTool(main, "SecurityAdmin")
+            'Turning security on added the logged-on Windows user too; each user has its own number.
+            Dim rows = account.Query("SELECT UserNumber, fldUser, fldPassword FROM ztblPPSampleData WHERE fldUser IN ('Admin', 'ann', 'bob') ORDER BY UserNumber")
+            Assert.Equal({"Admin password", "ann annpw2"}, rows.Rows.Cast(Of DataRow)().Select(Function(r) r(1) & " " & r(2)).ToArray())
+            Assert.Equal(1, CInt(rows.Rows(0)("UserNumber")))
+            'The logged-in user changes its own password; the Admin's stays.
+            Screen.WhenShown("frmChangePassword", Sub(f)
+                                                    Named(Of Control)(f, "txtTSUserID").Text = "ann"
+                                                    Named(Of Control)(f, "txtTSExistingPWD").Text = "annpw2"
+                                                    Named(Of Control)(f, "txtTSPWDConfirm1").Text = "annpw3"
+                                                    Named(Of Control)(f, "txtTSPWDConfirm2").Text = "annpw3"
+                                                    Screen.Click(Screen.Member(f, "cmdUpdateTSPWD"))
+                                                    f.Close()
+                                                End Sub)
+            Screen.ClickTool(main, "ChangeUserPWD")
+            rows = account.Query("SELECT fldPassword FROM ztblPPSampleData WHERE fldUser IN ('Admin', 'ann') ORDER BY UserNumber")
+            Assert.Equal({"password", "annpw3"}, rows.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))).ToArray())
+            Assert.Equal("Your Password has been updated.  Please exit and restart the program", screen.Messages.Last())
+            Assert.DoesNotContain(screen.Messages, Function(m) m.Contains("Procedure:"))
+            'Security off again, as the account was (the program keeps the mode in shared state).
+            Screen.WhenShown("frmSecurityLogin", Sub(f)
+                                                   Named(Of TextBox)(f, "UsernameTextBox").Text = "Admin"
+                                                   Named(Of TextBox)(f, "PasswordTextBox").Text = "password"
+                                                   Screen.Click(Screen.Member(f, "OK"))
+                                               End Sub)
+            Screen.WhenShown("frmSecurity", Sub(f)
+                                             Named(Of RadioButton)(f, "rdNoSecurity").Checked = True
+                                             Screen.Click(Screen.Member(f, "cmdEnableSecurity"))
+                                             f.Close()
+                                         End Sub)
+            Screen.ClickTool(main, "SecurityAdmin")
+            host.Close()
+        End Using
+    End Sub
+
+    Private Shared Sub ShowTab(security As Form, key As String)
+        Dim tabs = Named(Of Infragistics.Win.UltraWinTabControl.UltraTabControl)(security, "UltraTabControl1")
+        tabs.SelectedTab = tabs.Tabs(key)
+    End Sub
+
+    'Add User or Edit User on the users tab, and the user dialog filled and saved (role Clerks).
+    Private Shared Sub AddOrEditUser(security As Form, button As String, user As String, password As String)
+        Screen.WhenShown("frmAddEditUsers", Sub(d)
+                                               Named(Of TextBox)(d, "txtUser").Text = user
+                                               Named(Of TextBox)(d, "txtPassword").Text = password
+                                               Named(Of TextBox)(d, "txtConfirmPassword").Text = password
+                                               Named(Of ComboBox)(d, "ComboBox1").SelectedItem = "Clerks"
+                                               Screen.Click(Screen.Member(d, "cmdSave"))
+                                           End Sub)
+        Screen.Click(Screen.Member(security, button))
+    End Sub
+
+    <Fact>
+    Public Sub ARolesDollarLimitReadsBackAsTheAmount()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenHome(host, "ACH Universal")
+            Dim limit As Object = Nothing
+            Screen.WhenShown("frmSecurityLogin", Sub(f)
+                                                   Named(Of TextBox)(f, "UsernameTextBox").Text = "Admin"
+                                                   Named(Of TextBox)(f, "PasswordTextBox").Text = "password"
+                                                   Screen.Click(Screen.Member(f, "OK"))
+                                               End Sub)
+            Screen.WhenShown("frmSecurity", Sub(f)
+                                             ShowTab(f, "Set Permissions")
+                                             Dim roles = Named(Of Infragistics.Win.UltraWinEditors.UltraComboEditor)(f, "ddroles")
+                                             roles.SelectedItem = roles.Items.Cast(Of Object)().First(Function(i) i.ToString() = "Clerks")
+                                             Screen.Member(f, "chkManAddDebit").Checked = True
+                                             Screen.Member(f, "curManAddDebit").Value = 2500.5D
+                                             Screen.Click(Screen.Member(f, "UltraButton4"))
+                                             f.GetType().GetMethod("PopulateFeaturesDS").Invoke(f, Nothing)
+                                             limit = Screen.Member(f, "curManAddDebit").Value
+                                             f.Close()
+                                         End Sub)
+            Screen.ClickTool(main, "SecurityAdmin")
+            Assert.Equal(2500.5D, CDec(account.Query("SELECT disablefeature200 FROM tblDisableFeature WHERE fldGroupName = 'Clerks'").Rows(0)(0)))
+            Assert.Equal(2500.5D, CDec(limit))
+            host.Close()
+        End Using
+    End Sub
+
+End Class
