@@ -113,10 +113,11 @@ Public Class SchemaJobTests
     End Sub
 
     <Fact>
-    Public Sub UsersAreAddedEditedDeletedAndChangeTheirOwnPasswords()
+    Public Sub UsersAreAddedEditedDeletedAndChangeTheirOwnPasswordsAndARoleKeepsItsDollarLimit()
         Using account As New TestAccount(), screen As New Screen()
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim main = OpenHome(host, "Bank Rec")
+            Dim limit As Object = Nothing
             Screen.WhenShown("frmSecurityLogin", Sub(f)
                                                    Named(Of TextBox)(f, "UsernameTextBox").Text = "Admin"
                                                    Named(Of TextBox)(f, "PasswordTextBox").Text = "password"
@@ -135,6 +136,15 @@ Public Class SchemaJobTests
                                                  users.Selected.Rows.Add(users.Rows.Cast(Of UltraGridRow)().First(Function(r) CStr(r.Cells("fldUser").Value) = If(job = "cmdDeleteUser", "bob", "ann")))
                                                  If job = "cmdDeleteUser" Then Screen.Click(Screen.Member(f, job)) Else AddOrEditUser(f, job, "ann", "annpw2")
                                              Next
+                                             'A role's manual-add debit limit, saved and read back.
+                                             ShowTab(f, "Permissions")
+                                             Dim roles = Named(Of Infragistics.Win.UltraWinEditors.UltraComboEditor)(f, "ddroles")
+                                             roles.SelectedItem = roles.Items.Cast(Of Object)().First(Function(i) i.ToString() = "Clerks")
+                                             Screen.Member(f, "chkManAddDebit").Checked = True
+                                             Screen.Member(f, "curManAddDebit").Value = 2500.5D
+                                             Screen.Click(Screen.Member(f, "UltraButton4"))
+                                             f.GetType().GetMethod("PopulateFeaturesDS").Invoke(f, Nothing)
+                                             limit = Screen.Member(f, "curManAddDebit").Value
                                              f.Close()
                                          End Sub)
             Screen.ClickTool(main, "SecurityAdmin")
@@ -142,6 +152,8 @@ Public Class SchemaJobTests
             Dim rows = account.Query("SELECT UserNumber, fldUser, fldPassword FROM ztblPPSampleData WHERE fldUser IN ('Admin', 'ann', 'bob') ORDER BY UserNumber")
             Assert.Equal({"Admin password", "ann annpw2"}, rows.Rows.Cast(Of DataRow)().Select(Function(r) r(1) & " " & r(2)).ToArray())
             Assert.Equal(1, CInt(rows.Rows(0)("UserNumber")))
+            Assert.Equal(2500.5D, CDec(account.Query("SELECT disablefeature200 FROM tblDisableFeature WHERE fldGroupName = 'Clerks'").Rows(0)(0)))
+            Assert.Equal(2500.5D, CDec(limit))
             'The logged-in user changes its own password; the Admin's stays.
             Screen.WhenShown("frmChangePassword", Sub(f)
                                                     Named(Of Control)(f, "txtTSUserID").Text = "ann"
@@ -187,35 +199,6 @@ Public Class SchemaJobTests
                                                Screen.Click(Screen.Member(d, "cmdSave"))
                                            End Sub)
         Screen.Click(Screen.Member(security, button))
-    End Sub
-
-    <Fact>
-    Public Sub ARolesDollarLimitReadsBackAsTheAmount()
-        Using account As New TestAccount(), screen As New Screen()
-            Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            Dim main = OpenHome(host, "ACH Universal")
-            Dim limit As Object = Nothing
-            Screen.WhenShown("frmSecurityLogin", Sub(f)
-                                                   Named(Of TextBox)(f, "UsernameTextBox").Text = "Admin"
-                                                   Named(Of TextBox)(f, "PasswordTextBox").Text = "password"
-                                                   Screen.Click(Screen.Member(f, "OK"))
-                                               End Sub)
-            Screen.WhenShown("frmSecurity", Sub(f)
-                                             ShowTab(f, "Set Permissions")
-                                             Dim roles = Named(Of Infragistics.Win.UltraWinEditors.UltraComboEditor)(f, "ddroles")
-                                             roles.SelectedItem = roles.Items.Cast(Of Object)().First(Function(i) i.ToString() = "Clerks")
-                                             Screen.Member(f, "chkManAddDebit").Checked = True
-                                             Screen.Member(f, "curManAddDebit").Value = 2500.5D
-                                             Screen.Click(Screen.Member(f, "UltraButton4"))
-                                             f.GetType().GetMethod("PopulateFeaturesDS").Invoke(f, Nothing)
-                                             limit = Screen.Member(f, "curManAddDebit").Value
-                                             f.Close()
-                                         End Sub)
-            Screen.ClickTool(main, "SecurityAdmin")
-            Assert.Equal(2500.5D, CDec(account.Query("SELECT disablefeature200 FROM tblDisableFeature WHERE fldGroupName = 'Clerks'").Rows(0)(0)))
-            Assert.Equal(2500.5D, CDec(limit))
-            host.Close()
-        End Using
     End Sub
 
 End Class
