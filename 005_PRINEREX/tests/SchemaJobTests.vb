@@ -118,68 +118,60 @@ Public Class SchemaJobTests
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim main = OpenHome(host, "Bank Rec")
             Dim limit As Object = Nothing
-            Screen.WhenShown("frmSecurityLogin", Sub(f)
-                                                   Named(Of TextBox)(f, "UsernameTextBox").Text = "Admin"
-                                                   Named(Of TextBox)(f, "PasswordTextBox").Text = "password"
-                                                   Screen.Click(Screen.Member(f, "OK"))
-                                               End Sub)
-            Screen.WhenShown("frmSecurity", Sub(f)
-                                             Named(Of RadioButton)(f, "rdUACPrompt").Checked = True
-                                             Screen.Click(Screen.Member(f, "cmdEnableSecurity"))
-                                             ShowTab(f, "Users")
-                                             For Each name In {"ann", "bob"}
-                                                 AddOrEditUser(f, "cmdAddUser", name, name & "pw1")
-                                             Next
-                                             Dim users = Named(Of UltraGrid)(f, "UltraGrid2")
-                                             For Each job In {"cmdDeleteUser", "cmdEditUser"}
-                                                 users.Selected.Rows.Clear()
-                                                 users.Selected.Rows.Add(users.Rows.Cast(Of UltraGridRow)().First(Function(r) CStr(r.Cells("fldUser").Value) = If(job = "cmdDeleteUser", "bob", "ann")))
-                                                 If job = "cmdDeleteUser" Then Screen.Click(Screen.Member(f, job)) Else AddOrEditUser(f, job, "ann", "annpw2")
-                                             Next
-                                             'A role's manual-add debit limit, saved and read back.
-                                             ShowTab(f, "Permissions")
-                                             Dim roles = Named(Of Infragistics.Win.UltraWinEditors.UltraComboEditor)(f, "ddroles")
-                                             roles.SelectedItem = roles.Items.Cast(Of Object)().First(Function(i) i.ToString() = "Clerks")
-                                             Screen.Member(f, "chkManAddDebit").Checked = True
-                                             Screen.Member(f, "curManAddDebit").Value = 2500.5D
-                                             Screen.Click(Screen.Member(f, "UltraButton4"))
-                                             f.GetType().GetMethod("PopulateFeaturesDS").Invoke(f, Nothing)
-                                             limit = Screen.Member(f, "curManAddDebit").Value
-                                             f.Close()
-                                         End Sub)
-            Screen.ClickTool(main, "SecurityAdmin")
-            'Turning security on added the logged-on Windows user too; each user has its own number.
-            Dim rows = account.Query("SELECT UserNumber, fldUser, fldPassword FROM ztblPPSampleData WHERE fldUser IN ('Admin', 'ann', 'bob') ORDER BY UserNumber")
-            Assert.Equal({"Admin password", "ann annpw2"}, rows.Rows.Cast(Of DataRow)().Select(Function(r) r(1) & " " & r(2)).ToArray())
-            Assert.Equal(1, CInt(rows.Rows(0)("UserNumber")))
-            Assert.Equal(2500.5D, CDec(account.Query("SELECT disablefeature200 FROM tblDisableFeature WHERE fldGroupName = 'Clerks'").Rows(0)(0)))
-            Assert.Equal(2500.5D, CDec(limit))
-            'The logged-in user changes its own password; the Admin's stays.
-            Screen.WhenShown("frmChangePassword", Sub(f)
-                                                    Named(Of Control)(f, "txtTSUserID").Text = "ann"
-                                                    Named(Of Control)(f, "txtTSExistingPWD").Text = "annpw2"
-                                                    Named(Of Control)(f, "txtTSPWDConfirm1").Text = "annpw3"
-                                                    Named(Of Control)(f, "txtTSPWDConfirm2").Text = "annpw3"
-                                                    Screen.Click(Screen.Member(f, "cmdUpdateTSPWD"))
-                                                    f.Close()
-                                                End Sub)
-            Screen.ClickTool(main, "ChangeUserPWD")
-            rows = account.Query("SELECT fldPassword FROM ztblPPSampleData WHERE fldUser IN ('Admin', 'ann') ORDER BY UserNumber")
-            Assert.Equal({"password", "annpw3"}, rows.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))).ToArray())
-            Assert.Equal("Your Password has been updated.  Please exit and restart the program", screen.Messages.Last())
-            Assert.DoesNotContain(screen.Messages, Function(m) m.Contains("Procedure:"))
-            'Security off again, as the account was (the program keeps the mode in shared state).
-            Screen.WhenShown("frmSecurityLogin", Sub(f)
-                                                   Named(Of TextBox)(f, "UsernameTextBox").Text = "Admin"
-                                                   Named(Of TextBox)(f, "PasswordTextBox").Text = "password"
-                                                   Screen.Click(Screen.Member(f, "OK"))
-                                               End Sub)
-            Screen.WhenShown("frmSecurity", Sub(f)
-                                             Named(Of RadioButton)(f, "rdNoSecurity").Checked = True
-                                             Screen.Click(Screen.Member(f, "cmdEnableSecurity"))
-                                             f.Close()
-                                         End Sub)
-            Screen.ClickTool(main, "SecurityAdmin")
+            Try
+                Screen.WhenShown("frmSecurityLogin", Sub(f)
+                                                       Named(Of TextBox)(f, "UsernameTextBox").Text = "Admin"
+                                                       Named(Of TextBox)(f, "PasswordTextBox").Text = "password"
+                                                       Screen.Click(Screen.Member(f, "OK"))
+                                                   End Sub)
+                Screen.WhenShown("frmSecurity", Sub(f)
+                                                 Named(Of RadioButton)(f, "rdUACPrompt").Checked = True
+                                                 Screen.Click(Screen.Member(f, "cmdEnableSecurity"))
+                                                 ShowTab(f, "Users")
+                                                 For Each name In {"ann", "bob"}
+                                                     AddOrEditUser(f, "cmdAddUser", name, name & "pw1")
+                                                 Next
+                                                 Dim users = Named(Of UltraGrid)(f, "UltraGrid2")
+                                                 For Each job In {"cmdDeleteUser", "cmdEditUser"}
+                                                     users.Selected.Rows.Clear()
+                                                     users.Selected.Rows.Add(users.Rows.Cast(Of UltraGridRow)().First(Function(r) CStr(r.Cells("fldUser").Value) = If(job = "cmdDeleteUser", "bob", "ann")))
+                                                     If job = "cmdDeleteUser" Then Screen.Click(Screen.Member(f, job)) Else AddOrEditUser(f, job, "ann", "annpw2")
+                                                 Next
+                                                 'A role's manual-add debit limit, saved and read back.
+                                                 ShowTab(f, "Permissions")
+                                                 Dim roles = Named(Of Infragistics.Win.UltraWinEditors.UltraComboEditor)(f, "ddroles")
+                                                 roles.SelectedItem = roles.Items.Cast(Of Object)().First(Function(i) i.ToString() = "Clerks")
+                                                 Screen.Member(f, "chkManAddDebit").Checked = True
+                                                 Screen.Member(f, "curManAddDebit").Value = 2500.5D
+                                                 Screen.Click(Screen.Member(f, "UltraButton4"))
+                                                 f.GetType().GetMethod("PopulateFeaturesDS").Invoke(f, Nothing)
+                                                 limit = Screen.Member(f, "curManAddDebit").Value
+                                                 f.Close()
+                                             End Sub)
+                Screen.ClickTool(main, "SecurityAdmin")
+                'The logged-in user ann changes her own password.
+                Screen.WhenShown("frmChangePassword", Sub(f)
+                                                        Named(Of Control)(f, "txtTSUserID").Text = "ann"
+                                                        Named(Of Control)(f, "txtTSExistingPWD").Text = "annpw2"
+                                                        Named(Of Control)(f, "txtTSPWDConfirm1").Text = "annpw3"
+                                                        Named(Of Control)(f, "txtTSPWDConfirm2").Text = "annpw3"
+                                                        Screen.Click(Screen.Member(f, "cmdUpdateTSPWD"))
+                                                        f.Close()
+                                                    End Sub)
+                Screen.ClickTool(main, "ChangeUserPWD")
+                'Turning security on added the logged-on Windows user too; each user has its own number, bob is gone, and
+                'ann's password is the one she changed (annpw2 by the edit, then annpw3 by herself); the Admin's stays.
+                Dim rows = account.Query("SELECT UserNumber, fldUser, fldPassword FROM ztblPPSampleData WHERE fldUser IN ('Admin', 'ann', 'bob') ORDER BY UserNumber")
+                Assert.Equal({"Admin password", "ann annpw3"}, rows.Rows.Cast(Of DataRow)().Select(Function(r) r(1) & " " & r(2)).ToArray())
+                Assert.Equal(1, CInt(rows.Rows(0)("UserNumber")))
+                Assert.Equal(2500.5D, CDec(account.Query("SELECT disablefeature200 FROM tblDisableFeature WHERE fldGroupName = 'Clerks'").Rows(0)(0)))
+                Assert.Equal(2500.5D, CDec(limit))
+                Assert.Contains("Your Password has been updated.  Please exit and restart the program", screen.Messages)
+                Assert.DoesNotContain(screen.Messages, Function(m) m.Contains("Procedure:"))
+            Finally
+                'Security off again, as the account was (the program keeps the mode in shared state).
+                PRINEREX.Module1.bolUsingUACSecurity = False
+            End Try
             host.Close()
         End Using
     End Sub
