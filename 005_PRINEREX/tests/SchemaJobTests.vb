@@ -25,16 +25,16 @@ Public Class SchemaJobTests
             Screen.ClickTool(main, "MatchingWindowALL")
             Dim matching = FindByType(host, "frmManualMatchingNET")
             For Each grid In {Named(Of UltraGrid)(matching, "ugBankGrid"), Named(Of UltraGrid)(matching, "ugGLGrid")}
-                grid.Selected.Rows.Add(grid.Rows.Cast(Of UltraGridRow)().First(Function(r) CInt(r.Cells("CheckNumber").Value) = 1004))
+                grid.Selected.Rows.Add(grid.Rows.Cast(Of UltraGridRow)().First(Function(r) CStr(r.Cells("Description").Value).EndsWith("ervice charge")))
             Next
             screen.Answers("You are about to create an out of balance match") = "OK"
             Screen.WhenShown("frmForceMatch", Sub(f) Screen.Click(Screen.Member(f, "cmdOOBSave")))
             Screen.Click(Screen.Member(matching, "cmdForceMatch"))
             Screen.Pump(500)
-            'The pair and the offset (bank -120.00 against G/L -119.50) share the next audit number.
+            'The pair and the offset (bank -12.00 against G/L -11.50) share the next audit number.
             Dim matched = account.Query("SELECT Amount, RecordType FROM tblMasterBoth WHERE Audit = 3 ORDER BY Amount")
-            Assert.Equal({-120D, -119.5D, -0.5D}, matched.Rows.Cast(Of DataRow)().Select(Function(r) CDec(r("Amount"))).ToArray())
-            Assert.Equal("1", CStr(matched.Rows(2)("RecordType")))
+            Assert.Equal({-12D, -11.5D, -0.5D}, matched.Rows.Cast(Of DataRow)().Select(Function(r) CDec(r("Amount"))).ToArray())
+            Assert.Equal("3", CStr(matched.Rows(2)("RecordType")))
             Assert.StartsWith("You are about to create an out of balance match", Assert.Single(screen.Messages))
             host.Close()
         End Using

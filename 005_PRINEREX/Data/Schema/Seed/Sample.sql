@@ -29,8 +29,8 @@ VALUES ('B', '2024-01-03 00:00:00', 1001, -250.00, 'Check 1001 Office Supply Co'
        ('G', '2024-01-12 00:00:00', 1003, -410.00, 'Rent', 1, 0, 1, 0, 'Unmatched', 2, 1, 'MAIN', '2024-01-31 00:00:00'),
        ('B', '2024-01-20 00:00:00', 0, -12.00, 'Service charge', 3, 0, 1, 0, 'Unmatched', 1, 1, 'MAIN', '2024-01-31 00:00:00'),
        ('G', '2024-01-09 00:00:00', 1002, -75.50, 'City Utilities', 1, 0, 1, 0, 'Unmatched', 2, 2, 'WEST', '2024-01-31 00:00:00'),
-       ('B', '2024-01-22 00:00:00', 1004, -120.00, 'Check 1004 Print Shop', 1, 0, 1, 0, 'Unmatched', 1, 1, 'MAIN', '2024-01-31 00:00:00'),
-       ('G', '2024-01-18 00:00:00', 1004, -119.50, 'Print Shop', 1, 0, 1, 0, 'Unmatched', 2, 1, 'MAIN', '2024-01-31 00:00:00');
+       -- Out of balance with the bank's service charge by 0.50 (within the manual rounding limit): a force match pair.
+       ('G', '2024-01-20 00:00:00', 0, -11.50, 'Bank service charge', 3, 0, 1, 0, 'Unmatched', 2, 1, 'MAIN', '2024-01-31 00:00:00');
 INSERT INTO [tblImportLogBank] ([importno], [Date], [FileName], [ImportCount], [ImportAmount]) VALUES (1, '2024-01-31 00:00:00', 'bank.csv', 4, 862.50), (2, '2024-01-31 00:00:00', 'gl.csv', 3, 540.00);
 INSERT INTO [tblACHCEV] ([Description], [ACH_Routing_ABA], [ACH_Account], [ACH_CheckingorSavings], [ACH_PersonalorCorporate], [fldActive], [fldInternalStatus], [fldtaxformat], [fldRecurringAmount], [fldCEV_type])
 VALUES ('Sample Vendor', '091000019', '123456789', '0', '1', 1, 0, 0, 100.00, 3);
