@@ -40,6 +40,10 @@ Public Class SchemaJobTests
         End Using
     End Sub
 
+    Private Shared Function Descend(c As Control) As IEnumerable(Of Control)
+        Return {c}.Concat(c.Controls.Cast(Of Control)().SelectMany(Function(x) Descend(x)))
+    End Function
+
     Private Shared Function FindByType(root As Control, typeName As String) As Control
         If root.GetType().Name = typeName Then Return root
         For Each c As Control In root.Controls
@@ -97,11 +101,16 @@ Public Class SchemaJobTests
                 Dim mail = File.ReadAllText(Directory.GetFiles(outbox).Single())
                 Assert.Contains("To: bank@sample.example", mail)
                 Assert.Contains("PosPay_Sample.txt (10 bytes)", mail)
-                'Change file location (the home's link) opens the save dialog on the stored file; Re-Transmit lists the sent files.
-                Screen.WhenShown("DialogForm", Sub(f) f.Close())
+                'Change file location (the home's link): the save dialog opens on the stored file and stores the one chosen.
+                'Re-Transmit lists the sent files.
+                Dim newFile = Path.Combine(account.Folder, "PosPay_New.txt")
+                Screen.WhenShown("DialogForm", Sub(f)
+                                                   Descend(f).OfType(Of ComboBox)().Single(Function(c) c.Text = "PosPay_Sample.txt").Text = newFile
+                                                   Descend(f).OfType(Of Button)().Single(Function(b) b.Text = "Save").PerformClick()
+                                               End Sub)
                 Dim links = Named(Of Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)(Screen.Find(Of PRINEREX.frmHomeBPP)(host), "BPPExplorerBAr")
                 links.PerformItemClick(links.Groups("QUICKLINKS").Items("CHANGELOCATION"))
-                Assert.Equal("PosPay_Sample.txt", Screen.Member(Screen.Member(main, "frmtransmitNET2"), "SaveFileDialog1").FileName)
+                Assert.Equal(newFile, account.Query("SELECT PosPayDefIssueFileName FROM tblPersistent").Rows(0)(0))
                 Screen.ClickTool(main, "Retransmit")
                 Assert.Equal("Re-Transmit a File", Screen.Member(Screen.Find(Of PRINEREX.InteropUserControl)(host), "Combo1").Text)
                 Assert.Empty(screen.Messages)
