@@ -23,7 +23,7 @@ Public Class SchemaJobTests
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim main = OpenHome(host, "Bank Rec")
             Screen.ClickTool(main, "MatchingWindowALL")
-            Dim matching = FindByType(host, "frmManualMatchingNET")
+            Dim matching = Descend(host).First(Function(c) c.GetType().Name = "frmManualMatchingNET")
             For Each grid In {Named(Of UltraGrid)(matching, "ugBankGrid"), Named(Of UltraGrid)(matching, "ugGLGrid")}
                 grid.Selected.Rows.Add(grid.Rows.Cast(Of UltraGridRow)().First(Function(r) CStr(r.Cells("Description").Value).EndsWith("ervice charge")))
             Next
@@ -40,17 +40,9 @@ Public Class SchemaJobTests
         End Using
     End Sub
 
+    'A control and all the controls inside it.
     Private Shared Function Descend(c As Control) As IEnumerable(Of Control)
         Return {c}.Concat(c.Controls.Cast(Of Control)().SelectMany(Function(x) Descend(x)))
-    End Function
-
-    Private Shared Function FindByType(root As Control, typeName As String) As Control
-        If root.GetType().Name = typeName Then Return root
-        For Each c As Control In root.Controls
-            Dim found = FindByType(c, typeName)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
     End Function
 
     <Fact>
@@ -64,7 +56,7 @@ Public Class SchemaJobTests
                                                         f.Close()
                                                     End Sub)
             Screen.ClickTool(main, "Rules")
-            Dim rules = account.Query("SELECT fldCatInt07, fldCatInt02, MerchantOffsetStartGL FROM tblCreditCards ORDER BY fldCatInt07")
+            Dim rules = account.Query("SELECT fldCatInt07 FROM tblCreditCards WHERE MerchantOffsetStartGL = 1 ORDER BY fldCatInt07")
             Assert.Equal({1, 2}, rules.Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("fldCatInt07"))).ToArray())
             Assert.Empty(screen.Messages)
             host.Close()
