@@ -40,7 +40,7 @@ Public Class ExportTests
                 manager.PerformToolClick(manager.Tools("QuickPay"))
             End Using
             Assert.Equal("Data Successfully Exported", screen.Messages(0))
-            Dim file = Directory.GetFiles(Path.Combine(account.Folder, "Reports"), "QuickPay_SAMPLE_*.XLS").Single()
+            Dim file = Directory.GetFiles(Path.Combine(account.Folder, "Reports"), "QuickPay_Sample_*.XLS").Single()
             AssertSheetShows(file, grid, "Sample Vendor")
             host.Close()
         End Using

@@ -28,7 +28,7 @@ Public Class HostTests
             Dim main = JobTests.OpenHome(host, "ACH Universal")
             DirectCast(Screen.Member(main, "QuickBooksIntegrationToolStripMenuItem"), ToolStripMenuItem).PerformClick()
             Screen.Pump(1000)
-            Dim qbo = Application.OpenForms.OfType(Of PRINEREX.frmQuickBooksOnline)().Single()
+            Dim qbo = Application.OpenForms.OfType(Of PRINEREX.frmQuickBooksOnline)().Last() 'the one this test opened
             Dim mark = LogMark()
             Screen.Click(Screen.Member(qbo, "btnProfilesAdd"))
             Screen.Click(Screen.Member(qbo, "btnProfilesRefresh2"))

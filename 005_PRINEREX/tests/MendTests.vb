@@ -126,6 +126,7 @@ Public Class MendTests
             IO.Compression.ZipFile.CreateFromDirectory(pack, other)
             Screen.WhenShown("frmServicePackUpdate", Sub(f)
                                                          Dim dialog = Screen.Member(f, "OpenFileDialog1")
+                                                         DirectCast(dialog, FileDialog).InitialDirectory = account.Folder 'not the last folder Mono remembers, which may be gone
                                                          Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
                                                          Screen.WhenShown("DialogForm", Sub(d)
                                                                                             DirectCast(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = other
