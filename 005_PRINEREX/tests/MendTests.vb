@@ -5,14 +5,6 @@ Imports System.Net.Sockets
 'Change Password, the SFTP transmission, the account name, the service packs and the video screen.
 Public Class MendTests
 
-    Private Shared Function OpenHome(host As BRCOM.HostForm, Optional tile As String = "ACH Universal") As PRINEREX.frmMainNET
-        host.Show()
-        Screen.Pump(1500)
-        Screen.Click(Screen.FindTile(Screen.Find(Of PRINEREX.frmWelcomeNET)(host), tile))
-        Screen.Pump(1500)
-        Return Screen.Find(Of PRINEREX.frmMainNET)(host)
-    End Function
-
     'Change Password as the logged-on user: old, new and confirmed password, then Update and Close.
     Private Shared Sub ChangePassword(main As PRINEREX.frmMainNET, user As String, old As String, [new] As String)
         main.LoginName(user)
@@ -31,12 +23,12 @@ Public Class MendTests
         Using account As New TestAccount(), screen As New Screen()
             account.Query("INSERT INTO ztblPPSampleData (UserNumber, fldUser, fldPassword, fldRole, fldGroup) VALUES (2, 'carol', 'carol1', 'Users', 3)")
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            Screen.ClickTool(OpenHome(host), "ChangeUserPWD")
+            Screen.ClickTool(JobTests.OpenHome(host, "ACH Universal"), "ChangeUserPWD")
             host.Close()
             'Role-based security as frmSecurity saves it, then the account opened again.
             account.Query("UPDATE tblPersistent2 SET fldRequireDesktopLogin = 1, fldDisableRecordDeletions = 1")
             host = New BRCOM.HostForm("Sample", account.Folder)
-            Dim main = OpenHome(host)
+            Dim main = JobTests.OpenHome(host, "ACH Universal")
             Screen.WhenShown("frmChangePassword", Sub(f)
                                                       Screen.Member(f, "txtSQLPWD").Text = PRINEREX.Module1.strSQLPassword
                                                       Screen.Member(f, "txtSQLNewPWD").Text = "pw"
@@ -57,7 +49,7 @@ Public Class MendTests
             'Account security without roles (the account's own prompt), the account opened again.
             account.Query("UPDATE tblPersistent2 SET fldRequireDesktopLogin = 0")
             host = New BRCOM.HostForm("Sample", account.Folder)
-            ChangePassword(OpenHome(host), "carol", "carol2", "carol3")
+            ChangePassword(JobTests.OpenHome(host, "ACH Universal"), "carol", "carol2", "carol3")
             Assert.Equal({"admin2", "carol3"}, account.Query("SELECT fldPassword FROM ztblPPSampleData ORDER BY UserNumber").Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))).ToArray())
             Assert.Equal({"You do not have security enabled for this account.", "Your password has been updated.", "Your Password has been updated.", "Your Password has been updated.", "You do not have appropriate permissions to run a backup.", "Your Password has been updated."}, screen.Messages.Select(Function(m) m.Split("."c)(0) & ".").ToArray())
             host.Close()
@@ -98,7 +90,7 @@ Public Class MendTests
         Using account As New TestAccount(), screen As New Screen()
             Directory.CreateDirectory(Path.Combine(account.Folder, "UserDefinedReports"))
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            Screen.ClickTool(OpenHome(host, "Bank Rec"), "MatchingWindowALL")
+            Screen.ClickTool(JobTests.OpenHome(host, "Bank Rec"), "MatchingWindowALL")
             Dim matching = DirectCast(Screen.Member(Screen.Find(Of PRINEREX.frmMainNET)(host), "frmManualMatchingNET2"), Form)
             DirectCast(Screen.Member(matching, "btnBankSaveLayout"), ToolStripButton).PerformClick()
             'The name as the host passes it (the welcome tile's switch of account passes it in capitals).
@@ -114,7 +106,7 @@ Public Class MendTests
             Directory.CreateDirectory(Path.Combine(account.Folder, "Reports"))
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim commands As New List(Of String)
-            Dim main = OpenHome(host)
+            Dim main = JobTests.OpenHome(host, "ACH Universal")
             AddHandler main.frmMainEvent2, Sub(n, command, text) commands.Add(command)
             'Automatic: the update server has a newer service pack, but no zip for this version.
             Screen.ClickTool(main, "UpdateServicePack")
@@ -148,7 +140,7 @@ Public Class MendTests
     Public Sub ReturnOnTheVideoScreenBringsBackTheGettingStartedScreen()
         Using account As New TestAccount(), screen As New Screen()
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            Dim main = OpenHome(host)
+            Dim main = JobTests.OpenHome(host, "ACH Universal")
             Dim bar = DirectCast(main.Controls.Find("UltraExplorerBar1", True)(0), Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)
             bar.PerformItemClick(bar.Groups("ACH").Items("ACHGettingStarted"))
             Screen.Pump(500)

@@ -5,14 +5,6 @@ Imports Infragistics.Win.UltraWinGrid
 'print preview, user reports saved and loaded.
 Public Class ReportGridTests
 
-    Private Shared Function OpenAchHome(host As BRCOM.HostForm) As PRINEREX.frmMainNET
-        host.Show()
-        Screen.Pump(1500)
-        Screen.Click(Screen.FindTile(Screen.Find(Of PRINEREX.frmWelcomeNET)(host), "ACH Universal"))
-        Screen.Pump(1500)
-        Return Screen.Find(Of PRINEREX.frmMainNET)(host)
-    End Function
-
     Private Shared Function Grid(host As Control) As PRINEREX.InteropUserControl
         Return Screen.Find(Of PRINEREX.InteropUserControl)(host)
     End Function
@@ -45,7 +37,7 @@ Public Class ReportGridTests
             AddAchRows(account, "Sent", 5)
             account.Query("UPDATE tblPersistent SET UFileNameGL = 'ALLOWDELETE45256'")
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            Dim main = OpenAchHome(host)
+            Dim main = JobTests.OpenHome(host, "ACH Universal")
             'Untransmitted rows, on Edit or Delete Records: deleted after the grid's question.
             Screen.ClickTool(main, "Edit or Delete Records")
             Assert.Equal(2, SelectRows(host, "Mine"))
@@ -78,7 +70,7 @@ Public Class ReportGridTests
     Public Sub EachFlaggedReportShowsItsMenus()
         Using account As New TestAccount(), screen As New Screen()
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            Dim main = OpenAchHome(host)
+            Dim main = JobTests.OpenHome(host, "ACH Universal")
             Dim shown = Function(name As String) CType(Screen.Member(Grid(host), name), ToolStripItem).Available
             Screen.ClickTool(main, "PreNotes")
             Assert.True(shown("mnuPrenotesToolStripMenuItem") And shown("mnuActionsDebitPreNote") And shown("mnuActionsCreditPreNote"))
@@ -102,7 +94,7 @@ Public Class ReportGridTests
             account.Query("INSERT INTO tblACHCEV (Description, ACH_Routing_ABA, ACH_Account, ACH_CheckingorSavings, ACH_PersonalorCorporate, fldActive, fldInternalStatus, fldtaxformat, fldRecurringAmount, fldCEV_type) " &
                           "VALUES ('Prenote Payee', '091000019', '4444', '40', '1', 1, 0, 0, 5, 1)")
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            Dim main = OpenAchHome(host)
+            Dim main = JobTests.OpenHome(host, "ACH Universal")
             Screen.ClickTool(main, "PreNotes")
             Assert.Equal(1, SelectRows(host, "Prenote Payee"))
             ClickItem(host, "mnuActionsDebitPreNote")
@@ -122,7 +114,7 @@ Public Class ReportGridTests
         Using account As New TestAccount(), screen As New Screen()
             AddAchRows(account, "Mine", 0)
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            Dim main = OpenAchHome(host)
+            Dim main = JobTests.OpenHome(host, "ACH Universal")
             Screen.ClickTool(main, "Edit or Delete Records")
             Assert.Equal(2, SelectRows(host, "Mine"))
             Screen.WhenShown("frmChangeDates", Sub(f)
@@ -143,7 +135,7 @@ Public Class ReportGridTests
             AddAchRows(account, "Mine", 0)
             Directory.CreateDirectory(Path.Combine(account.Folder, "Reports"))
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            Dim main = OpenAchHome(host)
+            Dim main = JobTests.OpenHome(host, "ACH Universal")
             Screen.ClickTool(main, "Edit or Delete Records")
             Screen.ClickTool(main, "ExportExcel")
             Dim file = Directory.GetFiles(Path.Combine(account.Folder, "Reports"), "*.xlsx").Single()
@@ -167,7 +159,7 @@ Public Class ReportGridTests
         Using account As New TestAccount(), screen As New Screen()
             account.Query("UPDATE tblPersistent2 SET fldPers2bool25 = 1") 'the grid's File menu of user reports
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            Dim main = OpenAchHome(host)
+            Dim main = JobTests.OpenHome(host, "ACH Universal")
             Screen.ClickTool(main, "Edit or Delete Records")
             Assert.True(CType(Screen.Member(Grid(host), "ToolStripMenuItem7"), ToolStripItem).Available)
             Dim ug = CType(Screen.Member(Grid(host), "UltraGrid1"), UltraGrid)
@@ -207,7 +199,7 @@ Public Class ReportGridTests
     Public Sub SecurityDeletesARoleWithoutMembers()
         Using account As New TestAccount(), screen As New Screen()
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            Dim main = OpenAchHome(host)
+            Dim main = JobTests.OpenHome(host, "ACH Universal")
             Screen.WhenShown("frmSecurityLogin", Sub(f)
                                                      CType(Screen.Member(f, "UsernameTextBox"), TextBox).Text = "Admin"
                                                      CType(Screen.Member(f, "PasswordTextBox"), TextBox).Text = "password"

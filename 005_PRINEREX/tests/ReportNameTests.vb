@@ -5,10 +5,7 @@ Public Class ReportNameTests
 
     Private Shared Function OpenBankRec(account As TestAccount) As BRCOM.HostForm
         Dim host As New BRCOM.HostForm("Sample", account.Folder)
-        host.Show()
-        Screen.Pump(1500)
-        Screen.Click(Screen.FindTile(Screen.Find(Of PRINEREX.frmWelcomeNET)(host), "Bank Rec"))
-        Screen.Pump(1500)
+        JobTests.OpenHome(host, "Bank Rec")
         Return host
     End Function
 

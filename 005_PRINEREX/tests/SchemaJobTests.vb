@@ -4,14 +4,6 @@ Imports Infragistics.Win.UltraWinGrid
 '(005_PRINEREX/Data/Schema), each from the program's start in the host stand-in.
 Public Class SchemaJobTests
 
-    Private Shared Function OpenHome(host As BRCOM.HostForm, tile As String) As PRINEREX.frmMainNET
-        host.Show()
-        Screen.Pump(1500)
-        Screen.Click(Screen.FindTile(Screen.Find(Of PRINEREX.frmWelcomeNET)(host), tile))
-        Screen.Pump(1500)
-        Return Screen.Find(Of PRINEREX.frmMainNET)(host)
-    End Function
-
     'A control or component of a screen by its designer name.
     Private Shared Function Named(Of T)(owner As Object, name As String) As T
         Return DirectCast(Screen.Member(owner, name), T)
@@ -21,7 +13,7 @@ Public Class SchemaJobTests
     Public Sub AForceMatchOfAnOutOfBalancePairWritesItsOffsetRecord()
         Using account As New TestAccount(), screen As New Screen()
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            Dim main = OpenHome(host, "Bank Rec")
+            Dim main = JobTests.OpenHome(host, "Bank Rec")
             Screen.ClickTool(main, "MatchingWindowALL")
             Dim matching = Descend(host).First(Function(c) c.GetType().Name = "frmManualMatchingNET")
             For Each grid In {Named(Of UltraGrid)(matching, "ugBankGrid"), Named(Of UltraGrid)(matching, "ugGLGrid")}
@@ -49,7 +41,7 @@ Public Class SchemaJobTests
     Public Sub TwoCategorizeRulesSave()
         Using account As New TestAccount(), screen As New Screen()
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            Dim main = OpenHome(host, "Bank Rec")
+            Dim main = JobTests.OpenHome(host, "Bank Rec")
             Screen.WhenShown("frmCategorizeRecordsvb", Sub(f)
                                                         Named(Of ToolStripItem)(f, "mnuAddBankRow").PerformClick()
                                                         Named(Of ToolStripItem)(f, "mnuAddBankRow").PerformClick()
@@ -70,7 +62,7 @@ Public Class SchemaJobTests
             account.Query("INSERT INTO tblcustomimportmenuselections (fldselection, fldAutoReportShrinkWrapName, fldAutoReportExportonOff, fldAutoReportExportDirectory, fldAutoReportExportFileName, fldAutoReportDateRelativeorAbsolute, fldAutoReportDateRelativeName) " &
                           "VALUES (1, 'Periods', 2, '" & account.Folder & "', 'AutoPeriods', 1, 'All Periods')")
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            Dim main = OpenHome(host, "Bank Rec")
+            Dim main = JobTests.OpenHome(host, "Bank Rec")
             Screen.Click(Screen.Member(main, "AUTOREPORTToolStripMenuItem"))
             Screen.Pump(500)
             Assert.Contains("2024", File.ReadAllText(Path.Combine(account.Folder, "AutoPeriods.csv")))
@@ -88,7 +80,7 @@ Public Class SchemaJobTests
                 Directory.CreateDirectory(Path.Combine(account.Folder, "Archive"))
                 File.WriteAllText(Path.Combine(account.Folder, "Archive", "PosPay_Sample.txt"), "issue file")
                 Dim host As New BRCOM.HostForm("Sample", account.Folder)
-                Dim main = OpenHome(host, "Bank Positive Pay")
+                Dim main = JobTests.OpenHome(host, "Bank Positive Pay")
                 main.actionfromvb6TwoStrings("OutlookTransmissionFile", "The file is attached.")
                 Dim mail = File.ReadAllText(Directory.GetFiles(outbox).Single())
                 Assert.Contains("To: bank@sample.example", mail)
@@ -117,7 +109,7 @@ Public Class SchemaJobTests
     Public Sub UsersAreAddedEditedDeletedAndChangeTheirOwnPasswordsAndARoleKeepsItsDollarLimit()
         Using account As New TestAccount(), screen As New Screen()
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            Dim main = OpenHome(host, "Bank Rec")
+            Dim main = JobTests.OpenHome(host, "Bank Rec")
             Dim limit As Object = Nothing
             Try
                 Screen.WhenShown("frmSecurityLogin", Sub(f)
