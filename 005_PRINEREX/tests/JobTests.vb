@@ -206,7 +206,7 @@ Public Class JobTests
     End Function
 
     'A screen of the program whose class is Friend, by its class name.
-    Private Shared Function OfType(root As Control, typeName As String) As Control
+    Friend Shared Function OfType(root As Control, typeName As String) As Control
         If root.GetType().Name = typeName Then Return root
         For Each c As Control In root.Controls
             Dim found = OfType(c, typeName)

@@ -114,4 +114,41 @@ Public Class QuickBooksOnlineTests
             qbo.Close()
         End Using
     End Sub
+
+    <Fact>
+    Public Sub TheReportButtonWritesTheTransactionListRows()
+        Using account As New TestAccount(), screen As New Screen(), output As New StringWriter()
+            Dim qbo = OpenScreen(account)
+            Dim console = System.Console.Out
+            System.Console.SetOut(output)
+            Try
+                Screen.Click(Screen.Member(qbo, "cmdReport"))
+            Finally
+                System.Console.SetOut(console)
+            End Try
+            Assert.Contains("Name --> Emily Davis" & vbCrLf & "Memo_Description --> Pay period ending 12/11" & vbCrLf & "Account --> Checking" & vbCrLf & "Amount --> -1540.18", output.ToString().Replace(vbLf, vbCrLf).Replace(vbCr & vbCrLf, vbCrLf))
+            Assert.Empty(screen.Messages)
+            qbo.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AddProfilesAddsTheDownloadedPayeesThatHadNoProfile()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim qbo = OpenScreen(account)
+            CType(Screen.Member(qbo, "dtQBOEStart"), Object).Value = New Date(2026, 12, 1)
+            CType(Screen.Member(qbo, "dtQBOEEnd"), Object).Value = New Date(2026, 12, 31)
+            Screen.Click(Screen.Member(qbo, "cmdViewTransactions"))
+            Screen.Pump(300)
+            'Two downloaded payees lose their profile (deleted on the Profiles tab); Add Profiles gives it back, once.
+            account.Query("DELETE FROM tblACHCEV WHERE Description IN ('Jane Miller', 'Sunrise Bakery')")
+            Screen.Click(Screen.Member(qbo, "cmdAddProfiles"))
+            Screen.Pump(300)
+            Dim profiles = account.Query("SELECT Description FROM tblACHCEV ORDER BY Description").Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))).ToArray()
+            Assert.Equal({"Acme Supplies", "Carlos Ruiz", "Emily Davis", "Jane Miller", "Main Street Properties", "Sample Vendor", "Speedy Couriers", "Sunrise Bakery"}, profiles)
+            Assert.Equal(2, screen.Messages.Count)
+            Assert.StartsWith("As you are in the Sample account, the system will add", screen.Messages(1))
+            qbo.Close()
+        End Using
+    End Sub
 End Class

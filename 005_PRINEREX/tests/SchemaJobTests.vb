@@ -15,7 +15,7 @@ Public Class SchemaJobTests
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim main = JobTests.OpenHome(host, "Bank Rec")
             Screen.ClickTool(main, "MatchingWindowALL")
-            Dim matching = Descend(host).First(Function(c) c.GetType().Name = "frmManualMatchingNET")
+            Dim matching = JobTests.OfType(host, "frmManualMatchingNET")
             For Each grid In {Named(Of UltraGrid)(matching, "ugBankGrid"), Named(Of UltraGrid)(matching, "ugGLGrid")}
                 grid.Selected.Rows.Add(grid.Rows.Cast(Of UltraGridRow)().First(Function(r) CStr(r.Cells("Description").Value).EndsWith("ervice charge")))
             Next
