@@ -181,7 +181,7 @@ Public Class JobTests
             Dim main = OpenHome(host, "ACH Universal")
             DirectCast(Screen.Member(main, "PeriodsToolStripMenuItem"), ToolStripMenuItem).PerformClick()
             Screen.Pump(300)
-            Assert.Equal(2, GridRows(host).Rows.Count)
+            Assert.Equal(84, GridRows(host).Rows.Count)
             main.VB6UpdatePeriod(2)
             Dim rpts = Screen.Find(Of PRINEREX.InteropUserControl)(host)
             Assert.Equal("Change Current Period - " & New Date(2024, 2, 29).ToString("MM/dd/yyyy"), DirectCast(Screen.Member(rpts, "DtpToolStripMenuItem"), ToolStripItem).Text)

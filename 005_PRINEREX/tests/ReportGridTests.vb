@@ -1,8 +1,8 @@
 Imports Infragistics.Win.UltraWinGrid
 
 'The report grid's own actions on the Sample account, from the host's start: delete (records, an import, a user
-'layout; a role on the security screen), the flagged menus, debit and credit pre-notes, change dates, export to Excel,
-'print preview, user reports saved and loaded.
+'layout; a role on the security screen), the flagged menus, debit and credit pre-notes, a Quick Pay day item, change dates,
+'export to Excel, print preview, user reports saved and loaded.
 Public Class ReportGridTests
 
     Private Shared Function Grid(host As Control) As PRINEREX.InteropUserControl
@@ -90,7 +90,6 @@ Public Class ReportGridTests
     Public Sub DebitAndCreditPreNotesTakeTheirOwnCodes()
         Using account As New TestAccount(), screen As New Screen()
             screen.Answers("") = "OK"
-            account.Query("INSERT INTO tblPeriods (Period, Month, Reconciled) VALUES (2, '2099-12-31 00:00:00', 'No')")
             account.Query("INSERT INTO tblACHCEV (Description, ACH_Routing_ABA, ACH_Account, ACH_CheckingorSavings, ACH_PersonalorCorporate, fldActive, fldInternalStatus, fldtaxformat, fldRecurringAmount, fldCEV_type) " &
                           "VALUES ('Prenote Payee', '091000019', '4444', '40', '1', 1, 0, 0, 5, 1)")
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
@@ -105,6 +104,24 @@ Public Class ReportGridTests
             Assert.Equal("47", CStr(rows.Rows(0)(0)).Trim())
             Assert.Equal("42", CStr(rows.Rows(1)(0)).Trim())
             Assert.Equal(0D, CDec(rows.Rows(1)(1)))
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AQuickPayDayItemWritesTheProfilesQuickPayAmountsOnItsDay()
+        Using account As New TestAccount(), screen As New Screen()
+            screen.Answers("") = "OK"
+            account.Query("UPDATE tblACHCEV SET fldCEVCurrency7 = 30 WHERE Description = 'Sample Vendor'")
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = JobTests.OpenHome(host, "ACH Universal")
+            Screen.ClickTool(main, "PreNotes")
+            CType(Screen.Member(Grid(host), "Combo1"), ComboBox).Text = "Quick Pay"
+            Screen.Click(Screen.Member(Grid(host), "cmdRun"))
+            ClickItem(host, "mnuThreeDaysQuickPay")
+            Dim rows = account.Query("SELECT [Date] FROM tblMasterBoth WHERE Description = 'Sample Vendor' AND Amount = -30")
+            Assert.True(rows.Rows.Count = 1, String.Join(" | ", screen.Messages))
+            Assert.Equal(New PRINEREX.frmRecurring().CalcBusinessDays(3, Date.Today), CDate(rows.Rows(0)(0)))
             host.Close()
         End Using
     End Sub

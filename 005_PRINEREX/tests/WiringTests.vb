@@ -8,8 +8,6 @@ Public Class WiringTests
     Public Sub ARecurringDayItemAddsTheSelectedProfilesEntriesForThatDay()
         Using account As New TestAccount(), answers As New Screen()
             answers.Answers("") = "OK"
-            'A period that holds the effective date (the Sample account's periods are past).
-            account.Query("INSERT INTO tblPeriods (Period, Month, Reconciled) VALUES (2, '2099-12-31 00:00:00', 0)")
             Dim seq = CLng(account.Query("SELECT sourceseq FROM tblACHCEV WHERE Description = 'Sample Vendor'").Rows(0)(0))
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             host.Show()
