@@ -185,7 +185,8 @@ Partial Public Class InteropUserControl
     ''' <summary>
     ''' Runs the report named in Combo1 for the period chosen in Combo2 (or the two dates) and shows its rows in
     ''' the grid. The rows are held in dsRecords / dsrecordsbrd (table "Table"), whose adapters can write back the
-    ''' rows the user deletes.
+    ''' rows the user deletes; in SQL Server mode the two Security reports show theirs from ds2 (da2), which their
+    ''' delete saves.
     ''' </summary>
     Public Sub cmdRun_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdRun.Click
         Try
@@ -264,6 +265,13 @@ Partial Public Class InteropUserControl
                     daRecords.Fill(dsRecords, "Table")
                     cmdbuilder = New SqlClient.SqlCommandBuilder(daRecords)
                     table = dsRecords.Tables("Table")
+                    If strReport = "Security - Users" Or strReport = "Security - Roles" Then 'btnDelete_Click saves these through da2/ds2
+                        da2.SelectCommand = command2
+                        ds2 = New DataSet
+                        da2.Fill(ds2, "table")
+                        cmdbuilder = New SqlClient.SqlCommandBuilder(da2)
+                        table = ds2.Tables("table")
+                    End If
             End Select
             UltraGrid1.DataSource = table
             If File.Exists(AutoLayoutPath(strReport)) Then UltraGrid1.DisplayLayout.LoadFromXml(AutoLayoutPath(strReport))
