@@ -56,7 +56,7 @@ Public Class SecurityGridTests
             AddUsersAndRoles(account)
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim main = JobTests.OpenHome(host, "ACH Universal")
-            Delete(RunAndSelect(host, main, "Security - Users", "fldUser", "bob", "erin"))
+            Delete(RunAndSelect(host, main, "Security - Users", "fldUser", "bob", "Admin"))
             Assert.StartsWith("A user with 'Admin' rights cannot be deleted.", screen.Messages.Last())
             Assert.Equal(5, account.Query("SELECT * FROM ztblPPSampleData").Rows.Count)
             Delete(RunAndSelect(host, main, "Security - Roles", "fldGroupName", "Clerks"))

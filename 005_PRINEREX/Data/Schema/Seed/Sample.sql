@@ -40,7 +40,7 @@ INSERT INTO [tblPeriods] ([Period], [Month], [Reconciled]) VALUES (1, '2024-01-3
 INSERT INTO [tblAuditCounter] ([Audit]) VALUES (3);
 INSERT INTO [tblDisableFeature] ([fldRole], [Description], [fldGroupName], [fldGroupNumber]) VALUES ('Administrator', 'All features', 'Admin', 1);
 -- The default administrator of the Admin role (the security screen's own default user and password).
-INSERT INTO [ztblPPSampleData] ([UserNumber], [fldUser], [fldPassword], [fldRole], [fldGroup]) VALUES (1, 'Admin', 'password', 'Admin', 1);
+INSERT INTO [ztblPPSampleData] ([UserNumber], [fldUser], [fldPassword], [fldRole], [fldGroup], [fldAdministrator]) VALUES (1, 'Admin', 'password', 'Admin', 1, 'True');
 INSERT INTO [tblDisableFeature] ([fldRole], [Description], [fldGroupName], [fldGroupNumber], [disablefeature3], [disablefeature5]) VALUES ('Clerk', 'No deletions or settings', 'Clerks', 2, 1, 1);
 INSERT INTO [tblMasterBoth] ([BankorGL], [Date], [CheckNumber], [Amount], [Description], [RecordType], [Audit], [Period], [PeriodMatch], [fldStatus], [ImportNo], [Site], [SiteAN], [dtPeriod])
 VALUES ('B', '2024-01-03 00:00:00', 1001, -250.00, 'Check 1001 Office Supply Co', 1, 1, 1, 1, 'Matched', 1, 1, 'MAIN', '2024-01-31 00:00:00'),
