@@ -52,6 +52,13 @@ Public Class QuickBooksOnlineTests
         Screen.Pump(300)
     End Sub
 
+    'View Transactions for December 2026, the month of the stand-in's transactions.
+    Private Shared Sub ViewTransactionsOfDecember(qbo As Form)
+        CType(Screen.Member(qbo, "dtQBOEStart"), Object).Value = New Date(2026, 12, 1)
+        CType(Screen.Member(qbo, "dtQBOEEnd"), Object).Value = New Date(2026, 12, 31)
+        Click(qbo, "cmdViewTransactions")
+    End Sub
+
     Private Shared Function BankAccounts(form As Form) As String()
         Return CType(Screen.Member(form, "ListViewBankAccounts"), ListView).Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(0).Text & "=" & i.SubItems(1).Text).ToArray()
     End Function
@@ -71,9 +78,7 @@ Public Class QuickBooksOnlineTests
     Public Sub ViewTransactionsDownloadsTheDateRangeOfTheSavedAccount()
         Using account As New TestAccount(), screen As New Screen()
             Dim qbo = OpenScreen(account)
-            CType(Screen.Member(qbo, "dtQBOEStart"), Object).Value = New Date(2026, 12, 1)
-            CType(Screen.Member(qbo, "dtQBOEEnd"), Object).Value = New Date(2026, 12, 31)
-            Click(qbo, "cmdViewTransactions")
+            ViewTransactionsOfDecember(qbo)
             Dim rows = account.Query("SELECT Text7, AmountUse FROM tblHoldingGLIntegration ORDER BY Text7").Rows.Cast(Of DataRow)().
                 Select(Function(r) r("Text7") & " " & CDec(r("AmountUse")).ToString("0.00", Globalization.CultureInfo.InvariantCulture)).ToArray()
             'In the Sample account the payees without a profile get one, and the screen says so.
@@ -136,14 +141,10 @@ Public Class QuickBooksOnlineTests
     Public Sub AddProfilesAddsTheDownloadedPayeesThatHadNoProfile()
         Using account As New TestAccount(), screen As New Screen()
             Dim qbo = OpenScreen(account)
-            CType(Screen.Member(qbo, "dtQBOEStart"), Object).Value = New Date(2026, 12, 1)
-            CType(Screen.Member(qbo, "dtQBOEEnd"), Object).Value = New Date(2026, 12, 31)
-            Screen.Click(Screen.Member(qbo, "cmdViewTransactions"))
-            Screen.Pump(300)
+            ViewTransactionsOfDecember(qbo)
             'Two downloaded payees lose their profile (deleted on the Profiles tab); Add Profiles gives it back, once.
             account.Query("DELETE FROM tblACHCEV WHERE Description IN ('Jane Miller', 'Sunrise Bakery')")
-            Screen.Click(Screen.Member(qbo, "cmdAddProfiles"))
-            Screen.Pump(300)
+            Click(qbo, "cmdAddProfiles")
             Dim profiles = account.Query("SELECT Description FROM tblACHCEV ORDER BY Description").Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))).ToArray()
             Assert.Equal({"Acme Supplies", "Carlos Ruiz", "Emily Davis", "Jane Miller", "Main Street Properties", "Sample Vendor", "Speedy Couriers", "Sunrise Bakery"}, profiles)
             Assert.Equal(2, screen.Messages.Count)
