@@ -274,6 +274,7 @@ Partial Public Class InteropUserControl
                     End If
             End Select
             UltraGrid1.DataSource = table
+            UltraGrid1.DisplayLayout.Override.RowSelectors = Infragistics.Win.DefaultableBoolean.True
             If File.Exists(AutoLayoutPath(strReport)) Then UltraGrid1.DisplayLayout.LoadFromXml(AutoLayoutPath(strReport))
             strrptnamefrmmainNET = strReport
             bolRanReport = True 'btnDelete_Click deletes from the report run, with the button it shows

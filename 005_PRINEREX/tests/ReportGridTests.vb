@@ -19,6 +19,21 @@ Public Class ReportGridTests
         Return ug.Selected.Rows.Count
     End Function
 
+    'Clicks the row selector of the grid's row whose Description starts with the text, as a person does.
+    Private Shared Function ClickRowSelector(host As Control, description As String) As Integer
+        Dim ug = CType(Screen.Member(Grid(host), "UltraGrid1"), UltraGrid)
+        Dim view = ug.Controls.OfType(Of DataGridView)().Single()
+        Dim row = ug.Rows.Cast(Of UltraGridRow)().First(Function(r) CStr(r.Cells("Description").Value).StartsWith(description))
+        Dim box = view.GetCellDisplayRectangle(-1, row.Index, False)
+        Dim at As New MouseEventArgs(MouseButtons.Left, 1, box.X + box.Width \ 2, box.Y + box.Height \ 2, 0)
+        view.Focus() 'a click on the grid gives it the focus
+        For Each handler In {"OnMouseDown", "OnMouseUp"}
+            GetType(DataGridView).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(view, {at})
+        Next
+        Screen.Pump(200)
+        Return ug.Selected.Rows.Count
+    End Function
+
     Private Shared Sub AddAchRows(account As TestAccount, description As String, achLog As Integer)
         account.Query("INSERT INTO tblMasterBoth (BankorGL, [Date], Amount, Description, ACH_Status, ACH_Log, Period, Audit) VALUES " &
                       "('g', '2024-01-27 00:00:00', 10, '" & description & " 1', '1', " & achLog & ", 1, 0), ('g', '2024-01-28 00:00:00', 20, '" & description & " 2', '1', " & achLog & ", 1, 0)")
@@ -95,9 +110,9 @@ Public Class ReportGridTests
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
             Dim main = JobTests.OpenHome(host, "ACH Universal")
             Screen.ClickTool(main, "PreNotes")
-            Assert.Equal(1, SelectRows(host, "Prenote Payee"))
+            Assert.Equal(1, ClickRowSelector(host, "Prenote Payee"))
             ClickItem(host, "mnuActionsDebitPreNote")
-            Assert.Equal(1, SelectRows(host, "Prenote Payee"))
+            Assert.Equal(1, ClickRowSelector(host, "Prenote Payee"))
             ClickItem(host, "mnuActionsCreditPreNote")
             Dim rows = account.Query("SELECT ACH_CheckingorSavings, Amount FROM tblMasterBoth WHERE Description = 'Prenote Payee' ORDER BY sourceseq")
             Assert.True(rows.Rows.Count = 2, String.Join(" | ", screen.Messages))
