@@ -119,6 +119,13 @@ Public Class ReportGridTests
             Assert.Equal("47", CStr(rows.Rows(0)(0)).Trim())
             Assert.Equal("42", CStr(rows.Rows(1)(0)).Trim())
             Assert.Equal(0D, CDec(rows.Rows(1)(1)))
+            'The entries they wrote, with their encrypted account numbers, are deleted as any other.
+            screen.Answers.Clear()
+            screen.Answers("You have selected") = "Yes"
+            Screen.ClickTool(main, "Edit or Delete Records")
+            Assert.Equal(2, SelectRows(host, "Prenote Payee"))
+            ClickItem(host, "btnDelete")
+            Assert.True(account.Query("SELECT * FROM tblMasterBoth WHERE Description = 'Prenote Payee'").Rows.Count = 0, String.Join(" | ", screen.Messages))
             host.Close()
         End Using
     End Sub
