@@ -26,7 +26,6 @@ Public Class ReportGridTests
         Dim row = ug.Rows.Cast(Of UltraGridRow)().First(Function(r) CStr(r.Cells("Description").Value).StartsWith(description))
         Dim box = view.GetCellDisplayRectangle(-1, row.Index, False)
         Dim at As New MouseEventArgs(MouseButtons.Left, 1, box.X + box.Width \ 2, box.Y + box.Height \ 2, 0)
-        view.Focus() 'a click on the grid gives it the focus
         For Each handler In {"OnMouseDown", "OnMouseUp"}
             GetType(DataGridView).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(view, {at})
         Next

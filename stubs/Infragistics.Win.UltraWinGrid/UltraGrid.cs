@@ -20,7 +20,7 @@ namespace Infragistics.Win.UltraWinGrid
         BindingSource binding;
         object dataSource;
         string dataMember = "";
-        bool initializing, syncing, rowsDirty = true;
+        bool initializing, syncing, clicking, rowsDirty = true;
         List<UltraGridRow> rowList = new List<UltraGridRow>();
         Dictionary<object, UltraGridRow> rowMap = new Dictionary<object, UltraGridRow>();
 
@@ -47,6 +47,8 @@ namespace Infragistics.Win.UltraWinGrid
             Controls.Add(View);
             Controls.Add(caption);
             View.SelectionChanged += (s, e) => SelectionChangedByUser();
+            View.MouseDown += (s, e) => clicking = true;
+            View.MouseUp += (s, e) => clicking = false;
             View.CurrentCellDirtyStateChanged += (s, e) =>
             {
                 if (View.IsCurrentCellDirty && View.CurrentCell != null && CellFor(View.CurrentCell.RowIndex, View.CurrentCell.ColumnIndex) is UltraGridCell cell)
@@ -482,9 +484,10 @@ namespace Infragistics.Win.UltraWinGrid
 
         void SelectionChangedByUser()
         {
-            // Only a selection the user makes counts here (the DataGridView also changes its selection when its
-            // rows are reset); selections the code makes go through SelectedRowsCollection.
-            if (syncing || !View.ContainsFocus) return;
+            // Only a selection the user makes (with the focus, or by a click that did not bring it) counts here (the
+            // DataGridView also changes its selection when its rows are reset); selections the code makes go through
+            // SelectedRowsCollection.
+            if (syncing || !(View.ContainsFocus || clicking)) return;
             var list = Selected.Rows.List;
             list.Clear();
             foreach (DataGridViewRow vr in View.SelectedRows.Cast<DataGridViewRow>().OrderBy(r => r.Index))
