@@ -58,9 +58,10 @@ namespace OAuthClient
                     state.queued = false;
                     return;
                 }
+                Monitor.Enter(state);
             }
 
-            lock (state)
+            try
             {
                 try
                 {
@@ -73,6 +74,10 @@ namespace OAuthClient
                 {
                     throw new ReplicateBusyException("Replicate is busy.");
                 }
+            }
+            finally
+            {
+                Monitor.Exit(state);
             }
         }
 
