@@ -90,6 +90,7 @@ namespace OAuthClient
                     fs = new FileContentReader(theFile);
                 }
                 catch (FileNotFoundException) {
+                    throw;
                 }
         
                 // The buffer is sized from the file length, so a file over int.MaxValue bytes
@@ -102,6 +103,7 @@ namespace OAuthClient
                     }
                 }
                 catch (IOException) {
+                    throw;
                 }
             }
             
@@ -114,9 +116,9 @@ namespace OAuthClient
             string multipartContentType = "multipart/form-data; boundary=" + boundary;
             MultipartWriter ms = new MultipartWriter();
 
-            // The body is later passed through Format with the boundary and part name as {0} and
-            // {1}, so any brace in the escaped input values would break that call.
-            string body = "\r\n--{0}\r\nContent-Disposition: form-data; name=\"{1}\"\r\nContent-Type: application/xml; charset=UTF-8\r\nContent-Transfer-Encoding: 8bit\r\n\r\n<?xml version=\"1.0\" encoding=\"UTF-8\" standalone=\"yes\"?><Attachable xmlns=\"http://schema.intuit.com/finance/v3\"><FileName>"+SecurityElement.Escape(fileName)+"</FileName><Size>"+fileToUpload.Length+"</Size><ContentType>" + SecurityElement.Escape(contentType)+"</ContentType><Category>"+SecurityElement.Escape(category)+"</Category><Lat>"+SecurityElement.Escape(latitude)+"</Lat><Long>"+SecurityElement.Escape(longitude)+"</Long> <PlaceName>"+SecurityElement.Escape(placeName)+"</PlaceName><Note>"+SecurityElement.Escape(note)+"</Note><Tag>"+SecurityElement.Escape(tag)+"</Tag>";
+            // Only the part header is passed through Format with the boundary and part name as {0}
+            // and {1}; the escaped input values are appended afterwards, so braces in them stay text.
+            string body = StringHelper.Format("\r\n--{0}\r\nContent-Disposition: form-data; name=\"{1}\"\r\nContent-Type: application/xml; charset=UTF-8\r\nContent-Transfer-Encoding: 8bit\r\n\r\n", boundary, "file_metadata_0") + "<?xml version=\"1.0\" encoding=\"UTF-8\" standalone=\"yes\"?><Attachable xmlns=\"http://schema.intuit.com/finance/v3\"><FileName>"+SecurityElement.Escape(fileName)+"</FileName><Size>"+fileToUpload.Length+"</Size><ContentType>" + SecurityElement.Escape(contentType)+"</ContentType><Category>"+SecurityElement.Escape(category)+"</Category><Lat>"+SecurityElement.Escape(latitude)+"</Lat><Long>"+SecurityElement.Escape(longitude)+"</Long> <PlaceName>"+SecurityElement.Escape(placeName)+"</PlaceName><Note>"+SecurityElement.Escape(note)+"</Note><Tag>"+SecurityElement.Escape(tag)+"</Tag>";
 
             // The entity reference is added only when both its value and type are given; a single
             // one is dropped.
@@ -128,7 +130,7 @@ namespace OAuthClient
             }
             body += "</Attachable>";
 
-            string fileMetaData = StringHelper.Format(body, boundary, "file_metadata_0");
+            string fileMetaData = body;
             byte[] fileMetaBytes = System.Text.Encoding.UTF8.GetBytes(fileMetaData);
             // The file content part is written before the metadata part.
             string boundaryBody = StringHelper.Format("\r\n--{0}\r\nContent-Disposition: form-data; name=\"{1}\"; filename=\"{2}\";\r\nContent-Type: {3}\r\n\r\n", boundary,"file_content_0", fileName,contentType);
