@@ -78,7 +78,7 @@ namespace OAuthClient {
               // The leftover table is merged only when option U() or d() is set; otherwise it is
               // dropped without merging.
               bool5 = !dataAccess.GetOptions().U() && !dataAccess.GetOptions().d();
-              if (!bool5) {
+              if (bool5) {
                  RemoveTable(this.TempTable);
               }
               else {
@@ -672,9 +672,10 @@ namespace OAuthClient {
               SqlTextBuilder aPreviousStringBuilder = new SqlTextBuilder();
               object[] Df5 = new object[KeyIndexes.Length];
               for (int x = 0; x < KeyIndexes.Length; x++) {
-                  // Key values are joined with no separator, so two different key tuples can
-                  // produce the same lookup string, for example ("1","12") and ("11","2").
-                  aPreviousStringBuilder.cV(((IDataRecord) resultSetReader)[KeyIndexes[x]]);
+                  // Each key value is prefixed with its length, so different key tuples give
+                  // different lookup strings.
+                  string keyText = ((IDataRecord) resultSetReader)[KeyIndexes[x]].ToString();
+                  aPreviousStringBuilder.cV(keyText.Length + ":" + keyText);
                   Df5[x] = ((IDataRecord) resultSetReader)[KeyIndexes[x]];
               }
 
@@ -746,7 +747,8 @@ namespace OAuthClient {
             while (resultSetReader.Read()) {
                 SqlTextBuilder keyColumns = new SqlTextBuilder();
                 for (var i = 0; i < KeyIndexes.Length; i++) {
-                    keyColumns.cV(((IDataRecord) resultSetReader)[i].ToString());
+                    string keyText = ((IDataRecord) resultSetReader)[i].ToString();
+                    keyColumns.cV(keyText.Length + ":" + keyText);
                 }
                 returnValue.P(keyColumns.ToString(), "");
             }
