@@ -209,8 +209,8 @@ namespace OAuthClient
       /// </summary>
       private void InitializeTypes(ColumnInfo[] storedColumns, ColumnInfo[] probeColumns)
       {
-        // The probe key is built first, while storedIndexes is still null, so it is built without
-        // conversion. BuildStoredKey then converts using the probe types just recorded.
+        // Both template keys are built while the type arrays are still null, so they are built
+        // without conversion. Afterwards both key builders convert using the probe types recorded here.
         RowContext probeRow = this.CreateTemplateRow(probeColumns);
         RowContext storedRow = this.CreateTemplateRow(storedColumns);
         TTC probeKey = this.BuildProbeKey(probeRow);
@@ -251,7 +251,7 @@ namespace OAuthClient
 
       /// <summary>
       /// Only the first child of each group key is evaluated; the break skips the rest. Values are
-      /// converted to the stored side's types so equal keys hash the same.
+      /// converted to the probe side's types, as stored keys are, so equal keys hash the same.
       /// </summary>
       private TTC BuildProbeKey(RowContext row)
       {
@@ -269,10 +269,10 @@ namespace OAuthClient
               {
                 IQueryChild child = enumerator2.get_Current();
                 IExpressionValue value = child.Evaluate(row);
-                bool flag = this.storedIndexes != null;
+                bool flag = this.probeIndexes != null;
                 if (flag)
                 {
-                  value = Defaults.U(value, this.storedIndexes[num], this.storedMarkers[num]);
+                  value = Defaults.U(value, this.probeIndexes[num], this.probeMarkers[num]);
                   num++;
                 }
                 key.AddEntry(value);
@@ -333,6 +333,7 @@ namespace OAuthClient
       public void StartGroup(RowContext row)
       {
         bool flag = this.GetRowCount() == 0;
+        this.currentGroup = null;
         if (!flag)
         {
           TTC key = this.BuildProbeKey(row);
