@@ -80,9 +80,9 @@ namespace OAuthClient
     }
 
     public void BeginTransaction() {
-      // Starting a transaction here only sets auto-commit to true on the connection; commit and
+      // Starting a transaction here only sets auto-commit to false on the connection; commit and
       // rollback are delegated directly to the cache connection.
-      this.SetAutoCommit(true);
+      this.SetAutoCommit(false);
     }
 
     public void CommitTransaction() {
