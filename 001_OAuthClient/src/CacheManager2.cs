@@ -69,7 +69,7 @@ namespace OAuthClient {
                         if ((value == null) || (value == System.DBNull.Value)) {
                             value = "";
                         }
-                        string name = StringHelper.dg(originalNames[index]);
+                        string name = StringHelper.dg(columnNames[index]);
                         string text = StringHelper.di(value);
                         // With ReportsGMTTime on, which is the default when the option is unset,
                         // DateTime values are written as "yyyy-MM-dd HH:mm:ss" through
@@ -237,7 +237,7 @@ namespace OAuthClient {
         /// strings but different non-string property objects therefore get different keys.
         /// </summary>
         public void BuildCacheKey(bool force) {
-            if ((!force && StringHelper.dr(this.cacheKey))) {
+            if ((!force && !StringHelper.dr(this.cacheKey))) {
                 return;
             }
             string key = connection.GetConnectionString(true);
@@ -363,8 +363,9 @@ namespace OAuthClient {
             string sql = builder.Build(statement.GetCacheStatement());
             EvdeFen.Sql.SqlTable table = statement.GetTable();
             DataStatementBase command = new CacheCommandFactory().l(connection, 1, sql);
+            EvdeFen.Sql.IResultSet results = null;
             try {
-                EvdeFen.Sql.IResultSet results = command.Execute(parameters);
+                results = command.Execute(parameters);
                 if (!dataAccess.TableExists(table)) {
                     return new CountResultSet(affected);
                 }
@@ -390,6 +391,11 @@ namespace OAuthClient {
                 // update is not committed through EndCaching(true).
                 dataAccess.EndCaching(false);
                 throw ex;
+            }
+            finally {
+                if ((results != null)) {
+                    results.Close();
+                }
             }
             return new CountResultSet(affected);
         }
@@ -515,10 +521,11 @@ namespace OAuthClient {
             }
             else {
                 if (!StringHelper.dr(resolvedLocation)) {
-                    StringHelper.e(resolvedLocation, this.CacheFileName);
+                    return StringHelper.e(resolvedLocation, this.CacheFileName);
                 }
                 string fileName = "cache.db";
                 bool writable = false;
+                bool probeCreated = false;
                 // The write probe runs under the shared lock so that two connections do not create
                 // and delete the same probe file at the same time.
                 lock (syncRoot) {
@@ -531,6 +538,7 @@ namespace OAuthClient {
                             // ApplicationData fallback.
                             if (!assembly.GlobalAssemblyCache) {
                                 path = connection.ResolveFilePath(fileName, true);
+                                probeCreated = !System.IO.File.Exists(path);
                                 stream = System.IO.File.Open(path, 
                                             System.IO.FileMode.OpenOrCreate, 
                                             System.IO.FileAccess.ReadWrite);
@@ -541,14 +549,17 @@ namespace OAuthClient {
                         }
                     }
                     finally {
-                        // The probe file is deleted right after a successful open. Only the fact
-                        // that it could be written is kept, not the file itself.
+                        // A probe file created here is deleted right after a successful open. For
+                        // such a file, only the fact that it could be written is kept, not the file
+                        // itself; a file that already existed is left in place.
                         if ((stream != null)) {
                             stream.Close();
-                            try {
-                                System.IO.File.Delete(path);
-                            }
-                            catch {
+                            if (probeCreated) {
+                                try {
+                                    System.IO.File.Delete(path);
+                                }
+                                catch {
+                                }
                             }
                         }
                     }
