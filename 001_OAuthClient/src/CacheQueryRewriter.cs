@@ -98,9 +98,9 @@ namespace OAuthClient
 				{
 					CacheDictionary<string, string> mapping = this.columnMappings.k(tableName);
 					
-					if(mapping.ContainsKey(sqlColumn.GetColumnName()))
+					if(mapping.ContainsKey(text))
 					{
-						text = mapping.k(sqlColumn.GetColumnName());
+						text = mapping.k(text);
 					}
 				}
 				
@@ -134,10 +134,11 @@ namespace OAuthClient
 			else
 			{
 				// The flag marks that nested columns are inside an expression so they get no
-				// alias; it is reset after the base visit.
+				// alias; its previous value is restored after the base visit.
+				bool wasInsideExpression = this.insideExpression;
 				this.insideExpression = true;
 				sqlColumn = base.Visit(sqlColumn);
-				this.insideExpression = false;
+				this.insideExpression = wasInsideExpression;
 				return sqlColumn;
 			}
 		}
@@ -200,8 +201,15 @@ namespace OAuthClient
 					{
 						sr = new ParameterList<string>();
 						zu3.P(text, sr);
-						zu2 = new CacheDictionary<string, string>();
-						zu.P(text, zu2);
+						if (zu.ContainsKey(text))
+						{
+							zu2 = zu.k(text);
+						}
+						else
+						{
+							zu2 = new CacheDictionary<string, string>();
+							zu.P(text, zu2);
+						}
 					}
 					if (sqlColumn.HasAlias() && this.enableColumnAlias)
 					{
