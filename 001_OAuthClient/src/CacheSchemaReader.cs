@@ -63,7 +63,7 @@ namespace OAuthClient
 				bool key = schemaTable.Columns.IndexOf("IsKey") > -1 ? this.ToBooleanOrDefault(dataRow["IsKey"], false) : false;
 				// Without nullability information a key column is treated as non-nullable and any
 				// other column as nullable.
-				bool nullable = schemaTable.Columns.IndexOf("IsNullable") > -1 ? this.ToBooleanOrDefault(dataRow["IsNullable"], !key) : !key;
+				bool nullable = schemaTable.Columns.IndexOf("AllowDBNull") > -1 ? this.ToBooleanOrDefault(dataRow["AllowDBNull"], !key) : !key;
 				bool readOnly = schemaTable.Columns.IndexOf("IsReadOnly") > -1 ? this.ToBooleanOrDefault(dataRow["IsReadOnly"], false) : false;
 				bool autoIncrement = schemaTable.Columns.IndexOf("IsAutoIncrement") > -1 ? this.ToBooleanOrDefault(dataRow["IsAutoIncrement"], false) : false;
 				int precision = schemaTable.Columns.IndexOf("NumericPrecision") > -1 ? this.ToInt32OrDefault(dataRow["NumericPrecision"], 0) : 0;
