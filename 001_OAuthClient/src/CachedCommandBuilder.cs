@@ -522,9 +522,8 @@ namespace OAuthClient {
 		}
 		/// <summary>
 		/// Reads the given columns, plus the timestamp column as the last column if one exists,
-		/// into a dictionary keyed by the concatenated values. Example: values "12" and "7" give
-		/// the key "127", so different rows can share a key and the later row replaces the earlier
-		/// one.
+		/// into a dictionary keyed by the concatenated values. Each value is prefixed by its length
+		/// (or marked as null), so rows with different values always get different keys.
 		/// </summary>
 		private CacheDictionary<String, CachedRow> ReadRows(IDataAccess dataAccess, SqlTable table, SqlCollection<SqlColumn> columns, String timestampColumn, KeyGenerator startTime,
 				KeyGenerator endTime) {
@@ -580,7 +579,7 @@ namespace OAuthClient {
 						}
 						else {
 							row.values[i] = (String) resultSet.GetValue(i, 16);
-							everything += row.values[i];
+							everything += row.values[i] == null ? "-;" : row.values[i].Length + ":" + row.values[i] + ";";
 						}
 					}
 					list.P(everything, row);
