@@ -72,17 +72,22 @@ namespace OAuthClient
                     // collected.
                     this.pageSemaphore.WaitOne();
 
-                    slot.NextKey = null;
+                    try {
+                        slot.NextKey = null;
 
-                    slot.StartTicks = Timer2.L();
+                        slot.StartTicks = Timer2.L();
 
-                    resContainer = this.Executor.n(this.Query, this.Parameters, this.CommandTimeout, this.Mode, this.State, this.BoundParameters, this.ExecutionOptions, slot);
-                    slot.Task = new RetryingExecutor(this.Connection, resContainer);
-                    // Starting the task can call OnNextPage, which queues the next token and
-                    // prefetches into the next slot.
-                    slot.Task.ExecuteInner();
-                    slot.Plan = resContainer;
-                    slot.State = 1;
+                        resContainer = this.Executor.n(this.Query, this.Parameters, this.CommandTimeout, this.Mode, this.State, this.BoundParameters, this.ExecutionOptions, slot);
+                        slot.Task = new RetryingExecutor(this.Connection, resContainer);
+                        // Starting the task can call OnNextPage, which queues the next token and
+                        // prefetches into the next slot.
+                        slot.Task.ExecuteInner();
+                        slot.Plan = resContainer;
+                        slot.State = 1;
+                    } catch {
+                        this.pageSemaphore.Release(1);
+                        throw;
+                    }
                 } else if (slot.State == 2) {
                     return null;
                 }
@@ -167,12 +172,14 @@ namespace OAuthClient
 
                     // record the next page in both the slot and the queue
                     run.NextKey = nextpage;
-                    // The token is queued before the fetch starts so that AdvanceToNextPage can
-                    // see it.
-                    nextPages.Enqueue(nextpage);
-
                     // Make a new Run
                     StartNextPage(run);
+
+                    // The token is queued once the fetch has started so that AdvanceToNextPage
+                    // only moves to a slot that is already in progress.
+                    lock (this.syncRoot) {
+                        nextPages.Enqueue(nextpage);
+                    }
                 }
             }
         }
@@ -218,6 +225,9 @@ namespace OAuthClient
                         run.Task.ExecuteInner();
                         run.Plan = pageStore;
                         run.State = 1;
+                    } catch {
+                        this.pageSemaphore.Release(1);
+                        throw;
                     } finally {
                         if (lt2) {
                             System.Threading.Monitor.Exit(run);
