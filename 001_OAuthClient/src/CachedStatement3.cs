@@ -311,14 +311,14 @@ namespace OAuthClient
         }
         /// <summary>
         /// The query cache is usable only when one exists, the connection is not offline, the
-        /// request is not schema-only and the SELECT has no joins. A non-SELECT parser would throw
-        /// here.
+        /// request is not schema-only and the SELECT has no joins. A non-SELECT parser does not
+        /// use it.
         /// </summary>
         protected internal bool GetContext()
         {
             bool b = this.context.GetBoolConnectionProperty("offline", false);
             CacheManager2 metadataCache = this.context.GetMetadataCache();
-            return metadataCache.QueryCache != null && !b && !ColumnFlagChecks.HasFlagTwo(this.behavior) && this.parser.GetSelect().GetJoins().Size() <= 0;
+            return metadataCache.QueryCache != null && !b && !ColumnFlagChecks.HasFlagTwo(this.behavior) && this.parser.GetSelect() != null && this.parser.GetSelect().GetJoins().Size() <= 0;
         }
         protected internal int CacheMode = 0;
         private sealed class CallbackHolder
