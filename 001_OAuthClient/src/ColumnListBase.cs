@@ -38,9 +38,9 @@ namespace OAuthClient
 
 		public void Sort()
 		{
-			// Sorting reorders items but does not drop the index, so a name lookup after Sort can
-			// return a different item.
+			// Sorting reorders items, so the index is dropped.
 			this.items.v(new Comparison<TItem>(this.CompareItems));
+			this._indexTable = null;
 		}
 
 		/// <summary>
@@ -105,11 +105,11 @@ namespace OAuthClient
 		{
 			if(keyword != null)
 			{				
-				// With a keyword, the item is looked up in this list, not in the collection passed
-				// in, and added again only if it exists.
-				if(this.ContainsName(keyword))
+				// With a keyword, the item is looked up in the collection passed in, and added
+				// only if it exists there.
+				if(collection.ContainsName(keyword))
 				{
-					this.items.Add(this.GetByName(keyword));
+					this.items.Add(collection.GetByName(keyword));
 					this._indexTable = null;
 				}
 
@@ -123,12 +123,12 @@ namespace OAuthClient
 		}
 
 		/// <summary>
-		/// Adds without dropping the index, so the new item stays unfindable by name if the index
-		/// was already built.
+		/// Adds the item and drops the index.
 		/// </summary>
 		public void Add(TItem col)
 		{
 			this.items.Add(col);
+			this._indexTable = null;
 		}
 
 		public virtual string GetExtraInfoByIndex(int colIdx, string attrName)
