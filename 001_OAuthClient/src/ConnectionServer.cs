@@ -504,7 +504,10 @@ namespace OAuthClient
 				connection.a(this.GetBufferSize());
 				// The connection is registered before it is queued, so it is already visible by id
 				// when its worker starts.
-				HashtableUtil.M(this.connections, text, connection);
+				lock (this.h)
+				{
+					HashtableUtil.M(this.connections, text, connection);
+				}
 				ThreadPool.QueueUserWorkItem(new WaitCallback(this.RunConnection), connection);
 			}
 			return array[0];
@@ -657,12 +660,18 @@ namespace OAuthClient
 			{
 				if (ac == 0)
 				{
-					this.pendingRemovals.Add(n);
+					lock (this.h)
+					{
+						this.pendingRemovals.Add(n);
+					}
 				}
 				this.NotifyClosed((string)n, ac, N);
-				if (ac != 0 && this.connections.ContainsKey(n))
+				lock (this.h)
 				{
-					this.connections.Remove(n);
+					if (ac != 0 && this.connections.ContainsKey(n))
+					{
+						this.connections.Remove(n);
+					}
 				}
 			}
 		}
