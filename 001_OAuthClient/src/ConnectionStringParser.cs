@@ -213,6 +213,10 @@ namespace OAuthClient
 					{
 						state = 6;
 					}
+					else if(char.IsWhiteSpace(current))
+					{
+						// Whitespace between '=' and the value is skipped.
+					}
 					else if(';' != current && '\0' != current)
 					{
 						state = 5;
