@@ -12,8 +12,8 @@ namespace OAuthClient {
 
         public override int Next() {
             NextBytes(buffer4);
-            // All four random bytes are used, so negative values can occur.
-            int nextInt = BitConverter.ToInt32(buffer4, 0);
+            // The sign bit is cleared, so negative values cannot occur.
+            int nextInt = BitConverter.ToInt32(buffer4, 0) & 0x7FFFFFFF;
             return nextInt;
         }
         public override int Next(int maxValue) {
