@@ -139,6 +139,10 @@ namespace OAuthClient
                 if (this.columnMap == null)
                 {
                     this.columnMap = new int[num];
+                    for (int m = 0; m < num; m++)
+                    {
+                        this.columnMap[m] = -1;
+                    }
                     int num2 = 0;
                     using (ItemEnumerator<DataReplicator.ColumnDefinition> enumerator = this.columns.G())
                     {
@@ -151,8 +155,7 @@ namespace OAuthClient
                                 // GetFieldName subtracts one.
                                 string text = (resultSet == null) ? DataReplicator.GetFieldName(reader, j + 1) : resultSet.GetMetadata()[j].GetColumnAlias();
                                 // Names are matched without regard to case. An unmatched source
-                                // column keeps the default entry 0, which is the first cache
-                                // column.
+                                // column keeps the entry -1 and is skipped.
                                 if (item.GetName().ToLower().Equals(text.ToLower()))
                                 {
                                     this.columnMap[j] = num2;
@@ -166,6 +169,22 @@ namespace OAuthClient
                 ProviderBase provider = this.dataAccess.GetCacheConnection().k();
                 for (int k = 0; k < this.columnMap.Length; k++)
                 {
+                    if (this.columnMap[k] < 0)
+                    {
+                        // An unmatched source column sets no cache column, but its value keeps its
+                        // place in the parameter list, which callers index by source column.
+                        if (k >= num)
+                        {
+                            break;
+                        }
+                        object unmatched = (resultSet != null) ? resultSet.GetValue(k) : DataReplicator.GetFieldValue(reader, k + 1);
+                        if (unmatched is KeyGenerator)
+                        {
+                            unmatched = ((KeyGenerator)unmatched).hG();
+                        }
+                        this.parameters.Add(new CacheParameter(System.Data.DbType.Object, unmatched));
+                        continue;
+                    }
                     DataReplicator.ColumnDefinition column = this.columns.Kt(this.columnMap[k]);
                     dbType = column.GetDbType();
                     // Stops when the map is longer than the current row's field count.
@@ -291,14 +310,17 @@ namespace OAuthClient
             object[] result;
             if (this.columnMap != null)
             {
-                // In this branch every mapped column is written, whatever the count. A count
-                // smaller than the map length overflows the array.
+                // In this branch mapped columns are written in source order, up to the count.
                 array = new object[(count == -1) ? this.columnMap.Length : count];
                 int[] array2 = this.columnMap;
                 for (int i = 0; i < array2.Length; i++)
                 {
                     int index = array2[i];
-                    array[num++] = this.columns.Kt(index).GetValue();
+                    array[num++] = (index < 0) ? null : this.columns.Kt(index).GetValue();
+                    if (count != -1 && num >= count)
+                    {
+                        break;
+                    }
                 }
                 result = array;
             }
