@@ -126,11 +126,15 @@ namespace OAuthClient
                         tokenizer.EnsureNextToken("TYPE");
                         TypeSpec p = ColumnSyntax.U(tokenizer, TypeNames);
                         column.DataType = p.G();
-                        // Only the first size argument is kept, so any scale in a type such as
-                        // DECIMAL(10,2) is dropped when parsed here.
+                        // The first size argument is the size and the second, when present, is the
+                        // scale, as in DECIMAL(10,2).
                         if (p.v().Length >= 1)
                         {
                             column.ColumnSize = p.v()[0];
+                        }
+                        if (p.v().Length >= 2)
+                        {
+                            column.Scale = p.v()[1];
                         }
                         columnList.Add(column);
                         action = new EvdeFen.Sql.AlterColumnAction(columnList);
