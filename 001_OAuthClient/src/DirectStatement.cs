@@ -55,12 +55,11 @@ namespace OAuthClient
         protected internal override void OnInitializing()
         {
             base.OnInitializing();
-            // When the provider has no join support, a SELECT with joins creates error 402, which
-            // is not thrown.
+            // When the provider has no join support, a SELECT with joins throws error 402.
             bool flag = this.parser.GetSelect() != null && this.parser.GetSelect().GetJoins().Size() > 0 && !OnlineOperations.OptionBuilder.GetConfigAsBoolean(DbOptions.IsJoinSupport);
             if (flag)
             {
-                SqlErrors.CreateException(402);
+                throw SqlErrors.CreateException(402);
             }
         }
         protected internal override IResultSet WrapResult(IResultSet b)
