@@ -224,6 +224,7 @@ namespace OAuthClient
 				for (int i = start; i != end + step; i += step)
 				{
 					keyword.enumItem.SetAttribute("_value", new StringBuilder().Append("").Append(i).ToString());
+					keyword.enumItem.SetAttribute("_index", new StringBuilder().Append("").Append(Math.Abs(i - start) + 1).ToString());
 					EnumKeyword.EnumerateItem(keyword, context);
 				}
 			}
@@ -243,6 +244,7 @@ namespace OAuthClient
 					for (int i = (int)first; i != last + step; i += step)
 					{
 						keyword.enumItem.SetAttribute("_value", new StringBuilder().Append("").Append((char)i).ToString());
+						keyword.enumItem.SetAttribute("_index", new StringBuilder().Append("").Append(Math.Abs(i - (int)first) + 1).ToString());
 						EnumKeyword.EnumerateItem(keyword, context);
 					}
 				}
