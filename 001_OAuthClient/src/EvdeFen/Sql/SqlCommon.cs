@@ -1442,8 +1442,8 @@ namespace nsoftware.Sys.Internal.Public
 		};
 
 	/// <summary>
-	/// Set dwSize from Marshal.SizeOf at run time. The two IntPtr fields make the struct 7 × 4 + 2
-	/// × 4 = 36 bytes in 32-bit, but 28 + 4 padding + 2 × 8 = 48 bytes in 64-bit.
+	/// Set dwSize from Marshal.SizeOf at run time. The three IntPtr fields make the struct 6 × 4 + 3
+	/// × 4 = 36 bytes in 32-bit, but 4 + 4 padding + 8 + 5 × 4 + 2 × 8 = 56 bytes in 64-bit.
 	/// </summary>
 	[EditorBrowsable(EditorBrowsableState.Never)]
 	[StructLayout(LayoutKind.Sequential)]
@@ -1451,8 +1451,7 @@ namespace nsoftware.Sys.Internal.Public
 	{
 		[MarshalAs(UnmanagedType.I4)]
 		public int dwSize;
-		[MarshalAs(UnmanagedType.I4)]
-		public int hwndOwnder;
+		public IntPtr hwndOwnder;
 		[MarshalAs(UnmanagedType.I4)]
 		public int dwFlags;
 		[MarshalAs(UnmanagedType.I4)]
