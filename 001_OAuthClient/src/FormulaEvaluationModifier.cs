@@ -35,7 +35,7 @@ namespace OAuthClient {
 
                 // Server-side functions are left in the query for the service to compute.
                 var fq = this.connection.GetFunctionResolver().IsServerSideFunction(cp, expr.GetColumnName());
-                vt = this.AreParametersEvaluatable(expr.GetParameters()) && !fq;
+                vt = AreParametersEvaluatable(expr.GetParameters()) && !fq;
                 if (vt)
                 {
                     FormulaEvaluator p = null;
