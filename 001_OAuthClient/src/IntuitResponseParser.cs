@@ -170,7 +170,7 @@ namespace OAuthClient
             string ns = this.reader.GetAttribute("refName");
             string nst = this.reader.GetAttribute("refType");
             
-            this.currentElement = e;
+            this.currentElement = StripPrefix(e);
             
             // The trailing slash ensures that only elements nested inside the entity are recorded,
             // not the entity element itself or a sibling with a longer name.
@@ -227,7 +227,7 @@ namespace OAuthClient
             
             // An ErrorDesc inside a RestResponse error is turned into the stored error and
             // rethrown by Parse.
-            h = this.currentPath.Equals("/RestResponse/Error") && e.Equals("ErrorDesc");
+            h = this.currentPath.Equals("/RestResponse/Error") && StripPrefix(e).Equals("ErrorDesc");
             if (h) {
                 this.error = new CacheException("500", this.text);
             }
