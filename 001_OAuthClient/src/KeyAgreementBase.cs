@@ -199,7 +199,7 @@ namespace OAuthClient
 				extra = 1;
 			}
 			int num = whole + extra;
-			int result = num / 8;
+			int result = num;
 			return result;
 		}
 
