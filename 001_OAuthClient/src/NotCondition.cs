@@ -48,7 +48,7 @@ namespace OAuthClient
 
 		public override string GetAlias()
 		{
-			return tableAlias;
+			return tableAlias ?? base.GetAlias();
 		}
 
 		protected override IExpressionValue ApplyNegation(IExpressionValue value)
