@@ -201,8 +201,7 @@ byte[] key = new byte[] { 0, 0, 0, 0, 0, 0, 0 };
 
 		/// <summary>
 		/// Copies every query pair into the settings' query parameters, decoding values where
-		/// possible. A pair without '=' has no second element, so indexing it throws out of this
-		/// method.
+		/// possible. A pair without '=' has no second element, so it is skipped.
 		/// </summary>
 		private void ParseQueryParameters(string request)
 		{
@@ -215,6 +214,10 @@ byte[] key = new byte[] { 0, 0, 0, 0, 0, 0, 0 };
 				for (int index = 0; index < pairs.Length; index++)
 				{
 					string[] pair = StringHelper.sg(pairs[index], '=');
+					if (pair.Length < 2)
+					{
+						continue;
+					}
 					try
 					{
 						pair[1] = StringHelper.dy(pair[1]);
