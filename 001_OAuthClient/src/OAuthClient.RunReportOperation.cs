@@ -32,8 +32,8 @@ namespace OAuthClient {
 			string startDueDate = "";
 			string endModDate = "";
 			// reporttype is always set, even when empty. The description advertises the input as
-			// reportname, which is never read here.
-			ContextValues.Set("reporttype", RequestValues.GetString("reporttype"));
+			// reportname; reporttype is still read when reportname is empty.
+			ContextValues.Set("reporttype", StringHelper.IsNullOrEmpty(RequestValues.GetString("reportname")) ? RequestValues.GetString("reporttype") : RequestValues.GetString("reportname"));
 			// Each optional filter is copied only when it is non-empty, so an unset filter stays
 			// absent from the context and the report applies no value for it.
 			if (!StringHelper.IsNullOrEmpty(request.GetString("Account")))
@@ -58,16 +58,18 @@ namespace OAuthClient {
 				ContextValues.Set("Cleared", request.GetString("Cleared"));
 			if (!StringHelper.IsNullOrEmpty(request.GetString("Columns")))
 				ContextValues.Set("Columns", request.GetString("Columns"));
-			// The key is spelled CreateDateMaco while the description advertises CreateDateMacro,
-			// so a caller using the advertised name is never forwarded.
-			if (!StringHelper.IsNullOrEmpty(request.GetString("CreateDateMaco")))
-				ContextValues.Set("CreateDateMaco", request.GetString("CreateDateMaco"));
+			// The create-date macro is read and forwarded under its advertised name,
+			// CreateDateMacro.
+			if (!StringHelper.IsNullOrEmpty(request.GetString("CreateDateMacro")))
+				ContextValues.Set("CreateDateMacro", request.GetString("CreateDateMacro"));
 			if (!StringHelper.IsNullOrEmpty(request.GetString("Customer")))
 				ContextValues.Set("Customer", request.GetString("Customer"));
 			if (!StringHelper.IsNullOrEmpty(request.GetString("DateMacro")))
 				ContextValues.Set("DateMacro", request.GetString("DateMacro"));
 			if (!StringHelper.IsNullOrEmpty(request.GetString("Department")))
 				ContextValues.Set("Department", request.GetString("Department"));
+			if (!StringHelper.IsNullOrEmpty(request.GetString("DocNum")))
+				ContextValues.Set("DocNum", request.GetString("DocNum"));
 			if (!StringHelper.IsNullOrEmpty(request.GetString("DueDateMacro")))
 				ContextValues.Set("DueDateMacro", request.GetString("DueDateMacro"));
 			if (!StringHelper.IsNullOrEmpty(request.GetString("Employee")))
@@ -86,6 +88,8 @@ namespace OAuthClient {
 				ContextValues.Set("Item", request.GetString("Item"));
 			if (!StringHelper.IsNullOrEmpty(request.GetString("Memo")))
 				ContextValues.Set("Memo", request.GetString("Memo"));
+			if (!StringHelper.IsNullOrEmpty(request.GetString("ModDateMacro")))
+				ContextValues.Set("ModDateMacro", request.GetString("ModDateMacro"));
 			if (!StringHelper.IsNullOrEmpty(request.GetString("NumPeriods")))
 				ContextValues.Set("NumPeriods", request.GetString("NumPeriods"));
 			if (!StringHelper.IsNullOrEmpty(request.GetString("PastDue")))
