@@ -15,7 +15,7 @@ namespace OAuthClient
 		public static string BaseUrlKey = "BaseUrl";
 		public static string CompanyIdKey = "CompanyID";
 		public static string CountryCodeKey = "CountryCode";
-		public static string HideLineTotalsKey = "UseOAuth";
+		public static string HideLineTotalsKey = "HideLineTotals";
 		public static string UseOAuthKey = "UseOAuth";
 		public static string UseSandboxKey = "UseSandbox";
 		public static string OAuthVersionKey = "OAuthVersion";
