@@ -525,8 +525,9 @@ namespace OAuthClient
           continue;
         }
 
-        // realm is left out of the base string but is still emitted by BuildOAuthHeader.
-        if (entry.GetName().Equals("realm"))
+        // realm and oauth_signature are left out of the base string but are still emitted by
+        // BuildOAuthHeader.
+        if (entry.GetName().Equals("realm") || entry.GetName().Equals("oauth_signature"))
         {
           continue;
         }
@@ -597,14 +598,14 @@ namespace OAuthClient
     /// </summary>
     private string BuildOAuthHeader(string method, string url, int location)
     {
-      // AddParameterIfMissing keeps existing values, so timestamp, nonce and signature from an
-      // earlier call are reused until the list is cleared, for example by ParseResponse.
+      // Timestamp, nonce and signature are renewed on every call. Other values already present
+      // are kept.
       AddParameterIfMissing("oauth_token", f_token);
       AddParameterIfMissing("oauth_version", OAuthVersion());
       AddParameterIfMissing("oauth_signature_method", SignatureMethod());
       AddParameterIfMissing("oauth_consumer_key", ClientId());
-      AddParameterIfMissing("oauth_timestamp", GetUnixTimestamp()+"");
-      AddParameterIfMissing("oauth_nonce", StringHelper.B());
+      SetParameter("oauth_timestamp", GetUnixTimestamp()+"");
+      SetParameter("oauth_nonce", StringHelper.B());
       string  tokenSecret = TokenSecret();
       // The token secret forms the second half of the "clientSecret&tokenSecret" signing key. '+'
       // is escaped first so that it survives the decode-then-encode round trip.
@@ -612,7 +613,7 @@ namespace OAuthClient
       // PLAINTEXT: the signature is the key itself.
       if (f_sigMethod == 2)
       {
-        AddParameterIfMissing("oauth_signature", ClientSecret()+"&"+encodedSecret);
+        SetParameter("oauth_signature", ClientSecret()+"&"+encodedSecret);
       }
       else
       {
@@ -624,7 +625,7 @@ namespace OAuthClient
           {
             // HMAC-SHA1 over the base string. The result is converted by StringHelper.mc before it
             // is stored as oauth_signature.
-            AddParameterIfMissing("oauth_signature", StringHelper.mc(HmacHelper.ComputeHmac(HashAlgorithm.Create("SHA1"), HmacHelper.NormalizeKey(
+            SetParameter("oauth_signature", StringHelper.mc(HmacHelper.ComputeHmac(HashAlgorithm.Create("SHA1"), HmacHelper.NormalizeKey(
                 HashAlgorithm.Create("SHA1"), key), data)));
           }
           catch (Exception )
@@ -637,9 +638,10 @@ namespace OAuthClient
         {
           if (f_sigMethod == 1)
           {
-            // RSA-SHA1: a signature is produced only when no SigningKey has been set, and the
-            // result is cached in m_key. Later calls reuse it even though the base string changes.
-            if (m_key == null)
+            // RSA-SHA1: a signature is produced for this base string only when no SigningKey has
+            // been set.
+            byte[] signature = m_key;
+            if (signature == null)
             {
               SignatureBaseBuilder  signer = new SignatureBaseBuilder();
               signer.T(GetSignatureBaseString(method, url));
@@ -650,12 +652,12 @@ namespace OAuthClient
               signer.y(RequestToken());
               signer.M(StringHelper.sh(RequestTokenSecret(), "*"));
               signer.s();
-              SigningKey(signer.d());
+              signature = signer.d();
             }
 
             try
             {
-              AddParameterIfMissing("oauth_signature", StringHelper.mc(SigningKey()));
+              SetParameter("oauth_signature", StringHelper.mc(signature));
             }
             catch (Exception )
             {
