@@ -150,7 +150,7 @@ namespace OAuthClient
 				{
 					// Only a match preceded by a comma is found, so an aggregate column in first
 					// place is left as is.
-					int position = builder.ToString().IndexOf("," + aggregateColumns[index]);
+					int position = (builder.ToString() + ",").IndexOf("," + aggregateColumns[index] + ",");
 					if (position > -1)
 					{
 						string listColumns = "";
