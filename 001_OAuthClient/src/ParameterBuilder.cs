@@ -528,12 +528,12 @@ namespace OAuthClient
 					string str = value.ToString();
 					if (value is string)
 					{
-						// Float is not in this list, unlike the statement path, so float strings
-						// pass through unchanged.
+						// Numeric strings are reformatted as in the statement path.
 						if ((TypeInteger == dataType) ||
 							(TypeLong == dataType) ||
 							(TypeDecimal == dataType) ||
-							(TypeDouble == dataType))
+							(TypeDouble == dataType) ||
+							(TypeFloat == dataType))
 						{
 							try
 							{
