@@ -98,7 +98,7 @@ namespace OAuthClient {
 				// If the connection hasn't been opened yet, the connection properties may not have been loaded yet
 				result = "QuickBooksOnline";
 			}
-			if (IsUpperCaseIdentifiers()) {
+			if (IsUpperCaseIdentifiers() && result != null) {
 				result = result.ToUpper();
 			}
 			return result;
