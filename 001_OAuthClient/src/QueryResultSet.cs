@@ -764,6 +764,7 @@ namespace OAuthClient
 			if (flag)
 			{
 				QueryResultSet.CachedPage page = (QueryResultSet.CachedPage)this.pageCache.s(this.pageIndex);
+				this.pageOffset += ((this.rows == null) ? 0 : this.rows.N());
 				this.bindings = page.Bindings;
 				this.rows = page.Rows;
 				this.cursorIndex = 0;
