@@ -396,7 +396,7 @@ namespace OAuthClient
          // applies its own default of rows.
          oBuilder.Append("<rsb:input name=PushType                   desc=\"The type of push to execute. Select either columns or rows.\" values=\"columns,rows\" default=\"rows\" />");
          oBuilder.Append(
-            "<rsb:input name=ReportType                 desc='The name of the report in QuickBooks. Casing does matter.' required=true");
+            "<rsb:input name=ReportType                 desc='The name of the report in QuickBooks. Casing does matter.' required=true />");
          oBuilder.Append(
             "<input name=\"Account\"                    desc=\"Filters report contents to include information for specified accounts. This is a comma separated list of one or more Item IDs.\"/>");
          oBuilder.Append(
