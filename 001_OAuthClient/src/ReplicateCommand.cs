@@ -57,7 +57,7 @@ namespace OAuthClient
 						tableStatement.SetExcludedTables(null);
 						tableStatement.SetCacheStatement(null);
 						tableStatement.SetReplicateAllQuery(false);
-						tableStatement.SetTable(new SqlTable(table.GetName()));
+						tableStatement.SetTable(new SqlTable(table.GetCatalog(), table.GetSchema(), table.GetName()));
 						// Lookup uses the lower-cased name to match the keys built by
 						// GroupColumnsByTable.
 						if(excludedByTable.Contains(tableName.ToLower()))
