@@ -371,7 +371,15 @@ namespace OAuthClient {
         // starts every 124 columns. A batch is also closed at the last column.
         int step = index % (maxColumns - keyCount);
 
-        if ((step == 0 && index != 0) ||
+        if (chunk.Size() == 0) {
+          for (int key = 0; key < keyColumns.Size(); key++) {
+            chunk.Add(keyColumns.Get(key));
+          }
+        }
+
+        chunk.Add(otherColumns.Get(index));
+
+        if ((step == (maxColumns - keyCount - 1)) ||
           (index == (otherColumns.Size() - 1))) {
           EvdeFen.Sql.SqlQueryStatement chunkQuery = BuildSelectQuery(tables, sourceTable, chunk, CacheContext.GetCacheConnection().Sh(), CacheContext.GetOptions(), storesUpperCase);
           queries.Add(chunkQuery);
