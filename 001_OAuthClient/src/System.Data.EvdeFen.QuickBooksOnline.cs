@@ -875,8 +875,8 @@ namespace OAuthClient {
 			}
 			try
 			{
-				// The slot number is reserved before this wait, so a timeout throws with the slot
-				// still marked taken; any exception from WaitOne, including the timeout, surfaces
+				// The slot number is reserved before this wait, so a failure frees the slot
+				// before throwing; any exception from WaitOne, including the timeout, surfaces
 				// as "semaphore acquire failed."
 				if (!semaphore.WaitOne(120000))
 				{
@@ -885,6 +885,7 @@ namespace OAuthClient {
 			}
 			catch (Exception)
 			{
+				PagedQueryRequest.slotAllocators.k(text).Release(num);
 				throw new CacheException("rsb:iterator", "semaphore acquire failed.");
 			}
 			return num;
@@ -956,13 +957,13 @@ namespace OAuthClient {
 			object obj = SlotAllocator.syncRoot;
 			lock (obj)
 			{
-				// A single wait of up to 120 seconds, not a loop: if no slot frees in time,
-				// FindFreeSlot returns -1 and the next line indexes with -1 and throws.
-				if (!this.HasFreeSlot())
+				// Waits, up to 120 seconds per wakeup, until a slot is free; if a wait times
+				// out with no free slot, a timeout is thrown.
+				while (!this.HasFreeSlot())
 				{
-					if (result < 0)
+					if (!Monitor.Wait(SlotAllocator.syncRoot, 120000))
 					{
-						Monitor.Wait(SlotAllocator.syncRoot, 120000);
+						throw new CacheException("rsb:iterator", "Timeout.");
 					}
 				}
 				result = this.FindFreeSlot();
