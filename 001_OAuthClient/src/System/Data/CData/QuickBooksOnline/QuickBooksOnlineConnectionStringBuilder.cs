@@ -1217,6 +1217,7 @@ namespace System.Data.CData.QuickBooksOnline {
 		/// Resets the contents of this System.Data.CData.QuickBooksOnline.QuickBooksOnlineConnectionStringBuilder to their defaults.
 		/// </summary>
 		public override void Clear() {
+			base.Clear();
 			_AutoCache = false;
 			_CacheConnection = "";
 			_CacheLocation = "";
@@ -1599,7 +1600,7 @@ namespace System.Data.CData.QuickBooksOnline {
 			// Whitespace is stripped before matching, so "Company Id", "CompanyId" and "company
 			// id" all reach the same property. Matching on the known names is case-insensitive
 			// through the ordinal-ignore-case comparer.
-			key = Regex.Replace(key, @"\s+", string.Empty);
+			key = Regex.Replace(key, @"\s+", string.Empty).ToLowerInvariant();
 			value = null;
 			if (_comparer.Compare(key, "autocache") == 0) {
 				value = AutoCache;
@@ -1914,7 +1915,7 @@ namespace System.Data.CData.QuickBooksOnline {
 		private bool TrySetValue(string key, object value) {
 			// This uses the same whitespace stripping as TryGetValue, so every key that can be
 			// read can also be written under any spacing.
-			key = Regex.Replace(key, @"\s+", string.Empty);
+			key = Regex.Replace(key, @"\s+", string.Empty).ToLowerInvariant();
 			if (_comparer.Compare(key, "autocache") == 0) {
 				// Convert.ToBoolean accepts bool values and the strings "true"/"false" in any
 				// case. Other strings such as "1" or "yes" throw FormatException, and null becomes
