@@ -45,6 +45,7 @@ namespace OAuthClient
                 if (TableUtil.k(this.connection, this.backupTable))
                 {
                     DropBackup();
+                    OpenConnection();
                 }
                 this.connection.k(BuildRenameSql(false), false);
                 this.connection.N();
