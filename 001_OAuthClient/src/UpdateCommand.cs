@@ -83,7 +83,7 @@ namespace OAuthClient
             builderSql.Append("UPDATE ").Append(tableName);
             builderSql.Append(" (").Append(inColumnNames).Append(")");
             builderSql.Append(" (SELECT ").Append(inColumnNames);
-            builderSql.Append(" FROM ").Append("[").Append(rootTable.GetFullName() + "#TEMP").Append("]");
+            builderSql.Append(" FROM ").Append("[").Append(rootTable.GetName() + "#TEMP").Append("]");
             builderSql.Append(")");
 
             String sql = builderSql.ToString();
@@ -269,17 +269,17 @@ namespace OAuthClient
 
                     hitColCnt++;
                     String colName = curTab.GetColumnNameAt(i);
-                    // A key column found here makes isNullIndepenent false, which leads to error
-                    // 405 below.
-                    if (curTab.ContainsName(colName))
+                    // A key column missing from the criteria makes isNullIndepenent false, which
+                    // leads to error 405 below.
+                    if (!CriteriaContainsColumn(statement.GetCriteria(), colName))
                     {
                         isNullIndepenent = false;
                         break;
                     }
                 }
 
-                // Error 405 is raised unless at least one key column was seen and none of them was
-                // found by name.
+                // Error 405 is raised unless at least one key column was seen and all of them were
+                // found in the criteria.
                 if (hitColCnt == 0 || !isNullIndepenent)
                 {
                     throw SqlErrors.CreateException(405);
@@ -289,6 +289,22 @@ namespace OAuthClient
             {
                 throw SqlErrors.CreateException(405);
             }
+        }
+
+        private static bool CriteriaContainsColumn(SqlConditionNode criteria, string columnName)
+        {
+            using (ItemEnumerator<EvdeFen.Sql.SqlColumn> itor = ColumnCollector.Collect(criteria).G())
+            {
+                while (itor.MoveNext())
+                {
+                    if (StringHelper2.v(itor.Current.GetColumnName(), columnName))
+                    {
+                        return true;
+                    }
+                }
+            }
+
+            return false;
         }
 
         private static void SetUpdateKeyCondition(BaseDataConnection connection, SqlUpdateStatement query, CacheDictionary<string, ColumnInfoList> envTables)
