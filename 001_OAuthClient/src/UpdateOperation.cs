@@ -68,7 +68,7 @@ namespace OAuthClient
             
             // The entity name is lowercased for the path while the realm id and record id are
             // URL-encoded, so the id may contain reserved characters.
-            string url = baseurl + "/v3/company/" + StringHelper.UrlEncode(Settings.GetInput("realmid")) + "/" + Settings.GetInput("entityname").ToLower() + "/" + StringHelper.UrlEncodeSegment(Settings.GetInput("id"));
+            string url = baseurl + "/v3/company/" + StringHelper.UrlEncode(Settings.GetInput("realmid")) + "/" + (StringHelper.IsNullOrEmpty(Settings.GetInput("urlentity")) ? Settings.GetInput("entityname") : Settings.GetInput("urlentity")).ToLower() + "/" + StringHelper.UrlEncodeSegment(Settings.GetInput("id"));
 
             // The same parameter set, including minorversion, is reused for the later POST.
             parameters.Add("minorversion", "8");
@@ -108,7 +108,7 @@ namespace OAuthClient
 
             // The update POST goes to the entity collection URL without the id, which travels in
             // the body.
-            url = baseurl + "/v3/company/" + StringHelper.UrlEncode(Settings.GetInput("realmid")) + "/" + Settings.GetInput("entityname").ToLower();
+            url = baseurl + "/v3/company/" + StringHelper.UrlEncode(Settings.GetInput("realmid")) + "/" + (StringHelper.IsNullOrEmpty(Settings.GetInput("urlentity")) ? Settings.GetInput("entityname") : Settings.GetInput("urlentity")).ToLower();
             
             string theBody = "";
             
@@ -169,9 +169,9 @@ namespace OAuthClient
           xml.Append(AuthParameterXml);
           xml.Append(CompanyParameterXml);
           xml.Append(ConnectionParameterXml);
-          // These input lines omit the closing slash, unlike the other inputs.
-          xml.Append("<input  name=urlentity         desc='An alternative entity to use in the url if the entityname does not match the entity used in the url. For example, you use Terms in the url but the response entity is SalesTerms.'");
-          xml.Append("<input  name=entityname        desc='The name of the object in QuickBooks. Casing does matter.' required=true");
+          // These input lines are closed like the other inputs.
+          xml.Append("<input  name=urlentity         desc='An alternative entity to use in the url if the entityname does not match the entity used in the url. For example, you use Terms in the url but the response entity is SalesTerms.' />");
+          xml.Append("<input  name=entityname        desc='The name of the object in QuickBooks. Casing does matter.' required=true />");
 
           xml.Append("<input  name=property#         desc='The name of the property to be added.' />");
           xml.Append("<input  name=propertyvalue#    desc='The value of the property to be added.' />");
