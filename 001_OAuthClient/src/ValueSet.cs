@@ -28,6 +28,10 @@ namespace OAuthClient
       bool flag = !this.ContainsValue(value);
       if (flag)
       {
+        if (this.compareAsText && !value.IsNull())
+        {
+          value = new TypedValue(QueryExecutor.GetFormatter(false).N(value.GetValue()));
+        }
         this.Replace(value, ValueSet.placeholder);
       }
     }
