@@ -93,7 +93,7 @@ namespace OAuthClient
 							// Only conditions that render SQL, or that are known to be always
 							// false, are kept; anything else must be filtered locally, which rules
 							// out pushing the limit.
-							if (condition.Equals(SqlCondition2.Unconstrained) && condition.GetSql() != null)
+							if (!condition.Equals(SqlCondition2.Unconstrained) && condition.GetSql() != null)
 							{
 								conditions.P(current3, condition);
 							}
@@ -204,7 +204,7 @@ namespace OAuthClient
 
 		private ItemList2<object> GetParts(QueryPartitioner.QueryPartKind kind)
 		{
-			return partitioner.GetPartsOfKind(kind);
+			return partitioner != null ? partitioner.GetPartsOfKind(kind) : new ItemList2<object>();
 		}
 
 		/// <summary>
