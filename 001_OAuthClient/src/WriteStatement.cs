@@ -40,7 +40,7 @@ namespace OAuthClient
             IResultSet result;
             try
             {
-                result = new CountResultSet(this.CollectRows(iResultSet), this.rowsAffected);
+                result = new CountResultSet((iResultSet == null) ? new ParameterList<ResultRow>() : this.CollectRows(iResultSet), this.rowsAffected);
             }
             finally
             {
