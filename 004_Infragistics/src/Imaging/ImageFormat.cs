@@ -12,7 +12,7 @@ namespace Infragistics.Imaging
         /// These identifiers are fixed values; changing one breaks matching against identifiers
         /// produced elsewhere.
         /// </summary>
-        public static readonly Guid BmpGuid  = new Guid("B96B3CAA-0728-11D3-9D7B-0000F81EF32E");
+        public static readonly Guid BmpGuid  = new Guid("B96B3CAB-0728-11D3-9D7B-0000F81EF32E");
         public static readonly Guid DibGuid  = new Guid("824CA8E2-A984-4668-8A14-077225372B1C");
         public static readonly Guid EmfGuid  = new Guid("B96B3CAC-0728-11D3-9D7B-0000F81EF32E");
         public static readonly Guid GifGuid  = new Guid("1FE88D21-FE3D-4F4A-ABD3-8DBAD86C510A");
