@@ -835,10 +835,9 @@ namespace App.Records
             RsaSigner signer = new RsaSigner();
             signer.ImportParameters(parameters);
             byte[] signature = signer.k(certificate.H.ru(), new RandomSource());
-            // A zero byte is prepended when the first byte of the signature is non-zero, to go
-            // with the unused-bits octet. For example, a 256-byte signature becomes 257 bytes. A
-            // signature that already starts with zero is stored as it is.
-            if ((signature != null) && (signature.Length > 0) && (signature[0] != 0))
+            // A zero byte is prepended to every non-empty signature as the unused-bits octet. For
+            // example, a 256-byte signature becomes 257 bytes.
+            if ((signature != null) && (signature.Length > 0))
             {
                 byte[] padded = new byte[signature.Length + 1];
                 ArrayUtil.g(signature, 0, padded, 1, signature.Length);
