@@ -50,7 +50,7 @@ namespace App.Records {
 			lock ((syncRoot = SyncRoot)) {
 				// Captured before connecting, so a connection that already existed with blocking
 				// enabled is left open afterwards.
-				skipDisconnect = !this.IsConnected() && Timeout > 0;
+				skipDisconnect = this.IsConnected() && Timeout > 0;
 				// A null or empty command does nothing.
 				if ((object)command != null && command.Length > 0) {
 					try {
