@@ -237,8 +237,9 @@ internal sealed class ScpTransfer : SecureShellClient {
   /// finally block, so a nested call made from inside an action leaves the outer one in place.
   /// </summary>
   private void RunAction(int action) {
-    int previousAction = currentAction;
+    int previousAction;
     lock(pm) {
+      previousAction = currentAction;
       if ( action == 0 ) {
         this.CheckForData();
         return;
