@@ -633,6 +633,8 @@ namespace App.Records
             // that.
             bool[] tried = new bool[7];
             tried[0] = true;
+            // The last refused method, named when no other method is left to try.
+            string failedMethod = null;
 
             // The loop runs until the server reports success; each pass tries the first usable
             // method the server still lists, in the fixed order below.
@@ -936,20 +938,27 @@ namespace App.Records
                 }
                 else
                 {
-                    string o = "Cannot authenticate with provided credentials. The following authentication methods are available for this user: " + methods + ".";
+                    string o = (failedMethod != null ? failedMethod + " authentication failed" : "Cannot authenticate with provided credentials") + ". The following authentication methods are available for this user: " + methods + ".";
                     throw new ProductException(1032, o);
                 }
 
-                // A failure with partial success continues the loop using the server's new method
-                // list; a plain failure ends authentication.
+                // A failure continues the loop using the server's new method list; a plain failure
+                // ends authentication only when methods may be repeated or custom authentication
+                // is in use.
                 if (SshTransport.GetMessageType(reply) == 51)
                 {
                     methods = reply.rj();
                     bool partial_success = reply.re();
-                    if (!partial_success)
+                    if (!partial_success && (!doNotRepeatAuthMethods || GetKexAlgorithms() == 6))
                     {
                         string o = authMethod + " authentication failed. The following authentication methods are available for this user: " + methods + ".";
                         throw new ProductException(1032, o);
+                    }
+                    if (!partial_success)
+                    {
+                        LogMessage(authMethod + " authentication failed.");
+                        failedMethod = authMethod;
+                        continue;
                     }
                 }
                 LogMessage(authMethod + " authentication succeeded.");
