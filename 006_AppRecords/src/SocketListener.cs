@@ -465,9 +465,17 @@ namespace App.Records
                     CollectionUtil.NotifyAll(syncRoot);
                     if (wait)
                     {
-                        while (ListenerThread != null)
+                        Monitor.Exit(obj);
+                        try
                         {
-                            DoEvents();
+                            while (ListenerThread != null)
+                            {
+                                DoEvents();
+                            }
+                        }
+                        finally
+                        {
+                            Monitor.Enter(obj);
                         }
                     }
                 }
