@@ -337,7 +337,7 @@ internal class SshConnection : SshTransport, ICloneable {
         // A method missing from the comma-separated allowed list is refused without calling the
         // handler.
         if (!EncodingHelper2.rH(allowed, method)) {
-          SendAuthFailure(methods, false);
+          accept[0] = false;
         }
         else {
           if (EncodingHelper2.rP(method, "password")) {
