@@ -8,9 +8,8 @@ namespace App.Records {
     /// <summary>
     /// Maps "requestType:field" in lower case to a format string: "%" followed by comma-separated
     /// types. ReadField reads every listed type in order and returns the last one. For example,
-    /// "%s,i,i" skips the terminal type and width, then returns the height. The keys
-    /// "exit-signal:signalName" and "exit-signal:coreDumped" contain capitals, so the lower-cased
-    /// lookup never finds them.
+    /// "%s,i,i" skips the terminal type and width, then returns the height. All keys are lower
+    /// case to match the lower-cased lookup.
     /// </summary>
     static SshMessageCodec()
     {
@@ -29,9 +28,9 @@ namespace App.Records {
         CollectionUtil.Put(fieldFormats, "env:variablevalue", "%s,s");
         CollectionUtil.Put(fieldFormats, "exec:command", "%s");
         CollectionUtil.Put(fieldFormats, "exit-status:status", "%i");
-        CollectionUtil.Put(fieldFormats, "exit-signal:signalName", "%s");
-        CollectionUtil.Put(fieldFormats, "exit-signal:coreDumped", "%s,f");
-        CollectionUtil.Put(fieldFormats, "exit-signal:errorMessage", "%s,f,s");
+        CollectionUtil.Put(fieldFormats, "exit-signal:signalname", "%s");
+        CollectionUtil.Put(fieldFormats, "exit-signal:coredumped", "%s,f");
+        CollectionUtil.Put(fieldFormats, "exit-signal:errormessage", "%s,f,s");
         CollectionUtil.Put(fieldFormats, "exit-signal:language", "%s,f,s,s");
         CollectionUtil.Put(fieldFormats, "subsystem:subsystem", "%s");
         CollectionUtil.Put(fieldFormats, "xon-xoff:clientcando", "%f");
