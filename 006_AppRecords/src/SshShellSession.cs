@@ -258,7 +258,7 @@ namespace App.Records
 			}
 			try
 			{
-				this.SetState(1);
+				this.SetState(0);
 				this.SendAndWait(command);
 			}
 			finally
