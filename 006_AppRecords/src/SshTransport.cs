@@ -1597,7 +1597,7 @@ namespace App.Records {
 
 
 
-        public SshChannel OpenDirectTcpChannel() { return OpenChannelOfType("direct-tcpip"); }
+        public SshChannel OpenDirectTcpChannel() { return CreateChannel("direct-tcpip"); }
 
 
 
