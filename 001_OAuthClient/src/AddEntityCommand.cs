@@ -57,7 +57,7 @@ namespace OAuthClient
 			builder.cV(AuthParameterXml);
 			builder.cV(CompanyParameterXml);
 			builder.cV(ConnectionParameterXml);
-			builder.cV("<rsb:input  name=entityname        desc='The name of the object in QuickBooks. Casing does matter.' required=true");
+			builder.cV("<rsb:input  name=entityname        desc='The name of the object in QuickBooks. Casing does matter.' required=true />");
 			builder.cV("<rsb:input  name=property#         desc='The name of the property to be added.' />");
 			builder.cV("<rsb:input  name=propertyvalue#    desc='The value of the property to be added.' />");
 			builder.cV("<rsb:input  name=propertytype#     desc='The type of the property to update.' values='string,date,datetime,double,integer,boolean,aggregate,guid,attr,reference' default='string'/>");
