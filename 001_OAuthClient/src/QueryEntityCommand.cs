@@ -87,9 +87,9 @@ namespace OAuthClient
 			builder.cV(CompanyParameterXml);
 			builder.cV(QueryParameterXml);
 			builder.cV(ConnectionParameterXml);
-			builder.cV("<rsb:input  name=entityname        desc='The name of the object in QuickBooks. Casing does matter.' required=true");
-			builder.cV("<rsb:input  name=urlentity         desc='An alternative entity to use in the url if the entityname does not match the entity used in the url. For example, you use Terms in the url but the response entity is SalesTerms.'");
-			builder.cV("<rsb:input  name=queryobject       desc='The name of the query object if it does not match the entityname. For instance, TermsQuery is used to request SalesTerms entities.'");
+			builder.cV("<rsb:input  name=entityname        desc='The name of the object in QuickBooks. Casing does matter.' required=true />");
+			builder.cV("<rsb:input  name=urlentity         desc='An alternative entity to use in the url if the entityname does not match the entity used in the url. For example, you use Terms in the url but the response entity is SalesTerms.' />");
+			builder.cV("<rsb:input  name=queryobject       desc='The name of the query object if it does not match the entityname. For instance, TermsQuery is used to request SalesTerms entities.' />");
 			builder.cV("<rsb:input  name=page              desc='The page number to begin returning results on.' />");
 			builder.cV("<rsb:input  name=sort              desc='How to sort the results. Only used for QuickBooks Online.' />");
 			builder.cV("<rsb:input  name=pushonaggregate        desc='The name of an aggregate element to push on. Useful for making pushes at the pushing LineItem level.'/>");
