@@ -1,5 +1,5 @@
 // Types that built first-commit files name and no file of the part holds, written from their callers with only
-// the members called: the random source of CryptoRandom.cs, the replication mode of AY.cs (as ReplicateCommand2
+// the members called: the random source of CryptoRandom.cs, the replication mode of ReplicationTask.cs (as ReplicateCommand2
 // names it), the stream base and seek modes of StreamWrapper.cs, the query child of FlaggedRowList.cs, the
 // pool's wait and signal of PoolManager.cs and the types CallbackTypes.cs's delegates take.
 using System.Security.Cryptography;
