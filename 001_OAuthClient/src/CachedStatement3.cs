@@ -81,8 +81,8 @@ namespace OAuthClient
             }
             else
             {
-                // An unprepared statement also returns only an empty, metadata-bound result and
-                // does not reach the source.
+                // A statement with isPrepared set also returns only an empty, metadata-bound result
+                // without reaching the source; nothing sets it, so every statement goes on below.
                 n = !this.isPrepared;
                 if (!n)
                 {
