@@ -142,18 +142,18 @@ namespace OAuthClient
 			return result;
 		}
 
-		public bool ContainsColumn(string tableName, string colName)
+		public bool ContainsColumn(string colName, string colAlias)
 		{
-			bool result = !(this.FindColumn(tableName, colName) == null);
+			bool result = !(this.FindColumn(colName, colAlias) == null);
 			return result;
 		}
 
 		/// <summary>
 		/// Returns null rather than throwing when the column is not found.
 		/// </summary>
-		public ColumnInfo FindColumn(string tableName, string colName)
+		public ColumnInfo FindColumn(string colName, string colAlias)
 		{
-			int colIdx = this.FindIndex(tableName, colName);
+			int colIdx = this.FindIndex(colName, colAlias);
 			try
 			{
 				return colIdx > -1 ? this.GetAt(colIdx) : null;
@@ -166,12 +166,11 @@ namespace OAuthClient
 		}
 
 		/// <summary>
-		/// The table name is passed as the column name and the column name as the alias, matching
-		/// the parameters of FindIndexInTable.
+		/// Finds the column by its name and alias in any table, as FindIndexInTable with no table filter.
 		/// </summary>
-		public int FindIndex(string tableName, string colName)
+		public int FindIndex(string colName, string colAlias)
 		{
-			int result = this.FindIndexInTable(null, tableName, colName);
+			int result = this.FindIndexInTable(null, colName, colAlias);
 			return result;
 		}
 
