@@ -21,7 +21,7 @@ namespace OAuthClient
 			{
 				throw new OperationNotFoundException("A OAuth Client ID and OAuth Client Secret must be specified.");
 			}
-			string authMode = StringHelper.sh(context.nS("authmode"),"Web").ToUpper();
+			string authMode = StringHelper.DefaultIfEmpty(context.nS("authmode"),"Web").ToUpper();
 			settings.AuthSuccessMessage("QuickBooks Authorization Successful!");
 			settings.AuthFailureMessage("QuickBooks Authorization Failed!");
 			if (authMode.Equals("APP"))

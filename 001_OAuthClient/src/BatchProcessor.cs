@@ -809,12 +809,12 @@ namespace OAuthClient {
        if (bool5) {
          SqlTokenizer tokenizer = new SqlTokenizer(paramValue);
          SqlToken token = tokenizer.NextToken();
-         bool5 = StringHelper.sN(token.Value, "CREATE");
+         bool5 = StringHelper.EqualsIgnoreCase(token.Value, "CREATE");
 
          if (bool5) {
            token = tokenizer.NextToken();
 
-           bool5 = StringHelper.sN(token.Value, "TABLE");
+           bool5 = StringHelper.EqualsIgnoreCase(token.Value, "TABLE");
            if (bool5) {
              tokenizer.NextToken();
              paramValue = "CREATE TABLE " + aTemporaryTableName + " " + TextHelper.P(paramValue, tokenizer.CurrentPosition());

@@ -941,7 +941,7 @@ namespace OAuthClient
           foreach (EvdeFen.Sql.SqlColumn column in statement.GetColumns())
           {
             EvdeFen.Sql.ColumnInfo info = column.GetMetadata().GetInfo();
-            if (!StringHelper.sN(cached.GetName(), column.GetAlias()))
+            if (!StringHelper.EqualsIgnoreCase(cached.GetName(), column.GetAlias()))
             {
               continue;
             }

@@ -29,7 +29,7 @@ namespace OAuthClient
 				// maps to the renamed table.
 				tableName = this.TrimTableName(sqlTable.GetName());
 				
-				if (!StringHelper.sN(tableName, sqlTable.GetName()))
+				if (!StringHelper.EqualsIgnoreCase(tableName, sqlTable.GetName()))
 				{
 					string alias = sqlTable.GetName().ToLower();
 					
@@ -51,7 +51,7 @@ namespace OAuthClient
 			{
 				// With no catalog, no schema and no rename, the table is left to the base visitor
 				// unchanged.
-				if (StringHelper.dr(sqlTable.GetCatalog()) && StringHelper.dr(sqlTable.GetSchema()) && StringHelper.sN(tableName, sqlTable.GetName()))
+				if (StringHelper.dr(sqlTable.GetCatalog()) && StringHelper.dr(sqlTable.GetSchema()) && StringHelper.EqualsIgnoreCase(tableName, sqlTable.GetName()))
 				{
 					return base.Visit(sqlTable);
 				}
@@ -108,7 +108,7 @@ namespace OAuthClient
 				{
 					// When the mapped name equals the existing alias nothing needs rewriting and
 					// the same instance is returned.
-					if (StringHelper.sN(sqlColumn.GetAlias(), text))
+					if (StringHelper.EqualsIgnoreCase(sqlColumn.GetAlias(), text))
 					{
 						return sqlColumn;
 					}
@@ -265,7 +265,7 @@ namespace OAuthClient
 			if (SqlTable != null)
 			{
 				string text = this.TrimTableName(SqlTable.GetName());
-				if (!StringHelper.sN(text, SqlTable.GetName()))
+				if (!StringHelper.EqualsIgnoreCase(text, SqlTable.GetName()))
 				{
 					if (SqlTable.HasAlias())
 					{
@@ -355,7 +355,7 @@ namespace OAuthClient
 			for (int i = 0; i < Structures.N(); i++)
 			{
 				string text = Structures.Kt(i);
-				if (StringHelper.sN(columnName, text))
+				if (StringHelper.EqualsIgnoreCase(columnName, text))
 				{
 					return true;
 				}

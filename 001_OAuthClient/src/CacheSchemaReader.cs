@@ -108,35 +108,35 @@ namespace OAuthClient
 				{
 					ProviderConnection providerConnection = (ProviderConnection)IDataReader;
 					string dataTypeName = providerConnection.GetDataTypeName(ordinal);
-					if (StringHelper.sN("tinyint", dataTypeName))
+					if (StringHelper.EqualsIgnoreCase("tinyint", dataTypeName))
 					{
 						text = dataTypeName;
 						num = 2;
 					}
 					else
 					{
-						if (StringHelper.sN("integer", dataTypeName))
+						if (StringHelper.EqualsIgnoreCase("integer", dataTypeName))
 						{
 							text = dataTypeName;
 							num = 11;
 						}
 						else
 						{
-							if (StringHelper.sN("bigint", dataTypeName))
+							if (StringHelper.EqualsIgnoreCase("bigint", dataTypeName))
 							{
 								text = dataTypeName;
 								num = 12;
 							}
 							else
 							{
-								if (StringHelper.sN("double", dataTypeName))
+								if (StringHelper.EqualsIgnoreCase("double", dataTypeName))
 								{
 									text = dataTypeName;
 									num = 8;
 								}
 								else
 								{
-									if (StringHelper.sN("decimal", dataTypeName))
+									if (StringHelper.EqualsIgnoreCase("decimal", dataTypeName))
 									{
 										text = dataTypeName;
 										num = 7;

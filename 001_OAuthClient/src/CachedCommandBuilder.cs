@@ -384,7 +384,7 @@ namespace OAuthClient {
 		/// </summary>
 		public bool IsServerSideFunction(String schema, String name) {
 			for (int functionIndex = 0; functionIndex < CacheDataAccess.jsonFunctionNames.Length; ++functionIndex) {
-				if (StringHelper.sN(name, CacheDataAccess.jsonFunctionNames[functionIndex])) {
+				if (StringHelper.EqualsIgnoreCase(name, CacheDataAccess.jsonFunctionNames[functionIndex])) {
 					return false;
 				}
 			}
@@ -415,7 +415,7 @@ namespace OAuthClient {
 					if (column is SqlFormulaColumn) {
 						SqlFormulaColumn formulaColumn = (SqlFormulaColumn) column;
 						for (int passThroughIndex = 0; passThroughIndex < CacheDataAccess.jsonFunctionNames.Length; ++passThroughIndex) {
-							if (StringHelper.sN(formulaColumn.GetColumnName(), CacheDataAccess.jsonFunctionNames[passThroughIndex])) {
+							if (StringHelper.EqualsIgnoreCase(formulaColumn.GetColumnName(), CacheDataAccess.jsonFunctionNames[passThroughIndex])) {
 								formulas.P(column.GetAlias().ToUpper(), FormulaEvaluator.E(parameter, stmt, formulaColumn, stmt.GetTableName(), null, null));
 							}
 						}

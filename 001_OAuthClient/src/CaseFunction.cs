@@ -96,7 +96,7 @@ namespace OAuthClient
 			}
 			else
 			{
-				s = !StringHelper.sN("CASE", a.GetColumnName());
+				s = !StringHelper.EqualsIgnoreCase("CASE", a.GetColumnName());
 				if (!s)
 				{
 					e = a.GetParameters();

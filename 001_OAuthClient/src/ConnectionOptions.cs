@@ -340,123 +340,123 @@ namespace OAuthClient
             {
                 string key = (string)keys.cV();
                 string value = pairs.k(key);
-                if (StringHelper.sN(key, "AutoCommit"))
+                if (StringHelper.EqualsIgnoreCase(key, "AutoCommit"))
                 {
                     options.SetAutoCommit(true);
                     continue;
                 }
-                if (StringHelper.sN(key, "AutoTruncateStrings"))
+                if (StringHelper.EqualsIgnoreCase(key, "AutoTruncateStrings"))
                 {
                     options.SetAutoTruncateStrings(true);
                     continue;
                 }
-                if (StringHelper.sN(key, "AlterSchema"))
+                if (StringHelper.EqualsIgnoreCase(key, "AlterSchema"))
                 {
                     options.SetAlterSchema(ParseBoolOption(value));
                     continue;
                 }
                 // Each "||" accepts an alias as well, for example DropTable for DropExisting.
-                if (StringHelper.sN(key, "DropExisting") || StringHelper.sN(key, "DropTable"))
+                if (StringHelper.EqualsIgnoreCase(key, "DropExisting") || StringHelper.EqualsIgnoreCase(key, "DropTable"))
                 {
                     options.SetDropExisting(true);
                     continue;
                 }
-                if (StringHelper.sN(key, "SkipDeleted") || StringHelper.sN(key, "ArchiveMode"))
+                if (StringHelper.EqualsIgnoreCase(key, "SkipDeleted") || StringHelper.EqualsIgnoreCase(key, "ArchiveMode"))
                 {
                     options.SetSkipDeleted(true);
                     continue;
                 }
-                if (StringHelper.sN(key, "WithTruncate") || StringHelper.sN(key, "TruncateTableData"))
+                if (StringHelper.EqualsIgnoreCase(key, "WithTruncate") || StringHelper.EqualsIgnoreCase(key, "TruncateTableData"))
                 {
                     options.SetWithTruncate(true);
                     continue;
                 }
-                if (StringHelper.sN(key, "EnforcePrimaryKeys"))
+                if (StringHelper.EqualsIgnoreCase(key, "EnforcePrimaryKeys"))
                 {
                     options.SetEnforcePrimaryKeys(ParseBoolOption(value));
                     continue;
                 }
-                if (StringHelper.sN(key, "ReplicateIgnoreDeletedErrors") || StringHelper.sN(key, "IgnoreDeletedErrors"))
+                if (StringHelper.EqualsIgnoreCase(key, "ReplicateIgnoreDeletedErrors") || StringHelper.EqualsIgnoreCase(key, "IgnoreDeletedErrors"))
                 {
                     options.SetIgnoreDeletedErrors(true);
                     continue;
                 }
-                if (StringHelper.sN(key, "BatchSize"))
+                if (StringHelper.EqualsIgnoreCase(key, "BatchSize"))
                 {
                     options.SetBatchSize(ParseIntOption(value));
                     continue;
                 }
-                if (StringHelper.sN(key, "ColumnNameMaxSize"))
+                if (StringHelper.EqualsIgnoreCase(key, "ColumnNameMaxSize"))
                 {
                     options.SetColumnNameMaxSize(ParseIntOption(value));
                     continue;
                 }
-                if (StringHelper.sN(key, "TransactionSize"))
+                if (StringHelper.EqualsIgnoreCase(key, "TransactionSize"))
                 {
                     options.SetTransactionSize(ParseIntOption(value));
                     continue;
                 }
-                if (StringHelper.sN(key, "ColumnNameIncludeVowels"))
+                if (StringHelper.EqualsIgnoreCase(key, "ColumnNameIncludeVowels"))
                 {
                     options.SetColumnNameIncludeVowels(ParseBoolOption(value));
                     continue;
                 }
-                if (StringHelper.sN(key, "CommandTimeout"))
+                if (StringHelper.EqualsIgnoreCase(key, "CommandTimeout"))
                 {
                     options.SetCommandTimeout(ParseIntOption(value));
                     continue;
                 }
-                if (StringHelper.sN(key, "BytesPerCharacter"))
+                if (StringHelper.EqualsIgnoreCase(key, "BytesPerCharacter"))
                 {
                     options.SetBytesPerCharacter(ParseIntOption(value));
                     continue;
                 }
-                if (StringHelper.sN(key, "ReplaceInvalidDatesWithNull"))
+                if (StringHelper.EqualsIgnoreCase(key, "ReplaceInvalidDatesWithNull"))
                 {
                     options.SetReplaceInvalidDatesWithNull(true);
                     continue;
                 }
-                if (StringHelper.sN(key, "StoresUpperCaseIdentifiers") || StringHelper.sN(key, "StoreUpperCaseIdentifiers"))
+                if (StringHelper.EqualsIgnoreCase(key, "StoresUpperCaseIdentifiers") || StringHelper.EqualsIgnoreCase(key, "StoreUpperCaseIdentifiers"))
                 {
                     options.SetStoresUpperCaseIdentifiers(true);
                     continue;
                 }
-                if (StringHelper.sN(key, "StoresLowerCaseIdentifiers") || StringHelper.sN(key, "StoreLowerCaseIdentifiers"))
+                if (StringHelper.EqualsIgnoreCase(key, "StoresLowerCaseIdentifiers") || StringHelper.EqualsIgnoreCase(key, "StoreLowerCaseIdentifiers"))
                 {
                     options.SetStoresLowerCaseIdentifiers(true);
                     continue;
                 }
-                if (StringHelper.sN(key, "ContinueOnError"))
+                if (StringHelper.EqualsIgnoreCase(key, "ContinueOnError"))
                 {
                     options.SetContinueOnError(ParseBoolOption(value));
                     continue;
                 }
-                if (StringHelper.sN(key, "ReplicateInterval") || StringHelper.sN(key, "StartInterval"))
+                if (StringHelper.EqualsIgnoreCase(key, "ReplicateInterval") || StringHelper.EqualsIgnoreCase(key, "StartInterval"))
                 {
                     options.SetReplicateInterval(ParseIntOption(value));
                     continue;
                 }
-                if (StringHelper.sN(key, "ClockSkewInterval"))
+                if (StringHelper.EqualsIgnoreCase(key, "ClockSkewInterval"))
                 {
                     options.SetClockSkewInterval(ParseIntOption(value));
                     continue;
                 }
-                if (StringHelper.sN(key, "ReplicateIntervalUnit") || StringHelper.sN(key, "StartIntervalUnit"))
+                if (StringHelper.EqualsIgnoreCase(key, "ReplicateIntervalUnit") || StringHelper.EqualsIgnoreCase(key, "StartIntervalUnit"))
                 {
                     options.SetReplicateIntervalUnit(value);
                     continue;
                 }
-                if (StringHelper.sN(key, "temp") || StringHelper.sN(key, "temporary") || StringHelper.sN(key, "UseTempTable"))
+                if (StringHelper.EqualsIgnoreCase(key, "temp") || StringHelper.EqualsIgnoreCase(key, "temporary") || StringHelper.EqualsIgnoreCase(key, "UseTempTable"))
                 {
                     options.SetUseTempTable(ParseBoolOption(value));
                     continue;
                 }
-                if (StringHelper.sN(key, "ConvertDateToDateTime"))
+                if (StringHelper.EqualsIgnoreCase(key, "ConvertDateToDateTime"))
                 {
                     options.SetConvertDateToDateTime(true);
                     continue;
                 }
-                if (StringHelper.sN(key, "ReplicateStartDate"))
+                if (StringHelper.EqualsIgnoreCase(key, "ReplicateStartDate"))
                 {
                     options.SetReplicateStartDate(value);
                     continue;

@@ -103,7 +103,7 @@ namespace OAuthClient
                 genSchemaFilesOption = "Never";
             }
             bool manageFiles = false;
-            if (!StringHelper.sx("Never", genSchemaFilesOption))
+            if (!StringHelper.EqualsIgnoreCase("Never", genSchemaFilesOption))
             {
                 manageFiles = true;
             }
@@ -680,10 +680,10 @@ namespace OAuthClient
                                     if (temp is ElementAttribute)
                                     {
                                         ElementAttribute blf = (ElementAttribute)temp;
-                                        if (StringHelper.sN("attr", blf.r()))
+                                        if (StringHelper.EqualsIgnoreCase("attr", blf.r()))
                                         {
                                             attr= blf.B();
-                                        } else if (StringHelper.sN("value", blf.r()))
+                                        } else if (StringHelper.EqualsIgnoreCase("value", blf.r()))
                                         {
                                             val = blf.B();
                                         }
@@ -994,7 +994,7 @@ namespace OAuthClient
                     if (fs != null)
                     {
                         catalog = fs[i];
-                        if (!(s == null || StringHelper.sN(s, catalog)))
+                        if (!(s == null || StringHelper.EqualsIgnoreCase(s, catalog)))
                         {
                             continue;
                         }
@@ -1019,7 +1019,7 @@ namespace OAuthClient
                 {
                     foreach (String k in fty)
                     {
-                        if (s == null || StringHelper.sN(s, k))
+                        if (s == null || StringHelper.EqualsIgnoreCase(s, k))
                         {
                             dd.Add(new EvdeFen.Sql.SchemaInfo(k, ez, null));
                         }
@@ -1037,7 +1037,7 @@ namespace OAuthClient
                     {
                         ga = new EvdeFen.Sql.SchemaInfo(catalog, ga.GetSchemaName(), ga.GetExtraInfo());
                     }
-                    if (s1 == null || StringHelper.sN(s1, ga.GetSchemaName()))
+                    if (s1 == null || StringHelper.EqualsIgnoreCase(s1, ga.GetSchemaName()))
                     {
                         dd.Add(ga);
                     }

@@ -177,7 +177,7 @@ byte[] key = new byte[] { 0, 0, 0, 0, 0, 0, 0 };
 				for (int index = 0; index < pairs.Length; index++)
 				{
 					string[] pair = StringHelper.sg(pairs[index], '=');
-					string version = StringHelper.sh(settings.OAuthVersion(), "1.0");
+					string version = StringHelper.DefaultIfEmpty(settings.OAuthVersion(), "1.0");
 					skip = (!version.Equals("1.0") || !pair[0].Equals("oauth_verifier")) && (!version.Equals("2.0") || !pair[0].Equals("code"));
 					if (!skip)
 					{
@@ -238,7 +238,7 @@ byte[] key = new byte[] { 0, 0, 0, 0, 0, 0, 0 };
 		{
 			int queryStart = request.IndexOf('?');
 			string accessToken = "";
-			string version = StringHelper.sh(settings.OAuthVersion(), "1.0");
+			string version = StringHelper.DefaultIfEmpty(settings.OAuthVersion(), "1.0");
 			bool skip = !version.Equals("2.0");
 			string result;
 			if (!skip)

@@ -384,7 +384,7 @@ namespace OAuthClient {
                     EvdeFen.Sql.SqlColumn cacheColumn;
                     if (column is EvdeFen.Sql.SqlFormulaColumn) {
                         // ISNULL is renamed to IFNULL and keeps its alias and parameters.
-                        if (StringHelper.sN("ISNULL", column.GetColumnName())) {
+                        if (StringHelper.EqualsIgnoreCase("ISNULL", column.GetColumnName())) {
                             cacheColumn = new EvdeFen.Sql.SqlFormulaColumn("IFNULL", column.GetAlias(), ((EvdeFen.Sql.SqlFormulaColumn) column)
                                                                                                       .
                                                                                                       GetParameters());

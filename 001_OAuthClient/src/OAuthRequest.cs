@@ -650,7 +650,7 @@ namespace OAuthClient
               signer.G(ConsumerSecret());
               signer.H(ConsumerKey());
               signer.y(RequestToken());
-              signer.M(StringHelper.sh(RequestTokenSecret(), "*"));
+              signer.M(StringHelper.DefaultIfEmpty(RequestTokenSecret(), "*"));
               signer.s();
               signature = signer.d();
             }

@@ -209,7 +209,7 @@ namespace OAuthClient
 				{
 					s = (string) m;
 					// Only string values take part in the key.
-					bool u = !StringHelper.sN(i, UseConnectionPooling) && !StringHelper.sN(i, PoolMaxSizeKey) && !StringHelper.sN(i, PoolWaitTimeKey) && !StringHelper.sN(i, PoolIdleTimeoutKey);
+					bool u = !StringHelper.EqualsIgnoreCase(i, UseConnectionPooling) && !StringHelper.EqualsIgnoreCase(i, PoolMaxSizeKey) && !StringHelper.EqualsIgnoreCase(i, PoolWaitTimeKey) && !StringHelper.EqualsIgnoreCase(i, PoolIdleTimeoutKey);
 					if (u && !i.StartsWith("_"))
 					{
 						b.AppendPair(i, s);

@@ -472,7 +472,7 @@ namespace OAuthClient {
 
                                 // The paging token is a transport field and never becomes a
                                 // column.
-                                if (StringHelper.sN(colName, "rows@next")){
+                                if (StringHelper.EqualsIgnoreCase(colName, "rows@next")){
                                     continue;
                                 }
 
@@ -524,7 +524,7 @@ namespace OAuthClient {
                 while (iterCollString.MoveNext()) {
                     StringC = iterCollString.get_Current();
 
-                    vt = StringHelper.sN(StringC, cnx);
+                    vt = StringHelper.EqualsIgnoreCase(StringC, cnx);
                     if (vt) {
                         return true;
                     }

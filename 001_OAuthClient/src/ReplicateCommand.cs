@@ -138,7 +138,7 @@ namespace OAuthClient
 				SqlTable table = includedTbls.Get(i);
 				for(int j = 0; j < skipTables.Length; j++)
 				{
-					if(StringHelper.sN(table.GetName(), skipTables[j]))
+					if(StringHelper.EqualsIgnoreCase(table.GetName(), skipTables[j]))
 					{
 						includedTbls.RemoveAt(i);
 						break;
@@ -163,7 +163,7 @@ namespace OAuthClient
 				while(enumerator.MoveNext())
 				{
 					candidate = enumerator.Current;
-					if(!((candidate.GetCatalog() != null && !StringHelper.sN(tbl.GetCatalog(), candidate.GetCatalog())) || (candidate.GetSchema() != null && !StringHelper.sN(tbl.GetSchema(), candidate.GetSchema())) || (!StringHelper.sN(tbl.GetName(), candidate.GetName()))))
+					if(!((candidate.GetCatalog() != null && !StringHelper.EqualsIgnoreCase(tbl.GetCatalog(), candidate.GetCatalog())) || (candidate.GetSchema() != null && !StringHelper.EqualsIgnoreCase(tbl.GetSchema(), candidate.GetSchema())) || (!StringHelper.EqualsIgnoreCase(tbl.GetName(), candidate.GetName()))))
 					{
 						return true;
 					}

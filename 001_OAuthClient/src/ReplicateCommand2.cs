@@ -1006,7 +1006,7 @@ namespace OAuthClient {
 
             string[] pair = StringHelper2.F(entry, "=");
 
-            if (StringHelper.sN(pair[0], tableName)) {
+            if (StringHelper.EqualsIgnoreCase(pair[0], tableName)) {
               configured = new string[] {
                 pair[1]
               };
@@ -1126,7 +1126,7 @@ namespace OAuthClient {
       EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn> columns,
       string name) {
       for (int index = 0; index < columns.Size(); index++) {
-        if (StringHelper.sN(name, columns.Get(index).GetColumnName())) {
+        if (StringHelper.EqualsIgnoreCase(name, columns.Get(index).GetColumnName())) {
           return true;
         }
       }

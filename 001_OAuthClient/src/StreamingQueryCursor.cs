@@ -35,7 +35,7 @@ namespace OAuthClient
 
             // The token is sent only when it is new; an empty or repeated token means the first
             // request, which uses the bound parameters as they are.
-            vt = StringHelper.dr(nextPage) || StringHelper.sN(nextPage, this.requestedPage);
+            vt = StringHelper.dr(nextPage) || StringHelper.EqualsIgnoreCase(nextPage, this.requestedPage);
 
             if (vt == false)
             {
@@ -91,7 +91,7 @@ namespace OAuthClient
 
             // Same rule as FetchRows: only a token that is non-empty and not yet requested starts
             // another page.
-            vt = StringHelper.dr(nextPage) || StringHelper.sN(nextPage, this.requestedPage);
+            vt = StringHelper.dr(nextPage) || StringHelper.EqualsIgnoreCase(nextPage, this.requestedPage);
 
             if (vt == false)
             {

@@ -139,7 +139,7 @@ namespace OAuthClient {
 				{
 					CollectExpression(columns, sqlCriteria.GetLeft());
 					// For the "PREDICT TRUE" custom operator the right operand is skipped.
-					if (!StringHelper.sN("PREDICT TRUE", sqlCriteria.GetCustomOp()))
+					if (!StringHelper.EqualsIgnoreCase("PREDICT TRUE", sqlCriteria.GetCustomOp()))
 					{
 						CollectExpression(columns, sqlCriteria.GetRight());
 					}
@@ -183,7 +183,7 @@ namespace OAuthClient {
 				if (!StringHelper.dr(id))
 				{
 					CachedStatement2 entry = StatementCache.GetEntry(id);
-					if (entry != null && (fingerprint == null || StringHelper.sN(entry.Fingerprint, fingerprint)))
+					if (entry != null && (fingerprint == null || StringHelper.EqualsIgnoreCase(entry.Fingerprint, fingerprint)))
 					{
 						// Copies are returned so callers never change the cached Enabled or Count
 						// values.
@@ -196,9 +196,9 @@ namespace OAuthClient {
 					while (iterator.cR())
 					{
 						CachedStatement2 entry = StatementCache.entries.k((string)iterator.cV());
-						if (fingerprint == null || StringHelper.sN(fingerprint, entry.Fingerprint))
+						if (fingerprint == null || StringHelper.EqualsIgnoreCase(fingerprint, entry.Fingerprint))
 						{
-							if (id == null || StringHelper.sN(id, entry.Id))
+							if (id == null || StringHelper.EqualsIgnoreCase(id, entry.Id))
 							{
 								list.Add(entry.Clone());
 							}

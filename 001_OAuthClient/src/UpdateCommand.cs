@@ -1016,7 +1016,7 @@ namespace OAuthClient
 
                 // The LastResultInfo table is set up in the store on first use, before the query
                 // is rebuilt against it.
-                if (StringHelper.sN("LastResultInfo", tableName))
+                if (StringHelper.EqualsIgnoreCase("LastResultInfo", tableName))
                 {
                     ResultInfoStore store = context.GetConnectionFactory();
                     if (!store.B("LastResultInfo"))

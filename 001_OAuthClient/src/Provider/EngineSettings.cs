@@ -190,10 +190,6 @@ namespace OAuthClient
 
 	static partial class StringHelper
 	{
-		/// <summary>Whether two names are equal whatever their case (two nulls are equal).</summary>
-		public static bool sN(string a, string b) { return string.Equals(a, b, StringComparison.OrdinalIgnoreCase); }
-		public static bool sx(string a, string b) { return string.Equals(a, b, StringComparison.OrdinalIgnoreCase); }
-
 		/// <summary>The message of an exception.</summary>
 		public static string ma(Exception e) { return e == null ? "" : e.Message; }
 

@@ -39,7 +39,7 @@ namespace OAuthClient
 				string prefix = pattern.Substring(0, pattern.Length - 1);
 				return Names().Where(n => n.StartsWith(prefix, StringComparison.OrdinalIgnoreCase)).ToArray();
 			}
-			return Names().Where(n => StringHelper.sN(n, pattern)).ToArray();
+			return Names().Where(n => StringHelper.EqualsIgnoreCase(n, pattern)).ToArray();
 		}
 
 		/// <summary>How many values a name holds.</summary>
@@ -71,7 +71,7 @@ namespace OAuthClient
 		/// <summary>A procedure parameter from its script row.</summary>
 		public static SpParameterInfo Q(string catalog, string schema, string procedure, string name, string direction, string dataType, string size, string defaultValue, string description, int ordinal, ProviderParameter extra)
 		{
-			bool output = !StringHelper.sN(direction, "IN");
+			bool output = !StringHelper.EqualsIgnoreCase(direction, "IN");
 			SpParameterInfo p = new SpParameterInfo(name, output)
 			{
 				DataType = Definitions.ParseType(dataType), CatalogName = catalog, SchemaName = schema, ProcedureName = procedure,

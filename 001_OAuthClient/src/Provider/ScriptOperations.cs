@@ -86,7 +86,7 @@ namespace OAuthClient
 		{
 			if (connection == null) throw new CacheException("ConnectionException", "The script " + script + " runs on a connection: none is set.");
 			string name = Path.GetFileNameWithoutExtension(script ?? "");
-			bool table = StringHelper.sN(Path.GetExtension(script ?? ""), ".rsd");
+			bool table = StringHelper.EqualsIgnoreCase(Path.GetExtension(script ?? ""), ".rsd");
 			if (table)
 			{
 				TableInfo t = Definitions.FindTable(name, Definitions.Location(connection));

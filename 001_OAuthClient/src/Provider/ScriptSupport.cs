@@ -49,8 +49,8 @@ namespace OAuthClient
 		{
 			string name = Path.GetFileNameWithoutExtension(fileName ?? "");
 			string extension = Path.GetExtension(fileName ?? "");
-			if (StringHelper.sN(extension, ".rsd")) return Definitions.FindTable(name, location) != null;
-			if (StringHelper.sN(extension, ".rsb")) return Definitions.FindProcedure(name) != null;
+			if (StringHelper.EqualsIgnoreCase(extension, ".rsd")) return Definitions.FindTable(name, location) != null;
+			if (StringHelper.EqualsIgnoreCase(extension, ".rsb")) return Definitions.FindProcedure(name) != null;
 			return false;
 		}
 	}
@@ -132,7 +132,7 @@ namespace OAuthClient
 			if (inputs != null && inputs.Get("@info") != null)
 			{
 				ResultRow info = new ResultRow();
-				TableInfo table = StringHelper.sN(Path.GetExtension(script), ".rsd") ? Definitions.FindTable(name, Definitions.Location(W)) : null;
+				TableInfo table = StringHelper.EqualsIgnoreCase(Path.GetExtension(script), ".rsd") ? Definitions.FindTable(name, Definitions.Location(W)) : null;
 				SpInfo proc = table == null ? Definitions.FindProcedure(name) : null;
 				if (table == null && proc == null) return rows;
 				info.Kl("info:name", table != null ? table.Name : proc.Name);
@@ -177,7 +177,7 @@ namespace OAuthClient
 			doc.Load(path);
 			b = new ElementList();
 			foreach (XmlElement e in doc.DocumentElement.ChildNodes.OfType<XmlElement>()) b.Add(new Element(e));
-			XmlElement info = doc.DocumentElement.ChildNodes.OfType<XmlElement>().FirstOrDefault(e => StringHelper.sN(e.LocalName, "info"));
+			XmlElement info = doc.DocumentElement.ChildNodes.OfType<XmlElement>().FirstOrDefault(e => StringHelper.EqualsIgnoreCase(e.LocalName, "info"));
 			E = new ScriptInfoReader(info);
 		}
 	}
@@ -264,8 +264,8 @@ namespace OAuthClient
 		/// <summary>The tag of an element name: a table's body (script) or a parameter setting (set).</summary>
 		public static ScriptTag For(string name)
 		{
-			if (StringHelper.sN(name, "script")) return new ScriptTableTag(name);
-			if (StringHelper.sN(name, "set")) return new ScriptParamTag(name);
+			if (StringHelper.EqualsIgnoreCase(name, "script")) return new ScriptTableTag(name);
+			if (StringHelper.EqualsIgnoreCase(name, "set")) return new ScriptParamTag(name);
 			return new ScriptTag { Name = name };
 		}
 	}

@@ -192,7 +192,6 @@ namespace OAuthClient
 		public static bool dr(string s) { return string.IsNullOrEmpty(s); }
 		public static string DefaultIfNull(string s, string fallback) { return s ?? fallback; }
 		public static string DefaultIfEmpty(string s, string fallback) { return string.IsNullOrEmpty(s) ? fallback : s; }
-		public static string sh(string s, string fallback) { return DefaultIfEmpty(s, fallback); }
 		public static bool EqualsIgnoreCase(string a, string b) { return string.Equals(a, b, StringComparison.OrdinalIgnoreCase); }
 		public static string Format(string format, string[] args) { return string.Format(CultureInfo.InvariantCulture, format, args); }
 		public static string Replace(string s, string from, string to) { return s.Replace(from, to); }

@@ -158,7 +158,7 @@ namespace OAuthClient
 		public void F(SqlParser parser, CacheDictionary<string, ColumnInfoList> cache)
 		{
 			Tables = cache ?? new CacheDictionary<string, ColumnInfoList>();
-			if (StringHelper.sN(Mode, "Disable")) return;
+			if (StringHelper.EqualsIgnoreCase(Mode, "Disable")) return;
 			foreach (SqlTable t in SqlUtilities.GetSourceTables(parser.GetStatement()))
 			{
 				string key = t.GetName().ToLower();

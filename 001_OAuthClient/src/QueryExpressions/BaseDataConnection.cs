@@ -257,7 +257,7 @@ namespace OAuthClient {
 										ParameterList<SchemaInfo> rs = new ParameterList<SchemaInfo>();
 										foreach (SchemaInfo schema in list) {
 											string cat = schema.GetCatalogName();
-											if (cat != null && StringHelper.sN(cat, realCat)) {
+											if (cat != null && StringHelper.EqualsIgnoreCase(cat, realCat)) {
 												rs.Add(schema);
 											}
 										}
@@ -436,10 +436,10 @@ namespace OAuthClient {
 
 								// keep the part that belongs to the requested table
 								if (list == null && tableName != null) {
-									if (StringHelper.sN(internalTableName, tableName)) {
+									if (StringHelper.EqualsIgnoreCase(internalTableName, tableName)) {
 										partTableName = current[0].GetTableName();
 										list = current;
-									} else if (StringHelper.sN(partTableName, tableName)) {
+									} else if (StringHelper.EqualsIgnoreCase(partTableName, tableName)) {
 										list = current;
 									}
 								}
@@ -857,9 +857,9 @@ namespace OAuthClient {
 			object result;
 			if (connectionStringProperties.ContainsKey(key)) {
 				result = connectionStringProperties.k(key);
-			} else if (StringHelper.sx("_userconnection", propertyName)) {
+			} else if (StringHelper.EqualsIgnoreCase("_userconnection", propertyName)) {
 				result = connectionId;
-			} else if (StringHelper.sx("_defaultlocation", propertyName)) {
+			} else if (StringHelper.EqualsIgnoreCase("_defaultlocation", propertyName)) {
 				string location = GetConnectionProperty("Location");
 				if (location == null || location.Length <= 0) {
 					try {
@@ -1610,10 +1610,10 @@ namespace OAuthClient {
 				// When a property is configured to stand for the catalog or schema, its value is
 				// also stored under "catalog" or "schema". That way GetCatalogName and
 				// GetSchemaName can find it either way.
-				if (!StringHelper.dr(specialProperty) && StringHelper.sN(propertyName, specialProperty)) {
+				if (!StringHelper.dr(specialProperty) && StringHelper.EqualsIgnoreCase(propertyName, specialProperty)) {
 					// the mapped catalog property is also stored as catalog
 					connectionStringProperties.P("catalog", propertyValue);
-				} else if (!StringHelper.dr(specialProperty2) && StringHelper.sN(propertyName, specialProperty2)) {
+				} else if (!StringHelper.dr(specialProperty2) && StringHelper.EqualsIgnoreCase(propertyName, specialProperty2)) {
 					// the mapped schema property is also stored as schema
 					connectionStringProperties.P("schema", propertyValue);
 				}
@@ -1831,7 +1831,7 @@ namespace OAuthClient {
 						ResultRow row = iter.Current;
 						string type = row.ch("info:type");
 						// Summary rows describe the script, not a property, so they are skipped.
-						if (!StringHelper.sN("SUMMARY", type)) {
+						if (!StringHelper.EqualsIgnoreCase("SUMMARY", type)) {
 							result.Add(row);
 						}
 					}
@@ -2154,7 +2154,7 @@ namespace OAuthClient {
 							string table = ConvertName(name);
 							if (tableList.ContainsName(table)) {
 								TableInfo existing = tableList.GetByName(table);
-								if (StringHelper.sN(existing.GetCatalogName(), catalog) && StringHelper.sN(existing.GetSchemaName(), schema)) {
+								if (StringHelper.EqualsIgnoreCase(existing.GetCatalogName(), catalog) && StringHelper.EqualsIgnoreCase(existing.GetSchemaName(), schema)) {
 									continue;
 								}
 							}
@@ -2246,7 +2246,7 @@ namespace OAuthClient {
 							string view = ConvertName(name);
 							if (viewList.ContainsName(view)) {
 								TableInfo existing = viewList.GetByName(view);
-								if (StringHelper.sN(existing.GetCatalogName(), catalog) && StringHelper.sN(existing.GetSchemaName(), schema)) {
+								if (StringHelper.EqualsIgnoreCase(existing.GetCatalogName(), catalog) && StringHelper.EqualsIgnoreCase(existing.GetSchemaName(), schema)) {
 									continue;
 								}
 							}
@@ -2368,7 +2368,7 @@ namespace OAuthClient {
 					if (multipleCatalogs) {
 						string catalogName2 = dbTable.GetCatalogName();
 						if (catalogName2 != null) {
-							if (!StringHelper.sN(catalogName2, catalogName)) {
+							if (!StringHelper.EqualsIgnoreCase(catalogName2, catalogName)) {
 								continue;
 							}
 						}
@@ -2378,7 +2378,7 @@ namespace OAuthClient {
 					if (multipleSchemas) {
 						string schemaName2 = dbTable.GetSchemaName();
 						if (schemaName2 != null) {
-							if (!StringHelper.sN(schemaName2, schemaName)) {
+							if (!StringHelper.EqualsIgnoreCase(schemaName2, schemaName)) {
 								continue;
 							}
 						}
@@ -2406,7 +2406,7 @@ namespace OAuthClient {
 					if (multipleCatalogs) {
 						string catalogName2 = dbSp.GetCatalogName();
 						if (catalogName2 != null) {
-							if (!StringHelper.sN(catalogName2, catalogName)) {
+							if (!StringHelper.EqualsIgnoreCase(catalogName2, catalogName)) {
 								continue;
 							}
 						}
@@ -2416,7 +2416,7 @@ namespace OAuthClient {
 					if (multipleSchemas) {
 						string schemaName2 = dbSp.GetSchemaName();
 						if (schemaName2 != null) {
-							if (!StringHelper.sN(schemaName2, schemaName)) {
+							if (!StringHelper.EqualsIgnoreCase(schemaName2, schemaName)) {
 								continue;
 							}
 						}
