@@ -12,7 +12,7 @@ namespace OAuthClient
 			string operationName = "";
 
 			// CompanyID is checked before the query is touched.
-			bool missingCompanyId = StringHelper.dr(Record.ch("companyid"));
+			bool missingCompanyId = StringHelper.dr(Record.GetValue("companyid"));
 			if (missingCompanyId)
 			{
 				throw SettingsLookup.CreateService("500", "The CompanyID must be specified in order to communicate with QuickBooks Online.", new object[0]);
@@ -33,7 +33,7 @@ namespace OAuthClient
 				queryBuilder.Translate(parser, Record, context);
 
 				string includeColumns = this.BuildIncludeColumns(context, this, "*", tableName);
-				Record.Kl("includecolumns", includeColumns);
+				Record.SetValue("includecolumns", includeColumns);
 			}
 			else if (ObjectType.Equals("IPPLineItem"))
 			{
@@ -43,7 +43,7 @@ namespace OAuthClient
 				queryBuilder.Translate(parser, Record, context);
 
 				string includeColumns = this.BuildIncludeColumns(context, this, "*", tableName);
-				Record.Kl("includecolumns", includeColumns);
+				Record.SetValue("includecolumns", includeColumns);
 
 				// With no parent id (for "Invoice" the input "Invoiceid"), a new object is added.
 				// Otherwise that id becomes the record id and the call becomes an update with
@@ -54,8 +54,8 @@ namespace OAuthClient
 				}
 				else
 				{
-					Record.Kl("id", context.nS(EntityName + "id"));
-					Record.Kl("billid", "");
+					Record.SetValue("id", context.nS(EntityName + "id"));
+					Record.SetValue("billid", "");
 					operationName = "qbippUpdateObject";
 				}
 			}
@@ -77,7 +77,7 @@ namespace OAuthClient
 				{
 					ResultRow row = this.Rows.s(p);
 
-					if (!StringHelper.dr(row.ch(LineKey)))
+					if (!StringHelper.dr(row.GetValue(LineKey)))
 					{
 						if (p > 0)
 						{

@@ -366,11 +366,11 @@ namespace OAuthClient {
 					if (i < info.Length) {
 						ResultRow result_info = info[i];
 						if (result_info != null) {
-							if (StringHelper.Q(result_info.ch("Success"), false)) {
+							if (StringHelper.Q(result_info.GetValue("Success"), false)) {
 								success = 1;
 							}
-							string error_message = result_info.ch("ErrorMessage");
-							string error_status_code = result_info.ch("ErrorStatusCode");
+							string error_message = result_info.GetValue("ErrorMessage");
+							string error_status_code = result_info.GetValue("ErrorStatusCode");
 							// A row with an error message but no status code gets "BatchException"
 							// as its code.
 							error_status_code = StringHelper.dr(error_status_code) ? "BatchException" : error_status_code;

@@ -81,7 +81,7 @@ namespace OAuthClient {
                                 text = dateValue.d("yyyy-MM-dd HH:mm:ss", true);
                             }
                         }
-                        row.Kl(name, text);
+                        row.SetValue(name, text);
                     }
                     rows.Add(row);
                 }

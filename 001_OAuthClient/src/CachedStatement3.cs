@@ -116,7 +116,7 @@ namespace OAuthClient
                         {
                             ParameterList<ResultRow> rows = new ParameterList<ResultRow>();
                             ResultRow row = RowFactory.j();
-                            row.Kl("X", "X");
+                            row.SetValue("X", "X");
                             rows.Add(row);
                             SqlParser b = this.BuildStatement("Disable");
                             m = new PagingResultSet(new QueryResultSet(rows, b.GetStatement(), this.context, this), b.GetStatement(), this.context);

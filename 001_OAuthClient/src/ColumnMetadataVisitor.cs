@@ -25,7 +25,7 @@ namespace OAuthClient
 					{
 						break;
 					}
-					name = schemaRows.Kt(index).ch("TableName");
+					name = schemaRows.Kt(index).GetValue("TableName");
 				}
 				if (StringHelper.dr(name))
 				{
@@ -40,7 +40,7 @@ namespace OAuthClient
 					EvdeFen.Sql.ColumnInfo column = loaded[index];
 					// BaseColumnName is read from the schema row at the same index, so the loaded
 					// columns must match the schema rows one to one.
-					string baseColumnName = schemaRows.Kt(index).ch("BaseColumnName");
+					string baseColumnName = schemaRows.Kt(index).GetValue("BaseColumnName");
 					if (baseColumnName == null)
 					{
 						baseColumnName = column.GetColumnName();

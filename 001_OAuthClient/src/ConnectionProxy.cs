@@ -166,24 +166,24 @@ namespace OAuthClient
 
                 foreach (ResultRow item in zc)
                 {
-                    string catalogName = item.ch("BaseCatalogName");
+                    string catalogName = item.GetValue("BaseCatalogName");
                     // A script without its own catalog or schema takes those of the schema being
                     // walked.
                     if (StringHelper.dr(catalogName))
                     {
                         catalogName = catalog;
                     }
-                    string schemaName = item.ch("BaseSchemaName");
+                    string schemaName = item.GetValue("BaseSchemaName");
                     if (StringHelper.dr(schemaName))
                     {
                         schemaName = sc;
                     }
 
-                    string procedureName = item.ch("TableName");
-                    string description = item.ch("Description");
+                    string procedureName = item.GetValue("TableName");
+                    string description = item.GetValue("Description");
                     
                     ProviderParameter config = new ProviderParameter();
-                    config.H("Properties", item.ch("Properties"));
+                    config.H("Properties", item.GetValue("Properties"));
 
                     // A null filter or a null name counts as a match. The catalog argument is
                     // compared with the catalog name and the procedure argument with the schema
@@ -218,7 +218,7 @@ namespace OAuthClient
             ParameterList<string> procedureNames = new ParameterList<string>();
             foreach (ResultRow item in zc)
             {
-                string tableName = item.ch("TableName");
+                string tableName = item.GetValue("TableName");
                 if (!StringHelper.dr(tableName))
                 {
                     // Procedure names are compared in upper case, so a request for "getitems"
@@ -254,16 +254,16 @@ namespace OAuthClient
             { 
                 // A row of type "summary" carries the procedure title rather than a parameter; its
                 // title replaces the name used for every parameter after it.
-                String type = item.ch("info:type");
+                String type = item.GetValue("info:type");
                 if (type != null && StringHelper2.v(type, "summary"))
                 {
-                    procedureName = item.ch("info:title");
+                    procedureName = item.GetValue("info:title");
                 }
                 else
                 {
-                    String pname = item.ch("info:name");
-                    String dname = item.ch("info:datatype");
-                    String desc = item.ch("info:description");
+                    String pname = item.GetValue("info:name");
+                    String dname = item.GetValue("info:datatype");
+                    String desc = item.GetValue("info:description");
                     // A parameter named "*" is skipped and gets no ordinal, so the ordinals of the
                     // parameters that follow stay contiguous.
                     if (pname.Equals("*"))
@@ -277,7 +277,7 @@ namespace OAuthClient
                         pname = StringHelper2.a(pname, 0, pname.Length - 1);
                     }
 
-                    string datasize = item.ch("info:columnsize");
+                    string datasize = item.GetValue("info:columnsize");
                     if (datasize == null || datasize.Length <= 0)
                     {
                         // When a script gives no column size, the parameter is reported with size
@@ -292,7 +292,7 @@ namespace OAuthClient
                     string[] array = item.cx("other:*");
                     foreach (string text in array)
                     {
-                        config.H(text, item.ch(text));
+                        config.H(text, item.GetValue(text));
                     }
 
                     lst1.Add(ColumnInfoFactory.Q(this.W.GetCatalogName(), this.W.GetSchemaName(), procedureName, pname, direction,
@@ -363,7 +363,7 @@ namespace OAuthClient
                             // A script that declares methods is run through the parameter builder;
                             // one without methods only feeds its "set:" values into the query
                             // settings and leaves execution to the underlying connection.
-                            useConfig = !StringHelper.dr(ci.ch("rsb:methods"));
+                            useConfig = !StringHelper.dr(ci.GetValue("rsb:methods"));
                         }
                         if (!useConfig)
                         {
@@ -384,7 +384,7 @@ namespace OAuthClient
                                 // values is stored as a string array in their order.
                                 if (ci.ci(dw) <= 1)
                                 {
-                                    eg = ci.ch(dw);
+                                    eg = ci.GetValue(dw);
                                 }
                                 else
                                 {
@@ -465,7 +465,7 @@ namespace OAuthClient
                     {
                         // The methods are read from the first info row of the table's .rsd script.
                         ResultRow db = this.y(fn, true).Kt(0);
-                        methods = db.ch("info:methods");
+                        methods = db.GetValue("info:methods");
                     }
                 }
                 catch (Exception)
@@ -495,7 +495,7 @@ namespace OAuthClient
                 ResultRow en = cu.Kt(g); bool pseudoColumn = false;
                 // info:type must be present, since it is upper-cased without a null check. Rows of
                 // other types are dropped silently.
-                String eo = en.ch("info:type").ToUpper();
+                String eo = en.GetValue("info:type").ToUpper();
                 if (eo.Equals("SUMMARY"))
                 {
                     continue;
@@ -507,7 +507,7 @@ namespace OAuthClient
                         // Input rows are reported as columns but marked as pseudo-columns.
                         pseudoColumn = true;
                     }
-                    string name = en.ch("info:name");
+                    string name = en.GetValue("info:name");
                     // The "rows@next" entry is left out of the column list.
                     if (StringHelper2.v(name, "rows@next"))
                     {
@@ -520,34 +520,34 @@ namespace OAuthClient
                         // "true".
                         islist = "true";
                     }
-                    string datatype = en.ch("info:datatype");
+                    string datatype = en.GetValue("info:datatype");
                     if (datatype == null || datatype.Equals(""))
                     {
                         datatype = "string";
                     }
                     datatype = this.a(datatype);
 
-                    bool isKeyColumn = StringHelper.Q(en.ch("info:iskey"), false);
-                    bool isReadOnly = StringHelper.Q(en.ch("info:isreadonly"), false);
+                    bool isKeyColumn = StringHelper.Q(en.GetValue("info:iskey"), false);
+                    bool isReadOnly = StringHelper.Q(en.GetValue("info:isreadonly"), false);
                     
-                    String isNullable = en.ch("info:isnullable");
-                    String description = en.ch("info:description");
+                    String isNullable = en.GetValue("info:isnullable");
+                    String description = en.GetValue("info:description");
                     if (description == null || description.Length <= 0)
                     {
                         // With no description, the column name is used as its description.
                         description = name;
                     }
-                    String stc_name1 = en.ch("info:properties");
-                    string colsize = en.ch("info:columnsize");
+                    String stc_name1 = en.GetValue("info:properties");
+                    string colsize = en.GetValue("info:columnsize");
                     colsize = this.P(colsize, datatype);
-                    string scale = en.ch("info:scale");
+                    string scale = en.GetValue("info:scale");
                     // The column size is worked out from the data type first, and the scale is
                     // then derived from that size.
                     scale = IDataAccessor.H(colsize, scale, datatype);
  
                     if (normalize)
                     {
-                        String stc_name = en.ch("info:normalized");
+                        String stc_name = en.GetValue("info:normalized");
                         // Under schema normalization, a column is dropped only when
                         // info:normalized is set and is not true.
                         if (!(StringHelper.dr(stc_name) || StringHelper.Q(stc_name, true)))
@@ -570,17 +570,17 @@ namespace OAuthClient
                     {
                         config.H("IsPseudoColumn", "true");
                     }
-                    String stc_name2 = en.ch("info:other");
+                    String stc_name2 = en.GetValue("info:other");
                     if (stc_name2 != null)
                     {
                         config.H("other", stc_name2);
                     }
-                    stc_name2 = en.ch("info:alias");
+                    stc_name2 = en.GetValue("info:alias");
                     if (stc_name2 != null)
                     {
                         config.H("alias", stc_name2);
                     }
-                    stc_name2 = en.ch("info:required");
+                    stc_name2 = en.GetValue("info:required");
                     if (stc_name2 != null)
                     {
                         config.H("required", stc_name2);
@@ -608,17 +608,17 @@ namespace OAuthClient
                         }
                         else
                         {
-                            val = en.ch(text);
+                            val = en.GetValue(text);
                         }
                         config.H(text, val);
                     }
                     string[] cy = en.cx("other:*");
                     foreach (string xa in cy)
                     {
-                        config.H(xa, en.ch(xa));
+                        config.H(xa, en.GetValue(xa));
                     }
 
-                    String references = en.ch("info:references");
+                    String references = en.GetValue("info:references");
                     EvdeFen.Sql.ColumnInfo item = ColumnInfoFactory.w(this.W.GetCatalogName(), this.W.GetSchemaName(), 
                         catalog, name, colsize, sp++, datatype, isKeyColumn, isReadOnly, isNullable, description, stc_name1, scale
                         , false, null, false, false, references, config);
@@ -647,9 +647,9 @@ namespace OAuthClient
             ScriptMetadata paso = webClient.E.X();
             if (paso != null)
             {
-                configuration.Kl("rsb:methods", paso.bbz);
-                configuration.Kl("rsb:properties", paso.E);
-                configuration.Kl("rsb:description", paso.V);
+                configuration.SetValue("rsb:methods", paso.bbz);
+                configuration.SetValue("rsb:properties", paso.E);
+                configuration.SetValue("rsb:description", paso.V);
                 if (paso.g != null && paso.g.W() > 0)
                 {
                     KeyIterator ate;
@@ -657,7 +657,7 @@ namespace OAuthClient
                         ate.cR();)
                     {
                         string opts = (String)ate.cV();
-                        configuration.Kl("other:" + opts, (String)paso.g.d(opts));
+                        configuration.SetValue("other:" + opts, (String)paso.g.d(opts));
                     }
                 }
             }
@@ -693,7 +693,7 @@ namespace OAuthClient
                                 // empty, to be recorded.
                                 if (!StringHelper.dr(attr) && val != null)
                                 {
-                                    configuration.Kl("set:" + attr, val);
+                                    configuration.SetValue("set:" + attr, val);
                                 }
                             }
                         }
@@ -730,22 +730,22 @@ namespace OAuthClient
                     if ((fn.EndsWith(".rsb") || fn.EndsWith(".rsd")) && !fn.StartsWith("sys_"))
                     {
                         ResultRow configuration = RowFactory.j();
-                        configuration.Kl("rsb:fullpath", fi.FullName);
-                        configuration.Kl("rsb:filename", fi.Name);
+                        configuration.SetValue("rsb:fullpath", fi.FullName);
+                        configuration.SetValue("rsb:filename", fi.Name);
 
                         configurations.Add(configuration);
                     }
                 }
                 foreach (ResultRow item in configurations)
                 {
-                    String k= item.ch("rsb:fullpath");
+                    String k= item.GetValue("rsb:fullpath");
                     QueryRequest webClient = this.LoadScript(k);
                     ScriptMetadata paso = webClient.E.X();
                     if (paso != null)
                     {
-                        item.Kl("rsb:methods", paso.bbz);
-                        item.Kl("rsb:properties", paso.E);
-                        item.Kl("rsb:description", paso.V);
+                        item.SetValue("rsb:methods", paso.bbz);
+                        item.SetValue("rsb:properties", paso.E);
+                        item.SetValue("rsb:description", paso.V);
                         if (paso.g != null && paso.g.W() > 0)
                         {
                             KeyIterator ate;
@@ -753,7 +753,7 @@ namespace OAuthClient
                                 ate.cR();)
                             {
                                 string opts = (String)ate.cV();
-                                item.Kl("other:" + opts, (String)paso.g.d(opts));
+                                item.SetValue("other:" + opts, (String)paso.g.d(opts));
                             }
                         }
                     }
@@ -787,18 +787,18 @@ namespace OAuthClient
 
                     foreach (ResultRow m in cu)
                     {
-                        String f1 = m.ch("BaseCatalogName");
+                        String f1 = m.GetValue("BaseCatalogName");
                         if (StringHelper.dr(f1))
                         {
                             f1 = f;
                         }
-                        String f2 = m.ch("BaseSchemaName");
+                        String f2 = m.GetValue("BaseSchemaName");
                         if (StringHelper.dr(f2))
                         {
                             f2 = e;
                         }
                         
-                        String n = m.ch("TableName");
+                        String n = m.GetValue("TableName");
 
                         EvdeFen.Sql.TableInfo item = new EvdeFen.Sql.TableInfo(f1, f2, n, null, null, null,false, null);
 
@@ -816,29 +816,29 @@ namespace OAuthClient
 
                 foreach (ResultRow m in t)
                 {
-                    String f1 = m.ch("BaseCatalogName");
+                    String f1 = m.GetValue("BaseCatalogName");
                     if (StringHelper.dr(f1))
                     {
                         f1 = f;
                     }
-                    String f2 = m.ch("BaseSchemaName");
+                    String f2 = m.GetValue("BaseSchemaName");
                     if (StringHelper.dr(f2))
                     {
                         f2 = e;
                     }
 
-                    String n = m.ch("TableName");
-                    String ty = m.ch("Properties");
-                    String desc = m.ch("Description");
+                    String n = m.GetValue("TableName");
+                    String ty = m.GetValue("Properties");
+                    String desc = m.GetValue("Description");
                     
                     String[] names = m.cx("other:*");
                     ProviderParameter config = new ProviderParameter();
                     foreach (string text in names)
                     {
-                        config.H(text, m.ch(text));
+                        config.H(text, m.GetValue(text));
                     }
 
-                    bool hz = StringHelper.Q(m.ch("IsHidden"), false);
+                    bool hz = StringHelper.Q(m.GetValue("IsHidden"), false);
 
                     // A null filter or a null name counts as a match; the name is compared without
                     // regard to case.
@@ -1084,7 +1084,7 @@ namespace OAuthClient
                     throw CacheErrors.Q("ConnectionException", "Unable to get the info item.", new Object[0]);
                 }
 
-                string fileName = np.ch("info:name");
+                string fileName = np.GetValue("info:name");
                 fileName = fileName.Replace(" ", "");
                 if (mr.EndsWith(".RSD"))
                 {
@@ -1095,7 +1095,7 @@ namespace OAuthClient
                     fileName += ".RSB";
                 }
 
-                np.Kl("embeddedname", fileName);
+                np.SetValue("embeddedname", fileName);
 
                 lmn.Add(np);
                 if (usingProcedureName)
@@ -1135,7 +1135,7 @@ namespace OAuthClient
             for (int n = 0; n < lmn.N(); n++)
             {
                 ResultRow p = lmn.Kt(n);
-                String mu = this.GetBaseName(p.ch("rsb:filename"));
+                String mu = this.GetBaseName(p.GetValue("rsb:filename"));
                 if (usingProcedureName && !mu.ToLower().Equals(procedure.ToLower()))
                 {
                     continue;
@@ -1144,23 +1144,23 @@ namespace OAuthClient
                 {
                     mu = mu.ToUpper();
                 }
-                bool rsdFileOnly = ConnectionProxy.IsRsdFile(p.ch("rsb:filename"));
+                bool rsdFileOnly = ConnectionProxy.IsRsdFile(p.GetValue("rsb:filename"));
                 String methods;
                 if (tableOnly && rsdFileOnly)
                 {
-                    methods = p.ch("rsb:methods");
+                    methods = p.GetValue("rsb:methods");
                     CacheObjectKind oc = ConnectionProxy.ParseMethods(methods);
                     if (whichType == oc)
                     {
                         cf.Add(mu.ToUpper());
                         ResultRow item = RowFactory.j();
-                        item.Kl("TableName", mu);
-                        item.Kl("Properties", p.ch("rsb:properties"));
-                        item.Kl("Description", p.ch("rsb:description"));
+                        item.SetValue("TableName", mu);
+                        item.SetValue("Properties", p.GetValue("rsb:properties"));
+                        item.SetValue("Description", p.GetValue("rsb:description"));
                         String [] names = p.cx("other:*");
                         foreach (String st in names)
                         {
-                            item.Kl(st, p.ch(st));
+                            item.SetValue(st, p.GetValue(st));
                         }
                         
                         lst.Add(item);
@@ -1170,13 +1170,13 @@ namespace OAuthClient
                 {
                     ResultRow item = RowFactory.j();
                     cf.Add(mu.ToUpper());
-                    item.Kl("TableName", mu);
-                    item.Kl("Properties", p.ch("rsb:properties"));
-                    item.Kl("Description", p.ch("rsb:description"));
+                    item.SetValue("TableName", mu);
+                    item.SetValue("Properties", p.GetValue("rsb:properties"));
+                    item.SetValue("Description", p.GetValue("rsb:description"));
                     String[] names = p.cx("other:*");
                     foreach (String st in names)
                     {
-                        item.Kl(st, p.ch(st));
+                        item.SetValue(st, p.GetValue(st));
                     }
                     lst.Add(item);
                 }
@@ -1195,7 +1195,7 @@ namespace OAuthClient
                 ParameterList<ResultRow> eN = this.GetEmbeddedScripts(procedure);
                 for (int n = 0; n < eN.N(); n++)
                 {
-                    ConfigStr = eN.Kt(n).ch("embeddedname");
+                    ConfigStr = eN.Kt(n).GetValue("embeddedname");
                     String tableName = this.GetBaseName(ConfigStr);
                     if (tableName != null && this.W.er())
                     {
@@ -1213,13 +1213,13 @@ namespace OAuthClient
                     if (tableOnly && ConfigStr.EndsWith(".RSD"))
                     {
                         ResultRow item = RowFactory.j();
-                        String re = eN.Kt(n).ch("info:methods");
+                        String re = eN.Kt(n).GetValue("info:methods");
                         CacheObjectKind cy = ConnectionProxy.ParseMethods(re);
                         if (whichType == cy)
                         {
                             cf.Add(this.GetBaseName(ConfigStr).ToUpper());
-                            item.Kl("TableName", tableName);
-                            item.Kl("Properties", eN.Kt(n).ch("info:properties"));
+                            item.SetValue("TableName", tableName);
+                            item.SetValue("Properties", eN.Kt(n).GetValue("info:properties"));
                             lst.Add(item);
                         }
                     }
@@ -1227,8 +1227,8 @@ namespace OAuthClient
                     {
                         ResultRow item = RowFactory.j();
                         cf.Add(this.GetBaseName(ConfigStr).ToUpper());
-                        item.Kl("TableName", tableName);
-                        item.Kl("Properties", eN.Kt(n).ch("info:properties"));
+                        item.SetValue("TableName", tableName);
+                        item.SetValue("Properties", eN.Kt(n).GetValue("info:properties"));
                         lst.Add(item);
                     }
                 }

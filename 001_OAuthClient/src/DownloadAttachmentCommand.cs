@@ -62,8 +62,8 @@ namespace OAuthClient
 		public void ReadAttachmentInfo(IRequestContext context)
 		{
 			ResultRow row = context.nq();
-			fileName = row.ch("FileName");
-			downloadUri = row.ch("TempDownloadUri");
+			fileName = row.GetValue("FileName");
+			downloadUri = row.GetValue("TempDownloadUri");
 		}
 		public void HandleResponse(ParameterList<ResultRow> rows)
 		{

@@ -76,18 +76,18 @@ namespace OAuthClient
 				throw new CacheException("", StringHelper.ma(e4));
 			}
 			ConnectionHelpers.ApplyConnectionProperties(b, c);
-			b.Kl("usehttpkeepalive", "false");
+			b.SetValue("usehttpkeepalive", "false");
 			// This is sent on every connection, whatever the user set.
-			b.Kl("SSLEnabledProtocols", "0xFC0");
+			b.SetValue("SSLEnabledProtocols", "0xFC0");
 			bool flag5 = !StringHelper.dr(c.GetConnectionProperty("oauthclientid"));
 			if (flag5)
 			{
-				b.Kl("oauth_client_id", c.GetConnectionProperty("oauthclientid"));
+				b.SetValue("oauth_client_id", c.GetConnectionProperty("oauthclientid"));
 			}
 			bool flag6 = !StringHelper.dr(c.GetConnectionProperty("oauthclientsecret"));
 			if (flag6)
 			{
-				b.Kl("oauth_client_secret", c.GetConnectionProperty("oauthclientsecret"));
+				b.SetValue("oauth_client_secret", c.GetConnectionProperty("oauthclientsecret"));
 			}
 			// The built-in app credentials are used when the user gave neither a client id nor a
 			// secret, or gave an id equal to the built-in one. Either way a user-supplied secret
@@ -95,36 +95,36 @@ namespace OAuthClient
 			bool flag7 = (StringHelper.dr(c.GetConnectionProperty("oauthclientid")) && StringHelper.dr(c.GetConnectionProperty("oauthclientsecret"))) || str4.Equals(c.GetConnectionProperty("oauthclientid"));
 			if (flag7)
 			{
-				b.Kl("oauth_client_id", str4);
-				b.Kl("oauth_client_secret", text2);
-				b.Kl("IsEvdeFenOAuth", "true");
+				b.SetValue("oauth_client_id", str4);
+				b.SetValue("oauth_client_secret", text2);
+				b.SetValue("IsEvdeFenOAuth", "true");
 				flag = true;
 			}
 			// This must come after the credential choice above, because that choice can change the
 			// flag.
-			b.Kl("UseOAuth1", string.Concat(flag));
+			b.SetValue("UseOAuth1", string.Concat(flag));
 			bool flag8 = !StringHelper.dr(c.GetConnectionProperty("OAuthLaunchBrowserCmd"));
 			if (flag8)
 			{
-				b.Kl("launch_browser_cmd", c.GetConnectionProperty("OAuthLaunchBrowserCmd"));
+				b.SetValue("launch_browser_cmd", c.GetConnectionProperty("OAuthLaunchBrowserCmd"));
 			}
 			bool flag9 = !StringHelper.dr(c.GetConnectionProperty("callbackurl"));
 			if (flag9)
 			{
-				b.Kl("callbackurl", c.GetConnectionProperty("callbackurl"));
+				b.SetValue("callbackurl", c.GetConnectionProperty("callbackurl"));
 			}
 			bool flag10 = !StringHelper.dr(c.GetConnectionProperty("scope"));
 			if (flag10)
 			{
-				b.Kl("scope", c.GetConnectionProperty("scope"));
+				b.SetValue("scope", c.GetConnectionProperty("scope"));
 			}
 			string text3 = GetCompanyId(c).Trim();
 			bool flag11 = !StringHelper.dr(text3);
 			if (flag11)
 			{
 				// The same id is written under both names.
-				b.Kl("companyid", text3);
-				b.Kl("realmid", text3);
+				b.SetValue("companyid", text3);
+				b.SetValue("realmid", text3);
 			}
 			// This is the page size used when the PageSize property is not given.
 			string text4 = "500";
@@ -133,37 +133,37 @@ namespace OAuthClient
 			{
 				text4 = c.GetConnectionProperty("PageSize");
 			}
-			b.Kl("chuncksize", text4);
+			b.SetValue("chuncksize", text4);
 			bool flag13 = !StringHelper.dr(c.GetConnectionProperty("RecordToFile"));
 			if (flag13)
 			{
-				b.Kl("recordtofile", c.GetConnectionProperty("RecordToFile"));
+				b.SetValue("recordtofile", c.GetConnectionProperty("RecordToFile"));
 			}
 			bool flag14 = !StringHelper.dr(c.GetConnectionProperty(HideLineTotalsKey));
 			if (flag14)
 			{
-				b.Kl("hidelinetotals", c.GetConnectionProperty(HideLineTotalsKey));
+				b.SetValue("hidelinetotals", c.GetConnectionProperty(HideLineTotalsKey));
 			}
 			// Always written, with "false" when sandbox is off or unset.
 			bool flag15 = flag2;
 			if (flag15)
 			{
-				b.Kl("usesandbox", "true");
+				b.SetValue("usesandbox", "true");
 			}
 			else
 			{
-				b.Kl("usesandbox", "false");
+				b.SetValue("usesandbox", "false");
 			}
 			bool flag16 = !StringHelper.dr(c.GetConnectionProperty(AuthUrlKey));
 			if (flag16)
 			{
-				b.Kl("auth_url", c.GetConnectionProperty(AuthUrlKey));
+				b.SetValue("auth_url", c.GetConnectionProperty(AuthUrlKey));
 			}
 			else
 			{
 				// The default address follows the flag, so it may have been forced to the 1.0
 				// address by the built-in credential choice.
-				b.Kl("auth_url", flag ? "https://appcenter.intuit.com/Connect/Begin" : "https://appcenter.intuit.com/connect/oauth2");
+				b.SetValue("auth_url", flag ? "https://appcenter.intuit.com/Connect/Begin" : "https://appcenter.intuit.com/connect/oauth2");
 			}
 			bool flag17 = flag;
 			if (flag17)
@@ -175,11 +175,11 @@ namespace OAuthClient
 				bool flag18 = !StringHelper.dr(text6) && !StringHelper.dr(text5);
 				if (flag18)
 				{
-					b.Kl("secret_key", text5);
+					b.SetValue("secret_key", text5);
 					// Writing the tokens back to the "_persist_" keys lets the getters fall back
 					// to them on a later call when the connection string leaves them out.
 					c.SetConnectionProperty("_persist_oauthaccesstokensecret", text5);
-					b.Kl("token", text6);
+					b.SetValue("token", text6);
 					c.SetConnectionProperty("_persist_oauthaccesstoken", text6);
 				}
 			}
@@ -189,7 +189,7 @@ namespace OAuthClient
 				bool flag19 = !StringHelper.dr(text6);
 				if (flag19)
 				{
-					b.Kl("token", text6);
+					b.SetValue("token", text6);
 					c.SetConnectionProperty("_persist_oauthaccesstoken", text6);
 				}
 			}
@@ -197,47 +197,47 @@ namespace OAuthClient
 			bool flag20 = !StringHelper.dr(text7);
 			if (flag20)
 			{
-				b.Kl("OAuthRefreshToken", text7);
+				b.SetValue("OAuthRefreshToken", text7);
 				c.SetConnectionProperty("_persist_oauthrefreshtoken", text7);
 			}
 			bool flag21 = !StringHelper.dr(c.GetConnectionProperty("UseManagedSecurityAPI"));
 			if (flag21)
 			{
-				b.Kl("usemanagedsecurityapi", c.GetConnectionProperty("UseManagedSecurityAPI"));
+				b.SetValue("usemanagedsecurityapi", c.GetConnectionProperty("UseManagedSecurityAPI"));
 			}
 			bool flag22 = !StringHelper.dr(c.GetConnectionProperty("authscheme"));
 			if (flag22)
 			{
-				b.Kl("authscheme", c.GetConnectionProperty("authscheme"));
+				b.SetValue("authscheme", c.GetConnectionProperty("authscheme"));
 			}
 			bool flag23 = !StringHelper.dr(c.GetConnectionProperty("user"));
 			if (flag23)
 			{
-				b.Kl("user", c.GetConnectionProperty("user"));
+				b.SetValue("user", c.GetConnectionProperty("user"));
 			}
 			bool flag24 = !StringHelper.dr(c.GetConnectionProperty("password"));
 			if (flag24)
 			{
-				b.Kl("password", c.GetConnectionProperty("password"));
+				b.SetValue("password", c.GetConnectionProperty("password"));
 			}
 			bool flag25 = !StringHelper.dr(c.GetConnectionProperty(BaseUrlKey));
 			if (flag25)
 			{
-				b.Kl("baseurl", c.GetConnectionProperty(BaseUrlKey));
+				b.SetValue("baseurl", c.GetConnectionProperty(BaseUrlKey));
 			}
 			// An explicit value is passed through as given. Without one, "false" is written only
 			// when a base URL was given; otherwise the key is not set at all.
 			bool flag26 = !StringHelper.dr(c.GetConnectionProperty(UseOAuthKey));
 			if (flag26)
 			{
-				b.Kl("useoauth", c.GetConnectionProperty(UseOAuthKey));
+				b.SetValue("useoauth", c.GetConnectionProperty(UseOAuthKey));
 			}
 			else
 			{
 				bool flag27 = !StringHelper.dr(c.GetConnectionProperty(BaseUrlKey));
 				if (flag27)
 				{
-					b.Kl("useoauth", "false");
+					b.SetValue("useoauth", "false");
 				}
 			}
 		}

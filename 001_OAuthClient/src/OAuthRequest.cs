@@ -54,7 +54,7 @@ namespace OAuthClient
     {
       if (m_log != null)
       {
-        m_log.Kl(name, value);
+        m_log.SetValue(name, value);
       }
     }
 
@@ -304,7 +304,7 @@ namespace OAuthClient
       {
         if (m_log != null)
         {
-          m_log.Kl("logfile", logFile);
+          m_log.SetValue("logfile", logFile);
         }
       }
       catch (Exception )
@@ -318,7 +318,7 @@ namespace OAuthClient
       {
         if (m_log != null)
         {
-          m_log.Kl("verbosity", verbosity);
+          m_log.SetValue("verbosity", verbosity);
         }
       }
       catch (Exception )
@@ -332,7 +332,7 @@ namespace OAuthClient
       {
         if (m_log != null)
         {
-          m_log.Kl("hiderequestfromlogfile", hide ? "true" : "false");
+          m_log.SetValue("hiderequestfromlogfile", hide ? "true" : "false");
         }
       }
       catch (Exception )

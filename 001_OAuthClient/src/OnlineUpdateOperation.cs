@@ -33,7 +33,7 @@ namespace OAuthClient {
 
 			// This is checked before the query is parsed, so a missing company id fails even if
 			// the request is otherwise valid.
-			if ( ! ( StringHelper.dr(boe.ch("companyid"))))
+			if ( ! ( StringHelper.dr(boe.GetValue("companyid"))))
 			{
 				throw SettingsLookup.CreateService("500","The CompanyID must be specified in order to communicate with QuickBooks Online.", new object[0]);
 			}
@@ -55,14 +55,14 @@ namespace OAuthClient {
 					V_3 = bod.nS(s + "id") + "|" + bod.nS(W);
 				}
 
-				boe.Kl("id",V_3);
+				boe.SetValue("id",V_3);
 				V_4 = new QueryBuilder();
 				V_4.SetMetadata(OperationBase.P(P_0,V_1));
 				V_4.SetCountryCode(g.GetConnectionProperty(OAuthConnectionBuilder.CountryCodeKey));
 				V_4.Translate(V_0,boe,P_0);
 
 				V_5 = this.y(P_0,this,"*",V_1);
-				boe.Kl("includecolumns",V_5);
+				boe.SetValue("includecolumns",V_5);
 			}
 
 			// V_2 is still empty here only if the object type was not one of the three accepted
@@ -93,9 +93,9 @@ namespace OAuthClient {
 				{
 					V_8 = ( ResultRow ) this.resultRows.s(V_7);
 
-					if ( ! ( StringHelper.dr(V_8.ch(bof))))
+					if ( ! ( StringHelper.dr(V_8.GetValue(bof))))
 					{
-						if ( ! ( V_6.Equals(V_8.ch(bof))))
+						if ( ! ( V_6.Equals(V_8.GetValue(bof))))
 						{
 							// Row 0 is never removed on this path, so if nothing matches, the
 							// first returned row remains.

@@ -54,7 +54,7 @@ namespace OAuthClient
 				}
 				// Stored on Record so later steps see the same name, including the "LineId"
 				// default.
-				Record.Kl("collectionidname", CollectionIdName);
+				Record.SetValue("collectionidname", CollectionIdName);
 
 				if (StringHelper.dr(LineKey) && ObjectType.Equals("LineItem"))
 				{
@@ -236,7 +236,7 @@ namespace OAuthClient
 				target.o(source.X());
 			}
 
-			ConnectionHelpers.SetAllProperties(countAliases, row.ch("qb:count"), Context.nq());
+			ConnectionHelpers.SetAllProperties(countAliases, row.GetValue("qb:count"), Context.nq());
 
 			Context.np();
 		}

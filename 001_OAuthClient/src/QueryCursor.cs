@@ -118,7 +118,7 @@ namespace OAuthClient {
 
                     // Only the run of "@isschema" rows at the head counts as schema output; once a
                     // non-schema row follows them, later tagged rows go to the values too.
-                    if ((isValueMetadata) && (objTCH.ch("@isschema") != null)) {
+                    if ((isValueMetadata) && (objTCH.GetValue("@isschema") != null)) {
                         this.FilteredRows.Add(objTCH);
                     }
                     else {
@@ -295,7 +295,7 @@ namespace OAuthClient {
                     var k = q.Kt(0);
 
                     try {
-                        vt = k.ch("@isschema") != null;
+                        vt = k.GetValue("@isschema") != null;
 
                         if (vt) {
                             return true;

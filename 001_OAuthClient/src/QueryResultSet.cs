@@ -866,7 +866,7 @@ namespace OAuthClient
 				}
 			}
 			ResultRow row = RowFactory.j();
-			row.Kl("Value", value);
+			row.SetValue("Value", value);
 			object obj2 = handler.u(this.session, info, row);
 			this.cachedRowIndex = this.GetRowIndex();
 			this.cachedColumnIndex = columnIndex;

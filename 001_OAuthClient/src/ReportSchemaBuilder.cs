@@ -30,7 +30,7 @@ namespace OAuthClient {
       ResultRow connectionInfo = langService.Oq("_connection");
 
       // set schema location
-      String schemaLocation = connectionInfo.ch("location");
+      String schemaLocation = connectionInfo.GetValue("location");
       if (StringHelper.dr(schemaLocation)) {
         throw SettingsLookup.CreateService("500", "Please set the Location connection string property. The Location is the folder where schema files are created and it must be specified to define new schemas.", new object[0]);
       }
@@ -116,54 +116,54 @@ namespace OAuthClient {
       }
 
       // set SQL language inputs
-      if (!StringHelper.dr(account)) pProperties.Kl("Account", account);
-      if (!StringHelper.dr(accountType)) pProperties.Kl("AccountType", accountType);
-      if (!StringHelper.dr(accountingMethod)) pProperties.Kl("AccountingMethod", accountingMethod);
-      if (!StringHelper.dr(agingMethod)) pProperties.Kl("AgingMethod", agingMethod);
-      if (!StringHelper.dr(agingPeriod)) pProperties.Kl("AgingPeriod", agingPeriod);
-      if (!StringHelper.dr(APPaid)) pProperties.Kl("APPaid", APPaid);
-      if (!StringHelper.dr(ARPaid)) pProperties.Kl("ARPaid", ARPaid);
-      if (!StringHelper.dr(bothAmount)) pProperties.Kl("BothAmount", bothAmount);
-      if (!StringHelper.dr(class_)) pProperties.Kl("Class", class_);
-      if (!StringHelper.dr(cleared)) pProperties.Kl("Cleared", cleared);
-      if (!StringHelper.dr(columns)) pProperties.Kl("Columns", columns);
-      if (!StringHelper.dr(createDateMacro)) pProperties.Kl("CreateDateMacro", createDateMacro);
-      if (!StringHelper.dr(customer)) pProperties.Kl("Customer", customer);
-      if (!StringHelper.dr(dateMacro)) pProperties.Kl("DateMacro", dateMacro);
-      if (!StringHelper.dr(department)) pProperties.Kl("Department", department);
-      if (!StringHelper.dr(docNum)) pProperties.Kl("DocNum", docNum);
-      if (!StringHelper.dr(dueDateMacro)) pProperties.Kl("DueDateMacro", dueDateMacro);
-      if (!StringHelper.dr(employee)) pProperties.Kl("Employee", employee);
-      if (!StringHelper.dr(endCreateDate)) pProperties.Kl("EndCreateDate", endCreateDate);
-      if (!StringHelper.dr(endDate)) pProperties.Kl("EndDate", endDate);
-      if (!StringHelper.dr(endDueDate)) pProperties.Kl("EndDueDate", endDueDate);
-      if (!StringHelper.dr(endModDate)) pProperties.Kl("EndModDate", endModDate);
-      if (!StringHelper.dr(groupBy)) pProperties.Kl("GroupBy", groupBy);
-      if (!StringHelper.dr(item)) pProperties.Kl("Item", item);
-      if (!StringHelper.dr(memo)) pProperties.Kl("Memo", memo);
-      if (!StringHelper.dr(modDateMacro)) pProperties.Kl("ModDateMacro", modDateMacro);
-      if (!StringHelper.dr(numPeriods)) pProperties.Kl("NumPeriods", numPeriods);
-      if (!StringHelper.dr(pastDue)) pProperties.Kl("PastDue", pastDue);
-      if (!StringHelper.dr(paymentMethod)) pProperties.Kl("PaymentMethod", paymentMethod);
-      if (!StringHelper.dr(printed)) pProperties.Kl("Printed", printed);
-      if (!StringHelper.dr(reportDate)) pProperties.Kl("ReportDate", reportDate);
-      if (!StringHelper.dr(shipVia)) pProperties.Kl("ShipVia", shipVia);
-      if (!StringHelper.dr(sortBy)) pProperties.Kl("SortBy", sortBy);
-      if (!StringHelper.dr(sortOrder)) pProperties.Kl("SortOrder", sortOrder);
-      if (!StringHelper.dr(sourceAccount)) pProperties.Kl("SourceAccount", sourceAccount);
-      if (!StringHelper.dr(sourceAccountType)) pProperties.Kl("SourceAccountType", sourceAccountType);
-      if (!StringHelper.dr(startCreateDate)) pProperties.Kl("StartCreateDate", startCreateDate);
-      if (!StringHelper.dr(startDate)) pProperties.Kl("StartDate", startDate);
-      if (!StringHelper.dr(startDueDate)) pProperties.Kl("StartDueDate", startDueDate);
-      if (!StringHelper.dr(startModDate)) pProperties.Kl("StartModDate", startModDate);
-      if (!StringHelper.dr(summarizeColumnsBy)) pProperties.Kl("SummarizeColumnsBy", summarizeColumnsBy);
-      if (!StringHelper.dr(term)) pProperties.Kl("Term", term);
-      if (!StringHelper.dr(transactionType)) pProperties.Kl("TransactionType", transactionType);
-      if (!StringHelper.dr(vendor)) pProperties.Kl("Vendor", vendor);
+      if (!StringHelper.dr(account)) pProperties.SetValue("Account", account);
+      if (!StringHelper.dr(accountType)) pProperties.SetValue("AccountType", accountType);
+      if (!StringHelper.dr(accountingMethod)) pProperties.SetValue("AccountingMethod", accountingMethod);
+      if (!StringHelper.dr(agingMethod)) pProperties.SetValue("AgingMethod", agingMethod);
+      if (!StringHelper.dr(agingPeriod)) pProperties.SetValue("AgingPeriod", agingPeriod);
+      if (!StringHelper.dr(APPaid)) pProperties.SetValue("APPaid", APPaid);
+      if (!StringHelper.dr(ARPaid)) pProperties.SetValue("ARPaid", ARPaid);
+      if (!StringHelper.dr(bothAmount)) pProperties.SetValue("BothAmount", bothAmount);
+      if (!StringHelper.dr(class_)) pProperties.SetValue("Class", class_);
+      if (!StringHelper.dr(cleared)) pProperties.SetValue("Cleared", cleared);
+      if (!StringHelper.dr(columns)) pProperties.SetValue("Columns", columns);
+      if (!StringHelper.dr(createDateMacro)) pProperties.SetValue("CreateDateMacro", createDateMacro);
+      if (!StringHelper.dr(customer)) pProperties.SetValue("Customer", customer);
+      if (!StringHelper.dr(dateMacro)) pProperties.SetValue("DateMacro", dateMacro);
+      if (!StringHelper.dr(department)) pProperties.SetValue("Department", department);
+      if (!StringHelper.dr(docNum)) pProperties.SetValue("DocNum", docNum);
+      if (!StringHelper.dr(dueDateMacro)) pProperties.SetValue("DueDateMacro", dueDateMacro);
+      if (!StringHelper.dr(employee)) pProperties.SetValue("Employee", employee);
+      if (!StringHelper.dr(endCreateDate)) pProperties.SetValue("EndCreateDate", endCreateDate);
+      if (!StringHelper.dr(endDate)) pProperties.SetValue("EndDate", endDate);
+      if (!StringHelper.dr(endDueDate)) pProperties.SetValue("EndDueDate", endDueDate);
+      if (!StringHelper.dr(endModDate)) pProperties.SetValue("EndModDate", endModDate);
+      if (!StringHelper.dr(groupBy)) pProperties.SetValue("GroupBy", groupBy);
+      if (!StringHelper.dr(item)) pProperties.SetValue("Item", item);
+      if (!StringHelper.dr(memo)) pProperties.SetValue("Memo", memo);
+      if (!StringHelper.dr(modDateMacro)) pProperties.SetValue("ModDateMacro", modDateMacro);
+      if (!StringHelper.dr(numPeriods)) pProperties.SetValue("NumPeriods", numPeriods);
+      if (!StringHelper.dr(pastDue)) pProperties.SetValue("PastDue", pastDue);
+      if (!StringHelper.dr(paymentMethod)) pProperties.SetValue("PaymentMethod", paymentMethod);
+      if (!StringHelper.dr(printed)) pProperties.SetValue("Printed", printed);
+      if (!StringHelper.dr(reportDate)) pProperties.SetValue("ReportDate", reportDate);
+      if (!StringHelper.dr(shipVia)) pProperties.SetValue("ShipVia", shipVia);
+      if (!StringHelper.dr(sortBy)) pProperties.SetValue("SortBy", sortBy);
+      if (!StringHelper.dr(sortOrder)) pProperties.SetValue("SortOrder", sortOrder);
+      if (!StringHelper.dr(sourceAccount)) pProperties.SetValue("SourceAccount", sourceAccount);
+      if (!StringHelper.dr(sourceAccountType)) pProperties.SetValue("SourceAccountType", sourceAccountType);
+      if (!StringHelper.dr(startCreateDate)) pProperties.SetValue("StartCreateDate", startCreateDate);
+      if (!StringHelper.dr(startDate)) pProperties.SetValue("StartDate", startDate);
+      if (!StringHelper.dr(startDueDate)) pProperties.SetValue("StartDueDate", startDueDate);
+      if (!StringHelper.dr(startModDate)) pProperties.SetValue("StartModDate", startModDate);
+      if (!StringHelper.dr(summarizeColumnsBy)) pProperties.SetValue("SummarizeColumnsBy", summarizeColumnsBy);
+      if (!StringHelper.dr(term)) pProperties.SetValue("Term", term);
+      if (!StringHelper.dr(transactionType)) pProperties.SetValue("TransactionType", transactionType);
+      if (!StringHelper.dr(vendor)) pProperties.SetValue("Vendor", vendor);
 
       // set operation specific inputs and outputs
-      pProperties.Kl("reporttype", pResource.nS("ReportType"));
-      pProperties.Kl("PushType", "columns");
+      pProperties.SetValue("reporttype", pResource.nS("ReportType"));
+      pProperties.SetValue("PushType", "columns");
 
       ResultRow[] columnsResult = ((IRequestHandler)pTable).xg(new QuickBooksReport(), pProperties);
       if (columnsResult == null || columnsResult.Length == 0)

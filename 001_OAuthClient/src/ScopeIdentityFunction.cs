@@ -52,7 +52,7 @@ namespace OAuthClient
 										{
 											// Row values are looked up by the lower-cased column
 											// name.
-											return h.Kt(0).ch(g.ToLower());
+											return h.Kt(0).GetValue(g.ToLower());
 										}
 									}
 								}

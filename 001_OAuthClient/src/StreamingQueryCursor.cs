@@ -106,7 +106,7 @@ namespace OAuthClient
 
         private string GetNextPage(ResultRow pxResClone)
         {
-            string nP = pxResClone.ch("rows@next"), ws;
+            string nP = pxResClone.GetValue("rows@next"), ws;
             bool vt;
 
             // A token equal to the current one counts as no next page, which stops an endless loop

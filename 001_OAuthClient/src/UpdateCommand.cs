@@ -407,7 +407,7 @@ namespace OAuthClient
                     // the literal NULL.
                     String val = sqlValue == null ? "NULL" : map.N(sqlValue.GetOriginalValue());
                     String key = StringHelper.dg(column.GetColumnName());
-                    column_data_map.Kl(key, val == null ? "NULL" : val);
+                    column_data_map.SetValue(key, val == null ? "NULL" : val);
                 }
             }
 
@@ -496,7 +496,7 @@ namespace OAuthClient
                         lastRow.Add(value);
                         String literal = formatter.N(value);
                         String key = StringHelper.dg(metaData[i].GetColumnName());
-                        row.Kl(key, literal);
+                        row.SetValue(key, literal);
                     }
 
                     store.v(tempTableName, row);
@@ -829,7 +829,7 @@ namespace OAuthClient
             {
                 // Only the first cached row is checked; a column missing there makes the table be
                 // queried again.
-                if (firstRow.ch(column.GetColumnName()) == null)
+                if (firstRow.GetValue(column.GetColumnName()) == null)
                 {
                     requeryNeeded = true;
                     break;
@@ -904,7 +904,7 @@ namespace OAuthClient
                 string columnName = columns.GetColumnNameAt(i);
                 sql.Append("[").Append(columnName).Append("] = ");
 
-                string value = Convert.ToString(row.ch(columnName));
+                string value = Convert.ToString(row.GetValue(columnName));
                 Type type = ConnectionHelpers.ParseType(columns.GetDataTypeNameAt(i));
                 // Integer keys are written without quotes; other values are quoted with single
                 // quotes doubled so a quote cannot end the literal.

@@ -99,10 +99,10 @@ namespace OAuthClient
                             flag = (batchId != null);
                             if (flag)
                             {
-                                item.Kl("Batch", batchId.ToString());
+                                item.SetValue("Batch", batchId.ToString());
                             }
-                            item.Kl("Operation", this.GetOperationName());
-                            item.Kl("Message", this.GetResultMessage(item));
+                            item.SetValue("Operation", this.GetOperationName());
+                            item.SetValue("Message", this.GetResultMessage(item));
                             rows.Add(item);
                         }
                     }
@@ -121,16 +121,16 @@ namespace OAuthClient
                     if (flag)
                     {
                         ResultRow row = rows.Kt(0);
-                        row.Kl("Batch", "1");
-                        row.Kl("Operation", this.GetOperationName());
-                        row.Kl("Message", this.GetResultMessage(row));
+                        row.SetValue("Batch", "1");
+                        row.SetValue("Operation", this.GetOperationName());
+                        row.SetValue("Message", this.GetResultMessage(row));
                     }
                     else
                     {
                       rows = new ParameterList<ResultRow>();
                       ResultRow newRow = RowFactory.j();
-                      newRow.Kl("Batch", "1");
-                      newRow.Kl("Operation", this.GetOperationName());
+                      newRow.SetValue("Batch", "1");
+                      newRow.SetValue("Operation", this.GetOperationName());
                       rows.Add(newRow);
                     }
                 }
@@ -190,7 +190,7 @@ namespace OAuthClient
                             value2 = value.ToString();
                         }
                         text = StringHelper.dg(text);
-                        item.Kl(text, value2);
+                        item.SetValue(text, value2);
                     }
                     rows.Add(item);
                 }
@@ -244,9 +244,9 @@ namespace OAuthClient
         private string GetResultMessage(ResultRow row)
         {
             string result = "";
-            string value = row.ch("Success");
-            string value2 = row.ch("ErrorMessage");
-            string value3 = row.ch("ErrorStatusCode");
+            string value = row.GetValue("Success");
+            string value2 = row.GetValue("ErrorMessage");
+            string value3 = row.GetValue("ErrorStatusCode");
             // A row is a failure when Success is "false" or an error message is present. Failures
             // show "FAILED" when there is no status code and "code:message" otherwise, and
             // successes show an empty message.

@@ -22,7 +22,7 @@ namespace OAuthClient
 		public void SetProperty(string name, string value)
 		{
 			if (name.EndsWith("#")) Add(name.Substring(0, name.Length - 1), value);
-			else Kl(name, value);
+			else SetValue(name, value);
 		}
 
 		/// <summary>Sets the value at a position of a setting with several values (cookiename at i, cookievalue
@@ -33,7 +33,7 @@ namespace OAuthClient
 			for (int i = 0; i < GetCount(name); i++) values.Add(GetValueAt(name, i));
 			while (values.Count <= index) values.Add(null);
 			values[index] = value;
-			Kl(name, values[0]);
+			SetValue(name, values[0]);
 			for (int i = 1; i < values.Count; i++) Add(name, values[i]);
 		}
 

@@ -169,17 +169,17 @@ namespace OAuthClient
 				foreach (ColumnInfo c in t.Columns)
 				{
 					ResultRow row = new ResultRow();
-					row.Kl("info:name", c.GetColumnName());
-					row.Kl("info:datatype", c.GetDataTypeName());
-					row.Kl("info:iskey", c.GetIsKey() ? "true" : "false");
-					row.Kl("info:isreadonly", c.GetIsReadonly() ? "true" : "false");
-					row.Kl("info:isnullable", c.GetIsNullable() ? "true" : "false");
-					row.Kl("info:type", "data");
-					if (c.Description != null) row.Kl("info:description", c.Description);
+					row.SetValue("info:name", c.GetColumnName());
+					row.SetValue("info:datatype", c.GetDataTypeName());
+					row.SetValue("info:iskey", c.GetIsKey() ? "true" : "false");
+					row.SetValue("info:isreadonly", c.GetIsReadonly() ? "true" : "false");
+					row.SetValue("info:isnullable", c.GetIsNullable() ? "true" : "false");
+					row.SetValue("info:type", "data");
+					if (c.Description != null) row.SetValue("info:description", c.Description);
 					// The definition's own entries (path, and QueryBuilder's other:selectname, other:filtername...)
 					// as the script's "other:" options.
 					foreach (string key in c.ListExtraInfoNames())
-						row.Kl(key.StartsWith("other:") ? key : "other:" + key, c.GetExtraInfo(key));
+						row.SetValue(key.StartsWith("other:") ? key : "other:" + key, c.GetExtraInfo(key));
 					rows.Add(row);
 				}
 			}
@@ -190,12 +190,12 @@ namespace OAuthClient
 				foreach (SpParameterInfo a in p.Parameters)
 				{
 					ResultRow row = new ResultRow();
-					row.Kl("info:name", a.Name);
-					row.Kl("info:datatype", a.DataType.Name.ToLowerInvariant());
-					row.Kl("info:direction", a.IsOutput ? "output" : "input");
-					row.Kl("info:type", a.IsOutput ? "output" : "input");
-					row.Kl("info:required", a.Required ? "true" : "false");
-					if (a.DefaultValue != null) row.Kl("info:default", a.DefaultValue);
+					row.SetValue("info:name", a.Name);
+					row.SetValue("info:datatype", a.DataType.Name.ToLowerInvariant());
+					row.SetValue("info:direction", a.IsOutput ? "output" : "input");
+					row.SetValue("info:type", a.IsOutput ? "output" : "input");
+					row.SetValue("info:required", a.Required ? "true" : "false");
+					if (a.DefaultValue != null) row.SetValue("info:default", a.DefaultValue);
 					rows.Add(row);
 				}
 			}

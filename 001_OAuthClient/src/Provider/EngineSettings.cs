@@ -329,12 +329,6 @@ namespace OAuthClient
 		public int M() { return values.Count; }
 	}
 
-	partial class ResultRow
-	{
-		/// <summary>The value of a setting (its first value), or null.</summary>
-		public string ch(string name) { return GetValue(name); }
-	}
-
 	partial class StringList
 	{
 		public object y(int index) { return this[index]; }

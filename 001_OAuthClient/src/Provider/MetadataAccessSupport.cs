@@ -53,12 +53,6 @@ namespace OAuthClient
 		public T ItemAt(int index) { return this[index]; }
 	}
 
-	partial class ResultRow
-	{
-		/// <summary>Sets the single value of a column.</summary>
-		public void SetValue(string name, string value) { Kl(name, value); }
-	}
-
 	/// <summary>Makes the rows a data access returns.</summary>
 	static partial class RowFactory
 	{
@@ -73,7 +67,7 @@ namespace OAuthClient
 			foreach (string name in row.Names().ToList())
 				for (int i = 0; i < row.GetCount(name); i++)
 				{
-					if (i == 0) copy.Kl(name, row.GetValueAt(name, 0));
+					if (i == 0) copy.SetValue(name, row.GetValueAt(name, 0));
 					else copy.Add(name, row.GetValueAt(name, i));
 				}
 			return copy;

@@ -165,7 +165,7 @@ namespace OAuthClient
 		{
 			ResultRow settings = new ResultRow();
 			StringHelper.Dv(inputs, settings, true);
-			if (StringHelper.dr(settings.GetValue("xpath"))) settings.Kl("xpath", "/" + settings.GetValue("entityname"));
+			if (StringHelper.dr(settings.GetValue("xpath"))) settings.SetValue("xpath", "/" + settings.GetValue("entityname"));
 			RequestContext child = handler.Child(settings);
 			try { OperationBase.Factory.ResolveOperation(Name).Execute(child); }
 			finally { handler.AdoptProperties(child); }
@@ -182,7 +182,7 @@ namespace OAuthClient
 				if (limit <= 0 || next < limit)
 				{
 					ResultRow marker = new ResultRow();
-					marker.Kl("nextpageoverride", next.ToString(CultureInfo.InvariantCulture));
+					marker.SetValue("nextpageoverride", next.ToString(CultureInfo.InvariantCulture));
 					operationContext.AddResultRow(marker);
 				}
 			}
@@ -262,7 +262,7 @@ namespace OAuthClient
 		}
 	}
 
-	/// <summary>A row is also positional (IRowSource); Get and ch read a value by name.</summary>
+	/// <summary>A row is also positional (IRowSource); Get and GetValue read a value by name.</summary>
 	partial class ResultRow : IRowSource
 	{
 		public override DataRowBuffer a() { return new DataRowBuffer(values); }
@@ -296,7 +296,7 @@ namespace OAuthClient
 					settings.Add("errorretrypath", path);
 					settings.Add("errorretryvalue", value);
 				}
-			settings.Kl("retrymatch", matchMode);
+			settings.SetValue("retrymatch", matchMode);
 		}
 
 		/// <summary>Sets the paths of the service's error messages and codes in a request's settings (HttpSession).</summary>

@@ -62,13 +62,13 @@ namespace OAuthClient
 		internal ResultRow SessionSettings()
 		{
 			ResultRow settings = new ResultRow();
-			settings.Kl("timeout", Timeout().ToString(CultureInfo.InvariantCulture));
+			settings.SetValue("timeout", Timeout().ToString(CultureInfo.InvariantCulture));
 			foreach (string path in FaultPaths.ErrorMessagePaths) settings.Add("errormessagepath", path);
 			foreach (string path in FaultPaths.ErrorCodePaths) settings.Add("errorcodepath", path);
 			if (Prop("Logfile").Length > 0)
 			{
-				settings.Kl("logfile", Prop("Logfile"));
-				settings.Kl("verbosity", Prop("Verbosity").Length > 0 ? Prop("Verbosity") : "1");
+				settings.SetValue("logfile", Prop("Logfile"));
+				settings.SetValue("verbosity", Prop("Verbosity").Length > 0 ? Prop("Verbosity") : "1");
 			}
 			return settings;
 		}
@@ -79,15 +79,15 @@ namespace OAuthClient
 		internal ResultRow ConnectionSettings()
 		{
 			ResultRow settings = SessionSettings();
-			settings.Kl("realmid", Company());
+			settings.SetValue("realmid", Company());
 			string baseUrl = engine.Setting("BaseUrl");
-			if (!string.IsNullOrEmpty(baseUrl)) settings.Kl("baseurl", baseUrl.TrimEnd('/'));
-			settings.Kl("usesandbox", string.Equals(Prop("UseSandbox"), "true", StringComparison.OrdinalIgnoreCase) ? "true" : "false");
-			settings.Kl("useoauth1", Prop("OAuthVersion") == "2.0" ? "false" : "true");
-			settings.Kl("oauth_client_id", ClientId());
-			settings.Kl("oauth_client_secret", ClientSecret());
-			settings.Kl("token", Prop("OAuthAccessToken"));
-			settings.Kl("secret_key", Prop("OAuthAccessTokenSecret"));
+			if (!string.IsNullOrEmpty(baseUrl)) settings.SetValue("baseurl", baseUrl.TrimEnd('/'));
+			settings.SetValue("usesandbox", string.Equals(Prop("UseSandbox"), "true", StringComparison.OrdinalIgnoreCase) ? "true" : "false");
+			settings.SetValue("useoauth1", Prop("OAuthVersion") == "2.0" ? "false" : "true");
+			settings.SetValue("oauth_client_id", ClientId());
+			settings.SetValue("oauth_client_secret", ClientSecret());
+			settings.SetValue("token", Prop("OAuthAccessToken"));
+			settings.SetValue("secret_key", Prop("OAuthAccessTokenSecret"));
 			return settings;
 		}
 
@@ -99,9 +99,9 @@ namespace OAuthClient
 		public List<ResultRow> Query(string query, string entity)
 		{
 			ResultRow settings = ConnectionSettings();
-			settings.Kl("entityname", entity);
-			settings.Kl("query", query);
-			settings.Kl("xpath", "/" + entity);
+			settings.SetValue("entityname", entity);
+			settings.SetValue("query", query);
+			settings.SetValue("xpath", "/" + entity);
 			RequestContext context = new RequestContext(settings);
 			engine.Log(2, "HTTP", "GET " + BaseUrl() + "/v3/company/" + StringHelper.FormatPathValue(context.GetInput("realmid")) + "/query " + query);
 			try { new QueryEntityCommand().Execute(context); }

@@ -67,7 +67,7 @@ namespace OAuthClient
 			{
 				object key = keys.Next();
 				object value = options.Get(key);
-				context.nf().Kl(Convert.ToString(key), value == null ? null : Convert.ToString(value));
+				context.nf().SetValue(Convert.ToString(key), value == null ? null : Convert.ToString(value));
 			}
 		}
 

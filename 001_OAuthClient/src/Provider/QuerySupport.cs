@@ -167,7 +167,7 @@ namespace OAuthClient
 	static class QueryContextExtensions
 	{
 		/// <summary>Sets the single value of a setting.</summary>
-		public static void Set(this ResultRow row, string name, string value) { row.Kl(name, value); }
+		public static void Set(this ResultRow row, string name, string value) { row.SetValue(name, value); }
 
 		/// <summary>Sets the value at a position of a setting with several values (property#0, property#1...).</summary>
 		public static void SetIndexed(this ResultRow row, string name, string value, int index) { row.SetIndexedProperty(name, value, index); }

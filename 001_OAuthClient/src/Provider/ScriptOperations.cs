@@ -136,12 +136,12 @@ namespace OAuthClient
 			QboClient client = new QboClient(connection);
 			SqlQueryStatement st = parser.GetSelect();
 			ResultRow settings = client.ConnectionSettings();
-			settings.Kl("entityname", table.Entity);
-			settings.Kl("objecttype", table.ObjectType);
+			settings.SetValue("entityname", table.Entity);
+			settings.SetValue("objecttype", table.ObjectType);
 			// The tables list whole entities, none of their lines: no line key.
-			settings.Kl("linekey", "");
+			settings.SetValue("linekey", "");
 			List<SqlColumn> selected = AskEveryColumnToEvaluate(st);
-			settings.Kl("includecolumns", string.Join(",", st.GetColumns().Select(c => c.GetColumnName())));
+			settings.SetValue("includecolumns", string.Join(",", st.GetColumns().Select(c => c.GetColumnName())));
 			RequestContext context = Context(connection, settings, parser);
 			connection.LogMessage("[Search] " + table.Name + " (" + table.Entity + ")", 2);
 			try { new ObjectSearchOperation().Execute(context); }
@@ -176,8 +176,8 @@ namespace OAuthClient
 		{
 			QboClient client = new QboClient(connection);
 			ResultRow settings = client.ConnectionSettings();
-			settings.Kl("reporttype", table.Entity);
-			foreach (KeyValuePair<string, string> input in table.ReportParameters) settings.Kl(input.Key, input.Value);
+			settings.SetValue("reporttype", table.Entity);
+			foreach (KeyValuePair<string, string> input in table.ReportParameters) settings.SetValue(input.Key, input.Value);
 			RequestContext context = Context(connection, settings, null);
 			connection.LogMessage("[Report] " + table.Entity + " " + string.Join(", ", table.ReportParameters.Select(i => i.Key + "=" + i.Value)), 2);
 			try { new RunReportOperation().Execute(context); }
@@ -187,7 +187,7 @@ namespace OAuthClient
 			foreach (ResultRow pushed in context.Pushed)
 			{
 				ResultRow row = new ResultRow();
-				foreach (ColumnInfo c in table.Columns) row.Kl(c.GetColumnName(), pushed.GetValue(c.GetExtraInfo("path")) ?? "");
+				foreach (ColumnInfo c in table.Columns) row.SetValue(c.GetColumnName(), pushed.GetValue(c.GetExtraInfo("path")) ?? "");
 				rows.Add(row);
 			}
 			return rows;
@@ -219,13 +219,13 @@ namespace OAuthClient
 		{
 			IClientSettings source = new ConnectionClientSettings(connection);
 			ResultRow settings = new QboClient(connection).SessionSettings();
-			settings.Kl("operationname", "qbippAuth");
-			settings.Kl("authmode", inputs.ContainsKey("AuthMode") ? inputs["AuthMode"] : null);
+			settings.SetValue("operationname", "qbippAuth");
+			settings.SetValue("authmode", inputs.ContainsKey("AuthMode") ? inputs["AuthMode"] : null);
 			string callback = inputs.ContainsKey("CallbackURL") && inputs["CallbackURL"] != null ? inputs["CallbackURL"] : source.GetConnectionProperty("CallbackURL");
-			if (!string.IsNullOrEmpty(callback)) settings.Kl("callbackurl", callback);
-			settings.Kl("request_token_url", source.Setting("OAuthRequestTokenUrl") ?? "https://oauth.intuit.com/oauth/v1/get_request_token");
-			settings.Kl("access_token_url", source.Setting("OAuthAccessTokenUrl") ?? "https://oauth.intuit.com/oauth/v1/get_access_token");
-			settings.Kl("callback_timeout", source.Setting("OAuthCallbackTimeout") ?? "");
+			if (!string.IsNullOrEmpty(callback)) settings.SetValue("callbackurl", callback);
+			settings.SetValue("request_token_url", source.Setting("OAuthRequestTokenUrl") ?? "https://oauth.intuit.com/oauth/v1/get_request_token");
+			settings.SetValue("access_token_url", source.Setting("OAuthAccessTokenUrl") ?? "https://oauth.intuit.com/oauth/v1/get_access_token");
+			settings.SetValue("callback_timeout", source.Setting("OAuthCallbackTimeout") ?? "");
 			RequestContext context = Context(connection, settings, null);
 			source.Log(1, "OAuth", "Authorizing through " + (source.Setting("AuthUrl") ?? "https://appcenter.intuit.com/Connect/Begin") + ", callback " + (string.IsNullOrEmpty(callback) ? "http://localhost:33333" : callback));
 			try { new OAuthTokenOperation().Execute(context); }
@@ -240,9 +240,9 @@ namespace OAuthClient
 			connection.SetConnectionProperty("_persist_oauthaccesstokensecret", secret);
 			if (!string.IsNullOrEmpty(realm)) connection.SetConnectionProperty("_persist_companyid", realm);
 			ResultRow output = new ResultRow();
-			output.Kl("OAuthAccessToken", token);
-			output.Kl("OAuthAccessTokenSecret", secret);
-			output.Kl("CompanyId", realm);
+			output.SetValue("OAuthAccessToken", token);
+			output.SetValue("OAuthAccessTokenSecret", secret);
+			output.SetValue("CompanyId", realm);
 			return output;
 		}
 
@@ -253,8 +253,8 @@ namespace OAuthClient
 		{
 			QboClient client = new QboClient(connection);
 			ResultRow settings = client.ConnectionSettings();
-			settings.Kl("ReportType", proc.Report);
-			foreach (KeyValuePair<string, string> input in inputs) if (input.Value != null) settings.Kl(input.Key, input.Value);
+			settings.SetValue("ReportType", proc.Report);
+			foreach (KeyValuePair<string, string> input in inputs) if (input.Value != null) settings.SetValue(input.Key, input.Value);
 			RequestContext context = Context(connection, settings, null);
 			connection.LogMessage("[CreateReport] " + proc.Report + " " + string.Join(", ", inputs.Where(i => i.Value != null).Select(i => i.Key + "=" + i.Value)), 2);
 			try { ((IOperation)new ReportSchemaBuilder()).Execute(context); }

@@ -135,11 +135,11 @@ namespace OAuthClient
 				TableInfo table = StringHelper.EqualsIgnoreCase(Path.GetExtension(script), ".rsd") ? Definitions.FindTable(name, Definitions.Location(W)) : null;
 				SpInfo proc = table == null ? Definitions.FindProcedure(name) : null;
 				if (table == null && proc == null) return rows;
-				info.Kl("info:name", table != null ? table.Name : proc.Name);
+				info.SetValue("info:name", table != null ? table.Name : proc.Name);
 				// A report reads only; an entity table takes the service's writes too.
-				info.Kl("info:methods", proc != null ? "" : table.IsReport ? "GET" : "GET,POST,MERGE,DELETE");
-				info.Kl("info:properties", table != null ? table.GetProperties() : null);
-				info.Kl("info:description", table != null ? table.Description : proc.Description);
+				info.SetValue("info:methods", proc != null ? "" : table.IsReport ? "GET" : "GET,POST,MERGE,DELETE");
+				info.SetValue("info:properties", table != null ? table.GetProperties() : null);
+				info.SetValue("info:description", table != null ? table.Description : proc.Description);
 				rows.Add(info);
 				return rows;
 			}

@@ -179,7 +179,7 @@ namespace OAuthClient
 		public int GetCount(string name) { List<string> v; return values.TryGetValue(name, out v) ? v.Count : 0; }
 		public string GetValueAt(string name, int index) { List<string> v; return values.TryGetValue(name, out v) && index < v.Count ? v[index] : null; }
 		/// <summary>Sets the single value of a setting.</summary>
-		public void Kl(string name, string value) { values[name] = new List<string> { value }; }
+		public void SetValue(string name, string value) { values[name] = new List<string> { value }; }
 		public void Add(string name, string value) { List<string> v; if (!values.TryGetValue(name, out v)) values[name] = v = new List<string>(); v.Add(value); }
 		public IEnumerable<string> Names() { return values.Keys; }
 	}
@@ -304,7 +304,7 @@ namespace OAuthClient
 			foreach (string name in from.Names().ToList())
 				if (replace || to.GetCount(name) == 0)
 					for (int i = 0; i < from.GetCount(name); i++)
-						if (i == 0) to.Kl(name, from.GetValueAt(name, 0)); else to.Add(name, from.GetValueAt(name, i));
+						if (i == 0) to.SetValue(name, from.GetValueAt(name, 0)); else to.Add(name, from.GetValueAt(name, i));
 		}
 
 		/// <summary>The properties whose names match a pattern "prefix*", by the rest of their names.</summary>

@@ -1800,13 +1800,13 @@ namespace OAuthClient {
 				using (ItemEnumerator<ResultRow> iter = rows.G()) {
 					while (iter.MoveNext()) {
 						ResultRow row = iter.Current;
-						string name = row.ch("info:name");
+						string name = row.GetValue("info:name");
 						if (name != null) {
 							name = StringHelper.B(name.ToLower(), "\\s+", "");
 							// A default value is added only for names that are not already set. A
 							// missing default is stored as "".
 							if (!connectionStringProperties.ContainsKey(name)) {
-								string defaultValue = row.ch("info:default");
+								string defaultValue = row.GetValue("info:default");
 								connectionStringProperties.P(name, defaultValue == null ? "" : defaultValue);
 							}
 						}
@@ -1829,7 +1829,7 @@ namespace OAuthClient {
 				using (ItemEnumerator<ResultRow> iter = rows.G()) {
 					while (iter.MoveNext()) {
 						ResultRow row = iter.Current;
-						string type = row.ch("info:type");
+						string type = row.GetValue("info:type");
 						// Summary rows describe the script, not a property, so they are skipped.
 						if (!StringHelper.EqualsIgnoreCase("SUMMARY", type)) {
 							result.Add(row);
