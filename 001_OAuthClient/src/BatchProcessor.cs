@@ -289,7 +289,7 @@ namespace OAuthClient {
             bool bool5 = !aLogError;
             if (!bool5) {
                string failFmt = "Batch Processor: Failed to drop table [{0}]. Error message: [{1}].";
-               this.logger.hi(StringHelper.sQ(failFmt, new string[] { aTableToDrop.GetName(), StringHelper.ma(aException) }), 1);
+               this.logger.hi(StringHelper.sQ(failFmt, new string[] { aTableToDrop.GetName(), StringHelper.MessageOrEmpty(aException) }), 1);
              // The exception is rethrown only when aLogError is true; otherwise the failure is
              // swallowed and the drop is still logged as executed.
              throw aException;

@@ -918,7 +918,7 @@ namespace OAuthClient
       {
         // Any failure in adding or resizing is rethrown as an EnsureSchemaException carrying the
         // original message.
-        throw CacheErrors.Q("EnsureSchemaException", "Unable to alter the table schema. Error: {0}", new object[] { StringHelper.ma(ex) });
+        throw CacheErrors.Q("EnsureSchemaException", "Unable to alter the table schema. Error: {0}", new object[] { StringHelper.MessageOrEmpty(ex) });
       }
     }
 

@@ -135,9 +135,9 @@ namespace OAuthClient {
                 }
                 catch (System.Exception ex) {
                     string message = ("Temp database failed to close. Error: " 
-                                + StringHelper.ma(ex));
+                                + StringHelper.MessageOrEmpty(ex));
                     connection.LogMessage(message, 3);
-                    throw new System.Exception(CacheErrors.v("Temp database creation failed. Error: {0}", StringHelper.ma(ex)));
+                    throw new System.Exception(CacheErrors.v("Temp database creation failed. Error: {0}", StringHelper.MessageOrEmpty(ex)));
                 }
                 connection.LogMessage("Temp database closed successfully.", 3);
             }
@@ -1109,7 +1109,7 @@ namespace OAuthClient {
                                 // With ContinueOnError, row failures are collected with their
                                 // 1-based row number. After the loop they are raised as a single
                                 // exception, so the whole run still counts as failed.
-                                errors.cV("Failed to cache row [").cV((rowCount + 1)).cV("] ").cV(StringHelper.ma(ex)).cV(System.Environment.NewLine);
+                                errors.cV("Failed to cache row [").cV((rowCount + 1)).cV("] ").cV(StringHelper.MessageOrEmpty(ex)).cV(System.Environment.NewLine);
                             }
                             else {
                                 throw ex;
@@ -1131,11 +1131,11 @@ namespace OAuthClient {
                 // message reports how many rows were processed.
                 if (((rowCount > 0) 
                             && statement.IsAutoCommit())) {
-                    ex = new System.Exception((StringHelper.ma(ex) 
+                    ex = new System.Exception((StringHelper.MessageOrEmpty(ex) 
                                     + (" Cache update affected: " 
                                     + (rowCount + "."))));
                 }
-                connection.LogMessage(("Cache failed: " + StringHelper.ma(ex)), 0);
+                connection.LogMessage(("Cache failed: " + StringHelper.MessageOrEmpty(ex)), 0);
                 failed = true;
                 throw ex;
             }

@@ -239,7 +239,7 @@ namespace OAuthClient
                     }
                 }
             } catch (Exception ex) {
-				Connection.LogMessage("Error: " + StringHelper.ma(ex), 0);
+				Connection.LogMessage("Error: " + StringHelper.MessageOrEmpty(ex), 0);
                 // Every failure is logged and rethrown as a CacheException.
                 throw new CacheException("", ExceptionMessage.I(ex));
             }

@@ -464,7 +464,7 @@ namespace OAuthClient
 				// Normalization errors are only logged as warnings and never stop execution.
 				this.context.LogMessage(MessageFormatter.G("Warning: {0}", new object[]
 				{
-					StringHelper.ma(ex)
+					StringHelper.MessageOrEmpty(ex)
 				}), 2);
 			}
 		}
@@ -528,7 +528,7 @@ namespace OAuthClient
 			}
 			catch (System.Exception x)
 			{
-				throw new CacheException("preEvaluate", StringHelper.ma(x));
+				throw new CacheException("preEvaluate", StringHelper.MessageOrEmpty(x));
 			}
 		}
 

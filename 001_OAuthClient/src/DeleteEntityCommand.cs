@@ -60,7 +60,7 @@ namespace OAuthClient
 				}
 				catch (Exception e1)
 				{
-					throw new OperationNotFoundException(StringHelper.ma(e1));
+					throw new OperationNotFoundException(StringHelper.MessageOrEmpty(e1));
 				}
 			}
 			else

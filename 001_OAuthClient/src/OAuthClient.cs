@@ -234,7 +234,7 @@ namespace OAuthClient {
                     return result;
                 } catch (System.Exception ex) {
                     this.context.LogMessage("Executed query: " + this.parser.GetOriginal() + ". ", 0);
-                    this.context.LogMessage("Cache failed: " + StringHelper.ma(ex) + ".", 0);
+                    this.context.LogMessage("Cache failed: " + StringHelper.MessageOrEmpty(ex) + ".", 0);
                     throw SqlErrors.AsException(ex);
                 }
             }
@@ -734,7 +734,7 @@ namespace OAuthClient {
                     if (errors.G() > 0) {
                         errors.cV(System.Environment.NewLine);
                     }
-                    errors.cV("Sync[" + syncIndex + "]: " + StringHelper.ma(ex));
+                    errors.cV("Sync[" + syncIndex + "]: " + StringHelper.MessageOrEmpty(ex));
                 }
                 syncIndex++;
             }

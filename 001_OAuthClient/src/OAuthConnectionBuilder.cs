@@ -73,7 +73,7 @@ namespace OAuthClient
 			}
 			catch (Exception e4)
 			{
-				throw new CacheException("", StringHelper.ma(e4));
+				throw new CacheException("", StringHelper.MessageOrEmpty(e4));
 			}
 			ConnectionHelpers.ApplyConnectionProperties(b, c);
 			b.SetValue("usehttpkeepalive", "false");

@@ -831,7 +831,7 @@ namespace OAuthClient
 				}
 				catch (System.Exception ex)
 				{
-					this.session.LogMessage("Error: " + StringHelper.ma(ex), 0);
+					this.session.LogMessage("Error: " + StringHelper.MessageOrEmpty(ex), 0);
 					throw new CacheException("", ExceptionMessage.I(ex));
 				}
 			}

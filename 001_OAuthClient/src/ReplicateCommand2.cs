@@ -80,7 +80,7 @@ namespace OAuthClient {
         }
       }
       catch (System.Exception ex) {
-        log.cV("Error: " + StringHelper.ma(ex));
+        log.cV("Error: " + StringHelper.MessageOrEmpty(ex));
         Connection.LogMessage(log.ToString(), 0);
       }
       finally {
@@ -160,7 +160,7 @@ namespace OAuthClient {
           log.cV(
             MessageFormatter.G("Error: {0}",
               new object[] {
-                StringHelper.ma(ex)
+                StringHelper.MessageOrEmpty(ex)
               })
           );
           Connection.LogMessage(log.ToString(), 0);
@@ -825,7 +825,7 @@ namespace OAuthClient {
         // The backup taken for a rebuild is put back before the error status is written. The
         // exception is then rethrown unchanged.
         swapper.Restore();
-        this.SaveStatus(CacheContext, StringHelper.ma(ex), destinationTable, checkpoint, now, -1);
+        this.SaveStatus(CacheContext, StringHelper.MessageOrEmpty(ex), destinationTable, checkpoint, now, -1);
 
         if (Connection.GetMetadataCache().o.g != null) {
           Connection.GetMetadataCache().o.g.k();

@@ -439,7 +439,7 @@ namespace OAuthClient {
 				baseConnection.LogMessage(MessageFormatter.G("Retrying the request attempt number [{0}] after finding error: {1}", new object[]
 				{
 					this.attempts,
-					StringHelper.ma(error)
+					StringHelper.MessageOrEmpty(error)
 				}), 2);
 			}
 		}

@@ -66,7 +66,7 @@ namespace OAuthClient
                }
             } catch (Exception ex) {
                throw ErrorFactory.U("Function",
-                 ErrorFactory.v("{0}  For xpath = {1}.", new string[] { StringHelper.ma(ex), selectors }));
+                 ErrorFactory.v("{0}  For xpath = {1}.", new string[] { StringHelper.MessageOrEmpty(ex), selectors }));
             }
          }
 

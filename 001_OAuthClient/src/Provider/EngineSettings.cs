@@ -190,8 +190,8 @@ namespace OAuthClient
 
 	static partial class StringHelper
 	{
-		/// <summary>The message of an exception.</summary>
-		public static string ma(Exception e) { return e == null ? "" : e.Message; }
+		/// <summary>The message of an exception; "" for none.</summary>
+		public static string MessageOrEmpty(Exception e) { return e == null ? "" : e.Message; }
 
 		/// <summary>A file in a folder; a rooted name stays as it is.</summary>
 		public static string e(string folder, string name)

@@ -172,7 +172,7 @@ namespace OAuthClient {
 					ResetConnectionState();
 				}
 			} catch (Exception e) {
-				LogMessage("Failed to close QuickBooksOnline connection. " + StringHelper.ma(e), 1);
+				LogMessage("Failed to close QuickBooksOnline connection. " + StringHelper.MessageOrEmpty(e), 1);
 				throw new CacheException("ConnectionException", ExceptionMessage.I(e));
 			}
 			// The close is logged before the logger is released, so the last message still reaches
@@ -209,7 +209,7 @@ namespace OAuthClient {
 					list = GetDataAccess().GetCatalogs();
 				}
 				catch (Exception e) {
-					LogMessage(MessageFormatter.G("Error: {0}", new object[] { StringHelper.ma(e) }), 1);
+					LogMessage(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }), 1);
 					throw e;
 				}
 			} else {
@@ -271,7 +271,7 @@ namespace OAuthClient {
 					}
 				}
 				catch (Exception e) {
-					LogMessage(MessageFormatter.G("Error: {0}", new object[] { StringHelper.ma(e) }), 1);
+					LogMessage(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }), 1);
 					throw e;
 				}
 			} else {
@@ -474,7 +474,7 @@ namespace OAuthClient {
 				}
 			}
 			catch (Exception e) {
-				sb.cV(" ").cV(MessageFormatter.G("Error: {0}", new object[] { StringHelper.ma(e) }));
+				sb.cV(" ").cV(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
 				LogMessage(sb.ToString(), 1);
 				throw e;
 			}
@@ -580,7 +580,7 @@ namespace OAuthClient {
 				}
 			}
 			catch (Exception e) {
-				sb.cV(" ").cV(MessageFormatter.G("Error: {0}", new object[] { StringHelper.ma(e) }));
+				sb.cV(" ").cV(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
 				LogMessage(sb.ToString(), 1);
 				throw e;
 			}
@@ -656,7 +656,7 @@ namespace OAuthClient {
 				}
 			}
 			catch (Exception e) {
-				sb.cV(" ").cV(MessageFormatter.G("Error: {0}", new object[] { StringHelper.ma(e) }));
+				sb.cV(" ").cV(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
 				LogMessage(sb.ToString(), 1);
 				throw e;
 			}
@@ -978,7 +978,7 @@ namespace OAuthClient {
 				try {
 					_dataAccessCache = CreateDataAccess();
 				} catch (Exception ex) {
-					LogMessage(StringHelper.ma(ex), 1);
+					LogMessage(StringHelper.MessageOrEmpty(ex), 1);
 				}
 			}
 
@@ -1015,7 +1015,7 @@ namespace OAuthClient {
 				try {
 					data = OnlineOperations.CreateDataAccess(option);
 				} catch (Exception ex) {
-					LogMessage(StringHelper.ma(ex), 0);
+					LogMessage(StringHelper.MessageOrEmpty(ex), 0);
 				}
 			}
 
@@ -1851,7 +1851,7 @@ namespace OAuthClient {
 				}
 				_dataAccessCache.Connect();
 			} catch (Exception e) {
-				sb.cV(" Error: " + StringHelper.ma(e));
+				sb.cV(" Error: " + StringHelper.MessageOrEmpty(e));
 				LogMessage(sb.ToString(), 0);
 				throw new CacheException("", ExceptionMessage.I(e));
 			}
@@ -1868,7 +1868,7 @@ namespace OAuthClient {
 				IDataAccess dataAccess = GetDataAccess();
 				dataAccess.Disconnect();
 			} catch (Exception e) {
-				sb.cV(" Error: " + StringHelper.ma(e));
+				sb.cV(" Error: " + StringHelper.MessageOrEmpty(e));
 				LogMessage(sb.ToString(), 0);
 				// A failed disconnect is logged and ignored, so Close still resets the connection
 				// state.
@@ -2170,7 +2170,7 @@ namespace OAuthClient {
 				}
 			}
 			catch (Exception e) {
-				sb.cV(" ").cV(MessageFormatter.G("Error: {0}", new object[] { StringHelper.ma(e) }));
+				sb.cV(" ").cV(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
 				LogMessage(sb.ToString(), 1);
 				throw e;
 			}
@@ -2262,7 +2262,7 @@ namespace OAuthClient {
 				}
 			}
 			catch (Exception e) {
-				sb.cV(" ").cV(MessageFormatter.G("Error: {0}", new object[] { StringHelper.ma(e) }));
+				sb.cV(" ").cV(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
 				LogMessage(sb.ToString(), 1);
 				throw e;
 			}
@@ -2333,7 +2333,7 @@ namespace OAuthClient {
 				}
 			}
 			catch (Exception e) {
-				sb.cV(" ").cV(MessageFormatter.G("Error: {0}", new object[] { StringHelper.ma(e) }));
+				sb.cV(" ").cV(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
 				LogMessage(sb.ToString(), 1);
 				throw e;
 			}
