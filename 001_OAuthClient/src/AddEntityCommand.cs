@@ -22,33 +22,33 @@ namespace OAuthClient
 			ValidateAuthSettings(true);
 			ProviderParameter parameters = new ProviderParameter();
 			string baseUrl = "https://quickbooks.api.intuit.com";
-			if (!StringHelper.dr(Settings.nS("baseurl")))
+			if (!StringHelper.dr(Settings.GetInput("baseurl")))
 			{
-				baseUrl = Settings.nS("baseurl");
+				baseUrl = Settings.GetInput("baseurl");
 			}
 			else
 			{
-				if (!StringHelper.dr(Settings.nS("usesandbox")) && StringHelper.Q(Settings.nS("usesandbox"),false))
+				if (!StringHelper.dr(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
 				{
 					baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 				}
 			}
-			string url = baseUrl + "/v3/company/" + StringHelper.dB(Settings.nS("realmid")) + "/" + Settings.nS("entityname").ToLower();
+			string url = baseUrl + "/v3/company/" + StringHelper.dB(Settings.GetInput("realmid")) + "/" + Settings.GetInput("entityname").ToLower();
 			parameters.H("minorversion","8");
-			string body = "<" + Settings.nS("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n" + BuildColumnXml() + "</" + Settings.nS("entityname") + ">\r\n";
+			string body = "<" + Settings.GetInput("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n" + BuildColumnXml() + "</" + Settings.GetInput("entityname") + ">\r\n";
 			session.SetHeader("application/xml");
 			RequestClient.SessionId("application/xml");
-			response = SendRequest(session,"POST",url,parameters,Settings.nS("qbedition"),body,UseOAuth);
+			response = SendRequest(session,"POST",url,parameters,Settings.GetInput("qbedition"),body,UseOAuth);
 			QueryResponseParser parser = new QueryResponseParser(Settings);
-			if (!StringHelper.dr(Settings.nS("pushonaggregate")))
+			if (!StringHelper.dr(Settings.GetInput("pushonaggregate")))
 			{
-				parser.SetTargetRow(Settings.nS("pushonaggregate"));
+				parser.SetTargetRow(Settings.GetInput("pushonaggregate"));
 			}
-			if (!StringHelper.dr(Settings.nS("linekey")))
+			if (!StringHelper.dr(Settings.GetInput("linekey")))
 			{
-				parser.SetDetailType(Settings.nS("linekey"));
+				parser.SetDetailType(Settings.GetInput("linekey"));
 			}
-			parser.Start("/IntuitResponse", Settings.nS("entityname"), response);
+			parser.Start("/IntuitResponse", Settings.GetInput("entityname"), response);
 		}
 		public string Describe()
 		{

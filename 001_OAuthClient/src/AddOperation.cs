@@ -48,13 +48,13 @@ namespace OAuthClient
 				// With no parent id (for "Invoice" the input "Invoiceid"), a new object is added.
 				// Otherwise that id becomes the record id and the call becomes an update with
 				// billid cleared.
-				if (StringHelper.dr(context.nS(EntityName + "id")))
+				if (StringHelper.dr(context.GetInput(EntityName + "id")))
 				{
 					operationName = "qbippAddObject";
 				}
 				else
 				{
-					Record.SetValue("id", context.nS(EntityName + "id"));
+					Record.SetValue("id", context.GetInput(EntityName + "id"));
 					Record.SetValue("billid", "");
 					operationName = "qbippUpdateObject";
 				}

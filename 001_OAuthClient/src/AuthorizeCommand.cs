@@ -15,20 +15,20 @@ namespace OAuthClient
 				StringHelper.NO(context, null);
 			}
 			bool useOAuth1=false;
-			useOAuth1 = StringHelper.Q(context.nS("UseOauth1"),useOAuth1);
+			useOAuth1 = StringHelper.Q(context.GetInput("UseOauth1"),useOAuth1);
 			OAuthSettingsLoader settings = new OAuthSettingsLoader(context);
-			if (StringHelper.dr(context.nS("oauth_client_id")) || StringHelper.dr(context.nS("oauth_client_secret")))
+			if (StringHelper.dr(context.GetInput("oauth_client_id")) || StringHelper.dr(context.GetInput("oauth_client_secret")))
 			{
 				throw new OperationNotFoundException("A OAuth Client ID and OAuth Client Secret must be specified.");
 			}
-			string authMode = StringHelper.DefaultIfEmpty(context.nS("authmode"),"Web").ToUpper();
+			string authMode = StringHelper.DefaultIfEmpty(context.GetInput("authmode"),"Web").ToUpper();
 			settings.AuthSuccessMessage("QuickBooks Authorization Successful!");
 			settings.AuthFailureMessage("QuickBooks Authorization Failed!");
 			if (authMode.Equals("APP"))
 			{
-				if (!StringHelper.dr(context.nS("callbackurl")))
+				if (!StringHelper.dr(context.GetInput("callbackurl")))
 				{
-					settings.CallbackUrl(context.nS("callbackurl"));
+					settings.CallbackUrl(context.GetInput("callbackurl"));
 				}
 				else
 				{
@@ -38,7 +38,7 @@ namespace OAuthClient
 			}
 			else
 			{
-				if (useOAuth1 && (StringHelper.dr(context.nS("token")) || StringHelper.dr(context.nS("secret_key"))))
+				if (useOAuth1 && (StringHelper.dr(context.GetInput("token")) || StringHelper.dr(context.GetInput("secret_key"))))
 				{
 					throw new OperationNotFoundException("A token/token_secret must be specified.");
 				}
@@ -47,32 +47,32 @@ namespace OAuthClient
 			ProviderParameter extraParameters = settings.ExtraParameters();
 			long expiresIn=0;
 			expiresIn = useOAuth1 ? 15552000 : 3600;
-			context.xR("expiresin",""+expiresIn);
-			context.xR("oauthaccesstoken",settings.AccessToken());
+			context.SetOutput("expiresin",""+expiresIn);
+			context.SetOutput("oauthaccesstoken",settings.AccessToken());
 			if (useOAuth1)
 			{
-				context.xR("oauthaccesstokensecret",settings.SecretKey());
-				context.xR("oauthrefreshtoken",settings.AccessToken());
+				context.SetOutput("oauthaccesstokensecret",settings.SecretKey());
+				context.SetOutput("oauthrefreshtoken",settings.AccessToken());
 			}
 			else
 			{
 				if (extraParameters!=null && extraParameters.ContainsKey("refresh_token"))
 				{
-					context.xR("oauthrefreshtoken",(String)extraParameters.d("refresh_token"));
+					context.SetOutput("oauthrefreshtoken",(String)extraParameters.d("refresh_token"));
 				}
 			}
 			if (settings.QueryParameters().ContainsKey("realmId"))
 			{
-				context.xR("companyid",(String)settings.QueryParameters().d("realmId"));
+				context.SetOutput("companyid",(String)settings.QueryParameters().d("realmId"));
 			}
 			else
 			{
-				if (!StringHelper.dr(context.nS("companyid")))
+				if (!StringHelper.dr(context.GetInput("companyid")))
 				{
-					context.xR("companyid",context.nS("companyid"));
+					context.SetOutput("companyid",context.GetInput("companyid"));
 				}
 			}
-			context.np();
+			context.Push();
 		}
 	}
 }

@@ -22,41 +22,41 @@ namespace OAuthClient
 			ValidateAuthSettings(true);
 			ProviderParameter parameters = new ProviderParameter();
 			string baseUrl = "https://quickbooks.api.intuit.com";
-			if (!StringHelper.dr(Settings.nS("baseurl")))
+			if (!StringHelper.dr(Settings.GetInput("baseurl")))
 			{
-				baseUrl = Settings.nS("baseurl");
+				baseUrl = Settings.GetInput("baseurl");
 			}
 			else
 			{
-				if (!StringHelper.dr(Settings.nS("usesandbox")) && StringHelper.Q(Settings.nS("usesandbox"),false))
+				if (!StringHelper.dr(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
 				{
 					baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 				}
 			}
-			string url = baseUrl + "/v3/company/" + StringHelper.dB(Settings.nS("realmid")) + "/" + Settings.nS("entityname").ToLower() + "/" + StringHelper.dQ(Settings.nS("id"));
+			string url = baseUrl + "/v3/company/" + StringHelper.dB(Settings.GetInput("realmid")) + "/" + Settings.GetInput("entityname").ToLower() + "/" + StringHelper.dQ(Settings.GetInput("id"));
 			parameters.H("minorversion","8");
 			String body = "";
-			String syncToken = Settings.nS("synctoken");
+			String syncToken = Settings.GetInput("synctoken");
 			if (StringHelper.dr(syncToken))
 			{
 				try
 				{
-					response = SendRequest(session,"GET",url,parameters,Settings.nS("qbedition"),body,UseOAuth);
+					response = SendRequest(session,"GET",url,parameters,Settings.GetInput("qbedition"),body,UseOAuth);
 					IntuitResponseParser parser = new IntuitResponseParser(Settings);
-					parser.Parse("/IntuitResponse", Settings.nS("entityname"), response);
+					parser.Parse("/IntuitResponse", Settings.GetInput("entityname"), response);
 					if (parser.GetEntries().I() < 1)
 					{
-						throw new OperationNotFoundException("Unable to locate a match for the specified "+Settings.nS("entityname")+" Id.");
+						throw new OperationNotFoundException("Unable to locate a match for the specified "+Settings.GetInput("entityname")+" Id.");
 					}
-					int start = response.IndexOf("<" + Settings.nS("entityname") + " ");
+					int start = response.IndexOf("<" + Settings.GetInput("entityname") + " ");
 					if (start == -1)
 					{
-						start = response.IndexOf("<" + Settings.nS("entityname") + ">");
+						start = response.IndexOf("<" + Settings.GetInput("entityname") + ">");
 					}
 					start = StringHelper2.P(response, start+1).IndexOf(">") + start + 2;
-					int end = response.IndexOf("</" + Settings.nS("entityname") + ">");
+					int end = response.IndexOf("</" + Settings.GetInput("entityname") + ">");
 					String content = StringHelper2.a(response, start, end); 
-					body = "<" + Settings.nS("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n" + content + "</" + Settings.nS("entityname") + ">\r\n";
+					body = "<" + Settings.GetInput("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n" + content + "</" + Settings.GetInput("entityname") + ">\r\n";
 				}
 				catch (Exception e1)
 				{
@@ -65,15 +65,15 @@ namespace OAuthClient
 			}
 			else
 			{
-				body = "<" + Settings.nS("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n  <Id>" + StringHelper.dQ(Settings.nS("id")) + "</Id>\r\n  <SyncToken>" + StringHelper.dQ(Settings.nS("synctoken")) + "</SyncToken>\r\n</" + Settings.nS("entityname") + ">\r\n";
+				body = "<" + Settings.GetInput("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n  <Id>" + StringHelper.dQ(Settings.GetInput("id")) + "</Id>\r\n  <SyncToken>" + StringHelper.dQ(Settings.GetInput("synctoken")) + "</SyncToken>\r\n</" + Settings.GetInput("entityname") + ">\r\n";
 			}
 			parameters.H("operation","delete");
-			url = baseUrl + "/v3/company/" + StringHelper.dB(Settings.nS("realmid")) + "/" + Settings.nS("entityname").ToLower();
+			url = baseUrl + "/v3/company/" + StringHelper.dB(Settings.GetInput("realmid")) + "/" + Settings.GetInput("entityname").ToLower();
 			session.SetHeader("application/xml");
 			RequestClient.SessionId("application/xml");
-			response = SendRequest(session,"POST",url,parameters,Settings.nS("qbedition"),body,UseOAuth);
+			response = SendRequest(session,"POST",url,parameters,Settings.GetInput("qbedition"),body,UseOAuth);
 			QueryResponseParser resultParser = new QueryResponseParser(Settings);
-			resultParser.Start("/IntuitResponse", Settings.nS("entityname"), response);
+			resultParser.Start("/IntuitResponse", Settings.GetInput("entityname"), response);
 		}
 		public string Describe()
 		{

@@ -28,17 +28,17 @@ namespace OAuthClient
 			string response = "";
 			ValidateAuthSettings(true);
 			string baseUrl = "https://appcenter.intuit.com";
-			if (!StringHelper.dr(Settings.nS("baseurl")))
+			if (!StringHelper.dr(Settings.GetInput("baseurl")))
 			{
-				baseUrl = Settings.nS("baseurl");
+				baseUrl = Settings.GetInput("baseurl");
 			}
 			bool useOAuth=true;
-			if (!StringHelper.dr(Settings.nS("useoauth")))
+			if (!StringHelper.dr(Settings.GetInput("useoauth")))
 			{
-				useOAuth = StringHelper.Q(Settings.nS("useoauth"),useOAuth);
+				useOAuth = StringHelper.Q(Settings.GetInput("useoauth"),useOAuth);
 			}
 			string url = baseUrl + "/api/v1/connection/disconnect";
-			response = SendRequest(session,"GET",url,new ProviderParameter(),Settings.nS("qbedition"),"",useOAuth);
+			response = SendRequest(session,"GET",url,new ProviderParameter(),Settings.GetInput("qbedition"),"",useOAuth);
 			ValueMap parser = new ValueMap();
 			try
 			{
@@ -54,8 +54,8 @@ namespace OAuthClient
 			{
 				throw new OperationNotFoundException(e1);
 			}
-			Settings.xR("success","true");
-			Settings.np();
+			Settings.SetOutput("success","true");
+			Settings.Push();
 		}
 		public string Describe()
 		{

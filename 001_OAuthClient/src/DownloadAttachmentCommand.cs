@@ -9,25 +9,25 @@ namespace OAuthClient
 			Settings = context;
 			ValidateAuthSettings(true);
 			string baseUrl = "https://quickbooks.api.intuit.com";
-			if (!StringHelper.dr(Settings.nS("baseurl")))
+			if (!StringHelper.dr(Settings.GetInput("baseurl")))
 			{
-				baseUrl = Settings.nS("baseurl");
+				baseUrl = Settings.GetInput("baseurl");
 			}
 			else
 			{
-				if (!StringHelper.dr(Settings.nS("usesandbox")) && StringHelper.Q(Settings.nS("usesandbox"),false))
+				if (!StringHelper.dr(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
 				{
 					baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 				}
 			}
 			bool useOAuth=true;
-			if (!StringHelper.dr(Settings.nS("useoauth")))
+			if (!StringHelper.dr(Settings.GetInput("useoauth")))
 			{
-				useOAuth = StringHelper.Q(Settings.nS("useoauth"),useOAuth);
+				useOAuth = StringHelper.Q(Settings.GetInput("useoauth"),useOAuth);
 			}
-			string realmId = Settings.nS("realmid");
-			string attachmentId = Settings.nS("AttachmentId");
-			string downloadFolder = Settings.nS("DownloadFolder");
+			string realmId = Settings.GetInput("realmid");
+			string attachmentId = Settings.GetInput("AttachmentId");
+			string downloadFolder = Settings.GetInput("DownloadFolder");
 			string companyUrl = baseUrl + "/v3/company/" + realmId;
 			ResultRow connectionRow = Settings.nf();
 			HttpSession session = new HttpSession(connectionRow,GetConnectionId(Settings));
@@ -49,8 +49,8 @@ namespace OAuthClient
 			session.GetFromUrl(downloadUri);
 			string localFileName = Path.GetFileName(fileName ?? "");
 			StringHelper.G(Settings,session.GetResponseBytes(),downloadFolder + localFileName);
-			Settings.xR("FileName",localFileName);
-			context.np();
+			Settings.SetOutput("FileName",localFileName);
+			context.Push();
 		}
 		private string fileName = "";
 		private string downloadUri = "";

@@ -7,43 +7,43 @@ namespace OAuthClient
 		{
 			Settings = context;
 			ValidateAuthSettings(true);
-			string txnId = Settings.nS("");
+			string txnId = Settings.GetInput("");
 			if (StringHelper.dr(txnId))
 			{
 				throw new CacheException("QBOnlineDownloadPDF","TxnId must be set");
 			}
-			if (StringHelper.dr(Settings.nS("TxnType")))
+			if (StringHelper.dr(Settings.GetInput("TxnType")))
 			{
 				throw new CacheException("QBOnlineDoqnloadPDF","TxnType must be set");
 			}
-			string txnType = Settings.nS("TxnType").ToLower();
+			string txnType = Settings.GetInput("TxnType").ToLower();
 			if (!txnType.Equals("invoice") && !txnType.Equals("salesreceipt") && !txnType.Equals("estimate"))
 			{
 				throw new CacheException("QBOnlineDoqnloadPDF","Invalid TxnType. Options are invoice, estimate or salesreceipt");
 			}
-			if (StringHelper.dr(Settings.nS("DownloadFolder")))
+			if (StringHelper.dr(Settings.GetInput("DownloadFolder")))
 			{
 				throw new CacheException("QBOnlineDoqnloadPDF","DownloadFolder must be set");
 			}
-			string pdfFile = Settings.nS("DownloadFolder") + "/" + txnType + txnId + ".pdf";
+			string pdfFile = Settings.GetInput("DownloadFolder") + "/" + txnType + txnId + ".pdf";
 			string baseUrl = "https://quickbooks.api.intuit.com";
-			if (!StringHelper.dr(Settings.nS("baseurl")))
+			if (!StringHelper.dr(Settings.GetInput("baseurl")))
 			{
-				baseUrl = Settings.nS("baseurl");
+				baseUrl = Settings.GetInput("baseurl");
 			}
 			else
 			{
-				if (!StringHelper.dr(Settings.nS("usesandbox")) && StringHelper.Q(Settings.nS("usesandbox"),false))
+				if (!StringHelper.dr(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
 				{
 					baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 				}
 			}
 			bool useOAuth=true;
-			if (!StringHelper.dr(Settings.nS("useoauth")))
+			if (!StringHelper.dr(Settings.GetInput("useoauth")))
 			{
-				useOAuth = StringHelper.Q(Settings.nS("useoauth"),useOAuth);
+				useOAuth = StringHelper.Q(Settings.GetInput("useoauth"),useOAuth);
 			}
-			string realmId = Settings.nS("realmid");
+			string realmId = Settings.GetInput("realmid");
 			baseUrl = baseUrl + "/v3/company/" + realmId + "/";
 			ResultRow connectionRow = Settings.nf();
 			HttpSession session = new HttpSession(connectionRow,GetConnectionId(Settings));
@@ -56,9 +56,9 @@ namespace OAuthClient
 			session.SetOption("application/pdf");
 			string response = session.GetFromUrl(pdfUrl);
 			StringHelper.G(Settings, session.GetResponseBytes(), pdfFile);
-			Settings.xR("result","Success");
-			Settings.xR("pdffile", pdfFile);
-			context.np();
+			Settings.SetOutput("result","Success");
+			Settings.SetOutput("pdffile", pdfFile);
+			context.Push();
 		}
 		public string Describe()
 		{

@@ -46,13 +46,13 @@ namespace OAuthClient {
 			if ( i.Equals("IPPTransaction") || i.Equals("IPPEntity") || i.Equals("IPPLineItem"))
 			{
 				V_2 = "qbippUpdateObject";
-				V_3 = bod.nS("id");
+				V_3 = bod.GetInput("id");
 				// A composite id is only built for IPPLineItem, and only when both parts are
 				// non-empty. Parts "12" and "3" give "12|3". In every other case the plain "id"
 				// value is used.
-				if ( ! ( StringHelper.dr(bod.nS(W)) || StringHelper.dr(bod.nS(s + "id")) || !i.Equals("IPPLineItem")))
+				if ( ! ( StringHelper.dr(bod.GetInput(W)) || StringHelper.dr(bod.GetInput(s + "id")) || !i.Equals("IPPLineItem")))
 				{
-					V_3 = bod.nS(s + "id") + "|" + bod.nS(W);
+					V_3 = bod.GetInput(s + "id") + "|" + bod.GetInput(W);
 				}
 
 				boe.SetValue("id",V_3);
@@ -81,7 +81,7 @@ namespace OAuthClient {
 			if ( ! ( StringHelper.dr(bof)))
 			{
 
-				V_6 = P_0.nS(W);
+				V_6 = P_0.GetInput(W);
 
 				// The key is lowercased before the column lookups in the loop.
 				bof = bof.ToLower();

@@ -29,7 +29,7 @@ namespace OAuthClient
 			Record = context.ng();
 			StringHelper.Dv(context.nf(), Record, false);
 			StringHelper.H(Record, FaultPaths.ErrorMessagePaths, FaultPaths.ErrorCodePaths, FaultPaths.ErrorMessageDetailPaths, FaultPaths.ThrottleErrors, "CONTAINS");
-			EntityName = context.nS("entityname");
+			EntityName = context.GetInput("entityname");
 			Connection = (BaseDataConnection) context.nf("connection");
 			OAuthConnectionBuilder.ApplyOAuthSettings(Record, Connection);
 
@@ -41,12 +41,12 @@ namespace OAuthClient
 					throw SettingsLookup.CreateService("500", "The EntityName must be specified.", new object[0]);
 				}
 
-				ObjectType = context.nS("objecttype");
-				LineKey = context.nS("linekey");
+				ObjectType = context.GetInput("objecttype");
+				LineKey = context.GetInput("linekey");
 
-				if (!StringHelper.dr(context.nS("collectionidname")))
+				if (!StringHelper.dr(context.GetInput("collectionidname")))
 				{
-					CollectionIdName = context.nS("collectionidname");
+					CollectionIdName = context.GetInput("collectionidname");
 				}
 				else
 				{
@@ -138,12 +138,12 @@ namespace OAuthClient
 				}
 			}
 
-			if (!StringHelper.dr(context.nS("aggregatecolumns")))
+			if (!StringHelper.dr(context.GetInput("aggregatecolumns")))
 			{
-				string[] aggregateColumns = StringHelper.sM(context.nS("aggregatecolumns"), ",");
+				string[] aggregateColumns = StringHelper.sM(context.GetInput("aggregatecolumns"), ",");
 				// Must name one child table per aggregate column, in the same order, since both
 				// arrays share an index.
-				string[] childTables = StringHelper.sM(context.nS("childtables"), ",");
+				string[] childTables = StringHelper.sM(context.GetInput("childtables"), ",");
 
 				index = 0;
 				while (index < aggregateColumns.Length)
@@ -238,7 +238,7 @@ namespace OAuthClient
 
 			ConnectionHelpers.SetAllProperties(countAliases, row.GetValue("qb:count"), Context.nq());
 
-			Context.np();
+			Context.Push();
 		}
 
 		/// <summary>

@@ -23,14 +23,14 @@ namespace OAuthClient
 			string responsePath = "/IntuitResponse/QueryResponse";
 			string url = "";
 			string query = "";
-			string entityName = Settings.nS("entityname");
+			string entityName = Settings.GetInput("entityname");
 			bool wholeResponse=false;
 			if (entityName.Equals("Entitlement"))
 			{
 				responsePath = "/EntitlementsResponse";
-				url = "https://qbo.sbfinance.intuit.com/manage/entitlements/v3/" + StringHelper.dB(Settings.nS("realmid"));
+				url = "https://qbo.sbfinance.intuit.com/manage/entitlements/v3/" + StringHelper.dB(Settings.GetInput("realmid"));
 				wholeResponse=true;
-				if (!StringHelper.dr(Settings.nS("usesandbox")) && StringHelper.Q(Settings.nS("usesandbox"),false))
+				if (!StringHelper.dr(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
 				{
 					throw new CacheException("500","Entitlements are only available to production accounts.");
 				}
@@ -38,23 +38,23 @@ namespace OAuthClient
 			else
 			{
 				string baseUrl = "https://quickbooks.api.intuit.com";
-				if (!StringHelper.dr(Settings.nS("baseurl")))
+				if (!StringHelper.dr(Settings.GetInput("baseurl")))
 				{
-					baseUrl = Settings.nS("baseurl");
+					baseUrl = Settings.GetInput("baseurl");
 				}
 				else
 				{
-					if (!StringHelper.dr(Settings.nS("usesandbox")) && StringHelper.Q(Settings.nS("usesandbox"),false))
+					if (!StringHelper.dr(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
 					{
 						baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 					}
 				}
-				url = baseUrl + "/v3/company/" + StringHelper.dB(Settings.nS("realmid")) + "/query";
-				query = OAuthUtility.UrlEncode(Settings.nS("query"));
+				url = baseUrl + "/v3/company/" + StringHelper.dB(Settings.GetInput("realmid")) + "/query";
+				query = OAuthUtility.UrlEncode(Settings.GetInput("query"));
 				queryParameters.H("query", query);
 				queryParameters.H("minorversion", "8");
 			}
-			string rowPath = responsePath + Settings.nS("xpath");
+			string rowPath = responsePath + Settings.GetInput("xpath");
 			ProviderParameter attributeColumns = new ProviderParameter();
 			ProviderParameter aggregateColumns = new ProviderParameter();
 			if (query.ToLower().Contains("count%28"))
@@ -65,13 +65,13 @@ namespace OAuthClient
 			}
 			else
 			{
-				for (int index = 0; index < Settings.nb("aggregatename"); index++)
+				for (int index = 0; index < Settings.GetOptionCount("aggregatename"); index++)
 				{
-					aggregateColumns.H(rowPath + "/" + Settings.xV("aggregatexpath", index), Settings.xV("aggregatename", index));
+					aggregateColumns.H(rowPath + "/" + Settings.GetIndexedOption("aggregatexpath", index), Settings.GetIndexedOption("aggregatename", index));
 				}
 			}
 			PushHandler handler = new PushHandler(Settings, rowPath, responsePath, entityName, session, attributeColumns, aggregateColumns, wholeResponse);
-			RequestClient.PrepareRequest(session, "GET", url, queryParameters, Settings.nS("qbedition"), "", UseOAuth);
+			RequestClient.PrepareRequest(session, "GET", url, queryParameters, Settings.GetInput("qbedition"), "", UseOAuth);
 			session.GetText();
 			if (handler.GetFault() != null)
 			{

@@ -11,9 +11,9 @@ namespace OAuthClient {
       StringHelper.a(pProperties, FaultPaths.ErrorMessagePaths, FaultPaths.ErrorCodePaths);
       OAuthConnectionBuilder.ApplyOAuthSettings(pProperties, (BaseDataConnection)pTable.nf("connection"));
 
-      String reportName = pTable.nS("ReportName");
-      String reportDescription = pTable.nS("ReportDescription");
-      String reportType = pTable.nS("ReportType");
+      String reportName = pTable.GetInput("ReportName");
+      String reportDescription = pTable.GetInput("ReportDescription");
+      String reportType = pTable.GetInput("ReportType");
 
       // use report type if report name is empty
       if (StringHelper.dr(reportName)) {
@@ -43,50 +43,50 @@ namespace OAuthClient {
       schemaLocation += rsdFileName;
 
       // get inputs from a SQL statement
-      String account = StringHelper.dr(pTable.nS("Account")) ? "" : pTable.nS("Account");
-      String accountType = StringHelper.dr(pTable.nS("AccountType")) ? "" : pTable.nS("AccountType");
-      String accountingMethod = StringHelper.dr(pTable.nS("AccountingMethod")) ? "" : pTable.nS("AccountingMethod");
-      String agingMethod = StringHelper.dr(pTable.nS("AgingMethod")) ? "" : pTable.nS("AgingMethod");
-      String agingPeriod = StringHelper.dr(pTable.nS("AgingPeriod")) ? "" : pTable.nS("AgingPeriod");
-      String APPaid = StringHelper.dr(pTable.nS("APPaid")) ? "" : pTable.nS("APPaid");
-      String ARPaid = StringHelper.dr(pTable.nS("ARPaid")) ? "" : pTable.nS("ARPaid");
-      String bothAmount = StringHelper.dr(pTable.nS("BothAmount")) ? "" : pTable.nS("BothAmount");
-      String class_ = StringHelper.dr(pTable.nS("Class")) ? "" : pTable.nS("Class");
-      String cleared = StringHelper.dr(pTable.nS("Cleared")) ? "" : pTable.nS("Cleared");
-      String columns = StringHelper.dr(pTable.nS("Columns")) ? "" : pTable.nS("Columns");
-      String createDateMacro = StringHelper.dr(pTable.nS("CreateDateMacro")) ? "" : pTable.nS("CreateDateMacro");
-      String customer = StringHelper.dr(pTable.nS("Customer")) ? "" : pTable.nS("Customer");
-      String dateMacro = StringHelper.dr(pTable.nS("DateMacro")) ? "" : pTable.nS("DateMacro");
-      String department = StringHelper.dr(pTable.nS("Department")) ? "" : pTable.nS("Department");
-      String docNum = StringHelper.dr(pTable.nS("DocNum")) ? "" : pTable.nS("DocNum");
-      String dueDateMacro = StringHelper.dr(pTable.nS("DueDateMacro")) ? "" : pTable.nS("DueDateMacro");
-      String employee = StringHelper.dr(pTable.nS("Employee")) ? "" : pTable.nS("Employee");
-      String endCreateDate = StringHelper.dr(pTable.nS("EndCreateDate")) ? "" : pTable.nS("EndCreateDate");
-      String endDate = StringHelper.dr(pTable.nS("EndDate")) ? "" : pTable.nS("EndDate");
-      String endDueDate = StringHelper.dr(pTable.nS("EndDueDate")) ? "" : pTable.nS("EndDueDate");
-      String endModDate = StringHelper.dr(pTable.nS("EndModDate")) ? "" : pTable.nS("EndModDate");
-      String groupBy = StringHelper.dr(pTable.nS("GroupBy")) ? "" : pTable.nS("GroupBy");
-      String item = StringHelper.dr(pTable.nS("Item")) ? "" : pTable.nS("Item");
-      String memo = StringHelper.dr(pTable.nS("Memo")) ? "" : pTable.nS("Memo");
-      String modDateMacro = StringHelper.dr(pTable.nS("ModDateMacro")) ? "" : pTable.nS("ModDateMacro");
-      String numPeriods = StringHelper.dr(pTable.nS("NumPeriods")) ? "" : pTable.nS("NumPeriods");
-      String pastDue = StringHelper.dr(pTable.nS("PastDue")) ? "" : pTable.nS("PastDue");
-      String paymentMethod = StringHelper.dr(pTable.nS("PaymentMethod")) ? "" : pTable.nS("PaymentMethod");
-      String printed = StringHelper.dr(pTable.nS("Printed")) ? "" : pTable.nS("Printed");
-      String reportDate = StringHelper.dr(pTable.nS("ReportDate")) ? "" : pTable.nS("ReportDate");
-      String shipVia = StringHelper.dr(pTable.nS("ShipVia")) ? "" : pTable.nS("ShipVia");
-      String sortBy = StringHelper.dr(pTable.nS("SortBy")) ? "" : pTable.nS("SortBy");
-      String sortOrder = StringHelper.dr(pTable.nS("SortOrder")) ? "" : pTable.nS("SortOrder");
-      String sourceAccount = StringHelper.dr(pTable.nS("SourceAccount")) ? "" : pTable.nS("SourceAccount");
-      String sourceAccountType = StringHelper.dr(pTable.nS("SourceAccountType")) ? "" : pTable.nS("SourceAccountType");
-      String startCreateDate = StringHelper.dr(pTable.nS("StartCreateDate")) ? "" : pTable.nS("StartCreateDate");
-      String startDate = StringHelper.dr(pTable.nS("StartDate")) ? "" : pTable.nS("StartDate");
-      String startDueDate = StringHelper.dr(pTable.nS("StartDueDate")) ? "" : pTable.nS("StartDueDate");
-      String startModDate = StringHelper.dr(pTable.nS("StartModDate")) ? "" : pTable.nS("StartModDate");
-      String summarizeColumnsBy = StringHelper.dr(pTable.nS("SummarizeColumnsBy")) ? "" : pTable.nS("SummarizeColumnsBy");
-      String term = StringHelper.dr(pTable.nS("Term")) ? "" : pTable.nS("Term");
-      String transactionType = StringHelper.dr(pTable.nS("TransactionType")) ? "" : pTable.nS("TransactionType");
-      String vendor = StringHelper.dr(pTable.nS("Vendor")) ? "" : pTable.nS("Vendor");
+      String account = StringHelper.dr(pTable.GetInput("Account")) ? "" : pTable.GetInput("Account");
+      String accountType = StringHelper.dr(pTable.GetInput("AccountType")) ? "" : pTable.GetInput("AccountType");
+      String accountingMethod = StringHelper.dr(pTable.GetInput("AccountingMethod")) ? "" : pTable.GetInput("AccountingMethod");
+      String agingMethod = StringHelper.dr(pTable.GetInput("AgingMethod")) ? "" : pTable.GetInput("AgingMethod");
+      String agingPeriod = StringHelper.dr(pTable.GetInput("AgingPeriod")) ? "" : pTable.GetInput("AgingPeriod");
+      String APPaid = StringHelper.dr(pTable.GetInput("APPaid")) ? "" : pTable.GetInput("APPaid");
+      String ARPaid = StringHelper.dr(pTable.GetInput("ARPaid")) ? "" : pTable.GetInput("ARPaid");
+      String bothAmount = StringHelper.dr(pTable.GetInput("BothAmount")) ? "" : pTable.GetInput("BothAmount");
+      String class_ = StringHelper.dr(pTable.GetInput("Class")) ? "" : pTable.GetInput("Class");
+      String cleared = StringHelper.dr(pTable.GetInput("Cleared")) ? "" : pTable.GetInput("Cleared");
+      String columns = StringHelper.dr(pTable.GetInput("Columns")) ? "" : pTable.GetInput("Columns");
+      String createDateMacro = StringHelper.dr(pTable.GetInput("CreateDateMacro")) ? "" : pTable.GetInput("CreateDateMacro");
+      String customer = StringHelper.dr(pTable.GetInput("Customer")) ? "" : pTable.GetInput("Customer");
+      String dateMacro = StringHelper.dr(pTable.GetInput("DateMacro")) ? "" : pTable.GetInput("DateMacro");
+      String department = StringHelper.dr(pTable.GetInput("Department")) ? "" : pTable.GetInput("Department");
+      String docNum = StringHelper.dr(pTable.GetInput("DocNum")) ? "" : pTable.GetInput("DocNum");
+      String dueDateMacro = StringHelper.dr(pTable.GetInput("DueDateMacro")) ? "" : pTable.GetInput("DueDateMacro");
+      String employee = StringHelper.dr(pTable.GetInput("Employee")) ? "" : pTable.GetInput("Employee");
+      String endCreateDate = StringHelper.dr(pTable.GetInput("EndCreateDate")) ? "" : pTable.GetInput("EndCreateDate");
+      String endDate = StringHelper.dr(pTable.GetInput("EndDate")) ? "" : pTable.GetInput("EndDate");
+      String endDueDate = StringHelper.dr(pTable.GetInput("EndDueDate")) ? "" : pTable.GetInput("EndDueDate");
+      String endModDate = StringHelper.dr(pTable.GetInput("EndModDate")) ? "" : pTable.GetInput("EndModDate");
+      String groupBy = StringHelper.dr(pTable.GetInput("GroupBy")) ? "" : pTable.GetInput("GroupBy");
+      String item = StringHelper.dr(pTable.GetInput("Item")) ? "" : pTable.GetInput("Item");
+      String memo = StringHelper.dr(pTable.GetInput("Memo")) ? "" : pTable.GetInput("Memo");
+      String modDateMacro = StringHelper.dr(pTable.GetInput("ModDateMacro")) ? "" : pTable.GetInput("ModDateMacro");
+      String numPeriods = StringHelper.dr(pTable.GetInput("NumPeriods")) ? "" : pTable.GetInput("NumPeriods");
+      String pastDue = StringHelper.dr(pTable.GetInput("PastDue")) ? "" : pTable.GetInput("PastDue");
+      String paymentMethod = StringHelper.dr(pTable.GetInput("PaymentMethod")) ? "" : pTable.GetInput("PaymentMethod");
+      String printed = StringHelper.dr(pTable.GetInput("Printed")) ? "" : pTable.GetInput("Printed");
+      String reportDate = StringHelper.dr(pTable.GetInput("ReportDate")) ? "" : pTable.GetInput("ReportDate");
+      String shipVia = StringHelper.dr(pTable.GetInput("ShipVia")) ? "" : pTable.GetInput("ShipVia");
+      String sortBy = StringHelper.dr(pTable.GetInput("SortBy")) ? "" : pTable.GetInput("SortBy");
+      String sortOrder = StringHelper.dr(pTable.GetInput("SortOrder")) ? "" : pTable.GetInput("SortOrder");
+      String sourceAccount = StringHelper.dr(pTable.GetInput("SourceAccount")) ? "" : pTable.GetInput("SourceAccount");
+      String sourceAccountType = StringHelper.dr(pTable.GetInput("SourceAccountType")) ? "" : pTable.GetInput("SourceAccountType");
+      String startCreateDate = StringHelper.dr(pTable.GetInput("StartCreateDate")) ? "" : pTable.GetInput("StartCreateDate");
+      String startDate = StringHelper.dr(pTable.GetInput("StartDate")) ? "" : pTable.GetInput("StartDate");
+      String startDueDate = StringHelper.dr(pTable.GetInput("StartDueDate")) ? "" : pTable.GetInput("StartDueDate");
+      String startModDate = StringHelper.dr(pTable.GetInput("StartModDate")) ? "" : pTable.GetInput("StartModDate");
+      String summarizeColumnsBy = StringHelper.dr(pTable.GetInput("SummarizeColumnsBy")) ? "" : pTable.GetInput("SummarizeColumnsBy");
+      String term = StringHelper.dr(pTable.GetInput("Term")) ? "" : pTable.GetInput("Term");
+      String transactionType = StringHelper.dr(pTable.GetInput("TransactionType")) ? "" : pTable.GetInput("TransactionType");
+      String vendor = StringHelper.dr(pTable.GetInput("Vendor")) ? "" : pTable.GetInput("Vendor");
    
 
       // fix date format
@@ -162,7 +162,7 @@ namespace OAuthClient {
       if (!StringHelper.dr(vendor)) pProperties.SetValue("Vendor", vendor);
 
       // set operation specific inputs and outputs
-      pProperties.SetValue("reporttype", pResource.nS("ReportType"));
+      pProperties.SetValue("reporttype", pResource.GetInput("ReportType"));
       pProperties.SetValue("PushType", "columns");
 
       ResultRow[] columnsResult = ((IRequestHandler)pTable).xg(new QuickBooksReport(), pProperties);
@@ -538,9 +538,9 @@ namespace OAuthClient {
       StringHelper.s(pTable, schema.ToString(), rsdFileName, false);
 
       // return success and the number of columns
-      pTable.xR("result", "success");
-      pTable.xR("schemafile", schemaLocation);
-      pTable.xR("columns", columnsResult[0].ci("columnname") + "");
+      pTable.SetOutput("result", "success");
+      pTable.SetOutput("schemafile", schemaLocation);
+      pTable.SetOutput("columns", columnsResult[0].ci("columnname") + "");
       pTable.xf("Schema: " + reportName + ".rsd", "The schema " + schemaLocation + " was created.");
     }
 

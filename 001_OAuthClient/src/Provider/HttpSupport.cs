@@ -574,15 +574,9 @@ namespace OAuthClient
 	/// ng: a request's own copy), which are also its inputs by name (GetInput, also called GetOption; a name
 	/// may hold several values: GetOptionCount, GetIndexedOption); named properties and the outputs it commits
 	/// (the OAuth operations); the rows it pushes (SetOutput sets a value of the current row, a name ending in
-	/// "#" adds one more value under the name without it; Push ends the row). The operations also call these by
-	/// their short names: nS GetInput, nb GetOptionCount, xV GetIndexedOption, xR SetOutput, np Push.</summary>
+	/// "#" adds one more value under the name without it; Push ends the row).</summary>
 	partial interface IRequestContext
 	{
-		string nS(string name);
-		int nb(string name);
-		string xV(string name, int index);
-		void xR(string name, string value);
-		void np();
 		ResultRow nf();
 		ResultRow GetEnvironment();
 		ResultRow ng();

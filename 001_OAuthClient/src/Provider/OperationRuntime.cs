@@ -19,7 +19,7 @@ namespace OAuthClient
 	/// <summary>The members of the request context that the operations call, under both naming layers:
 	/// nf(name) or GetObject/GetItem(name) an object input (the connection, the parsed query); nf() or GetInput()
 	/// the settings (the inputs); ng() or CreateContext() a fresh row for a request's own settings; nq() or
-	/// GetOutput() the row being output (np or Push pushes it).</summary>
+	/// GetOutput() the row being output (Push pushes it).</summary>
 	partial interface IRequestContext
 	{
 		object nf(string name);

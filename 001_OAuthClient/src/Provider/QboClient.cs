@@ -136,11 +136,6 @@ namespace OAuthClient
 		public ResultRow GetEnvironment() { return settings; }
 		public ResultRow ng() { return new ResultRow(); }
 		public string GetInput(string name) { return settings.GetValue(name); }
-		public string nS(string name) { return GetInput(name); }
-		public int nb(string name) { return GetOptionCount(name); }
-		public string xV(string name, int index) { return GetIndexedOption(name, index); }
-		public void xR(string name, string value) { SetOutput(name, value); }
-		public void np() { Push(); }
 		public string GetOption(string name) { return GetInput(name); }
 		public int GetOptionCount(string name) { return settings.GetCount(name); }
 		public string GetIndexedOption(string name, int index) { return settings.GetValueAt(name, index); }

@@ -30,9 +30,9 @@ namespace OAuthClient
 		private void Reconnect(HttpSession session)
 		{
 			ValidateAuthSettings(true);
-			string baseUrl = StringHelper.dr(Settings.nS("baseurl")) ? "https://appcenter.intuit.com" : Settings.nS("baseurl");
-			bool useOAuth = StringHelper.dr(Settings.nS("useoauth")) || StringHelper.Q(Settings.nS("useoauth"), true);
-			string response = SendRequest(session, "GET", baseUrl + "/api/v1/connection/reconnect", new ProviderParameter(), Settings.nS("qbedition"), "", useOAuth);
+			string baseUrl = StringHelper.dr(Settings.GetInput("baseurl")) ? "https://appcenter.intuit.com" : Settings.GetInput("baseurl");
+			bool useOAuth = StringHelper.dr(Settings.GetInput("useoauth")) || StringHelper.Q(Settings.GetInput("useoauth"), true);
+			string response = SendRequest(session, "GET", baseUrl + "/api/v1/connection/reconnect", new ProviderParameter(), Settings.GetInput("qbedition"), "", useOAuth);
 			ValueMap answer = new ValueMap();
 			answer.yp(response);
 			answer.yn("/ReconnectResponse/ErrorCode");
@@ -45,9 +45,9 @@ namespace OAuthClient
 			string token = answer.o();
 			answer.yn("/ReconnectResponse/OAuthTokenSecret");
 			string secret = answer.o();
-			Settings.xR("oauthaccesstoken", token);
-			Settings.xR("oauthaccesstokensecret", secret);
-			Settings.np();
+			Settings.SetOutput("oauthaccesstoken", token);
+			Settings.SetOutput("oauthaccesstokensecret", secret);
+			Settings.Push();
 		}
 	}
 }
