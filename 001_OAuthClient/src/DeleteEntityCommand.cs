@@ -33,7 +33,7 @@ namespace OAuthClient
 					baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 				}
 			}
-			string url = baseUrl + "/v3/company/" + StringHelper.dB(Settings.GetInput("realmid")) + "/" + Settings.GetInput("entityname").ToLower() + "/" + StringHelper.dQ(Settings.GetInput("id"));
+			string url = baseUrl + "/v3/company/" + StringHelper.UrlEncode(Settings.GetInput("realmid")) + "/" + Settings.GetInput("entityname").ToLower() + "/" + StringHelper.dQ(Settings.GetInput("id"));
 			parameters.H("minorversion","8");
 			String body = "";
 			String syncToken = Settings.GetInput("synctoken");
@@ -68,7 +68,7 @@ namespace OAuthClient
 				body = "<" + Settings.GetInput("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n  <Id>" + StringHelper.dQ(Settings.GetInput("id")) + "</Id>\r\n  <SyncToken>" + StringHelper.dQ(Settings.GetInput("synctoken")) + "</SyncToken>\r\n</" + Settings.GetInput("entityname") + ">\r\n";
 			}
 			parameters.H("operation","delete");
-			url = baseUrl + "/v3/company/" + StringHelper.dB(Settings.GetInput("realmid")) + "/" + Settings.GetInput("entityname").ToLower();
+			url = baseUrl + "/v3/company/" + StringHelper.UrlEncode(Settings.GetInput("realmid")) + "/" + Settings.GetInput("entityname").ToLower();
 			session.SetHeader("application/xml");
 			RequestClient.SessionId("application/xml");
 			response = SendRequest(session,"POST",url,parameters,Settings.GetInput("qbedition"),body,UseOAuth);

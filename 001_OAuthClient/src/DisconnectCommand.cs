@@ -42,11 +42,11 @@ namespace OAuthClient
 			ValueMap parser = new ValueMap();
 			try
 			{
-				parser.yp(response);
-				parser.yn("/PlatformResponse/ErrorCode");
+				parser.SetInput(response);
+				parser.SetXPath("/PlatformResponse/ErrorCode");
 				if (!"0".Equals(parser.o()))
 				{
-					parser.yn("/PlatformResponse/ErrorMessage");
+					parser.SetXPath("/PlatformResponse/ErrorMessage");
 					throw new OperationNotFoundException(parser.o());
 				}
 			}

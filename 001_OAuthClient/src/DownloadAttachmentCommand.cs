@@ -31,7 +31,7 @@ namespace OAuthClient
 			string companyUrl = baseUrl + "/v3/company/" + realmId;
 			ResultRow connectionRow = Settings.nf();
 			HttpSession session = new HttpSession(connectionRow,GetConnectionId(Settings));
-			string query = StringHelper.dB("SELECT * FROM Attachable WHERE Id = '" + (attachmentId ?? "").Replace("\\","\\\\").Replace("'","\\'") + "'").Replace("*","%2A").Replace("%3d","%3D");
+			string query = StringHelper.UrlEncode("SELECT * FROM Attachable WHERE Id = '" + (attachmentId ?? "").Replace("\\","\\\\").Replace("'","\\'") + "'").Replace("*","%2A").Replace("%3d","%3D");
 			string queryUrl = companyUrl + "/query?query=" + query;
 			if (useOAuth)
 			{

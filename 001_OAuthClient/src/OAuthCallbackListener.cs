@@ -186,7 +186,7 @@ byte[] key = new byte[] { 0, 0, 0, 0, 0, 0, 0 };
 							// The decoded value goes to the settings, but the raw undecoded value
 							// is returned; a decode failure leaves the settings untouched yet
 							// still returns the raw value.
-							settings.Verifier(StringHelper.dy(pair[1]));
+							settings.Verifier(StringHelper.UrlDecode(pair[1]));
 						}
 						catch (Exception )
 						{
@@ -220,7 +220,7 @@ byte[] key = new byte[] { 0, 0, 0, 0, 0, 0, 0 };
 					}
 					try
 					{
-						pair[1] = StringHelper.dy(pair[1]);
+						pair[1] = StringHelper.UrlDecode(pair[1]);
 					}
 					catch (CacheException )
 					{
@@ -256,7 +256,7 @@ byte[] key = new byte[] { 0, 0, 0, 0, 0, 0, 0 };
 						{
 							try
 							{
-								settings.AccessToken(StringHelper.dy(pair[1]));
+								settings.AccessToken(StringHelper.UrlDecode(pair[1]));
 							}
 							catch (Exception )
 							{
@@ -269,7 +269,7 @@ byte[] key = new byte[] { 0, 0, 0, 0, 0, 0, 0 };
 						{
 							try
 							{
-								settings.OAuthRefreshToken(StringHelper.dy(pair[1]));
+								settings.OAuthRefreshToken(StringHelper.UrlDecode(pair[1]));
 							}
 							catch (Exception )
 							{
@@ -282,7 +282,7 @@ byte[] key = new byte[] { 0, 0, 0, 0, 0, 0, 0 };
 							{
 								// expires_in is parsed with -1 as the fallback when it isn't a
 								// number.
-								settings.RetryLimit(StringHelper.v(StringHelper.dy(pair[1]), -1));
+								settings.RetryLimit(StringHelper.v(StringHelper.UrlDecode(pair[1]), -1));
 							}
 							catch (Exception )
 							{

@@ -609,7 +609,7 @@ namespace OAuthClient
       string  tokenSecret = TokenSecret();
       // The token secret forms the second half of the "clientSecret&tokenSecret" signing key. '+'
       // is escaped first so that it survives the decode-then-encode round trip.
-      string  encodedSecret = StringHelper.sP(StringHelper.dy(tokenSecret.Replace("+", "%2B")), true);
+      string  encodedSecret = StringHelper.sP(StringHelper.UrlDecode(tokenSecret.Replace("+", "%2B")), true);
       // PLAINTEXT: the signature is the key itself.
       if (f_sigMethod == 2)
       {
@@ -778,8 +778,8 @@ namespace OAuthClient
         {
           m_xml.r();
           m_xml.H(true);
-          m_xml.yp(response);
-          m_xml.yn("/");
+          m_xml.SetInput(response);
+          m_xml.SetXPath("/");
           for (int i = 0; i < m_xml.H(); i = i+1)
           {
             string  name = Unquote(m_xml.v(i));
@@ -789,7 +789,7 @@ namespace OAuthClient
         }
         else
         {
-          response = StringHelper.dy(response);
+          response = StringHelper.UrlDecode(response);
           StringList  items = new StringList();
           Split(response, "&", items);
           StringList  pair = new StringList();
@@ -1318,13 +1318,13 @@ namespace OAuthClient
       KeyIterator  keys;
       string  name;
       // Resource-owner password body. The user name, password, scope and extra values are passed
-      // through StringHelper.dB, while the extra names are not.
-      body.cV("grant_type=password&username="+StringHelper.dB(userName)+"&password="+StringHelper.dB(password)+(StringHelper.dr(scope) ? "" : "&scope="+StringHelper.dB(scope)));
+      // through StringHelper.UrlEncode, while the extra names are not.
+      body.cV("grant_type=password&username="+StringHelper.UrlEncode(userName)+"&password="+StringHelper.UrlEncode(password)+(StringHelper.dr(scope) ? "" : "&scope="+StringHelper.UrlEncode(scope)));
       keys = extra.B();
       while (keys.cR())
       {
         name = (string)keys.cV();
-        body.cV("&"+name+"="+StringHelper.dB((string)extra.d(name)));
+        body.cV("&"+name+"="+StringHelper.UrlEncode((string)extra.d(name)));
       }
 
       session.SetPostDataFromFile(body.ToString());

@@ -28,7 +28,7 @@ namespace OAuthClient
 			if (entityName.Equals("Entitlement"))
 			{
 				responsePath = "/EntitlementsResponse";
-				url = "https://qbo.sbfinance.intuit.com/manage/entitlements/v3/" + StringHelper.dB(Settings.GetInput("realmid"));
+				url = "https://qbo.sbfinance.intuit.com/manage/entitlements/v3/" + StringHelper.UrlEncode(Settings.GetInput("realmid"));
 				wholeResponse=true;
 				if (!StringHelper.dr(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
 				{
@@ -49,7 +49,7 @@ namespace OAuthClient
 						baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 					}
 				}
-				url = baseUrl + "/v3/company/" + StringHelper.dB(Settings.GetInput("realmid")) + "/query";
+				url = baseUrl + "/v3/company/" + StringHelper.UrlEncode(Settings.GetInput("realmid")) + "/query";
 				query = OAuthUtility.UrlEncode(Settings.GetInput("query"));
 				queryParameters.H("query", query);
 				queryParameters.H("minorversion", "8");

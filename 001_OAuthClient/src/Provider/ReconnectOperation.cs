@@ -34,16 +34,16 @@ namespace OAuthClient
 			bool useOAuth = StringHelper.dr(Settings.GetInput("useoauth")) || StringHelper.Q(Settings.GetInput("useoauth"), true);
 			string response = SendRequest(session, "GET", baseUrl + "/api/v1/connection/reconnect", new ProviderParameter(), Settings.GetInput("qbedition"), "", useOAuth);
 			ValueMap answer = new ValueMap();
-			answer.yp(response);
-			answer.yn("/ReconnectResponse/ErrorCode");
+			answer.SetInput(response);
+			answer.SetXPath("/ReconnectResponse/ErrorCode");
 			if (!"0".Equals(answer.o()))
 			{
-				answer.yn("/ReconnectResponse/ErrorMessage");
+				answer.SetXPath("/ReconnectResponse/ErrorMessage");
 				throw new OperationNotFoundException(answer.o());
 			}
-			answer.yn("/ReconnectResponse/OAuthToken");
+			answer.SetXPath("/ReconnectResponse/OAuthToken");
 			string token = answer.o();
-			answer.yn("/ReconnectResponse/OAuthTokenSecret");
+			answer.SetXPath("/ReconnectResponse/OAuthTokenSecret");
 			string secret = answer.o();
 			Settings.SetOutput("oauthaccesstoken", token);
 			Settings.SetOutput("oauthaccesstokensecret", secret);

@@ -271,10 +271,8 @@ namespace OAuthClient
 
 		// URL encoding
 		public static string UrlEncode(string s) { return OAuthUtility.UrlEncode(s ?? ""); }
-		public static string dB(string s) { return UrlEncode(s); }
 		public static string sP(string s, bool strict) { return strict ? OAuthUtility.UrlEncode(s ?? "") : Uri.EscapeDataString(s ?? ""); }
 		public static string UrlDecode(string s) { return s == null ? null : Uri.UnescapeDataString(s.Replace('+', ' ')); }
-		public static string dy(string s) { return UrlDecode(s); }
 		public static string Unescape(string s) { return UrlDecode(s); }
 
 		/// <summary>A fresh nonce: 32 hexadecimal characters from a cryptographic random source.</summary>
@@ -440,12 +438,10 @@ namespace OAuthClient
 		public string GetAttributePrefix(int i) { return Attributes()[i].Prefix; }
 		public string GetAttributeValue(int i) { return Attributes()[i].Value; }
 
-		// the second naming layer: r() resets, H(bool) keeps whitespace, yp sets the input, yn the path,
+		// the second naming layer: r() resets, H(bool) keeps whitespace,
 		// H() counts the children, v(i) and z(i) give a child's name and text
 		public void r() { doc = null; current = null; path = "/"; }
 		public void H(bool preserveWhitespace) { config["PreserveWhitespace"] = preserveWhitespace ? "true" : "false"; }
-		public void yp(string text) { SetInput(text); }
-		public void yn(string xpath) { SetXPath(xpath); }
 		public int H() { return GetChildCount(); }
 		public string v(int i) { return GetChildName(i); }
 		public string z(int i) { return GetChildText(i); }
