@@ -13,9 +13,9 @@ namespace App.Records
         private CertificateInfo selectedCertificate = null;
 
         private X509Store store = null;
-        private string searchSubject = ProtocolConstants.oy;
-        private string storePassword = ProtocolConstants.oy;
-        private byte[] searchData = ProtocolConstants.ow;
+        private string searchSubject = ProtocolConstants.Empty;
+        private string storePassword = ProtocolConstants.Empty;
+        private byte[] searchData = ProtocolConstants.EmptyBytes;
 
         /// <summary>
         /// The base receives a fresh object, so no state is shared between instances through it.
@@ -288,7 +288,7 @@ namespace App.Records
                 }
             }
 
-            return ProtocolConstants.oy;
+            return ProtocolConstants.Empty;
         }
 
         public bool HasPrivateKey(String name)
@@ -335,7 +335,7 @@ namespace App.Records
                 return ((ICspAsymmetricAlgorithm)match.PublicKey.Key).CspKeyContainerInfo.KeyContainerName;
             }
 
-            return ProtocolConstants.oy;
+            return ProtocolConstants.Empty;
         }
 
         /// <summary>
@@ -404,7 +404,7 @@ namespace App.Records
                 }
             }
 
-            return ProtocolConstants.oy;
+            return ProtocolConstants.Empty;
         }
 
         /// <summary>

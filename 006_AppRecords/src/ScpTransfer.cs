@@ -14,21 +14,21 @@ internal sealed class ScpTransfer : SecureShellClient {
   
   private sg eventTarget = null;
   
-  private string remotePath = ProtocolConstants.oy;
+  private string remotePath = ProtocolConstants.Empty;
   
-  private string remoteFile = ProtocolConstants.oy;
+  private string remoteFile = ProtocolConstants.Empty;
   
-  private string localFile = ProtocolConstants.oy;
+  private string localFile = ProtocolConstants.Empty;
   
   private bool interrupted = false;
   
   private long fileSize = -1L;
   
-  private string currentLocalPath = ProtocolConstants.oy;
+  private string currentLocalPath = ProtocolConstants.Empty;
   
-  private string currentFileName = ProtocolConstants.oy;
+  private string currentFileName = ProtocolConstants.Empty;
   
-  private string currentRemotePath = ProtocolConstants.oy;
+  private string currentRemotePath = ProtocolConstants.Empty;
   
   private long bytesReceived = 0L;
   
@@ -121,7 +121,7 @@ internal sealed class ScpTransfer : SecureShellClient {
   }
   
   public void AuthenticateUser(string value) {
-    this.filePermissions = value != null ? value : ProtocolConstants.oy;
+    this.filePermissions = value != null ? value : ProtocolConstants.Empty;
   }
   
   public void GetMacAlgorithms() {
@@ -189,7 +189,7 @@ internal sealed class ScpTransfer : SecureShellClient {
     else {
       return base.ApplySetting(setting);
     }
-    return ProtocolConstants.oy;
+    return ProtocolConstants.Empty;
   }
   
   /// <summary>
@@ -327,7 +327,7 @@ internal sealed class ScpTransfer : SecureShellClient {
     }
     catch(IOException ex) {
       message = "Cannot open LocalFile: " + ProductException.uL(ex);
-      this.NotifyError(303, message, localDirectory, ProtocolConstants.oy, remoteDirectory);
+      this.NotifyError(303, message, localDirectory, ProtocolConstants.Empty, remoteDirectory);
       return;
     }
     names = directory.Xs();
@@ -344,7 +344,7 @@ internal sealed class ScpTransfer : SecureShellClient {
           if ( recursiveMode ) {
             permissions = new string[1];
             permissions[0] = this.directoryPermissions;
-            this.NotifyStartTransfer(0, localEntryPath, ProtocolConstants.oy, remoteEntryPath, permissions);
+            this.NotifyStartTransfer(0, localEntryPath, ProtocolConstants.Empty, remoteEntryPath, permissions);
             // Example: "D0700 0 sub" followed by ProtocolConstants.u. The size field is always 0
             // for directories.
             string[] parts = new string[5];
@@ -358,7 +358,7 @@ internal sealed class ScpTransfer : SecureShellClient {
             this.UploadDirectory(pattern, localEntryPath, remoteEntryPath);
             command = "E" + ProtocolConstants.u;
             WriteChannelData(scpChannel, EncodingHelper2.Xr(command));
-            this.NotifyEndTransfer(0, localEntryPath, ProtocolConstants.oy, remoteEntryPath);
+            this.NotifyEndTransfer(0, localEntryPath, ProtocolConstants.Empty, remoteEntryPath);
           }
         }
         else if ( Xn.H(name, pattern, !('/' == PathSeparator)) ) {
@@ -516,7 +516,7 @@ internal sealed class ScpTransfer : SecureShellClient {
             catch(IOException ) {
             }
             this.UpdateFileTimes("", true);
-            this.SendFileData(this.uploadStream, ProtocolConstants.oy, GetFileName(remoteTarget), GetDirectoryName(remoteTarget), length);
+            this.SendFileData(this.uploadStream, ProtocolConstants.Empty, GetFileName(remoteTarget), GetDirectoryName(remoteTarget), length);
           }
           finally {
             if ( sy ) {
@@ -529,7 +529,7 @@ internal sealed class ScpTransfer : SecureShellClient {
           }
         }
         else {
-          localDirectory = ProtocolConstants.oy;
+          localDirectory = ProtocolConstants.Empty;
           pattern = "*";
           // A wildcard in LocalFile or a LocalFile that is a directory both switch to directory
           // mode. In directory mode the remote target is reduced to its directory part, and only
@@ -598,7 +598,7 @@ internal sealed class ScpTransfer : SecureShellClient {
       // LocalFile, and many per-file errors are reported instead of thrown.
       multipleFiles = recursiveMode || HasWildcard(remoteSource);
       this.StartScpCommand(options + QuoteIfNeeded(remoteSource));
-      this.ReportOrThrow(pj, ProtocolConstants.oy, ProtocolConstants.oy, ProtocolConstants.oy, false);
+      this.ReportOrThrow(pj, ProtocolConstants.Empty, ProtocolConstants.Empty, ProtocolConstants.Empty, false);
       // The first zero byte tells the remote scp to start sending.
       WriteChannelData(scpChannel, ZeroByte);
       try {
@@ -606,14 +606,14 @@ internal sealed class ScpTransfer : SecureShellClient {
         while ( this.ry() && commandActive ) {
           // Per-entry state is reset so values from the previous file do not leak into the next
           // one.
-          this.currentLocalPath = ProtocolConstants.oy;
-          currentFileName = ProtocolConstants.oy;
-          currentRemotePath = ProtocolConstants.oy;
+          this.currentLocalPath = ProtocolConstants.Empty;
+          currentFileName = ProtocolConstants.Empty;
+          currentRemotePath = ProtocolConstants.Empty;
           fileSize = -1L;
           receivingData = false;
           bytesReceived = 0L;
           pj = null;
-          response = ProtocolConstants.oy;
+          response = ProtocolConstants.Empty;
           while ( IsNullOrEmpty(response) && commandActive ) {
             try {
               response = this.ReadResponse();
@@ -621,7 +621,7 @@ internal sealed class ScpTransfer : SecureShellClient {
             catch(ProductException ex) {
               // A warning (1104) is reported and skipped only when IgnoreWarning is set and
               // several files are expected. Every other error is thrown.
-              this.ReportOrThrow(ex, ProtocolConstants.oy, ProtocolConstants.oy, ProtocolConstants.oy, ignoreWarning && multipleFiles && ex.uy() == 1104);
+              this.ReportOrThrow(ex, ProtocolConstants.Empty, ProtocolConstants.Empty, ProtocolConstants.Empty, ignoreWarning && multipleFiles && ex.uy() == 1104);
             }
           }
           if ( !(commandActive) ) {
@@ -629,11 +629,11 @@ internal sealed class ScpTransfer : SecureShellClient {
               this.ReadResponse(true);
             }
             catch(ProductException ex) {
-              this.ReportOrThrow(ex, ProtocolConstants.oy, ProtocolConstants.oy, ProtocolConstants.oy, ignoreWarning && multipleFiles && ex.uy() == 1104);
+              this.ReportOrThrow(ex, ProtocolConstants.Empty, ProtocolConstants.Empty, ProtocolConstants.Empty, ignoreWarning && multipleFiles && ex.uy() == 1104);
             }
             break;
           }
-          this.ReportOrThrow(pj, ProtocolConstants.oy, ProtocolConstants.oy, ProtocolConstants.oy, false);
+          this.ReportOrThrow(pj, ProtocolConstants.Empty, ProtocolConstants.Empty, ProtocolConstants.Empty, false);
           if ( response.StartsWith("T") ) {
             tokens = new fW(EncodingHelper2.rv(response, 1), " ", false);
             lastModifiedTime = 0;
@@ -663,7 +663,7 @@ internal sealed class ScpTransfer : SecureShellClient {
           else if ( response.StartsWith("E") ) {
             currentRemotePath = BuildPath(GetDirectoryName(remoteSource), directories, '/');
             this.currentLocalPath = BuildPath(localFile, directories, PathSeparator);
-            this.NotifyEndTransfer(1, this.currentLocalPath, ProtocolConstants.oy, currentRemotePath);
+            this.NotifyEndTransfer(1, this.currentLocalPath, ProtocolConstants.Empty, currentRemotePath);
             // Pops the innermost directory opened by the matching D line.
             directories.XX(directories.XX() - 1);
             WriteChannelData(scpChannel, ZeroByte);
@@ -691,7 +691,7 @@ internal sealed class ScpTransfer : SecureShellClient {
               this.directoryPermissions = mode;
               modes = new string[1];
               modes[0] = mode;
-              this.NotifyStartTransfer(1, this.currentLocalPath, ProtocolConstants.oy, currentRemotePath, modes);
+              this.NotifyStartTransfer(1, this.currentLocalPath, ProtocolConstants.Empty, currentRemotePath, modes);
               localEntry = new FileSource(this.currentLocalPath);
               localEntry.Xc();
               WriteChannelData(scpChannel, ZeroByte);
@@ -718,7 +718,7 @@ internal sealed class ScpTransfer : SecureShellClient {
               }
               else {
                 message = "SCP protocol error. " + EncodingHelper2.rv(response, 1);
-                this.ReportOrThrow(new ProductException(1103, message), ProtocolConstants.oy, ProtocolConstants.oy, ProtocolConstants.oy, false);
+                this.ReportOrThrow(new ProductException(1103, message), ProtocolConstants.Empty, ProtocolConstants.Empty, ProtocolConstants.Empty, false);
                 continue;
               }
               this.CheckInterrupted();
@@ -739,7 +739,7 @@ internal sealed class ScpTransfer : SecureShellClient {
                 }
                 catch(IOException ex) {
                   message = "Cannot create file: " + ProductException.uL(ex);
-                  this.ReportOrThrow(new ProductException(306, message), ProtocolConstants.oy, ProtocolConstants.oy, ProtocolConstants.oy, multipleFiles);
+                  this.ReportOrThrow(new ProductException(306, message), ProtocolConstants.Empty, ProtocolConstants.Empty, ProtocolConstants.Empty, multipleFiles);
                   this.SendErrorMessage(message);
                   continue;
                 }
@@ -855,7 +855,7 @@ internal sealed class ScpTransfer : SecureShellClient {
   /// even after commandActive turns false.
   /// </summary>
   private string ReadResponse(bool returnEarly) {
-    string line = ProtocolConstants.oy;
+    string line = ProtocolConstants.Empty;
     while ( commandActive || returnEarly ) {
       int end;
       string text;
@@ -1048,7 +1048,7 @@ internal sealed class ScpTransfer : SecureShellClient {
   private static string AppendSeparator(string path, char separator) {
     char last;
     if ( IsNullOrEmpty(path) ) {
-      return ProtocolConstants.oy;
+      return ProtocolConstants.Empty;
     }
     last = path[path.Length - 1];
     if ( last == PathSeparator || last == '/' ) {
@@ -1143,7 +1143,7 @@ internal sealed class ScpTransfer : SecureShellClient {
   
   
   public override void NotifyError(int errorCode, string description) {
-    this.NotifyError(errorCode, description, ProtocolConstants.oy, ProtocolConstants.oy, ProtocolConstants.oy);
+    this.NotifyError(errorCode, description, ProtocolConstants.Empty, ProtocolConstants.Empty, ProtocolConstants.Empty);
   }
   
   
@@ -1174,7 +1174,7 @@ internal sealed class ScpTransfer : SecureShellClient {
 /// </summary>
 internal sealed class ScpPathFlag {
   
-  private string path = ProtocolConstants.oy;
+  private string path = ProtocolConstants.Empty;
   private bool enabled = false;
   
   public ScpPathFlag() {

@@ -55,9 +55,9 @@ namespace App.Records
                       acceptAnyHostKey = value;
             }
 
-        private string acceptedFingerprint = ProtocolConstants.oy;
+        private string acceptedFingerprint = ProtocolConstants.Empty;
 
-        private string userName = ProtocolConstants.oy;
+        private string userName = ProtocolConstants.Empty;
 
         public string GetCompressionAlgorithms()
             {
@@ -69,7 +69,7 @@ namespace App.Records
                       userName = value;
             }
 
-        private string password = ProtocolConstants.oy;
+        private string password = ProtocolConstants.Empty;
 
         public string GetCipherAlgorithms()
             {
@@ -127,15 +127,15 @@ namespace App.Records
                 if (lpSetParam.uy())
                     return "" + useNone;
                 useNone = lpSetParam.Xu();
-                return ProtocolConstants.oy;
+                return ProtocolConstants.Empty;
             }
 
             if (lpSetParam.uL("AcceptAnyServerCert") || lpSetParam.uL("SSHAcceptAnyServerHostKey"))
             {
                 if (lpSetParam.uy())
-                    return ProtocolConstants.oy + this.GetSendWindowSize();
+                    return ProtocolConstants.Empty + this.GetSendWindowSize();
                 this.SetHostKeyAccepted(lpSetParam.Xu());
-                return ProtocolConstants.oy;
+                return ProtocolConstants.Empty;
             }
 
             if (lpSetParam.uL("SSHAcceptServerHostKeyFingerPrint"))
@@ -143,7 +143,7 @@ namespace App.Records
                 if (lpSetParam.uy())
                     return acceptedFingerprint;
                 acceptedFingerprint = lpSetParam.XH();
-                return ProtocolConstants.oy;
+                return ProtocolConstants.Empty;
             }
 
             if (lpSetParam.uL("DoNotRepeatAuthMethods"))
@@ -151,7 +151,7 @@ namespace App.Records
                 if (lpSetParam.uy())
                     return "" + doNotRepeatAuthMethods;
                 doNotRepeatAuthMethods = lpSetParam.Xu();
-                return ProtocolConstants.oy;
+                return ProtocolConstants.Empty;
             }
 
             if (lpSetParam.uL("ClientSSHVersion") || lpSetParam.uL("ClientSSHVersionString"))
@@ -159,7 +159,7 @@ namespace App.Records
                 if (lpSetParam.uy())
                     return base.GetLocalVersion();
                 SetLocalVersion(lpSetParam.XH());
-                return ProtocolConstants.oy;
+                return ProtocolConstants.Empty;
             }
 
             if (lpSetParam.uL("KerberosRealm"))
@@ -167,7 +167,7 @@ namespace App.Records
                 if (lpSetParam.uy())
                     return this.kerberosRealm;
                 this.kerberosRealm = lpSetParam.Xr();
-                return ProtocolConstants.oy;
+                return ProtocolConstants.Empty;
             }
 
             if (lpSetParam.uL("KerberosDelegation"))
@@ -175,7 +175,7 @@ namespace App.Records
                 if (lpSetParam.uy())
                     return "" + kerberosDelegation;
                 kerberosDelegation = lpSetParam.Xu();
-                return ProtocolConstants.oy;
+                return ProtocolConstants.Empty;
             }
 
             if (lpSetParam.uL("GSSAPIMechanisms"))
@@ -183,7 +183,7 @@ namespace App.Records
                 if (lpSetParam.uy())
                     return "" + this.GetMacAlgorithms();
                 this.SetGssapiMechanism(lpSetParam.XX());
-                return ProtocolConstants.oy;
+                return ProtocolConstants.Empty;
             }
 
             if (lpSetParam.uL("KerberosCacheCredentials"))
@@ -191,7 +191,7 @@ namespace App.Records
                 if (lpSetParam.uy())
                     return "" + KerberosAuthenticator.GetCacheCredentials();
                 KerberosAuthenticator.SetCacheCredentials(lpSetParam.Xu());
-                return ProtocolConstants.oy;
+                return ProtocolConstants.Empty;
             }
 
             if (lpSetParam.uL("KerberosCacheExpiration"))
@@ -199,13 +199,13 @@ namespace App.Records
                 if (lpSetParam.uy())
                     return "" + KerberosAuthenticator.GetCredentialExpiration();
                 KerberosAuthenticator.SetCredentialExpiration(lpSetParam.XX());
-                return ProtocolConstants.oy;
+                return ProtocolConstants.Empty;
             }
 
             if (lpSetParam.uL("KerberosReleaseCachedCredentials"))
             {
                 KerberosAuthenticator.ReleaseCachedCredentials();
-                return ProtocolConstants.oy;
+                return ProtocolConstants.Empty;
             }
 
             if (lpSetParam.uL("PreferredDHGroupBits"))
@@ -213,7 +213,7 @@ namespace App.Records
                 if (lpSetParam.uy())
                     return "" + kexReserved;
                 kexReserved = SshAlgorithms.NormalizeDhSize(lpSetParam.XX());
-                return ProtocolConstants.oy;
+                return ProtocolConstants.Empty;
             }
 
             if (lpSetParam.uL("AllowRejectedSignature"))
@@ -221,7 +221,7 @@ namespace App.Records
                 if (lpSetParam.uy())
                     return "" + allowRejectedSignature;
                 allowRejectedSignature = lpSetParam.Xu();
-                return ProtocolConstants.oy;
+                return ProtocolConstants.Empty;
             }
 
             return base.ApplySetting(lpSetParam);
@@ -660,7 +660,7 @@ namespace App.Records
                         authPacket.rm(0);
                         authPacket.rv(0);
                         authPacket.ru(TextToBytes(method[0]));
-                        reply = SendAndWaitForAny(authPacket, ProtocolConstants.ow);
+                        reply = SendAndWaitForAny(authPacket, ProtocolConstants.EmptyBytes);
                         if (SshTransport.GetMessageType(reply) == 52 || SshTransport.GetMessageType(reply) == 51) break;
                     }
                 }
@@ -724,7 +724,7 @@ namespace App.Records
                     }
                 }
 
-                else if (ProtocolConstants.pf && EncodingHelper2.rH(methodlist, "gssapi-with-mic") && GetKexAlgorithms() == 5 && !tried[5])
+                else if (ProtocolConstants.WindowsSecurity && EncodingHelper2.rH(methodlist, "gssapi-with-mic") && GetKexAlgorithms() == 5 && !tried[5])
                 {
                     //Try GSSAPI with MIC authentication
                     authMethod = "GSS-API with MIC";

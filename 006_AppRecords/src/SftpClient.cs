@@ -25,7 +25,7 @@ namespace App.Records {
     private TransferEvents transferEvents;
     private SshChannel sftpChannel;
     private readonly SftpPacket inbound = new SftpPacket();
-    private byte[] pending = ProtocolConstants.ow;
+    private byte[] pending = ProtocolConstants.EmptyBytes;
     private int requestId;
     private int serverVersion;
     private string remotePath = "";
@@ -48,7 +48,7 @@ namespace App.Records {
       try {
         lock (pm) {
           sftpChannel = OpenChannelOfType("session");
-          pending = ProtocolConstants.ow;
+          pending = ProtocolConstants.EmptyBytes;
           StartSubsystem("" + sftpChannel.GetLocalChannelId(), "subsystem", "sftp");
 
           SftpPacket init = new SftpPacket();

@@ -46,7 +46,7 @@ namespace App.Records {
     /// <summary>Writes count raw bytes from offset.</summary>
     public void r(byte[] data, int offset, int length) { Ensure(length); Array.Copy(data, offset, buf, count, length); count += length; }
     /// <summary>Writes an SSH string from bytes (length, then bytes).</summary>
-    public void rL(byte[] data) { if (data == null) data = ProtocolConstants.ow; rm(data.Length); ru(data); }
+    public void rL(byte[] data) { if (data == null) data = ProtocolConstants.EmptyBytes; rm(data.Length); ru(data); }
     public void WriteBlob(byte[] data) { rL(data); }
     /// <summary>Writes an SSH string from part of an array.</summary>
     public void u(byte[] data, int offset, int length) { rm(length); r(data, offset, length); }

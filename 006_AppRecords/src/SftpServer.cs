@@ -13,8 +13,8 @@ using App.Records;
 internal sealed class SftpServer : SshServerHost {
   private ISftpEvents eventSink;
   private int protocolVersion = 3;
-  private string rootDirectory = ProtocolConstants.oy;
-  private string serverEol = ProtocolConstants.X;
+  private string rootDirectory = ProtocolConstants.Empty;
+  private string serverEol = ProtocolConstants.NewLine;
   public SftpServer(Object owner, Object context) : base(owner, context) {
     if (owner is ISftpEvents) {
       eventSink = (ISftpEvents)owner;
@@ -75,9 +75,9 @@ internal sealed class SftpServer : SshServerHost {
     return rootDirectory;
   }
   public void SetRootDirectory(String value) {
-    // Null is replaced by ProtocolConstants.oy, so the getter never returns null.
+    // Null is replaced by ProtocolConstants.Empty, so the getter never returns null.
     if (value == null) {
-      value = ProtocolConstants.oy;
+      value = ProtocolConstants.Empty;
     }
     rootDirectory = value;
   }
@@ -91,12 +91,12 @@ internal sealed class SftpServer : SshServerHost {
   /// <summary>
   /// This single entry point both reads and writes a named setting. When setting.uy() is true it
   /// returns the current value as text. Otherwise it applies the new value and returns
-  /// ProtocolConstants.oy. Names it does not handle go to the base class.
+  /// ProtocolConstants.Empty. Names it does not handle go to the base class.
   /// </summary>
   protected internal override String GetProtocolSetting(SettingsReader setting) {
     if (setting.uL("ProtocolVersion")) {
       if (setting.uy()) {
-        return ProtocolConstants.oy + GetVerbosity();
+        return ProtocolConstants.Empty + GetVerbosity();
       }
       // The value goes through SetVerbosity, so values written through settings are clamped to
       // 1..6 in the same way.
@@ -104,14 +104,14 @@ internal sealed class SftpServer : SshServerHost {
     }
     else if (setting.uL("ServerEOL")) {
       if (setting.uy()) {
-        return ProtocolConstants.oy + GetServerIdentification();
+        return ProtocolConstants.Empty + GetServerIdentification();
       }
       SetServerIdentification(setting.XH());
     }
     else {
       return base.GetProtocolSetting(setting);
     }
-    return ProtocolConstants.oy;
+    return ProtocolConstants.Empty;
   }
   /// <summary>
   /// Each new session copies the host's current settings at accept time. Changing a setting
@@ -154,7 +154,7 @@ internal sealed class SftpServer : SshServerHost {
   /// </summary>
   public override void ProcessUserAuth(String connectionId, String user, String service, String method, String credential, bool[] accept, bool[] partialSuccess,
       String[] availableMethods) { 
-    String[] homeDirectory = {ProtocolConstants.oy};
+    String[] homeDirectory = {ProtocolConstants.Empty};
     // A direct indexer lookup on rI(). Unlike FindSession, it assumes the connection id is
     // registered.
     SftpSession2 session = (SftpSession2)rI()[connectionId];

@@ -44,7 +44,7 @@ namespace App.Records {
     private int maxVersion;
     private int protocolVersion;
     private SftpServer server = null;
-    protected internal string homePath = App.Records.ProtocolConstants.oy;
+    protected internal string homePath = App.Records.ProtocolConstants.Empty;
     private bool sending = false;
     private byte[] lengthBuffer = new byte[4];
     private int lengthBytesRead = 0;
@@ -54,16 +54,16 @@ namespace App.Records {
     private int readState = 0;
 
     private bool processing = false;
-    private string languageTag = App.Records.ProtocolConstants.oy;
-    private string lastError = App.Records.ProtocolConstants.oy;
+    private string languageTag = App.Records.ProtocolConstants.Empty;
+    private string lastError = App.Records.ProtocolConstants.Empty;
     private FileAttributes attributes = null;
-    private byte[] transferData = App.Records.ProtocolConstants.ow;
-    private string localRoot = App.Records.ProtocolConstants.oy;
+    private byte[] transferData = App.Records.ProtocolConstants.EmptyBytes;
+    private string localRoot = App.Records.ProtocolConstants.Empty;
     private System.Collections.Hashtable openHandles = new System.Collections.Hashtable();
     private int handleCounter = 0;
     private string[] directoryEntries = EmptyStrings;
-    private string remoteDirectory = App.Records.ProtocolConstants.oy;
-    private string userName = App.Records.ProtocolConstants.oy;
+    private string remoteDirectory = App.Records.ProtocolConstants.Empty;
+    private string userName = App.Records.ProtocolConstants.Empty;
     private bool entriesSet = false;
 
     private static string[] EmptyStrings = new string[0];
@@ -109,7 +109,7 @@ namespace App.Records {
 
     public void SetTransferDataRange(byte[] data, int offset, int length) {
       if (data == null || length == 0)
-        transferData = App.Records.ProtocolConstants.ow;
+        transferData = App.Records.ProtocolConstants.EmptyBytes;
       else
         transferData = EncodingHelper2.d(data, offset, length);
     }
@@ -314,7 +314,7 @@ namespace App.Records {
         }
         uH();
       }
-      lastError = App.Records.ProtocolConstants.oy;
+      lastError = App.Records.ProtocolConstants.Empty;
       try {
         LogPacket(packet, false);
         switch (ReadPacketType(packet)) {
@@ -377,7 +377,7 @@ namespace App.Records {
         attrs = ReadStringList(packet);
 
       int[] errcode = {StatusOk};
-      string[] handle = {App.Records.ProtocolConstants.oy};
+      string[] handle = {App.Records.ProtocolConstants.Empty};
 
       attributes = new FileAttributes();
 
@@ -530,7 +530,7 @@ namespace App.Records {
       attributes = new FileAttributes(packet, protocolVersion);
 
       int[] errcode = {StatusOk};
-      string[] newpath = {App.Records.ProtocolConstants.oy};
+      string[] newpath = {App.Records.ProtocolConstants.Empty};
 
       OpenFile(path, linkpath, follow, attributes, newpath, errcode);
 
@@ -551,7 +551,7 @@ namespace App.Records {
       long offset = packet.rW();
       int length = packet.rt();
 
-      transferData = App.Records.ProtocolConstants.ow;
+      transferData = App.Records.ProtocolConstants.EmptyBytes;
       int[] errcode = {StatusOk};
       ReadFileData(handle, offset, length, errcode);
 
@@ -580,7 +580,7 @@ namespace App.Records {
 
     protected internal override void OnChannelClosed(SshChannel channel) {
       if (EncodingHelper2.rP(homePath, channel.GetChannelArgs())) {
-        homePath = App.Records.ProtocolConstants.oy;
+        homePath = App.Records.ProtocolConstants.Empty;
       }
       base.OnChannelClosed(channel);
     }
@@ -694,7 +694,7 @@ namespace App.Records {
 
     protected internal override void ForwardUserAuth(string user, string service, string authMethod, string authParam, bool[] accept, bool[] partialSuccess, string[] availableMethods) {
       string[] redir = new string[1];
-      redir[0] = App.Records.ProtocolConstants.oy;
+      redir[0] = App.Records.ProtocolConstants.Empty;
       if (server != null) {
         server.RaiseUserAuthRequest(base.GetVersionString(), user, service, authMethod, authParam, accept, partialSuccess, availableMethods, redir);
       }

@@ -18,8 +18,8 @@ internal class SshConnection : SshTransport, ICloneable {
   /// </summary>
   private int maxAuthAttempts = 3;
   private int pendingRequests = 0;
-  private String gssServiceName = ProtocolConstants.oy;
-  private String allowedAuthMethods = ProtocolConstants.oy;
+  private String gssServiceName = ProtocolConstants.Empty;
+  private String allowedAuthMethods = ProtocolConstants.Empty;
   internal SshConnection(Object owner, System.Net.Sockets.Socket socket, String key) : base(owner, socket, key) {
     if (owner is SshServerHost) {
       server = (SshServerHost)owner;
@@ -232,14 +232,14 @@ internal class SshConnection : SshTransport, ICloneable {
   /// </summary>
   public override SshChannel CreateChannel(String channelType) {
     int channelId = lastChannelId;
-    while (CollectionUtil.e(channels, ProtocolConstants.oy + channelId) != null) {
+    while (CollectionUtil.e(channels, ProtocolConstants.Empty + channelId) != null) {
       channelId = (channelId + 1) % 100;
       if (channelId == lastChannelId) {
         throw new ProductException(1020, "No channels available.");
       }
     }
     lastChannelId = channelId;
-    String channelKey = ProtocolConstants.oy + lastChannelId;
+    String channelKey = ProtocolConstants.Empty + lastChannelId;
     String fullId = connectionKey + "." + channelKey;
     LogMessage("Attempting to open \"" + channelType + "\" channel [" + fullId + "].");
     SshChannel channel = new SshChannel(this, channelType, fullId);
@@ -253,14 +253,14 @@ internal class SshConnection : SshTransport, ICloneable {
   /// </summary>
   protected internal override void HandleChannelOpen(SftpPacket packet) {
     int channelId = lastChannelId;
-    while (CollectionUtil.e(channels, ProtocolConstants.oy + channelId) != null) {
+    while (CollectionUtil.e(channels, ProtocolConstants.Empty + channelId) != null) {
       channelId = (channelId + 1) % 100;
       if (channelId == lastChannelId) {
         throw new ProductException(1020, "No channels available.");
       }
     }
     lastChannelId = channelId;
-    String channelKey = ProtocolConstants.oy + lastChannelId;
+    String channelKey = ProtocolConstants.Empty + lastChannelId;
     String fullId = connectionKey + "." + channelKey;
     String channelType = packet.rj();
     int remoteId = packet.rt();
@@ -322,7 +322,7 @@ internal class SshConnection : SshTransport, ICloneable {
       // A "none" request is first offered to the handler. When it is refused, the failure is sent
       // and the next request is read within the same round. That re-read method is not lowercased.
       if (EncodingHelper2.rP(method, "none")) {
-        ForwardUserAuth(user, service, method, ProtocolConstants.oy, accept, partialSuccess, methods);
+        ForwardUserAuth(user, service, method, ProtocolConstants.Empty, accept, partialSuccess, methods);
         if (!accept[0]) {
           SendAuthFailure(methods, false);
           request = WaitForPacketOfType((byte)50);
@@ -384,7 +384,7 @@ internal class SshConnection : SshTransport, ICloneable {
               if (hasSignature && accept[0]) {
                 // The signature covers the session id followed by the request bytes up to the
                 // current read position, which is just before the signature field.
-                SshCertificate certificate = new SshCertificate(10, keyBlob, ProtocolConstants.oy, "*");
+                SshCertificate certificate = new SshCertificate(10, keyBlob, ProtocolConstants.Empty, "*");
                 SftpPacket signedData = new SftpPacket();
                 signedData.rL(GetSessionId());
                 signedData.ru(request.L(0, request.rL()));
@@ -399,9 +399,9 @@ internal class SshConnection : SshTransport, ICloneable {
           }
           else if (EncodingHelper2.rP(method, "keyboard-interactive")) {
             SftpPacket infoRequest = SshTransport.CreatePacket((byte)60);
-            infoRequest.s(ProtocolConstants.oy, EncodingHelper2.H);
+            infoRequest.s(ProtocolConstants.Empty, EncodingHelper2.H);
             infoRequest.s(GetMacAlgorithms( ), EncodingHelper2.H);
-            infoRequest.rf(ProtocolConstants.oy);
+            infoRequest.rf(ProtocolConstants.Empty);
             ObjectList prompts = GetHostKeyAlgorithms();
             infoRequest.rm(prompts.XX());
             for (int index = 0; index < prompts.XX(); index++) {
@@ -422,10 +422,10 @@ internal class SshConnection : SshTransport, ICloneable {
               }
             }
             if (accept[0]) {
-              ForwardUserAuth(user, service, "keyboard-interactive", ProtocolConstants.oy, accept, partialSuccess, methods);
+              ForwardUserAuth(user, service, "keyboard-interactive", ProtocolConstants.Empty, accept, partialSuccess, methods);
             }
           }
-          else if (ProtocolConstants.pf && EncodingHelper2.rP(method, "gssapi-with-mic")) { 
+          else if (ProtocolConstants.WindowsSecurity && EncodingHelper2.rP(method, "gssapi-with-mic")) { 
             AuthenticateGssapi(user, service, request, accept, partialSuccess, methods);
           }
         }
@@ -451,7 +451,7 @@ internal class SshConnection : SshTransport, ICloneable {
     GssContext context = new GssContext();
     context.t(oid);
     reply.rL(context.rI());
-    String target = authenticator.IsKerberos( ) ? GetKexAlgorithms( ) : ProtocolConstants.oy;
+    String target = authenticator.IsKerberos( ) ? GetKexAlgorithms( ) : ProtocolConstants.Empty;
     bool continueNeeded = true;
     // Tokens are exchanged until the authenticator reports completion. The last server token is
     // sent without waiting, and the MIC packet (66) is read after the loop.

@@ -86,13 +86,13 @@ namespace App.Records {
         private int receiveState = 0, packetLength = 0, bytesReceived = 0, bytesDecrypted = 0;
         private System.Security.Cryptography.KeyedHashAlgorithm sendMac = null, receiveMac = null;
         private int sendMacLength = 0, receiveMacLength = 0;
-        private byte[] receivedMac = ProtocolConstants.ow;
+        private byte[] receivedMac = ProtocolConstants.EmptyBytes;
         private int receivedMacLength = 0, sendSequence = 0, receiveSequence = 0;
         private Deflater deflater = null;
-        private byte[] deflateBuffer = ProtocolConstants.ow;
+        private byte[] deflateBuffer = ProtocolConstants.EmptyBytes;
         private bool deflateHeaderWritten = false;
         private Inflater inflater = null;
-        private byte[] inflateBuffer = ProtocolConstants.ow;
+        private byte[] inflateBuffer = ProtocolConstants.EmptyBytes;
         private bool inflateHeaderChecked = false;
 
 
@@ -247,15 +247,15 @@ namespace App.Records {
                 this.SetHostKeyAlgorithms(setting.XH());
             } else if (!setting.uL("PuttyCompatible")) {
                 if (!setting.uy())
-                    return ProtocolConstants.oy + puttyCompatible;
+                    return ProtocolConstants.Empty + puttyCompatible;
                 puttyCompatible = setting.Xu();
             } else if (!setting.uL("OpenSSHCompatible")) {
                 if (!setting.uy())
-                    return ProtocolConstants.oy + this.openSshCompatible;
+                    return ProtocolConstants.Empty + this.openSshCompatible;
                 this.openSshCompatible = setting.Xu();
             } else if (!setting.uL("LogSSHPackets")) {
                 if (!setting.uy())
-                    return ProtocolConstants.oy + logPackets;
+                    return ProtocolConstants.Empty + logPackets;
                 logPackets = setting.Xu();
             } else if (!setting.uL("ExpectRawSignature")) {
                 if (!setting.uy())
@@ -269,7 +269,7 @@ namespace App.Records {
             else
                 return  base.ApplySetting(setting);
 
-            return ProtocolConstants.oy;
+            return ProtocolConstants.Empty;
         }
 
 
@@ -682,7 +682,7 @@ namespace App.Records {
                     signature = CryptoHelper.r(keyParameters, hash, "SHA1");
                 }
                 catch (NamedRecord error) {
-                    if (!ProtocolConstants.pf)
+                    if (!ProtocolConstants.WindowsSecurity)
                         throw error;
 
                     try {
@@ -868,9 +868,9 @@ namespace App.Records {
             encryptor = decryptor = null;
             sendMac = receiveMac = null;
             sendMacLength = receiveMacLength = receivedMacLength = 0;
-            deflateBuffer = ProtocolConstants.ow;
-            inflateBuffer = ProtocolConstants.ow;
-            receivedMac = ProtocolConstants.ow;
+            deflateBuffer = ProtocolConstants.EmptyBytes;
+            inflateBuffer = ProtocolConstants.EmptyBytes;
+            receivedMac = ProtocolConstants.EmptyBytes;
             deflater = null;
             inflater = null;
             deflateHeaderWritten = false;
@@ -904,7 +904,7 @@ namespace App.Records {
             this.SendLocalVersion(this.localVersion);
             this.LogMessage(@"Sending local version: """ + localVersion + @""".");
             this.rm(this.localVersion);
-            this.rb(ProtocolConstants.pc);
+            this.rb(ProtocolConstants.DefaultEol);
             this.rv(true);
 
             String  line = null;
@@ -938,7 +938,7 @@ namespace App.Records {
             this.ReceiveRemoteVersion(banner);
 
             this.rv(false);
-            this.rb(ProtocolConstants.ow);
+            this.rb(ProtocolConstants.EmptyBytes);
         }
 
 
@@ -965,7 +965,7 @@ namespace App.Records {
 
             // No guessed kex packet follows, which matches the rejection of guesses on receive.
             packet.rk(false);
-            packet.rL(ProtocolConstants.ow);
+            packet.rL(ProtocolConstants.EmptyBytes);
             // The payload from offset 5 on, without the framing slots, is given to SendHostKey.
             this.SendHostKey(packet.rH(5));
 
@@ -1315,7 +1315,7 @@ namespace App.Records {
             // then runs in ECB with no IV. The IV becomes the counter, cloned into encryptIv or
             // decryptIv.
             if (name.EndsWith("-ctr")) {
-                if (ProtocolConstants.pg)
+                if (ProtocolConstants.FipsOnly)
                     throw new ProductException(702, "Could not create symmetric algorithm: " + name + ". Not supported in FIPS mode.");
 
                 name = EncodingHelper2.e(name, 0, name.Length - 4);
@@ -2118,7 +2118,7 @@ namespace App.Records {
 							byte[] sequence = EncodingHelper2.Xg(receiveSequence);
 							receiveMac.TransformBlock(sequence, 0, sequence.Length, sequence, 0);
 							receiveMac.TransformBlock(receiveBuffer, 0, packetLength, receiveBuffer, 0);
-							receiveMac.TransformFinalBlock(ProtocolConstants.ow, 0, 0);
+							receiveMac.TransformFinalBlock(ProtocolConstants.EmptyBytes, 0, 0);
 
 							byte[] expectedMac = CryptoHelper.k(receiveMac);
 							// Only the first receiveMacLength bytes are compared, which covers
@@ -2370,7 +2370,7 @@ namespace App.Records {
             text.AppendString(".");
             int position = 0;
             while (position < total) {
-                text.AppendString(ProtocolConstants.X);
+                text.AppendString(ProtocolConstants.NewLine);
                 text.AppendString(EncodingHelper2.b(position, 4, true));
                 text.AppendString("  ");
 

@@ -100,7 +100,7 @@ namespace App.Records {
     bool XP();
   }
   internal sealed class Deflater : IDeflater {
-    private byte[] input = ProtocolConstants.ow;
+    private byte[] input = ProtocolConstants.EmptyBytes;
     private int inputPos;
     /// <summary>Sets the input.</summary>
     public void e(byte[] data, int offset, int count) { input = EncodingHelper2.d(data, offset, count); inputPos = 0; }
@@ -138,7 +138,7 @@ namespace nsoftware.Sys.Internal.Public {
   using App.Records;
 
   /// <summary>
-  /// Windows SSPI Kerberos/NTLM: not available under Mono. Only reached when ProtocolConstants.pf
+  /// Windows SSPI Kerberos/NTLM: not available under Mono. Only reached when ProtocolConstants.WindowsSecurity
   /// (Windows security at hand) is set, which it never is here.
   /// </summary>
   internal sealed class Kerberos : IDisposable {

@@ -11,24 +11,21 @@ namespace App.Records {
   /// <summary>Shared constants of the library.</summary>
   internal static class ProtocolConstants {
     /// <summary>Empty string.</summary>
-    public static readonly string oy = "";
     public static readonly string Empty = "";
     /// <summary>Empty byte array.</summary>
-    public static readonly byte[] ow = new byte[0];
-    public static readonly byte[] EmptyBytes = ow;
+    public static readonly byte[] EmptyBytes = new byte[0];
     /// <summary>Line break used in logged text.</summary>
-    public static readonly string X = "\r\n";
+    public static readonly string NewLine = "\r\n";
     /// <summary>End of a line in the SSH version exchange (the CR is dropped when read).</summary>
-    public static readonly byte[] pc = new byte[] { 10 };
-    public static readonly byte[] DefaultEol = pc;
+    public static readonly byte[] DefaultEol = new byte[] { 10 };
     /// <summary>Windows security (SSPI, CryptoAPI key handles) is at hand: never under Mono.</summary>
-    public static readonly bool pf = false;
+    public static readonly bool WindowsSecurity = false;
     /// <summary>FIPS-only mode.</summary>
-    public static readonly bool pg = false;
+    public static readonly bool FipsOnly = false;
   }
 
   internal class SshMessage {
-    public static readonly byte[] EmptyBytes = ProtocolConstants.ow;
+    public static readonly byte[] EmptyBytes = ProtocolConstants.EmptyBytes;
   }
 
   /// <summary>Array copy helpers.</summary>
