@@ -840,7 +840,7 @@ namespace App.Records
             if ((signature != null) && (signature.Length > 0))
             {
                 byte[] padded = new byte[signature.Length + 1];
-                ArrayUtil.g(signature, 0, padded, 1, signature.Length);
+                ArrayUtil.Copy(signature, 0, padded, 1, signature.Length);
                 certificate.afu.nt = padded;
             }
             else

@@ -47,7 +47,7 @@ namespace App.Records
 				if ((num & 3) == 3)
 				{
 					int num2 = array[0];
-					reader = new GssContext(EncodingHelper2.Copy(array, 1, checked(array.Length - 1)));
+					reader = new GssContext(EncodingHelper2.SubArray(array, 1, checked(array.Length - 1)));
 					array = reader.ReadValue();
 				}
 				if ((reader.GetTag() & 2) != 2)

@@ -12,12 +12,12 @@ namespace App.Records
         public static byte[] GetBytes(String text, String encoding)
         {
 
-            return EncodingHelper2.rd(text, encoding);
+            return EncodingHelper2.GetBytes(text, encoding);
         }
 
         public static String GetString(byte[] data, String encoding)
         {
-            return EncodingHelper2.rm(data, encoding);
+            return EncodingHelper2.GetString(data, encoding);
         }
 
     }

@@ -75,7 +75,7 @@ namespace App.Records {
     private static byte[] DecryptTraditional(byte[] data, string dekInfo, string password) {
       string[] parts = dekInfo.Split(',');
       string cipher = parts[0].Trim().ToUpperInvariant();
-      byte[] iv = EncodingHelper2.Decode(8, EncodingHelper2.XH(parts[1].Trim()));
+      byte[] iv = EncodingHelper2.Decode(8, EncodingHelper2.TextToBytes(parts[1].Trim()));
       SymmetricAlgorithm alg; int keyLength;
       switch (cipher) {
         case "DES-EDE3-CBC": alg = TripleDES.Create(); keyLength = 24; break;
@@ -113,7 +113,7 @@ namespace App.Records {
     private static AsymmetricKeyBase FromOpenSsh(byte[] data) {
       byte[] magic = Encoding.ASCII.GetBytes("openssh-key-v1\0");
       for (int i = 0; i < magic.Length; i++) if (data.Length <= i || data[i] != magic[i]) throw new ProductException(280, "Not an OpenSSH private key.");
-      SftpPacket p = new SftpPacket(EncodingHelper2.d(data, magic.Length, data.Length - magic.Length));
+      SftpPacket p = new SftpPacket(EncodingHelper2.SubArray(data, magic.Length, data.Length - magic.Length));
       string cipher = p.rj(); p.rj(); p.rO();
       if (cipher != "none")
         throw new ProductException(280, "OpenSSH-format keys with a passphrase are not supported; convert the key with ssh-keygen -p -m PEM.");
@@ -184,8 +184,8 @@ namespace App.Records {
         byte[] macKey;
         using (SHA1 sha = SHA1.Create()) macKey = sha.ComputeHash(Concat(Encoding.ASCII.GetBytes("putty-private-key-file-mac-key"), pass));
         using (HMACSHA1 h = new HMACSHA1(macKey)) {
-          string actual = EncodingHelper2.BytesToText(EncodingHelper2.e(8, h.ComputeHash(macData.rs())));
-          if (!EncodingHelper2.rP(actual, mac)) throw WrongPassword();
+          string actual = EncodingHelper2.BytesToText(EncodingHelper2.Encode(8, h.ComputeHash(macData.rs())));
+          if (!EncodingHelper2.EqualsIgnoreCase(actual, mac)) throw WrongPassword();
         }
       }
       SftpPacket pubReader = new SftpPacket(pub), privReader = new SftpPacket(priv);

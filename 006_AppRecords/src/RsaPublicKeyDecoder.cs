@@ -34,7 +34,7 @@ namespace App.Records
 			if ((reader.GetTag() & 3) == 3)
 			{
 				int num3 = array[0];
-				reader = new GssContext(EncodingHelper2.Copy(array, 1, checked(array.Length - 1)));
+				reader = new GssContext(EncodingHelper2.SubArray(array, 1, checked(array.Length - 1)));
 				reader.ReadSequence();
 				array = reader.ReadValue();
 			}

@@ -66,7 +66,7 @@ internal sealed class ScpTransfer : SecureShellClient {
     ((SshChannelBase)this).ru(true);
     ((SshChannelBase)this).rr(true);
     // Both window sizes are 256 KiB, which also matches the 262144 pump interval in SendFileData.
-    this.uf(EncodingHelper2.H);
+    this.uf(EncodingHelper2.Utf8Charset);
     this.rZ(262144);
     this.uH(262144);
   }
@@ -202,7 +202,7 @@ internal sealed class ScpTransfer : SecureShellClient {
       if ( interrupted ) return;
       interrupted = true;
       if ( ReferenceEquals(((SshChannelBase)this).rc(), CollectionUtil.uy()) ) return;
-      CollectionUtil.uL(pm);
+      CollectionUtil.PulseAll(pm);
     }
     while ( this.IsTransferring() ) {
       ((SshChannelBase)this).uH();
@@ -461,7 +461,7 @@ internal sealed class ScpTransfer : SecureShellClient {
         // Every time the running total lands on a 256 KiB multiple (262144), one extra uH() pass
         // is made.
         if ( sent % 262144L == 0L ) ((SshChannelBase)this).uH();
-        chunk = EncodingHelper2.d(buffer, 0, count);
+        chunk = EncodingHelper2.SubArray(buffer, 0, count);
         // Example: 512 of 2048 sent gives 25. Zero length gives -1.
         percent = length != 0L ? (int)((double) sent / (double) length * 100) : -1;
         this.NotifyTransferProgress(0, localPath, fileName, remoteDirectory, sent, percent, chunk);
@@ -635,7 +635,7 @@ internal sealed class ScpTransfer : SecureShellClient {
           }
           this.ReportOrThrow(pj, ProtocolConstants.Empty, ProtocolConstants.Empty, ProtocolConstants.Empty, false);
           if ( response.StartsWith("T") ) {
-            tokens = new fW(EncodingHelper2.rv(response, 1), " ", false);
+            tokens = new fW(EncodingHelper2.SubstringFrom(response, 1), " ", false);
             lastModifiedTime = 0;
             lastAccessedTime = 0;
             // A token that parses to 0, or fails to parse, leaves its slot unset, so the next
@@ -673,11 +673,11 @@ internal sealed class ScpTransfer : SecureShellClient {
             // is everything after the second space, so it may contain spaces.
             header = response.Trim();
             spaceIndex = header.IndexOf(' ');
-            mode = EncodingHelper2.e(header, 1, spaceIndex);
-            header = EncodingHelper2.rv(header, spaceIndex + 1);
+            mode = EncodingHelper2.Substring(header, 1, spaceIndex);
+            header = EncodingHelper2.SubstringFrom(header, spaceIndex + 1);
             spaceIndex = header.IndexOf(' ');
-            size = EncodingHelper2.rr(EncodingHelper2.e(header, 0, spaceIndex), 10);
-            name = EncodingHelper2.rv(header, spaceIndex + 1);
+            size = EncodingHelper2.rr(EncodingHelper2.Substring(header, 0, spaceIndex), 10);
+            name = EncodingHelper2.SubstringFrom(header, spaceIndex + 1);
             // Rejecting ".", "..", empty names and names containing a separator keeps each entry
             // one level under the current local directory.
             if ( (response.StartsWith("D") || response.StartsWith("C")) && !IsValidEntryName(name) ) {
@@ -717,7 +717,7 @@ internal sealed class ScpTransfer : SecureShellClient {
                 this.filePermissions = mode;
               }
               else {
-                message = "SCP protocol error. " + EncodingHelper2.rv(response, 1);
+                message = "SCP protocol error. " + EncodingHelper2.SubstringFrom(response, 1);
                 this.ReportOrThrow(new ProductException(1103, message), ProtocolConstants.Empty, ProtocolConstants.Empty, ProtocolConstants.Empty, false);
                 continue;
               }
@@ -1004,7 +1004,7 @@ internal sealed class ScpTransfer : SecureShellClient {
         if ( outputStream != null ) {
           outputStream.m(data, 0, count);
         }
-        data = EncodingHelper2.d(data, 0, count);
+        data = EncodingHelper2.SubArray(data, 0, count);
         // Example: 250 of 1000 bytes gives 25. A zero-byte file reports -1 instead of dividing by
         // zero.
         percent = fileSize != 0L ? (int)((double) bytesReceived / (double) fileSize * 100) : -1;
@@ -1091,10 +1091,10 @@ internal sealed class ScpTransfer : SecureShellClient {
   /// </summary>
   private static string GetDirectoryName(string path) {
     int index = LastSeparatorIndex(path);
-    if ( index == 0 ) return EncodingHelper2.e(path, 0, 1);
+    if ( index == 0 ) return EncodingHelper2.Substring(path, 0, 1);
     if ( index == -1 ) return "";
-    if ( index > 1 && path[index - 1] == ':' ) return EncodingHelper2.e(path, 0, index + 1);
-    return EncodingHelper2.e(path, 0, index);
+    if ( index > 1 && path[index - 1] == ':' ) return EncodingHelper2.Substring(path, 0, index + 1);
+    return EncodingHelper2.Substring(path, 0, index);
   }
   
   private static string GetFileName(string path) {
@@ -1102,7 +1102,7 @@ internal sealed class ScpTransfer : SecureShellClient {
     if ( index == -1 ) {
       return path;
     }
-    return EncodingHelper2.rv(path, index + 1);
+    return EncodingHelper2.SubstringFrom(path, index + 1);
   }
   
   protected internal override void OnChannelDataEnd(SshChannel channel) {

@@ -502,7 +502,7 @@ namespace App.Records
                 // The fingerprint is built from this hash, two hex characters per byte joined by
                 // colons; the loop reads two entries per pass, so the hash length must be even or
                 // the second read runs past the end.
-                byte[] hash = EncodingHelper2.e(8, EncodingHelper2.e(6, qs));
+                byte[] hash = EncodingHelper2.Encode(8, EncodingHelper2.Encode(6, qs));
 
                 String formatted_string = "";
                 // For a 16-byte digest the encoded hash has 32 characters and the result is
@@ -521,7 +521,7 @@ namespace App.Records
                 // only remaining way to accept an unknown key.
                 if (acceptedFingerprint != null && acceptedFingerprint.Length > 0)
                 {
-                    flag[0] = (flag[0] || EncodingHelper2.rP(formatted_string, acceptedFingerprint));
+                    flag[0] = (flag[0] || EncodingHelper2.EqualsIgnoreCase(formatted_string, acceptedFingerprint));
                 }
                 NotifyServerAuthentication(qs, formatted_string, negotiatedHostKeyAlgorithm, flag);
 
@@ -603,14 +603,14 @@ namespace App.Records
             LogMessage("Authenticating user for service \"" + s + "\".");
 
             SftpPacket authPacket = SshTransport.CreatePacket(50);
-            authPacket.s(userName, EncodingHelper2.H);
-            authPacket.s(s, EncodingHelper2.u);
+            authPacket.s(userName, EncodingHelper2.Utf8Charset);
+            authPacket.s(s, EncodingHelper2.AsciiCharset);
 
             // With the setting off, the first request carries an empty method name; either way the
             // reply only serves to fetch the method list unless the server accepts at once.
             if (useNone)
             {
-                authPacket.s("none", EncodingHelper2.u);
+                authPacket.s("none", EncodingHelper2.AsciiCharset);
             }
             else
             {
@@ -640,13 +640,13 @@ namespace App.Records
             // method the server still lists, in the fixed order below.
             while (SshTransport.GetMessageType(reply) != 52)
             {
-                String[] methodlist = EncodingHelper2.y(methods, ",");
+                String[] methodlist = EncodingHelper2.Split(methods, ",");
                 string authMethod = "Anonymous";
                 
                 //Build auth packet
                 authPacket = SshTransport.CreatePacket(50);
-                authPacket.s(userName, EncodingHelper2.H);
-                authPacket.s(s, EncodingHelper2.u);
+                authPacket.s(userName, EncodingHelper2.Utf8Charset);
+                authPacket.s(s, EncodingHelper2.AsciiCharset);
                 // Type 6 bypasses the method list: raw payloads are swapped with the handler until
                 // the server answers with success or failure.
                 if (GetKexAlgorithms() == 6)
@@ -664,7 +664,7 @@ namespace App.Records
                         if (SshTransport.GetMessageType(reply) == 52 || SshTransport.GetMessageType(reply) == 51) break;
                     }
                 }
-                else if (EncodingHelper2.rH(methodlist, "publickey") && GetHostKeySize() != 0 && !tried[3])
+                else if (EncodingHelper2.ContainsIgnoreCase(methodlist, "publickey") && GetHostKeySize() != 0 && !tried[3])
                 {
                     //Try public key authentication
                     authMethod = "Public key";
@@ -683,7 +683,7 @@ namespace App.Records
                         sigAlgo = SshAlgorithms.SshDss;
                     }
 
-                    authPacket.s("publickey", EncodingHelper2.u);
+                    authPacket.s("publickey", EncodingHelper2.AsciiCharset);
                     authPacket.rk(false);
                     authPacket.rf(sigAlgo);
                     authPacket.rL(hostKeyBlob);
@@ -694,9 +694,9 @@ namespace App.Records
                     if (SshTransport.GetMessageType(reply) == 60)
                     {
                         authPacket = SshTransport.CreatePacket(50);
-                        authPacket.s(userName, EncodingHelper2.H);
-                        authPacket.s(s, EncodingHelper2.u);
-                        authPacket.s("publickey", EncodingHelper2.u);
+                        authPacket.s(userName, EncodingHelper2.Utf8Charset);
+                        authPacket.s(s, EncodingHelper2.AsciiCharset);
+                        authPacket.s("publickey", EncodingHelper2.AsciiCharset);
                         authPacket.rk(true);
                         authPacket.rf(sigAlgo);
                         authPacket.rL(hostKeyBlob);
@@ -724,13 +724,13 @@ namespace App.Records
                     }
                 }
 
-                else if (ProtocolConstants.WindowsSecurity && EncodingHelper2.rH(methodlist, "gssapi-with-mic") && GetKexAlgorithms() == 5 && !tried[5])
+                else if (ProtocolConstants.WindowsSecurity && EncodingHelper2.ContainsIgnoreCase(methodlist, "gssapi-with-mic") && GetKexAlgorithms() == 5 && !tried[5])
                 {
                     //Try GSSAPI with MIC authentication
                     authMethod = "GSS-API with MIC";
                     LogMessage("Attempting GSS-API with MIC authentication.");
 
-                    authPacket.s("gssapi-with-mic", EncodingHelper2.u);
+                    authPacket.s("gssapi-with-mic", EncodingHelper2.AsciiCharset);
                     KerberosAuthenticator kInterface = new KerberosAuthenticator();
 
                     try
@@ -815,8 +815,8 @@ namespace App.Records
                             var payload = new SftpPacket();
                             payload.rL(GetSessionId());
                             payload.rP(50);
-                            payload.s(GetCompressionAlgorithms(), EncodingHelper2.H);
-                            payload.s(s, EncodingHelper2.u);
+                            payload.s(GetCompressionAlgorithms(), EncodingHelper2.Utf8Charset);
+                            payload.s(s, EncodingHelper2.AsciiCharset);
                             payload.rf("gssapi-with-mic");
                             LogMessage("Signing GSSAPI MIC packet.");
                             var signature = kInterface.Sign(payload.rs());
@@ -836,15 +836,15 @@ namespace App.Records
                         tried[5] = true;
                     }
                 }
-                else if (EncodingHelper2.rH(methodlist, "password") && password != null && password.Length > 0 && !tried[2])
+                else if (EncodingHelper2.ContainsIgnoreCase(methodlist, "password") && password != null && password.Length > 0 && !tried[2])
                 {
                     //Password Authentication
                     authMethod = "Password";
                     LogMessage("Attempting password authentication.");
 
-                    authPacket.s("password", EncodingHelper2.u);
+                    authPacket.s("password", EncodingHelper2.AsciiCharset);
                     authPacket.rk(false);
-                    authPacket.s(password, EncodingHelper2.H);
+                    authPacket.s(password, EncodingHelper2.Utf8Charset);
 
                     reply = SendAndWaitForAny(authPacket, new byte[] { 52, 51, 60 });
 
@@ -867,12 +867,12 @@ namespace App.Records
                         LogMessage("Requesting new user password.");
                         //Build new password request packet
                         authPacket = SshTransport.CreatePacket(50);
-                        authPacket.s(userName, EncodingHelper2.H);
-                        authPacket.s(s, EncodingHelper2.u);
-                        authPacket.s("password", EncodingHelper2.u);
+                        authPacket.s(userName, EncodingHelper2.Utf8Charset);
+                        authPacket.s(s, EncodingHelper2.AsciiCharset);
+                        authPacket.s("password", EncodingHelper2.AsciiCharset);
                         authPacket.rk(true);
-                        authPacket.s(password, EncodingHelper2.H);
-                        authPacket.s(newpassword, EncodingHelper2.H);
+                        authPacket.s(password, EncodingHelper2.Utf8Charset);
+                        authPacket.s(newpassword, EncodingHelper2.Utf8Charset);
 
                         reply = SendAndWaitForAny(authPacket, new byte[] { 52, 51 });
 
@@ -886,13 +886,13 @@ namespace App.Records
                         tried[2] = true;
                     }
                 }
-                else if (EncodingHelper2.rH(methodlist, "keyboard-interactive") && !tried[4])
+                else if (EncodingHelper2.ContainsIgnoreCase(methodlist, "keyboard-interactive") && !tried[4])
                 {
                     //Keyboard Interactive
                     authMethod = "Keyboard-Interactive";
                     LogMessage("Attempting keyboard-interactive authentication.");
 
-                    authPacket.s("keyboard-interactive", EncodingHelper2.u);
+                    authPacket.s("keyboard-interactive", EncodingHelper2.AsciiCharset);
                     authPacket.rf("");
                     authPacket.rf("");
 
@@ -1006,7 +1006,7 @@ namespace App.Records
 
             // Only for subsystem requests with data is the data added to the logged name, e.g.
             // "sftp subsystem".
-            if (EncodingHelper2.rP(type, "subsystem") && lpData != null && lpData.Length > 0)
+            if (EncodingHelper2.EqualsIgnoreCase(type, "subsystem") && lpData != null && lpData.Length > 0)
             {
                 s = s + lpData + " ";
             }
@@ -1053,11 +1053,11 @@ namespace App.Records
             switch (type)
             {
                 case 53:
-                    LogMessage("Userauth banner: " + data.re(EncodingHelper2.H));
+                    LogMessage("Userauth banner: " + data.re(EncodingHelper2.Utf8Charset));
                     break;
                 case 64:
                     //Userauth failure
-                    String reason = "(" + data.rt() + "." + data.rt() + ") " + data.re(EncodingHelper2.H);
+                    String reason = "(" + data.rt() + "." + data.rt() + ") " + data.re(EncodingHelper2.Utf8Charset);
                     NotifyError(1032, reason);
                     break;
                 default:
@@ -1158,7 +1158,7 @@ namespace App.Records
             // On disconnect every channel entry is removed, walking a key list obtained before the
             // removals start.
             Hashtable tunnelConnections = GetChannels();
-            IEnumerator keys = CollectionUtil.us(tunnelConnections);
+            IEnumerator keys = CollectionUtil.EnumerateKeys(tunnelConnections);
             while (keys.MoveNext())
             {
                 string ic = (string)keys.Current;

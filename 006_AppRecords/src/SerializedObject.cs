@@ -26,11 +26,11 @@ namespace App.Records
 		public void AddProperty(SerializedProperty property)
 		{
 			// The key is the name taken from the property's name attribute.
-			CollectionUtil.d(this.properties, property.GetName(), property);
+			CollectionUtil.Put(this.properties, property.GetName(), property);
 		}
 		public SerializedProperty GetProperty(string propertyName)
 		{
-			return (SerializedProperty)CollectionUtil.e(this.properties, propertyName);
+			return (SerializedProperty)CollectionUtil.Get(this.properties, propertyName);
 		}
 		/// <summary>
 		/// Returns the live table, so changes made by a caller show in the record.

@@ -221,11 +221,11 @@ namespace App.Records {
       lock (pm) {
         while (true) {
           if (pending.Length >= 4) {
-            int length = EncodingHelper2.rf(pending, 0);
+            int length = EncodingHelper2.ReadInt32(pending, 0);
             if (length < 1 || length > 16 * 1024 * 1024) throw new ProductException(1101, "Bad SFTP packet length " + length + ".");
             if (pending.Length >= 4 + length) {
-              byte[] body = EncodingHelper2.d(pending, 4, length);
-              pending = EncodingHelper2.d(pending, 4 + length, pending.Length - 4 - length);
+              byte[] body = EncodingHelper2.SubArray(pending, 4, length);
+              pending = EncodingHelper2.SubArray(pending, 4 + length, pending.Length - 4 - length);
               return new SftpPacket(body);
             }
           }

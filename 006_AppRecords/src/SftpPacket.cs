@@ -30,9 +30,9 @@ namespace App.Records {
 
     // ---- writing ----
     /// <summary>Writes a uint32.</summary>
-    public void rm(int value) { Ensure(4); EncodingHelper2.c((uint)value, buf, count, 4); count += 4; }
+    public void rm(int value) { Ensure(4); EncodingHelper2.WriteBigEndian((uint)value, buf, count, 4); count += 4; }
     public void WriteInt(int value) { rm(value); }
-    public void WriteLong(long value) { Ensure(8); EncodingHelper2.c(value, buf, count, 8); count += 8; }
+    public void WriteLong(long value) { Ensure(8); EncodingHelper2.WriteBigEndian(value, buf, count, 8); count += 8; }
     /// <summary>Writes a byte.</summary>
     public void rP(byte value) { Ensure(1); buf[count++] = value; }
     public void rv(byte value) { rP(value); }
@@ -54,7 +54,7 @@ namespace App.Records {
     public void rf(string text) { rL(Encoding.UTF8.GetBytes(text ?? "")); }
     public void WriteString(string text) { rf(text); }
     /// <summary>Writes an SSH string in the given charset.</summary>
-    public void s(string text, string charset) { rL(EncodingHelper2.rd(text ?? "", charset)); }
+    public void s(string text, string charset) { rL(EncodingHelper2.GetBytes(text ?? "", charset)); }
     /// <summary>Writes count random bytes (the KEXINIT cookie).</summary>
     public void rc(int length) { ru(CryptoHelper.f(length)); }
 
@@ -64,12 +64,12 @@ namespace App.Records {
     /// <summary>The backing array (may be longer than rf()).</summary>
     public byte[] rb() { return buf; }
     /// <summary>A copy of all bytes written.</summary>
-    public byte[] rs() { return EncodingHelper2.d(buf, 0, count); }
+    public byte[] rs() { return EncodingHelper2.SubArray(buf, 0, count); }
     public byte[] ToArray() { return rs(); }
     /// <summary>A copy of the bytes from offset to the end.</summary>
-    public byte[] rH(int offset) { return EncodingHelper2.d(buf, offset, count - offset); }
+    public byte[] rH(int offset) { return EncodingHelper2.SubArray(buf, offset, count - offset); }
     /// <summary>A copy of length bytes from offset.</summary>
-    public byte[] L(int offset, int length) { return EncodingHelper2.d(buf, offset, length); }
+    public byte[] L(int offset, int length) { return EncodingHelper2.SubArray(buf, offset, length); }
     /// <summary>Copies length bytes from offset into dest at destOffset.</summary>
     public void u(int offset, int length, byte[] dest, int destOffset) { Array.Copy(buf, offset, dest, destOffset, length); }
     /// <summary>The byte at an absolute index.</summary>
@@ -88,13 +88,13 @@ namespace App.Records {
     public int rt() { return (int)rQ(4); }
     public int ReadInt() { return rt(); }
     /// <summary>Reads length bytes as an unsigned big-endian number.</summary>
-    public long rQ(int length) { Need(length); long v = EncodingHelper2.t(buf, pos, length); pos += length; return v; }
+    public long rQ(int length) { Need(length); long v = EncodingHelper2.ReadBigEndian(buf, pos, length); pos += length; return v; }
     public long ReadLong() { return rQ(8); }
     /// <summary>Reads a boolean.</summary>
     public bool re() { return ReadByte() != 0; }
     public bool ReadBoolean() { return re(); }
     /// <summary>Reads an SSH string as bytes.</summary>
-    public byte[] rO() { int n = rt(); Need(n); byte[] r = EncodingHelper2.d(buf, pos, n); pos += n; return r; }
+    public byte[] rO() { int n = rt(); Need(n); byte[] r = EncodingHelper2.SubArray(buf, pos, n); pos += n; return r; }
     public byte[] ReadBlob() { return rO(); }
     public byte[] ReadBytes() { return rO(); }
     public byte[] ReadMpint() { return rO(); }
@@ -102,8 +102,8 @@ namespace App.Records {
     public string rj() { return Encoding.UTF8.GetString(rO()); }
     public string ReadString() { return rj(); }
     /// <summary>Reads an SSH string in the given charset.</summary>
-    public string re(string charset) { return EncodingHelper2.rm(rO(), charset); }
+    public string re(string charset) { return EncodingHelper2.GetString(rO(), charset); }
     /// <summary>Reads count raw bytes.</summary>
-    public byte[] ReadRaw(int length) { Need(length); byte[] r = EncodingHelper2.d(buf, pos, length); pos += length; return r; }
+    public byte[] ReadRaw(int length) { Need(length); byte[] r = EncodingHelper2.SubArray(buf, pos, length); pos += length; return r; }
   }
 }

@@ -176,7 +176,7 @@ internal sealed class SftpServer : SshServerHost {
     OnStatusMessage(connectionId, "Received open channel request for " + channelType + " service.");
     // Only "session" channels are accepted. Every other channel type, including forwarding types,
     // is refused.
-    if (EncodingHelper2.rP(channelType, "session")) {
+    if (EncodingHelper2.EqualsIgnoreCase(channelType, "session")) {
       accept[0] = true;
     }
     else {
@@ -187,7 +187,7 @@ internal sealed class SftpServer : SshServerHost {
     base.OnChannelData(connectionId, channelId, data);
   }
   public override void OnChannelRequest(String connectionId, String channelId, String requestType, byte[] data, bool[] accept) {
-    if (EncodingHelper2.rP(requestType, "subsystem")) {
+    if (EncodingHelper2.EqualsIgnoreCase(requestType, "subsystem")) {
       // The four reads advance past the fields that come before the subsystem name in the request
       // payload, so that rj() below returns the name. Their order must match the packet layout.
       SftpPacket packet = new SftpPacket(data);
@@ -201,7 +201,7 @@ internal sealed class SftpServer : SshServerHost {
       // The sftp subsystem is accepted only while the session's GetSendWindowSize() string is
       // still empty. This limits each connection to one sftp channel. The accepted channel id is
       // then stored on the session.
-      if (EncodingHelper2.rP(subsystem, "sftp") && session.GetSendWindowSize().Length == 0) {
+      if (EncodingHelper2.EqualsIgnoreCase(subsystem, "sftp") && session.GetSendWindowSize().Length == 0) {
         session.SetMacAlgorithms(channelId);
         accept[0] = true;
         return;
@@ -219,7 +219,7 @@ internal sealed class SftpServer : SshServerHost {
     OnStatusMessage(connectionId, "Received request for service " + service + ".");
     // "ssh-userauth" is the only service this server grants. The connection answers any other
     // service with a disconnect.
-    if (EncodingHelper2.rP(service, "ssh-userauth")) {
+    if (EncodingHelper2.EqualsIgnoreCase(service, "ssh-userauth")) {
       accept[0] = true;
     }
     else {

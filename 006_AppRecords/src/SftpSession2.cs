@@ -111,7 +111,7 @@ namespace App.Records {
       if (data == null || length == 0)
         transferData = App.Records.ProtocolConstants.EmptyBytes;
       else
-        transferData = EncodingHelper2.d(data, offset, length);
+        transferData = EncodingHelper2.SubArray(data, offset, length);
     }
 
     public string[] GetKexAlgorithms() {
@@ -133,7 +133,7 @@ namespace App.Records {
         try {
           value = f.Xm();
           if (value.EndsWith("\\") || value.EndsWith("/"))
-            value = EncodingHelper2.e(value, 0, value.Length - 1);
+            value = EncodingHelper2.Substring(value, 0, value.Length - 1);
         } catch (IOException ioe) { throw new ProductException(ioe); } 
       }
       localRoot = value;
@@ -182,7 +182,7 @@ namespace App.Records {
         LogPacket(packet, true);
         lock(pm) {
           sending = false;
-          CollectionUtil.uL(pm);
+          CollectionUtil.PulseAll(pm);
         }
       }
     }
@@ -216,7 +216,7 @@ namespace App.Records {
 
       string[] ret = new string[c];
       for (int i = 0; i < c; i++)
-        ret[i] = packet.re(EncodingHelper2.H);
+        ret[i] = packet.re(EncodingHelper2.Utf8Charset);
 
       return ret;
     }
@@ -263,14 +263,14 @@ namespace App.Records {
       SftpPacket req = CreateResponse(PacketStatus);
       req.rm(requestId);
       req.rm(status);
-      req.s(GetStatusMessage(status), EncodingHelper2.H);
+      req.s(GetStatusMessage(status), EncodingHelper2.Utf8Charset);
       req.rf(languageTag);
       SendResponse(req);
     }
 
     //7 Scheme-Independent File Attributes and Status
     private void WriteName(SftpPacket packet, string name) {
-      packet.s(name, EncodingHelper2.H);
+      packet.s(name, EncodingHelper2.Utf8Charset);
       if (protocolVersion <= 3) {
         string x = name;
         if (attributes != null) {
@@ -282,7 +282,7 @@ namespace App.Records {
           x = x + " "+ SftpTimestamp.k(new DateTime(UnixTimeConverter.uy(attributes.kX())), "MMM d HH:mm");
           x = x + " "+ name;
         }
-        packet.s(x, EncodingHelper2.H);
+        packet.s(x, EncodingHelper2.Utf8Charset);
       }
       if (attributes == null)
         attributes = new FileAttributes();
@@ -367,7 +367,7 @@ namespace App.Records {
 
     protected internal void HandleRealPath(SftpPacket packet) {
       int reqid = packet.rt();
-      string path = packet.re(EncodingHelper2.H);
+      string path = packet.re(EncodingHelper2.Utf8Charset);
       int flags = 0;
       string[] attrs = EmptyStrings;
 
@@ -397,7 +397,7 @@ namespace App.Records {
 
     protected internal void HandleOpenDir(SftpPacket packet) {
       int reqid = packet.rt();
-      string path = packet.re(EncodingHelper2.H);
+      string path = packet.re(EncodingHelper2.Utf8Charset);
       string[] realpath = {""};
       int[] errcode = {StatusOk};
       ListDirectory(path, realpath, errcode);
@@ -443,7 +443,7 @@ namespace App.Records {
 
     protected internal void HandleStat(SftpPacket packet) {
       int reqid = packet.rt();
-      string handle = packet.re(EncodingHelper2.H);
+      string handle = packet.re(EncodingHelper2.Utf8Charset);
       int attrflags = 0xFFFF; //all
       if (protocolVersion > 3)
         attrflags = packet.rt();
@@ -466,7 +466,7 @@ namespace App.Records {
 
     protected internal void HandleSetStat(SftpPacket packet) {
       int reqid = packet.rt();
-      string handle = packet.re(EncodingHelper2.H);
+      string handle = packet.re(EncodingHelper2.Utf8Charset);
       bool setstat = (ReadPacketType(packet) == PacketFsetstat);
       attributes = new FileAttributes(packet, protocolVersion);
 
@@ -479,7 +479,7 @@ namespace App.Records {
 
     protected internal void HandleMakeDirectory(SftpPacket packet) {
       int reqid = packet.rt();
-      string path = packet.re(EncodingHelper2.H);
+      string path = packet.re(EncodingHelper2.Utf8Charset);
       attributes = new FileAttributes(packet, protocolVersion);
       int[] errcode = {StatusOk};
       CreateDirectory(path, attributes, errcode);
@@ -488,8 +488,8 @@ namespace App.Records {
 
     protected internal void HandleRename(SftpPacket packet) {
       int reqid = packet.rt();
-      string oldpath = packet.re(EncodingHelper2.H);
-      string newpath = packet.re(EncodingHelper2.H);
+      string oldpath = packet.re(EncodingHelper2.Utf8Charset);
+      string newpath = packet.re(EncodingHelper2.Utf8Charset);
       int flags = 0;
       if (protocolVersion > 3)
         flags = packet.rt();
@@ -502,7 +502,7 @@ namespace App.Records {
 
     protected internal void HandleRemoveFile(SftpPacket packet) {
       int reqid = packet.rt();
-      string path = packet.re(EncodingHelper2.H);
+      string path = packet.re(EncodingHelper2.Utf8Charset);
       int[] errcode = {StatusOk};
 
       RemoveDirectory(path, errcode);
@@ -512,7 +512,7 @@ namespace App.Records {
 
     protected internal void HandleRemoveDirectory(SftpPacket packet) {
       int reqid = packet.rt();
-      string path = packet.re(EncodingHelper2.H);
+      string path = packet.re(EncodingHelper2.Utf8Charset);
 
       int[] errcode = {StatusOk};
 
@@ -522,7 +522,7 @@ namespace App.Records {
 
     protected internal void HandleOpenFile(SftpPacket packet) {
       int reqid = packet.rt();
-      string path = packet.re(EncodingHelper2.H);
+      string path = packet.re(EncodingHelper2.Utf8Charset);
       int linkpath = 0;
       if (protocolVersion >= 5)
         linkpath = packet.rt();
@@ -579,7 +579,7 @@ namespace App.Records {
     }
 
     protected internal override void OnChannelClosed(SshChannel channel) {
-      if (EncodingHelper2.rP(homePath, channel.GetChannelArgs())) {
+      if (EncodingHelper2.EqualsIgnoreCase(homePath, channel.GetChannelArgs())) {
         homePath = App.Records.ProtocolConstants.Empty;
       }
       base.OnChannelClosed(channel);
@@ -593,7 +593,7 @@ namespace App.Records {
 
     private int CopyBytes(byte[] source, int sourceOffset, byte[] target, int targetOffset, int count) {
       count = Math.Min(source.Length - sourceOffset, count);
-      ArrayUtil.g(source, sourceOffset, target, targetOffset, count);
+      ArrayUtil.Copy(source, sourceOffset, target, targetOffset, count);
       return count;
     }
 
@@ -622,7 +622,7 @@ namespace App.Records {
           lengthBytesRead += toadd;
           sz -= toadd;
           if (lengthBytesRead < 4) continue;
-          packetLength = EncodingHelper2.rf(lengthBuffer, 0);
+          packetLength = EncodingHelper2.ReadInt32(lengthBuffer, 0);
           packetBytesRead = 0;
           readState = 1;
         }
@@ -647,22 +647,22 @@ namespace App.Records {
     private void AddHandle(OpenHandle handle) {
       lock(pm) {
         handle.XW(NextHandleId());
-        App.Records.CollectionUtil.d(openHandles, handle.Xc(), handle);
+        App.Records.CollectionUtil.Put(openHandles, handle.Xc(), handle);
       }
     }
     protected internal OpenHandle GetOpenHandle(string handle) {
-      return (OpenHandle) App.Records.CollectionUtil.e(openHandles, handle);
+      return (OpenHandle) App.Records.CollectionUtil.Get(openHandles, handle);
     }
     private void RemoveHandle(OpenHandle handle) {
       openHandles.Remove(handle.Xc());
     }
     private void CloseAllHandles() {
       lock (pm) {
-        IEnumerator files = CollectionUtil.us(openHandles);
+        IEnumerator files = CollectionUtil.EnumerateKeys(openHandles);
         try {
           while (files.MoveNext()) {
             string handle = (string) files.Current;
-            OpenHandle x = (OpenHandle) App.Records.CollectionUtil.e(openHandles, handle);
+            OpenHandle x = (OpenHandle) App.Records.CollectionUtil.Get(openHandles, handle);
             x.XO();
           }
         }

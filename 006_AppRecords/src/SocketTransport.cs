@@ -64,7 +64,7 @@ namespace App.Records {
     /// <summary>Send buffer size of the socket.</summary>
     protected internal int rj() { return socket != null ? socket.SendBufferSize : bufferSize; }
     /// <summary>Charset of text sent in requests.</summary>
-    protected internal string uW() { return EncodingHelper2.H; }
+    protected internal string uW() { return EncodingHelper2.Utf8Charset; }
     /// <summary>Turns delivery of received data to OnDataReceived on or off.</summary>
     protected internal void rs(bool accept) { acceptData = accept; }
     /// <summary>Line mode for the version exchange.</summary>
@@ -137,7 +137,7 @@ namespace App.Records {
       socket = null;
       NotifyDisconnected(0, "Connection closed.");
       closing = false;
-      CollectionUtil.uL(pm);
+      CollectionUtil.PulseAll(pm);
     }
 
     // ---- sending ----

@@ -232,7 +232,7 @@ internal class SshConnection : SshTransport, ICloneable {
   /// </summary>
   public override SshChannel CreateChannel(String channelType) {
     int channelId = lastChannelId;
-    while (CollectionUtil.e(channels, ProtocolConstants.Empty + channelId) != null) {
+    while (CollectionUtil.Get(channels, ProtocolConstants.Empty + channelId) != null) {
       channelId = (channelId + 1) % 100;
       if (channelId == lastChannelId) {
         throw new ProductException(1020, "No channels available.");
@@ -244,7 +244,7 @@ internal class SshConnection : SshTransport, ICloneable {
     LogMessage("Attempting to open \"" + channelType + "\" channel [" + fullId + "].");
     SshChannel channel = new SshChannel(this, channelType, fullId);
     channel.SetLocalLimits(lastChannelId, GetMaxWindowSize(), GetMaxPacketSize());
-    CollectionUtil.d(channels, channelKey, channel);
+    CollectionUtil.Put(channels, channelKey, channel);
     return channel;
   }
   /// <summary>
@@ -253,7 +253,7 @@ internal class SshConnection : SshTransport, ICloneable {
   /// </summary>
   protected internal override void HandleChannelOpen(SftpPacket packet) {
     int channelId = lastChannelId;
-    while (CollectionUtil.e(channels, ProtocolConstants.Empty + channelId) != null) {
+    while (CollectionUtil.Get(channels, ProtocolConstants.Empty + channelId) != null) {
       channelId = (channelId + 1) % 100;
       if (channelId == lastChannelId) {
         throw new ProductException(1020, "No channels available.");
@@ -283,7 +283,7 @@ internal class SshConnection : SshTransport, ICloneable {
       SshChannel channel = new SshChannel(this, channelType, fullId);
       channel.SetLocalLimits(lastChannelId, 1048576, 16384);
       channel.SetRemoteLimits(remoteId, remoteWindow, remoteMaxPacket);
-      CollectionUtil.d(channels, channelKey, channel);
+      CollectionUtil.Put(channels, channelKey, channel);
       packet = SshTransport.CreatePacket((byte)91);
       packet.rm(channel.GetRemoteChannelId());
       packet.rm(channel.GetLocalChannelId());
@@ -321,7 +321,7 @@ internal class SshConnection : SshTransport, ICloneable {
       bool[] partialSuccess = new bool[1];
       // A "none" request is first offered to the handler. When it is refused, the failure is sent
       // and the next request is read within the same round. That re-read method is not lowercased.
-      if (EncodingHelper2.rP(method, "none")) {
+      if (EncodingHelper2.EqualsIgnoreCase(method, "none")) {
         ForwardUserAuth(user, service, method, ProtocolConstants.Empty, accept, partialSuccess, methods);
         if (!accept[0]) {
           SendAuthFailure(methods, false);
@@ -331,20 +331,20 @@ internal class SshConnection : SshTransport, ICloneable {
           method = request.rj();
         }
       }
-      if (!EncodingHelper2.rP(method, "none")) {
-        String[] allowed = EncodingHelper2.y(methods[0], ",");
+      if (!EncodingHelper2.EqualsIgnoreCase(method, "none")) {
+        String[] allowed = EncodingHelper2.Split(methods[0], ",");
         bool hasSignature = false;
         // A method missing from the comma-separated allowed list is refused without calling the
         // handler.
-        if (!EncodingHelper2.rH(allowed, method)) {
+        if (!EncodingHelper2.ContainsIgnoreCase(allowed, method)) {
           accept[0] = false;
         }
         else {
-          if (EncodingHelper2.rP(method, "password")) {
+          if (EncodingHelper2.EqualsIgnoreCase(method, "password")) {
             hasSignature = request.re();
 						server.ProcessUserAuth( connectionKey,user,service,method,request.rj(),accept,partialSuccess,methods);
           }
-          else if (EncodingHelper2.rP(method, "publickey")) {
+          else if (EncodingHelper2.EqualsIgnoreCase(method, "publickey")) {
             hasSignature = request.re();
             String keyAlgorithm = request.rj();
             byte[] keyBlob = request.rO();
@@ -369,7 +369,7 @@ internal class SshConnection : SshTransport, ICloneable {
                 hasSignature = request.re();
                 keyAlgorithm = request.rj();
                 keyBlob = request.rO();
-                if (!EncodingHelper2.rP(method, "publickey")) {
+                if (!EncodingHelper2.EqualsIgnoreCase(method, "publickey")) {
                   accept[0] = false;
                 }
                 else {
@@ -397,16 +397,16 @@ internal class SshConnection : SshTransport, ICloneable {
               }
             }
           }
-          else if (EncodingHelper2.rP(method, "keyboard-interactive")) {
+          else if (EncodingHelper2.EqualsIgnoreCase(method, "keyboard-interactive")) {
             SftpPacket infoRequest = SshTransport.CreatePacket((byte)60);
-            infoRequest.s(ProtocolConstants.Empty, EncodingHelper2.H);
-            infoRequest.s(GetMacAlgorithms( ), EncodingHelper2.H);
+            infoRequest.s(ProtocolConstants.Empty, EncodingHelper2.Utf8Charset);
+            infoRequest.s(GetMacAlgorithms( ), EncodingHelper2.Utf8Charset);
             infoRequest.rf(ProtocolConstants.Empty);
             ObjectList prompts = GetHostKeyAlgorithms();
             infoRequest.rm(prompts.XX());
             for (int index = 0; index < prompts.XX(); index++) {
               ScpPathFlag prompt = (ScpPathFlag)prompts.Xr(index);
-              infoRequest.s(prompt.GetPath(), EncodingHelper2.H);
+              infoRequest.s(prompt.GetPath(), EncodingHelper2.Utf8Charset);
               infoRequest.rk(prompt.IsEnabled());
             }
             request = SendAndWaitFor(infoRequest, 61);
@@ -415,7 +415,7 @@ internal class SshConnection : SshTransport, ICloneable {
             // first refusal ends the loop. A final call with the plain method name runs only when
             // every answer was accepted.
             for (int index = 0; index < responseCount; index++) {
-              String response = request.re(EncodingHelper2.H);
+              String response = request.re(EncodingHelper2.Utf8Charset);
               ForwardUserAuth(user, service,"keyboard-interactive-"+(index+1),response, accept, partialSuccess, methods);
               if (!accept[0]) {
                 break;
@@ -425,7 +425,7 @@ internal class SshConnection : SshTransport, ICloneable {
               ForwardUserAuth(user, service, "keyboard-interactive", ProtocolConstants.Empty, accept, partialSuccess, methods);
             }
           }
-          else if (ProtocolConstants.WindowsSecurity && EncodingHelper2.rP(method, "gssapi-with-mic")) { 
+          else if (ProtocolConstants.WindowsSecurity && EncodingHelper2.EqualsIgnoreCase(method, "gssapi-with-mic")) { 
             AuthenticateGssapi(user, service, request, accept, partialSuccess, methods);
           }
         }
@@ -473,8 +473,8 @@ internal class SshConnection : SshTransport, ICloneable {
     SftpPacket micData = new SftpPacket();
     micData.rL(GetSessionId());
     micData.rP(50);
-    micData.s(user, EncodingHelper2.H);
-    micData.s(service, EncodingHelper2.u);
+    micData.s(user, EncodingHelper2.Utf8Charset);
+    micData.s(service, EncodingHelper2.AsciiCharset);
     micData.rf("gssapi-with-mic");
     LogMessage("Processing GSSAPI MIC packet.");
     authenticator.VerifySignature(micData.rs( ), packet.rO( ));

@@ -409,7 +409,7 @@ namespace App.Records
 			{
 				return;
 			}
-			byte[] array = EncodingHelper2.rd(command + "\0", this.encoding);
+			byte[] array = EncodingHelper2.GetBytes(command + "\0", this.encoding);
 			this.SendChannelData(this.shellChannel, array);
 			while ((new bool[]
 			{
@@ -522,7 +522,7 @@ namespace App.Records
 							attribute.XX().Equals("isnull")
 						})[0])
 						{
-							bool isNull = EncodingHelper2.rP("true", attribute.Xv());
+							bool isNull = EncodingHelper2.EqualsIgnoreCase("true", attribute.Xv());
 							property.SetIsNull(isNull);
 						}
 						else
@@ -747,7 +747,7 @@ namespace App.Records
 						{
 							return;
 						}
-						string text3 = EncodingHelper2.rm(array2, this.encoding);
+						string text3 = EncodingHelper2.GetString(array2, this.encoding);
 						bool[] canParse = new bool[2];
 						canParse[0] = (text3 != null);
 						canParse[1] = (this.xmlParser != null);

@@ -120,15 +120,15 @@ namespace App.Records {
 
         public int GetSendWindowSize() { return this.rj(); }
 
-        public string GetCompressionAlgorithms() { return EncodingHelper2.n(",", compressionAlgorithms); }
+        public string GetCompressionAlgorithms() { return EncodingHelper2.JoinWith(",", compressionAlgorithms); }
 
-        public string GetCipherAlgorithms() { return EncodingHelper2.n(",", cipherAlgorithms); }
+        public string GetCipherAlgorithms() { return EncodingHelper2.JoinWith(",", cipherAlgorithms); }
 
-        public string GetKexAlgorithms() { return EncodingHelper2.n(",", kexAlgorithms); }
+        public string GetKexAlgorithms() { return EncodingHelper2.JoinWith(",", kexAlgorithms); }
 
-        public string GetMacAlgorithms() { return EncodingHelper2.n(",", macAlgorithms); }
+        public string GetMacAlgorithms() { return EncodingHelper2.JoinWith(",", macAlgorithms); }
 
-        public string GetHostKeyAlgorithms() { return EncodingHelper2.n(",", hostKeyAlgorithms); }
+        public string GetHostKeyAlgorithms() { return EncodingHelper2.JoinWith(",", hostKeyAlgorithms); }
 
         public SshCertificate GetHostCertificate() { return hostCertificate; }
 
@@ -154,15 +154,15 @@ namespace App.Records {
                 this.rL(level);
         }
 
-        public void SetCompressionAlgorithms(String  list) { SetCompressionAlgorithms(EncodingHelper2.s(list, ",", true)); }
+        public void SetCompressionAlgorithms(String  list) { SetCompressionAlgorithms(EncodingHelper2.Split(list, ",", true)); }
 
-        public void SetCipherAlgorithms(String  list) { SetCipherAlgorithms(EncodingHelper2.s(list, ",", true)); }
+        public void SetCipherAlgorithms(String  list) { SetCipherAlgorithms(EncodingHelper2.Split(list, ",", true)); }
 
-        public void Execute(String  list) { SetKexAlgorithms(EncodingHelper2.s(list, ",", true)); }
+        public void Execute(String  list) { SetKexAlgorithms(EncodingHelper2.Split(list, ",", true)); }
 
-        public void SetMacAlgorithms(String  list) { SetMacAlgorithms(EncodingHelper2.s(list, ",", true)); }
+        public void SetMacAlgorithms(String  list) { SetMacAlgorithms(EncodingHelper2.Split(list, ",", true)); }
 
-        public void SetHostKeyAlgorithms(String  list) { SetHostKeyAlgorithms(EncodingHelper2.s(list, ",", true)); }
+        public void SetHostKeyAlgorithms(String  list) { SetHostKeyAlgorithms(EncodingHelper2.Split(list, ",", true)); }
 
         public void SetCompressionAlgorithms(String[]  algorithms) { compressionAlgorithms = SshAlgorithms.FilterCompression( algorithms); }
 
@@ -370,7 +370,7 @@ namespace App.Records {
                     // The header is written only once for each deflater. InitEncryption resets the
                     // flag when a new deflater is created.
                     if (!deflateHeaderWritten) {
-                        ArrayUtil.g(ZlibHeader, 0, deflateBuffer, 0, ZlibHeader.Length);
+                        ArrayUtil.Copy(ZlibHeader, 0, deflateBuffer, 0, ZlibHeader.Length);
                         compressedLength += ZlibHeader.Length;
                         deflateHeaderWritten = true;
                     }
@@ -397,16 +397,16 @@ namespace App.Records {
                 // block size. Example: length 30 with block 8 gives max(34, 16) = 34, then 40, so
                 // the padding is 10 bytes. The "+4" makes sure there are always at least 4 bytes
                 // of padding.
-                paddedLength = EncodingHelper2.O(Math.Max(length + 4, 16), encryptBlockSize);
+                paddedLength = EncodingHelper2.RoundUp(Math.Max(length + 4, 16), encryptBlockSize);
                 paddingLength = paddedLength - length;
 
                 buffer = new byte[paddedLength + sendMacLength];
                 // The written length leaves out its own 4 bytes. In the example above it is 36.
-                EncodingHelper2.c(paddedLength - 4, buffer, 0, 4);
+                EncodingHelper2.WriteBigEndian(paddedLength - 4, buffer, 0, 4);
                 buffer[4] = (byte) paddingLength;
 
                 if (deflater != null)
-                    ArrayUtil.g(deflateBuffer, 0, buffer, 5, length - 5);
+                    ArrayUtil.Copy(deflateBuffer, 0, buffer, 5, length - 5);
                 else
                     packet.u(5, length - 5, buffer, 5);
 
@@ -418,12 +418,12 @@ namespace App.Records {
                 // the plaintext using its own receive sequence count.
                 if (sendMac != null) {
                     sendMac.Initialize();
-                    byte[] sequence = EncodingHelper2.Xg(this.sendSequence);
+                    byte[] sequence = EncodingHelper2.Int32ToBytes(this.sendSequence);
                     sendMac.TransformBlock(sequence, 0, sequence.Length, sequence, 0);
                     sendMac.TransformBlock(buffer, 0, paddedLength, buffer, 0);
                     sendMac.TransformFinalBlock(new byte[0], 0, 0);
                     // The MAC is appended after the padded packet, truncated to sendMacLength.
-                    ArrayUtil.g(CryptoHelper.k(sendMac), 0, buffer, paddedLength, sendMacLength);
+                    ArrayUtil.Copy(CryptoHelper.k(sendMac), 0, buffer, paddedLength, sendMacLength);
                 }
 
                 // Only the first paddedLength bytes are encrypted. The MAC bytes stay in the clear
@@ -441,7 +441,7 @@ namespace App.Records {
                 finally {
                     lock(this.pm) {
                         sending = false;
-                        CollectionUtil.uL( this.pm);
+                        CollectionUtil.PulseAll( this.pm);
                     }
                 }
                 throw new ProductException(error, 1014, message);
@@ -470,7 +470,7 @@ namespace App.Records {
                     bytesSinceRekey += paddedLength;
                 }
 
-                CollectionUtil.uL( this.pm);
+                CollectionUtil.PulseAll( this.pm);
             }
         }
 
@@ -487,7 +487,7 @@ namespace App.Records {
                 base.CheckForData();
                 this.isRekeying = false;
 
-                CollectionUtil.uL( this.pm);
+                CollectionUtil.PulseAll( this.pm);
             }
         }
 
@@ -582,7 +582,7 @@ namespace App.Records {
 
 
             if (bytes[0] == 0)
-                bytes = EncodingHelper2.d(bytes, 1, (bytes.Length - 1));
+                bytes = EncodingHelper2.SubArray(bytes, 1, (bytes.Length - 1));
 
             return bytes;
         }
@@ -802,7 +802,7 @@ namespace App.Records {
                     // The flag is cleared even on an exception, so that CheckForData and other
                     // senders are not left waiting.
                     waitingForPacket = false;
-                    CollectionUtil.uL( this.pm);
+                    CollectionUtil.PulseAll( this.pm);
                 }
             }
 
@@ -949,16 +949,16 @@ namespace App.Records {
             // The 16-byte field goes first and is skipped on receive at the matching step.
             packet.rc(16);
 
-            packet.rf(EncodingHelper2.rc(kexAlgorithms, ","));
-            packet.rf(EncodingHelper2.rc(hostKeyAlgorithms, ","));
-            packet.rf(EncodingHelper2.rc(cipherAlgorithms, ","));
+            packet.rf(EncodingHelper2.Join(kexAlgorithms, ","));
+            packet.rf(EncodingHelper2.Join(hostKeyAlgorithms, ","));
+            packet.rf(EncodingHelper2.Join(cipherAlgorithms, ","));
             // Each list is written twice, once for each direction, in the order the peer reads
             // them.
-            packet.rf(EncodingHelper2.rc(cipherAlgorithms, ","));
-            packet.rf(EncodingHelper2.rc(macAlgorithms, ","));
-            packet.rf(EncodingHelper2.rc(macAlgorithms, ","));
-            packet.rf(EncodingHelper2.rc(compressionAlgorithms, ","));
-            packet.rf(EncodingHelper2.rc(compressionAlgorithms, ","));
+            packet.rf(EncodingHelper2.Join(cipherAlgorithms, ","));
+            packet.rf(EncodingHelper2.Join(macAlgorithms, ","));
+            packet.rf(EncodingHelper2.Join(macAlgorithms, ","));
+            packet.rf(EncodingHelper2.Join(compressionAlgorithms, ","));
+            packet.rf(EncodingHelper2.Join(compressionAlgorithms, ","));
             // The two language lists are empty.
             packet.rf("");
             packet.rf("");
@@ -1039,18 +1039,18 @@ namespace App.Records {
             // The peer's 16-byte field is skipped.
             packet.rb(16);
 
-            this.negotiatedKexAlgorithm = SelectAlgorithm(kexAlgorithms, EncodingHelper2.y(packet.rj(), ","), "key exchange");
-            this.negotiatedHostKeyAlgorithm = SelectAlgorithm(hostKeyAlgorithms, EncodingHelper2.y(packet.rj(), ","), "server host key");
+            this.negotiatedKexAlgorithm = SelectAlgorithm(kexAlgorithms, EncodingHelper2.Split(packet.rj(), ","), "key exchange");
+            this.negotiatedHostKeyAlgorithm = SelectAlgorithm(hostKeyAlgorithms, EncodingHelper2.Split(packet.rj(), ","), "server host key");
 
             // Each direction is negotiated on its own, against the same local preference list.
-            this.clientCipherAlgorithm = SelectAlgorithm(cipherAlgorithms, EncodingHelper2.y(packet.rj(), ","), "client encryption");
-            this.serverCipherAlgorithm = SelectAlgorithm(cipherAlgorithms, EncodingHelper2.y(packet.rj(), ","), "server encryption");
+            this.clientCipherAlgorithm = SelectAlgorithm(cipherAlgorithms, EncodingHelper2.Split(packet.rj(), ","), "client encryption");
+            this.serverCipherAlgorithm = SelectAlgorithm(cipherAlgorithms, EncodingHelper2.Split(packet.rj(), ","), "server encryption");
 
-            this.clientMacAlgorithm = SelectAlgorithm(macAlgorithms, EncodingHelper2.y(packet.rj(), ","), "client MAC");
-            this.serverMacAlgorithm = SelectAlgorithm(macAlgorithms, EncodingHelper2.y(packet.rj(), ","), "server MAC");
+            this.clientMacAlgorithm = SelectAlgorithm(macAlgorithms, EncodingHelper2.Split(packet.rj(), ","), "client MAC");
+            this.serverMacAlgorithm = SelectAlgorithm(macAlgorithms, EncodingHelper2.Split(packet.rj(), ","), "server MAC");
 
-            this.clientCompression = SelectAlgorithm(compressionAlgorithms, EncodingHelper2.y(packet.rj(), ","), "client compression");
-            this.serverCompression = SelectAlgorithm(compressionAlgorithms, EncodingHelper2.y(packet.rj(), ","), "server compression");
+            this.clientCompression = SelectAlgorithm(compressionAlgorithms, EncodingHelper2.Split(packet.rj(), ","), "client compression");
+            this.serverCompression = SelectAlgorithm(compressionAlgorithms, EncodingHelper2.Split(packet.rj(), ","), "server compression");
 
             packet.rj();
             packet.rj();
@@ -1102,7 +1102,7 @@ namespace App.Records {
         /// </summary>
         private string StripBannerPrefix(string banner) {
             int index = banner.ToUpper().IndexOf("SSH-");
-            if (index > 0) return EncodingHelper2.rv(banner, index); else return banner;
+            if (index > 0) return EncodingHelper2.SubstringFrom(banner, index); else return banner;
         }
 
 
@@ -1215,7 +1215,7 @@ namespace App.Records {
 
                 byte[] digest = exchangeHashAlgorithm.ComputeHash( buffer.rs());
                 int filled = Math.Min(digest.Length, length);
-                ArrayUtil.g(digest, 0, key, 0, filled);
+                ArrayUtil.Copy(digest, 0, key, 0, filled);
 
                 while (filled < key.Length) {
                     buffer = new SftpPacket();
@@ -1224,7 +1224,7 @@ namespace App.Records {
                     buffer.r(key, 0, filled);
 
                     digest = exchangeHashAlgorithm.ComputeHash( buffer.rs());
-                    ArrayUtil.g(digest, 0, key, filled, Math.Min(length - filled, digest.Length));
+                    ArrayUtil.Copy(digest, 0, key, filled, Math.Min(length - filled, digest.Length));
                     // filled may pass length on the last round. That only ends the loop, because
                     // the copy above is already clamped.
                     filled += digest.Length;
@@ -1261,7 +1261,7 @@ namespace App.Records {
                     sendMac = null;
                     sendMacLength = 0;
                 } else {
-                    sendMac = CryptoHelper.m(EncodingHelper2.d("", EncodingHelper2.y(mac, "-"), 0, 2));
+                    sendMac = CryptoHelper.m(EncodingHelper2.JoinWith("", EncodingHelper2.Split(mac, "-"), 0, 2));
                     CryptoHelper.g(sendMac, macKey);
 
                     sendMacLength = CryptoHelper.X(sendMac);
@@ -1318,7 +1318,7 @@ namespace App.Records {
                 if (ProtocolConstants.FipsOnly)
                     throw new ProductException(702, "Could not create symmetric algorithm: " + name + ". Not supported in FIPS mode.");
 
-                name = EncodingHelper2.e(name, 0, name.Length - 4);
+                name = EncodingHelper2.Substring(name, 0, name.Length - 4);
                 algorithm = CryptoHelper.v(name);
                 CryptoHelper.X(algorithm, System.Security.Cryptography.CipherMode.ECB);
                 initVector = null;
@@ -1371,7 +1371,7 @@ namespace App.Records {
                     receiveMac = null;
                     receiveMacLength = 0;
                 } else {
-                    receiveMac = CryptoHelper.m(EncodingHelper2.d("", EncodingHelper2.y(mac, "-"), 0, 2));
+                    receiveMac = CryptoHelper.m(EncodingHelper2.JoinWith("", EncodingHelper2.Split(mac, "-"), 0, 2));
                     CryptoHelper.g(receiveMac, macKey);
 
                     receiveMacLength = CryptoHelper.X(receiveMac);
@@ -1443,14 +1443,14 @@ namespace App.Records {
             // 00, and the word at offset 8 goes up by one.
             int position = counter.Length - 4;
             while (position > 0) {
-                long value = EncodingHelper2.t(counter, position, 4);
+                long value = EncodingHelper2.ReadBigEndian(counter, position, 4);
                 value++;
 
                 if (value > UInt32.MaxValue) {
                     value = 0;
-                    EncodingHelper2.c(value, counter, position, 4);
+                    EncodingHelper2.WriteBigEndian(value, counter, position, 4);
                 } else {
-                    EncodingHelper2.c(value, counter, position, 4);
+                    EncodingHelper2.WriteBigEndian(value, counter, position, 4);
                     return;
                 }
 
@@ -1567,7 +1567,7 @@ namespace App.Records {
             packet.rm(channel.GetLocalWindow());
             packet.rm(channel.GetLocalMaxPacket());
 
-            if (EncodingHelper2.rP(channelType, "direct-tcpip") || EncodingHelper2.rP(channelType, "forwarded-tcpip")) {
+            if (EncodingHelper2.EqualsIgnoreCase(channelType, "direct-tcpip") || EncodingHelper2.EqualsIgnoreCase(channelType, "forwarded-tcpip")) {
                 packet.rf((string)args[0]);
                 packet.rm((int)args[1]);
                 packet.rf((string)args[2]);
@@ -1614,14 +1614,14 @@ namespace App.Records {
                     throw new ProductException(1020, "No channels available.");
                 }
             }
-            while (CollectionUtil.e(channels, "" + id) != null);
+            while (CollectionUtil.Get(channels, "" + id) != null);
 
             lastChannelId = id;
             this.LogMessage("Attempting to open \"" + channelType + "\" channel [" + id + "].");
 
             SshChannel channel = new SshChannel(this, channelType, "" + id);
             channel.SetLocalLimits(id, maxWindowSize, maxPacketSize);
-            CollectionUtil.d( channels, "" + id, channel);
+            CollectionUtil.Put( channels, "" + id, channel);
 
             return channel;
         }
@@ -1639,7 +1639,7 @@ namespace App.Records {
                     throw new ProductException(1020, "No channels available.");
                 }
             }
-            while (CollectionUtil.e(channels, "" + id) != null);
+            while (CollectionUtil.Get(channels, "" + id) != null);
 
             lastChannelId = id;
             string channelType = packet.rj();
@@ -1669,7 +1669,7 @@ namespace App.Records {
                 // maxPacketSize.
                 channel.SetLocalLimits(id, 1048576, 16384);
                 channel.SetRemoteLimits(remoteId, remoteWindow, remoteMaxPacket);
-                CollectionUtil.d( channels, "" + id, channel);
+                CollectionUtil.Put( channels, "" + id, channel);
 
                 packet = CreatePacket((byte) 91);
                 packet.rm(channel.GetRemoteChannelId());
@@ -1693,7 +1693,7 @@ namespace App.Records {
             if (!channels.ContainsKey(channelId)) {
                 throw new ProductException(1021, "Invalid channel id.");
             }
-            return (SshChannel) CollectionUtil.e( channels, channelId);
+            return (SshChannel) CollectionUtil.Get( channels, channelId);
         }
 
 
@@ -1714,7 +1714,7 @@ namespace App.Records {
                 throw new ProductException(1023, message);
             }
 
-            SshChannel channel = (SshChannel) CollectionUtil.e( channels, channelId);
+            SshChannel channel = (SshChannel) CollectionUtil.Get( channels, channelId);
 
             if (consumeWindow) {
                 // The local window is charged with the whole packet size, header bytes included.
@@ -1781,7 +1781,7 @@ namespace App.Records {
             string selected = this.NegotiateAlgorithm(localAlgorithms, remoteAlgorithms);
 
             if (selected == null) {
-                string message = "Could not negotiate " + description + " algorithm. Remote host supports the following algorithms: \"" + EncodingHelper2.rc(remoteAlgorithms, ",") + "\".";
+                string message = "Could not negotiate " + description + " algorithm. Remote host supports the following algorithms: \"" + EncodingHelper2.Join(remoteAlgorithms, ",") + "\".";
                 throw new ProductException(1003, message);
             }
 
@@ -1807,7 +1807,7 @@ namespace App.Records {
         protected internal static String FindCommonAlgorithm(String[] localAlgorithms, String[] remoteAlgorithms) {
             for (int localIndex = 0; localIndex < localAlgorithms.Length; localIndex++)
                 for (int remoteIndex = 0; remoteIndex < remoteAlgorithms.Length; remoteIndex++)
-                    if (EncodingHelper2.rP(localAlgorithms[localIndex], remoteAlgorithms[remoteIndex]))
+                    if (EncodingHelper2.EqualsIgnoreCase(localAlgorithms[localIndex], remoteAlgorithms[remoteIndex]))
                         return localAlgorithms[localIndex];
 
             return null;
@@ -1891,7 +1891,7 @@ namespace App.Records {
                     this.bytesSinceRekey = 0;
 
                     ICollection values = channels.Values;
-                    IEnumerator enumerator = CollectionUtil.ub(values);
+                    IEnumerator enumerator = CollectionUtil.EnumerateCopy(values);
 
                     while (enumerator.MoveNext()) {
                         SshChannel current = (SshChannel) enumerator.Current;
@@ -1943,7 +1943,7 @@ namespace App.Records {
                     // This request turns off threshold rekeying, because the check on receive
                     // requires a threshold above 0. The request is not passed to
                     // OnChannelRequestReceived, so success stays false.
-                    if (puttyCompatible && EncodingHelper2.rP(requestType, "winadj@putty.projects.tartarus.org")) {
+                    if (puttyCompatible && EncodingHelper2.EqualsIgnoreCase(requestType, "winadj@putty.projects.tartarus.org")) {
                         rekeyThreshold = 0;
                     }
                     else
@@ -2000,7 +2000,7 @@ namespace App.Records {
 
         private void AppendReceived(byte[] data, int offset, int count) {
             try {
-                ArrayUtil.g(data, offset, receiveBuffer, bytesReceived, count);
+                ArrayUtil.Copy(data, offset, receiveBuffer, bytesReceived, count);
             }
             catch (Exception error) {
                 Exception cause = error;
@@ -2064,7 +2064,7 @@ namespace App.Records {
 						if (bytesReceived < decryptBlockSize)
 							continue;
 
-						int declaredLength = EncodingHelper2.rf(receiveBuffer, 0);
+						int declaredLength = EncodingHelper2.ReadInt32(receiveBuffer, 0);
 						// The declared length must leave room for the rest of the first block. It
 						// must also fit the larger of the buffer and maxWindowSize, less 4.
 						// Example: with block 16, any value below 12 is rejected.
@@ -2078,7 +2078,7 @@ namespace App.Records {
 						packetLength = declaredLength + 4;
 						if (packetLength > receiveBuffer.Length) {
 							byte[] larger = new byte[packetLength];
-							ArrayUtil.g(receiveBuffer, 0, larger, 0, bytesReceived);
+							ArrayUtil.Copy(receiveBuffer, 0, larger, 0, bytesReceived);
 							receiveBuffer = larger;
 						}
 
@@ -2103,7 +2103,7 @@ namespace App.Records {
 					// receivedMac.
 					if (receiveMacLength > 0) {
 						count = Math.Min(remaining, receiveMacLength - receivedMacLength);
-						ArrayUtil.g(data, offset, receivedMac, receivedMacLength, count);
+						ArrayUtil.Copy(data, offset, receivedMac, receivedMacLength, count);
 						receivedMacLength += count;
 
 						offset += count;
@@ -2115,7 +2115,7 @@ namespace App.Records {
 					if (receivedMacLength >= receiveMacLength) {
 						if (receiveMac != null) {
 							receiveMac.Initialize();
-							byte[] sequence = EncodingHelper2.Xg(receiveSequence);
+							byte[] sequence = EncodingHelper2.Int32ToBytes(receiveSequence);
 							receiveMac.TransformBlock(sequence, 0, sequence.Length, sequence, 0);
 							receiveMac.TransformBlock(receiveBuffer, 0, packetLength, receiveBuffer, 0);
 							receiveMac.TransformFinalBlock(ProtocolConstants.EmptyBytes, 0, 0);
@@ -2136,7 +2136,7 @@ namespace App.Records {
 
 						// The payload starts after the 5-byte header and stops before the padding.
 						// Byte 4 gives the padding length.
-						byte[] payload = EncodingHelper2.d(receiveBuffer, 5, packetLength - 5 - receiveBuffer[4]);
+						byte[] payload = EncodingHelper2.SubArray(receiveBuffer, 5, packetLength - 5 - receiveBuffer[4]);
 
 						int position = 0;
 						if (inflater != null) {
@@ -2173,7 +2173,7 @@ namespace App.Records {
 								inflatedLength += inflater.Q(inflateBuffer, inflatedLength, inflateBuffer.Length - inflatedLength);
 							} while (inflater.Xg() > 0);
 
-							payload = EncodingHelper2.d(inflateBuffer, 0, inflatedLength);
+							payload = EncodingHelper2.SubArray(inflateBuffer, 0, inflatedLength);
 						}
 
 						receiveState = 0;
@@ -2190,7 +2190,7 @@ namespace App.Records {
 							pendingPackets.uy(packet);
 						}
 
-						CollectionUtil.uL( pm);
+						CollectionUtil.PulseAll( pm);
 
 						// Rekeying by volume counts received packets only when keys are active and
 						// no renegotiation is running. The state is set back to 4 so that traffic
@@ -2371,7 +2371,7 @@ namespace App.Records {
             int position = 0;
             while (position < total) {
                 text.AppendString(ProtocolConstants.NewLine);
-                text.AppendString(EncodingHelper2.b(position, 4, true));
+                text.AppendString(EncodingHelper2.ToHex(position, 4, true));
                 text.AppendString("  ");
 
                 ascii.Resize(0);
@@ -2379,7 +2379,7 @@ namespace App.Records {
                 for (int column = 0; column < 16; column++, position++) {
                     char shown;
                     if (position < length) {
-                        text.AppendString(EncodingHelper2.b(buffer[start + position], 1, true));
+                        text.AppendString(EncodingHelper2.ToHex(buffer[start + position], 1, true));
                         // Only printable ASCII from 32 to 126 is shown as text. Anything else
                         // prints as '.'.
                         shown = ((buffer[start + position] >= 32) && (buffer[start + position] <= 126)) ? (char) buffer[start + position] : '.';

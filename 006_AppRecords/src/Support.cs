@@ -53,7 +53,7 @@ namespace App.Records {
     }
     public string Name { get { return name; } }
     /// <summary>Whether the entry names this setting.</summary>
-    public bool uL(string settingName) { return EncodingHelper2.rP(name, settingName); }
+    public bool uL(string settingName) { return EncodingHelper2.EqualsIgnoreCase(name, settingName); }
     /// <summary>A query (no value given).</summary>
     public bool uy() { return query; }
     /// <summary>Value as text.</summary>
@@ -61,7 +61,7 @@ namespace App.Records {
     /// <summary>Value as text, null when empty.</summary>
     public string Xr() { return string.IsNullOrEmpty(value) ? null : value; }
     /// <summary>Value as a boolean ("true" or a non-zero number).</summary>
-    public bool Xu() { string v = XH().Trim(); int n; return int.TryParse(v, out n) ? n != 0 : EncodingHelper2.rP(v, "true"); }
+    public bool Xu() { string v = XH().Trim(); int n; return int.TryParse(v, out n) ? n != 0 : EncodingHelper2.EqualsIgnoreCase(v, "true"); }
     /// <summary>Value as an int.</summary>
     public int XX() { return int.Parse(XH().Trim()); }
     /// <summary>Value as a long.</summary>
@@ -103,7 +103,7 @@ namespace App.Records {
     private byte[] input = ProtocolConstants.EmptyBytes;
     private int inputPos;
     /// <summary>Sets the input.</summary>
-    public void e(byte[] data, int offset, int count) { input = EncodingHelper2.d(data, offset, count); inputPos = 0; }
+    public void e(byte[] data, int offset, int count) { input = EncodingHelper2.SubArray(data, offset, count); inputPos = 0; }
     void IDeflater.Xg() { }
     bool IDeflater.XP() { return inputPos >= input.Length; }
     /// <summary>Writes stored blocks of pending input into buffer; returns the bytes written.</summary>

@@ -72,7 +72,7 @@ namespace App.Records
         {
             // The bytes are decoded with the helper's default encoding rather than appended as
             // numbers.
-            this.buffer.Append(EncodingHelper2.uy().GetChars(data, offset, count));
+            this.buffer.Append(EncodingHelper2.Latin1().GetChars(data, offset, count));
             return this;
         }
 
@@ -110,7 +110,7 @@ namespace App.Records
 
         public byte[] ToByteArray()
         {
-            return EncodingHelper2.XH(ToText());
+            return EncodingHelper2.TextToBytes(ToText());
         }
 
         public String ToText()

@@ -30,24 +30,21 @@ namespace App.Records {
 
   /// <summary>Array copy helpers.</summary>
   internal static class ArrayUtil {
-    public static void g(Array src, int srcOffset, Array dst, int dstOffset, int count) { Array.Copy(src, srcOffset, dst, dstOffset, count); }
     public static void Copy(Array src, int srcOffset, Array dst, int dstOffset, int count) { Array.Copy(src, srcOffset, dst, dstOffset, count); }
   }
 
   /// <summary>Hashtable and monitor helpers.</summary>
   internal static class CollectionUtil {
     /// <summary>Wakes every thread waiting on the lock object.</summary>
-    public static void uL(object lockObject) { lock (lockObject) Monitor.PulseAll(lockObject); }
+    public static void PulseAll(object lockObject) { lock (lockObject) Monitor.PulseAll(lockObject); }
     /// <summary>Value of a key, or null.</summary>
-    public static object e(Hashtable table, object key) { return table[key]; }
     public static object Get(Hashtable table, object key) { return table[key]; }
     /// <summary>Sets a key's value.</summary>
-    public static void d(Hashtable table, object key, object value) { table[key] = value; }
     public static void Put(Hashtable table, object key, object value) { table[key] = value; }
     /// <summary>Enumerator over a copy of the table's keys, so entries may be removed meanwhile.</summary>
-    public static IEnumerator us(Hashtable table) { return new ArrayList(table.Keys).GetEnumerator(); }
+    public static IEnumerator EnumerateKeys(Hashtable table) { return new ArrayList(table.Keys).GetEnumerator(); }
     /// <summary>Enumerator over a copy of a collection.</summary>
-    public static IEnumerator ub(ICollection values) { return new ArrayList(values).GetEnumerator(); }
+    public static IEnumerator EnumerateCopy(ICollection values) { return new ArrayList(values).GetEnumerator(); }
   }
 
   /// <summary>A list of objects (queue of received packets, lists of algorithm names).</summary>
@@ -102,9 +99,9 @@ namespace App.Records {
   /// <summary>Text, number and byte helpers.</summary>
   internal static class EncodingHelper2 {
     /// <summary>Charset of user names and passwords.</summary>
-    public static readonly string H = "UTF-8";
+    public static readonly string Utf8Charset = "UTF-8";
     /// <summary>Charset of protocol names.</summary>
-    public static readonly string u = "US-ASCII";
+    public static readonly string AsciiCharset = "US-ASCII";
 
     public static Encoding Enc(string charset) {
       if (charset == null || charset.Length == 0) return new UTF8Encoding(false);
@@ -113,87 +110,77 @@ namespace App.Records {
     }
 
     /// <summary>Latin-1, which maps bytes 0-255 to chars one to one.</summary>
-    public static Encoding uy() { return Encoding.GetEncoding(28591); }
+    public static Encoding Latin1() { return Encoding.GetEncoding(28591); }
     public static Encoding uy(string charset) { return Enc(charset); }
 
-    public static byte[] rd(string text, string charset) { return Enc(charset).GetBytes(text ?? ""); }
-    public static string rm(byte[] data, string charset) { return Enc(charset).GetString(data); }
+    public static byte[] GetBytes(string text, string charset) { return Enc(charset).GetBytes(text ?? ""); }
+    public static string GetString(byte[] data, string charset) { return Enc(charset).GetString(data); }
     /// <summary>Text to bytes, one byte per char.</summary>
-    public static byte[] XH(string text) { return uy().GetBytes(text ?? ""); }
     public static byte[] GetBytes(string text) { return Encoding.UTF8.GetBytes(text ?? ""); }
     public static string GetString(byte[] data) { return Encoding.UTF8.GetString(data); }
-    public static string BytesToText(byte[] data) { return uy().GetString(data); }
-    public static byte[] TextToBytes(string text) { return uy().GetBytes(text ?? ""); }
+    public static string BytesToText(byte[] data) { return Latin1().GetString(data); }
+    public static byte[] TextToBytes(string text) { return Latin1().GetBytes(text ?? ""); }
 
     /// <summary>Case-insensitive equality.</summary>
-    public static bool rP(string a, string b) { return string.Equals(a, b, StringComparison.OrdinalIgnoreCase); }
-    public static bool EqualsIgnoreCase(string a, string b) { return rP(a, b); }
+    public static bool EqualsIgnoreCase(string a, string b) { return string.Equals(a, b, StringComparison.OrdinalIgnoreCase); }
     /// <summary>Whether the list holds the item (case-insensitive).</summary>
-    public static bool rH(string[] list, string item) { foreach (string s in list) if (rP(s, item)) return true; return false; }
+    public static bool ContainsIgnoreCase(string[] list, string item) { foreach (string s in list) if (EqualsIgnoreCase(s, item)) return true; return false; }
 
     /// <summary>Splits on a separator, keeping empty parts.</summary>
-    public static string[] y(string text, string separator) { return (text ?? "").Split(new string[] { separator }, StringSplitOptions.None); }
+    public static string[] Split(string text, string separator) { return (text ?? "").Split(new string[] { separator }, StringSplitOptions.None); }
     /// <summary>Splits on a separator; with skipEmpty, trims and drops empty parts.</summary>
-    public static string[] s(string text, string separator, bool skipEmpty) {
-      string[] parts = y(text, separator);
+    public static string[] Split(string text, string separator, bool skipEmpty) {
+      string[] parts = Split(text, separator);
       if (!skipEmpty) return parts;
       ArrayList list = new ArrayList();
       foreach (string p in parts) { string t = p.Trim(); if (t.Length > 0) list.Add(t); }
       return (string[])list.ToArray(typeof(string));
     }
-    public static string[] Split(string text, string separator, bool skipEmpty) { return s(text, separator, skipEmpty); }
     /// <summary>Joins with a separator first.</summary>
-    public static string n(string separator, string[] items) { return string.Join(separator, items ?? new string[0]); }
+    public static string JoinWith(string separator, string[] items) { return string.Join(separator, items ?? new string[0]); }
     /// <summary>Joins with the separator second.</summary>
-    public static string rc(string[] items, string separator) { return string.Join(separator, items ?? new string[0]); }
-    public static string Join(string[] items, string separator) { return rc(items, separator); }
+    public static string Join(string[] items, string separator) { return string.Join(separator, items ?? new string[0]); }
     /// <summary>Joins count items from start with a separator first.</summary>
-    public static string d(string separator, string[] items, int start, int count) { return string.Join(separator, items, start, Math.Min(count, items.Length - start)); }
+    public static string JoinWith(string separator, string[] items, int start, int count) { return string.Join(separator, items, start, Math.Min(count, items.Length - start)); }
 
     /// <summary>Substring from start with length.</summary>
-    public static string e(string text, int start, int length) { return text.Substring(start, length); }
+    public static string Substring(string text, int start, int length) { return text.Substring(start, length); }
     /// <summary>Substring from index on.</summary>
-    public static string rv(string text, int start) { return text.Substring(start); }
     public static string SubstringFrom(string text, int start) { return text.Substring(start); }
 
     /// <summary>Part of an array.</summary>
-    public static byte[] d(byte[] data, int offset, int count) { byte[] r = new byte[count]; Array.Copy(data, offset, r, 0, count); return r; }
-    public static byte[] SubArray(byte[] data, int offset, int count) { return d(data, offset, count); }
-    public static byte[] Copy(byte[] data, int offset, int count) { return d(data, offset, count); }
+    public static byte[] SubArray(byte[] data, int offset, int count) { byte[] r = new byte[count]; Array.Copy(data, offset, r, 0, count); return r; }
 
     /// <summary>Rounds value up to a multiple of block (block 0 or 1 leaves it).</summary>
-    public static int O(int value, int block) { if (block <= 1) return value; return (value + block - 1) / block * block; }
+    public static int RoundUp(int value, int block) { if (block <= 1) return value; return (value + block - 1) / block * block; }
 
     /// <summary>Reads a big-endian 32-bit int.</summary>
-    public static int rf(byte[] data, int offset) { return (int)t(data, offset, 4); }
+    public static int ReadInt32(byte[] data, int offset) { return (int)ReadBigEndian(data, offset, 4); }
     /// <summary>Reads count bytes big-endian as an unsigned number.</summary>
-    public static long t(byte[] data, int offset, int count) { long v = 0; for (int i = 0; i < count; i++) v = (v << 8) | data[offset + i]; return v; }
-    public static long ReadBigEndian(byte[] data, int offset, int count) { return t(data, offset, count); }
+    public static long ReadBigEndian(byte[] data, int offset, int count) { long v = 0; for (int i = 0; i < count; i++) v = (v << 8) | data[offset + i]; return v; }
     public static long ReadLittleEndian(byte[] data, int offset, int count) { long v = 0; for (int i = count - 1; i >= 0; i--) v = (v << 8) | data[offset + i]; return v; }
     /// <summary>Writes count bytes of value big-endian.</summary>
-    public static void c(long value, byte[] data, int offset, int count) { for (int i = count - 1; i >= 0; i--) { data[offset + i] = (byte)value; value >>= 8; } }
-    public static void WriteBigEndian(long value, byte[] data, int offset, int count) { c(value, data, offset, count); }
+    public static void WriteBigEndian(long value, byte[] data, int offset, int count) { for (int i = count - 1; i >= 0; i--) { data[offset + i] = (byte)value; value >>= 8; } }
     public static void WriteLittleEndian(long value, byte[] data, int offset, int count) { for (int i = 0; i < count; i++) { data[offset + i] = (byte)value; value >>= 8; } }
     /// <summary>A 32-bit int as 4 big-endian bytes.</summary>
-    public static byte[] Xg(int value) { byte[] r = new byte[4]; c((uint)value, r, 0, 4); return r; }
+    public static byte[] Int32ToBytes(int value) { byte[] r = new byte[4]; WriteBigEndian((uint)value, r, 0, 4); return r; }
 
     /// <summary>Value as hex text with at least digits digits.</summary>
-    public static string b(long value, int digits, bool upper) { return value.ToString((upper ? "X" : "x") + digits); }
+    public static string ToHex(long value, int digits, bool upper) { return value.ToString((upper ? "X" : "x") + digits); }
     public static long ParseLong(string text, int radix) { return Convert.ToInt64(text, radix); }
 
     /// <summary>
     /// Encodes data: 1 Base64, 6 MD5 digest, 7 SHA-1 digest, 8 lower-case hex (as bytes of text).
     /// </summary>
-    public static byte[] e(int kind, byte[] data) {
+    public static byte[] Encode(int kind, byte[] data) {
       switch (kind) {
-        case 1: return XH(Convert.ToBase64String(data));
+        case 1: return TextToBytes(Convert.ToBase64String(data));
         case 6: using (MD5 md5 = MD5.Create()) return md5.ComputeHash(data);
         case 7: using (SHA1 sha = SHA1.Create()) return sha.ComputeHash(data);
-        case 8: { StringBuilder sb = new StringBuilder(); foreach (byte x in data) sb.Append(x.ToString("x2")); return XH(sb.ToString()); }
+        case 8: { StringBuilder sb = new StringBuilder(); foreach (byte x in data) sb.Append(x.ToString("x2")); return TextToBytes(sb.ToString()); }
       }
       throw new ProductException(1500, "Unknown encoding " + kind + ".");
     }
-    public static byte[] Encode(int kind, byte[] data) { return e(kind, data); }
 
     /// <summary>Decodes data: 1 Base64, 8 hex.</summary>
     public static byte[] Decode(int kind, byte[] data) {

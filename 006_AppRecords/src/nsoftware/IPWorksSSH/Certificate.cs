@@ -52,7 +52,7 @@ namespace nsoftware.IPWorksSSH {
     public string Fingerprint {
       get {
         if (Key == null) return "";
-        string hex = EncodingHelper2.BytesToText(EncodingHelper2.e(8, EncodingHelper2.e(6, Key.GetPublicBlob())));
+        string hex = EncodingHelper2.BytesToText(EncodingHelper2.Encode(8, EncodingHelper2.Encode(6, Key.GetPublicBlob())));
         StringBuilder sb = new StringBuilder();
         for (int i = 0; i < hex.Length; i += 2) { if (i > 0) sb.Append(':'); sb.Append(hex, i, 2); }
         return sb.ToString();
