@@ -8,7 +8,7 @@ namespace App.Records
 	/// ProductException 1005 instead of falling back to a default. A null name throws
 	/// NullReferenceException from Equals or StartsWith.
 	/// </summary>
-	internal sealed partial class SshCipherInfo
+	internal sealed class SshCipherInfo
 	{
 		/// <summary>
 		/// Returns the cipher block size in bytes: 16 for every AES variant and 8 for the

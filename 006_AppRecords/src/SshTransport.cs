@@ -17,7 +17,7 @@ namespace App.Records {
 
         protected internal static string SshVersionPattern = "SSH-(1.99|2.0)-(.*)";
         private static SshVersionMatcher versionMatcher = new SshVersionMatcher(SshVersionPattern, 4);
-        public static bool IsSshVersion(string version) { return versionMatcher.uL(version); }
+        public static bool IsSshVersion(string version) { return versionMatcher.IsMatch(version); }
 
 
         public abstract void SendDhPublicValue(BigNumber value);
@@ -1181,13 +1181,13 @@ namespace App.Records {
 
 
         protected internal void DeriveKeys() {
-            clientIv = DeriveKey('A', SshCipherInfo.Xc(clientCipherAlgorithm));
-            clientEncryptionKey = DeriveKey('C', SshCipherInfo.Xs(clientCipherAlgorithm));
-            clientIntegrityKey = this.DeriveKey('E', SshCipherInfo.rH(clientMacAlgorithm, bugCompatibleHmac));
+            clientIv = DeriveKey('A', SshCipherInfo.GetBlockSize(clientCipherAlgorithm));
+            clientEncryptionKey = DeriveKey('C', SshCipherInfo.GetKeySize(clientCipherAlgorithm));
+            clientIntegrityKey = this.DeriveKey('E', SshCipherInfo.GetHmacSize(clientMacAlgorithm, bugCompatibleHmac));
 
-            serverIv = this.DeriveKey('B', SshCipherInfo.Xc(serverCipherAlgorithm));
-            serverEncryptionKey = this.DeriveKey('D', SshCipherInfo.Xs(serverCipherAlgorithm));
-            serverIntegrityKey = this.DeriveKey('F', SshCipherInfo.rH(serverMacAlgorithm, bugCompatibleHmac));
+            serverIv = this.DeriveKey('B', SshCipherInfo.GetBlockSize(serverCipherAlgorithm));
+            serverEncryptionKey = this.DeriveKey('D', SshCipherInfo.GetKeySize(serverCipherAlgorithm));
+            serverIntegrityKey = this.DeriveKey('F', SshCipherInfo.GetHmacSize(serverMacAlgorithm, bugCompatibleHmac));
         }
 
 

@@ -2,7 +2,7 @@ using System.Text.RegularExpressions;
 
 
 namespace App.Records {
-internal sealed partial class SshVersionMatcher {
+internal sealed class SshVersionMatcher {
 
         public SshVersionMatcher(string pattern) : this(pattern, 0) {
         }

@@ -82,20 +82,6 @@ namespace App.Records {
     }
   }
 
-  internal sealed partial class SshVersionMatcher {
-    /// <summary>Whether the input matches (the transport's name for IsMatch).</summary>
-    public bool uL(string input) { return IsMatch(input); }
-  }
-
-  internal sealed partial class SshCipherInfo {
-    /// <summary>Block size, the length of the IV.</summary>
-    public static int Xc(string algorithm) { return GetBlockSize(algorithm); }
-    /// <summary>Key length.</summary>
-    public static int Xs(string algorithm) { return GetKeySize(algorithm); }
-    /// <summary>HMAC key length.</summary>
-    public static int rH(string algorithm, bool truncated) { return GetHmacSize(algorithm, truncated); }
-  }
-
   /// <summary>Text, number and byte helpers.</summary>
   internal static class EncodingHelper2 {
     /// <summary>Charset of user names and passwords.</summary>
