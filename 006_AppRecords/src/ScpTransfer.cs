@@ -665,7 +665,7 @@ internal sealed class ScpTransfer : SecureShellClient {
             this.currentLocalPath = BuildPath(localFile, directories, PathSeparator);
             this.NotifyEndTransfer(1, this.currentLocalPath, ProtocolConstants.Empty, currentRemotePath);
             // Pops the innermost directory opened by the matching D line.
-            directories.XX(directories.XX() - 1);
+            directories.RemoveAt(directories.Count - 1);
             WriteChannelData(scpChannel, ZeroByte);
           }
           else {
@@ -1035,7 +1035,7 @@ internal sealed class ScpTransfer : SecureShellClient {
   
   private static string BuildPath(string basePath, ObjectList parts, char separator) {
     basePath = AppendSeparator(basePath, separator);
-    for(int i = 0; i < parts.XX(); i++) {
+    for(int i = 0; i < parts.Count; i++) {
       basePath = basePath + (string) parts.Xr(i) + separator;
     }
     return basePath;

@@ -403,8 +403,8 @@ internal class SshConnection : SshTransport, ICloneable {
             infoRequest.s(GetMacAlgorithms( ), EncodingHelper2.Utf8Charset);
             infoRequest.rf(ProtocolConstants.Empty);
             ObjectList prompts = GetHostKeyAlgorithms();
-            infoRequest.rm(prompts.XX());
-            for (int index = 0; index < prompts.XX(); index++) {
+            infoRequest.rm(prompts.Count);
+            for (int index = 0; index < prompts.Count; index++) {
               ScpPathFlag prompt = (ScpPathFlag)prompts.Xr(index);
               infoRequest.s(prompt.GetPath(), EncodingHelper2.Utf8Charset);
               infoRequest.rk(prompt.IsEnabled());

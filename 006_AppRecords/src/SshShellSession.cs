@@ -436,7 +436,7 @@ namespace App.Records
 			int num = 0;
 			while ((new bool[]
 			{
-				num < attributes.XX()
+				num < attributes.Count
 			})[0])
 			{
 				gg attribute = (gg)attributes.Xr(num);
@@ -461,7 +461,7 @@ namespace App.Records
 			int num = 0;
 			while ((new bool[]
 			{
-				num < attributes.XX()
+				num < attributes.Count
 			})[0])
 			{
 				gg attribute = (gg)attributes.Xr(num);
@@ -495,7 +495,7 @@ namespace App.Records
 			int num = 0;
 			while ((new bool[]
 			{
-				num < attributes.XX()
+				num < attributes.Count
 			})[0])
 			{
 				gg attribute = (gg)attributes.Xr(num);
@@ -552,7 +552,7 @@ namespace App.Records
 			int num = 0;
 			while ((new bool[]
 			{
-				num < attributes.XX()
+				num < attributes.Count
 			})[0])
 			{
 				gg attribute = (gg)attributes.Xr(num);

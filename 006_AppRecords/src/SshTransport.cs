@@ -499,7 +499,7 @@ namespace App.Records {
             lock (this.pm) {
                 // The loop waits until a packet is queued. A dropped connection ends the wait with
                 // error 1001.
-                while (pendingPackets.XX() == 0) {
+                while (pendingPackets.Count == 0) {
                     this.uH();
                     if (!this.ry()) {
                         message = "Encountered error while waiting for packet: remote end disconnected.";
@@ -508,11 +508,11 @@ namespace App.Records {
                 }
 
                 try {
-                    return (SftpPacket) pendingPackets.XH(0);
+                    return (SftpPacket) pendingPackets[0];
                 }
                 finally {
                     // The head packet is removed even though it is returned from inside the try.
-                    pendingPackets.XX(0);
+                    pendingPackets.RemoveAt(0);
                 }
             }
 
@@ -1979,16 +1979,16 @@ namespace App.Records {
         /// </summary>
         private void ProcessQueuedPackets() {
             lock (this.pm) {
-                while(pendingPackets.XX() > 0)
+                while(pendingPackets.Count > 0)
                 {
                         try {
-                                    SftpPacket queued = (SftpPacket) pendingPackets.XH(0);
+                                    SftpPacket queued = (SftpPacket) pendingPackets[0];
                                     bool handled = this.DispatchMessage(queued);
 
                                     if (!handled) return;
                             }
                             finally {
-                                    pendingPackets.XX(0);
+                                    pendingPackets.RemoveAt(0);
                             }
                 }
             }
@@ -2187,7 +2187,7 @@ namespace App.Records {
 						// Packets the dispatcher does not take are queued for ReceivePacket and
 						// WaitForPacketMatch.
 						if (!handled) {
-							pendingPackets.uy(packet);
+							pendingPackets.Add(packet);
 						}
 
 						CollectionUtil.PulseAll( pm);

@@ -49,14 +49,6 @@ namespace App.Records {
 
   /// <summary>A list of objects (queue of received packets, lists of algorithm names).</summary>
   internal sealed class ObjectList : ArrayList {
-    /// <summary>Count.</summary>
-    public int XX() { return Count; }
-    /// <summary>Removes the item at index.</summary>
-    public void XX(int index) { RemoveAt(index); }
-    /// <summary>Item at index.</summary>
-    public object XH(int index) { return this[index]; }
-    /// <summary>Appends an item.</summary>
-    public void uy(object item) { Add(item); }
     public void AddUnique(object item) { if (!Contains(item)) Add(item); }
     public int GetCount() { return Count; }
   }
