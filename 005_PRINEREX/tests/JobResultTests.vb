@@ -1,9 +1,9 @@
 Imports System.Net
 Imports System.Net.Sockets
 
-'Jobs that ended short of their result (issue 18), each from the program's start on the Sample account: security's
-'Change Password, the SFTP transmission, the account name, the service packs and the video screen.
-Public Class MendTests
+'Jobs carried through to their result, each from the program's start on the Sample account: security's Change
+'Password, the SFTP transmission, the account name, the service packs and the video screen.
+Public Class JobResultTests
 
     'Change Password as the logged-on user: old, new and confirmed password, then Update and Close.
     Private Shared Sub ChangePassword(main As PRINEREX.frmMainNET, user As String, old As String, [new] As String)
