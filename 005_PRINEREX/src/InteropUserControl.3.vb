@@ -98,10 +98,10 @@ Partial Public Class InteropUserControl
             If inttimeout > 0 Then intcommandtimeout = inttimeout
 
             For Each rst As ADODB.Recordset In New ADODB.Recordset() {rsttblPersistent, rsttblPersistent2, rsttblACH, rsttblSystemPersistent}
-                If rst.State <> 0 Then rst.Close()
+                If rst.State <> ADODB.ObjectStateEnum.adStateClosed Then rst.Close()
             Next
-            If cnnhomeADODB.State <> 0 Then cnnhomeADODB.Close()
-            If cnnAccounts.State <> 0 Then cnnAccounts.Close()
+            If cnnhomeADODB.State <> ADODB.ObjectStateEnum.adStateClosed Then cnnhomeADODB.Close()
+            If cnnAccounts.State <> ADODB.ObjectStateEnum.adStateClosed Then cnnAccounts.Close()
             If cnnhome.State <> ConnectionState.Closed Then cnnhome.Close()
             If cnnhomebrd IsNot Nothing AndAlso cnnhomebrd.State <> ConnectionState.Closed Then cnnhomebrd.Close()
 

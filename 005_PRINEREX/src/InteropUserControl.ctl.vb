@@ -280,7 +280,7 @@ Partial Public Class InteropUserControl
 38030:                  Dim rstldapRolesAssociatedToUsers As New ADODB.Recordset
 38035:                  Dim strRole As String
 
-38040:                  If rstldapRolesAssociatedToUsers.State <> 0 Then '0 = closed
+38040:                  If rstldapRolesAssociatedToUsers.State <> ADODB.ObjectStateEnum.adStateClosed Then
 38045:                      rstldapRolesAssociatedToUsers.Close()
                         End If
 

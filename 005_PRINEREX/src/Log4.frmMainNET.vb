@@ -26,8 +26,8 @@ Partial Public Class frmMainNET
 
 50925:      rsmail2 = New ADODB.Recordset
 
-50935:      If rsmail.State <> 0 Then rsmail.Close()
-50950:      If rsmail2.State <> 0 Then rsmail2.Close()
+50935:      If rsmail.State <> ADODB.ObjectStateEnum.adStateClosed Then rsmail.Close()
+50950:      If rsmail2.State <> ADODB.ObjectStateEnum.adStateClosed Then rsmail2.Close()
 50965:      rsmail.Open("SELECT * FROM tblPersistent", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic, ADODB.CommandTypeEnum.adCmdText)
 50970:      rsmail2.Open("SELECT * FROM tblPersistent2", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic, ADODB.CommandTypeEnum.adCmdText)
 
@@ -86,8 +86,8 @@ Partial Public Class frmMainNET
 
 51085:      rsmail2 = New ADODB.Recordset
 
-51090:      If rsmail.State <> 0 Then rsmail.Close()
-51105:      If rsmail2.State <> 0 Then rsmail2.Close()
+51090:      If rsmail.State <> ADODB.ObjectStateEnum.adStateClosed Then rsmail.Close()
+51105:      If rsmail2.State <> ADODB.ObjectStateEnum.adStateClosed Then rsmail2.Close()
 51120:      rsmail.Open("SELECT * FROM tblPersistent", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic, ADODB.CommandTypeEnum.adCmdText)
 51125:      rsmail2.Open("SELECT * FROM tblPersistent2", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic, ADODB.CommandTypeEnum.adCmdText)
 

@@ -145,7 +145,7 @@ Public Class frmAddEditRoles
 325:                Exit Sub
                 End If
 
-335:            If rsUsers.State <> 0 Then
+335:            If rsUsers.State <> ADODB.ObjectStateEnum.adStateClosed Then
 340:                rsUsers.Close()
 345:
                 End If

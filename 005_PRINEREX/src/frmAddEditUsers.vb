@@ -89,7 +89,7 @@ Public Class frmAddEditUsers
 240:
 245:            txtUser.Enabled = True
 250:            chkAdministrator.Enabled = True
-255:            If rst.State <> 0 Then
+255:            If rst.State <> ADODB.ObjectStateEnum.adStateClosed Then
 260:                rst.Close()
 265:
                 End If
@@ -395,7 +395,7 @@ Public Class frmAddEditUsers
                     'ADD
                     'Add the new user to the recordset
 1255:               rst = New Recordset
-1260:               If rst.State <> 0 Then
+1260:               If rst.State <> ADODB.ObjectStateEnum.adStateClosed Then
 1265:                   rst.Close()
 1270:
                     End If

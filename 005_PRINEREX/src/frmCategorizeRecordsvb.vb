@@ -115,13 +115,13 @@ Public Class frmCategorizeRecordsvb
 
 115:        LoadBankCCGrid()
 120:        LoadGLCCGrid()
-125:        If rsttblPersistent2CategoryType.State <> 0 Then
+125:        If rsttblPersistent2CategoryType.State <> ADODB.ObjectStateEnum.adStateClosed Then
 130:            rsttblPersistent2CategoryType.Close()
 135:
             End If
 140:        rsttblPersistent2CategoryType.Open("SELECT fldPers2bool49 FROM tblPersistent2", cnnhomeADODB, _
                                              ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
-145:        If rsttblPersistent2CategoryType.State <> 0 Then
+145:        If rsttblPersistent2CategoryType.State <> ADODB.ObjectStateEnum.adStateClosed Then
 150:            chkRulesOnOff.Checked = rsttblPersistent2CategoryType.Fields("fldPers2bool49").Value
 155:
             End If
@@ -977,7 +977,7 @@ Public Class frmCategorizeRecordsvb
             End Select
 
 2360:       rsttblcreditcards = New ADODB.Recordset
-2365:       If rsttblcreditcards.State <> 0 Then
+2365:       If rsttblcreditcards.State <> ADODB.ObjectStateEnum.adStateClosed Then
 2370:           rsttblcreditcards.Close()
 2375:
             End If
@@ -990,7 +990,7 @@ Public Class frmCategorizeRecordsvb
 2405:           rsttblcreditcards.MoveFirst()
 2410:
 2415:           rsttblcreditcardtypes = New ADODB.Recordset
-2420:           If rsttblcreditcardtypes.State <> 0 Then
+2420:           If rsttblcreditcardtypes.State <> ADODB.ObjectStateEnum.adStateClosed Then
 2425:               rsttblcreditcardtypes.Close()
 2430:
                 End If

@@ -59,7 +59,7 @@ Public Class frmChangePeriod
 145:        lngperiod = lngUsePeriod
 150:        dtMonth = dtUseMonth
 155:        rstPeriods = New ADODB.Recordset
-160:        If rstPeriods.State <> 0 Then
+160:        If rstPeriods.State <> ADODB.ObjectStateEnum.adStateClosed Then
 165:            rstPeriods.Close()
 170:        End If
 175:        rstPeriods.Open("SELECT * FROM tblPeriods", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)

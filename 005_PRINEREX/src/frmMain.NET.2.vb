@@ -25,8 +25,8 @@ Partial Public Class frmMainNET
 48550:      cnn3 = New Connection
 
             'Open database
-48555:      If cnn3.State <> 0 Then cnn3.Close()
-48570:      If rst3.State <> 0 Then rst3.Close()
+48555:      If cnn3.State <> ADODB.ObjectStateEnum.adStateClosed Then cnn3.Close()
+48570:      If rst3.State <> ADODB.ObjectStateEnum.adStateClosed Then rst3.Close()
 
 48585:      cnn3.Open("provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Module1.straccountbrd2Global & ";" & _
                         "Jet OLEDB:Database Password=YOUR_DATABASE_PASSWORD;")

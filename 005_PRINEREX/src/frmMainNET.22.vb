@@ -27,7 +27,7 @@ Partial Public Class frmMainNET
 20310:
             Dim RSperiod As New ADODB.Recordset
 20315:
-            If RSperiod.State <> 0 Then
+            If RSperiod.State <> ADODB.ObjectStateEnum.adStateClosed Then
 20320:
                 RSperiod.Close()
 20325:

@@ -65,7 +65,7 @@ Partial Public Class frmMainNET
 
             rsEmail_ACH_Recipients = New ADODB.Recordset
 
-            If rsEmail_ACH_Recipients.State <> 0 Then rsEmail_ACH_Recipients.Close()
+            If rsEmail_ACH_Recipients.State <> ADODB.ObjectStateEnum.adStateClosed Then rsEmail_ACH_Recipients.Close()
             rsEmail_ACH_Recipients.Open("SELECT * FROM tblPersistent2", cnnhomeADODB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic, CommandTypeEnum.adCmdText)
             ' Settings come from the first row of tblPersistent2 only. An inactive flag exits
             ' before any record is touched.
@@ -166,7 +166,7 @@ Partial Public Class frmMainNET
             End If
 
             If intcustomcode = 268 Then
-                If rsDetail.State <> 0 Then rsDetail.Close()
+                If rsDetail.State <> ADODB.ObjectStateEnum.adStateClosed Then rsDetail.Close()
                 strSQL = "SELECT [tblmasterboth].[Date], tblmasterboth.Description, tblmasterboth.Amount, tblmasterboth.Text1, tblmasterboth.Text2, tblmasterboth.Text3, tblmasterboth.Text4, tblmasterboth.Text5, tblmasterboth.Text7, tblmasterboth.ACH_Routing_ABA, tblmasterboth.ACH_Account, tblmasterboth.ACH_CheckingorSavings, tblmasterboth.fldACHDescription, tblmasterboth.fldOriginationAccountText, tblmasterboth.Descriptive_Date, tblmasterboth.Email_Status, tblmasterboth.Email_DateTime, tblmasterboth.Email_Log, tblmasterboth.Text20, tblmasterboth.Text8, tblmasterboth.Text9, tblmasterboth.Text10, tblmasterboth.Text11, tblmasterboth.Amount2 From tblmasterboth Where (((tblmasterboth.Email_Status) = 268)) ORDER BY tblmasterboth.Text1;"
 
                 rsDetail.Open(strSQL, cnnhomeADODB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic, CommandTypeEnum.adCmdText)
@@ -192,7 +192,7 @@ Partial Public Class frmMainNET
 
             Dim rsx As New ADODB.Recordset
 
-            If rsx.State <> 0 Then rsx.Close()
+            If rsx.State <> ADODB.ObjectStateEnum.adStateClosed Then rsx.Close()
             rsx.Open("SELECT * FROM tblCounterEmailLog", cnnhomeADODB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic, CommandTypeEnum.adCmdText)
 
             ' The batch number comes from a counter row. An empty table creates the row with 100,
@@ -526,7 +526,7 @@ Partial Public Class frmMainNET
             Dim rsLOG As New ADODB.Recordset
             Dim rsDbLog As New ADODB.Recordset
 
-            If rsLOG.State <> 0 Then rsLOG.Close()
+            If rsLOG.State <> ADODB.ObjectStateEnum.adStateClosed Then rsLOG.Close()
             ' The Log = 1 filter only limits the rows loaded. AddNew appends the batch row
             ' whatever Log values exist.
             rsLOG.Open("SELECT * FROM Email_Log_Workstation WHERE Email_Log_Workstation.Log = 1", cnnAccounts, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic, CommandTypeEnum.adCmdText)
@@ -546,7 +546,7 @@ Partial Public Class frmMainNET
             End With
 
 
-            If rsDbLog.State <> 0 Then rsDbLog.Close()
+            If rsDbLog.State <> ADODB.ObjectStateEnum.adStateClosed Then rsDbLog.Close()
             ' The same batch summary is written a second time, to the account database through
             ' cnnhomeADODB.
             rsDbLog.Open("SELECT * FROM tblEmail_Log_Account WHERE tblEmail_Log_Account.Log = 1", cnnhomeADODB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic, CommandTypeEnum.adCmdText)

@@ -75,11 +75,11 @@ Public Class frmMatchingOptions
 145:    Try
 150:        UltraLabel1.Text = "Click the desired Matching option button to turn on or off the associated Matching Rule." & vbNewLine & vbNewLine & "To learn more about each Matching Rule, move the mouse over the button to display the rule information."
 
-155:        If rsttblPersistent.State <> 0 Then
+155:        If rsttblPersistent.State <> ADODB.ObjectStateEnum.adStateClosed Then
 160:            rsttblPersistent.Close()
 165:        End If
 170:        rsttblPersistent.Open("SELECT * FROM tblPersistent", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
-175:        If rsttblPersistent.State <> 0 Then
+175:        If rsttblPersistent.State <> ADODB.ObjectStateEnum.adStateClosed Then
 180:            chkChecktoCheck.Checked = rsttblPersistent.Fields("fldRunATMPass1ChecktoCheck").Value
 185:            chkVoidtoIssue.Checked = rsttblPersistent.Fields("fldRunATMPass2VoidtoIssue").Value
 190:            chkAlphaMatch.Checked = rsttblPersistent.Fields("fldText1MatchingRoutine").Value
@@ -102,11 +102,11 @@ Public Class frmMatchingOptions
 250:            Exit Sub
 255:        End If
 
-260:        If rsttblPersistent2.State <> 0 Then
+260:        If rsttblPersistent2.State <> ADODB.ObjectStateEnum.adStateClosed Then
 265:            rsttblPersistent2.Close()
 270:        End If
 275:        rsttblPersistent2.Open("SELECT * FROM tblPersistent2", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
-280:        If rsttblPersistent2.State <> 0 Then
+280:        If rsttblPersistent2.State <> ADODB.ObjectStateEnum.adStateClosed Then
 285:            ChkManytoMany.Checked = rsttblPersistent2.Fields("fldPers2bool31").Value
 290:            chkCreditCard.Checked = rsttblPersistent2.Fields("fldPers2bool32").Value
 295:        Else

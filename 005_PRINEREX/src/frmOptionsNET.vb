@@ -16,19 +16,19 @@ Public Class frmOptionsNET
     Private Sub frmOptionsNET_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
 
-        ' State 1 is adStateOpen, so a recordset left open by an earlier showing is reused rather
-        ' than opened again. Opening an already open recordset raises an error.
-        If rsttblACH.State <> 1 Then
+        ' A recordset left open by an earlier showing is reused rather than opened again. Opening
+        ' an already open recordset raises an error.
+        If rsttblACH.State <> ADODB.ObjectStateEnum.adStateOpen Then
             ' Cursor 1 and lock 3 are keyset and optimistic, which let the row be edited and saved
             ' on close.
             rsttblACH.Open("SELECT * FROM tblACH", cnnhomeADODB, 1, 3)
             Debug.Print("OPEN tblACH")
         End If
 
-        If rsttblPersistent.State <> 1 Then
+        If rsttblPersistent.State <> ADODB.ObjectStateEnum.adStateOpen Then
             rsttblPersistent.Open("SELECT * FROM tblPersistent", cnnhomeADODB, 1, 3)
         End If
-        If rsttblPersistent2.State <> 1 Then
+        If rsttblPersistent2.State <> ADODB.ObjectStateEnum.adStateOpen Then
             rsttblPersistent2.Open("SELECT * FROM tblPersistent2", cnnhomeADODB, 1, 3)
         End If
 

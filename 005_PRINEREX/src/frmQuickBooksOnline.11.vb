@@ -34,14 +34,14 @@ Partial Public Class frmQuickBooksOnline
 
 4982:       System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
-4984:       If rsttblPersistent3.State <> 0 Then
+4984:       If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then
 4986:           rsttblPersistent3.Close()        'holds current
 4988:       End If
 
 4990:       rsttblPersistent3.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
 
 4992:       If bolUsecnnSample = True Then
-4994:           If rstSample.State <> 0 Then
+4994:           If rstSample.State <> ADODB.ObjectStateEnum.adStateClosed Then
 4996:               rstSample.Close()        'holds current
 4998:           End If
 
@@ -174,22 +174,22 @@ Partial Public Class frmQuickBooksOnline
     Private Sub frmQuickBooksOnline_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
 5144:   Try
 5146:       If bolUsecnnSample = True Then
-5148:           If rstSample.State <> 0 Then
+5148:           If rstSample.State <> ADODB.ObjectStateEnum.adStateClosed Then
 5150:               rstSample.Close()        'holds current
 5152:           End If
-5154:           If cnnSampleADODB.State <> 0 Then
+5154:           If cnnSampleADODB.State <> ADODB.ObjectStateEnum.adStateClosed Then
 5156:               cnnSampleADODB.Close()        'holds current
 5158:           End If
 5160:       End If
 
-5162:       If rsttblPersistent3.State <> 0 Then
+5162:       If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then
 5164:           rsttblPersistent3.Close()        'holds current
 5166:       End If
 
 5168:       If intDatabase = 1 Then
 5170:           cnnhomebrd.Close()        'holds current
 5172:           connstrbrd = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + strdeskaccountpath + ";Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER;"
-5174:           If cnnhomebrd.State <> 0 Then
+5174:           If cnnhomebrd.State <> ConnectionState.Closed Then
 5176:               cnnhomebrd.Close()        'holds current
 5178:           End If
 5180:           cnnhomebrd.ConnectionString = connstrbrd
@@ -197,12 +197,12 @@ Partial Public Class frmQuickBooksOnline
 5184:       End If
 
 5186:       If intDatabase = 1 Then
-5188:           If rsttblACH.State <> 0 Then
+5188:           If rsttblACH.State <> ADODB.ObjectStateEnum.adStateClosed Then
 5190:               rsttblACH.Close()        'holds current
 5192:           End If
 
 5194:           connstrbrd = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + strdeskaccountpath + ";Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER;"
-5196:           If cnnhomeADODB.State <> 0 Then
+5196:           If cnnhomeADODB.State <> ADODB.ObjectStateEnum.adStateClosed Then
 5198:               cnnhomeADODB.Close()        'holds current
 5200:           End If
 
@@ -354,7 +354,7 @@ Partial Public Class frmQuickBooksOnline
 5334:       If intDatabase = 1 Then
 5336:           cnnhomebrd.Close()
 5338:           connstrbrd = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strdeskaccountpath & ";Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER;"
-5340:           If cnnhomebrd.State <> 0 Then
+5340:           If cnnhomebrd.State <> ConnectionState.Closed Then
 5342:               cnnhomebrd.Close()        'holds current
 5344:           End If
 5346:           cnnhomebrd.ConnectionString = connstrbrd

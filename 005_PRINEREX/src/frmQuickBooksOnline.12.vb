@@ -162,7 +162,7 @@ Partial Public Class frmQuickBooksOnline
 5666:           MessageBox.Show("Please recheck your entry for your 'Origin ID' typically '1' followed by your Fed ID.  It should be 10 characters.")
 5668:           Exit Sub
 5670:       End If
-5672:       If rsttblACH.State <> 0 Then
+5672:       If rsttblACH.State <> ADODB.ObjectStateEnum.adStateClosed Then
 5674:           rsttblACH.Close()
 5676:       End If
 5678:       rsttblACH.Open("SELECT * FROM tblACH", cnnhomeADODB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)

@@ -260,7 +260,7 @@ Partial Public Class frmQuickBooksOnline
 168:
                 ' State 0 means closed. Opening an ADO connection or recordset that is already
                 ' open raises an error, so each one is closed before it is reopened.
-                If cnnSampleADODB.State <> 0 Then
+                If cnnSampleADODB.State <> ADODB.ObjectStateEnum.adStateClosed Then
 170:
                     cnnSampleADODB.Close()
 172:
@@ -309,7 +309,7 @@ Partial Public Class frmQuickBooksOnline
                 End Select
 
 206:
-                If rstSample.State <> 0 Then
+                If rstSample.State <> ADODB.ObjectStateEnum.adStateClosed Then
 208:
                     rstSample.Close()
 210:
@@ -322,7 +322,7 @@ Partial Public Class frmQuickBooksOnline
             End If
 
 216:
-            If rsttblACH.State <> 0 Then
+            If rsttblACH.State <> ADODB.ObjectStateEnum.adStateClosed Then
 218:
                 rsttblACH.Close()
 220:
@@ -330,7 +330,7 @@ Partial Public Class frmQuickBooksOnline
 222:
             rsttblACH.Open("SELECT * FROM tblACH", cnnhomeADODB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
 224:
-            If rsttblPersistent3.State <> 0 Then
+            If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then
 226:
                 rsttblPersistent3.Close()
 228:

@@ -9,7 +9,7 @@ Partial Public Class frmQuickBooksOnline
     Private Sub UltraButton1_Click(sender As Object, e As EventArgs)
         Try
             Dim rsttblPeriods As New ADODB.Recordset
-            If rsttblPeriods.State <> 0 Then rsttblPeriods.Close()
+            If rsttblPeriods.State <> ADODB.ObjectStateEnum.adStateClosed Then rsttblPeriods.Close()
 
             rsttblPeriods.Open("SELECT * FROM tblPeriods", cnnhomeADODB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
             ' The tblPeriods rows are loaded from an ADODB recordset into the "table" table of
@@ -222,7 +222,7 @@ Partial Public Class frmQuickBooksOnline
         Try
             ' The recordset is reopened on each run, so the tokens and company ID are read from
             ' the current stored row.
-            If rsttblPersistent3.State <> 0 Then rsttblPersistent3.Close()
+            If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then rsttblPersistent3.Close()
 
             rsttblPersistent3.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
 
@@ -290,7 +290,7 @@ Partial Public Class frmQuickBooksOnline
             ' If the save fails, the user must select the account again.
             bolSelectedAccountActiveSession = False
 
-            If rsttblPersistent3.State <> 0 Then rsttblPersistent3.Close()
+            If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then rsttblPersistent3.Close()
 
             rsttblPersistent3.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
 

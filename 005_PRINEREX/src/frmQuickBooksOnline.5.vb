@@ -67,7 +67,7 @@ Partial Public Class frmQuickBooksOnline
             intStep = 940
             ' A State of 0 means closed. The recordset is closed first so Open does not fail when
             ' it was left open by an earlier click.
-            If rsttblPersistent3.State <> 0 Then
+            If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then
                 intStep = 942
                 rsttblPersistent3.Close()
                 intStep = 944
@@ -77,7 +77,7 @@ Partial Public Class frmQuickBooksOnline
             intStep = 948
             If bolUsecnnSample = True Then
                 intStep = 950
-                If rstSample.State <> 0 Then
+                If rstSample.State <> ADODB.ObjectStateEnum.adStateClosed Then
                     intStep = 952
                     rstSample.Close()
                     intStep = 954

@@ -422,7 +422,7 @@ Partial Public Class frmQuickBooksOnline
                     If intDatabase = 1 Then
                         cnnhomebrd.Close()
                         connstrbrd = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strdeskaccountpath & ";Jet OLEDB:Database Password=YOUR_DATABASE_PASSWORD;"
-                        If cnnhomebrd.State <> 0 Then   'open
+                        If cnnhomebrd.State <> ConnectionState.Closed Then   'open
                             cnnhomebrd.Close()
                         End If
                         cnnhomebrd.ConnectionString = connstrbrd
@@ -643,7 +643,7 @@ SkipSQLServerProfiles:
                     If intDatabase = 1 Then
                         cnnhomebrd.Close()
                         connstrbrd = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strdeskaccountpath & ";Jet OLEDB:Database Password=YOUR_DATABASE_PASSWORD;"
-                        If cnnhomebrd.State <> 0 Then   'open
+                        If cnnhomebrd.State <> ConnectionState.Closed Then   'open
                             cnnhomebrd.Close()
                         End If
                         cnnhomebrd.ConnectionString = connstrbrd
@@ -879,7 +879,7 @@ SkipSQLServerValidation:
                 If intDatabase = 1 Then
                     cnnhomebrd.Close()
                     connstrbrd = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strdeskaccountpath & ";Jet OLEDB:Database Password=YOUR_DATABASE_PASSWORD;"
-                    If cnnhomebrd.State <> 0 Then   'open
+                    If cnnhomebrd.State <> ConnectionState.Closed Then   'open
                         cnnhomebrd.Close()
                     End If
                     cnnhomebrd.ConnectionString = connstrbrd

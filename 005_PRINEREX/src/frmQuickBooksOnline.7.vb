@@ -165,7 +165,7 @@ Partial Public Class frmQuickBooksOnline
 
 2776:       Cursor.Current = Cursors.WaitCursor
 
-2778:       If rsttblPersistent3.State <> 0 Then
+2778:       If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then
 2780:           rsttblPersistent3.Close()
             End If
 

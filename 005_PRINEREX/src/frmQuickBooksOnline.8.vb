@@ -210,7 +210,7 @@ ErrorToString() & vbCrLf & strGlobalErrorStringEnd)
         Cursor.Current = Cursors.WaitCursor
 
         '#### Make sure recordset (rsHoldPerm) is closed
-        If rsHoldPerm.State <> 0 Then
+        If rsHoldPerm.State <> ADODB.ObjectStateEnum.adStateClosed Then
             rsHoldPerm.Close()
         End If
 

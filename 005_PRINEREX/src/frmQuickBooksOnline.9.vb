@@ -113,7 +113,7 @@ Partial Public Class frmQuickBooksOnline
     Private Sub cmdCdataSampleMon_Click(sender As System.Object, e As System.EventArgs) Handles cmdCdataSampleMon.Click
         ' An ADO recordset that is already open (State other than 0) cannot be opened again, so it
         ' is closed first.
-        If rsttblPersistent3.State <> 0 Then
+        If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then
             rsttblPersistent3.Close()
         End If
 

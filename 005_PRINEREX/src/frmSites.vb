@@ -50,7 +50,7 @@ Public Class frmSites
             grdSites.DataSource = sites.Table
             chkSitesOn.Checked = bolSitesOn_Off
             chkAlphanumeric.Checked = bolSiteAN_orNUM
-            If rsttblPersistent.State <> 0 Then
+            If rsttblPersistent.State <> ADODB.ObjectStateEnum.adStateClosed Then
                 chkSitesOn.Checked = CBool(rsttblPersistent.Fields("fldOnSite").Value)
                 chkAlphanumeric.Checked = CBool(rsttblPersistent.Fields("fldSiteAN_orNUM").Value)
             End If
@@ -65,7 +65,7 @@ Public Class frmSites
             If sites IsNot Nothing Then sites.Save()
             bolSitesOn_Off = chkSitesOn.Checked
             bolSiteAN_orNUM = chkAlphanumeric.Checked
-            If rsttblPersistent.State <> 0 Then
+            If rsttblPersistent.State <> ADODB.ObjectStateEnum.adStateClosed Then
                 rsttblPersistent.Fields("fldOnSite").Value = chkSitesOn.Checked
                 rsttblPersistent.Fields("fldSiteAN_orNUM").Value = chkAlphanumeric.Checked
                 rsttblPersistent.Update()

@@ -116,9 +116,9 @@ Public Class frmTransmitNET
         Dim lblbbbb As Integer = 5
         Try
             lblbbbb = 10
-            ' 1 is ADODB's open state. When tblPersistent is not open, or PosPayDefIssueFileName
-            ' is DBNull, strissuefilepath keeps its previous value.
-            If rsttblPersistent.State = 1 Then
+            ' When tblPersistent is not open, or PosPayDefIssueFileName is DBNull, strissuefilepath
+            ' keeps its previous value.
+            If rsttblPersistent.State = ADODB.ObjectStateEnum.adStateOpen Then
                 lblbbbb = 15
                 If rsttblPersistent.Fields("PosPayDefIssueFileName").Value Is DBNull.Value Then
                     lblbbbb = 20
@@ -1141,7 +1141,7 @@ Public Class frmTransmitNET
             lblbbbb = 2135
             ' Same refresh of strissuefilepath as in frmTransmitNET_Load, so calling this method
             ' alone also picks up a changed path.
-            If rsttblPersistent.State = 1 Then
+            If rsttblPersistent.State = ADODB.ObjectStateEnum.adStateOpen Then
                 lblbbbb = 2140
                 If rsttblPersistent.Fields("PosPayDefIssueFileName").Value Is DBNull.Value Then
                     lblbbbb = 2145

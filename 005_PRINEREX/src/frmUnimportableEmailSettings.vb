@@ -41,7 +41,7 @@ Public Class frmUnimportableEmailSettings
 
     Private Sub frmUnimportableEmailSettings_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
-            If rsttblPersistent2.State <> 0 Then
+            If rsttblPersistent2.State <> ADODB.ObjectStateEnum.adStateClosed Then
                 txtRecipients.Text = rsttblPersistent2.Fields("fldPers2Text43").Value & ""
                 txtSubject.Text = rsttblPersistent2.Fields("fldPers2Text44").Value & ""
             End If
@@ -56,7 +56,7 @@ Public Class frmUnimportableEmailSettings
             MsgBox("Please enter the recipients, separated by ; (no commas).", MsgBoxStyle.Exclamation, "Email Settings")
             Return False
         End If
-        If rsttblPersistent2.State = 0 Then
+        If rsttblPersistent2.State = ADODB.ObjectStateEnum.adStateClosed Then
             MsgBox("No account is open.", MsgBoxStyle.Exclamation, "Email Settings")
             Return False
         End If
