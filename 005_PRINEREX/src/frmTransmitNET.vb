@@ -111,435 +111,435 @@ Public Class frmTransmitNET
         Dim Rect As Rectangle
         Dim rownum As Integer
 
-        ' lblbbbb records the last step reached. Each step in this class sets a different value,
+        ' intLastStep records the last step reached. Each step in this class sets a different value,
         ' so a debugger shows where a run stopped.
-        Dim lblbbbb As Integer = 5
+        Dim intLastStep As Integer = 5
         Try
-            lblbbbb = 10
+            intLastStep = 10
             ' When tblPersistent is not open, or PosPayDefIssueFileName is DBNull, strissuefilepath
             ' keeps its previous value.
             If rsttblPersistent.State = ADODB.ObjectStateEnum.adStateOpen Then
-                lblbbbb = 15
+                intLastStep = 15
                 If rsttblPersistent.Fields("PosPayDefIssueFileName").Value Is DBNull.Value Then
-                    lblbbbb = 20
+                    intLastStep = 20
                 Else
-                    lblbbbb = 25
+                    intLastStep = 25
                     strissuefilepath = rsttblPersistent.Fields("PosPayDefIssueFileName").Value
-                    lblbbbb = 30
+                    intLastStep = 30
                 End If
-                lblbbbb = 35
+                intLastStep = 35
             End If
 
             'Form layout based on screen resolution
-            lblbbbb = 40
+            intLastStep = 40
             Rect = Screen.PrimaryScreen.Bounds
             ' A screen exactly 600 pixels high gets the compact layout: 8.5-point fonts, 400 × 50
             ' labels at y 65 and 120, and the button at (125, 175). Heights from 601 to 767 keep
             ' the designer layout.
             If Rect.Height = 600 Then
-                lblbbbb = 45
+                intLastStep = 45
                 lblInstructions.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.5, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point)
-                lblbbbb = 50
+                intLastStep = 50
                 lblInstructions.Width = 400
-                lblbbbb = 55
+                intLastStep = 55
                 lblInstructions.Height = 50
-                lblbbbb = 60
+                intLastStep = 60
                 lblTransmissionMethod.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.5, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point)
-                lblbbbb = 65
+                intLastStep = 65
                 lblTransmissionMethod.Width = 400
-                lblbbbb = 70
+                intLastStep = 70
                 lblTransmissionMethod.Height = 50
-                lblbbbb = 75
+                intLastStep = 75
                 lblTransmissionMethod.Location = New Point(25, 65)
-                lblbbbb = 80
+                intLastStep = 80
                 lblTransmitFileLocation.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.5, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point)
-                lblbbbb = 85
+                intLastStep = 85
                 lblTransmitFileLocation.Width = 400
-                lblbbbb = 90
+                intLastStep = 90
                 lblTransmitFileLocation.Height = 50
-                lblbbbb = 95
+                intLastStep = 95
                 lblTransmitFileLocation.Location = New Point(25, 120)
-                lblbbbb = 100
+                intLastStep = 100
                 UltraButton1.Location = New Point(125, 175)
-                lblbbbb = 105
+                intLastStep = 105
             End If
 
-            lblbbbb = 110
+            intLastStep = 110
             Rect = Screen.PrimaryScreen.Bounds
             ' 768 passes this test and the next one. The next block runs last, so at 768 the
             ' labels are stretched here and the button ends at (209, 230).
             If Rect.Height > 767 Then
-                lblbbbb = 115
+                intLastStep = 115
                 lblInstructions.Width = SplitContainer2.Panel1.Width - 50
-                lblbbbb = 120
+                intLastStep = 120
                 lblTransmissionMethod.Width = SplitContainer2.Panel1.Width - 50
-                lblbbbb = 125
+                intLastStep = 125
                 lblTransmitFileLocation.Width = SplitContainer2.Panel1.Width - 50
-                lblbbbb = 130
+                intLastStep = 130
                 ' Example: a 567-pixel Panel1 gives 283.5 − 100, so Left becomes 184 after
                 ' rounding.
                 UltraButton1.Left = (SplitContainer2.Panel1.Width / 2) - 100
-                lblbbbb = 135
+                intLastStep = 135
             End If
-            lblbbbb = 140
+            intLastStep = 140
             Rect = Screen.PrimaryScreen.Bounds
             If Rect.Height = 768 Then
-                lblbbbb = 145
+                intLastStep = 145
                 UltraButton1.Location = New Point(209, 240)
-                lblbbbb = 150
+                intLastStep = 150
                 UltraButton1.Top = 230
-                lblbbbb = 155
+                intLastStep = 155
             End If
 
-            lblbbbb = 160
+            intLastStep = 160
             If bolTransmittingwithACHorPosPay = True Then
-                lblbbbb = 165
+                intLastStep = 165
                 lblPageHeader.Text = straccountname & ": Create ACH File"
-                lblbbbb = 170
+                intLastStep = 170
                 UltraButton1.Text = "Create ACH File"
-                lblbbbb = 175
+                intLastStep = 175
                 ' Index 3 of imglistTransmit, the list assigned to this button in the designer.
                 UltraButton1.Appearance.Image = 3
 
-                lblbbbb = 180
+                intLastStep = 180
                 ' Only the imported counters are reset here. PopulateGrid adds to them and resets
                 ' the manual ones itself. dtachgridinfo is created anew below, so a reload does
                 ' not stack rows in the grid.
                 DRcountimp = 0
-                lblbbbb = 185
+                intLastStep = 185
                 CRcountimp = 0
-                lblbbbb = 190
+                intLastStep = 190
                 DRsumimp = 0.0
-                lblbbbb = 195
+                intLastStep = 195
                 CRsumimp = 0.0
-                lblbbbb = 200
+                intLastStep = 200
                 PNcountimp = 0
-                lblbbbb = 205
+                intLastStep = 205
                 ' Docks the grid to fill the bottom panel again, because a reload can follow an
                 ' earlier run that collapsed that panel.
                 SplitContainer1.Panel2.Controls.Add(UltraGrid1)
-                lblbbbb = 210
+                intLastStep = 210
                 UltraGrid1.Dock = DockStyle.Fill
 
-                lblbbbb = 215
+                intLastStep = 215
                 dtachgridinfo = New DataTable()
-                lblbbbb = 220
+                intLastStep = 220
                 FldDescCol = New DataColumn("fldDesc")
-                lblbbbb = 225
+                intLastStep = 225
                 dtachgridinfo.Columns.Add(FldDescCol)
                 'create  the cols
-                lblbbbb = 230
+                intLastStep = 230
                 DRcountCol = New DataColumn("DRcount")
-                lblbbbb = 235
+                intLastStep = 235
                 dtachgridinfo.Columns.Add(DRcountCol)
-                lblbbbb = 240
+                intLastStep = 240
                 DRamountCol = New DataColumn("DRamount")
-                lblbbbb = 245
+                intLastStep = 245
                 ' Type Double lets the grid's "c" currency format apply. The count columns keep
                 ' the DataColumn default type of String.
                 DRamountCol.DataType = System.Type.GetType("System.Double")
-                lblbbbb = 250
+                intLastStep = 250
                 dtachgridinfo.Columns.Add(DRamountCol)
-                lblbbbb = 255
+                intLastStep = 255
                 CRcountCol = New DataColumn("CRcount")
-                lblbbbb = 260
+                intLastStep = 260
                 dtachgridinfo.Columns.Add(CRcountCol)
-                lblbbbb = 265
+                intLastStep = 265
                 CRamountCol = New DataColumn("CRamount")
-                lblbbbb = 270
+                intLastStep = 270
                 CRamountCol.DataType = System.Type.GetType("System.Double")
-                lblbbbb = 275
+                intLastStep = 275
                 dtachgridinfo.Columns.Add(CRamountCol)
-                lblbbbb = 280
+                intLastStep = 280
                 PNcountCol = New DataColumn("PNcount")
-                lblbbbb = 285
+                intLastStep = 285
                 dtachgridinfo.Columns.Add(PNcountCol)
-                lblbbbb = 290
+                intLastStep = 290
                 TotalCountCol = New DataColumn("TotalCount")
-                lblbbbb = 295
+                intLastStep = 295
                 dtachgridinfo.Columns.Add(TotalCountCol)
-                lblbbbb = 300
+                intLastStep = 300
                 TotalAmountCol = New DataColumn("TotalAmount")
-                lblbbbb = 305
+                intLastStep = 305
                 TotalAmountCol.DataType = System.Type.GetType("System.Double")
-                lblbbbb = 310
+                intLastStep = 310
                 dtachgridinfo.Columns.Add(TotalAmountCol)
-                lblbbbb = 315
+                intLastStep = 315
                 DateFromCol = New DataColumn("DateFrom")
-                lblbbbb = 320
+                intLastStep = 320
                 DateFromCol.DataType = System.Type.GetType("System.DateTime")
-                lblbbbb = 325
+                intLastStep = 325
                 dtachgridinfo.Columns.Add(DateFromCol)
-                lblbbbb = 330
+                intLastStep = 330
                 DateToCol = New DataColumn("DateTo")
-                lblbbbb = 335
+                intLastStep = 335
                 DateToCol.DataType = System.Type.GetType("System.DateTime")
-                lblbbbb = 340
+                intLastStep = 340
                 dtachgridinfo.Columns.Add(DateToCol)
                 'create filler col
-                lblbbbb = 345
+                intLastStep = 345
                 ' Created in every case, because UltraGrid1_InitializeLayout looks the Filler
                 ' column up by key whatever the screen width.
                 Filler = New DataColumn("Filler")
-                lblbbbb = 350
+                intLastStep = 350
                 dtachgridinfo.Columns.Add(Filler)
 
-                lblbbbb = 355
+                intLastStep = 355
                 ' Any value other than 1 or 2 leaves the grid with columns but no rows. The
                 ' counters then stay zero and the no-records text is shown.
                 Select Case intDatabase
                     Case 1
-                        lblbbbb = 360
+                        intLastStep = 360
                         Call PopulateGrid("D")
-                        lblbbbb = 365
+                        intLastStep = 365
                     Case 2
-                        lblbbbb = 370
+                        intLastStep = 370
                         Call PopulateGrid("S")
-                        lblbbbb = 375
+                        intLastStep = 375
                 End Select
-                lblbbbb = 380
+                intLastStep = 380
                 ' Bound only after the rows are in place. Binding fires InitializeLayout, which
                 ' expects every column created above.
                 UltraGrid1.DataSource = dtachgridinfo
-                lblbbbb = 385
+                intLastStep = 385
             Else
-                lblbbbb = 390
+                intLastStep = 390
                 lblPageHeader.Text = straccountname & ": Create Positive Pay File"
-                lblbbbb = 395
+                intLastStep = 395
                 UltraButton1.Text = "Create Issue File"
-                lblbbbb = 400
+                intLastStep = 400
                 UltraButton1.Appearance.Image = 3
 
-                lblbbbb = 405
+                intLastStep = 405
                 ' The positive pay path shows no grid; the top panel takes the whole form.
                 UltraGrid1.Visible = False
-                lblbbbb = 410
+                intLastStep = 410
                 Me.SplitContainer1.Panel2Collapsed = True
 
-                lblbbbb = 415
+                intLastStep = 415
                 Select Case intDatabase
                     Case 1
-                        lblbbbb = 420
+                        intLastStep = 420
                         cmdBPPtransmitbrd.Connection = cnnhomebrd
-                        lblbbbb = 425
+                        intLastStep = 425
                         cmdBPPtransmitbrd.CommandType = CommandType.Text
-                        lblbbbb = 430
+                        intLastStep = 430
                         ' Only the Min/Max row is read from this query. When no cheque qualifies
                         ' both values are DBNull and the two dates keep their previous values,
                         ' which is Date's default on the first load.
                         cmdBPPtransmitbrd.CommandText = "SELECT Min(tblmasterboth.Date) AS MinOfDate, Max(tblmasterboth.Date) AS MaxOfDate from tblmasterboth where (((PosPayLog)=0) AND ((BankorGL)='G') AND ((CheckNumber)>0))"
-                        lblbbbb = 435
+                        intLastStep = 435
                         dsbpptransmit.Clear()
-                        lblbbbb = 440
+                        intLastStep = 440
                         dabpptransmitbrd.SelectCommand = cmdBPPtransmitbrd
-                        lblbbbb = 445
+                        intLastStep = 445
                         dabpptransmitbrd.Fill(dsbpptransmit)
-                        lblbbbb = 450
+                        intLastStep = 450
                         If dsbpptransmit.Tables(0).Rows(0).Item("MinOfDate") Is DBNull.Value Then
-                            lblbbbb = 455
+                            intLastStep = 455
                         Else
-                            lblbbbb = 460
+                            intLastStep = 460
                             dtbppmindate = dsbpptransmit.Tables(0).Rows(0).Item("MinOfDate")
-                            lblbbbb = 465
+                            intLastStep = 465
                         End If
-                        lblbbbb = 470
+                        intLastStep = 470
                         If dsbpptransmit.Tables(0).Rows(0).Item("MaxOfDate") Is DBNull.Value Then
-                            lblbbbb = 475
+                            intLastStep = 475
                         Else
-                            lblbbbb = 480
+                            intLastStep = 480
                             dtbppmaxdate = dsbpptransmit.Tables(0).Rows(0).Item("MaxOfDate")
-                            lblbbbb = 485
+                            intLastStep = 485
                         End If
-                        lblbbbb = 490
+                        intLastStep = 490
                         dsbpptransmit.Clear()
-                        lblbbbb = 495
+                        intLastStep = 495
                         ' Same WHERE as the Min/Max query, so whenever this returns rows the two
                         ' dates were just set. Clear kept the schema of table 0, so Rows.Count
                         ' below counts only these cheque rows.
                         cmdBPPtransmitbrd.CommandText = "SELECT SourceSeq, fldOrigin, Date, CheckNumber, Amount, Description, Text1, Text2, Text3, userdesc, bankorgl, importno, recordtype, period, pospaylog, text4, Text5 FROM tblmasterboth WHERE (((PosPayLog)=0) AND ((BankorGL)='G') AND ((CheckNumber)>0)) ORDER BY checknumber;"
-                        lblbbbb = 500
+                        intLastStep = 500
                         dabpptransmitbrd.SelectCommand = cmdBPPtransmitbrd
-                        lblbbbb = 505
+                        intLastStep = 505
                         dabpptransmitbrd.Fill(dsbpptransmit)
-                        lblbbbb = 510
+                        intLastStep = 510
                     Case 2
-                        lblbbbb = 515
+                        intLastStep = 515
                         dsbpptransmit.Clear()
-                        lblbbbb = 520
+                        intLastStep = 520
                         cmdbpptransmitsql.Connection = cnnhome
-                        lblbbbb = 525
+                        intLastStep = 525
                         cmdbpptransmitsql.CommandType = CommandType.Text
-                        lblbbbb = 530
+                        intLastStep = 530
                         cmdbpptransmitsql.CommandText = "SELECT Min(tblmasterboth.Date) AS MinOfDate, Max(tblmasterboth.Date) AS MaxOfDate from tblmasterboth where (((PosPayLog)=0) AND ((BankorGL)='G') AND ((CheckNumber)>0))"
-                        lblbbbb = 535
+                        intLastStep = 535
                         dabpptransmitsql.SelectCommand = cmdbpptransmitsql
-                        lblbbbb = 540
+                        intLastStep = 540
                         dabpptransmitsql.Fill(dsbpptransmit)
-                        lblbbbb = 545
+                        intLastStep = 545
                         If dsbpptransmit.Tables(0).Rows(0).Item("MinofDate") Is DBNull.Value Then
-                            lblbbbb = 550
+                            intLastStep = 550
                         Else
-                            lblbbbb = 555
+                            intLastStep = 555
                             dtbppmindate = dsbpptransmit.Tables(0).Rows(0).Item("MinOfDate")
-                            lblbbbb = 560
+                            intLastStep = 560
                         End If
-                        lblbbbb = 565
+                        intLastStep = 565
                         If dsbpptransmit.Tables(0).Rows(0).Item("MaxofDate") Is DBNull.Value Then
-                            lblbbbb = 570
+                            intLastStep = 570
                         Else
-                            lblbbbb = 575
+                            intLastStep = 575
                             dtbppmaxdate = dsbpptransmit.Tables(0).Rows(0).Item("MaxOfDate")
-                            lblbbbb = 580
+                            intLastStep = 580
                         End If
-                        lblbbbb = 585
+                        intLastStep = 585
                         dsbpptransmit.Clear()
-                        lblbbbb = 590
+                        intLastStep = 590
                         cmdbpptransmitsql.CommandText = "SELECT SourceSeq, fldOrigin, Date, CheckNumber, Amount, Description, Text1, Text2, Text3, userdesc, bankorgl, importno, recordtype, period, pospaylog, text4, Text5 FROM tblmasterboth WHERE (((PosPayLog)=0) AND ((BankorGL)='G') AND ((CheckNumber)>0)) ORDER BY checknumber;"
-                        lblbbbb = 595
+                        intLastStep = 595
                         dabpptransmitsql.SelectCommand = cmdbpptransmitsql
-                        lblbbbb = 600
+                        intLastStep = 600
                         dabpptransmitsql.Fill(dsbpptransmit)
-                        lblbbbb = 605
+                        intLastStep = 605
                 End Select
-                lblbbbb = 610
+                intLastStep = 610
             End If
 
-            lblbbbb = 615
+            intLastStep = 615
             'be allowed to create a file with no data, if the fldSkipMatchingSQLStmts is true in tblPersistent2
-            lblbbbb = 620
+            intLastStep = 620
             If bolTransmittingwithACHorPosPay = True Then
-                lblbbbb = 625
+                intLastStep = 625
                 ' Adds up the counters PopulateGrid filled. Zero gives the no-records text.
                 intrownum = DRcountimp + CRcountimp + PNcountimp + DRcountman + CRcountman + PNcountman
-                lblbbbb = 630
+                intLastStep = 630
                 If intrownum = 0 Then
-                    lblbbbb = 635
+                    intLastStep = 635
                     lblInstructions.Text = straccountname & ":  There are no records to transmit at this time."
-                    lblbbbb = 640
+                    intLastStep = 640
                 Else
-                    lblbbbb = 645
+                    intLastStep = 645
                     lblInstructions.Text = straccountname & ":  Press the 'Create ACH File' button below to create and transmit the file.  You may review the records and/or modify the settings below."
-                    lblbbbb = 650
+                    intLastStep = 650
                 End If
-                lblbbbb = 655
+                intLastStep = 655
             Else
-                lblbbbb = 660
+                intLastStep = 660
                 rownum = dsbpptransmit.Tables(0).Rows.Count
-                lblbbbb = 665
+                intLastStep = 665
                 If rownum = 0 Then
-                    lblbbbb = 670
+                    intLastStep = 670
                     ' With no cheques, this flag switches the message to the BAI file text instead
                     ' of the no-records text.
                     If rsttblPersistent2.Fields("fldSkipMatchingSQLStmts").Value = True Then
-                        lblbbbb = 675
+                        intLastStep = 675
                         lblInstructions.Text = "BAI File - Click the button below to create the file."
-                        lblbbbb = 680
+                        intLastStep = 680
                     Else
-                        lblbbbb = 685
+                        intLastStep = 685
                         lblInstructions.Text = "There are no records to transmit at this time."
-                        lblbbbb = 690
+                        intLastStep = 690
                     End If
-                    lblbbbb = 695
+                    intLastStep = 695
                 Else
-                    lblbbbb = 700
+                    intLastStep = 700
                     ' Shows the cheque count and the date range in month/day/year form.
                     lblInstructions.Text = straccountname & ":  There are " & rownum & " records to transmit at this time, ranging from " & dtbppmindate.ToString("MM/dd/yyyy") & " thru " & dtbppmaxdate.ToString("MM/dd/yyyy") & ".  Press the 'Create' button on the bottom of the page to create and transmit the file.  If you wish, you may review the records and/or modify any of the settings below"
-                    lblbbbb = 705
+                    intLastStep = 705
                 End If
-                lblbbbb = 710
+                intLastStep = 710
             End If
-            lblbbbb = 715
+            intLastStep = 715
             ' CustomCode 273 hides the instruction label. Its text is still built below.
             If rsttblPersistent.Fields("CustomCode").Value = 273 Then
-                lblbbbb = 720
+                intLastStep = 720
                 lblInstructions.Visible = False
-                lblbbbb = 725
+                intLastStep = 725
             Else
-                lblbbbb = 730
+                intLastStep = 730
             End If
 
-            lblbbbb = 735
+            intLastStep = 735
             lblReviewRecords.Text = "Review Records, add manual records, and/or delete"
-            lblbbbb = 740
+            intLastStep = 740
             ' The two line breaks separate the status sentence from the transmission method line
             ' that follows. The file location is added after that.
             lblInstructions.Text &= vbCrLf & vbCrLf
 
-            lblbbbb = 745
+            intLastStep = 745
             ' The match is exact. A value outside these six leaves lblTransmissionMethod with its
             ' current text and adds no method line to the instructions.
             Select Case strpospaytransmitmethod
                 Case "none"
-                    lblbbbb = 750
+                    intLastStep = 750
                     lblTransmissionMethod.Text = "A transmission method has not been selected.  Please transmit the file manually."
-                    lblbbbb = 755
+                    intLastStep = 755
                     lblInstructions.Text &= "A transmission method has not been selected.  Please transmit the file manually."
-                    lblbbbb = 760
+                    intLastStep = 760
                 Case "FTP"
-                    lblbbbb = 765
+                    intLastStep = 765
                     lblTransmissionMethod.Text = "FTP - The file will automatically be transmitted via FTP."
-                    lblbbbb = 770
+                    intLastStep = 770
                     lblInstructions.Text &= "FTP - The file will automatically be transmitted via FTP."
-                    lblbbbb = 775
+                    intLastStep = 775
                 Case "URL"
-                    lblbbbb = 780
+                    intLastStep = 780
                     ' The URL comes straight from tblPersistent's PosPayURL field.
                     lblTransmissionMethod.Text = "Web Upload - After file creation, the system will open your internet browser to " & rsttblPersistent.Fields("PosPayURL").Value & ".  You will then perform your upload routine."
-                    lblbbbb = 785
+                    intLastStep = 785
                     lblInstructions.Text &= "Web Upload - After file creation, the system will open your internet browser to " & rsttblPersistent.Fields("PosPayURL").Value & ".  You will then perform your upload routine."
-                    lblbbbb = 790
+                    intLastStep = 790
                 Case "email"
-                    lblbbbb = 795
+                    intLastStep = 795
                     lblTransmissionMethod.Text = "After file creation, the system will send the file as an attachment to the recipient."
-                    lblbbbb = 800
+                    intLastStep = 800
                     lblInstructions.Text &= "After file creation, the system will send the file as an attachment to the recipient."
-                    lblbbbb = 805
+                    intLastStep = 805
                 Case "other"
-                    lblbbbb = 810
+                    intLastStep = 810
                     lblTransmissionMethod.Text = "Other - You have selected to transmit the file with a third party utility, such as a modem or bank proprietary software package."
-                    lblbbbb = 815
+                    intLastStep = 815
                     lblInstructions.Text &= "Other - You have selected to transmit the file with a third party utility, such as a modem or bank proprietary software package."
-                    lblbbbb = 820
+                    intLastStep = 820
                 Case "SSH"
-                    lblbbbb = 825
+                    intLastStep = 825
                     lblTransmissionMethod.Text = "SSH-FTP - The file will automatically be transmitted via SSH-FTP."
-                    lblbbbb = 830
+                    intLastStep = 830
                     lblInstructions.Text &= "SSH-FTP - The file will automatically be transmitted via SSH-FTP."
-                    lblbbbb = 835
+                    intLastStep = 835
             End Select
 
-            lblbbbb = 840
+            intLastStep = 840
             ' FillTransmitExplorerBar re-reads PosPayDefIssueFileName, so strissuefilepath is
             ' current for the location text below.
             Call FillTransmitExplorerBar()
 
-            lblbbbb = 845
+            intLastStep = 845
             ' + with a Nothing string gives the leading text alone, so an unset path prints an
             ' empty location.
             lblInstructions.Text &= vbCrLf & vbCrLf & "Your transmission file can be found (after pressing the button below) at - " + strissuefilepath
-            lblbbbb = 850
+            intLastStep = 850
             lblTransmitFileLocation.Text = "Your transmission file can be found (after pressing the button below) at - " + strissuefilepath
-            lblbbbb = 855
+            intLastStep = 855
             ' The explorer bar settings are applied after it is filled, on every load.
             TransmitExplorerBar.ShowDefaultContextMenu = False
-            lblbbbb = 860
+            intLastStep = 860
             TransmitExplorerBar.NavigationPaneExpansionMode = Infragistics.Win.UltraWinExplorerBar.NavigationPaneExpansionMode.Default
-            lblbbbb = 865
+            intLastStep = 865
             TransmitExplorerBar.CreationFilter = Nothing
-            lblbbbb = 870
+            intLastStep = 870
             SplitContainer2.Panel1.BackColor = Color.White
-            lblbbbb = 875
+            intLastStep = 875
             UltraPanel1.Appearance.BackColor = Color.White
-            lblbbbb = 880
+            intLastStep = 880
             SplitContainer2.Panel1.Refresh()
-            lblbbbb = 885
+            intLastStep = 885
             UltraPanel1.Refresh()
-            lblbbbb = 890
+            intLastStep = 890
 
         Catch ex As Exception
-            lblbbbb = 895
+            intLastStep = 895
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmTransmitNET.frmTransmitNET_Load " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & CStr(Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
-            lblbbbb = 900
+            intLastStep = 900
         End Try
     End Sub
 
@@ -555,561 +555,561 @@ Public Class frmTransmitNET
         Dim myrownewTot As DataRow
         Dim myrownewtobill As DataRow
         Dim Rect As Rectangle
-        Dim lblbbbb As Integer = 905 'for troubleshooting
+        Dim intLastStep As Integer = 905 'for troubleshooting
 
         Try
-            lblbbbb = 910
+            intLastStep = 910
             Select Case strplat
                 Case "D"
-                    lblbbbb = 915
+                    intLastStep = 915
                     ' The imported and detail datasets are cleared so each call fills them fresh.
                     ' Rows(0) below then refers to this call's aggregate row.
                     dsimportbrd.Clear()
-                    lblbbbb = 920
+                    intLastStep = 920
                     dstransmitbrd.Clear()
-                    lblbbbb = 925
+                    intLastStep = 925
                     dsmanualbrd.Clear()
-                    lblbbbb = 930
+                    intLastStep = 930
                     cmdtransmitbrd.Connection = cnnhomebrd
-                    lblbbbb = 935
+                    intLastStep = 935
                     cmdtransmitbrd.CommandType = CommandType.Text
-                    lblbbbb = 940
+                    intLastStep = 940
                     ' ImportMaster above 2 marks imported records and below 2 marks manual ones. A
                     ' row with ImportMaster exactly 2 falls in neither group and appears nowhere
                     ' in this grid.
                     cmdtransmitbrd.CommandText = "SELECT Min(tblmasterboth.Date) AS MinOfDate, Max(tblmasterboth.Date) AS MaxOfDate, Sum(tblmasterboth.Amount) AS SumOfAmount, Count(tblmasterboth.Amount) AS CountOfAmount FROM tblmasterboth WHERE (((tblmasterboth.ACH_Status)=1) AND ((tblmasterboth.ACH_Log)=0) AND ((tblmasterboth.ImportMaster)>2))"
-                    lblbbbb = 945
+                    intLastStep = 945
                     datransmitbrd.SelectCommand = cmdtransmitbrd
-                    lblbbbb = 950
+                    intLastStep = 950
                     datransmitbrd.Fill(dstransmitbrd)
-                    lblbbbb = 955
+                    intLastStep = 955
                     cmdimportbrd.Connection = cnnhomebrd
-                    lblbbbb = 960
+                    intLastStep = 960
                     cmdimportbrd.CommandType = CommandType.Text
-                    lblbbbb = 965
+                    intLastStep = 965
                     ' Same WHERE clause as the aggregate query above. Keep the two in step, or the
                     ' counts and the Datefrom/Dateto beside them describe different record sets.
                     cmdimportbrd.CommandText = "SELECT tblmasterboth.Amount FROM tblmasterboth WHERE (((tblmasterboth.ACH_Status)=1) AND ((tblmasterboth.ACH_Log)=0) AND ((tblmasterboth.ImportMaster)>2))"
-                    lblbbbb = 970
+                    intLastStep = 970
                     daimportbrd.SelectCommand = cmdimportbrd
-                    lblbbbb = 975
+                    intLastStep = 975
                     daimportbrd.Fill(dsimportbrd)
-                    lblbbbb = 980
-                    lblbbbb = 985
+                    intLastStep = 980
+                    intLastStep = 985
                     ' These counters are added to, not set. The imported ones are zeroed in
                     ' frmTransmitNET_Load before this call, and the manual ones are zeroed further
                     ' down in this method.
                     For Each myrow In dsimportbrd.Tables("table").Rows
-                        lblbbbb = 990
+                        intLastStep = 990
                         ' The sign of Amount picks the bucket: positive is a debit, exactly zero
                         ' is a pre-note, negative is a credit. Credit sums keep their minus sign,
                         ' so CRsumimp is zero or below.
                         Select Case myrow("Amount")
                             Case Is > 0
-                                lblbbbb = 995
+                                intLastStep = 995
                                 DRcountimp += 1
-                                lblbbbb = 1000
+                                intLastStep = 1000
                                 DRsumimp += Math.Abs(myrow("Amount"))
-                                lblbbbb = 1005
+                                intLastStep = 1005
                             Case 0
-                                lblbbbb = 1010
+                                intLastStep = 1010
                                 PNcountimp += 1
-                                lblbbbb = 1015
+                                intLastStep = 1015
                             Case Is < 0
-                                lblbbbb = 1020
+                                intLastStep = 1020
                                 CRcountimp += 1
-                                lblbbbb = 1025
+                                intLastStep = 1025
                                 CRsumimp += myrow("Amount")
-                                lblbbbb = 1030
+                                intLastStep = 1030
                         End Select
                     Next
-                    lblbbbb = 1035
+                    intLastStep = 1035
 
                     'create new row for imported
-                    lblbbbb = 1040
+                    intLastStep = 1040
                     myrownewImp = dtachgridinfo.NewRow
-                    lblbbbb = 1045
+                    intLastStep = 1045
                     myrownewImp("fldDesc") = "Imported"
-                    lblbbbb = 1050
+                    intLastStep = 1050
                     myrownewImp("DRcount") = DRcountimp
-                    lblbbbb = 1055
+                    intLastStep = 1055
                     myrownewImp("DRamount") = DRsumimp
-                    lblbbbb = 1060
+                    intLastStep = 1060
                     myrownewImp("CRcount") = CRcountimp
-                    lblbbbb = 1065
+                    intLastStep = 1065
                     myrownewImp("CRamount") = CRsumimp
-                    lblbbbb = 1070
+                    intLastStep = 1070
                     myrownewImp("PNcount") = PNcountimp
-                    lblbbbb = 1075
+                    intLastStep = 1075
                     myrownewImp("TotalCount") = DRcountimp + CRcountimp + PNcountimp
-                    lblbbbb = 1080
+                    intLastStep = 1080
                     myrownewImp("TotalAmount") = DRsumimp + CRsumimp
-                    lblbbbb = 1085
+                    intLastStep = 1085
                     ' With no matching records MinofDate and MaxofDate come back as DBNull, which
                     ' the DateTime column accepts, so the cell shows empty. DataRow column names
                     ' are looked up case-insensitively, so "MinofDate" finds MinOfDate and
                     ' "Datefrom" finds DateFrom.
                     myrownewImp("Datefrom") = dstransmitbrd.Tables("table").Rows(0).Item("MinofDate")
-                    lblbbbb = 1090
+                    intLastStep = 1090
                     myrownewImp("Dateto") = dstransmitbrd.Tables("table").Rows(0).Item("MaxofDate")
-                    lblbbbb = 1095
+                    intLastStep = 1095
                     If intScreenResWidth >= 1280 Then
-                        lblbbbb = 1100
+                        intLastStep = 1100
                         myrownewImp("Filler") = " "
-                        lblbbbb = 1105
+                        intLastStep = 1105
                     End If
-                    lblbbbb = 1110
+                    intLastStep = 1110
                     dtachgridinfo.Rows.Add(myrownewImp)
 
-                    lblbbbb = 1115
+                    intLastStep = 1115
                     cmdmanualall.Connection = cnnhomebrd
-                    lblbbbb = 1120
+                    intLastStep = 1120
                     cmdmanualall.CommandType = CommandType.Text
-                    lblbbbb = 1125
+                    intLastStep = 1125
                     ' Manual counterpart of the imported aggregate: same filter apart from
                     ' ImportMaster below 2. It feeds the dates of the Manual Records row and the
                     ' totals row.
                     cmdmanualall.CommandText = "SELECT Min(tblmasterboth.Date) AS MinOfDate, Max(tblmasterboth.Date) AS MaxOfDate, Sum(tblmasterboth.Amount) AS SumOfAmount, Count(tblmasterboth.Amount) AS CountOfAmount FROM tblmasterboth WHERE (((tblmasterboth.ACH_Status)=1) AND ((tblmasterboth.ACH_Log)=0) AND ((tblmasterboth.ImportMaster)<2))"
-                    lblbbbb = 1130
+                    intLastStep = 1130
                     damanualall.SelectCommand = cmdmanualall
-                    lblbbbb = 1135
+                    intLastStep = 1135
                     damanualall.Fill(dsmanualall)
 
-                    lblbbbb = 1140
+                    intLastStep = 1140
                     cmdmanualbrd.Connection = cnnhomebrd
-                    lblbbbb = 1145
+                    intLastStep = 1145
                     cmdmanualbrd.CommandType = CommandType.Text
-                    lblbbbb = 1150
+                    intLastStep = 1150
                     cmdmanualbrd.CommandText = "SELECT tblmasterboth.Amount FROM tblmasterboth WHERE (((tblmasterboth.ACH_Status)=1) AND ((tblmasterboth.ACH_Log)=0) AND ((tblmasterboth.ImportMaster)<2))"
-                    lblbbbb = 1155
+                    intLastStep = 1155
                     damanualbrd.SelectCommand = cmdmanualbrd
-                    lblbbbb = 1160
+                    intLastStep = 1160
                     damanualbrd.Fill(dsmanualbrd)
 
-                    lblbbbb = 1165
+                    intLastStep = 1165
                     ' The manual counters are reset here, unlike the imported ones, which
                     ' frmTransmitNET_Load resets.
                     DRcountman = 0
-                    lblbbbb = 1170
+                    intLastStep = 1170
                     DRsumman = 0.0
-                    lblbbbb = 1175
+                    intLastStep = 1175
                     CRcountman = 0
-                    lblbbbb = 1180
+                    intLastStep = 1180
                     CRsumman = 0.0
-                    lblbbbb = 1185
+                    intLastStep = 1185
                     PNcountman = 0
-                    lblbbbb = 1190
+                    intLastStep = 1190
 
-                    lblbbbb = 1195
+                    intLastStep = 1195
                     For Each myrow In dsmanualbrd.Tables(0).Rows
-                        lblbbbb = 1200
+                        intLastStep = 1200
                         Select Case myrow("Amount")
                             Case Is > 0
-                                lblbbbb = 1205
+                                intLastStep = 1205
                                 DRcountman += 1
-                                lblbbbb = 1210
+                                intLastStep = 1210
                                 DRsumman += Math.Abs(myrow("Amount"))
-                                lblbbbb = 1215
+                                intLastStep = 1215
                             Case 0
-                                lblbbbb = 1220
+                                intLastStep = 1220
                                 PNcountman += 1
-                                lblbbbb = 1225
+                                intLastStep = 1225
                             Case Is < 0
-                                lblbbbb = 1230
+                                intLastStep = 1230
                                 CRcountman += 1
-                                lblbbbb = 1235
+                                intLastStep = 1235
                                 ' Adds the negative amount as is, so CRsumman holds a negative
                                 ' total. Example: -40 and -10 give -50.
                                 CRsumman += myrow("Amount")
-                                lblbbbb = 1240
+                                intLastStep = 1240
                         End Select
                     Next
-                    lblbbbb = 1245
+                    intLastStep = 1245
                     'create new row for manual records
-                    lblbbbb = 1250
+                    intLastStep = 1250
                     myrownewMan = dtachgridinfo.NewRow
-                    lblbbbb = 1255
+                    intLastStep = 1255
                     myrownewMan("fldDesc") = "Manual Records"
-                    lblbbbb = 1260
+                    intLastStep = 1260
                     myrownewMan("DRcount") = DRcountman
-                    lblbbbb = 1265
+                    intLastStep = 1265
                     myrownewMan("DRamount") = DRsumman
-                    lblbbbb = 1270
+                    intLastStep = 1270
                     myrownewMan("CRcount") = CRcountman
-                    lblbbbb = 1275
+                    intLastStep = 1275
                     myrownewMan("CRamount") = CRsumman
-                    lblbbbb = 1280
+                    intLastStep = 1280
                     myrownewMan("PNcount") = PNcountman
-                    lblbbbb = 1285
+                    intLastStep = 1285
                     myrownewMan("TotalCount") = DRcountman + CRcountman + PNcountman
-                    lblbbbb = 1290
+                    intLastStep = 1290
                     myrownewMan("TotalAmount") = DRsumman + CRsumman
-                    lblbbbb = 1295
+                    intLastStep = 1295
                     myrownewMan("Datefrom") = dsmanualall.Tables("table").Rows(0).Item("MinofDate")
-                    lblbbbb = 1300
+                    intLastStep = 1300
                     myrownewMan("Dateto") = dsmanualall.Tables("table").Rows(0).Item("MaxofDate")
-                    lblbbbb = 1305
+                    intLastStep = 1305
                     If intScreenResWidth >= 1280 Then
-                        lblbbbb = 1310
+                        intLastStep = 1310
                         myrownewMan("Filler") = ""
-                        lblbbbb = 1315
+                        intLastStep = 1315
                     End If
-                    lblbbbb = 1320
+                    intLastStep = 1320
                     dtachgridinfo.Rows.Add(myrownewMan)
 
-                    lblbbbb = 1325
+                    intLastStep = 1325
 
                     'create new row for totals
-                    lblbbbb = 1330
+                    intLastStep = 1330
                     myrownewTot = dtachgridinfo.NewRow
-                    lblbbbb = 1335
+                    intLastStep = 1335
                     myrownewTot("FldDesc") = "Totals"
-                    lblbbbb = 1340
+                    intLastStep = 1340
                     myrownewTot("DRcount") = DRcountimp + DRcountman
-                    lblbbbb = 1345
+                    intLastStep = 1345
                     myrownewTot("DRAmount") = DRsumimp + DRsumman
-                    lblbbbb = 1350
+                    intLastStep = 1350
                     myrownewTot("CRcount") = CRcountimp + CRcountman
-                    lblbbbb = 1355
+                    intLastStep = 1355
                     myrownewTot("CrAmount") = CRsumimp + CRsumman
-                    lblbbbb = 1360
+                    intLastStep = 1360
                     myrownewTot("PNCount") = PNcountimp + PNcountman
-                    lblbbbb = 1365
+                    intLastStep = 1365
                     myrownewTot("TotalCount") = DRcountimp + CRcountimp + PNcountimp + DRcountman + CRcountman + PNcountman
-                    lblbbbb = 1370
+                    intLastStep = 1370
                     ' TotalAmount is a net figure because debit sums are kept positive and credit
                     ' sums negative. Example: imported amounts 100 and -40 plus manual amounts 25
                     ' and 0 give DRAmount 125, CRAmount -40, PNCount 1, TotalCount 4 and
                     ' TotalAmount 85.
                     myrownewTot("TotalAmount") = DRsumman + CRsumman + DRsumimp + CRsumimp
-                    lblbbbb = 1375
+                    intLastStep = 1375
                     ' Bit flags: 1 means manual rows were counted and 2 means imported rows were
                     ' counted. With 0 or 1 the totals dates stay empty. With 2 the imported range
                     ' is copied. With 3 the earlier start and the later end of the two ranges are
                     ' used. Example: imported 1 to 10 of a month and manual 25th of the month
                     ' before to 5th give the 25th to the 10th.
                     intDecisionTreeForDates = 0
-                    lblbbbb = 1380
+                    intLastStep = 1380
                     If DRcountman + CRcountman + PNcountman > 0 Then
-                        lblbbbb = 1385
+                        intLastStep = 1385
                         intDecisionTreeForDates = intDecisionTreeForDates + 1
-                        lblbbbb = 1390
+                        intLastStep = 1390
                     End If
-                    lblbbbb = 1395
+                    intLastStep = 1395
                     If DRcountimp + CRcountimp + PNcountimp > 0 Then
-                        lblbbbb = 1400
+                        intLastStep = 1400
                         intDecisionTreeForDates = intDecisionTreeForDates + 2
-                        lblbbbb = 1405
+                        intLastStep = 1405
                     End If
-                    lblbbbb = 1410
+                    intLastStep = 1410
                     Select Case intDecisionTreeForDates
                         Case 0
-                            lblbbbb = 1415
+                            intLastStep = 1415
                         Case 1
-                            lblbbbb = 1420
+                            intLastStep = 1420
                         Case 2
-                            lblbbbb = 1425
+                            intLastStep = 1425
                             myrownewTot("Datefrom") = dstransmitbrd.Tables("table").Rows(0).Item("MinofDate")
-                            lblbbbb = 1430
+                            intLastStep = 1430
                             myrownewTot("Dateto") = dstransmitbrd.Tables("table").Rows(0).Item("MaxofDate")
-                            lblbbbb = 1435
+                            intLastStep = 1435
                         Case 3
-                            lblbbbb = 1440
+                            intLastStep = 1440
                             ' The earlier start wins. On a tie the manual date is taken, which is
                             ' the same value.
                             If dstransmitbrd.Tables("table").Rows(0).Item("MinofDate") < dsmanualall.Tables("table").Rows(0).Item("MinofDate") Then
-                                lblbbbb = 1445
+                                intLastStep = 1445
                                 myrownewTot("Datefrom") = dstransmitbrd.Tables("table").Rows(0).Item("MinofDate")
-                                lblbbbb = 1450
+                                intLastStep = 1450
                             Else
-                                lblbbbb = 1455
+                                intLastStep = 1455
                                 myrownewTot("Datefrom") = dsmanualall.Tables("table").Rows(0).Item("MinofDate")
-                                lblbbbb = 1460
+                                intLastStep = 1460
                             End If
-                            lblbbbb = 1465
+                            intLastStep = 1465
                             ' The later end wins. On a tie the manual date is taken.
                             If dstransmitbrd.Tables("table").Rows(0).Item("MaxofDate") > dsmanualall.Tables("table").Rows(0).Item("MaxofDate") Then
-                                lblbbbb = 1470
+                                intLastStep = 1470
                                 myrownewTot("Dateto") = dstransmitbrd.Tables("table").Rows(0).Item("MaxofDate")
-                                lblbbbb = 1475
+                                intLastStep = 1475
                             Else
-                                lblbbbb = 1480
+                                intLastStep = 1480
                                 myrownewTot("Dateto") = dsmanualall.Tables("table").Rows(0).Item("MaxofDate")
-                                lblbbbb = 1485
+                                intLastStep = 1485
                             End If
-                            lblbbbb = 1490
+                            intLastStep = 1490
                     End Select
-                    lblbbbb = 1495
+                    intLastStep = 1495
                     dtachgridinfo.Rows.Add(myrownewTot)
 
-                    lblbbbb = 1500
+                    intLastStep = 1500
                     Rect = Screen.PrimaryScreen.Bounds
                     ' Only on a primary screen wider than 1280 pixels is an empty row added under
                     ' the totals. It matches the Filler group that UltraGrid1_InitializeLayout
                     ' adds under the same condition.
                     If Rect.Width > 1280 Then
                         'if wide screen, add a filler col; else if lower resolution screen, not all columns are displayed and date horiz scroll is not needed
-                        lblbbbb = 1505
+                        intLastStep = 1505
                         'create  blank row
-                        lblbbbb = 1510
+                        intLastStep = 1510
                         myrownewtobill = dtachgridinfo.NewRow
-                        lblbbbb = 1515
+                        intLastStep = 1515
                         dtachgridinfo.Rows.Add(myrownewtobill)
-                        lblbbbb = 1520
+                        intLastStep = 1520
                     Else
-                        lblbbbb = 1525
+                        intLastStep = 1525
                     End If
-                    lblbbbb = 1530
+                    intLastStep = 1530
 
                 Case "S"
-                    lblbbbb = 1535
+                    intLastStep = 1535
                     dsimportsql.Clear()
-                    lblbbbb = 1540
+                    intLastStep = 1540
                     dstransmitsql.Clear()
-                    lblbbbb = 1545
+                    intLastStep = 1545
                     dsmanualsql.Clear()
-                    lblbbbb = 1550
+                    intLastStep = 1550
                     cmdtransmitsql.Connection = cnnhome
-                    lblbbbb = 1555
+                    intLastStep = 1555
                     cmdtransmitsql.CommandType = CommandType.Text
-                    lblbbbb = 1560
+                    intLastStep = 1560
                     cmdtransmitsql.CommandText = "SELECT Min(tblmasterboth.Date) AS MinOfDate, Max(tblmasterboth.Date) AS MaxOfDate, Sum(tblmasterboth.Amount) AS SumOfAmount, Count(tblmasterboth.Amount) AS CountOfAmount FROM tblmasterboth WHERE (((tblmasterboth.ACH_Status)=1) AND ((tblmasterboth.ACH_Log)=0) AND ((tblmasterboth.ImportMaster)>2))"
-                    lblbbbb = 1565
+                    intLastStep = 1565
                     datransmitsql.SelectCommand = cmdtransmitsql
-                    lblbbbb = 1570
+                    intLastStep = 1570
                     datransmitsql.Fill(dstransmitsql)
-                    lblbbbb = 1575
+                    intLastStep = 1575
                     cmdimportsql.Connection = cnnhome
-                    lblbbbb = 1580
+                    intLastStep = 1580
                     cmdimportsql.CommandType = CommandType.Text
-                    lblbbbb = 1585
+                    intLastStep = 1585
                     cmdimportsql.CommandText = "SELECT tblmasterboth.Amount FROM tblmasterboth WHERE (((tblmasterboth.ACH_Status)=1) AND ((tblmasterboth.ACH_Log)=0) AND ((tblmasterboth.ImportMaster)>2))"
-                    lblbbbb = 1590
+                    intLastStep = 1590
                     daimportsql.SelectCommand = cmdimportsql
-                    lblbbbb = 1595
+                    intLastStep = 1595
                     daimportsql.Fill(dsimportsql)
-                    lblbbbb = 1600
-                    lblbbbb = 1605
+                    intLastStep = 1600
+                    intLastStep = 1605
                     ' Same sign rules as the OleDb branch: positive is a debit, zero is a
                     ' pre-note, negative is a credit kept negative.
                     For Each myrow In dsimportsql.Tables("table").Rows
-                        lblbbbb = 1610
+                        intLastStep = 1610
                         Select Case myrow("Amount")
                             Case Is > 0
-                                lblbbbb = 1615
+                                intLastStep = 1615
                                 DRcountimp += 1
-                                lblbbbb = 1620
+                                intLastStep = 1620
                                 DRsumimp += Math.Abs(myrow("Amount"))
-                                lblbbbb = 1625
+                                intLastStep = 1625
                             Case 0
-                                lblbbbb = 1630
+                                intLastStep = 1630
                                 PNcountimp += 1
-                                lblbbbb = 1635
+                                intLastStep = 1635
                             Case Is < 0
-                                lblbbbb = 1640
+                                intLastStep = 1640
                                 CRcountimp += 1
-                                lblbbbb = 1645
+                                intLastStep = 1645
                                 CRsumimp += myrow("Amount")
-                                lblbbbb = 1650
+                                intLastStep = 1650
                         End Select
                     Next
-                    lblbbbb = 1655
-                    lblbbbb = 1660
+                    intLastStep = 1655
+                    intLastStep = 1660
                     myrownewImp = dtachgridinfo.NewRow
-                    lblbbbb = 1665
+                    intLastStep = 1665
                     myrownewImp("fldDesc") = "Imported"
-                    lblbbbb = 1670
+                    intLastStep = 1670
                     myrownewImp("DRcount") = DRcountimp
-                    lblbbbb = 1675
+                    intLastStep = 1675
                     myrownewImp("DRamount") = DRsumimp
-                    lblbbbb = 1680
+                    intLastStep = 1680
                     myrownewImp("CRcount") = CRcountimp
-                    lblbbbb = 1685
+                    intLastStep = 1685
                     myrownewImp("CRamount") = CRsumimp
-                    lblbbbb = 1690
+                    intLastStep = 1690
                     myrownewImp("PNcount") = PNcountimp
-                    lblbbbb = 1695
+                    intLastStep = 1695
                     myrownewImp("TotalCount") = DRcountimp + CRcountimp + PNcountimp
-                    lblbbbb = 1700
+                    intLastStep = 1700
                     myrownewImp("TotalAmount") = DRsumimp + CRsumimp
-                    lblbbbb = 1705
+                    intLastStep = 1705
                     myrownewImp("Datefrom") = dstransmitsql.Tables("table").Rows(0).Item("MinofDate")
-                    lblbbbb = 1710
+                    intLastStep = 1710
                     myrownewImp("Dateto") = dstransmitsql.Tables("table").Rows(0).Item("MaxofDate")
-                    lblbbbb = 1715
+                    intLastStep = 1715
                     dtachgridinfo.Rows.Add(myrownewImp)
 
-                    lblbbbb = 1720
+                    intLastStep = 1720
                     cmdmanualallsql.Connection = cnnhome
-                    lblbbbb = 1725
+                    intLastStep = 1725
                     cmdmanualallsql.CommandType = CommandType.Text
-                    lblbbbb = 1730
+                    intLastStep = 1730
                     cmdmanualallsql.CommandText = "SELECT Min(tblmasterboth.Date) AS MinOfDate, Max(tblmasterboth.Date) AS MaxOfDate, Sum(tblmasterboth.Amount) AS SumOfAmount, Count(tblmasterboth.Amount) AS CountOfAmount FROM tblmasterboth WHERE (((tblmasterboth.ACH_Status)=1) AND ((tblmasterboth.ACH_Log)=0) AND ((tblmasterboth.ImportMaster)<2))"
-                    lblbbbb = 1735
+                    intLastStep = 1735
                     damanualallsql.SelectCommand = cmdmanualallsql
-                    lblbbbb = 1740
+                    intLastStep = 1740
                     damanualallsql.Fill(dsmanualallsql)
 
-                    lblbbbb = 1745
+                    intLastStep = 1745
                     cmdmanualsql.Connection = cnnhome
-                    lblbbbb = 1750
+                    intLastStep = 1750
                     cmdmanualsql.CommandType = CommandType.Text
-                    lblbbbb = 1755
+                    intLastStep = 1755
                     cmdmanualsql.CommandText = "SELECT tblmasterboth.Amount FROM tblmasterboth WHERE (((tblmasterboth.ACH_Status)=1) AND ((tblmasterboth.ACH_Log)=0) AND ((tblmasterboth.ImportMaster)<2))"
-                    lblbbbb = 1760
+                    intLastStep = 1760
                     damanualsql.SelectCommand = cmdmanualsql
-                    lblbbbb = 1765
+                    intLastStep = 1765
                     damanualsql.Fill(dsmanualsql)
-                    lblbbbb = 1770
+                    intLastStep = 1770
                     DRcountman = 0
-                    lblbbbb = 1775
+                    intLastStep = 1775
                     DRsumman = 0.0
-                    lblbbbb = 1780
+                    intLastStep = 1780
                     CRcountman = 0
-                    lblbbbb = 1785
+                    intLastStep = 1785
                     CRsumman = 0.0
-                    lblbbbb = 1790
+                    intLastStep = 1790
                     PNcountman = 0
-                    lblbbbb = 1795
+                    intLastStep = 1795
 
-                    lblbbbb = 1800
+                    intLastStep = 1800
                     For Each myrow In dsmanualsql.Tables(0).Rows
-                        lblbbbb = 1805
+                        intLastStep = 1805
                         Select Case myrow("Amount")
                             Case Is > 0
-                                lblbbbb = 1810
+                                intLastStep = 1810
                                 DRcountman += 1
-                                lblbbbb = 1815
+                                intLastStep = 1815
                                 DRsumman += Math.Abs(myrow("Amount"))
-                                lblbbbb = 1820
+                                intLastStep = 1820
                             Case 0
-                                lblbbbb = 1825
+                                intLastStep = 1825
                                 PNcountman += 1
-                                lblbbbb = 1830
+                                intLastStep = 1830
                             Case Is < 0
-                                lblbbbb = 1835
+                                intLastStep = 1835
                                 CRcountman += 1
-                                lblbbbb = 1840
+                                intLastStep = 1840
                                 CRsumman += myrow("Amount")
-                                lblbbbb = 1845
+                                intLastStep = 1845
                         End Select
                     Next
-                    lblbbbb = 1850
+                    intLastStep = 1850
                     'create new row for manual records
-                    lblbbbb = 1855
+                    intLastStep = 1855
                     myrownewMan = dtachgridinfo.NewRow
-                    lblbbbb = 1860
+                    intLastStep = 1860
                     myrownewMan("fldDesc") = "Manual Records"
-                    lblbbbb = 1865
+                    intLastStep = 1865
                     myrownewMan("DRcount") = DRcountman
-                    lblbbbb = 1870
+                    intLastStep = 1870
                     myrownewMan("DRamount") = DRsumman
-                    lblbbbb = 1875
+                    intLastStep = 1875
                     myrownewMan("CRcount") = CRcountman
-                    lblbbbb = 1880
+                    intLastStep = 1880
                     myrownewMan("CRamount") = CRsumman
-                    lblbbbb = 1885
+                    intLastStep = 1885
                     myrownewMan("PNcount") = PNcountman
-                    lblbbbb = 1890
+                    intLastStep = 1890
                     myrownewMan("TotalCount") = DRcountman + CRcountman + PNcountman
-                    lblbbbb = 1895
+                    intLastStep = 1895
                     myrownewMan("TotalAmount") = DRsumman + CRsumman
-                    lblbbbb = 1900
+                    intLastStep = 1900
                     myrownewMan("Datefrom") = dsmanualallsql.Tables("table").Rows(0).Item("MinofDate")
-                    lblbbbb = 1905
+                    intLastStep = 1905
                     myrownewMan("Dateto") = dsmanualallsql.Tables("table").Rows(0).Item("MaxofDate")
-                    lblbbbb = 1910
+                    intLastStep = 1910
                     dtachgridinfo.Rows.Add(myrownewMan)
 
-                    lblbbbb = 1915
+                    intLastStep = 1915
 
                     'create new row for totals
-                    lblbbbb = 1920
+                    intLastStep = 1920
                     myrownewTot = dtachgridinfo.NewRow
-                    lblbbbb = 1925
+                    intLastStep = 1925
                     myrownewTot("FldDesc") = "Totals"
-                    lblbbbb = 1930
+                    intLastStep = 1930
                     myrownewTot("DRcount") = DRcountimp + DRcountman
-                    lblbbbb = 1935
+                    intLastStep = 1935
                     myrownewTot("DRAmount") = DRsumimp + DRsumman
-                    lblbbbb = 1940
+                    intLastStep = 1940
                     myrownewTot("CRcount") = CRcountimp + CRcountman
-                    lblbbbb = 1945
+                    intLastStep = 1945
                     myrownewTot("CrAmount") = CRsumimp + CRsumman
-                    lblbbbb = 1950
+                    intLastStep = 1950
                     myrownewTot("PNCount") = PNcountimp + PNcountman
-                    lblbbbb = 1955
+                    intLastStep = 1955
                     myrownewTot("TotalCount") = DRcountimp + CRcountimp + PNcountimp + DRcountman + CRcountman + PNcountman
-                    lblbbbb = 1960
+                    intLastStep = 1960
                     myrownewTot("TotalAmount") = DRsumman + CRsumman + DRsumimp + CRsumimp
-                    lblbbbb = 1965
+                    intLastStep = 1965
                     intDecisionTreeForDates = 0
-                    lblbbbb = 1970
+                    intLastStep = 1970
                     If DRcountman + CRcountman + PNcountman > 0 Then
-                        lblbbbb = 1975
+                        intLastStep = 1975
                         intDecisionTreeForDates = intDecisionTreeForDates + 1
-                        lblbbbb = 1980
+                        intLastStep = 1980
                     End If
-                    lblbbbb = 1985
+                    intLastStep = 1985
                     If DRcountimp + CRcountimp + PNcountimp > 0 Then
-                        lblbbbb = 1990
+                        intLastStep = 1990
                         intDecisionTreeForDates = intDecisionTreeForDates + 2
-                        lblbbbb = 1995
+                        intLastStep = 1995
                     End If
-                    lblbbbb = 2000
+                    intLastStep = 2000
                     ' Same bit flags as the OleDb branch: 1 for manual rows, 2 for imported rows.
                     Select Case intDecisionTreeForDates
                         Case 0
-                            lblbbbb = 2005
+                            intLastStep = 2005
                         Case 1
-                            lblbbbb = 2010
+                            intLastStep = 2010
                         Case 2
-                            lblbbbb = 2015
+                            intLastStep = 2015
                             myrownewTot("Datefrom") = dstransmitsql.Tables("table").Rows(0).Item("MinofDate")
-                            lblbbbb = 2020
+                            intLastStep = 2020
                             myrownewTot("Dateto") = dstransmitsql.Tables("table").Rows(0).Item("MaxofDate")
-                            lblbbbb = 2025
+                            intLastStep = 2025
                         Case 3
-                            lblbbbb = 2030
+                            intLastStep = 2030
                             If dstransmitsql.Tables("table").Rows(0).Item("MinofDate") < dsmanualallsql.Tables("table").Rows(0).Item("MinofDate") Then
-                                lblbbbb = 2035
+                                intLastStep = 2035
                                 myrownewTot("Datefrom") = dstransmitsql.Tables("table").Rows(0).Item("MinofDate")
-                                lblbbbb = 2040
+                                intLastStep = 2040
                             Else
-                                lblbbbb = 2045
+                                intLastStep = 2045
                                 myrownewTot("Datefrom") = dsmanualallsql.Tables("table").Rows(0).Item("MinofDate")
-                                lblbbbb = 2050
+                                intLastStep = 2050
                             End If
-                            lblbbbb = 2055
+                            intLastStep = 2055
                             If dstransmitsql.Tables("table").Rows(0).Item("MaxofDate") > dsmanualallsql.Tables("table").Rows(0).Item("MaxofDate") Then
-                                lblbbbb = 2060
+                                intLastStep = 2060
                                 myrownewTot("Dateto") = dstransmitsql.Tables("table").Rows(0).Item("MaxofDate")
-                                lblbbbb = 2065
+                                intLastStep = 2065
                             Else
-                                lblbbbb = 2070
+                                intLastStep = 2070
                                 myrownewTot("Dateto") = dsmanualallsql.Tables("table").Rows(0).Item("MaxofDate")
-                                lblbbbb = 2075
+                                intLastStep = 2075
                             End If
-                            lblbbbb = 2080
+                            intLastStep = 2080
                     End Select
-                    lblbbbb = 2085
+                    intLastStep = 2085
                     dtachgridinfo.Rows.Add(myrownewTot)
 
-                    lblbbbb = 2090
+                    intLastStep = 2090
             End Select
-            lblbbbb = 2095
+            intLastStep = 2095
             SplitContainer2.Panel1.BackColor = Color.White
-            lblbbbb = 2100
+            intLastStep = 2100
             UltraPanel1.Appearance.BackColor = Color.White
-            lblbbbb = 2105
+            intLastStep = 2105
             SplitContainer2.Panel1.Refresh()
-            lblbbbb = 2110
+            intLastStep = 2110
             UltraPanel1.Refresh()
-            lblbbbb = 2115
+            intLastStep = 2115
         Catch ex As Exception
-            lblbbbb = 2120
+            intLastStep = 2120
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmTransmitNET.PopulateGrid " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & CStr(Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
-            lblbbbb = 2125
+            intLastStep = 2125
         End Try
     End Sub
 
@@ -1136,138 +1136,138 @@ Public Class frmTransmitNET
         Dim itemRefresh As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem
         Dim itemViewLastFile As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem
         Dim itemDeleteImport As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem
-        Dim lblbbbb As Integer = 2130
+        Dim intLastStep As Integer = 2130
         Try
-            lblbbbb = 2135
+            intLastStep = 2135
             ' Same refresh of strissuefilepath as in frmTransmitNET_Load, so calling this method
             ' alone also picks up a changed path.
             If rsttblPersistent.State = ADODB.ObjectStateEnum.adStateOpen Then
-                lblbbbb = 2140
+                intLastStep = 2140
                 If rsttblPersistent.Fields("PosPayDefIssueFileName").Value Is DBNull.Value Then
-                    lblbbbb = 2145
+                    intLastStep = 2145
                 Else
-                    lblbbbb = 2150
+                    intLastStep = 2150
                     strissuefilepath = rsttblPersistent.Fields("PosPayDefIssueFileName").Value
-                    lblbbbb = 2155
+                    intLastStep = 2155
                 End If
-                lblbbbb = 2160
+                intLastStep = 2160
             End If
             'fill explorerbar of toolbars
-            lblbbbb = 2165
+            intLastStep = 2165
             ' Cleared first because every reload calls this method. Without it the groups would be
             ' duplicated.
             TransmitExplorerBar.Groups.Clear()
 
-            lblbbbb = 2170
+            intLastStep = 2170
             grpRecords = New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarGroup
-            lblbbbb = 2175
+            intLastStep = 2175
             itemReviewRecs = New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem
-            lblbbbb = 2180
+            intLastStep = 2180
             grpModify = New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarGroup
-            lblbbbb = 2185
+            intLastStep = 2185
             itemFileLocation = New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem
-            lblbbbb = 2190
+            intLastStep = 2190
             grpAdvanced = New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarGroup
-            lblbbbb = 2195
+            intLastStep = 2195
             itemAdvanced = New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem
-            lblbbbb = 2200
+            intLastStep = 2200
             grpSettings = New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarGroup
-            lblbbbb = 2205
+            intLastStep = 2205
             itemSettings = New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem
-            lblbbbb = 2210
+            intLastStep = 2210
             grpHelp = New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarGroup
-            lblbbbb = 2215
+            intLastStep = 2215
             itemHelp = New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem
-            lblbbbb = 2220
+            intLastStep = 2220
             grpArchives = New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarGroup
-            lblbbbb = 2225
+            intLastStep = 2225
             itemViewArchive = New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem
-            lblbbbb = 2230
+            intLastStep = 2230
             grpTools = New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarGroup
-            lblbbbb = 2235
+            intLastStep = 2235
             itemRefresh = New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem
-            lblbbbb = 2240
+            intLastStep = 2240
             itemViewLastFile = New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem
-            lblbbbb = 2245
+            intLastStep = 2245
             itemDeleteImport = New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem
 
-            lblbbbb = 2250
+            intLastStep = 2250
             grpRecords.Key = "RECORDS"
-            lblbbbb = 2255
+            intLastStep = 2255
             grpRecords.Text = "Review Records"
-            lblbbbb = 2260
+            intLastStep = 2260
             itemReviewRecs.Key = "REVIEWRECS"
-            lblbbbb = 2265
+            intLastStep = 2265
             itemReviewRecs.Text = "Review untransmitted records, add manual records, and/or delete"
-            lblbbbb = 2270
+            intLastStep = 2270
             ' The item texts are long, so they wrap to up to 3 or 4 lines instead of being cut
             ' off.
             itemReviewRecs.Settings.MaxLines = 3
-            lblbbbb = 2275
+            intLastStep = 2275
             grpRecords.Items.Add(itemReviewRecs)
-            lblbbbb = 2280
+            intLastStep = 2280
             TransmitExplorerBar.Groups.Add(grpRecords)
 
-            lblbbbb = 2285
+            intLastStep = 2285
             grpModify.Key = "MODIFY"
-            lblbbbb = 2290
+            intLastStep = 2290
             grpModify.Text = "Change File Name/Location"
-            lblbbbb = 2295
+            intLastStep = 2295
             itemFileLocation.Key = "ITEMFILELOCATION"
-            lblbbbb = 2300
+            intLastStep = 2300
             If bolTransmittingwithACHorPosPay Then
-                lblbbbb = 2305
+                intLastStep = 2305
                 itemFileLocation.Text = "Change ACH file name/location"
-                lblbbbb = 2310
+                intLastStep = 2310
             Else
-                lblbbbb = 2315
+                intLastStep = 2315
                 itemFileLocation.Text = "Change transmission file name/location"
-                lblbbbb = 2320
+                intLastStep = 2320
             End If
-            lblbbbb = 2325
+            intLastStep = 2325
             itemFileLocation.Settings.MaxLines = 4
-            lblbbbb = 2330
+            intLastStep = 2330
             grpModify.Items.Add(itemFileLocation)
-            lblbbbb = 2335
+            intLastStep = 2335
             TransmitExplorerBar.Groups.Add(grpModify)
 
-            lblbbbb = 2340
+            intLastStep = 2340
             grpArchives.Key = "GRPARC"
-            lblbbbb = 2345
+            intLastStep = 2345
             grpArchives.Text = "Archives"
-            lblbbbb = 2350
+            intLastStep = 2350
             itemViewArchive.Key = "VIEWARCHIVE"
-            lblbbbb = 2355
+            intLastStep = 2355
             If bolTransmittingwithACHorPosPay Then
-                lblbbbb = 2360
+                intLastStep = 2360
                 itemViewArchive.Text = "View archived ACH files"
-                lblbbbb = 2365
+                intLastStep = 2365
             Else
-                lblbbbb = 2370
+                intLastStep = 2370
                 itemViewArchive.Text = "View archived transmission files"
-                lblbbbb = 2375
+                intLastStep = 2375
             End If
-            lblbbbb = 2380
+            intLastStep = 2380
             grpArchives.Items.Add(itemViewArchive)
-            lblbbbb = 2385
+            intLastStep = 2385
             itemViewLastFile.Text = "View last file"
-            lblbbbb = 2390
+            intLastStep = 2390
             itemViewLastFile.Key = "VIEWLASTFILE"
-            lblbbbb = 2395
+            intLastStep = 2395
             grpArchives.Items.Add(itemViewLastFile)
-            lblbbbb = 2400
+            intLastStep = 2400
             TransmitExplorerBar.Groups.Add(grpArchives)
-            lblbbbb = 2405
+            intLastStep = 2405
             ' No item has an image, so no space is kept for one.
             TransmitExplorerBar.ItemSettings.UseDefaultImage = Infragistics.Win.DefaultableBoolean.False
-            lblbbbb = 2410
+            intLastStep = 2410
             TransmitExplorerBar.ItemSettings.ReserveImageSpace = Infragistics.Win.DefaultableBoolean.False
-            lblbbbb = 2415
+            intLastStep = 2415
 
         Catch ex As Exception
-            lblbbbb = 2420
+            intLastStep = 2420
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmTransmitNET.FillTransmitExplorerBar " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & CStr(Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
-            lblbbbb = 2425
+            intLastStep = 2425
         End Try
     End Sub
 
@@ -1279,325 +1279,325 @@ Public Class frmTransmitNET
         Dim introwcnt As Integer
         Dim Rect As Rectangle
         Dim intwidth As Long
-        Dim lblbbbb As Integer = 2430
+        Dim intLastStep As Integer = 2430
         Try
-            lblbbbb = 2435
-            lblbbbb = 2440
-            lblbbbb = 2445
-            lblbbbb = 2450
+            intLastStep = 2435
+            intLastStep = 2440
+            intLastStep = 2445
+            intLastStep = 2450
 
             'get screen size
             Rect = Screen.PrimaryScreen.Bounds
             intwidth = Rect.Width
-            lblbbbb = 2455
+            intLastStep = 2455
             Dim intscreenwidth As Long = SplitContainer1.Panel2.Width
-            lblbbbb = 2460
+            intLastStep = 2460
             Dim intscreenheight As Long = SplitContainer1.Panel2.Height
-            lblbbbb = 2465
+            intLastStep = 2465
             ' Grouping, editing, column moving and sizing are all turned off below, so the summary
             ' can be read but not changed.
             Me.UltraGrid1.DisplayLayout.Override.AllowGroupBy = Infragistics.Win.DefaultableBoolean.False
-            lblbbbb = 2470
+            intLastStep = 2470
             Me.UltraGrid1.DisplayLayout.Override.ActiveRowAppearance.Reset()
-            lblbbbb = 2475
+            intLastStep = 2475
             UltraGrid1.DisplayLayout.Override.AllowUpdate = Infragistics.Win.DefaultableBoolean.False
-            lblbbbb = 2480
+            intLastStep = 2480
             Me.UltraGrid1.DisplayLayout.GroupByBox.Hidden = True
-            lblbbbb = 2485
+            intLastStep = 2485
             Me.UltraGrid1.DisplayLayout.Bands(0).Groups.Clear()
-            lblbbbb = 2490
+            intLastStep = 2490
             Me.UltraGrid1.DisplayLayout.Bands(0).Groups.Add(" ")
-            lblbbbb = 2495
+            intLastStep = 2495
             Me.UltraGrid1.DisplayLayout.Bands(0).Groups(" ").Width = 101
-            lblbbbb = 2500
+            intLastStep = 2500
             Me.UltraGrid1.DisplayLayout.Bands(0).Groups.Add("Debits (Cash In)")
-            lblbbbb = 2505
+            intLastStep = 2505
             Me.UltraGrid1.DisplayLayout.Bands(0).Groups("Debits (Cash In)").Width = 25
-            lblbbbb = 2510
+            intLastStep = 2510
             Me.UltraGrid1.DisplayLayout.Bands(0).Groups.Add("Credits (Cash out)")
-            lblbbbb = 2515
+            intLastStep = 2515
             Me.UltraGrid1.DisplayLayout.Bands(0).Groups.Add("Pre-Notes")
-            lblbbbb = 2520
+            intLastStep = 2520
             Me.UltraGrid1.DisplayLayout.Bands(0).Groups.Add("Total")
-            lblbbbb = 2525
+            intLastStep = 2525
             Me.UltraGrid1.DisplayLayout.Bands(0).Groups.Add("Dates")
-            lblbbbb = 2530
+            intLastStep = 2530
             Rect = Screen.PrimaryScreen.Bounds
             ' The Filler group depends on the primary screen width. The column widths further down
             ' depend on intScreenResWidth instead.
             If Rect.Width > 1280 Then
                 'if wide screen, add a filler col; else if lower resolution screen, not all columns are displayed and date horiz scroll is not needed
-                lblbbbb = 2535
+                intLastStep = 2535
                 Me.UltraGrid1.DisplayLayout.Bands(0).Groups.Add("Filler")
-                lblbbbb = 2540
+                intLastStep = 2540
                 Me.UltraGrid1.DisplayLayout.Bands(0).Groups("Filler").Header.Caption = " "
-                lblbbbb = 2545
+                intLastStep = 2545
             End If
-            lblbbbb = 2550
+            intLastStep = 2550
             Me.UltraGrid1.DisplayLayout.Bands(0).Groups("Debits (Cash In)").Header.Appearance.TextHAlign = Infragistics.Win.HAlign.Center
-            lblbbbb = 2555
+            intLastStep = 2555
             Me.UltraGrid1.DisplayLayout.Bands(0).Groups("Credits (Cash out)").Header.Appearance.TextHAlign = Infragistics.Win.HAlign.Center
-            lblbbbb = 2560
+            intLastStep = 2560
             Me.UltraGrid1.DisplayLayout.Bands(0).Groups("Pre-Notes").Header.Appearance.TextHAlign = Infragistics.Win.HAlign.Center
-            lblbbbb = 2565
+            intLastStep = 2565
             Me.UltraGrid1.DisplayLayout.Bands(0).Groups("Total").Header.Appearance.TextHAlign = Infragistics.Win.HAlign.Center
-            lblbbbb = 2570
+            intLastStep = 2570
             Me.UltraGrid1.DisplayLayout.Bands(0).Groups("Dates").Header.Appearance.TextHAlign = Infragistics.Win.HAlign.Center
-            lblbbbb = 2575
+            intLastStep = 2575
             ' Group keys must match the Groups.Add keys above exactly, including the single-space
             ' key of the description group.
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("fldDesc").Group = UltraGrid1.DisplayLayout.Bands(0).Groups(" ")
-            lblbbbb = 2580
+            intLastStep = 2580
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("flddesc").Width = 100
-            lblbbbb = 2585
+            intLastStep = 2585
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("DRcount").Group = UltraGrid1.DisplayLayout.Bands(0).Groups("Debits (Cash In)")
-            lblbbbb = 2590
+            intLastStep = 2590
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("DRcount").Width = 50
-            lblbbbb = 2595
+            intLastStep = 2595
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("DRamount").Group = UltraGrid1.DisplayLayout.Bands(0).Groups("Debits (Cash In)")
-            lblbbbb = 2600
+            intLastStep = 2600
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("DRamount").Width = 100
-            lblbbbb = 2605
+            intLastStep = 2605
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("CRcount").Group = UltraGrid1.DisplayLayout.Bands(0).Groups("Credits (Cash out)")
-            lblbbbb = 2610
+            intLastStep = 2610
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("CRcount").Width = 50
-            lblbbbb = 2615
+            intLastStep = 2615
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("CRamount").Group = UltraGrid1.DisplayLayout.Bands(0).Groups("Credits (Cash out)")
-            lblbbbb = 2620
+            intLastStep = 2620
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("CRamount").Width = 100
-            lblbbbb = 2625
+            intLastStep = 2625
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("PNcount").Group = UltraGrid1.DisplayLayout.Bands(0).Groups("Pre-Notes")
-            lblbbbb = 2630
+            intLastStep = 2630
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("PNcount").Width = 50
-            lblbbbb = 2635
+            intLastStep = 2635
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("TotalCount").Group = UltraGrid1.DisplayLayout.Bands(0).Groups("Total")
-            lblbbbb = 2640
+            intLastStep = 2640
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("TotalCount").Width = 50
-            lblbbbb = 2645
+            intLastStep = 2645
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("TotalAmount").Group = UltraGrid1.DisplayLayout.Bands(0).Groups("Total")
-            lblbbbb = 2650
+            intLastStep = 2650
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("TotalAmount").Width = 100
-            lblbbbb = 2655
+            intLastStep = 2655
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Datefrom").Group = UltraGrid1.DisplayLayout.Bands(0).Groups("Dates")
-            lblbbbb = 2660
+            intLastStep = 2660
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Datefrom").Width = 75
-            lblbbbb = 2665
+            intLastStep = 2665
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Dateto").Group = UltraGrid1.DisplayLayout.Bands(0).Groups("Dates")
-            lblbbbb = 2670
+            intLastStep = 2670
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Dateto").Width = 75
-            lblbbbb = 2675
+            intLastStep = 2675
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("fldDesc").Header.Caption = " "
-            lblbbbb = 2680
+            intLastStep = 2680
             ' Each count sits under its group header, so a plain "#" caption and a "$" caption on
             ' the amount are enough.
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("DRcount").Header.Caption = "#"
-            lblbbbb = 2685
+            intLastStep = 2685
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("DRcount").Header.Appearance.TextHAlign = Infragistics.Win.HAlign.Right
-            lblbbbb = 2690
+            intLastStep = 2690
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("DRcount").CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right
-            lblbbbb = 2695
+            intLastStep = 2695
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Dramount").Header.Caption = "$"
-            lblbbbb = 2700
+            intLastStep = 2700
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Dramount").Header.Appearance.TextHAlign = Infragistics.Win.HAlign.Right
-            lblbbbb = 2705
+            intLastStep = 2705
             ' The "c" format shows the amount in the current culture's currency. Credit amounts
             ' are negative, so they display as negative currency.
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Dramount").Format = "c"
-            lblbbbb = 2710
+            intLastStep = 2710
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Dramount").CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right
-            lblbbbb = 2715
+            intLastStep = 2715
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("CRcount").Header.Caption = "#"
-            lblbbbb = 2720
+            intLastStep = 2720
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("CRCount").Header.Appearance.TextHAlign = Infragistics.Win.HAlign.Right
-            lblbbbb = 2725
+            intLastStep = 2725
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("CRcount").CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right
-            lblbbbb = 2730
+            intLastStep = 2730
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("CRamount").Header.Caption = "$"
-            lblbbbb = 2735
+            intLastStep = 2735
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("CRamount").Header.Appearance.TextHAlign = Infragistics.Win.HAlign.Right
-            lblbbbb = 2740
+            intLastStep = 2740
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("CRamount").Format = "c"
-            lblbbbb = 2745
+            intLastStep = 2745
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("CRamount").CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right
-            lblbbbb = 2750
+            intLastStep = 2750
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("PNcount").Header.Caption = "#"
-            lblbbbb = 2755
+            intLastStep = 2755
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("PNcount").Header.Appearance.TextHAlign = Infragistics.Win.HAlign.Right
-            lblbbbb = 2760
+            intLastStep = 2760
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("PNcount").CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right
-            lblbbbb = 2765
+            intLastStep = 2765
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("TotalCount").Header.Caption = "#"
-            lblbbbb = 2770
+            intLastStep = 2770
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("TotalCount").Header.Appearance.TextHAlign = Infragistics.Win.HAlign.Right
-            lblbbbb = 2775
+            intLastStep = 2775
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("TotalCount").CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right
-            lblbbbb = 2780
+            intLastStep = 2780
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("TotalAmount").Header.Caption = "$"
-            lblbbbb = 2785
+            intLastStep = 2785
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("TotalAmount").Header.Appearance.TextHAlign = Infragistics.Win.HAlign.Right
-            lblbbbb = 2790
+            intLastStep = 2790
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("TotalAmount").Format = "c"
-            lblbbbb = 2795
+            intLastStep = 2795
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("TotalAmount").CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right
-            lblbbbb = 2800
+            intLastStep = 2800
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Datefrom").Header.Caption = "From"
-            lblbbbb = 2805
+            intLastStep = 2805
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Datefrom").Header.Appearance.TextHAlign = Infragistics.Win.HAlign.Right
-            lblbbbb = 2810
+            intLastStep = 2810
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Datefrom").CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right
-            lblbbbb = 2815
+            intLastStep = 2815
             ' Both date columns use month/day/year. The "/" is the current culture's date
             ' separator.
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Datefrom").Format = "MM/dd/yyyy"
-            lblbbbb = 2820
+            intLastStep = 2820
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Dateto").Header.Caption = "To"
-            lblbbbb = 2825
+            intLastStep = 2825
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Dateto").Header.Appearance.TextHAlign = Infragistics.Win.HAlign.Right
-            lblbbbb = 2830
+            intLastStep = 2830
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Dateto").CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right
-            lblbbbb = 2835
+            intLastStep = 2835
             Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Dateto").Format = "MM/dd/yyyy"
-            lblbbbb = 2840
+            intLastStep = 2840
             Me.UltraGrid1.DisplayLayout.Override.AllowColMoving = AllowColMoving.NotAllowed
-            lblbbbb = 2845
+            intLastStep = 2845
             Me.UltraGrid1.DisplayLayout.Override.AllowColSizing = AllowColSizing.None
-            lblbbbb = 2850
+            intLastStep = 2850
             Me.UltraGrid1.DisplayLayout.Override.AllowGroupSwapping = AllowGroupSwapping.NotAllowed
-            lblbbbb = 2855
+            intLastStep = 2855
             Me.UltraGrid1.DisplayLayout.Override.AllowGroupMoving = AllowGroupMoving.NotAllowed
-            lblbbbb = 2860
+            intLastStep = 2860
             Rect = Screen.PrimaryScreen.Bounds
             If Rect.Width > 1280 Then
                 'create filler for 1280 or higher screen resolutions
-                lblbbbb = 2865
+                intLastStep = 2865
                 ' The Filler column is attached to the Filler group only here, under the same
                 ' width test that created the group.
                 Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Filler").Header.Caption = " "
-                lblbbbb = 2870
+                intLastStep = 2870
                 Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Filler").Group = UltraGrid1.DisplayLayout.Bands(0).Groups("Filler")
-                lblbbbb = 2875
+                intLastStep = 2875
                 UltraGrid1.Width = SplitContainer2.Panel1.Width
-                lblbbbb = 2880
+                intLastStep = 2880
 
             End If
-            lblbbbb = 2885
+            intLastStep = 2885
             ' Up to 1280 the widths are fractions of SplitContainer1.Panel2's width: four columns
             ' at 0.133, four at 0.066 and two at 0.1, which is 0.996 in all. Example: an 800-pixel
             ' panel gives about 106, 53 and 80 pixels.
             Select Case intScreenResWidth
                 Case Is <= 1280
-                    lblbbbb = 2890
+                    intLastStep = 2890
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("flddesc").Width = intscreenwidth * 0.133
-                    lblbbbb = 2895
+                    intLastStep = 2895
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("DRAmount").Width = intscreenwidth * 0.133
-                    lblbbbb = 2900
+                    intLastStep = 2900
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("CRAmount").Width = intscreenwidth * 0.133
-                    lblbbbb = 2905
+                    intLastStep = 2905
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("TotalAmount").Width = intscreenwidth * 0.133
-                    lblbbbb = 2910
+                    intLastStep = 2910
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("DRCount").Width = intscreenwidth * 0.066
-                    lblbbbb = 2915
+                    intLastStep = 2915
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("CRCount").Width = intscreenwidth * 0.066
-                    lblbbbb = 2920
+                    intLastStep = 2920
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("PNCount").Width = intscreenwidth * 0.066
-                    lblbbbb = 2925
+                    intLastStep = 2925
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("TotalCount").Width = intscreenwidth * 0.066
-                    lblbbbb = 2930
+                    intLastStep = 2930
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("DateFrom").Width = intscreenwidth * 0.1
-                    lblbbbb = 2935
+                    intLastStep = 2935
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("DateTo").Width = intscreenwidth * 0.1
-                    lblbbbb = 2940
+                    intLastStep = 2940
                     ' The Filler column exists whatever the width, because frmTransmitNET_Load
                     ' always adds it to dtachgridinfo. In this branch it is only hidden.
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Filler").Hidden = True
-                    lblbbbb = 2945
+                    intLastStep = 2945
                     ' Row height is a fifth of the bottom panel's height here and a sixth in the
                     ' wider case. Example: a 163-pixel panel gives 33 or 27 pixels once rounded.
                     UltraGrid1.DisplayLayout.Override.DefaultRowHeight = intscreenheight / 5
-                    lblbbbb = 2950
+                    intLastStep = 2950
                 Case Else
-                    lblbbbb = 2955
+                    intLastStep = 2955
                     UltraGrid1.Width = SplitContainer2.Panel1.Width
-                    lblbbbb = 2960
+                    intLastStep = 2960
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("flddesc").Width = 125
-                    lblbbbb = 2965
+                    intLastStep = 2965
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("DRAmount").Width = 100
-                    lblbbbb = 2970
+                    intLastStep = 2970
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("CRAmount").Width = 100
-                    lblbbbb = 2975
+                    intLastStep = 2975
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("TotalAmount").Width = 100
-                    lblbbbb = 2980
+                    intLastStep = 2980
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("DRCount").Width = 65
-                    lblbbbb = 2985
+                    intLastStep = 2985
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("CRCount").Width = 65
-                    lblbbbb = 2990
+                    intLastStep = 2990
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("PNCount").Width = 65
-                    lblbbbb = 2995
+                    intLastStep = 2995
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("TotalCount").Width = 65
-                    lblbbbb = 3000
+                    intLastStep = 3000
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("DateFrom").Width = 75
-                    lblbbbb = 3005
+                    intLastStep = 3005
                     Me.UltraGrid1.DisplayLayout.Bands(0).Columns("DateTo").Width = 75
-                    lblbbbb = 3010
+                    intLastStep = 3010
                     ' The widths set just above add up to 835 (125 + 3 × 100 + 4 × 65 + 2 × 75),
                     ' so Filler takes whatever is left of Panel1's width. Example: a 1000-pixel
                     ' panel gives Filler 165. An 800-pixel panel leaves a negative remainder, so
                     ' Filler is hidden with width 0.
                     If SplitContainer2.Panel1.Width - 835 < 0 Then
-                        lblbbbb = 3015
+                        intLastStep = 3015
                         Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Filler").Width = 0
-                        lblbbbb = 3020
+                        intLastStep = 3020
                         Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Filler").Hidden = True
-                        lblbbbb = 3025
+                        intLastStep = 3025
                     Else
-                        lblbbbb = 3030
+                        intLastStep = 3030
                         Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Filler").Width = SplitContainer2.Panel1.Width - 835
-                        lblbbbb = 3035
+                        intLastStep = 3035
                         Me.UltraGrid1.DisplayLayout.Bands(0).Columns("Filler").Hidden = False
-                        lblbbbb = 3040
+                        intLastStep = 3040
                     End If
-                    lblbbbb = 3045
+                    intLastStep = 3045
                     UltraGrid1.DisplayLayout.Override.DefaultRowHeight = intscreenheight / 6
-                    lblbbbb = 3050
+                    intLastStep = 3050
             End Select
-            lblbbbb = 3055
+            intLastStep = 3055
 
-            lblbbbb = 3060
+            intLastStep = 3060
             Dim intscreenlimit As Integer = 1
-            lblbbbb = 3065
+            intLastStep = 3065
             introwcnt = UltraGrid1.Rows.Count
-            lblbbbb = 3070
+            intLastStep = 3070
         Catch ex As Exception
-            lblbbbb = 3075
+            intLastStep = 3075
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmTransmitNET.UltraGrid1_InitializeLayout " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & CStr(Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
-            lblbbbb = 3080
+            intLastStep = 3080
         End Try
 
     End Sub
 
     Private Sub cmdmodify_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim lblbbbb As Integer = 3085
+        Dim intLastStep As Integer = 3085
         Try
-            lblbbbb = 3090
+            intLastStep = 3090
             RaiseEvent frmTransmitNET2(0, "MODIFYSETTINGS", "")
-            lblbbbb = 3095
+            intLastStep = 3095
         Catch ex As Exception
-            lblbbbb = 3100
+            intLastStep = 3100
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmTransmitNET.cmdmodify_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & CStr(Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
-            lblbbbb = 3105
+            intLastStep = 3105
         End Try
     End Sub
 
     Private Sub cmdAdvanced_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim lblbbbb As Integer = 3110
+        Dim intLastStep As Integer = 3110
         Try
-            lblbbbb = 3115
+            intLastStep = 3115
             RaiseEvent frmTransmitNET2(0, "ADVANCEDREVERSALS", "")
-            lblbbbb = 3120
+            intLastStep = 3120
         Catch ex As Exception
-            lblbbbb = 3125
+            intLastStep = 3125
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmTransmitNET.cmdAdvanced_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & CStr(Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
-            lblbbbb = 3130
+            intLastStep = 3130
         End Try
     End Sub
 
@@ -1605,29 +1605,29 @@ Public Class frmTransmitNET
     ''' Opens the same archive folder as the VIEWARCHIVE item, but lists only .txt files.
     ''' </summary>
     Private Sub cmdviewarchive_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim lblbbbb As Integer = 3135
+        Dim intLastStep As Integer = 3135
         Try
-            lblbbbb = 3140
+            intLastStep = 3140
             If bolUseRemoteArchiveDirectories = True Then
-                lblbbbb = 3145
+                intLastStep = 3145
                 OpenFileDialog1.InitialDirectory = strRemoteArchiveDirectory & "\archive"
-                lblbbbb = 3150
+                intLastStep = 3150
             Else
-                lblbbbb = 3155
+                intLastStep = 3155
                 OpenFileDialog1.InitialDirectory = strdefaultdir & "archive"
-                lblbbbb = 3160
+                intLastStep = 3160
             End If
-            lblbbbb = 3165
+            intLastStep = 3165
             OpenFileDialog1.FileName = ""
-            lblbbbb = 3170
+            intLastStep = 3170
             OpenFileDialog1.Filter = "Text Files (.TXT)|*.txt"
-            lblbbbb = 3175
+            intLastStep = 3175
             OpenFileDialog1.ShowDialog()
-            lblbbbb = 3180
+            intLastStep = 3180
         Catch ex As Exception
-            lblbbbb = 3185
+            intLastStep = 3185
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmTransmitNET.cmdviewarchive_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & CStr(Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
-            lblbbbb = 3190
+            intLastStep = 3190
         End Try
     End Sub
 
@@ -1635,23 +1635,23 @@ Public Class frmTransmitNET
     End Sub
 
     Private Sub cmdReviewRecs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim lblbbbb As Integer = 3195
+        Dim intLastStep As Integer = 3195
         Try
-            lblbbbb = 3200
+            intLastStep = 3200
             If bolTransmittingwithACHorPosPay Then
-                lblbbbb = 3205
+                intLastStep = 3205
                 RaiseEvent frmTransmitNETcallMAin("ACHUNTRANS")
-                lblbbbb = 3210
+                intLastStep = 3210
             Else
-                lblbbbb = 3215
+                intLastStep = 3215
                 RaiseEvent frmTransmitNETcallMAin("BPPUNTRANS")
-                lblbbbb = 3220
+                intLastStep = 3220
             End If
-            lblbbbb = 3225
+            intLastStep = 3225
         Catch ex As Exception
-            lblbbbb = 3230
+            intLastStep = 3230
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmTransmitNET.cmdReviewRecs_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & CStr(Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
-            lblbbbb = 3235
+            intLastStep = 3235
         End Try
     End Sub
 
@@ -1661,18 +1661,18 @@ Public Class frmTransmitNET
     ''' </summary>
     Private Sub OpenFileDialog1_FileOk(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles OpenFileDialog1.FileOk
         Dim strfile As String
-        Dim lblbbbb As Integer = 3240
+        Dim intLastStep As Integer = 3240
         Try
-            lblbbbb = 3245
-            lblbbbb = 3250
+            intLastStep = 3245
+            intLastStep = 3250
             strfile = OpenFileDialog1.FileName
-            lblbbbb = 3255
+            intLastStep = 3255
             System.Diagnostics.Process.Start(strfile)
-            lblbbbb = 3260
+            intLastStep = 3260
         Catch ex As Exception
-            lblbbbb = 3265
+            intLastStep = 3265
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmTransmitNET.OpenFileDialog1_FileOk " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & CStr(Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
-            lblbbbb = 3270
+            intLastStep = 3270
         End Try
     End Sub
 
@@ -1681,59 +1681,59 @@ Public Class frmTransmitNET
     ''' creation. The host is then sent to HOME.
     ''' </summary>
     Private Sub UltraButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UltraButton1.Click
-        Dim lblbbbb As Integer = 3275
+        Dim intLastStep As Integer = 3275
         Try
-            lblbbbb = 3280
+            intLastStep = 3280
             ' The 245 path returns before the wait cursor and before CREATEACHFILE, so neither
             ' applies to it.
             If rsttblPersistent.Fields("CustomCode").Value = 245 Then
                 'this handles the Fidelity transfer on a custom code basis. If customcode is 245, then handle the transfer of data to fidelity FBO from pospay
-                lblbbbb = 3285
+                intLastStep = 3285
                 RaiseEvent frmTransmitNET2(0, "FIDELITYTRANSMIT", "")
-                lblbbbb = 3290
+                intLastStep = 3290
                 RaiseEvent frmTransmitNETcallMAin("HOME")
-                lblbbbb = 3295
+                intLastStep = 3295
                 Exit Sub
             End If
-            lblbbbb = 3305
+            intLastStep = 3305
             Me.Cursor = Cursors.WaitCursor
-            lblbbbb = 3310
+            intLastStep = 3310
             RaiseEvent frmTransmitNET2(0, "CREATEACHFILE", "")
-            lblbbbb = 3315
+            intLastStep = 3315
             Me.Cursor = Cursors.Default
-            lblbbbb = 3320
+            intLastStep = 3320
             RaiseEvent frmTransmitNETcallMAin("HOME")
-            lblbbbb = 3325
+            intLastStep = 3325
         Catch ex As Exception
-            lblbbbb = 3330
+            intLastStep = 3330
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmTransmitNET.UltraButton1_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & CStr(Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
-            lblbbbb = 3335
+            intLastStep = 3335
         End Try
     End Sub
 
     Private Sub cmdhelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim lblbbbb As Integer = 3340
+        Dim intLastStep As Integer = 3340
         Try
-            lblbbbb = 3345
+            intLastStep = 3345
             RaiseEvent frmTransmitNETcallMAin("HELP")
-            lblbbbb = 3350
+            intLastStep = 3350
         Catch ex As Exception
-            lblbbbb = 3355
+            intLastStep = 3355
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmTransmitNET.cmdhelp_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & CStr(Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
-            lblbbbb = 3360
+            intLastStep = 3360
         End Try
     End Sub
 
     Private Sub cmdrefreshgrid_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim lblbbbb As Integer = 3365
+        Dim intLastStep As Integer = 3365
         Try
-            lblbbbb = 3370
+            intLastStep = 3370
             Call frmTransmitNET_Load(sender, e)
-            lblbbbb = 3375
+            intLastStep = 3375
         Catch ex As Exception
-            lblbbbb = 3380
+            intLastStep = 3380
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmTransmitNET.cmdrefreshgrid_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & CStr(Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
-            lblbbbb = 3385
+            intLastStep = 3385
         End Try
     End Sub
 
@@ -1745,137 +1745,137 @@ Public Class frmTransmitNET
     Private Sub TransmitExplorerBar_ItemClick(ByVal sender As System.Object, ByVal e As Infragistics.Win.UltraWinExplorerBar.ItemEventArgs) Handles TransmitExplorerBar.ItemClick
         Dim strActiveKey As String
         Dim strcustomiconvalue As String
-        Dim lblbbbb As Integer = 3390
+        Dim intLastStep As Integer = 3390
         Try
-            lblbbbb = 3395
-            lblbbbb = 3400
+            intLastStep = 3395
+            intLastStep = 3400
             strActiveKey = TransmitExplorerBar.ActiveItem.Key.ToString()
-            lblbbbb = 3405
+            intLastStep = 3405
             Select Case strActiveKey
                 Case "REVIEWRECS"
-                    lblbbbb = 3410
+                    intLastStep = 3410
                     If bolTransmittingwithACHorPosPay = True Then
-                        lblbbbb = 3415
+                        intLastStep = 3415
                         RaiseEvent frmTransmitNETcallMAin("ACHUNTRANS")
-                        lblbbbb = 3420
+                        intLastStep = 3420
                     Else
-                        lblbbbb = 3425
+                        intLastStep = 3425
                         RaiseEvent frmTransmitNETcallMAin("BPPUNTRANS")
-                        lblbbbb = 3430
+                        intLastStep = 3430
                     End If
-                    lblbbbb = 3435
+                    intLastStep = 3435
                 Case "ADVANCEDREVERSALS"
-                    lblbbbb = 3440
+                    intLastStep = 3440
                     RaiseEvent frmTransmitNET2(0, "ADVANCEDREVERSALS", "")
-                    lblbbbb = 3445
+                    intLastStep = 3445
                 Case "MODIFYSETTINGS"
-                    lblbbbb = 3450
+                    intLastStep = 3450
                     RaiseEvent frmTransmitNET2(0, "MODIFYSETTINGS", "")
-                    lblbbbb = 3455
+                    intLastStep = 3455
 
                 Case "CUSTOMICON"
-                    lblbbbb = 3460
-                    lblbbbb = 3465
+                    intLastStep = 3460
+                    intLastStep = 3465
                     strcustomiconvalue = ""
-                    lblbbbb = 3470
+                    intLastStep = 3470
                     ' InputBox returns an empty string on Cancel, so Cancel and an empty entry
                     ' both leave the image unchanged. Input that is not numeric is ignored too.
                     strcustomiconvalue = InputBox("Enter the new value (single digit) for the icon desired.", "Navigate through icons")
-                    lblbbbb = 3475
+                    intLastStep = 3475
                     If Len(strcustomiconvalue) > 0 Then
-                        lblbbbb = 3480
+                        intLastStep = 3480
                         If IsNumeric(strcustomiconvalue) Then
-                            lblbbbb = 3485
+                            intLastStep = 3485
                             UltraButton1.Appearance.Image = strcustomiconvalue
-                            lblbbbb = 3490
+                            intLastStep = 3490
                         Else
-                            lblbbbb = 3495
+                            intLastStep = 3495
                         End If
-                        lblbbbb = 3500
+                        intLastStep = 3500
                     Else
-                        lblbbbb = 3505
+                        intLastStep = 3505
                     End If
-                    lblbbbb = 3510
+                    intLastStep = 3510
 
                 Case "VIEWARCHIVE"
-                    lblbbbb = 3515
+                    intLastStep = 3515
                     If bolUseRemoteArchiveDirectories = True Then
-                        lblbbbb = 3520
+                        intLastStep = 3520
                         OpenFileDialog1.InitialDirectory = strRemoteArchiveDirectory & "\archive"
-                        lblbbbb = 3525
+                        intLastStep = 3525
                     Else
-                        lblbbbb = 3530
+                        intLastStep = 3530
                         ' strdefaultdir is joined with no separator, so it must end with a
                         ' backslash. The remote directory gets one added.
                         OpenFileDialog1.InitialDirectory = strdefaultdir & "archive"
-                        lblbbbb = 3535
+                        intLastStep = 3535
                     End If
-                    lblbbbb = 3540
+                    intLastStep = 3540
                     OpenFileDialog1.FileName = ""
-                    lblbbbb = 3545
+                    intLastStep = 3545
                     ' Shows all files here. The cmdviewarchive_Click path filters to .txt. Either
                     ' way OpenFileDialog1_FileOk opens the chosen file.
                     OpenFileDialog1.Filter = "All Files (*.*)|*.*"
-                    lblbbbb = 3550
+                    intLastStep = 3550
                     OpenFileDialog1.ShowDialog()
-                    lblbbbb = 3555
+                    intLastStep = 3555
                 Case "TRANSMITHELP"
-                    lblbbbb = 3560
+                    intLastStep = 3560
                     RaiseEvent frmTransmitNETcallMAin("HELP")
-                    lblbbbb = 3565
+                    intLastStep = 3565
                 Case "REFRESHGRID"
-                    lblbbbb = 3570
+                    intLastStep = 3570
                     Call frmTransmitNET_Load(sender, e)
-                    lblbbbb = 3575
+                    intLastStep = 3575
                 Case "DELETEANIMPORT"
-                    lblbbbb = 3580
+                    intLastStep = 3580
                     igalertimport.ScreenPosition = CType(5, Infragistics.Win.Misc.ScreenPosition)
-                    lblbbbb = 3585
+                    intLastStep = 3585
                     igalertimport.Caption = "Select the import to delete, then"
-                    lblbbbb = 3590
+                    intLastStep = 3590
                     igalertimport.Text = "Click the red 'X' on the report toolbar."
-                    lblbbbb = 3595
+                    intLastStep = 3595
                     UltraDesktopAlert1.AutoClose = Infragistics.Win.DefaultableBoolean.True
-                    lblbbbb = 3600
+                    intLastStep = 3600
                     ' 6000 milliseconds, so the alert closes itself after 6 seconds.
                     UltraDesktopAlert1.AutoCloseDelay = 6000
-                    lblbbbb = 3605
+                    intLastStep = 3605
                     UltraDesktopAlert1.Show(igalertimport)
-                    lblbbbb = 3610
+                    intLastStep = 3610
                     ' Show does not wait for the alert, so the host receives DELETEIMPORT while
                     ' the hint is still on screen.
                     RaiseEvent frmTransmitNETcallMAin("DELETEIMPORT")
-                    lblbbbb = 3615
+                    intLastStep = 3615
                 Case "ITEMFILELOCATION"
-                    lblbbbb = 3620
+                    intLastStep = 3620
                     ' After the location changes, the whole form reloads. The path is read again
                     ' from rsttblPersistent and the labels and explorer bar are rebuilt.
                     Call cmdChangeFileLocation_Click(sender, e)
-                    lblbbbb = 3625
+                    intLastStep = 3625
                     Call frmTransmitNET_Load(sender, e)
-                    lblbbbb = 3630
+                    intLastStep = 3630
                 Case "VIEWLASTFILE"
                     'Gets the Last .ach file. Would be nice to get the last unsuccessful file, but that is
                     'What the archive files are for in the first place.
-                    lblbbbb = 3635
+                    intLastStep = 3635
                     ' The file is opened with the program associated with its extension. If it is
                     ' missing the user gets a message and nothing is opened.
                     If IO.File.Exists(strissuefilepath) Then
-                        lblbbbb = 3640
+                        intLastStep = 3640
                         Process.Start(strissuefilepath)
-                        lblbbbb = 3645
+                        intLastStep = 3645
                     Else
-                        lblbbbb = 3650
+                        intLastStep = 3650
                         MessageBox.Show("The system was unable to locate the file.  Please create a file before attempting to view.", "File does not exist")
-                        lblbbbb = 3655
+                        intLastStep = 3655
                         Exit Sub
                     End If
-                    lblbbbb = 3665
+                    intLastStep = 3665
             End Select
         Catch ex As Exception
-            lblbbbb = 3670
+            intLastStep = 3670
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmTransmitNET.TransmitExplorerBar_ItemClick " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & CStr(Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
-            lblbbbb = 3675
+            intLastStep = 3675
         End Try
     End Sub
 
@@ -1888,35 +1888,35 @@ Public Class frmTransmitNET
         Dim strextension As String
         Dim strdirectory As String
         Dim myResult As DialogResult
-        Dim lblbbbb As Integer = 3680
+        Dim intLastStep As Integer = 3680
 
         Try
-            lblbbbb = 3685
-            lblbbbb = 3690
+            intLastStep = 3685
+            intLastStep = 3690
 
-            lblbbbb = 3695
-            lblbbbb = 3700
+            intLastStep = 3695
+            intLastStep = 3700
             strfilename = Path.GetFileName(SaveFileDialog1.FileName)
-            lblbbbb = 3705
+            intLastStep = 3705
             strextension = Path.GetExtension(SaveFileDialog1.FileName)
-            lblbbbb = 3710
+            intLastStep = 3710
             strdirectory = Path.GetDirectoryName(SaveFileDialog1.FileName)
-            lblbbbb = 3715
+            intLastStep = 3715
             Select Case strextension
                 ' Path.GetExtension returns the leading dot, so the dotted forms are the ones that
                 ' match. Mixed case such as ".Txt", or no extension at all, gets the warning.
                 Case ".txt", "txt", ".TXT", "TXT", "ach", "ACH", ".ach", ".ACH"
-                    lblbbbb = 3720
+                    intLastStep = 3720
                 Case Else
-                    lblbbbb = 3725
-                    lblbbbb = 3730
+                    intLastStep = 3725
+                    intLastStep = 3730
                     myResult = MessageBox.Show("You have used an extension of '" & strextension & "' which is not typical.  Most systems require an extension of 'txt'.  The system will save your entry - but please double check your requirements.", "Non-standard extension will be saved", MessageBoxButtons.OK)
-                    lblbbbb = 3735
+                    intLastStep = 3735
             End Select
         Catch ex As Exception
-            lblbbbb = 3740
+            intLastStep = 3740
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmTransmitNET.SaveFileDialog1_FileOk " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & CStr(Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
-            lblbbbb = 3745
+            intLastStep = 3745
         End Try
     End Sub
 
@@ -1932,137 +1932,137 @@ Public Class frmTransmitNET
         Dim strdirectory As String
         Dim strFullPathName As String
         Dim strDefaultFileName As String
-        Dim lblbbbb As Integer = 3750
+        Dim intLastStep As Integer = 3750
         Try
-            lblbbbb = 3755
+            intLastStep = 3755
             strFullPathName = ""
-            lblbbbb = 3760
+            intLastStep = 3760
             'first determine the pospaydeffilname and the old directory
-            lblbbbb = 3765
-            lblbbbb = 3770
+            intLastStep = 3765
+            intLastStep = 3770
             Select Case intDatabase
                 Case 1
-                    lblbbbb = 3775
+                    intLastStep = 3775
                     cmdGetTransmitFile.Connection = cnnhomebrd
-                    lblbbbb = 3780
+                    intLastStep = 3780
                     cmdGetTransmitFile.CommandText = "Select PosPayDefIssueFileName from tblPersistent"
-                    lblbbbb = 3785
+                    intLastStep = 3785
                     ' Reads the stored path straight from the table rather than from
                     ' rsttblPersistent.
                     strFullPathName = cmdGetTransmitFile.ExecuteScalar
-                    lblbbbb = 3790
+                    intLastStep = 3790
                 Case 2
-                    lblbbbb = 3795
+                    intLastStep = 3795
                     cmdGetTransmitFileSQL.Connection = cnnhome
-                    lblbbbb = 3800
+                    intLastStep = 3800
                     cmdGetTransmitFileSQL.CommandText = "Select PosPayDefIssueFileName from tblPersistent"
-                    lblbbbb = 3805
+                    intLastStep = 3805
                     strFullPathName = cmdGetTransmitFileSQL.ExecuteScalar
-                    lblbbbb = 3810
+                    intLastStep = 3810
             End Select
             ' An empty stored path ends the method here without a dialog, so no new location can
             ' be chosen until a path has been stored.
             If strFullPathName = "" Then
-                lblbbbb = 3815
+                intLastStep = 3815
                 strdirectory = ""
-                lblbbbb = 3820
+                intLastStep = 3820
                 Exit Sub
             End If
-            lblbbbb = 3830
+            intLastStep = 3830
             ' The stored path is split so the dialog opens in its folder with its file name filled
             ' in. With DefaultExt "txt", a name typed without an extension gets ".txt" added.
             strdirectory = Directory.GetParent(strFullPathName).ToString
-            lblbbbb = 3835
+            intLastStep = 3835
             strDefaultFileName = System.IO.Path.GetFileName(strFullPathName)
-            lblbbbb = 3840
+            intLastStep = 3840
 
-            lblbbbb = 3845
+            intLastStep = 3845
             SaveFileDialog1.InitialDirectory = strdirectory
-            lblbbbb = 3850
+            intLastStep = 3850
             SaveFileDialog1.FileName = strDefaultFileName
-            lblbbbb = 3855
+            intLastStep = 3855
             SaveFileDialog1.Filter = "All Files (*.*)|*.*"
-            lblbbbb = 3860
+            intLastStep = 3860
 
             ' Call the ShowDialog method to show the dialog box.
-            lblbbbb = 3865
+            intLastStep = 3865
             result = SaveFileDialog1.ShowDialog()
-            lblbbbb = 3870
+            intLastStep = 3870
 
             ' Test result.
-            lblbbbb = 3875
-            lblbbbb = 3880
+            intLastStep = 3875
+            intLastStep = 3880
 
-            lblbbbb = 3885
+            intLastStep = 3885
             strfilename = Path.GetFileName(SaveFileDialog1.FileName)
-            lblbbbb = 3890
+            intLastStep = 3890
             strextension = Path.GetExtension(SaveFileDialog1.FileName)
-            lblbbbb = 3895
+            intLastStep = 3895
             strdirectory = Path.GetDirectoryName(SaveFileDialog1.FileName)
-            lblbbbb = 3900
+            intLastStep = 3900
             If result = DialogResult.OK Then
-                lblbbbb = 3905
+                intLastStep = 3905
                 Try
-                    lblbbbb = 3910
+                    intLastStep = 3910
                     ' Reopened with a keyset cursor and optimistic locking so the field can be
                     ' written. Any error from the close or the reopen is swallowed, and the
                     ' assignment below runs on the recordset as it stands.
                     rsttblPersistent.Close()
-                    lblbbbb = 3915
+                    intLastStep = 3915
                     rsttblPersistent.Open("SELECT * FROM tblPersistent", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
-                    lblbbbb = 3920
+                    intLastStep = 3920
                 Catch ex As Exception
-                    lblbbbb = 3925
+                    intLastStep = 3925
                 End Try
-                lblbbbb = 3930
+                intLastStep = 3930
                 ' Stores the full path as chosen, including a non-standard extension. The warning
                 ' further down does not undo this.
                 rsttblPersistent.Fields("PosPayDefIssueFileName").Value = SaveFileDialog1.FileName
-                lblbbbb = 3935
+                intLastStep = 3935
                 rsttblPersistent.Update()
 
-                lblbbbb = 3940
+                intLastStep = 3940
                 ' Sent only after the new path has been stored.
                 RaiseEvent frmTransmitNET2(0, "REFRESHP", "")
 
-                lblbbbb = 3945
+                intLastStep = 3945
                 Me.Cursor = Cursors.WaitCursor
-                lblbbbb = 3950
+                intLastStep = 3950
                 ' Holds the UI thread for 2.5 seconds (2500 ms) under the wait cursor.
                 System.Threading.Thread.Sleep(2500)
-                lblbbbb = 3955
+                intLastStep = 3955
                 Me.Cursor = Cursors.Default
-                lblbbbb = 3960
+                intLastStep = 3960
             Else
-                lblbbbb = 3965
+                intLastStep = 3965
                 Exit Sub
             End If
 
-            lblbbbb = 3975
+            intLastStep = 3975
             ' SaveFileDialog1_FileOk runs the same check while the dialog is open, so a
             ' non-standard extension is reported there and again here, after the path is already
             ' saved.
             Select Case strextension
                 Case ".txt", "txt", ".TXT", "TXT", "ach", "ACH", ".ach", ".ACH"
-                    lblbbbb = 3980
+                    intLastStep = 3980
                 Case Else
-                    lblbbbb = 3985
-                    lblbbbb = 3990
+                    intLastStep = 3985
+                    intLastStep = 3990
                     result = MessageBox.Show("You have used an extension of '" & strextension & "' which is not typical.  Most systems require an extension of 'txt'.  The system will save your entry - but please double check your requirements.", "Non-standard extension will be saved", MessageBoxButtons.OK)
-                    lblbbbb = 3995
+                    intLastStep = 3995
             End Select
 
-            lblbbbb = 4000
+            intLastStep = 4000
             lblTransmitFileLocation.Text = "Your transmission file can be found (after pressing the button below) at - " + SaveFileDialog1.FileName
-            lblbbbb = 4005
+            intLastStep = 4005
             ' strissuefilepath has to follow the stored path, because VIEWLASTFILE opens whatever
             ' this holds.
             strissuefilepath = SaveFileDialog1.FileName
-            lblbbbb = 4010
+            intLastStep = 4010
         Catch ex As Exception
-            lblbbbb = 4015
+            intLastStep = 4015
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmTransmitNET.cmdChangeFileLocation_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & CStr(Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
-            lblbbbb = 4020
+            intLastStep = 4020
         End Try
     End Sub
 End Class
