@@ -145,8 +145,7 @@ Partial Public Class frmMainNET
 
             ' This is Nothing when the "public" variable is not set. The Catch also returns
             ' Nothing, so callers must handle Nothing as well as a path.
-            Dim strSharedPath As String = System.Environment.GetEnvironmentVariable("public")
-            Return strSharedPath
+            Return System.Environment.GetEnvironmentVariable("public")
 
         Catch ex As Exception
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMainNET.GetSpecialPath " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
