@@ -19,17 +19,16 @@ Public Class frmOptionsNET
         ' A recordset left open by an earlier showing is reused rather than opened again. Opening
         ' an already open recordset raises an error.
         If rsttblACH.State <> ADODB.ObjectStateEnum.adStateOpen Then
-            ' Cursor 1 and lock 3 are keyset and optimistic, which let the row be edited and saved
-            ' on close.
-            rsttblACH.Open("SELECT * FROM tblACH", cnnhomeADODB, 1, 3)
+            ' A keyset cursor and an optimistic lock let the row be edited and saved on close.
+            rsttblACH.Open("SELECT * FROM tblACH", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
             Debug.Print("OPEN tblACH")
         End If
 
         If rsttblPersistent.State <> ADODB.ObjectStateEnum.adStateOpen Then
-            rsttblPersistent.Open("SELECT * FROM tblPersistent", cnnhomeADODB, 1, 3)
+            rsttblPersistent.Open("SELECT * FROM tblPersistent", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
         End If
         If rsttblPersistent2.State <> ADODB.ObjectStateEnum.adStateOpen Then
-            rsttblPersistent2.Open("SELECT * FROM tblPersistent2", cnnhomeADODB, 1, 3)
+            rsttblPersistent2.Open("SELECT * FROM tblPersistent2", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
         End If
 
         ' Reads the first row. An empty tblACH leaves no current record, and the field read fails.

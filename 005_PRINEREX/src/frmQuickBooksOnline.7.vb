@@ -169,7 +169,7 @@ Partial Public Class frmQuickBooksOnline
 2780:           rsttblPersistent3.Close()
             End If
 
-2784:       rsttblPersistent3.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, 1, 3)
+2784:       rsttblPersistent3.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 
 2786:       If rsttblPersistent3.Fields("fldPers3Text42").Value Is DBNull.Value Then
 2788:           bolStopTransactionProcess = True

@@ -215,7 +215,7 @@ ErrorToString() & vbCrLf & strGlobalErrorStringEnd)
         End If
 
         '#### Open the recordset with the SELECT statement and add a new row to the recordset for the row selected
-        rsHoldPerm.Open("SELECT * FROM tblMasterboth WHERE sourceseq = 1", cnnhomeADODB, 1, 3)
+        rsHoldPerm.Open("SELECT * FROM tblMasterboth WHERE sourceseq = 1", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 
         For Each r As Infragistics.Win.UltraWinGrid.UltraGridRow In ugQBOEMain.Selected.Rows
             ' Mark the grid row as well, so the row is also held in this session's list and leaves
