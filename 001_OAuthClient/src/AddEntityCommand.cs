@@ -22,13 +22,13 @@ namespace OAuthClient
 			ValidateAuthSettings(true);
 			ProviderParameter parameters = new ProviderParameter();
 			string baseUrl = "https://quickbooks.api.intuit.com";
-			if (!StringHelper.dr(Settings.GetInput("baseurl")))
+			if (!StringHelper.IsNullOrEmpty(Settings.GetInput("baseurl")))
 			{
 				baseUrl = Settings.GetInput("baseurl");
 			}
 			else
 			{
-				if (!StringHelper.dr(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
+				if (!StringHelper.IsNullOrEmpty(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
 				{
 					baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 				}
@@ -40,11 +40,11 @@ namespace OAuthClient
 			RequestClient.SessionId("application/xml");
 			response = SendRequest(session,"POST",url,parameters,Settings.GetInput("qbedition"),body,UseOAuth);
 			QueryResponseParser parser = new QueryResponseParser(Settings);
-			if (!StringHelper.dr(Settings.GetInput("pushonaggregate")))
+			if (!StringHelper.IsNullOrEmpty(Settings.GetInput("pushonaggregate")))
 			{
 				parser.SetTargetRow(Settings.GetInput("pushonaggregate"));
 			}
-			if (!StringHelper.dr(Settings.GetInput("linekey")))
+			if (!StringHelper.IsNullOrEmpty(Settings.GetInput("linekey")))
 			{
 				parser.SetDetailType(Settings.GetInput("linekey"));
 			}

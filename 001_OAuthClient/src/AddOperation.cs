@@ -12,7 +12,7 @@ namespace OAuthClient
 			string operationName = "";
 
 			// CompanyID is checked before the query is touched.
-			bool missingCompanyId = StringHelper.dr(Record.GetValue("companyid"));
+			bool missingCompanyId = StringHelper.IsNullOrEmpty(Record.GetValue("companyid"));
 			if (missingCompanyId)
 			{
 				throw SettingsLookup.CreateService("500", "The CompanyID must be specified in order to communicate with QuickBooks Online.", new object[0]);
@@ -48,7 +48,7 @@ namespace OAuthClient
 				// With no parent id (for "Invoice" the input "Invoiceid"), a new object is added.
 				// Otherwise that id becomes the record id and the call becomes an update with
 				// billid cleared.
-				if (StringHelper.dr(context.GetInput(EntityName + "id")))
+				if (StringHelper.IsNullOrEmpty(context.GetInput(EntityName + "id")))
 				{
 					operationName = "qbippAddObject";
 				}
@@ -60,7 +60,7 @@ namespace OAuthClient
 				}
 			}
 
-			if (StringHelper.dr(operationName))
+			if (StringHelper.IsNullOrEmpty(operationName))
 			{
 				throw SettingsLookup.CreateService("500", "The ObjectType must be IPPTransaction, IPPEntity, or IPPLineItem", new object[0]);
 			}
@@ -69,7 +69,7 @@ namespace OAuthClient
 			this.Rows.Clear();
 			((IRequestHandler) (object) context).hS(OperationBase.Factory.ResolveOperation(operationName), Record, this);
 
-			if (!StringHelper.dr(LineKey))
+			if (!StringHelper.IsNullOrEmpty(LineKey))
 			{
 				LineKey = LineKey.ToLower();
 				int p;
@@ -77,7 +77,7 @@ namespace OAuthClient
 				{
 					ResultRow row = this.Rows.s(p);
 
-					if (!StringHelper.dr(row.GetValue(LineKey)))
+					if (!StringHelper.IsNullOrEmpty(row.GetValue(LineKey)))
 					{
 						if (p > 0)
 						{

@@ -17,7 +17,7 @@ namespace OAuthClient
 			bool useOAuth1=false;
 			useOAuth1 = StringHelper.Q(context.GetInput("UseOauth1"),useOAuth1);
 			OAuthSettingsLoader settings = new OAuthSettingsLoader(context);
-			if (StringHelper.dr(context.GetInput("oauth_client_id")) || StringHelper.dr(context.GetInput("oauth_client_secret")))
+			if (StringHelper.IsNullOrEmpty(context.GetInput("oauth_client_id")) || StringHelper.IsNullOrEmpty(context.GetInput("oauth_client_secret")))
 			{
 				throw new OperationNotFoundException("A OAuth Client ID and OAuth Client Secret must be specified.");
 			}
@@ -26,7 +26,7 @@ namespace OAuthClient
 			settings.AuthFailureMessage("QuickBooks Authorization Failed!");
 			if (authMode.Equals("APP"))
 			{
-				if (!StringHelper.dr(context.GetInput("callbackurl")))
+				if (!StringHelper.IsNullOrEmpty(context.GetInput("callbackurl")))
 				{
 					settings.CallbackUrl(context.GetInput("callbackurl"));
 				}
@@ -38,7 +38,7 @@ namespace OAuthClient
 			}
 			else
 			{
-				if (useOAuth1 && (StringHelper.dr(context.GetInput("token")) || StringHelper.dr(context.GetInput("secret_key"))))
+				if (useOAuth1 && (StringHelper.IsNullOrEmpty(context.GetInput("token")) || StringHelper.IsNullOrEmpty(context.GetInput("secret_key"))))
 				{
 					throw new OperationNotFoundException("A token/token_secret must be specified.");
 				}
@@ -67,7 +67,7 @@ namespace OAuthClient
 			}
 			else
 			{
-				if (!StringHelper.dr(context.GetInput("companyid")))
+				if (!StringHelper.IsNullOrEmpty(context.GetInput("companyid")))
 				{
 					context.SetOutput("companyid",context.GetInput("companyid"));
 				}

@@ -373,8 +373,8 @@ namespace OAuthClient {
 							string error_status_code = result_info.GetValue("ErrorStatusCode");
 							// A row with an error message but no status code gets "BatchException"
 							// as its code.
-							error_status_code = StringHelper.dr(error_status_code) ? "BatchException" : error_status_code;
-							if (!StringHelper.dr(error_message)) {
+							error_status_code = StringHelper.IsNullOrEmpty(error_status_code) ? "BatchException" : error_status_code;
+							if (!StringHelper.IsNullOrEmpty(error_message)) {
 								prev_exception = CacheErrors.Q(error_status_code, error_message, new object[0]);
 							}
 						}
@@ -475,7 +475,7 @@ namespace OAuthClient {
 				}
 
 				// Criteria with no plain column on either side add nothing to the staged row.
-				if (!StringHelper.dr(columnName)) {
+				if (!StringHelper.IsNullOrEmpty(columnName)) {
 					if ((column.G() > 0)) {
 						column.cV(", ");
 						value.cV(", ");

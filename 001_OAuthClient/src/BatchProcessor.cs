@@ -419,7 +419,7 @@ namespace OAuthClient {
 
                   // The provider's merge SQL runs only when it is non-empty and upsert is
                   // supported; otherwise rows are compared one by one.
-                  bool5 = !StringHelper.dr(sql) && UseUpsert;
+                  bool5 = !StringHelper.IsNullOrEmpty(sql) && UseUpsert;
                    if (bool5) {
                      this.logger.hi("Batch Processor: Merge query: " + sql, 1);
                      ExecuteSql(sql);

@@ -1682,7 +1682,7 @@ namespace OAuthClient
       {
         // Empty parts are skipped, and each remaining part is bracketed, e.g. catalog empty,
         // schema dbo, table Invoice gives [dbo][Invoice].
-        if (StringHelper.dr(parts[i])) continue;
+        if (StringHelper.IsNullOrEmpty(parts[i])) continue;
 
         id.cV("[").cV(parts[i]).cV("]");
       }
@@ -1723,7 +1723,7 @@ namespace OAuthClient
 
         string tableAlias = col.GetTableAlias();
         // An empty alias falls back to the default table name, lower-cased like all other aliases.
-        if (StringHelper.dr(tableAlias))
+        if (StringHelper.IsNullOrEmpty(tableAlias))
         {
           tableAlias = defaultTable.ToLower();
         }

@@ -170,7 +170,7 @@ namespace OAuthClient
 					// parameters; "]" is doubled to keep the bracketed name intact.
 					string[] parts = new string[5];
 					parts[0] = "CACHE WITH TRUNCATE SELECT * FROM ";
-					parts[1] = !StringHelper.dr(schema) ? "[" + EscapeIdentifier(schema) + "]." : "";
+					parts[1] = !StringHelper.IsNullOrEmpty(schema) ? "[" + EscapeIdentifier(schema) + "]." : "";
 					parts[2] = "[";
 					parts[3] = EscapeIdentifier(tableName);
 					parts[4] = "]";

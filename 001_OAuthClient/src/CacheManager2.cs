@@ -32,7 +32,7 @@ namespace OAuthClient {
                         // Reads the schema table row at the same index as the column, so the
                         // schema rows are taken to line up one to one with the reader's fields.
                         string tableName = schemaTable.Rows[index]["BaseTableName"] as string;
-                        if (!StringHelper.dr(tableName) && !StringHelper.dr(columnNames[index])) {
+                        if (!StringHelper.IsNullOrEmpty(tableName) && !StringHelper.IsNullOrEmpty(columnNames[index])) {
                             tableName = tableName.ToLower();
                             // A table with no usable internal names still gets an empty map here,
                             // so it is not listed a second time.
@@ -42,7 +42,7 @@ namespace OAuthClient {
                                 for (int column = 0; column < columns.Count(); column++) {
                                     string columnName = columns.GetColumnNameAt(column);
                                     string internalName = columns.GetExtraInfoByIndex(column, "internalcolumnname");
-                                    if (!StringHelper.dr(columnName) && !StringHelper.dr(internalName)) {
+                                    if (!StringHelper.IsNullOrEmpty(columnName) && !StringHelper.IsNullOrEmpty(internalName)) {
                                         tableNames.P(columnName, internalName);
                                     }
                                 }
@@ -107,10 +107,10 @@ namespace OAuthClient {
             string connectionString = this.GetCacheConnectionString();
             // Throws only when the provider is not the SQLite client and the connection string is
             // empty. For example, provider "X" with an empty "cacheconnection" fails here.
-            if (!(StringHelper2.v(provider, "Community.CsharpSqlite.SQLiteClient.SqliteConnection") || !StringHelper.dr(connectionString))) {
+            if (!(StringHelper2.v(provider, "Community.CsharpSqlite.SQLiteClient.SqliteConnection") || !StringHelper.IsNullOrEmpty(connectionString))) {
                 throw CacheErrors.Q("ConnectionException", "The Cache Connection property was not set.");
             }
-            if (!StringHelper.dr(connectionString)) {
+            if (!StringHelper.IsNullOrEmpty(connectionString)) {
                 this.CacheDatabase = this.CreateCacheDatabase();
             }
         }
@@ -237,7 +237,7 @@ namespace OAuthClient {
         /// strings but different non-string property objects therefore get different keys.
         /// </summary>
         public void BuildCacheKey(bool force) {
-            if ((!force && !StringHelper.dr(this.cacheKey))) {
+            if ((!force && !StringHelper.IsNullOrEmpty(this.cacheKey))) {
                 return;
             }
             string key = connection.GetConnectionString(true);
@@ -326,7 +326,7 @@ namespace OAuthClient {
                         return this.RollbackTransaction(statement);
                     }
                     else {
-                        if (!StringHelper.dr(statement.GetTransactionId())) {
+                        if (!StringHelper.IsNullOrEmpty(statement.GetTransactionId())) {
                             // Transaction ids are matched in upper case, so "t1" and "T1" refer to
                             // the same open transaction. The caller's dataAccess is replaced by
                             // that transaction's database.
@@ -516,11 +516,11 @@ namespace OAuthClient {
             string location = connection.GetLocation();
             string folder = StringHelper.@do(location);
             string resolvedLocation = connection.ResolveFilePath(connection.GetLocation(), false);
-            if (!StringHelper.dr(folder)) {
+            if (!StringHelper.IsNullOrEmpty(folder)) {
                 return StringHelper.e(folder, this.CacheFileName);
             }
             else {
-                if (!StringHelper.dr(resolvedLocation)) {
+                if (!StringHelper.IsNullOrEmpty(resolvedLocation)) {
                     return StringHelper.e(resolvedLocation, this.CacheFileName);
                 }
                 string fileName = "cache.db";
@@ -604,10 +604,10 @@ namespace OAuthClient {
         public string GetCacheConnectionString() {
             string provider = this.GetCacheProvider();
             string connectionString = this.connection.GetConnectionProperty("cacheconnection");
-            if (StringHelper.dr(connectionString)) {
+            if (StringHelper.IsNullOrEmpty(connectionString)) {
                 if (provider.ToLower().Equals("Community.CsharpSqlite.SQLiteClient.SqliteConnection".ToLower())) {
                     connectionString = this.GetCacheLocation();
-                    if (StringHelper.dr(connectionString)) {
+                    if (StringHelper.IsNullOrEmpty(connectionString)) {
                         connectionString = this.GetCacheFilePath();
                         this.connection.StoreConnectionProperty("cachelocation", connectionString);
                     }

@@ -51,7 +51,7 @@ namespace OAuthClient
 			{
 				// With no catalog, no schema and no rename, the table is left to the base visitor
 				// unchanged.
-				if (StringHelper.dr(sqlTable.GetCatalog()) && StringHelper.dr(sqlTable.GetSchema()) && StringHelper.EqualsIgnoreCase(tableName, sqlTable.GetName()))
+				if (StringHelper.IsNullOrEmpty(sqlTable.GetCatalog()) && StringHelper.IsNullOrEmpty(sqlTable.GetSchema()) && StringHelper.EqualsIgnoreCase(tableName, sqlTable.GetName()))
 				{
 					return base.Visit(sqlTable);
 				}
@@ -87,7 +87,7 @@ namespace OAuthClient
 				
 				string tableName = StringHelper.dP(sqlColumn.GetTableName());
 				
-				if (StringHelper.dr(tableName))
+				if (StringHelper.IsNullOrEmpty(tableName))
 				{
 					// An unqualified column belongs to the statement's main table, matching the
 					// key BuildColumnMappings used.
@@ -182,7 +182,7 @@ namespace OAuthClient
 				if (sqlColumn is EvdeFen.Sql.SqlGeneralColumn && !(sqlColumn is EvdeFen.Sql.SqlWildcardColumn))
 				{
 					string text = sqlColumn.GetTableName();
-					if (StringHelper.dr(text))
+					if (StringHelper.IsNullOrEmpty(text))
 					{
 						text = SqlStatement.GetTableName().ToLower();
 					}

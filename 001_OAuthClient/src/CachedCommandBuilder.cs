@@ -527,7 +527,7 @@ namespace OAuthClient {
 		/// </summary>
 		private CacheDictionary<String, CachedRow> ReadRows(IDataAccess dataAccess, SqlTable table, SqlCollection<SqlColumn> columns, String timestampColumn, KeyGenerator startTime,
 				KeyGenerator endTime) {
-			Boolean hasTimestampColumn = !StringHelper.dr(timestampColumn);
+			Boolean hasTimestampColumn = !StringHelper.IsNullOrEmpty(timestampColumn);
 			SqlSelectStatement selectStatement = new SqlSelectStatement((Dialect)null);
 			SqlCollection<SqlColumn> totalColumns = (SqlCollection<SqlColumn>) columns.Clone();
 			if (hasTimestampColumn) {
@@ -611,7 +611,7 @@ namespace OAuthClient {
 			foreach (ColumnInfo column in columns) {
 				if (column.GetIsKey()) {
 					String reference = column.GetReference();
-					if (!StringHelper.dr(reference)) {
+					if (!StringHelper.IsNullOrEmpty(reference)) {
 						return column;
 					}
 				}
@@ -626,7 +626,7 @@ namespace OAuthClient {
 		private String FindTimestampColumn(ColumnInfo[] columns) {
 			String userColumns = OnlineOperations.OptionBuilder.GetConfigAsString(DbOptions.ReplicationTimeCheckColumn);
 			String timestampColumn = null;
-			if (!StringHelper.dr(userColumns)) {
+			if (!StringHelper.IsNullOrEmpty(userColumns)) {
 				String[] possibleColumns;
 				if (userColumns.Contains(",")) {
 					possibleColumns = StringHelper.t(userColumns, true, ',');
@@ -642,7 +642,7 @@ namespace OAuthClient {
 								break;
 							}
 						}
-						if (!StringHelper.dr(timestampColumn)) {
+						if (!StringHelper.IsNullOrEmpty(timestampColumn)) {
 							break;
 						}
 					}
@@ -658,7 +658,7 @@ namespace OAuthClient {
 		/// </summary>
 		private Int32 CompareRows(CacheDictionary<String, CachedRow> cacheRow, CacheDictionary<String, CachedRow> sourceRow, SqlCollection<SqlColumn> columns, String timestampColumn) {
 			KeyIterator iterator = sourceRow.v();
-			Boolean hasTimestampColumn = !StringHelper.dr(timestampColumn);
+			Boolean hasTimestampColumn = !StringHelper.IsNullOrEmpty(timestampColumn);
 			int numberOfUpdates = 0;
 			while (iterator.cR()) {
 				String everything = (String) iterator.cV();

@@ -126,7 +126,7 @@ namespace OAuthClient
                     ts = nextPages.Dequeue();
                 }
 
-                vt = StringHelper.dr(ts);
+                vt = StringHelper.IsNullOrEmpty(ts);
                 if (vt) {
                     return false;
                 }
@@ -156,7 +156,7 @@ namespace OAuthClient
             // Get the NextPage returned.
             string nextpage = rows.Kx("rows@next", false);
 
-            if (!(StringHelper.dr(nextpage) || this.closed)) {
+            if (!(StringHelper.IsNullOrEmpty(nextpage) || this.closed)) {
                 // If we have a new nextpage, update our local version and fetch it.
                 if (!( (run.NextKey != null && run.NextKey.Equals(nextpage)) )) {
                     {
@@ -250,7 +250,7 @@ namespace OAuthClient
         {
             // An empty next key with a context means the last page, so the whole query is logged;
             // otherwise the row count grows.
-            if (StringHelper.dr(padding.NextKey) && this.Context != null) {
+            if (StringHelper.IsNullOrEmpty(padding.NextKey) && this.Context != null) {
                 LogPage(this.Connection, padding);
                 LogQuery(this.Connection, this.Query.GetQuery(), 0, padding, this.RowCount);
             } else {

@@ -50,7 +50,7 @@ namespace OAuthClient
 				// Comma-separated type names whose conversion errors give null instead of
 				// throwing.
 				string ignoreTypeErrors = this.session.GetConnectionProperty("ignoretypeerrors");
-				if (!StringHelper.dr(ignoreTypeErrors))
+				if (!StringHelper.IsNullOrEmpty(ignoreTypeErrors))
 				{
 					string[] typeNames = StringHelper.sg(ignoreTypeErrors, ',');
 					this.ignoredErrorCodes = new int[typeNames.Length];

@@ -62,7 +62,7 @@ namespace OAuthClient
 				{
 					// Only a key generated for this run is removed, so a caller-supplied key stays
 					// registered.
-					if (!StringHelper.dr(registeredKey))
+					if (!StringHelper.IsNullOrEmpty(registeredKey))
 					{
 						StatementCache.Remove(registeredKey);
 					}
@@ -82,7 +82,7 @@ namespace OAuthClient
 				}
 				finally
 				{
-					if (!StringHelper.dr(registeredKey))
+					if (!StringHelper.IsNullOrEmpty(registeredKey))
 					{
 						StatementCache.Remove(registeredKey);
 					}
@@ -135,7 +135,7 @@ namespace OAuthClient
 		{
 			string key;
 			
-			if (StringHelper.dr(this.cacheKey))
+			if (StringHelper.IsNullOrEmpty(this.cacheKey))
 			{
 				// A fresh key is generated and registered only when none was set; returning it
 				// marks it for removal after execution.

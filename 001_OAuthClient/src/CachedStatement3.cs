@@ -59,7 +59,7 @@ namespace OAuthClient
         {
             // Mode 2 needs a replication time-check column to find changed rows. When the provider
             // config has none, the statement fails here instead of replicating on every run.
-            bool b = this.CacheMode != 2 || !StringHelper.dr(OnlineOperations.OptionBuilder.GetConfigAsString(DbOptions.ReplicationTimeCheckColumn));
+            bool b = this.CacheMode != 2 || !StringHelper.IsNullOrEmpty(OnlineOperations.OptionBuilder.GetConfigAsString(DbOptions.ReplicationTimeCheckColumn));
             if (!b)
             {
                 this.context.LogMessage(CacheErrors.v("Auto Cache is not supported in this provider unless you also set CacheQueryResult. This is because incremental updates are not possible.", new object[0]), 1);
@@ -211,7 +211,7 @@ namespace OAuthClient
         {
             CachedStatement3.CallbackHolder holder = new CachedStatement3.CallbackHolder();
             holder.Target = b;
-            bool flag = holder.Target == null || this.parser.GetSelect() == null || StringHelper.dr(this.parser.GetSelect().GetTableName());
+            bool flag = holder.Target == null || this.parser.GetSelect() == null || StringHelper.IsNullOrEmpty(this.parser.GetSelect().GetTableName());
             IResultSet result;
             if (flag)
             {

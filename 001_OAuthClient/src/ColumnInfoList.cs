@@ -183,11 +183,11 @@ namespace OAuthClient
 			bool colAliasFirst;
 			try
 			{
-				colAliasFirst = !StringHelper.dr(colAlias) && !StringHelper2.v(colAlias, colNameOrAlias);
+				colAliasFirst = !StringHelper.IsNullOrEmpty(colAlias) && !StringHelper2.v(colAlias, colNameOrAlias);
 				for(int i = 0; i < this.Count(); i++)
 				{
 					ColumnInfo t = this.GetAt(i);
-					if(false == StringHelper.dr(tableOrAlias) && false == StringHelper2.v(tableOrAlias, t.GetTableAlias()))
+					if(false == StringHelper.IsNullOrEmpty(tableOrAlias) && false == StringHelper2.v(tableOrAlias, t.GetTableAlias()))
 					{
 						continue;
 					}

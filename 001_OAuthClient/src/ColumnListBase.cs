@@ -279,7 +279,7 @@ namespace OAuthClient
 						TItem item = enumerator.Current;
 						idx++;
 						string name = this.GetItemName(item);
-						if(!StringHelper.dr(name))
+						if(!StringHelper.IsNullOrEmpty(name))
 						{
 							string key = name.ToUpper();
 							this._indexTable.P(key, idx);

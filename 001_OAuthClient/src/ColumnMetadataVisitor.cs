@@ -27,7 +27,7 @@ namespace OAuthClient
 					}
 					name = schemaRows.Kt(index).GetValue("TableName");
 				}
-				if (StringHelper.dr(name))
+				if (StringHelper.IsNullOrEmpty(name))
 				{
 					name = defaultTableName;
 				}

@@ -494,7 +494,7 @@ namespace OAuthClient
         {
             // An empty or missing value counts as true, so a bare "AlterSchema" enables the
             // option; any other value is parsed with false as the fallback.
-            if (StringHelper.dr(value))
+            if (StringHelper.IsNullOrEmpty(value))
             {
                 return true;
             }
@@ -537,13 +537,13 @@ namespace OAuthClient
                         }
                         i++;
                     }
-                    while (i < optionKeys.N() && StringHelper.dr(value));
+                    while (i < optionKeys.N() && StringHelper.IsNullOrEmpty(value));
                 }
             }
             catch (Exception) { }
             finally
             {
-                if (StringHelper.dr(value))
+                if (StringHelper.IsNullOrEmpty(value))
                 {
                     // With no options key present, the whole connection string is parsed as the
                     // options list.

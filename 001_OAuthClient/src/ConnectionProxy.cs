@@ -98,7 +98,7 @@ namespace OAuthClient
             // when it is not "Never", and always run as a pair.
             string genSchemaFilesOption = this.W.GetConnectionProperty("GenerateSchemaFiles");
             bool ignoreGenSchemaFiles = this.W.o("_ignore_generateschemafiles", false);
-            if (StringHelper.dr(genSchemaFilesOption) || ignoreGenSchemaFiles)
+            if (StringHelper.IsNullOrEmpty(genSchemaFilesOption) || ignoreGenSchemaFiles)
             {
                 genSchemaFilesOption = "Never";
             }
@@ -169,12 +169,12 @@ namespace OAuthClient
                     string catalogName = item.GetValue("BaseCatalogName");
                     // A script without its own catalog or schema takes those of the schema being
                     // walked.
-                    if (StringHelper.dr(catalogName))
+                    if (StringHelper.IsNullOrEmpty(catalogName))
                     {
                         catalogName = catalog;
                     }
                     string schemaName = item.GetValue("BaseSchemaName");
-                    if (StringHelper.dr(schemaName))
+                    if (StringHelper.IsNullOrEmpty(schemaName))
                     {
                         schemaName = sc;
                     }
@@ -219,7 +219,7 @@ namespace OAuthClient
             foreach (ResultRow item in zc)
             {
                 string tableName = item.GetValue("TableName");
-                if (!StringHelper.dr(tableName))
+                if (!StringHelper.IsNullOrEmpty(tableName))
                 {
                     // Procedure names are compared in upper case, so a request for "getitems"
                     // matches a script named "GetItems".
@@ -363,7 +363,7 @@ namespace OAuthClient
                             // A script that declares methods is run through the parameter builder;
                             // one without methods only feeds its "set:" values into the query
                             // settings and leaves execution to the underlying connection.
-                            useConfig = !StringHelper.dr(ci.GetValue("rsb:methods"));
+                            useConfig = !StringHelper.IsNullOrEmpty(ci.GetValue("rsb:methods"));
                         }
                         if (!useConfig)
                         {
@@ -550,7 +550,7 @@ namespace OAuthClient
                         String stc_name = en.GetValue("info:normalized");
                         // Under schema normalization, a column is dropped only when
                         // info:normalized is set and is not true.
-                        if (!(StringHelper.dr(stc_name) || StringHelper.Q(stc_name, true)))
+                        if (!(StringHelper.IsNullOrEmpty(stc_name) || StringHelper.Q(stc_name, true)))
                         {
                             continue;
                         }
@@ -691,7 +691,7 @@ namespace OAuthClient
                                 }
                                 // A param tag needs a non-empty attr and a value, which may be
                                 // empty, to be recorded.
-                                if (!StringHelper.dr(attr) && val != null)
+                                if (!StringHelper.IsNullOrEmpty(attr) && val != null)
                                 {
                                     configuration.SetValue("set:" + attr, val);
                                 }
@@ -711,7 +711,7 @@ namespace OAuthClient
             String pathToServices = this.W.eV();
             string fullpath = "";
             // Which folder is used depends on whether the value read first is empty.
-            if (!StringHelper.dr(pathToServices))
+            if (!StringHelper.IsNullOrEmpty(pathToServices))
             {
                 fullpath = StringHelper.@do(this.W.eI());
             }
@@ -788,12 +788,12 @@ namespace OAuthClient
                     foreach (ResultRow m in cu)
                     {
                         String f1 = m.GetValue("BaseCatalogName");
-                        if (StringHelper.dr(f1))
+                        if (StringHelper.IsNullOrEmpty(f1))
                         {
                             f1 = f;
                         }
                         String f2 = m.GetValue("BaseSchemaName");
-                        if (StringHelper.dr(f2))
+                        if (StringHelper.IsNullOrEmpty(f2))
                         {
                             f2 = e;
                         }
@@ -817,12 +817,12 @@ namespace OAuthClient
                 foreach (ResultRow m in t)
                 {
                     String f1 = m.GetValue("BaseCatalogName");
-                    if (StringHelper.dr(f1))
+                    if (StringHelper.IsNullOrEmpty(f1))
                     {
                         f1 = f;
                     }
                     String f2 = m.GetValue("BaseSchemaName");
-                    if (StringHelper.dr(f2))
+                    if (StringHelper.IsNullOrEmpty(f2))
                     {
                         f2 = e;
                     }
@@ -883,11 +883,11 @@ namespace OAuthClient
         private static string GetTableKey(EvdeFen.Sql.TableInfo c)
         {
             SchemaXmlBuilder c1 = new SchemaXmlBuilder();
-            if (!StringHelper.dr(c.GetCatalogName()))
+            if (!StringHelper.IsNullOrEmpty(c.GetCatalogName()))
             {
                 c1.cV(c.GetCatalogName() + ".");
             }
-            if (!StringHelper.dr(c.GetSchemaName()))
+            if (!StringHelper.IsNullOrEmpty(c.GetSchemaName()))
             {
                 c1.cV(c.GetSchemaName() + ".");
             }
@@ -1061,7 +1061,7 @@ namespace OAuthClient
             ParameterList<ResultRow> lmn = new ParameterList<ResultRow>();
 
             lh.H("@info", "1");
-            bool usingProcedureName = !StringHelper.dr(procedurename);
+            bool usingProcedureName = !StringHelper.IsNullOrEmpty(procedurename);
 
             foreach (string mr in ts)
             {
@@ -1124,13 +1124,13 @@ namespace OAuthClient
             bool usingProcedureName = false;
 
             // The script folder is searched only when that setting is not empty.
-            if (!StringHelper.dr(this.W.eu()))
+            if (!StringHelper.IsNullOrEmpty(this.W.eu()))
             {
                 lmn = this.ListScriptFiles();
             }
 
             bool matched = false;
-            usingProcedureName = !StringHelper.dr(procedure);
+            usingProcedureName = !StringHelper.IsNullOrEmpty(procedure);
             
             for (int n = 0; n < lmn.N(); n++)
             {

@@ -246,7 +246,7 @@ namespace OAuthClient
 
 		public void SetParameter(string str, object value)
 		{
-			if (!StringHelper.dr(str))
+			if (!StringHelper.IsNullOrEmpty(str))
 			{
 				if(!(this.properties != null))
 				{
@@ -277,7 +277,7 @@ namespace OAuthClient
 		public object GetParameter(string str)
 		{
 			object result;
-			if (!StringHelper.dr(str) && this.properties != null)
+			if (!StringHelper.IsNullOrEmpty(str) && this.properties != null)
 			{
 				string key = str.ToLower();
 				result = this.properties.k(key);

@@ -22,13 +22,13 @@ namespace OAuthClient
 			ValidateAuthSettings(true);
 			ProviderParameter parameters = new ProviderParameter();
 			string baseUrl = "https://quickbooks.api.intuit.com";
-			if (!StringHelper.dr(Settings.GetInput("baseurl")))
+			if (!StringHelper.IsNullOrEmpty(Settings.GetInput("baseurl")))
 			{
 				baseUrl = Settings.GetInput("baseurl");
 			}
 			else
 			{
-				if (!StringHelper.dr(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
+				if (!StringHelper.IsNullOrEmpty(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
 				{
 					baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 				}
@@ -37,7 +37,7 @@ namespace OAuthClient
 			parameters.H("minorversion","8");
 			String body = "";
 			String syncToken = Settings.GetInput("synctoken");
-			if (StringHelper.dr(syncToken))
+			if (StringHelper.IsNullOrEmpty(syncToken))
 			{
 				try
 				{

@@ -135,7 +135,7 @@ namespace OAuthClient
             }
             // Star expansion is applied only when the provider opts in and a named root table is
             // known.
-            flag2 = (this.context.IsSqlParsingDisabled() || !OnlineOperations.OptionBuilder.GetConfigAsBoolean(DbOptions.ExpandAsteriskColumn, false) || this.rootTable == null || StringHelper.dr(this.rootTable.GetName()));
+            flag2 = (this.context.IsSqlParsingDisabled() || !OnlineOperations.OptionBuilder.GetConfigAsBoolean(DbOptions.ExpandAsteriskColumn, false) || this.rootTable == null || StringHelper.IsNullOrEmpty(this.rootTable.GetName()));
             if (!flag2)
             {
                 SqlParser sqlParser = QueryRewriter.U(this.parser, this);

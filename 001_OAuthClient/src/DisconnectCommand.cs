@@ -28,12 +28,12 @@ namespace OAuthClient
 			string response = "";
 			ValidateAuthSettings(true);
 			string baseUrl = "https://appcenter.intuit.com";
-			if (!StringHelper.dr(Settings.GetInput("baseurl")))
+			if (!StringHelper.IsNullOrEmpty(Settings.GetInput("baseurl")))
 			{
 				baseUrl = Settings.GetInput("baseurl");
 			}
 			bool useOAuth=true;
-			if (!StringHelper.dr(Settings.GetInput("useoauth")))
+			if (!StringHelper.IsNullOrEmpty(Settings.GetInput("useoauth")))
 			{
 				useOAuth = StringHelper.Q(Settings.GetInput("useoauth"),useOAuth);
 			}

@@ -9,19 +9,19 @@ namespace OAuthClient
 			Settings = context;
 			ValidateAuthSettings(true);
 			string baseUrl = "https://quickbooks.api.intuit.com";
-			if (!StringHelper.dr(Settings.GetInput("baseurl")))
+			if (!StringHelper.IsNullOrEmpty(Settings.GetInput("baseurl")))
 			{
 				baseUrl = Settings.GetInput("baseurl");
 			}
 			else
 			{
-				if (!StringHelper.dr(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
+				if (!StringHelper.IsNullOrEmpty(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
 				{
 					baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 				}
 			}
 			bool useOAuth=true;
-			if (!StringHelper.dr(Settings.GetInput("useoauth")))
+			if (!StringHelper.IsNullOrEmpty(Settings.GetInput("useoauth")))
 			{
 				useOAuth = StringHelper.Q(Settings.GetInput("useoauth"),useOAuth);
 			}

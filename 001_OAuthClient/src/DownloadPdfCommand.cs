@@ -8,11 +8,11 @@ namespace OAuthClient
 			Settings = context;
 			ValidateAuthSettings(true);
 			string txnId = Settings.GetInput("");
-			if (StringHelper.dr(txnId))
+			if (StringHelper.IsNullOrEmpty(txnId))
 			{
 				throw new CacheException("QBOnlineDownloadPDF","TxnId must be set");
 			}
-			if (StringHelper.dr(Settings.GetInput("TxnType")))
+			if (StringHelper.IsNullOrEmpty(Settings.GetInput("TxnType")))
 			{
 				throw new CacheException("QBOnlineDoqnloadPDF","TxnType must be set");
 			}
@@ -21,25 +21,25 @@ namespace OAuthClient
 			{
 				throw new CacheException("QBOnlineDoqnloadPDF","Invalid TxnType. Options are invoice, estimate or salesreceipt");
 			}
-			if (StringHelper.dr(Settings.GetInput("DownloadFolder")))
+			if (StringHelper.IsNullOrEmpty(Settings.GetInput("DownloadFolder")))
 			{
 				throw new CacheException("QBOnlineDoqnloadPDF","DownloadFolder must be set");
 			}
 			string pdfFile = Settings.GetInput("DownloadFolder") + "/" + txnType + txnId + ".pdf";
 			string baseUrl = "https://quickbooks.api.intuit.com";
-			if (!StringHelper.dr(Settings.GetInput("baseurl")))
+			if (!StringHelper.IsNullOrEmpty(Settings.GetInput("baseurl")))
 			{
 				baseUrl = Settings.GetInput("baseurl");
 			}
 			else
 			{
-				if (!StringHelper.dr(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
+				if (!StringHelper.IsNullOrEmpty(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
 				{
 					baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 				}
 			}
 			bool useOAuth=true;
-			if (!StringHelper.dr(Settings.GetInput("useoauth")))
+			if (!StringHelper.IsNullOrEmpty(Settings.GetInput("useoauth")))
 			{
 				useOAuth = StringHelper.Q(Settings.GetInput("useoauth"),useOAuth);
 			}

@@ -80,7 +80,7 @@ namespace OAuthClient
 
 			// Issuer, scope and audience are all required; sub is added only when set, since
 			// AppendProperty skips empty strings.
-			bool  valid = !StringHelper.dr(settings.Host()) && !StringHelper.dr(settings.Method()) && !StringHelper.dr(settings.Path());
+			bool  valid = !StringHelper.IsNullOrEmpty(settings.Host()) && !StringHelper.IsNullOrEmpty(settings.Method()) && !StringHelper.IsNullOrEmpty(settings.Path());
 			if (!valid)
 			{
 				throw OAuthMessages.CreateException("OAuthException", "The OAuth JWT Issuer, OAuth JWT Scope, OAuth JWT Audience properties must be specified.");
@@ -117,7 +117,7 @@ namespace OAuthClient
 		/// </summary>
 		private void AppendProperty(SchemaXmlBuilder builder, string name, object value)
 		{
-			bool append = value != null && (!(value is string) || !StringHelper.dr(value.ToString()));
+			bool append = value != null && (!(value is string) || !StringHelper.IsNullOrEmpty(value.ToString()));
 			if (append)
 			{
 				builder.cV("\"" + name + "\":");
@@ -165,7 +165,7 @@ namespace OAuthClient
 			string  algorithm = settings.Description();
 			// The certificate type must be positive and path, password and subject must be set
 			// before any JSON is built.
-			bool  valid = !StringHelper.dr(certificatePath) && !StringHelper.dr(certificatePassword) && !StringHelper.dr(certificateSubject) && certificateType > 0;
+			bool  valid = !StringHelper.IsNullOrEmpty(certificatePath) && !StringHelper.IsNullOrEmpty(certificatePassword) && !StringHelper.IsNullOrEmpty(certificateSubject) && certificateType > 0;
 			if (!valid)
 			{
 				throw OAuthMessages.CreateException("OAuthException", "The OAuth JWT Store Path, OAuth JWT Store Password, OAuth JWT Scope properties must be specified.");
@@ -174,7 +174,7 @@ namespace OAuthClient
 			string  claims = StringHelper.mi(this.BuildClaims());
 			// Here valid means "not RS256": only RS256 signs, while an empty or other algorithm
 			// throws.
-			valid = StringHelper.dr(algorithm) || !algorithm.Equals("RS256");
+			valid = StringHelper.IsNullOrEmpty(algorithm) || !algorithm.Equals("RS256");
 			string  signature;
 			if (!valid)
 			{

@@ -25,7 +25,7 @@ namespace OAuthClient
 			SqlKillStatement statement = this.parser.GetKill();
 			string queryId = statement.GetQueryId();
 			// An empty id leaves the statement cache untouched.
-			if(!StringHelper.dr(queryId))
+			if(!StringHelper.IsNullOrEmpty(queryId))
 			{
 				StatementCache.SetEnabled(queryId, false);
 			}

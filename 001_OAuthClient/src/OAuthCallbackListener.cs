@@ -133,7 +133,7 @@ byte[] key = new byte[] { 0, 0, 0, 0, 0, 0, 0 };
 			{
 				this.server.f("UsePlatformSecurityAPI=false");
 				byte[] certificateBytes = null;
-				bool isEmpty = StringHelper.dr(certificate);
+				bool isEmpty = StringHelper.IsNullOrEmpty(certificate);
 				if (!isEmpty)
 				{
 					certificateBytes = StringHelper.my(certificate);
@@ -332,7 +332,7 @@ byte[] key = new byte[] { 0, 0, 0, 0, 0, 0, 0 };
 						{
 							value = this.ExtractVerifier(request);
 						}
-						skip = StringHelper.dr(value);
+						skip = StringHelper.IsNullOrEmpty(value);
 						string head;
 						if (!skip)
 						{

@@ -764,7 +764,7 @@ namespace OAuthClient {
                 }
             } finally {
                 try {
-                    if (!StringHelper.dr(tempTable)) {
+                    if (!StringHelper.IsNullOrEmpty(tempTable)) {
                         this.ExecuteStatement("DROP TABLE " + tempTable, values);
                     }
                 } catch (System.Exception) {}

@@ -54,7 +54,7 @@ namespace OAuthClient
 			string text2 = null;
 			string str4 = null;
 			// The built-in secret is decrypted only when the built-in credentials are chosen (see flag7 below).
-			bool builtIn = (StringHelper.dr(c.GetConnectionProperty("oauthclientid")) && StringHelper.dr(c.GetConnectionProperty("oauthclientsecret"))) || (flag2 ? e : str3).Equals(c.GetConnectionProperty("oauthclientid"));
+			bool builtIn = (StringHelper.IsNullOrEmpty(c.GetConnectionProperty("oauthclientid")) && StringHelper.IsNullOrEmpty(c.GetConnectionProperty("oauthclientsecret"))) || (flag2 ? e : str3).Equals(c.GetConnectionProperty("oauthclientid"));
 			try
 			{
 				// Sandbox mode picks the sandbox secret and client id. Otherwise the regular pair
@@ -79,12 +79,12 @@ namespace OAuthClient
 			b.SetValue("usehttpkeepalive", "false");
 			// This is sent on every connection, whatever the user set.
 			b.SetValue("SSLEnabledProtocols", "0xFC0");
-			bool flag5 = !StringHelper.dr(c.GetConnectionProperty("oauthclientid"));
+			bool flag5 = !StringHelper.IsNullOrEmpty(c.GetConnectionProperty("oauthclientid"));
 			if (flag5)
 			{
 				b.SetValue("oauth_client_id", c.GetConnectionProperty("oauthclientid"));
 			}
-			bool flag6 = !StringHelper.dr(c.GetConnectionProperty("oauthclientsecret"));
+			bool flag6 = !StringHelper.IsNullOrEmpty(c.GetConnectionProperty("oauthclientsecret"));
 			if (flag6)
 			{
 				b.SetValue("oauth_client_secret", c.GetConnectionProperty("oauthclientsecret"));
@@ -92,7 +92,7 @@ namespace OAuthClient
 			// The built-in app credentials are used when the user gave neither a client id nor a
 			// secret, or gave an id equal to the built-in one. Either way a user-supplied secret
 			// is then overwritten, and the OAuth 1.0 flag is forced on.
-			bool flag7 = (StringHelper.dr(c.GetConnectionProperty("oauthclientid")) && StringHelper.dr(c.GetConnectionProperty("oauthclientsecret"))) || str4.Equals(c.GetConnectionProperty("oauthclientid"));
+			bool flag7 = (StringHelper.IsNullOrEmpty(c.GetConnectionProperty("oauthclientid")) && StringHelper.IsNullOrEmpty(c.GetConnectionProperty("oauthclientsecret"))) || str4.Equals(c.GetConnectionProperty("oauthclientid"));
 			if (flag7)
 			{
 				b.SetValue("oauth_client_id", str4);
@@ -103,23 +103,23 @@ namespace OAuthClient
 			// This must come after the credential choice above, because that choice can change the
 			// flag.
 			b.SetValue("UseOAuth1", string.Concat(flag));
-			bool flag8 = !StringHelper.dr(c.GetConnectionProperty("OAuthLaunchBrowserCmd"));
+			bool flag8 = !StringHelper.IsNullOrEmpty(c.GetConnectionProperty("OAuthLaunchBrowserCmd"));
 			if (flag8)
 			{
 				b.SetValue("launch_browser_cmd", c.GetConnectionProperty("OAuthLaunchBrowserCmd"));
 			}
-			bool flag9 = !StringHelper.dr(c.GetConnectionProperty("callbackurl"));
+			bool flag9 = !StringHelper.IsNullOrEmpty(c.GetConnectionProperty("callbackurl"));
 			if (flag9)
 			{
 				b.SetValue("callbackurl", c.GetConnectionProperty("callbackurl"));
 			}
-			bool flag10 = !StringHelper.dr(c.GetConnectionProperty("scope"));
+			bool flag10 = !StringHelper.IsNullOrEmpty(c.GetConnectionProperty("scope"));
 			if (flag10)
 			{
 				b.SetValue("scope", c.GetConnectionProperty("scope"));
 			}
 			string text3 = GetCompanyId(c).Trim();
-			bool flag11 = !StringHelper.dr(text3);
+			bool flag11 = !StringHelper.IsNullOrEmpty(text3);
 			if (flag11)
 			{
 				// The same id is written under both names.
@@ -128,18 +128,18 @@ namespace OAuthClient
 			}
 			// This is the page size used when the PageSize property is not given.
 			string text4 = "500";
-			bool flag12 = !StringHelper.dr(c.GetConnectionProperty("PageSize"));
+			bool flag12 = !StringHelper.IsNullOrEmpty(c.GetConnectionProperty("PageSize"));
 			if (flag12)
 			{
 				text4 = c.GetConnectionProperty("PageSize");
 			}
 			b.SetValue("chuncksize", text4);
-			bool flag13 = !StringHelper.dr(c.GetConnectionProperty("RecordToFile"));
+			bool flag13 = !StringHelper.IsNullOrEmpty(c.GetConnectionProperty("RecordToFile"));
 			if (flag13)
 			{
 				b.SetValue("recordtofile", c.GetConnectionProperty("RecordToFile"));
 			}
-			bool flag14 = !StringHelper.dr(c.GetConnectionProperty(HideLineTotalsKey));
+			bool flag14 = !StringHelper.IsNullOrEmpty(c.GetConnectionProperty(HideLineTotalsKey));
 			if (flag14)
 			{
 				b.SetValue("hidelinetotals", c.GetConnectionProperty(HideLineTotalsKey));
@@ -154,7 +154,7 @@ namespace OAuthClient
 			{
 				b.SetValue("usesandbox", "false");
 			}
-			bool flag16 = !StringHelper.dr(c.GetConnectionProperty(AuthUrlKey));
+			bool flag16 = !StringHelper.IsNullOrEmpty(c.GetConnectionProperty(AuthUrlKey));
 			if (flag16)
 			{
 				b.SetValue("auth_url", c.GetConnectionProperty(AuthUrlKey));
@@ -172,7 +172,7 @@ namespace OAuthClient
 				string text6 = GetAccessToken(c);
 				// OAuth 1.0 needs a token and a token secret together. If either is missing,
 				// neither one is written.
-				bool flag18 = !StringHelper.dr(text6) && !StringHelper.dr(text5);
+				bool flag18 = !StringHelper.IsNullOrEmpty(text6) && !StringHelper.IsNullOrEmpty(text5);
 				if (flag18)
 				{
 					b.SetValue("secret_key", text5);
@@ -186,7 +186,7 @@ namespace OAuthClient
 			else
 			{
 				string text6 = GetAccessToken(c);
-				bool flag19 = !StringHelper.dr(text6);
+				bool flag19 = !StringHelper.IsNullOrEmpty(text6);
 				if (flag19)
 				{
 					b.SetValue("token", text6);
@@ -194,47 +194,47 @@ namespace OAuthClient
 				}
 			}
 			string text7 = GetRefreshToken(c);
-			bool flag20 = !StringHelper.dr(text7);
+			bool flag20 = !StringHelper.IsNullOrEmpty(text7);
 			if (flag20)
 			{
 				b.SetValue("OAuthRefreshToken", text7);
 				c.SetConnectionProperty("_persist_oauthrefreshtoken", text7);
 			}
-			bool flag21 = !StringHelper.dr(c.GetConnectionProperty("UseManagedSecurityAPI"));
+			bool flag21 = !StringHelper.IsNullOrEmpty(c.GetConnectionProperty("UseManagedSecurityAPI"));
 			if (flag21)
 			{
 				b.SetValue("usemanagedsecurityapi", c.GetConnectionProperty("UseManagedSecurityAPI"));
 			}
-			bool flag22 = !StringHelper.dr(c.GetConnectionProperty("authscheme"));
+			bool flag22 = !StringHelper.IsNullOrEmpty(c.GetConnectionProperty("authscheme"));
 			if (flag22)
 			{
 				b.SetValue("authscheme", c.GetConnectionProperty("authscheme"));
 			}
-			bool flag23 = !StringHelper.dr(c.GetConnectionProperty("user"));
+			bool flag23 = !StringHelper.IsNullOrEmpty(c.GetConnectionProperty("user"));
 			if (flag23)
 			{
 				b.SetValue("user", c.GetConnectionProperty("user"));
 			}
-			bool flag24 = !StringHelper.dr(c.GetConnectionProperty("password"));
+			bool flag24 = !StringHelper.IsNullOrEmpty(c.GetConnectionProperty("password"));
 			if (flag24)
 			{
 				b.SetValue("password", c.GetConnectionProperty("password"));
 			}
-			bool flag25 = !StringHelper.dr(c.GetConnectionProperty(BaseUrlKey));
+			bool flag25 = !StringHelper.IsNullOrEmpty(c.GetConnectionProperty(BaseUrlKey));
 			if (flag25)
 			{
 				b.SetValue("baseurl", c.GetConnectionProperty(BaseUrlKey));
 			}
 			// An explicit value is passed through as given. Without one, "false" is written only
 			// when a base URL was given; otherwise the key is not set at all.
-			bool flag26 = !StringHelper.dr(c.GetConnectionProperty(UseOAuthKey));
+			bool flag26 = !StringHelper.IsNullOrEmpty(c.GetConnectionProperty(UseOAuthKey));
 			if (flag26)
 			{
 				b.SetValue("useoauth", c.GetConnectionProperty(UseOAuthKey));
 			}
 			else
 			{
-				bool flag27 = !StringHelper.dr(c.GetConnectionProperty(BaseUrlKey));
+				bool flag27 = !StringHelper.IsNullOrEmpty(c.GetConnectionProperty(BaseUrlKey));
 				if (flag27)
 				{
 					b.SetValue("useoauth", "false");
@@ -250,7 +250,7 @@ namespace OAuthClient
 			// An entered company id must agree with the stored one, since stored tokens belong to
 			// that company. For example, stored "123" and entered "456" throws. Entered empty with
 			// stored "123" returns "123".
-			bool flag = !StringHelper.dr(text2) && !StringHelper.dr(text3) && !text3.Equals(text2);
+			bool flag = !StringHelper.IsNullOrEmpty(text2) && !StringHelper.IsNullOrEmpty(text3) && !text3.Equals(text2);
 			if (flag)
 			{
 				throw
@@ -263,14 +263,14 @@ namespace OAuthClient
 							text3
 						});
 			}
-			bool flag2 = !StringHelper.dr(text3);
+			bool flag2 = !StringHelper.IsNullOrEmpty(text3);
 			if (flag2)
 			{
 				text = text3;
 			}
 			else
 			{
-				bool flag3 = !StringHelper.dr(text2);
+				bool flag3 = !StringHelper.IsNullOrEmpty(text2);
 				if (flag3)
 				{
 					text = text2;
@@ -285,14 +285,14 @@ namespace OAuthClient
 		public static string GetAccessToken(BaseDataConnection b)
 		{
 			string result = "";
-			bool flag = !StringHelper.dr(b.GetConnectionProperty("oauthaccesstoken"));
+			bool flag = !StringHelper.IsNullOrEmpty(b.GetConnectionProperty("oauthaccesstoken"));
 			if (flag)
 			{
 				result = b.GetConnectionProperty("oauthaccesstoken");
 			}
 			else
 			{
-				bool flag2 = !StringHelper.dr(b.GetConnectionProperty("_persist_oauthaccesstoken"));
+				bool flag2 = !StringHelper.IsNullOrEmpty(b.GetConnectionProperty("_persist_oauthaccesstoken"));
 				if (flag2)
 				{
 					result = b.GetConnectionProperty("_persist_oauthaccesstoken");
@@ -307,14 +307,14 @@ namespace OAuthClient
 		public static string GetRefreshToken(BaseDataConnection b)
 		{
 			string result = "";
-			bool flag = !StringHelper.dr(b.GetConnectionProperty("oauthrefreshtoken"));
+			bool flag = !StringHelper.IsNullOrEmpty(b.GetConnectionProperty("oauthrefreshtoken"));
 			if (flag)
 			{
 				result = b.GetConnectionProperty("oauthrefreshtoken");
 			}
 			else
 			{
-				bool flag2 = !StringHelper.dr(b.GetConnectionProperty("_persist_oauthrefreshtoken"));
+				bool flag2 = !StringHelper.IsNullOrEmpty(b.GetConnectionProperty("_persist_oauthrefreshtoken"));
 				if (flag2)
 				{
 					result = b.GetConnectionProperty("_persist_oauthrefreshtoken");
@@ -329,14 +329,14 @@ namespace OAuthClient
 		public static string GetAccessTokenSecret(BaseDataConnection b)
 		{
 			string result = "";
-			bool flag = !StringHelper.dr(b.GetConnectionProperty("oauthaccesstokensecret"));
+			bool flag = !StringHelper.IsNullOrEmpty(b.GetConnectionProperty("oauthaccesstokensecret"));
 			if (flag)
 			{
 				result = b.GetConnectionProperty("oauthaccesstokensecret");
 			}
 			else
 			{
-				bool flag2 = !StringHelper.dr(b.GetConnectionProperty("_persist_oauthaccesstokensecret"));
+				bool flag2 = !StringHelper.IsNullOrEmpty(b.GetConnectionProperty("_persist_oauthaccesstokensecret"));
 				if (flag2)
 				{
 					result = b.GetConnectionProperty("_persist_oauthaccesstokensecret");

@@ -392,12 +392,12 @@ namespace OAuthClient
     }
 
     /// <summary>
-    /// Empty values, as judged by StringHelper.dr, are never added. An existing entry of the same
+    /// Empty values, as judged by StringHelper.IsNullOrEmpty, are never added. An existing entry of the same
     /// name is kept, which lets caller-set values win.
     /// </summary>
     private void AddParameterIfMissing(string name, string value)
     {
-      if (FindParameter(name, true) < 0 && !StringHelper.dr(value))
+      if (FindParameter(name, true) < 0 && !StringHelper.IsNullOrEmpty(value))
       {
         f_extraParams.Add(new NameValueEntry(name, value));
       }
@@ -537,7 +537,7 @@ namespace OAuthClient
 
       // The post body joins the signed parameters only when the content type is form-urlencoded,
       // compared case-insensitively. Other bodies are not signed.
-      if (!StringHelper.dr(m_postBody) && !StringHelper.dr(m_requestType) && m_requestType.ToLower().Equals(
+      if (!StringHelper.IsNullOrEmpty(m_postBody) && !StringHelper.IsNullOrEmpty(m_requestType) && m_requestType.ToLower().Equals(
           "application/x-www-form-urlencoded"))
       {
         if (query.Length > 0)
@@ -730,7 +730,7 @@ namespace OAuthClient
     private string Unquote(string value)
     {
       string  result;
-      if (!StringHelper.dr(value) && value.StartsWith("\"") && value.EndsWith("\""))
+      if (!StringHelper.IsNullOrEmpty(value) && value.StartsWith("\"") && value.EndsWith("\""))
       {
         result = StringHelper2.a(value, 1, value.Length - 1);
       }
@@ -750,7 +750,7 @@ namespace OAuthClient
     {
       // A failed request with an empty reply rethrows at once. With a reply body, tokens are read
       // first and the error is rethrown at the end.
-      if (error != null && StringHelper.dr(response))
+      if (error != null && StringHelper.IsNullOrEmpty(response))
       {
         throw error;
       }
@@ -808,7 +808,7 @@ namespace OAuthClient
             }
             else
             {
-              if (!StringHelper.dr(item))
+              if (!StringHelper.IsNullOrEmpty(item))
               {
                 pair.Add(item);
                 pair.Add("");
@@ -910,7 +910,7 @@ namespace OAuthClient
       }
 
       session.SetListener(new NoOpRequestHandler());
-      if (!StringHelper.dr(m_postBody))
+      if (!StringHelper.IsNullOrEmpty(m_postBody))
       {
         // A caller-supplied body is set first. For OAuth 2.0 it is replaced by the form body built
         // below.
@@ -928,24 +928,24 @@ namespace OAuthClient
         }
       }
 
-      if (StringHelper.dr(url))
+      if (StringHelper.IsNullOrEmpty(url))
       {
         throw OAuthMessages.CreateException("OAuthException", "No access token URL specified.", new object[0]);
       }
 
       if (f_version == 1)
       {
-        if (!StringHelper.dr(code))
+        if (!StringHelper.IsNullOrEmpty(code))
         {
           AddParameterIfMissing("oauth_verifier", code);
         }
 
-        if (StringHelper.dr(f_clientId))
+        if (StringHelper.IsNullOrEmpty(f_clientId))
         {
           throw OAuthMessages.CreateException("OAuthException", "No client Id specified in ClientId property.", new object[0]);
         }
 
-        if (StringHelper.dr(f_clientSecret))
+        if (StringHelper.IsNullOrEmpty(f_clientSecret))
         {
           throw OAuthMessages.CreateException("OAuthException", "No client secret specified in ClientSecret property.", new object[0]);
         }
@@ -973,7 +973,7 @@ namespace OAuthClient
               throw OAuthMessages.CreateException("OAuthException", "Invalid authorization grant type.", new object[0]);
             }
 
-            if (f_grantType == 0 && StringHelper.dr(code))
+            if (f_grantType == 0 && StringHelper.IsNullOrEmpty(code))
             {
               throw OAuthMessages.CreateException("OAuthException", "No AuthorizationCode specified.", new object[0]);
             }
@@ -996,7 +996,7 @@ namespace OAuthClient
             if (f_grantType != 4)
             {
               AddParameterIfMissing("code", code);
-              if (StringHelper.dr(f_callback))
+              if (StringHelper.IsNullOrEmpty(f_callback))
               {
                 // Without a callback, the out-of-band redirect URI is sent.
                 AddParameterIfMissing("redirect_uri", "urn:ietf:wg:oauth:2.0:oob");
@@ -1008,7 +1008,7 @@ namespace OAuthClient
             }
             else
             {
-              if (StringHelper.dr(refreshToken))
+              if (StringHelper.IsNullOrEmpty(refreshToken))
               {
                 throw OAuthMessages.CreateException("OAuthException", "RefreshToken is required to refresh the access token.", new object[0]);
               }
@@ -1125,7 +1125,7 @@ namespace OAuthClient
     public string BuildAuthorization(string method, string url)
     {
       SchemaXmlBuilder  builder = new SchemaXmlBuilder();
-      if (f_tokenLocation == 1 && !StringHelper.dr(url))
+      if (f_tokenLocation == 1 && !StringHelper.IsNullOrEmpty(url))
       {
         builder.cV(url);
         builder.cV(url.IndexOf('?') < 0 ? '?' : '&');
@@ -1169,22 +1169,22 @@ namespace OAuthClient
     /// </summary>
     public void AcquireRequestToken(string url)
     {
-      if (StringHelper.dr(f_clientId))
+      if (StringHelper.IsNullOrEmpty(f_clientId))
       {
         throw OAuthMessages.CreateException("OAuthException", "No client Id specified in ClientId property.", new object[0]);
       }
 
-      if (StringHelper.dr(f_clientSecret))
+      if (StringHelper.IsNullOrEmpty(f_clientSecret))
       {
         throw OAuthMessages.CreateException("OAuthException", "No client secret specified in ClientSecret property.", new object[0]);
       }
 
-      if (StringHelper.dr(url))
+      if (StringHelper.IsNullOrEmpty(url))
       {
         throw OAuthMessages.CreateException("OAuthException", "No request token URL specified.", new object[0]);
       }
 
-      if (StringHelper.dr(f_callback))
+      if (StringHelper.IsNullOrEmpty(f_callback))
       {
         AddParameterIfMissing("oauth_callback", "oob");
       }
@@ -1219,7 +1219,7 @@ namespace OAuthClient
       string  value;
       NameValueEntry  entry;
       string  result;
-      if (StringHelper.dr(url))
+      if (StringHelper.IsNullOrEmpty(url))
       {
         throw OAuthMessages.CreateException("OAuthException", "No authorization URL specified.", new object[0]);
       }
@@ -1248,7 +1248,7 @@ namespace OAuthClient
       {
         if (f_version == 1)
         {
-          if (StringHelper.dr(f_token))
+          if (StringHelper.IsNullOrEmpty(f_token))
           {
             throw OAuthMessages.CreateException("OAuthException", "No token specified in Token property.", new object[0]);
           }
@@ -1260,7 +1260,7 @@ namespace OAuthClient
         {
           if (f_version == 2)
           {
-            if (StringHelper.dr(f_clientId))
+            if (StringHelper.IsNullOrEmpty(f_clientId))
             {
               throw OAuthMessages.CreateException("OAuthException", "No client Id specified in ClientId property.", new object[0]);
             }
@@ -1274,7 +1274,7 @@ namespace OAuthClient
 
             AddParameterIfMissing("client_id", f_clientId);
             AddParameterIfMissing("response_type", f_grantType == 0 ? "code" : "token");
-            if (StringHelper.dr(f_callback))
+            if (StringHelper.IsNullOrEmpty(f_callback))
             {
               AddParameterIfMissing("redirect_uri", "urn:ietf:wg:oauth:2.0:oob");
             }
@@ -1319,7 +1319,7 @@ namespace OAuthClient
       string  name;
       // Resource-owner password body. The user name, password, scope and extra values are passed
       // through StringHelper.UrlEncode, while the extra names are not.
-      body.cV("grant_type=password&username="+StringHelper.UrlEncode(userName)+"&password="+StringHelper.UrlEncode(password)+(StringHelper.dr(scope) ? "" : "&scope="+StringHelper.UrlEncode(scope)));
+      body.cV("grant_type=password&username="+StringHelper.UrlEncode(userName)+"&password="+StringHelper.UrlEncode(password)+(StringHelper.IsNullOrEmpty(scope) ? "" : "&scope="+StringHelper.UrlEncode(scope)));
       keys = extra.B();
       while (keys.cR())
       {

@@ -33,7 +33,7 @@ namespace OAuthClient {
 
 			// This is checked before the query is parsed, so a missing company id fails even if
 			// the request is otherwise valid.
-			if ( ! ( StringHelper.dr(boe.GetValue("companyid"))))
+			if ( ! ( StringHelper.IsNullOrEmpty(boe.GetValue("companyid"))))
 			{
 				throw SettingsLookup.CreateService("500","The CompanyID must be specified in order to communicate with QuickBooks Online.", new object[0]);
 			}
@@ -50,7 +50,7 @@ namespace OAuthClient {
 				// A composite id is only built for IPPLineItem, and only when both parts are
 				// non-empty. Parts "12" and "3" give "12|3". In every other case the plain "id"
 				// value is used.
-				if ( ! ( StringHelper.dr(bod.GetInput(W)) || StringHelper.dr(bod.GetInput(s + "id")) || !i.Equals("IPPLineItem")))
+				if ( ! ( StringHelper.IsNullOrEmpty(bod.GetInput(W)) || StringHelper.IsNullOrEmpty(bod.GetInput(s + "id")) || !i.Equals("IPPLineItem")))
 				{
 					V_3 = bod.GetInput(s + "id") + "|" + bod.GetInput(W);
 				}
@@ -67,7 +67,7 @@ namespace OAuthClient {
 
 			// V_2 is still empty here only if the object type was not one of the three accepted
 			// ones.
-			if ( StringHelper.dr(V_2))
+			if ( StringHelper.IsNullOrEmpty(V_2))
 			{
 				throw SettingsLookup.CreateService("500","The ObjectType must be IPPTransaction, IPPEntity, or IPPLineItem", new object[0]);
 			}
@@ -78,7 +78,7 @@ namespace OAuthClient {
 
 			( ( IRequestHandler ) P_0 ).hS(OperationBase.q.ResolveOperation(V_2), boe, this);
 
-			if ( ! ( StringHelper.dr(bof)))
+			if ( ! ( StringHelper.IsNullOrEmpty(bof)))
 			{
 
 				V_6 = P_0.GetInput(W);
@@ -93,7 +93,7 @@ namespace OAuthClient {
 				{
 					V_8 = ( ResultRow ) this.resultRows.s(V_7);
 
-					if ( ! ( StringHelper.dr(V_8.GetValue(bof))))
+					if ( ! ( StringHelper.IsNullOrEmpty(V_8.GetValue(bof))))
 					{
 						if ( ! ( V_6.Equals(V_8.GetValue(bof))))
 						{

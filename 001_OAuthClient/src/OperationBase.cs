@@ -36,7 +36,7 @@ namespace OAuthClient
 			SqlParser parser = (SqlParser) context.nf("query");
 			if (parser != null)
 			{
-				if (StringHelper.dr(EntityName))
+				if (StringHelper.IsNullOrEmpty(EntityName))
 				{
 					throw SettingsLookup.CreateService("500", "The EntityName must be specified.", new object[0]);
 				}
@@ -44,7 +44,7 @@ namespace OAuthClient
 				ObjectType = context.GetInput("objecttype");
 				LineKey = context.GetInput("linekey");
 
-				if (!StringHelper.dr(context.GetInput("collectionidname")))
+				if (!StringHelper.IsNullOrEmpty(context.GetInput("collectionidname")))
 				{
 					CollectionIdName = context.GetInput("collectionidname");
 				}
@@ -56,7 +56,7 @@ namespace OAuthClient
 				// default.
 				Record.SetValue("collectionidname", CollectionIdName);
 
-				if (StringHelper.dr(LineKey) && ObjectType.Equals("LineItem"))
+				if (StringHelper.IsNullOrEmpty(LineKey) && ObjectType.Equals("LineItem"))
 				{
 					throw SettingsLookup.CreateService("500", "LineKey must be specified if the ObjectType is LineItem.", new object[0]);
 				}
@@ -138,7 +138,7 @@ namespace OAuthClient
 				}
 			}
 
-			if (!StringHelper.dr(context.GetInput("aggregatecolumns")))
+			if (!StringHelper.IsNullOrEmpty(context.GetInput("aggregatecolumns")))
 			{
 				string[] aggregateColumns = StringHelper.sM(context.GetInput("aggregatecolumns"), ",");
 				// Must name one child table per aggregate column, in the same order, since both

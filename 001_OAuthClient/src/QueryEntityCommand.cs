@@ -30,7 +30,7 @@ namespace OAuthClient
 				responsePath = "/EntitlementsResponse";
 				url = "https://qbo.sbfinance.intuit.com/manage/entitlements/v3/" + StringHelper.UrlEncode(Settings.GetInput("realmid"));
 				wholeResponse=true;
-				if (!StringHelper.dr(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
+				if (!StringHelper.IsNullOrEmpty(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
 				{
 					throw new CacheException("500","Entitlements are only available to production accounts.");
 				}
@@ -38,13 +38,13 @@ namespace OAuthClient
 			else
 			{
 				string baseUrl = "https://quickbooks.api.intuit.com";
-				if (!StringHelper.dr(Settings.GetInput("baseurl")))
+				if (!StringHelper.IsNullOrEmpty(Settings.GetInput("baseurl")))
 				{
 					baseUrl = Settings.GetInput("baseurl");
 				}
 				else
 				{
-					if (!StringHelper.dr(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
+					if (!StringHelper.IsNullOrEmpty(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
 					{
 						baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 					}

@@ -53,7 +53,7 @@ namespace OAuthClient
 				}
 				// Cursor tracing is on only at verbosity 5 or higher and only when a log file is
 				// set. The cursor-based constructor never turns it on.
-				this.traceCursor = (connection.GetVerbosity() >= 5 && !StringHelper.dr(connection.GetLogFile()));
+				this.traceCursor = (connection.GetVerbosity() >= 5 && !StringHelper.IsNullOrEmpty(connection.GetLogFile()));
 			}
 		}
 

@@ -183,7 +183,7 @@ namespace OAuthClient
 			for(int i = 0; i < excludedCols.Size(); i++)
 			{
 				SqlColumn column = excludedCols.Get(i);
-				if(StringHelper.dr(column.GetTableName()))
+				if(StringHelper.IsNullOrEmpty(column.GetTableName()))
 				{
 					throw new CacheException("ReplicateStatement", StringHelper.sQ("The '{0}' column name in include expression MUST contains tableName. Such as Table1.Column1", column.GetColumnName()));
 				}

@@ -38,7 +38,7 @@ namespace OAuthClient {
       DataStatementBase statement = new CacheCommandFactory().l(Connection, 1, sql);
       EvdeFen.Sql.IResultSet results;
 
-      if (!StringHelper.dr(cacheKey) && statement is CachedStatement) {
+      if (!StringHelper.IsNullOrEmpty(cacheKey) && statement is CachedStatement) {
         ((CachedStatement) statement).SetCacheKey(cacheKey);
       }
 
@@ -342,7 +342,7 @@ namespace OAuthClient {
         // A column is skipped only when it carries an ISPSEUDOCOLUMN value other than "true". A
         // column with no such value stays in.
         bool skipColumn =
-          !StringHelper.dr(column.GetExtraInfo("ISPSEUDOCOLUMN")) &&
+          !StringHelper.IsNullOrEmpty(column.GetExtraInfo("ISPSEUDOCOLUMN")) &&
           !column.GetExtraInfo("ISPSEUDOCOLUMN").ToLower().Equals("true");
 
         if (column.GetIsKey()) {
@@ -682,7 +682,7 @@ namespace OAuthClient {
           if (!ignoreIntervals && lastModified == null) {
             string startDate = CacheContext.GetOptions().GetReplicateStartDate();
 
-            if (!StringHelper.dr(startDate)) {
+            if (!StringHelper.IsNullOrEmpty(startDate)) {
               try {
                 lastModified = KeyGenerator.e(startDate);
               }
@@ -699,7 +699,7 @@ namespace OAuthClient {
 
           // firstReplication makes the lower bound inclusive on the first pass, so rows stamped
           // exactly at the source minimum are not lost.
-          if (!ignoreIntervals && lastModified == null && !StringHelper.dr(minFunction)) {
+          if (!ignoreIntervals && lastModified == null && !StringHelper.IsNullOrEmpty(minFunction)) {
             lastModified = this.GetMinimumValue(cacheKey, sourceTable, timeCheckColumn, minFunction);
             firstReplication = true;
           }
@@ -718,7 +718,7 @@ namespace OAuthClient {
         int rowsAffected = 0;
         int totalRows = 0;
 
-        if (!StringHelper.dr(cacheKey)) {
+        if (!StringHelper.IsNullOrEmpty(cacheKey)) {
           StatementCache.SetEnabled(cacheKey, true);
         }
 
@@ -862,7 +862,7 @@ namespace OAuthClient {
       string mode = "";
       string message = "";
 
-      if (StringHelper.dr(error)) {
+      if (StringHelper.IsNullOrEmpty(error)) {
         mode = "S";
         message = "Records affected: " + rowCount;
       }
@@ -921,7 +921,7 @@ namespace OAuthClient {
     /// not listed returns an empty array. Each entry must contain "=", or indexing [1] fails.
     /// </summary>
     private static string[] GetTableColumns(string tableName, string setting) {
-      if (StringHelper.dr(setting)) {
+      if (StringHelper.IsNullOrEmpty(setting)) {
         return null;
       }
 
@@ -941,7 +941,7 @@ namespace OAuthClient {
     }
 
     private static string[] SplitColumns(string value) {
-      string[] columns = StringHelper.dr(value) ?
+      string[] columns = StringHelper.IsNullOrEmpty(value) ?
         new string[0] :
         StringHelper.t(value, true, ',');
 
@@ -1023,7 +1023,7 @@ namespace OAuthClient {
       string tableSetting = OnlineOperations.OptionBuilder
         .GetConfigAsString(EvdeFen.Sql.DbOptions.ReplicationTimeCheckTables);
 
-      if (!StringHelper.dr(tableSetting)) {
+      if (!StringHelper.IsNullOrEmpty(tableSetting)) {
         defaults = GetTableColumns(tableName, tableSetting);
       }
       else {
@@ -1105,7 +1105,7 @@ namespace OAuthClient {
             .FindTableInfo(connection, table.GetCatalog(), table.GetSchema(),
             table.GetName(), false, false);
 
-        if (tableInfo != null && !StringHelper.dr(tableInfo.GetExtraInfo("SupportGetDeleted"))) {
+        if (tableInfo != null && !StringHelper.IsNullOrEmpty(tableInfo.GetExtraInfo("SupportGetDeleted"))) {
           result =
             StringHelper
               .Q(tableInfo.GetExtraInfo("SupportGetDeleted"),

@@ -123,7 +123,7 @@ namespace OAuthClient
             string cacheSchema = connection.GetConnectionProperty("cacheschema");
             // A non-empty cacheschema connection property overrides the passed schema. This keeps
             // keys consistent with where the cache actually stores the table.
-            schema = ((!StringHelper.dr(cacheSchema) ? cacheSchema : schema));
+            schema = ((!StringHelper.IsNullOrEmpty(cacheSchema) ? cacheSchema : schema));
             if (schema != null)
             {
                 text = text + schema + ".";

@@ -16,12 +16,12 @@ namespace OAuthClient {
       String reportType = pTable.GetInput("ReportType");
 
       // use report type if report name is empty
-      if (StringHelper.dr(reportName)) {
+      if (StringHelper.IsNullOrEmpty(reportName)) {
         reportName = reportType;
       }
 
       // use default description
-      if (StringHelper.dr(reportDescription)) {
+      if (StringHelper.IsNullOrEmpty(reportDescription)) {
         reportDescription = "The QuickBooks report " + reportType;
       }
 
@@ -31,7 +31,7 @@ namespace OAuthClient {
 
       // set schema location
       String schemaLocation = connectionInfo.GetValue("location");
-      if (StringHelper.dr(schemaLocation)) {
+      if (StringHelper.IsNullOrEmpty(schemaLocation)) {
         throw SettingsLookup.CreateService("500", "Please set the Location connection string property. The Location is the folder where schema files are created and it must be specified to define new schemas.", new object[0]);
       }
 
@@ -43,123 +43,123 @@ namespace OAuthClient {
       schemaLocation += rsdFileName;
 
       // get inputs from a SQL statement
-      String account = StringHelper.dr(pTable.GetInput("Account")) ? "" : pTable.GetInput("Account");
-      String accountType = StringHelper.dr(pTable.GetInput("AccountType")) ? "" : pTable.GetInput("AccountType");
-      String accountingMethod = StringHelper.dr(pTable.GetInput("AccountingMethod")) ? "" : pTable.GetInput("AccountingMethod");
-      String agingMethod = StringHelper.dr(pTable.GetInput("AgingMethod")) ? "" : pTable.GetInput("AgingMethod");
-      String agingPeriod = StringHelper.dr(pTable.GetInput("AgingPeriod")) ? "" : pTable.GetInput("AgingPeriod");
-      String APPaid = StringHelper.dr(pTable.GetInput("APPaid")) ? "" : pTable.GetInput("APPaid");
-      String ARPaid = StringHelper.dr(pTable.GetInput("ARPaid")) ? "" : pTable.GetInput("ARPaid");
-      String bothAmount = StringHelper.dr(pTable.GetInput("BothAmount")) ? "" : pTable.GetInput("BothAmount");
-      String class_ = StringHelper.dr(pTable.GetInput("Class")) ? "" : pTable.GetInput("Class");
-      String cleared = StringHelper.dr(pTable.GetInput("Cleared")) ? "" : pTable.GetInput("Cleared");
-      String columns = StringHelper.dr(pTable.GetInput("Columns")) ? "" : pTable.GetInput("Columns");
-      String createDateMacro = StringHelper.dr(pTable.GetInput("CreateDateMacro")) ? "" : pTable.GetInput("CreateDateMacro");
-      String customer = StringHelper.dr(pTable.GetInput("Customer")) ? "" : pTable.GetInput("Customer");
-      String dateMacro = StringHelper.dr(pTable.GetInput("DateMacro")) ? "" : pTable.GetInput("DateMacro");
-      String department = StringHelper.dr(pTable.GetInput("Department")) ? "" : pTable.GetInput("Department");
-      String docNum = StringHelper.dr(pTable.GetInput("DocNum")) ? "" : pTable.GetInput("DocNum");
-      String dueDateMacro = StringHelper.dr(pTable.GetInput("DueDateMacro")) ? "" : pTable.GetInput("DueDateMacro");
-      String employee = StringHelper.dr(pTable.GetInput("Employee")) ? "" : pTable.GetInput("Employee");
-      String endCreateDate = StringHelper.dr(pTable.GetInput("EndCreateDate")) ? "" : pTable.GetInput("EndCreateDate");
-      String endDate = StringHelper.dr(pTable.GetInput("EndDate")) ? "" : pTable.GetInput("EndDate");
-      String endDueDate = StringHelper.dr(pTable.GetInput("EndDueDate")) ? "" : pTable.GetInput("EndDueDate");
-      String endModDate = StringHelper.dr(pTable.GetInput("EndModDate")) ? "" : pTable.GetInput("EndModDate");
-      String groupBy = StringHelper.dr(pTable.GetInput("GroupBy")) ? "" : pTable.GetInput("GroupBy");
-      String item = StringHelper.dr(pTable.GetInput("Item")) ? "" : pTable.GetInput("Item");
-      String memo = StringHelper.dr(pTable.GetInput("Memo")) ? "" : pTable.GetInput("Memo");
-      String modDateMacro = StringHelper.dr(pTable.GetInput("ModDateMacro")) ? "" : pTable.GetInput("ModDateMacro");
-      String numPeriods = StringHelper.dr(pTable.GetInput("NumPeriods")) ? "" : pTable.GetInput("NumPeriods");
-      String pastDue = StringHelper.dr(pTable.GetInput("PastDue")) ? "" : pTable.GetInput("PastDue");
-      String paymentMethod = StringHelper.dr(pTable.GetInput("PaymentMethod")) ? "" : pTable.GetInput("PaymentMethod");
-      String printed = StringHelper.dr(pTable.GetInput("Printed")) ? "" : pTable.GetInput("Printed");
-      String reportDate = StringHelper.dr(pTable.GetInput("ReportDate")) ? "" : pTable.GetInput("ReportDate");
-      String shipVia = StringHelper.dr(pTable.GetInput("ShipVia")) ? "" : pTable.GetInput("ShipVia");
-      String sortBy = StringHelper.dr(pTable.GetInput("SortBy")) ? "" : pTable.GetInput("SortBy");
-      String sortOrder = StringHelper.dr(pTable.GetInput("SortOrder")) ? "" : pTable.GetInput("SortOrder");
-      String sourceAccount = StringHelper.dr(pTable.GetInput("SourceAccount")) ? "" : pTable.GetInput("SourceAccount");
-      String sourceAccountType = StringHelper.dr(pTable.GetInput("SourceAccountType")) ? "" : pTable.GetInput("SourceAccountType");
-      String startCreateDate = StringHelper.dr(pTable.GetInput("StartCreateDate")) ? "" : pTable.GetInput("StartCreateDate");
-      String startDate = StringHelper.dr(pTable.GetInput("StartDate")) ? "" : pTable.GetInput("StartDate");
-      String startDueDate = StringHelper.dr(pTable.GetInput("StartDueDate")) ? "" : pTable.GetInput("StartDueDate");
-      String startModDate = StringHelper.dr(pTable.GetInput("StartModDate")) ? "" : pTable.GetInput("StartModDate");
-      String summarizeColumnsBy = StringHelper.dr(pTable.GetInput("SummarizeColumnsBy")) ? "" : pTable.GetInput("SummarizeColumnsBy");
-      String term = StringHelper.dr(pTable.GetInput("Term")) ? "" : pTable.GetInput("Term");
-      String transactionType = StringHelper.dr(pTable.GetInput("TransactionType")) ? "" : pTable.GetInput("TransactionType");
-      String vendor = StringHelper.dr(pTable.GetInput("Vendor")) ? "" : pTable.GetInput("Vendor");
+      String account = StringHelper.IsNullOrEmpty(pTable.GetInput("Account")) ? "" : pTable.GetInput("Account");
+      String accountType = StringHelper.IsNullOrEmpty(pTable.GetInput("AccountType")) ? "" : pTable.GetInput("AccountType");
+      String accountingMethod = StringHelper.IsNullOrEmpty(pTable.GetInput("AccountingMethod")) ? "" : pTable.GetInput("AccountingMethod");
+      String agingMethod = StringHelper.IsNullOrEmpty(pTable.GetInput("AgingMethod")) ? "" : pTable.GetInput("AgingMethod");
+      String agingPeriod = StringHelper.IsNullOrEmpty(pTable.GetInput("AgingPeriod")) ? "" : pTable.GetInput("AgingPeriod");
+      String APPaid = StringHelper.IsNullOrEmpty(pTable.GetInput("APPaid")) ? "" : pTable.GetInput("APPaid");
+      String ARPaid = StringHelper.IsNullOrEmpty(pTable.GetInput("ARPaid")) ? "" : pTable.GetInput("ARPaid");
+      String bothAmount = StringHelper.IsNullOrEmpty(pTable.GetInput("BothAmount")) ? "" : pTable.GetInput("BothAmount");
+      String class_ = StringHelper.IsNullOrEmpty(pTable.GetInput("Class")) ? "" : pTable.GetInput("Class");
+      String cleared = StringHelper.IsNullOrEmpty(pTable.GetInput("Cleared")) ? "" : pTable.GetInput("Cleared");
+      String columns = StringHelper.IsNullOrEmpty(pTable.GetInput("Columns")) ? "" : pTable.GetInput("Columns");
+      String createDateMacro = StringHelper.IsNullOrEmpty(pTable.GetInput("CreateDateMacro")) ? "" : pTable.GetInput("CreateDateMacro");
+      String customer = StringHelper.IsNullOrEmpty(pTable.GetInput("Customer")) ? "" : pTable.GetInput("Customer");
+      String dateMacro = StringHelper.IsNullOrEmpty(pTable.GetInput("DateMacro")) ? "" : pTable.GetInput("DateMacro");
+      String department = StringHelper.IsNullOrEmpty(pTable.GetInput("Department")) ? "" : pTable.GetInput("Department");
+      String docNum = StringHelper.IsNullOrEmpty(pTable.GetInput("DocNum")) ? "" : pTable.GetInput("DocNum");
+      String dueDateMacro = StringHelper.IsNullOrEmpty(pTable.GetInput("DueDateMacro")) ? "" : pTable.GetInput("DueDateMacro");
+      String employee = StringHelper.IsNullOrEmpty(pTable.GetInput("Employee")) ? "" : pTable.GetInput("Employee");
+      String endCreateDate = StringHelper.IsNullOrEmpty(pTable.GetInput("EndCreateDate")) ? "" : pTable.GetInput("EndCreateDate");
+      String endDate = StringHelper.IsNullOrEmpty(pTable.GetInput("EndDate")) ? "" : pTable.GetInput("EndDate");
+      String endDueDate = StringHelper.IsNullOrEmpty(pTable.GetInput("EndDueDate")) ? "" : pTable.GetInput("EndDueDate");
+      String endModDate = StringHelper.IsNullOrEmpty(pTable.GetInput("EndModDate")) ? "" : pTable.GetInput("EndModDate");
+      String groupBy = StringHelper.IsNullOrEmpty(pTable.GetInput("GroupBy")) ? "" : pTable.GetInput("GroupBy");
+      String item = StringHelper.IsNullOrEmpty(pTable.GetInput("Item")) ? "" : pTable.GetInput("Item");
+      String memo = StringHelper.IsNullOrEmpty(pTable.GetInput("Memo")) ? "" : pTable.GetInput("Memo");
+      String modDateMacro = StringHelper.IsNullOrEmpty(pTable.GetInput("ModDateMacro")) ? "" : pTable.GetInput("ModDateMacro");
+      String numPeriods = StringHelper.IsNullOrEmpty(pTable.GetInput("NumPeriods")) ? "" : pTable.GetInput("NumPeriods");
+      String pastDue = StringHelper.IsNullOrEmpty(pTable.GetInput("PastDue")) ? "" : pTable.GetInput("PastDue");
+      String paymentMethod = StringHelper.IsNullOrEmpty(pTable.GetInput("PaymentMethod")) ? "" : pTable.GetInput("PaymentMethod");
+      String printed = StringHelper.IsNullOrEmpty(pTable.GetInput("Printed")) ? "" : pTable.GetInput("Printed");
+      String reportDate = StringHelper.IsNullOrEmpty(pTable.GetInput("ReportDate")) ? "" : pTable.GetInput("ReportDate");
+      String shipVia = StringHelper.IsNullOrEmpty(pTable.GetInput("ShipVia")) ? "" : pTable.GetInput("ShipVia");
+      String sortBy = StringHelper.IsNullOrEmpty(pTable.GetInput("SortBy")) ? "" : pTable.GetInput("SortBy");
+      String sortOrder = StringHelper.IsNullOrEmpty(pTable.GetInput("SortOrder")) ? "" : pTable.GetInput("SortOrder");
+      String sourceAccount = StringHelper.IsNullOrEmpty(pTable.GetInput("SourceAccount")) ? "" : pTable.GetInput("SourceAccount");
+      String sourceAccountType = StringHelper.IsNullOrEmpty(pTable.GetInput("SourceAccountType")) ? "" : pTable.GetInput("SourceAccountType");
+      String startCreateDate = StringHelper.IsNullOrEmpty(pTable.GetInput("StartCreateDate")) ? "" : pTable.GetInput("StartCreateDate");
+      String startDate = StringHelper.IsNullOrEmpty(pTable.GetInput("StartDate")) ? "" : pTable.GetInput("StartDate");
+      String startDueDate = StringHelper.IsNullOrEmpty(pTable.GetInput("StartDueDate")) ? "" : pTable.GetInput("StartDueDate");
+      String startModDate = StringHelper.IsNullOrEmpty(pTable.GetInput("StartModDate")) ? "" : pTable.GetInput("StartModDate");
+      String summarizeColumnsBy = StringHelper.IsNullOrEmpty(pTable.GetInput("SummarizeColumnsBy")) ? "" : pTable.GetInput("SummarizeColumnsBy");
+      String term = StringHelper.IsNullOrEmpty(pTable.GetInput("Term")) ? "" : pTable.GetInput("Term");
+      String transactionType = StringHelper.IsNullOrEmpty(pTable.GetInput("TransactionType")) ? "" : pTable.GetInput("TransactionType");
+      String vendor = StringHelper.IsNullOrEmpty(pTable.GetInput("Vendor")) ? "" : pTable.GetInput("Vendor");
    
 
       // fix date format
-      if (!StringHelper.dr(endCreateDate)) {
+      if (!StringHelper.IsNullOrEmpty(endCreateDate)) {
         endCreateDate = KeyGenerator.M(endCreateDate, false, true).N("yyyy-MM-dd");
       }
-      if (!StringHelper.dr(endDate)) {
+      if (!StringHelper.IsNullOrEmpty(endDate)) {
         endDate = KeyGenerator.M(endDate, false, true).N("yyyy-MM-dd");
       }
-      if (!StringHelper.dr(endDueDate)) {
+      if (!StringHelper.IsNullOrEmpty(endDueDate)) {
         endDueDate = KeyGenerator.M(endDueDate, false, true).N("yyyy-MM-dd");
       }
-      if (!StringHelper.dr(endModDate)) {
+      if (!StringHelper.IsNullOrEmpty(endModDate)) {
         endModDate = KeyGenerator.M(endModDate, false, true).N("yyyy-MM-dd");
       }
-      if (!StringHelper.dr(startCreateDate)) {
+      if (!StringHelper.IsNullOrEmpty(startCreateDate)) {
         startCreateDate = KeyGenerator.M(startCreateDate, false, true).N("yyyy-MM-dd");
       }
-      if (!StringHelper.dr(startDate)) {
+      if (!StringHelper.IsNullOrEmpty(startDate)) {
         startDate = KeyGenerator.M(startDate, false, true).N("yyyy-MM-dd");
       }
-      if (!StringHelper.dr(startDueDate)) {
+      if (!StringHelper.IsNullOrEmpty(startDueDate)) {
         startDueDate = KeyGenerator.M(startDueDate, false, true).N("yyyy-MM-dd");
       }
-      if (!StringHelper.dr(startModDate)) {
+      if (!StringHelper.IsNullOrEmpty(startModDate)) {
         startModDate = KeyGenerator.M(startModDate, false, true).N("yyyy-MM-dd");
       }
 
       // set SQL language inputs
-      if (!StringHelper.dr(account)) pProperties.SetValue("Account", account);
-      if (!StringHelper.dr(accountType)) pProperties.SetValue("AccountType", accountType);
-      if (!StringHelper.dr(accountingMethod)) pProperties.SetValue("AccountingMethod", accountingMethod);
-      if (!StringHelper.dr(agingMethod)) pProperties.SetValue("AgingMethod", agingMethod);
-      if (!StringHelper.dr(agingPeriod)) pProperties.SetValue("AgingPeriod", agingPeriod);
-      if (!StringHelper.dr(APPaid)) pProperties.SetValue("APPaid", APPaid);
-      if (!StringHelper.dr(ARPaid)) pProperties.SetValue("ARPaid", ARPaid);
-      if (!StringHelper.dr(bothAmount)) pProperties.SetValue("BothAmount", bothAmount);
-      if (!StringHelper.dr(class_)) pProperties.SetValue("Class", class_);
-      if (!StringHelper.dr(cleared)) pProperties.SetValue("Cleared", cleared);
-      if (!StringHelper.dr(columns)) pProperties.SetValue("Columns", columns);
-      if (!StringHelper.dr(createDateMacro)) pProperties.SetValue("CreateDateMacro", createDateMacro);
-      if (!StringHelper.dr(customer)) pProperties.SetValue("Customer", customer);
-      if (!StringHelper.dr(dateMacro)) pProperties.SetValue("DateMacro", dateMacro);
-      if (!StringHelper.dr(department)) pProperties.SetValue("Department", department);
-      if (!StringHelper.dr(docNum)) pProperties.SetValue("DocNum", docNum);
-      if (!StringHelper.dr(dueDateMacro)) pProperties.SetValue("DueDateMacro", dueDateMacro);
-      if (!StringHelper.dr(employee)) pProperties.SetValue("Employee", employee);
-      if (!StringHelper.dr(endCreateDate)) pProperties.SetValue("EndCreateDate", endCreateDate);
-      if (!StringHelper.dr(endDate)) pProperties.SetValue("EndDate", endDate);
-      if (!StringHelper.dr(endDueDate)) pProperties.SetValue("EndDueDate", endDueDate);
-      if (!StringHelper.dr(endModDate)) pProperties.SetValue("EndModDate", endModDate);
-      if (!StringHelper.dr(groupBy)) pProperties.SetValue("GroupBy", groupBy);
-      if (!StringHelper.dr(item)) pProperties.SetValue("Item", item);
-      if (!StringHelper.dr(memo)) pProperties.SetValue("Memo", memo);
-      if (!StringHelper.dr(modDateMacro)) pProperties.SetValue("ModDateMacro", modDateMacro);
-      if (!StringHelper.dr(numPeriods)) pProperties.SetValue("NumPeriods", numPeriods);
-      if (!StringHelper.dr(pastDue)) pProperties.SetValue("PastDue", pastDue);
-      if (!StringHelper.dr(paymentMethod)) pProperties.SetValue("PaymentMethod", paymentMethod);
-      if (!StringHelper.dr(printed)) pProperties.SetValue("Printed", printed);
-      if (!StringHelper.dr(reportDate)) pProperties.SetValue("ReportDate", reportDate);
-      if (!StringHelper.dr(shipVia)) pProperties.SetValue("ShipVia", shipVia);
-      if (!StringHelper.dr(sortBy)) pProperties.SetValue("SortBy", sortBy);
-      if (!StringHelper.dr(sortOrder)) pProperties.SetValue("SortOrder", sortOrder);
-      if (!StringHelper.dr(sourceAccount)) pProperties.SetValue("SourceAccount", sourceAccount);
-      if (!StringHelper.dr(sourceAccountType)) pProperties.SetValue("SourceAccountType", sourceAccountType);
-      if (!StringHelper.dr(startCreateDate)) pProperties.SetValue("StartCreateDate", startCreateDate);
-      if (!StringHelper.dr(startDate)) pProperties.SetValue("StartDate", startDate);
-      if (!StringHelper.dr(startDueDate)) pProperties.SetValue("StartDueDate", startDueDate);
-      if (!StringHelper.dr(startModDate)) pProperties.SetValue("StartModDate", startModDate);
-      if (!StringHelper.dr(summarizeColumnsBy)) pProperties.SetValue("SummarizeColumnsBy", summarizeColumnsBy);
-      if (!StringHelper.dr(term)) pProperties.SetValue("Term", term);
-      if (!StringHelper.dr(transactionType)) pProperties.SetValue("TransactionType", transactionType);
-      if (!StringHelper.dr(vendor)) pProperties.SetValue("Vendor", vendor);
+      if (!StringHelper.IsNullOrEmpty(account)) pProperties.SetValue("Account", account);
+      if (!StringHelper.IsNullOrEmpty(accountType)) pProperties.SetValue("AccountType", accountType);
+      if (!StringHelper.IsNullOrEmpty(accountingMethod)) pProperties.SetValue("AccountingMethod", accountingMethod);
+      if (!StringHelper.IsNullOrEmpty(agingMethod)) pProperties.SetValue("AgingMethod", agingMethod);
+      if (!StringHelper.IsNullOrEmpty(agingPeriod)) pProperties.SetValue("AgingPeriod", agingPeriod);
+      if (!StringHelper.IsNullOrEmpty(APPaid)) pProperties.SetValue("APPaid", APPaid);
+      if (!StringHelper.IsNullOrEmpty(ARPaid)) pProperties.SetValue("ARPaid", ARPaid);
+      if (!StringHelper.IsNullOrEmpty(bothAmount)) pProperties.SetValue("BothAmount", bothAmount);
+      if (!StringHelper.IsNullOrEmpty(class_)) pProperties.SetValue("Class", class_);
+      if (!StringHelper.IsNullOrEmpty(cleared)) pProperties.SetValue("Cleared", cleared);
+      if (!StringHelper.IsNullOrEmpty(columns)) pProperties.SetValue("Columns", columns);
+      if (!StringHelper.IsNullOrEmpty(createDateMacro)) pProperties.SetValue("CreateDateMacro", createDateMacro);
+      if (!StringHelper.IsNullOrEmpty(customer)) pProperties.SetValue("Customer", customer);
+      if (!StringHelper.IsNullOrEmpty(dateMacro)) pProperties.SetValue("DateMacro", dateMacro);
+      if (!StringHelper.IsNullOrEmpty(department)) pProperties.SetValue("Department", department);
+      if (!StringHelper.IsNullOrEmpty(docNum)) pProperties.SetValue("DocNum", docNum);
+      if (!StringHelper.IsNullOrEmpty(dueDateMacro)) pProperties.SetValue("DueDateMacro", dueDateMacro);
+      if (!StringHelper.IsNullOrEmpty(employee)) pProperties.SetValue("Employee", employee);
+      if (!StringHelper.IsNullOrEmpty(endCreateDate)) pProperties.SetValue("EndCreateDate", endCreateDate);
+      if (!StringHelper.IsNullOrEmpty(endDate)) pProperties.SetValue("EndDate", endDate);
+      if (!StringHelper.IsNullOrEmpty(endDueDate)) pProperties.SetValue("EndDueDate", endDueDate);
+      if (!StringHelper.IsNullOrEmpty(endModDate)) pProperties.SetValue("EndModDate", endModDate);
+      if (!StringHelper.IsNullOrEmpty(groupBy)) pProperties.SetValue("GroupBy", groupBy);
+      if (!StringHelper.IsNullOrEmpty(item)) pProperties.SetValue("Item", item);
+      if (!StringHelper.IsNullOrEmpty(memo)) pProperties.SetValue("Memo", memo);
+      if (!StringHelper.IsNullOrEmpty(modDateMacro)) pProperties.SetValue("ModDateMacro", modDateMacro);
+      if (!StringHelper.IsNullOrEmpty(numPeriods)) pProperties.SetValue("NumPeriods", numPeriods);
+      if (!StringHelper.IsNullOrEmpty(pastDue)) pProperties.SetValue("PastDue", pastDue);
+      if (!StringHelper.IsNullOrEmpty(paymentMethod)) pProperties.SetValue("PaymentMethod", paymentMethod);
+      if (!StringHelper.IsNullOrEmpty(printed)) pProperties.SetValue("Printed", printed);
+      if (!StringHelper.IsNullOrEmpty(reportDate)) pProperties.SetValue("ReportDate", reportDate);
+      if (!StringHelper.IsNullOrEmpty(shipVia)) pProperties.SetValue("ShipVia", shipVia);
+      if (!StringHelper.IsNullOrEmpty(sortBy)) pProperties.SetValue("SortBy", sortBy);
+      if (!StringHelper.IsNullOrEmpty(sortOrder)) pProperties.SetValue("SortOrder", sortOrder);
+      if (!StringHelper.IsNullOrEmpty(sourceAccount)) pProperties.SetValue("SourceAccount", sourceAccount);
+      if (!StringHelper.IsNullOrEmpty(sourceAccountType)) pProperties.SetValue("SourceAccountType", sourceAccountType);
+      if (!StringHelper.IsNullOrEmpty(startCreateDate)) pProperties.SetValue("StartCreateDate", startCreateDate);
+      if (!StringHelper.IsNullOrEmpty(startDate)) pProperties.SetValue("StartDate", startDate);
+      if (!StringHelper.IsNullOrEmpty(startDueDate)) pProperties.SetValue("StartDueDate", startDueDate);
+      if (!StringHelper.IsNullOrEmpty(startModDate)) pProperties.SetValue("StartModDate", startModDate);
+      if (!StringHelper.IsNullOrEmpty(summarizeColumnsBy)) pProperties.SetValue("SummarizeColumnsBy", summarizeColumnsBy);
+      if (!StringHelper.IsNullOrEmpty(term)) pProperties.SetValue("Term", term);
+      if (!StringHelper.IsNullOrEmpty(transactionType)) pProperties.SetValue("TransactionType", transactionType);
+      if (!StringHelper.IsNullOrEmpty(vendor)) pProperties.SetValue("Vendor", vendor);
 
       // set operation specific inputs and outputs
       pProperties.SetValue("reporttype", pResource.GetInput("ReportType"));
@@ -515,10 +515,10 @@ namespace OAuthClient {
       schema.cV("<!-- Operation definitions -->\r\n");
       schema.cV("<rsb:script method=\"GET\">\r\n");
       schema.cV("\r\n");
-      if (!StringHelper.dr(columns)) {
+      if (!StringHelper.IsNullOrEmpty(columns)) {
         schema.cV("  <rsb:set attr=\"_input.Columns\" value=\"" + SecurityElement.Escape(columns) + "\"/>\r\n");
       }
-      if (!StringHelper.dr(summarizeColumnsBy)) {
+      if (!StringHelper.IsNullOrEmpty(summarizeColumnsBy)) {
         schema.cV("  <rsb:set attr=\"_input.SummarizeColumnsBy\" value=\"" + SecurityElement.Escape(summarizeColumnsBy) + "\"/>\r\n");
       }
       schema.cV("  <rsb:call op=\"quickbooksonlineadoOnlineExecuteReport\">\r\n");
@@ -573,7 +573,7 @@ namespace OAuthClient {
 
     #endregion
     private string CreateInput(string input, String value) {
-      if (!StringHelper.dr(value)) {
+      if (!StringHelper.IsNullOrEmpty(value)) {
         input = String.Format(input, "default=\"" + SecurityElement.Escape(value) + "\"");
       }
       else {

@@ -23,17 +23,17 @@ namespace OAuthClient
             // schema, then the table name. The first non-empty one is used.
             string text = this.targetDatabase;
             SqlTable sqlTable = this.targetTable;
-            bool flag = !StringHelper.dr(text);
+            bool flag = !StringHelper.IsNullOrEmpty(text);
             if (!flag)
             {
                 text = sqlTable.GetCatalog();
             }
-            flag = !StringHelper.dr(text);
+            flag = !StringHelper.IsNullOrEmpty(text);
             if (!flag)
             {
                 text = sqlTable.GetSchema();
             }
-            flag = !StringHelper.dr(text);
+            flag = !StringHelper.IsNullOrEmpty(text);
             if (!flag)
             {
                 text = sqlTable.GetName();
@@ -45,7 +45,7 @@ namespace OAuthClient
                 this.exportProvider = array[0];
                 this.exportConnection = array[1];
             }
-            flag = StringHelper.dr(this.exportProvider);
+            flag = StringHelper.IsNullOrEmpty(this.exportProvider);
             if (!flag)
             {
                 // For exports only the inner SELECT is re-parsed in the provider dialect, so the
@@ -59,7 +59,7 @@ namespace OAuthClient
         protected internal override IResultSet ExecuteCore()
         {
             IResultSet resultSet = base.ExecuteCore();
-            bool flag = StringHelper.dr(this.exportProvider);
+            bool flag = StringHelper.IsNullOrEmpty(this.exportProvider);
             IResultSet result;
             if (flag)
             {

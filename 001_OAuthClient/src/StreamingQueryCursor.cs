@@ -35,7 +35,7 @@ namespace OAuthClient
 
             // The token is sent only when it is new; an empty or repeated token means the first
             // request, which uses the bound parameters as they are.
-            vt = StringHelper.dr(nextPage) || StringHelper.EqualsIgnoreCase(nextPage, this.requestedPage);
+            vt = StringHelper.IsNullOrEmpty(nextPage) || StringHelper.EqualsIgnoreCase(nextPage, this.requestedPage);
 
             if (vt == false)
             {
@@ -91,7 +91,7 @@ namespace OAuthClient
 
             // Same rule as FetchRows: only a token that is non-empty and not yet requested starts
             // another page.
-            vt = StringHelper.dr(nextPage) || StringHelper.EqualsIgnoreCase(nextPage, this.requestedPage);
+            vt = StringHelper.IsNullOrEmpty(nextPage) || StringHelper.EqualsIgnoreCase(nextPage, this.requestedPage);
 
             if (vt == false)
             {
@@ -111,7 +111,7 @@ namespace OAuthClient
 
             // A token equal to the current one counts as no next page, which stops an endless loop
             // on the same page.
-            vt = (StringHelper.dr(nP) || (nextPage != null && nP.Equals(nextPage)));
+            vt = (StringHelper.IsNullOrEmpty(nP) || (nextPage != null && nP.Equals(nextPage)));
 
             if (vt == false)
             {
@@ -133,7 +133,7 @@ namespace OAuthClient
             bool vt;
 
             // The last page with a context logs the whole query with the total row count.
-            vt = StringHelper.dr(novl) && this.Context != null;
+            vt = StringHelper.IsNullOrEmpty(novl) && this.Context != null;
             if (vt) {
                 // Log the completion of the page read.
                 ConnectionHelpers.LogPageResult(Connection, novl, rowsp, StartTicks);

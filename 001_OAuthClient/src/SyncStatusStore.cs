@@ -167,8 +167,8 @@ namespace OAuthClient
                 string str = "";
                 // The statement runs only when there is a table and at least one field to write.
                 // Otherwise the result is false and nothing executes.
-                var flag = (status.LastModified != null || status.LastRun != null || !StringHelper.dr(status.Status) ||
-                    !StringHelper.dr(status.Info)) && status.Table != null;
+                var flag = (status.LastModified != null || status.LastRun != null || !StringHelper.IsNullOrEmpty(status.Status) ||
+                    !StringHelper.IsNullOrEmpty(status.Info)) && status.Table != null;
                 ParameterList<StatusParameter> list = new ParameterList<StatusParameter>();
                 // Checking for a row first decides between insert and update. Two writers for a
                 // new table can both take the insert path, and the primary key on TableName
@@ -273,7 +273,7 @@ namespace OAuthClient
             {
                 this.provider = this.cacheConnection.k();
                 string text = this.cacheConnection.C();
-                if (this.provider != null && !StringHelper.dr(text))
+                if (this.provider != null && !StringHelper.IsNullOrEmpty(text))
                 {
                     try
                     {

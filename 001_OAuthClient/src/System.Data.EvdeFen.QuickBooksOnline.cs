@@ -180,7 +180,7 @@ namespace OAuthClient {
 				ParameterList<CachedStatement2> list = new ParameterList<CachedStatement2>();
 				// With a non-empty id, only that entry is checked; otherwise every entry is
 				// scanned, and a null fingerprint or id matches all.
-				if (!StringHelper.dr(id))
+				if (!StringHelper.IsNullOrEmpty(id))
 				{
 					CachedStatement2 entry = StatementCache.GetEntry(id);
 					if (entry != null && (fingerprint == null || StringHelper.EqualsIgnoreCase(entry.Fingerprint, fingerprint)))
@@ -636,7 +636,7 @@ namespace OAuthClient {
 					// from host.
 					this.ExecuteProcedure(procId);
 				}
-				else if (StringHelper.dr(script = this.host.P(procName)))
+				else if (StringHelper.IsNullOrEmpty(script = this.host.P(procName)))
 				{
 					string objectName = tableAlias;
 					string schema = this.logger.GetSchemaSetting();
@@ -742,7 +742,7 @@ namespace OAuthClient {
 					else
 					{
 						string script;
-						if (StringHelper.dr(script = this.host.P(procName)))
+						if (StringHelper.IsNullOrEmpty(script = this.host.P(procName)))
 						{
 							string objectName = tableAlias;
 							string schema = this.logger.GetSchemaSetting();
@@ -834,7 +834,7 @@ namespace OAuthClient {
 			int num = 0;
 			Semaphore semaphore = null;
 			string text = connection.GetConnectionProperty("_userconnection");
-			if (StringHelper.dr(text))
+			if (StringHelper.IsNullOrEmpty(text))
 			{
 				throw new CacheException("rsb:pageresult:acquire page", "Unknown connection.  Shouldn't happen!");
 			}

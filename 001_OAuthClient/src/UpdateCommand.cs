@@ -184,7 +184,7 @@ namespace OAuthClient
         {
             string tableName = rootTable.GetName();
             // A table without a name cannot be matched to metadata, so no lookup is built.
-            if (StringHelper.dr(tableName))
+            if (StringHelper.IsNullOrEmpty(tableName))
             {
                 return null;
             }
@@ -875,7 +875,7 @@ namespace OAuthClient
 
             // Without a table name all table results of the monitor are returned instead of one
             // table's last results.
-            if (rootTable == null || StringHelper.dr(tableName))
+            if (rootTable == null || StringHelper.IsNullOrEmpty(tableName))
             {
                 return monitor.GetTableResults();
             }
@@ -1035,7 +1035,7 @@ namespace OAuthClient
 
                 parser = SqlParser.Parse(builder.Build());
 
-                if (parser.GetSelect() != null && rootTable != null && !StringHelper.dr(rootTable.GetName()))
+                if (parser.GetSelect() != null && rootTable != null && !StringHelper.IsNullOrEmpty(rootTable.GetName()))
                 {
                     rewritten = QueryRewriter.U(parser, this);
                     // The rewritten parser is used only when the rewriter returned a different

@@ -250,10 +250,10 @@ namespace OAuthClient
             // A row is a failure when Success is "false" or an error message is present. Failures
             // show "FAILED" when there is no status code and "code:message" otherwise, and
             // successes show an empty message.
-            bool flag = !StringHelper.EqualsIgnoreCase("false", value) && StringHelper.dr(value2);
+            bool flag = !StringHelper.EqualsIgnoreCase("false", value) && StringHelper.IsNullOrEmpty(value2);
             if (!flag)
             {
-                result = StringHelper.dr(value3) ? "FAILED" : value3 + ":" + value2;
+                result = StringHelper.IsNullOrEmpty(value3) ? "FAILED" : value3 + ":" + value2;
             }
             string result2 = result;
             return result2;

@@ -45,9 +45,9 @@ namespace OAuthClient
          StringList results = new StringList();
          string theDelimiter = ",";
          // An empty selector skips parsing and returns an empty string.
-         bool NJ = StringHelper.dr(selectors);
+         bool NJ = StringHelper.IsNullOrEmpty(selectors);
          if (!NJ)  {
-            bool5 = StringHelper.dr(delimiter);
+            bool5 = StringHelper.IsNullOrEmpty(delimiter);
             if (!bool5) {
                theDelimiter = delimiter;
             }

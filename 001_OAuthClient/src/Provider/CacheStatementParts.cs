@@ -65,10 +65,10 @@ namespace OAuthClient
 		{
 			string provider = GetCacheProvider();
 			string connectionString = connection.GetConnectionProperty("cacheconnection");
-			if (StringHelper.dr(connectionString) && provider.ToLower().Equals("Community.CsharpSqlite.SQLiteClient.SqliteConnection".ToLower()))
+			if (StringHelper.IsNullOrEmpty(connectionString) && provider.ToLower().Equals("Community.CsharpSqlite.SQLiteClient.SqliteConnection".ToLower()))
 			{
 				connectionString = BaseDataConnection.ResolveLocation(connection.GetConnectionProperty("cachelocation"));
-				if (StringHelper.dr(connectionString)) throw CacheParts.Unavailable();
+				if (StringHelper.IsNullOrEmpty(connectionString)) throw CacheParts.Unavailable();
 				if (Directory.Exists(connectionString)) connectionString = Path.Combine(connectionString, CacheFileName);
 				connectionString = "data source=file:" + connectionString;
 			}

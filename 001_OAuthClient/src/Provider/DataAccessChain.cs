@@ -76,7 +76,7 @@ namespace OAuthClient
 				ScriptOperations.AskEveryColumnToEvaluate(sqlQuery.GetQuery().GetSelect());
 				return system.ExecuteQuery(sqlQuery, commandParameters ?? new QueryParameterCollection(), behavior);
 			}
-			if (StringHelper.dr(IDataAccessor.T(sqlQuery.GetQuery(), sqlQuery.GetCommandType())))
+			if (StringHelper.IsNullOrEmpty(IDataAccessor.T(sqlQuery.GetQuery(), sqlQuery.GetCommandType())))
 				throw new CacheException("ExecutionException", "The statement names no table or procedure.");
 			SqlQueryStatement select = sqlQuery.GetQuery().GetSelect();
 			if (select != null && (select.GetLimit() < 0 || select.GetOffset() < 0))

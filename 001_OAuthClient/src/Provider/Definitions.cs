@@ -107,7 +107,7 @@ namespace OAuthClient
 		{
 			if (connection == null) return null;
 			string location = connection.GetConnectionProperty("Location");
-			return StringHelper.dr(location) ? new ConnectionPropertyAccessor(connection).ReadProperty("_defaultlocation") : location;
+			return StringHelper.IsNullOrEmpty(location) ? new ConnectionPropertyAccessor(connection).ReadProperty("_defaultlocation") : location;
 		}
 
 		/// <summary>The built-in tables and the report tables whose schemas are in location.</summary>

@@ -27,7 +27,7 @@ namespace OAuthClient
 		{
 			SqlParser parser = query == null ? null : query.GetQuery();
 			SqlQueryStatement select = parser == null ? null : parser.GetSelect();
-			return select != null && !StringHelper.dr(select.GetTableName()) && ColumnInfoFactory.k(ColumnInfoFactory.L(select.GetTableName()));
+			return select != null && !StringHelper.IsNullOrEmpty(select.GetTableName()) && ColumnInfoFactory.k(ColumnInfoFactory.L(select.GetTableName()));
 		}
 
 		/// <summary>The data access that runs a statement on a system table: a MetadataDataAccess on the connection

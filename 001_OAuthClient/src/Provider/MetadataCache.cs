@@ -48,10 +48,10 @@ namespace OAuthClient
 		public void EnsureCacheConnection()
 		{
 			string provider = connection.GetConnectionProperty("cacheprovider");
-			bool builtInProvider = StringHelper.dr(provider) || StringHelper.EqualsIgnoreCase(provider, "Community.CsharpSqlite.SQLiteClient.SqliteConnection");
+			bool builtInProvider = StringHelper.IsNullOrEmpty(provider) || StringHelper.EqualsIgnoreCase(provider, "Community.CsharpSqlite.SQLiteClient.SqliteConnection");
 			// Throws only when the provider is not the SQLite client and the connection string is
 			// empty. For example, provider "X" with an empty "cacheconnection" fails here.
-			if (!(builtInProvider || !StringHelper.dr(connection.GetConnectionProperty("cacheconnection"))))
+			if (!(builtInProvider || !StringHelper.IsNullOrEmpty(connection.GetConnectionProperty("cacheconnection"))))
 			{
 				throw CacheErrors.Q("ConnectionException", "The Cache Connection property was not set.");
 			}
@@ -72,7 +72,7 @@ namespace OAuthClient
 		/// </summary>
 		public void BuildCacheKey(bool force)
 		{
-			if (!force && StringHelper.dr(this.cacheKey))
+			if (!force && StringHelper.IsNullOrEmpty(this.cacheKey))
 			{
 				return;
 			}
@@ -250,8 +250,8 @@ namespace OAuthClient
 			connection.ValidateLocation();
 			string path = "";
 			string location = connection.GetLocation();
-			string folder = StringHelper.dr(location) ? "" : Path.GetDirectoryName(location);
-			if (!StringHelper.dr(folder))
+			string folder = StringHelper.IsNullOrEmpty(location) ? "" : Path.GetDirectoryName(location);
+			if (!StringHelper.IsNullOrEmpty(folder))
 			{
 				return Path.Combine(folder, this.CacheFileName);
 			}

@@ -165,7 +165,7 @@ namespace OAuthClient
 		{
 			ResultRow settings = new ResultRow();
 			StringHelper.Dv(inputs, settings, true);
-			if (StringHelper.dr(settings.GetValue("xpath"))) settings.SetValue("xpath", "/" + settings.GetValue("entityname"));
+			if (StringHelper.IsNullOrEmpty(settings.GetValue("xpath"))) settings.SetValue("xpath", "/" + settings.GetValue("entityname"));
 			RequestContext child = handler.Child(settings);
 			try { OperationBase.Factory.ResolveOperation(Name).Execute(child); }
 			finally { handler.AdoptProperties(child); }

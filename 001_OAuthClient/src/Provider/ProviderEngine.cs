@@ -72,7 +72,7 @@ namespace OAuthClient
 		internal string GetLocation()
 		{
 			string location = GetConnectionProperty("Location");
-			return StringHelper.dr(location) ? Definitions.Location(DataConnection()) : location;
+			return StringHelper.IsNullOrEmpty(location) ? Definitions.Location(DataConnection()) : location;
 		}
 
 		// ---- IDataConnection, ILogger, IFunctionResolver

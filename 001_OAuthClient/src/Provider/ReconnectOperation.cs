@@ -30,8 +30,8 @@ namespace OAuthClient
 		private void Reconnect(HttpSession session)
 		{
 			ValidateAuthSettings(true);
-			string baseUrl = StringHelper.dr(Settings.GetInput("baseurl")) ? "https://appcenter.intuit.com" : Settings.GetInput("baseurl");
-			bool useOAuth = StringHelper.dr(Settings.GetInput("useoauth")) || StringHelper.Q(Settings.GetInput("useoauth"), true);
+			string baseUrl = StringHelper.IsNullOrEmpty(Settings.GetInput("baseurl")) ? "https://appcenter.intuit.com" : Settings.GetInput("baseurl");
+			bool useOAuth = StringHelper.IsNullOrEmpty(Settings.GetInput("useoauth")) || StringHelper.Q(Settings.GetInput("useoauth"), true);
 			string response = SendRequest(session, "GET", baseUrl + "/api/v1/connection/reconnect", new ProviderParameter(), Settings.GetInput("qbedition"), "", useOAuth);
 			ValueMap answer = new ValueMap();
 			answer.SetInput(response);

@@ -48,10 +48,10 @@ namespace OAuthClient
 					string value = handler.ReadProperty(property);
 					if (value != null) row.SetValue(property, value);
 				}
-				if (StringHelper.dr(row.GetValue("location")))
+				if (StringHelper.IsNullOrEmpty(row.GetValue("location")))
 				{
 					string folder = handler.ReadProperty("_defaultlocation");
-					if (!StringHelper.dr(folder)) row.SetValue("location", folder.EndsWith(Path.DirectorySeparatorChar.ToString()) ? folder : folder + Path.DirectorySeparatorChar);
+					if (!StringHelper.IsNullOrEmpty(folder)) row.SetValue("location", folder.EndsWith(Path.DirectorySeparatorChar.ToString()) ? folder : folder + Path.DirectorySeparatorChar);
 				}
 				return row;
 			}
@@ -145,7 +145,7 @@ namespace OAuthClient
 			ConnectionService service = context.nR("language.service") as ConnectionService;
 			ResultRow connectionInfo = service == null ? null : service.Oq("_connection");
 			string folder = connectionInfo == null ? null : connectionInfo.GetValue("location");
-			if (dr(folder)) throw SettingsLookup.CreateService("500", "Please set the Location connection string property. The Location is the folder where schema files are created and it must be specified to define new schemas.", new object[0]);
+			if (IsNullOrEmpty(folder)) throw SettingsLookup.CreateService("500", "Please set the Location connection string property. The Location is the folder where schema files are created and it must be specified to define new schemas.", new object[0]);
 			folder = BaseDataConnection.ResolveLocation(folder).Replace('\\', Path.DirectorySeparatorChar);
 			Directory.CreateDirectory(folder);
 			string file = Path.Combine(folder, fileName);

@@ -101,7 +101,7 @@ namespace OAuthClient
 		/// <summary>A column's size: the script's, else the size of its type.</summary>
 		protected string P(string columnSize, string dataType)
 		{
-			if (!StringHelper.dr(columnSize)) return columnSize;
+			if (!StringHelper.IsNullOrEmpty(columnSize)) return columnSize;
 			switch (dataType)
 			{
 				case "int": return "19";
@@ -116,7 +116,7 @@ namespace OAuthClient
 		/// <summary>A column's scale: the script's, else 4 for a decimal of that size and 0 for other types.</summary>
 		public static string H(string columnSize, string scale, string dataType)
 		{
-			if (!StringHelper.dr(scale)) return scale;
+			if (!StringHelper.IsNullOrEmpty(scale)) return scale;
 			return dataType == "decimal" ? "4" : "0";
 		}
 

@@ -189,7 +189,6 @@ namespace OAuthClient
 	static partial class StringHelper
 	{
 		public static bool IsNullOrEmpty(string s) { return string.IsNullOrEmpty(s); }
-		public static bool dr(string s) { return string.IsNullOrEmpty(s); }
 		public static string DefaultIfNull(string s, string fallback) { return s ?? fallback; }
 		public static string DefaultIfEmpty(string s, string fallback) { return string.IsNullOrEmpty(s) ? fallback : s; }
 		public static bool EqualsIgnoreCase(string a, string b) { return string.Equals(a, b, StringComparison.OrdinalIgnoreCase); }

@@ -52,7 +52,7 @@ namespace OAuthClient {
 		public string GetCatalogName() {
 			string mappedProperty = OnlineOperations.OptionBuilder.GetConfigAsString(DbOptions.CatalogProperty);
 			string result;
-			if (StringHelper.dr(mappedProperty)) {
+			if (StringHelper.IsNullOrEmpty(mappedProperty)) {
 				result = GetConnectionProperty("catalog");
 			} else {
 				result = GetConnectionProperty(mappedProperty);
@@ -62,7 +62,7 @@ namespace OAuthClient {
 			if (!connected && result == null) {
 				// If the connection hasn't been opened yet, the connection properties may not have been loaded yet
 				string defaultCatalog = OnlineOperations.OptionBuilder.GetConfigAsString(DbOptions.DefaultCatalog);
-				if (!StringHelper.dr(defaultCatalog)) {
+				if (!StringHelper.IsNullOrEmpty(defaultCatalog)) {
 					result = defaultCatalog;
 				} else {
 					// This is the built-in catalog name, used when no default catalog is
@@ -71,7 +71,7 @@ namespace OAuthClient {
 				}
 			}
 			// A null or empty result becomes "", so the upper-casing below never sees null.
-			if (StringHelper.dr(result)) {
+			if (StringHelper.IsNullOrEmpty(result)) {
 				result = "";
 			}
 			if (IsUpperCaseIdentifiers()) {
@@ -86,7 +86,7 @@ namespace OAuthClient {
 			string result = GetSchemaSetting();
 			if (result == null || result.Length <= 0) {
 				string mappedProperty = OnlineOperations.OptionBuilder.GetConfigAsString(DbOptions.SchemaProperty);
-				if (StringHelper.dr(mappedProperty)) {
+				if (StringHelper.IsNullOrEmpty(mappedProperty)) {
 					result = GetConnectionProperty("schema");
 				} else {
 					result = GetConnectionProperty(mappedProperty);
@@ -115,7 +115,7 @@ namespace OAuthClient {
 				string propertyName = (string)keys.cV();
 				// An empty or null prefix removes every property. Otherwise only names starting
 				// with the prefix are removed.
-				if (!StringHelper.dr(prefix) && !propertyName.StartsWith(prefix))
+				if (!StringHelper.IsNullOrEmpty(prefix) && !propertyName.StartsWith(prefix))
 					continue;
 
 				connectionStringProperties.I(propertyName);
@@ -141,7 +141,7 @@ namespace OAuthClient {
 				// On failure the message, with the edition if there is one, and the masked
 				// connection string are logged at level 0 before the wrapped exception is thrown.
 				message.cV("Failed to open QuickBooksOnline connection. Version: [17.0.6556.0].");
-				if (!StringHelper.dr(edition)) {
+				if (!StringHelper.IsNullOrEmpty(edition)) {
 					message.cV(" Edition: [" + edition + "].");
 				}
 				LogMessage(message.ToString(), 0);
@@ -149,7 +149,7 @@ namespace OAuthClient {
 				throw new CacheException("ConnectionException", ExceptionMessage.I(e));
 			}
 			message.cV(MessageFormatter.G("Opened {0} connection. Version: {1}.", new object[] { "QuickBooksOnline", "17.0.6556.0" }));
-			if (!StringHelper.dr(edition)) {
+			if (!StringHelper.IsNullOrEmpty(edition)) {
 				message.cV(" ").cV(MessageFormatter.G("Edition: [{0}].", new object[] { edition }));
 			}
 			LogMessage(message.ToString(), 1);
@@ -323,7 +323,7 @@ namespace OAuthClient {
 					}
 					if (unfiltered == null) {
 						LogMessage(MessageFormatter.G("Executing column schema query: [{0}].", new object[] { tableName }), 2);
-						if (!StringHelper.dr(tableName)) {
+						if (!StringHelper.IsNullOrEmpty(tableName)) {
 							// Some table names are served by MetadataDataAccess instead of the
 							// data source. Their columns are never stored in the column cache (see
 							// the condition below).
@@ -358,7 +358,7 @@ namespace OAuthClient {
 								string tName = col.GetTableName();
 								// When no table name was requested, all columns are grouped under
 								// the empty requested name.
-								if (StringHelper.dr(tableName)) {
+								if (StringHelper.IsNullOrEmpty(tableName)) {
 									tName = tableName;
 								}
 
@@ -430,7 +430,7 @@ namespace OAuthClient {
 									partTableName = current[0].GetTableName();
 									internalTableName = current[0].GetExtraInfo("InternalTableName");
 								}
-								if (StringHelper.dr(partTableName)) {
+								if (StringHelper.IsNullOrEmpty(partTableName)) {
 									partTableName = tableName;
 								}
 
@@ -691,7 +691,7 @@ namespace OAuthClient {
 			ProcedureMetadata result;
 			// An empty or missing procedure name means the parameters of every procedure,
 			// collected one procedure at a time.
-			if (!StringHelper.dr(procedureName)) {
+			if (!StringHelper.IsNullOrEmpty(procedureName)) {
 				try {
 					result = QueryProcedureParameters(catalogName, schemaName, procedureName, true);
 				} catch (Exception e) {
@@ -723,7 +723,7 @@ namespace OAuthClient {
 			tableName = tableName != null ? tableName : "";
 			string resolvedTableName = ColumnInfoFactory.L(tableName);
 			ColumnInfoList result;
-			if (!StringHelper.dr(resolvedTableName)) {
+			if (!StringHelper.IsNullOrEmpty(resolvedTableName)) {
 				try {
 					result = QueryColumns(catalogName, schemaName, resolvedTableName, false, joinable);
 				} catch (Exception e) {
@@ -750,7 +750,7 @@ namespace OAuthClient {
 			tableName = tableName != null ? tableName : "";
 			string resolvedTableName = ColumnInfoFactory.L(tableName);
 			IndexInfoList result = new IndexInfoList();
-			if (!StringHelper.dr(resolvedTableName)) {
+			if (!StringHelper.IsNullOrEmpty(resolvedTableName)) {
 				try {
 					IndexInfo[] indexes = GetIndexes(catalogName, schemaName, resolvedTableName);
 					result = new IndexInfoList(indexes);
@@ -781,7 +781,7 @@ namespace OAuthClient {
 				ColumnInfo column = columns.GetColumn(index);
 				bool isKey = column.GetIsKey();
 				string reference = column.GetReference();
-				bool hasReference = !StringHelper.dr(reference);
+				bool hasReference = !StringHelper.IsNullOrEmpty(reference);
 				// A reference must name both a table and a column, separated by a dot, for example
 				// "Customers.Id". A reference without a dot fails the whole lookup.
 				if (hasReference && reference.IndexOf('.') == -1) {
@@ -1051,7 +1051,7 @@ namespace OAuthClient {
 				this.writeDateSettings.B(this.connectionSettings.a());
 
 				string defaultStringFormat = GetConnectionProperty("DateTimeStringFormat");
-				if (StringHelper.dr(defaultStringFormat)) {
+				if (StringHelper.IsNullOrEmpty(defaultStringFormat)) {
 					// Without "DateTimeStringFormat", dates are written as ISO 8601 with
 					// milliseconds and an offset, for example 2000-01-02T03:04:05.678+01:00.
 					defaultStringFormat = "yyyy-MM-dd'T'HH:mm:ss.fffzzz";
@@ -1134,7 +1134,7 @@ namespace OAuthClient {
 			string file;
 			try {
 				// Null, empty and already resolved names are returned unchanged.
-				if (StringHelper.dr(filename)) {
+				if (StringHelper.IsNullOrEmpty(filename)) {
 					file = filename;
 				} else if (StringHelper.dm(filename)) {
 					file = filename;
@@ -1367,7 +1367,7 @@ namespace OAuthClient {
 			TableInfo[] list = null;
 
 			// first, check to see if the table information is in the cache
-			if (!StringHelper.dr(tableName)) {
+			if (!StringHelper.IsNullOrEmpty(tableName)) {
 				TableInfo cachedInfo = metadataCache.GetCachedTable(GetTable(catalogName, schemaName, tableName), tableType);
 				if (cachedInfo != null) {
 					list = new TableInfo[] { cachedInfo };
@@ -1519,7 +1519,7 @@ namespace OAuthClient {
 
 		internal void ValidateLocation() {
 			string realLocation = GetLocation();
-			if (!StringHelper.dr(realLocation)) {
+			if (!StringHelper.IsNullOrEmpty(realLocation)) {
 				string parentFolder = StringHelper.@do(realLocation);
 				// Only the parent folder of the location has to exist. The location itself can
 				// still be created later.
@@ -1610,10 +1610,10 @@ namespace OAuthClient {
 				// When a property is configured to stand for the catalog or schema, its value is
 				// also stored under "catalog" or "schema". That way GetCatalogName and
 				// GetSchemaName can find it either way.
-				if (!StringHelper.dr(specialProperty) && StringHelper.EqualsIgnoreCase(propertyName, specialProperty)) {
+				if (!StringHelper.IsNullOrEmpty(specialProperty) && StringHelper.EqualsIgnoreCase(propertyName, specialProperty)) {
 					// the mapped catalog property is also stored as catalog
 					connectionStringProperties.P("catalog", propertyValue);
-				} else if (!StringHelper.dr(specialProperty2) && StringHelper.EqualsIgnoreCase(propertyName, specialProperty2)) {
+				} else if (!StringHelper.IsNullOrEmpty(specialProperty2) && StringHelper.EqualsIgnoreCase(propertyName, specialProperty2)) {
 					// the mapped schema property is also stored as schema
 					connectionStringProperties.P("schema", propertyValue);
 				}
@@ -1697,7 +1697,7 @@ namespace OAuthClient {
 				int verbosity = GetVerbosity();
 				// A log sink with no log file gets a virtual file name based on this instance, so
 				// events still flow.
-				if (StringHelper.dr(logFile) && logSink != null) {
+				if (StringHelper.IsNullOrEmpty(logFile) && logSink != null) {
 					logFile = "SINKEVENT://" + GetInstanceId();
 				}
 				if (logFile != null && logFile.Length > 0) {
@@ -1753,7 +1753,7 @@ namespace OAuthClient {
 
 		private CultureInfo GetConfiguredCulture() {
 			string cultureName = GetConnectionProperty("culture");
-			if (StringHelper.dr(cultureName)) {
+			if (StringHelper.IsNullOrEmpty(cultureName)) {
 				cultureName = OnlineOperations.OptionBuilder.GetConfigAsString(DbOptions.CultureName);
 			}
 			CultureInfo result = ValueFormatter.lP(cultureName);
@@ -1882,7 +1882,7 @@ namespace OAuthClient {
 		private string ConvertName(string name) {
 			// This leaves the name unchanged unless upper-case identifiers are on. Null and empty
 			// names are never changed.
-			if (IsUpperCaseIdentifiers() && !StringHelper.dr(name)) {
+			if (IsUpperCaseIdentifiers() && !StringHelper.IsNullOrEmpty(name)) {
 				name = name.ToUpper();
 			}
 			return name;
@@ -1904,7 +1904,7 @@ namespace OAuthClient {
 		private bool IsCacheKeyProperty(string propertyName) {
 			bool result = false;
 			string keyProperties = OnlineOperations.OptionBuilder.GetConfigAsString(DbOptions.CacheKeyProperties);
-			if (!StringHelper.dr(keyProperties)) {
+			if (!StringHelper.IsNullOrEmpty(keyProperties)) {
 				// A name counts as a cache key property when its lower-case form appears anywhere
 				// in the configured text. This is a substring test, not a match against a split
 				// list.
@@ -2065,7 +2065,7 @@ namespace OAuthClient {
 				}
 			}
 			if (t.GetTableValueFunction() == null) {
-				if (!StringHelper.dr(t.GetName())) {
+				if (!StringHelper.IsNullOrEmpty(t.GetName())) {
 					string tableName = t.GetValidName().ToLower();
 					// Each table is loaded only once per statement, whatever the number of
 					// references to it.
@@ -2145,7 +2145,7 @@ namespace OAuthClient {
 
 					// tables named in the connection string are added when missing
 					string extraTables = GetConnectionProperty("Tables");
-					if (!StringHelper.dr(extraTables)) {
+					if (!StringHelper.IsNullOrEmpty(extraTables)) {
 						TableInfoList tableList = new TableInfoList(tables);
 						string[] names = StringHelper.m(extraTables, true, ',', true, true);
 						foreach (string name in names) {
@@ -2237,7 +2237,7 @@ namespace OAuthClient {
 
 					// views named in the connection string are added when missing
 					string extraViews = GetConnectionProperty("Views");
-					if (!StringHelper.dr(extraViews)) {
+					if (!StringHelper.IsNullOrEmpty(extraViews)) {
 						TableInfoList viewList = new TableInfoList(views);
 						string[] names = StringHelper.m(extraViews, true, ',', true, true);
 						foreach (string name in names) {
