@@ -104,14 +104,14 @@ namespace OAuthClient
 		public string GetDescriptor()
 		{
 			SchemaXmlBuilder builder = new SchemaXmlBuilder();
-			builder.cV("<rsb:info                     desc='Searches for an entity in QuickBooks given an object type and entity name.'>");
-			builder.cV("<input name='entityname'      desc='The name of the entity being searched for.' required='true' />");
-			builder.cV("<input name='objecttype'      desc='The type of object. For instance, IPPTransaction or IPPEntity.' value='IPPTransaction, IPPEntity, IPPLineItem' required='true' />");
-			builder.cV("<input name='conn'            desc='The connection property.' />");
-			builder.cV("<input name='*'               desc='Inputs may vary for various operations.' />");
-			builder.cV("<output name='id'             desc='Id of the returned entity.' />");
-			builder.cV("<output name='*'              desc='Entities may be returned with many values.' />");
-			builder.cV("</rsb:info>");
+			builder.Append("<rsb:info                     desc='Searches for an entity in QuickBooks given an object type and entity name.'>");
+			builder.Append("<input name='entityname'      desc='The name of the entity being searched for.' required='true' />");
+			builder.Append("<input name='objecttype'      desc='The type of object. For instance, IPPTransaction or IPPEntity.' value='IPPTransaction, IPPEntity, IPPLineItem' required='true' />");
+			builder.Append("<input name='conn'            desc='The connection property.' />");
+			builder.Append("<input name='*'               desc='Inputs may vary for various operations.' />");
+			builder.Append("<output name='id'             desc='Id of the returned entity.' />");
+			builder.Append("<output name='*'              desc='Entities may be returned with many values.' />");
+			builder.Append("</rsb:info>");
 
 			string descriptor = builder.ToString();
 			return descriptor;

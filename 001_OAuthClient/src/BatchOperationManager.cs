@@ -127,7 +127,7 @@ namespace OAuthClient {
 				MakeBatchQuery(parser, columns, values);
 
 				SchemaXmlBuilder batch_query = new SchemaXmlBuilder();
-				batch_query.cV("INSERT INTO [").cV(tmp_table_name).cV("] (").cV(columns.ToString()).cV(")").cV(" VALUES (").cV(values.ToString()).cV(")");
+				batch_query.Append("INSERT INTO [").Append(tmp_table_name).Append("] (").Append(columns.ToString()).Append(")").Append(" VALUES (").Append(values.ToString()).Append(")");
 				batch_query_parser = SqlParser.Parse(batch_query.ToString());
 			} catch (Exception e) {
 				throw new Exception(ExceptionMessage.I(e));
@@ -426,22 +426,22 @@ namespace OAuthClient {
 		private static void MakeBatchQuery(SqlCollection<SqlColumn> cols, SchemaXmlBuilder column, SchemaXmlBuilder value) {
 			foreach (SqlColumn col in cols) {
 				if (column.G() > 0) {
-					column.cV(", ");
-					value.cV(", ");
+					column.Append(", ");
+					value.Append(", ");
 				}
-				column.cV("[").cV(col.GetColumnName()).cV("]");
+				column.Append("[").Append(col.GetColumnName()).Append("]");
 				// Parameter placeholders are kept as they are, so the staged INSERT is executed
 				// with the caller's own parameter collection.
 				if (col.IsValueParameter()) {
-					value.cV(((SqlGeneralColumn)col).GetValueParameterName());
+					value.Append(((SqlGeneralColumn)col).GetValueParameterName());
 				} else {
 					SqlValue val = col.EvaluateValue();
 					if (val.GetValueType() == SqlValueType.NULL) {
-						value.cV("NULL");
+						value.Append("NULL");
 					} else {
 						// Literal values are re-quoted as strings, with embedded single quotes
 						// doubled by EscapeLiteral.
-						value.cV("'").cV(EscapeLiteral(val.GetValueAsString(""))).cV("'");
+						value.Append("'").Append(EscapeLiteral(val.GetValueAsString(""))).Append("'");
 					}
 				}
 			}
@@ -477,16 +477,16 @@ namespace OAuthClient {
 				// Criteria with no plain column on either side add nothing to the staged row.
 				if (!StringHelper.IsNullOrEmpty(columnName)) {
 					if ((column.G() > 0)) {
-						column.cV(", ");
-						value.cV(", ");
+						column.Append(", ");
+						value.Append(", ");
 					}
-					column.cV("[").cV(columnName).cV("]");
+					column.Append("[").Append(columnName).Append("]");
 					if ((parameterName != null)) {
-						value.cV(parameterName);
+						value.Append(parameterName);
 					} else if (sqlValue.GetValueType() == SqlValueType.NULL) {
-						value.cV("NULL");
+						value.Append("NULL");
 					} else {
-						value.cV("'").cV(EscapeLiteral(sqlValue.GetValueAsString(""))).cV("'");
+						value.Append("'").Append(EscapeLiteral(sqlValue.GetValueAsString(""))).Append("'");
 					}
 				}
 			} else if (node is SqlCondition) {

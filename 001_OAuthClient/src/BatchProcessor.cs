@@ -354,29 +354,29 @@ namespace OAuthClient {
                   try {
                     // MySQL first copies the full CREATE statement so indexes and keys carry over;
                     // if that fails it falls back to an empty CREATE ... SELECT copy.
-                    returnValue.cV(BuildMySqlCreateTable(connection, originalTableName, tempTableName));
+                    returnValue.Append(BuildMySqlCreateTable(connection, originalTableName, tempTableName));
                   } catch (Exception ee) {
                     this.logger.hi(MessageFormatter.G("Error: {0}", new object[] { ee.Message }), 1);
-                    returnValue.cV("CREATE TABLE ").cV(tempTableName)
-                       .cV(" SELECT * FROM ").cV(originalTableName)
-                       .cV(" WHERE 1=0");
+                    returnValue.Append("CREATE TABLE ").Append(tempTableName)
+                       .Append(" SELECT * FROM ").Append(originalTableName)
+                       .Append(" WHERE 1=0");
                   }
 
              } else {
               bool5 = (provider is SqlServerDialect || provider is AccessDialect);
               if (bool5) {
-                returnValue.cV("SELECT * INTO ")
-                   .cV(tempTableName)
-                   .cV(" FROM ")
-                   .cV(originalTableName)
-                   .cV(" WHERE 1=0");
+                returnValue.Append("SELECT * INTO ")
+                   .Append(tempTableName)
+                   .Append(" FROM ")
+                   .Append(originalTableName)
+                   .Append(" WHERE 1=0");
               } else if (provider is PostgresDialect) {
-                   returnValue.cV("CREATE TABLE ").cV(tempTableName)
-                      .cV(" ( LIKE ").cV(originalTableName).cV(")");
+                   returnValue.Append("CREATE TABLE ").Append(tempTableName)
+                      .Append(" ( LIKE ").Append(originalTableName).Append(")");
               } else {
-                returnValue.cV("CREATE TABLE ").cV(tempTableName)
-                   .cV(" AS SELECT * FROM ").cV(originalTableName)
-                   .cV(" WHERE 1=0");
+                returnValue.Append("CREATE TABLE ").Append(tempTableName)
+                   .Append(" AS SELECT * FROM ").Append(originalTableName)
+                   .Append(" WHERE 1=0");
               }
              }
 
@@ -564,22 +564,22 @@ namespace OAuthClient {
            ColumnNames.Add(aColumnAlias);
 
          if (q.G() > 0) {
-            q.cV(",");
+            q.Append(",");
          }
-         q.cV(provider.KK(aColumnAlias));
+         q.Append(provider.KK(aColumnAlias));
 
          if (r.G() > 0) {
-            r.cV(",");
+            r.Append(",");
          }
-         r.cV(this.parameterPrefix + "p" + w);
+         r.Append(this.parameterPrefix + "p" + w);
 
            bool bool5 = columns[w].GetIsKey();
            if (bool5) {
              z.Add(aColumnAlias);
              y.Add(w);
            } else {
-             if (t.G() > 0) t.cV(",");
-             t.cV(provider.KK(aColumnAlias)).cV("=").cV(this.parameterPrefix + "p" + A++);
+             if (t.G() > 0) t.Append(",");
+             t.Append(provider.KK(aColumnAlias)).Append("=").Append(this.parameterPrefix + "p" + A++);
            }
            w++;
         }
@@ -589,9 +589,9 @@ namespace OAuthClient {
        KeyColumnNames = new string[z.N()];
        for (w = 0; w < z.N(); w++) {
          if (anotherStringBuilder.G() > 0) {
-            anotherStringBuilder.cV(" AND ");
+            anotherStringBuilder.Append(" AND ");
          }
-          anotherStringBuilder.cV(provider.KK(z.Kt(w))).cV("=").cV(this.parameterPrefix + "p" + A++);
+          anotherStringBuilder.Append(provider.KK(z.Kt(w))).Append("=").Append(this.parameterPrefix + "p" + A++);
 
            KeyIndexes[w] = y.Kt(w);
            KeyColumnNames[w] = z.Kt(w);
@@ -675,7 +675,7 @@ namespace OAuthClient {
                   // Each key value is prefixed with its length, so different key tuples give
                   // different lookup strings.
                   string keyText = ((IDataRecord) resultSetReader)[KeyIndexes[x]].ToString();
-                  aPreviousStringBuilder.cV(keyText.Length + ":" + keyText);
+                  aPreviousStringBuilder.Append(keyText.Length + ":" + keyText);
                   Df5[x] = ((IDataRecord) resultSetReader)[KeyIndexes[x]];
               }
 
@@ -731,9 +731,9 @@ namespace OAuthClient {
             SqlTextBuilder aPreviousStringBuilder = new SqlTextBuilder();
             for (var i = 0; i < KeyColumnNames.Length; i++) {
                 if (aPreviousStringBuilder.G() > 0) {
-                    aPreviousStringBuilder.cV(",");
+                    aPreviousStringBuilder.Append(",");
                 }
-                aPreviousStringBuilder.cV(provider.KK(KeyColumnNames[i]));
+                aPreviousStringBuilder.Append(provider.KK(KeyColumnNames[i]));
             }
 
             string arK = "SELECT " + aPreviousStringBuilder + " FROM " + dataAccess.GetCacheConnection().UU(SourceTable);
@@ -748,7 +748,7 @@ namespace OAuthClient {
                 SqlTextBuilder keyColumns = new SqlTextBuilder();
                 for (var i = 0; i < KeyIndexes.Length; i++) {
                     string keyText = ((IDataRecord) resultSetReader)[i].ToString();
-                    keyColumns.cV(keyText.Length + ":" + keyText);
+                    keyColumns.Append(keyText.Length + ":" + keyText);
                 }
                 returnValue.P(keyColumns.ToString(), "");
             }

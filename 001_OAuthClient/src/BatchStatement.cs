@@ -98,31 +98,31 @@ namespace OAuthClient {
 			int i;
 			for (i = 0; i < vcolumn.N(); i++) {
 				if ((column_buff.G() > 0)) {
-					column_buff.cV(", ");
+					column_buff.Append(", ");
 				}
-				column_buff.cV("[").cV(vcolumn.Kt(i)).cV("]");
+				column_buff.Append("[").Append(vcolumn.Kt(i)).Append("]");
 			}
 			if (BATCH_OP_INSERT == batch_id) {
 				SchemaXmlBuilder query = new SchemaXmlBuilder();
-				query.cV("INSERT INTO [").cV(baseTable).cV("] (").cV(column_buff.ToString()).cV(") ");
-				query.cV("SELECT ").cV(column_buff.ToString()).cV(" FROM [").cV(tempTable).cV("]");
+				query.Append("INSERT INTO [").Append(baseTable).Append("] (").Append(column_buff.ToString()).Append(") ");
+				query.Append("SELECT ").Append(column_buff.ToString()).Append(" FROM [").Append(tempTable).Append("]");
 				return query.ToString();
 			} else if (BATCH_OP_UPDATE == batch_id) {
 				SchemaXmlBuilder query = new SchemaXmlBuilder();
-				query.cV("UPDATE [").cV(baseTable).cV("] (").cV(column_buff.ToString()).cV(") ");
-				query.cV("SELECT ").cV(column_buff.ToString()).cV(" FROM [").cV(tempTable).cV("]");
+				query.Append("UPDATE [").Append(baseTable).Append("] (").Append(column_buff.ToString()).Append(") ");
+				query.Append("SELECT ").Append(column_buff.ToString()).Append(" FROM [").Append(tempTable).Append("]");
 				return query.ToString();
 			} else if (BATCH_OP_DELETE == batch_id) {
 				SchemaXmlBuilder query = new SchemaXmlBuilder();
-				query.cV("DELETE FROM [").cV(baseTable).cV("] ");
+				query.Append("DELETE FROM [").Append(baseTable).Append("] ");
 				// For a DELETE, the staged columns are selected from the temporary table after
 				// WHERE EXISTS.
-				query.cV("WHERE EXISTS SELECT ").cV(column_buff.ToString()).cV(" FROM [").cV(tempTable).cV("]");
+				query.Append("WHERE EXISTS SELECT ").Append(column_buff.ToString()).Append(" FROM [").Append(tempTable).Append("]");
 				return query.ToString();
 			} else if (BATCH_OP_UPSERT == batch_id) {
 				SchemaXmlBuilder query = new SchemaXmlBuilder();
-				query.cV("UPSERT INTO [").cV(baseTable).cV("] (").cV(column_buff.ToString()).cV(") ");
-				query.cV("SELECT ").cV(column_buff.ToString()).cV(" FROM [").cV(tempTable).cV("]");
+				query.Append("UPSERT INTO [").Append(baseTable).Append("] (").Append(column_buff.ToString()).Append(") ");
+				query.Append("SELECT ").Append(column_buff.ToString()).Append(" FROM [").Append(tempTable).Append("]");
 				return query.ToString();
 			} else {
 				throw new Exception(CacheErrors.v("Invalid query [{0}].", new object[] { baseTable }));

@@ -649,7 +649,7 @@ namespace OAuthClient
     private string FormatCommandLog(string sql, ParameterList<CacheParameter> args)
     {
       SchemaXmlBuilder message = new SchemaXmlBuilder();
-      message.cV(MessageFormatter.G("Executing cache query: [{0}]", new object[] { sql }));
+      message.Append(MessageFormatter.G("Executing cache query: [{0}]", new object[] { sql }));
 
       // Unnamed parameters are logged by position starting at 1, e.g. the second unnamed one shows
       // as p2='value', and null values as NULL without quotes.
@@ -662,15 +662,15 @@ namespace OAuthClient
         {
           if (!first)
           {
-            values.cV(",");
+            values.Append(",");
           }
           CacheParameter arg = args.Kt(x - 1);
           string name = (arg.F() == null) ? ("p" + x) : (arg.F());
           string value = (arg.s() == null) ? ("NULL") : (arg.s().ToString());
-          values.cV(name).cV("=").cV("'").cV(value).cV("'");
+          values.Append(name).Append("=").Append("'").Append(value).Append("'");
           first = false;
         }
-        message.cV(" ").cV(MessageFormatter.G("Args: [{0}].", new object[] { values.ToString() }));
+        message.Append(" ").Append(MessageFormatter.G("Args: [{0}].", new object[] { values.ToString() }));
       }
 
       return message.ToString();
@@ -757,7 +757,7 @@ namespace OAuthClient
       OpenConnection();
       SchemaXmlBuilder sqlCommand = new SchemaXmlBuilder();
       SchemaXmlBuilder keys = new SchemaXmlBuilder();
-      sqlCommand.cV("CREATE TABLE ").cV(this.cacheConnection.U(table, false)).cV(" (");
+      sqlCommand.Append("CREATE TABLE ").Append(this.cacheConnection.U(table, false)).Append(" (");
       bool first = true;
 
       try
@@ -766,20 +766,20 @@ namespace OAuthClient
         {
           if (!first)
           {
-            sqlCommand.cV(", ");
+            sqlCommand.Append(", ");
           }
           string columnName = columns[index].GetColumnAlias();
           // Key columns are passed to the type mapping, which may choose a different type for them
           // than for ordinary columns of the same data type.
           string columnType = this.cacheConnection.v(columns[index].GetIsKey(), columns[index].GetDataType(), columns[index].GetColumnSize(), columns[index].GetPrecision(), columns[index].GetScale());
-          sqlCommand.cV(ResultSetHelper.QuoteIdentifier(this.cacheConnection, columnName)).cV(" ").cV(columnType);
+          sqlCommand.Append(ResultSetHelper.QuoteIdentifier(this.cacheConnection, columnName)).Append(" ").Append(columnType);
           if (columns[index].GetIsKey())
           {
             if (keys.G() > 0)
             {
-              keys.cV(", ");
+              keys.Append(", ");
             }
-            keys.cV(ResultSetHelper.QuoteIdentifier(this.cacheConnection, columnName));
+            keys.Append(ResultSetHelper.QuoteIdentifier(this.cacheConnection, columnName));
           }
           first = false;
         }
@@ -790,11 +790,11 @@ namespace OAuthClient
         {
           // The key list is appended and the clause closes both the key list and the column list
           // with "))".
-          sqlCommand.cV(", PRIMARY KEY (").cV(keys).cV("))");
+          sqlCommand.Append(", PRIMARY KEY (").Append(keys).Append("))");
         }
         else
         {
-          sqlCommand.cV(")");
+          sqlCommand.Append(")");
         }
 
         this.ExecuteCommandWithLevel(sqlCommand.ToString(), new ParameterList<CacheParameter>(), 2);
@@ -1075,27 +1075,27 @@ namespace OAuthClient
     private void ModifyColumn(EvdeFen.Sql.SqlTable table, string column, string columnType)
     {
       SchemaXmlBuilder sqlCommand = new SchemaXmlBuilder("ALTER TABLE ");
-      sqlCommand.cV(this.cacheConnection.UU(table));
+      sqlCommand.Append(this.cacheConnection.UU(table));
 
       ProviderBase dialect = this.cacheConnection.k();
       // SQL Server, MySQL and SQLite get ALTER, others MODIFY; Oracle omits the COLUMN keyword and
       // MySQL adds TYPE before the type.
       if (dialect is SqlServerProvider || dialect is MySqlProvider || dialect is SqliteProvider)
       {
-        sqlCommand.cV(" ALTER");
+        sqlCommand.Append(" ALTER");
       }
       else
       {
-        sqlCommand.cV(" MODIFY");
+        sqlCommand.Append(" MODIFY");
       }
-      sqlCommand.cV(dialect is OracleProvider ? " " : " COLUMN ");
-      sqlCommand.cV(this.cacheConnection.B(column));
+      sqlCommand.Append(dialect is OracleProvider ? " " : " COLUMN ");
+      sqlCommand.Append(this.cacheConnection.B(column));
       if (dialect is MySqlProvider)
       {
-        sqlCommand.cV(" TYPE");
+        sqlCommand.Append(" TYPE");
       }
-      sqlCommand.cV(" ");
-      sqlCommand.cV(columnType);
+      sqlCommand.Append(" ");
+      sqlCommand.Append(columnType);
 
       lock (CacheDataAccess.syncRoot)
       {
@@ -1332,19 +1332,19 @@ namespace OAuthClient
 
         /* Create table */
         SchemaXmlBuilder sqlCommand = new SchemaXmlBuilder("CREATE TABLE ");
-        sqlCommand.cV(this.cacheConnection.Uq(tableName)).cV(" (");
+        sqlCommand.Append(this.cacheConnection.Uq(tableName)).Append(" (");
         // Columns alternate name and type, so the array length must be even; an odd length reads
         // past the end.
         for (int index = 0; index < columns.Length; index += 2)
         {
           if (index > 0)
           {
-            sqlCommand.cV(", ");
+            sqlCommand.Append(", ");
           }
-          sqlCommand.cV(ResultSetHelper.QuoteIdentifier(this.cacheConnection, columns[index])).cV(" ").cV(columns[index + 1]);
+          sqlCommand.Append(ResultSetHelper.QuoteIdentifier(this.cacheConnection, columns[index])).Append(" ").Append(columns[index + 1]);
         }
         // Every system table gets a single-column primary key.
-        sqlCommand.cV(", PRIMARY KEY (").cV(ResultSetHelper.QuoteIdentifier(this.cacheConnection, primaryKey)).cV("))");
+        sqlCommand.Append(", PRIMARY KEY (").Append(ResultSetHelper.QuoteIdentifier(this.cacheConnection, primaryKey)).Append("))");
 
         this.Log("Running command: " + sqlCommand.ToString(), 2);
         
@@ -1684,7 +1684,7 @@ namespace OAuthClient
         // schema dbo, table Invoice gives [dbo][Invoice].
         if (StringHelper.IsNullOrEmpty(parts[i])) continue;
 
-        id.cV("[").cV(parts[i]).cV("]");
+        id.Append("[").Append(parts[i]).Append("]");
       }
 
       string result = id.ToString();

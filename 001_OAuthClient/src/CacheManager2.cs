@@ -1109,7 +1109,7 @@ namespace OAuthClient {
                                 // With ContinueOnError, row failures are collected with their
                                 // 1-based row number. After the loop they are raised as a single
                                 // exception, so the whole run still counts as failed.
-                                errors.cV("Failed to cache row [").cV((rowCount + 1)).cV("] ").cV(StringHelper.MessageOrEmpty(ex)).cV(System.Environment.NewLine);
+                                errors.Append("Failed to cache row [").Append((rowCount + 1)).Append("] ").Append(StringHelper.MessageOrEmpty(ex)).Append(System.Environment.NewLine);
                             }
                             else {
                                 throw ex;

@@ -181,15 +181,15 @@ namespace OAuthClient {
 			}
 			SchemaXmlBuilder orderIdOnly = new SchemaXmlBuilder();
 			string parameterMarker = connection.Su();
-			orderIdOnly.cV("SELECT * FROM ").cV(connection.UU(dataAccess.GetCurrentTable())).cV(" WHERE ");
+			orderIdOnly.Append("SELECT * FROM ").Append(connection.UU(dataAccess.GetCurrentTable())).Append(" WHERE ");
 			int index = 0;
 			for (column = 0; column < primaryKeyIndexes.N(); column++) {
 				if (column > 0) {
-					orderIdOnly.cV(" AND ");
+					orderIdOnly.Append(" AND ");
 				}
 				int primaryKeyIndex = primaryKeyIndexes.Kt(column);
 				string primaryKey = ResultSetHelper.GetColumnAlias2(resultSet, primaryKeyIndex);
-				orderIdOnly.cV(ResultSetHelper.QuoteIdentifier(connection, primaryKey)).cV("=").cV(parameterMarker + "p" + index++);
+				orderIdOnly.Append(ResultSetHelper.QuoteIdentifier(connection, primaryKey)).Append("=").Append(parameterMarker + "p" + index++);
 			}
 			string orderIdOnlyString = orderIdOnly.ToString();
 			return orderIdOnlyString;
@@ -199,7 +199,7 @@ namespace OAuthClient {
 			needRefresh[0] = false;
 			string parameterMarker = connection.Su();
 			int index = 0;
-			sqlUpdate.cV("UPDATE ").cV(connection.UU(dataAccess.GetCurrentTable())).cV(" SET ");
+			sqlUpdate.Append("UPDATE ").Append(connection.UU(dataAccess.GetCurrentTable())).Append(" SET ");
 			// keep track of the first time through in case there are no updateable columns and the record needs a refresh
 			bool first = true;
 			ParameterList<int> keyIndexes = new ParameterList<int>();
@@ -212,9 +212,9 @@ namespace OAuthClient {
 						continue;
 					}
 					if (!first) {
-						sqlUpdate.cV(", ");
+						sqlUpdate.Append(", ");
 					}
-					sqlUpdate.cV(ResultSetHelper.QuoteIdentifier(connection, ResultSetHelper.GetColumnAlias2(resultSet, column))).cV(" = " + parameterMarker + "p" + index++);
+					sqlUpdate.Append(ResultSetHelper.QuoteIdentifier(connection, ResultSetHelper.GetColumnAlias2(resultSet, column))).Append(" = " + parameterMarker + "p" + index++);
 					parameterIndexes.Add(column);
 					first = false;
 				}
@@ -230,20 +230,20 @@ namespace OAuthClient {
 			if (first) {
 				needRefresh[0] = true;
 				sqlUpdate.M(0);
-				sqlUpdate.cV("SELECT * FROM ").cV(connection.UU(dataAccess.GetCurrentTable()));
+				sqlUpdate.Append("SELECT * FROM ").Append(connection.UU(dataAccess.GetCurrentTable()));
 			}
 			first = true;
-			sqlUpdate.cV(" WHERE ");
+			sqlUpdate.Append(" WHERE ");
 			for (int primaryKeyCount = 0; primaryKeyCount < keyIndexes.N(); ++primaryKeyCount) {
 				if (!first) {
-					sqlUpdate.cV(" AND ");
+					sqlUpdate.Append(" AND ");
 				}
 				int primaryKeyIndex = keyIndexes.Kt(primaryKeyCount);
 				string primaryKey = ResultSetHelper.GetColumnAlias2(resultSet, primaryKeyIndex);
 				sqlUpdate
-						.cV(ResultSetHelper.QuoteIdentifier(connection, primaryKey))
-						.cV(" = ")
-						.cV(parameterMarker + "p" + index++);
+						.Append(ResultSetHelper.QuoteIdentifier(connection, primaryKey))
+						.Append(" = ")
+						.Append(parameterMarker + "p" + index++);
 				parameterIndexes.Add(primaryKeyIndex);
 				first = false;
 			}
@@ -256,28 +256,28 @@ namespace OAuthClient {
 			SchemaXmlBuilder sqlInsert = new SchemaXmlBuilder();
 			string parameterMarker = connection.Su();
 			sqlInsert
-					.cV("INSERT INTO ")
-					.cV(connection.UU(dataAccess.GetCurrentTable()))
-					.cV(" (");
+					.Append("INSERT INTO ")
+					.Append(connection.UU(dataAccess.GetCurrentTable()))
+					.Append(" (");
 			for (int column = 0; column < columns; ++column) {
 				if (!ResultSetHelper.IsColumnIgnored(resultSet, column)) {
 					if (column > 0) {
-						sqlInsert.cV(", ");
+						sqlInsert.Append(", ");
 					}
-					sqlInsert.cV(ResultSetHelper.QuoteIdentifier(connection, ResultSetHelper.GetColumnAlias2(resultSet, column)));
+					sqlInsert.Append(ResultSetHelper.QuoteIdentifier(connection, ResultSetHelper.GetColumnAlias2(resultSet, column)));
 				}
 			}
-			sqlInsert.cV(") VALUES (");
+			sqlInsert.Append(") VALUES (");
 			for (int column = 0; column < columns; ++column) {
 				if (!ResultSetHelper.IsColumnIgnored(resultSet, column)) {
 					if (column > 0) {
-						sqlInsert.cV(", ");
+						sqlInsert.Append(", ");
 					}
-					sqlInsert.cV(parameterMarker + "p" + column);
+					sqlInsert.Append(parameterMarker + "p" + column);
 					columnIndexes.Add(column);
 				}
 			}
-			sqlInsert.cV(")");
+			sqlInsert.Append(")");
 			string sqlInsertString = sqlInsert.ToString();
 			return sqlInsertString;
 		}
@@ -290,7 +290,7 @@ namespace OAuthClient {
 			SchemaXmlBuilder sqlDelete = new SchemaXmlBuilder();
 			string parameterMarker = connection.Su();
 			int index = 0;
-			sqlDelete.cV("DELETE FROM ").cV(connection.UU(dataAccess.GetCurrentTable())).cV(" WHERE ");
+			sqlDelete.Append("DELETE FROM ").Append(connection.UU(dataAccess.GetCurrentTable())).Append(" WHERE ");
 			bool first = true;
 			// Primary key is not required for GETDELETED
 			SqlStatement stmt = dataAccess.CurrentStatement();
@@ -302,12 +302,12 @@ namespace OAuthClient {
 					continue;
 				}
 				if (!first) {
-					sqlDelete.cV(" AND ");
+					sqlDelete.Append(" AND ");
 				}
 				sqlDelete
-						.cV(ResultSetHelper.QuoteIdentifier(connection, ResultSetHelper.GetColumnAlias2(resultSet, column)))
-						.cV(" = ")
-						.cV(parameterMarker + "p" + index++);
+						.Append(ResultSetHelper.QuoteIdentifier(connection, ResultSetHelper.GetColumnAlias2(resultSet, column)))
+						.Append(" = ")
+						.Append(parameterMarker + "p" + index++);
 				primaryKeyIndexes.Add(column);
 				first = false;
 			}

@@ -263,12 +263,12 @@ namespace OAuthClient
 
             var lstrLog = new SchemaXmlBuilder();
 
-            lstrLog.cV(MessageFormatter.G("Page successful: {0} results ({1} ms).",
+            lstrLog.Append(MessageFormatter.G("Page successful: {0} results ({1} ms).",
                 new object[] { q.Rows.N(), q.EndTicks - q.StartTicks }));
 
             if (q.NextKey != null)
-                lstrLog.cV( " ").
-                    cV(
+                lstrLog.Append( " ").
+                    Append(
                         MessageFormatter.G("NextPage: [{0}].", new object[] { q.NextKey }));
 
             rp.LogMessage(lstrLog.ToString(), 2);
@@ -277,28 +277,28 @@ namespace OAuthClient
         private static void LogQuery(BaseDataConnection rConn, SqlParser p, int nCommandMode, PageSlot pb, int bbr)
         {
             var strBldr = new SchemaXmlBuilder();
-            strBldr.cV(MessageFormatter.G("Executed query: [{0}].", new object[] { p.GetOriginal() }));
+            strBldr.Append(MessageFormatter.G("Executed query: [{0}].", new object[] { p.GetOriginal() }));
             
             bool vt = ColumnFlagChecks.HasFlagTwo(nCommandMode);
 
             if (vt)
             {
-                strBldr.cV(" ").cV(MessageFormatter.G("Mode: [Schema Only].", new object[0]));
+                strBldr.Append(" ").Append(MessageFormatter.G("Mode: [Schema Only].", new object[0]));
             }
 
             var hasSelect = (p.GetSelect() != null);
 
             if (hasSelect)
             {
-                strBldr.cV(" ").
-                      cV(
+                strBldr.Append(" ").
+                      Append(
                       MessageFormatter.G("Success: {0} results ({1} ms).",
                           new object[] { bbr + pb.Rows.N(), pb.EndTicks - pb.StartTicks }));
             }
             else
             {
-                strBldr.cV(" ").
-                      cV(
+                strBldr.Append(" ").
+                      Append(
                       MessageFormatter.G("Success: ({0} ms).",
                           new object[] { pb.EndTicks - pb.StartTicks }));
             }

@@ -600,9 +600,9 @@ namespace OAuthClient
                             {
                                 if (db.G() > 0)
                                 {
-                                    db.cV(",");
+                                    db.Append(",");
                                 }
-                                db.cV(en.KD(text, sq));
+                                db.Append(en.KD(text, sq));
                             }
                             val = db.ToString();
                         }
@@ -885,18 +885,18 @@ namespace OAuthClient
             SchemaXmlBuilder c1 = new SchemaXmlBuilder();
             if (!StringHelper.IsNullOrEmpty(c.GetCatalogName()))
             {
-                c1.cV(c.GetCatalogName() + ".");
+                c1.Append(c.GetCatalogName() + ".");
             }
             if (!StringHelper.IsNullOrEmpty(c.GetSchemaName()))
             {
-                c1.cV(c.GetSchemaName() + ".");
+                c1.Append(c.GetSchemaName() + ".");
             }
             String internalName = c.GetExtraInfo("InternalTableName");
             if (internalName == null)
             {
                 internalName = c.GetTableName();
             }
-            c1.cV(internalName);
+            c1.Append(internalName);
             return c1.ToString().ToLower();
         }
 

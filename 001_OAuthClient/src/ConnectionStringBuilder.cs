@@ -36,30 +36,30 @@ namespace OAuthClient
 			// A separator is added only when the text does not already end with one.
 			if(builder.G() > 0 && builder.F(builder.G() - 1) != ';')
 			{
-				builder.cV(";");
+				builder.Append(";");
 			}
 
 			// An equals sign inside a key is doubled so the parser reads it as part of the key.
-			builder.cV(keyword.Replace("=", "=="));
-			builder.cV("=");
+			builder.Append(keyword.Replace("=", "=="));
+			builder.Append("=");
 			if(value != null)
 			{
 				if(ConnectionStringBuilder.PlainValuePattern.IsMatch(value))
 				{
 					// An empty value is written as '' so it is not mistaken for a missing value.
-					builder.cV(value.Equals("") ? "''" : value);
+					builder.Append(value.Equals("") ? "''" : value);
 				}
 				else if(value.IndexOf('"') > -1 && value.IndexOf('\'') == -1)
 				{
-					builder.cV('\'');
-					builder.cV(value);
-					builder.cV('\'');
+					builder.Append('\'');
+					builder.Append(value);
+					builder.Append('\'');
 				}
 				else
 				{
-					builder.cV('"');
-					builder.cV(value.Replace("\"", "\"\""));
-					builder.cV('"');
+					builder.Append('"');
+					builder.Append(value.Replace("\"", "\"\""));
+					builder.Append('"');
 				}
 
 			}

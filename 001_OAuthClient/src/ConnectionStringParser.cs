@@ -60,7 +60,7 @@ namespace OAuthClient
 						else if('=' != current)
 						{
 							state = 2;
-							this.buffer.cV(current);
+							this.buffer.Append(current);
 						}
 						else
 						{
@@ -72,7 +72,7 @@ namespace OAuthClient
 					case 2:
 						if('=' != current)
 						{
-							this.buffer.cV(current);
+							this.buffer.Append(current);
 						}
 						else
 						{
@@ -87,7 +87,7 @@ namespace OAuthClient
 						if('=' == current)
 						{
 							state = 2;
-							this.buffer.cV('=');
+							this.buffer.Append('=');
 						}
 						else
 						{
@@ -127,7 +127,7 @@ namespace OAuthClient
 						}
 						else
 						{
-							this.buffer.cV(current);
+							this.buffer.Append(current);
 						}
 
 						break;
@@ -138,7 +138,7 @@ namespace OAuthClient
 						if('"' == current)
 						{
 							state = 6;
-							this.buffer.cV(current);
+							this.buffer.Append(current);
 						}
 						else
 						{
@@ -159,7 +159,7 @@ namespace OAuthClient
 						}
 						else
 						{
-							this.buffer.cV(current);
+							this.buffer.Append(current);
 						}
 
 						break;
@@ -168,7 +168,7 @@ namespace OAuthClient
 						if('\'' == current)
 						{
 							state = 8;
-							this.buffer.cV(current);
+							this.buffer.Append(current);
 						}
 						else
 						{
@@ -201,7 +201,7 @@ namespace OAuthClient
 						break;
 					}
 
-					this.buffer.cV(current);
+					this.buffer.Append(current);
 				}
 				else if(state == 4)
 				{
@@ -220,7 +220,7 @@ namespace OAuthClient
 					else if(';' != current && '\0' != current)
 					{
 						state = 5;
-						this.buffer.cV(current);
+						this.buffer.Append(current);
 					}
 					else
 					{

@@ -228,9 +228,9 @@ namespace OAuthClient
                     // separator.
                     if (this.valueLog.G() > 0)
                     {
-                        this.valueLog.cV(", ");
+                        this.valueLog.Append(", ");
                     }
-                    this.valueLog.cV(MessageFormatter.G("[Parameter Column:{0}, DataType:{1}, Value:{2}]", new object[]
+                    this.valueLog.Append(MessageFormatter.G("[Parameter Column:{0}, DataType:{1}, Value:{2}]", new object[]
                     {
                         column.GetName(),
                         column.GetTypeCode(),

@@ -50,13 +50,13 @@ namespace OAuthClient
 						EvdeFen.Sql.QueryParameter queryParameter = this.parameters.Get(i);
 						if (i != 0)
 						{
-							builder.cV(", ");
+							builder.Append(", ");
 						}
 						// Unnamed parameters are logged by their position, for example "0 = 5, 1 =
 						// null".
-						builder.cV((queryParameter.GetName() == null) ? (string.Concat(i)) : queryParameter.GetName());
-						builder.cV(" = ");
-						builder.cV((queryParameter.GetOriginalValue() == null) ? "null" : queryParameter.GetOriginalValue());
+						builder.Append((queryParameter.GetName() == null) ? (string.Concat(i)) : queryParameter.GetName());
+						builder.Append(" = ");
+						builder.Append((queryParameter.GetOriginalValue() == null) ? "null" : queryParameter.GetOriginalValue());
 					}
 
 					this.context.LogMessage(MessageFormatter.G("Parameter: {0}", new object[]

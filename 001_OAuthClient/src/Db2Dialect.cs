@@ -17,10 +17,10 @@ namespace OAuthClient
             SchemaXmlBuilder sb = new SchemaXmlBuilder();
             if (table.HasAlias())
             {
-                sb.cV(" ");
+                sb.Append(" ");
                 // The alias is written after a leading space, for example ' "T"', and nothing is
                 // written when the table has no alias.
-                sb.cV(EvdeFen.Sql.RebuildOptions.DB2.QuoteIdentifierWithDot(table.GetAlias()));
+                sb.Append(EvdeFen.Sql.RebuildOptions.DB2.QuoteIdentifierWithDot(table.GetAlias()));
             }
             return sb.ToString();
         }
@@ -56,8 +56,8 @@ namespace OAuthClient
                         throw new CacheException("DB2Dialect", "Add column action must have one column definition.");
                     }
                     SchemaXmlBuilder sb = new SchemaXmlBuilder();
-                    sb.cV(" ADD");
-                    sb.cV(BuildColumnDefinition(columnList.Get(0)));
+                    sb.Append(" ADD");
+                    sb.Append(BuildColumnDefinition(columnList.Get(0)));
                     return sb.ToString();
                 }
                 if (alterAction.GetAlterOption() == EvdeFen.Sql.SqlAlterOptions.ALTER_COLUMN)
@@ -67,24 +67,24 @@ namespace OAuthClient
                         throw new CacheException("DB2Dialect", "Alter column action must have one column definition.");
                     }
                     SchemaXmlBuilder sb = new SchemaXmlBuilder();
-                    sb.cV(" ALTER");
+                    sb.Append(" ALTER");
                     EvdeFen.Sql.SqlColumnDefinition column = columnList.Get(0);
-                    sb.cV(" ").cV(Db2Options.QuoteIdentifierWithDot(Enclosure.r(column.ColumnName, Db2Options)));
+                    sb.Append(" ").Append(Db2Options.QuoteIdentifierWithDot(Enclosure.r(column.ColumnName, Db2Options)));
                     // The resulting form is "ALTER <col> SET DATA TYPE <type>", the DB2 syntax for
                     // changing a column type.
-                    sb.cV(" SET DATA TYPE ").cV(ColumnSyntax.X(column.DataType, column.ColumnSize, column.Scale));
+                    sb.Append(" SET DATA TYPE ").Append(ColumnSyntax.X(column.DataType, column.ColumnSize, column.Scale));
                     return sb.ToString();
                 }
                 if (alterAction.GetAlterOption() == EvdeFen.Sql.SqlAlterOptions.DROP_COLUMN)
                 {
                     SchemaXmlBuilder sb = new SchemaXmlBuilder();
-                    sb.cV(" DROP");
+                    sb.Append(" DROP");
                     if (columnList.Size() != 1)
                     {
                         throw new CacheException("DB2Dialect", "Drop column action must have one column definition.");
                     }
                     EvdeFen.Sql.SqlColumnDefinition column = columnList.Get(0);
-                    sb.cV(" ").cV(Db2Options.QuoteIdentifierWithDot(Enclosure.r(column.ColumnName, Db2Options)));
+                    sb.Append(" ").Append(Db2Options.QuoteIdentifierWithDot(Enclosure.r(column.ColumnName, Db2Options)));
                     return sb.ToString();
                 }
             }

@@ -63,13 +63,13 @@ namespace OAuthClient
 		public string Describe()
 		{
 			SchemaXmlBuilder builder = new SchemaXmlBuilder();
-			builder.cV("<rsb:info                     desc='Downloads a transaction in pdf form.'>");
-			builder.cV("<input name='txntype'         desc='The type of transaction. Required' />");
-			builder.cV("<input name='txnid'           desc='The ID of the transaction. Required' />");
-			builder.cV("<input name='downloadfolder'  desc='Download Folder. Required' />");
-			builder.cV("<output name='result'         desc='Success or Failure' />");
-			builder.cV("<output name='pdffile'        desc='The downloaded PDF File location' />");
-			builder.cV("</rsb:info>");
+			builder.Append("<rsb:info                     desc='Downloads a transaction in pdf form.'>");
+			builder.Append("<input name='txntype'         desc='The type of transaction. Required' />");
+			builder.Append("<input name='txnid'           desc='The ID of the transaction. Required' />");
+			builder.Append("<input name='downloadfolder'  desc='Download Folder. Required' />");
+			builder.Append("<output name='result'         desc='Success or Failure' />");
+			builder.Append("<output name='pdffile'        desc='The downloaded PDF File location' />");
+			builder.Append("</rsb:info>");
 			string description = builder.ToString();
 			return description;
 		}

@@ -142,7 +142,7 @@ namespace OAuthClient
 				case 'n':
 					if (this.state == 2)
 					{
-						this.buffer.cV('\n');
+						this.buffer.Append('\n');
 						this.state = this.escapeState;
 						continue;
 					}
@@ -152,7 +152,7 @@ namespace OAuthClient
 				case 'r':
 					if (this.state == 2)
 					{
-						this.buffer.cV('\r');
+						this.buffer.Append('\r');
 						this.state = this.escapeState;
 						continue;
 					}
@@ -163,7 +163,7 @@ namespace OAuthClient
 					if (this.state == 2)
 					{
 						//Replace \t with tab char
-						this.buffer.cV('\t');
+						this.buffer.Append('\t');
 						this.state = this.escapeState;
 						continue;
 					}
@@ -193,7 +193,7 @@ namespace OAuthClient
 					{
 						//If the start formatter is escaped, then we just use it as
 						//literal string data.
-						this.buffer.cV('[');
+						this.buffer.Append('[');
 						this.state = this.escapeState;
 						continue;
 					}
@@ -201,7 +201,7 @@ namespace OAuthClient
 					// matching ']' does not close the outer formatter.
 					if (this.state == 3 || this.state == 8)
 					{
-						this.buffer.cV('[');
+						this.buffer.Append('[');
 						this.nestedBrackets = this.nestedBrackets + 1;
 						continue;
 					}
@@ -250,13 +250,13 @@ namespace OAuthClient
 						else
 						{
 							this.nestedBrackets = this.nestedBrackets - 1;
-							this.buffer.cV(']');
+							this.buffer.Append(']');
 						}
 						continue;
 					}
 					if (this.state == 2 && this.escapeState == 1)
 					{
-						this.buffer.cV(']');
+						this.buffer.Append(']');
 						this.state = this.escapeState;
 						continue;
 					}
@@ -282,7 +282,7 @@ namespace OAuthClient
 					if (this.state == 2)
 					{
 						this.state = this.escapeState;
-						this.buffer.cV('\\');
+						this.buffer.Append('\\');
 						continue;
 					}
 					break;
@@ -401,7 +401,7 @@ namespace OAuthClient
 					}
 					if (this.state == 10)
 					{
-						this.buffer.cV('\'');
+						this.buffer.Append('\'');
 						this.state = this.escapeState;
 						continue;
 					}
@@ -426,7 +426,7 @@ namespace OAuthClient
 					}
 					if (this.state == 10)
 					{
-						this.buffer.cV('"');
+						this.buffer.Append('"');
 						this.state = this.escapeState;
 						continue;
 					}
@@ -444,12 +444,12 @@ namespace OAuthClient
 				//Any other character is literal data
 				if (this.state == 2 || this.state == 10)
 				{
-					this.buffer.cV(new StringBuilder().Append("\\").Append(ch).ToString());
+					this.buffer.Append(new StringBuilder().Append("\\").Append(ch).ToString());
 					this.state = this.escapeState;
 				}
 				else
 				{
-					this.buffer.cV(ch);
+					this.buffer.Append(ch);
 				}
 			}
 		}

@@ -57,7 +57,7 @@ namespace OAuthClient
       else
       {
         SchemaXmlBuilder builder = new SchemaXmlBuilder();
-        builder.cV("IN (");
+        builder.Append("IN (");
         bool flag2 = false;
         using (SortedDictionary<IExpressionValue, object>.KeyCollection.Enumerator enumerator = values.Keys.GetEnumerator())
         {
@@ -73,11 +73,11 @@ namespace OAuthClient
               bool flag4 = flag2;
               if (flag4)
               {
-                builder.cV(", ");
+                builder.Append(", ");
               }
               // Each value is formatted, then single quotes are doubled so it cannot end the
               // literal early; for example, O'Neil becomes 'O''Neil'.
-              builder.cV("'").cV(InListSubQueryExpression.EscapeLiteral(QueryExecutor.GetFormatter(false).N(value.GetValue()))).cV("'");
+              builder.Append("'").Append(InListSubQueryExpression.EscapeLiteral(QueryExecutor.GetFormatter(false).N(value.GetValue()))).Append("'");
               flag2 = true;
             }
           }
@@ -90,7 +90,7 @@ namespace OAuthClient
         }
         else
         {
-          builder.cV(")");
+          builder.Append(")");
           result = builder.ToString();
         }
       }

@@ -106,7 +106,7 @@ namespace OAuthClient
 
 		private void OpenObject(SchemaXmlBuilder builder)
 		{
-			builder.cV("{");
+			builder.Append("{");
 		}
 
 
@@ -120,19 +120,19 @@ namespace OAuthClient
 			bool append = value != null && (!(value is string) || !StringHelper.IsNullOrEmpty(value.ToString()));
 			if (append)
 			{
-				builder.cV("\"" + name + "\":");
+				builder.Append("\"" + name + "\":");
 				append = !(value is string);
 				if (!append)
 				{
-					builder.cV("\"");
+					builder.Append("\"");
 				}
-				builder.cV(StringHelper.se(value.ToString(), false));
+				builder.Append(StringHelper.se(value.ToString(), false));
 				append = !(value is string);
 				if (!append)
 				{
-					builder.cV("\"");
+					builder.Append("\"");
 				}
-				builder.cV(",");
+				builder.Append(",");
 			}
 		}
 
@@ -150,7 +150,7 @@ namespace OAuthClient
 			skip = StringHelper2.W(builder, builder.G() - 1).Equals("}");
 			if (!skip)
 			{
-				builder.cV("}");
+				builder.Append("}");
 			}
 			string  result = builder.ToString();
 			return result;

@@ -285,13 +285,13 @@ namespace OAuthClient {
                             }
                             // Puts a comma before every definition except the first.
                             if (columnDefinitions.G() > 0) {
-                                columnDefinitions.cV(", ");
+                                columnDefinitions.Append(", ");
                             }
-                            columnDefinitions.cV(cacheConnection.B(column.GetColumnName())).cV(" ").cV(dataType);
+                            columnDefinitions.Append(cacheConnection.B(column.GetColumnName())).Append(" ").Append(dataType);
                         }
                     }
                     SchemaXmlBuilder createTable = new SchemaXmlBuilder();
-                    createTable.cV("CREATE TABLE ").cV(cacheConnection.UU(table)).cV(" (").cV(columnDefinitions).cV(")");
+                    createTable.Append("CREATE TABLE ").Append(cacheConnection.UU(table)).Append(" (").Append(columnDefinitions).Append(")");
                     dataAccess.ExecuteNonQuery(createTable.ToString(), new EvdeFen.Sql.QueryParameterCollection());
                 }
             }
@@ -367,7 +367,7 @@ namespace OAuthClient {
             EvdeFen.Sql.SqlTable table = statement.GetTable();
             SchemaXmlBuilder query = new SchemaXmlBuilder();
             EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn> columns = new EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn>();
-            query.cV("SELECT ");
+            query.Append("SELECT ");
             if ((statement.GetColumns().Size() == 1 && statement.GetColumns().Get(0) is EvdeFen.Sql.SqlWildcardColumn) ||
                 mode != 0) {
                 EvdeFen.Sql.ColumnInfo[] columnInfos = this.context.GetColumns(table.GetCatalog(), table.GetSchema(), table.GetName
@@ -397,16 +397,16 @@ namespace OAuthClient {
                     columns.Add(cacheColumn);
                 }
             }
-            query.cV(builder.BuildColumns(columns));
-            query.cV(" FROM ");
+            query.Append(builder.BuildColumns(columns));
+            query.Append(" FROM ");
             // Only the table name is kept; catalog and schema are dropped.
-            query.cV(builder.BuildTable(new EvdeFen.Sql.SqlTable(table.GetName())));
+            query.Append(builder.BuildTable(new EvdeFen.Sql.SqlTable(table.GetName())));
             if (includeCriteria) {
                 string criteria = builder.BuildCriteria(statement.GetCriteria());
                 // An empty criteria string adds no WHERE clause.
                 if (criteria.Length > 0) {
-                    query.cV(" WHERE ");
-                    query.cV(criteria);
+                    query.Append(" WHERE ");
+                    query.Append(criteria);
                 }
             }
             string result = query.ToString();
@@ -732,9 +732,9 @@ namespace OAuthClient {
                     }
                 } catch (System.Exception ex) {
                     if (errors.G() > 0) {
-                        errors.cV(System.Environment.NewLine);
+                        errors.Append(System.Environment.NewLine);
                     }
-                    errors.cV("Sync[" + syncIndex + "]: " + StringHelper.MessageOrEmpty(ex));
+                    errors.Append("Sync[" + syncIndex + "]: " + StringHelper.MessageOrEmpty(ex));
                 }
                 syncIndex++;
             }

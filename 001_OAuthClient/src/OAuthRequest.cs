@@ -445,8 +445,8 @@ namespace OAuthClient
     private string BuildSignatureBaseString(string method, string url)
     {
       SchemaXmlBuilder  builder = new SchemaXmlBuilder();
-      builder.cV(method.ToUpper());
-      builder.cV('&');
+      builder.Append(method.ToUpper());
+      builder.Append('&');
       int  pos = url.IndexOf("://");
       // A URL without a scheme is treated as http. Setting pos to 4 points at the "://" that was
       // just prepended, as IndexOf would have.
@@ -463,7 +463,7 @@ namespace OAuthClient
         throw OAuthMessages.CreateException("OAuthException", "Invalid URL.", new object[0]);
       }
 
-      builder.cV(OAuthUtility.UrlEncode(scheme));
+      builder.Append(OAuthUtility.UrlEncode(scheme));
       url = StringHelper2.P(url, pos);
       // The host ends at the first '/', or else at the first '?', or else at the end of the
       // string.
@@ -497,23 +497,23 @@ namespace OAuthClient
         }
       }
 
-      builder.cV(OAuthUtility.UrlEncode(host));
+      builder.Append(OAuthUtility.UrlEncode(host));
       string  query = "";
       if (url.Length > 0)
       {
         pos = url.IndexOf('?');
         if (pos < 0)
         {
-          builder.cV(OAuthUtility.UrlEncode(url));
+          builder.Append(OAuthUtility.UrlEncode(url));
         }
         else
         {
-          builder.cV(OAuthUtility.UrlEncode(StringHelper2.a(url, 0, pos)));
+          builder.Append(OAuthUtility.UrlEncode(StringHelper2.a(url, 0, pos)));
           query = StringHelper2.P(url, pos+1);
         }
       }
 
-      builder.cV('&');
+      builder.Append('&');
       StringList  pairs = new StringList();
       for (int i = 0; i < f_extraParams.X(); i = i+1)
       {
@@ -577,14 +577,14 @@ namespace OAuthClient
         for (int i = 0; i < pairs.X(); i = i+1)
         {
           // A '+' left from form encoding becomes %20, so "a+b" and "a b" sign the same way.
-          joined.cV(StringHelper.X((string)pairs.k(i), "+", "%20"));
+          joined.Append(StringHelper.X((string)pairs.k(i), "+", "%20"));
           if (i < pairs.X()-1)
           {
-            joined.cV('&');
+            joined.Append('&');
           }
         }
 
-        builder.cV(OAuthUtility.UrlEncode(joined.ToString()));
+        builder.Append(OAuthUtility.UrlEncode(joined.ToString()));
       }
 
       string  baseString = builder.ToString();
@@ -672,7 +672,7 @@ namespace OAuthClient
       string terminator = "\",";
       if (location == 0)
       {
-        header.cV("OAuth ");
+        header.Append("OAuth ");
       }
       else
       {
@@ -691,10 +691,10 @@ namespace OAuthClient
           continue;
         }
 
-        header.cV(entry.GetName());
-        header.cV(separator);
-        header.cV(OAuthUtility.UrlEncode(entry.GetValue()));
-        header.cV(terminator);
+        header.Append(entry.GetName());
+        header.Append(separator);
+        header.Append(OAuthUtility.UrlEncode(entry.GetValue()));
+        header.Append(terminator);
       }
 
       // Drops the final separator character. It assumes at least one parameter was written; for
@@ -1056,8 +1056,8 @@ namespace OAuthClient
             }
 
             string  name = OAuthUtility.UrlEncode(entry.GetName());
-            body.cV(name);
-            body.cV('=');
+            body.Append(name);
+            body.Append('=');
             string  value;
             // Overrides are looked up by the encoded name, and their values are inserted without
             // encoding. Overrides whose names match no parameter are appended afterwards, also
@@ -1072,8 +1072,8 @@ namespace OAuthClient
               value = OAuthUtility.UrlEncode(entry.GetValue());
             }
 
-            body.cV(value);
-            body.cV('&');
+            body.Append(value);
+            body.Append('&');
           }
 
           KeyIterator  overrideKeys = overrides.B();
@@ -1085,10 +1085,10 @@ namespace OAuthClient
               continue;
             }
 
-            body.cV(name);
-            body.cV('=');
-            body.cV(overrides.d(name));
-            body.cV('&');
+            body.Append(name);
+            body.Append('=');
+            body.Append(overrides.d(name));
+            body.Append('&');
           }
 
           // Removes the trailing '&'.
@@ -1127,13 +1127,13 @@ namespace OAuthClient
       SchemaXmlBuilder  builder = new SchemaXmlBuilder();
       if (f_tokenLocation == 1 && !StringHelper.IsNullOrEmpty(url))
       {
-        builder.cV(url);
-        builder.cV(url.IndexOf('?') < 0 ? '?' : '&');
+        builder.Append(url);
+        builder.Append(url.IndexOf('?') < 0 ? '?' : '&');
       }
 
       if (f_version == 1)
       {
-        builder.cV(BuildOAuthHeader(method, url, f_tokenLocation));
+        builder.Append(BuildOAuthHeader(method, url, f_tokenLocation));
       }
       else
       {
@@ -1141,8 +1141,8 @@ namespace OAuthClient
         {
           if (f_tokenLocation == 1)
           {
-            builder.cV("access_token=");
-            builder.cV(OAuthUtility.UrlEncode(f_token));
+            builder.Append("access_token=");
+            builder.Append(OAuthUtility.UrlEncode(f_token));
           }
           else
           {
@@ -1152,8 +1152,8 @@ namespace OAuthClient
               {
                 // The builder is replaced so that the bearer value never carries a URL prefix.
                 builder = new SchemaXmlBuilder();
-                builder.cV("Bearer ");
-                builder.cV(f_token);
+                builder.Append("Bearer ");
+                builder.Append(f_token);
               }
             }
           }
@@ -1225,8 +1225,8 @@ namespace OAuthClient
       }
 
       builder = new SchemaXmlBuilder();
-      builder.cV(url);
-      builder.cV(url.IndexOf('?') < 0 ? '?' : '&');
+      builder.Append(url);
+      builder.Append(url.IndexOf('?') < 0 ? '?' : '&');
       if (paramValues.W() > 0)
       {
         keys = paramValues.B();
@@ -1239,9 +1239,9 @@ namespace OAuthClient
             value = f_token;
           }
 
-          builder.cV(key + "=");
-          builder.cV(OAuthUtility.UrlEncode(value));
-          builder.cV('&');
+          builder.Append(key + "=");
+          builder.Append(OAuthUtility.UrlEncode(value));
+          builder.Append('&');
         }
       }
       else
@@ -1253,8 +1253,8 @@ namespace OAuthClient
             throw OAuthMessages.CreateException("OAuthException", "No token specified in Token property.", new object[0]);
           }
 
-          builder.cV("oauth_token=");
-          builder.cV(OAuthUtility.UrlEncode(f_token));
+          builder.Append("oauth_token=");
+          builder.Append(OAuthUtility.UrlEncode(f_token));
         }
         else
         {
@@ -1291,10 +1291,10 @@ namespace OAuthClient
                 continue;
               }
 
-              builder.cV(OAuthUtility.UrlEncode(entry.GetName()));
-              builder.cV('=');
-              builder.cV(OAuthUtility.UrlEncode(entry.GetValue()));
-              builder.cV('&');
+              builder.Append(OAuthUtility.UrlEncode(entry.GetName()));
+              builder.Append('=');
+              builder.Append(OAuthUtility.UrlEncode(entry.GetValue()));
+              builder.Append('&');
             }
           }
         }
@@ -1319,12 +1319,12 @@ namespace OAuthClient
       string  name;
       // Resource-owner password body. The user name, password, scope and extra values are passed
       // through StringHelper.UrlEncode, while the extra names are not.
-      body.cV("grant_type=password&username="+StringHelper.UrlEncode(userName)+"&password="+StringHelper.UrlEncode(password)+(StringHelper.IsNullOrEmpty(scope) ? "" : "&scope="+StringHelper.UrlEncode(scope)));
+      body.Append("grant_type=password&username="+StringHelper.UrlEncode(userName)+"&password="+StringHelper.UrlEncode(password)+(StringHelper.IsNullOrEmpty(scope) ? "" : "&scope="+StringHelper.UrlEncode(scope)));
       keys = extra.B();
       while (keys.cR())
       {
         name = (string)keys.cV();
-        body.cV("&"+name+"="+StringHelper.UrlEncode((string)extra.d(name)));
+        body.Append("&"+name+"="+StringHelper.UrlEncode((string)extra.d(name)));
       }
 
       session.SetPostDataFromFile(body.ToString());

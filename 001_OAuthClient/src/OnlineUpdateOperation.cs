@@ -135,17 +135,17 @@ namespace OAuthClient {
 		public string GetDescriptor()
 		{
 			SchemaXmlBuilder V_0 = new SchemaXmlBuilder();
-			V_0.cV("<rsb:info                     desc='Searches for an entity in QuickBooks given an object type and entity name.'>");
-			V_0.cV("<input name='entityname'      desc='The name of the entity being updated.' />");
-			V_0.cV("<input name='id'              desc='The Id of the object if performing an update on a base object.' />");
-			V_0.cV("<input name='lineid'          desc='The line Id of a line item object.' />");
-			V_0.cV("<input name='objecttype'      desc='The type of object. For instance, IPPTransaction, IPPEntity.' value='IPPTransaction, IPPEntity, IPPLineItem' required='true' />");
-			V_0.cV("<input name='linekey'         desc='The line item key if the object type requires it.' />");
-			V_0.cV("<input name='conn'            desc='The connection property.' />");
-			V_0.cV("<input name='*'               desc='Inputs may vary for various operations.' />");
-			V_0.cV("<output name='id'             desc='Id of the returned entity.' />");
-			V_0.cV("<output name='*'              desc='Entities may be returned with many values.' />");
-			V_0.cV("</rsb:info>");
+			V_0.Append("<rsb:info                     desc='Searches for an entity in QuickBooks given an object type and entity name.'>");
+			V_0.Append("<input name='entityname'      desc='The name of the entity being updated.' />");
+			V_0.Append("<input name='id'              desc='The Id of the object if performing an update on a base object.' />");
+			V_0.Append("<input name='lineid'          desc='The line Id of a line item object.' />");
+			V_0.Append("<input name='objecttype'      desc='The type of object. For instance, IPPTransaction, IPPEntity.' value='IPPTransaction, IPPEntity, IPPLineItem' required='true' />");
+			V_0.Append("<input name='linekey'         desc='The line item key if the object type requires it.' />");
+			V_0.Append("<input name='conn'            desc='The connection property.' />");
+			V_0.Append("<input name='*'               desc='Inputs may vary for various operations.' />");
+			V_0.Append("<output name='id'             desc='Id of the returned entity.' />");
+			V_0.Append("<output name='*'              desc='Entities may be returned with many values.' />");
+			V_0.Append("</rsb:info>");
 			string V_1 = ((object) V_0).ToString();
 			return V_1;
 		}

@@ -129,11 +129,11 @@ namespace OAuthClient
 				{
 					if (builder.G() == 0)
 					{
-						builder.cV(name);
+						builder.Append(name);
 					}
 					else
 					{
-						builder.cV("," + name);
+						builder.Append("," + name);
 					}
 				}
 			}
@@ -191,11 +191,11 @@ namespace OAuthClient
 				{
 					if (builder.G() == 0)
 					{
-						builder.cV(name);
+						builder.Append(name);
 					}
 					else
 					{
-						builder.cV("," + name);
+						builder.Append("," + name);
 					}
 				}
 			}

@@ -70,7 +70,7 @@ namespace OAuthClient {
 
         string sql = BuildCountQuery(table, column);
 
-        log.cV("Executed cache query: " + sql);
+        log.Append("Executed cache query: " + sql);
 
         results = CacheContext.ExecuteQuery(
           new EvdeFen.Sql.SQLQuery(EvdeFen.Sql.SqlParser.Parse(sql), 1), null, 0);
@@ -80,7 +80,7 @@ namespace OAuthClient {
         }
       }
       catch (System.Exception ex) {
-        log.cV("Error: " + StringHelper.MessageOrEmpty(ex));
+        log.Append("Error: " + StringHelper.MessageOrEmpty(ex));
         Connection.LogMessage(log.ToString(), 0);
       }
       finally {
@@ -99,8 +99,8 @@ namespace OAuthClient {
 
       long end = Timer2.L();
 
-      log.cV(" Success: ");
-      log.cV("(").cV(end - start).cV(" ms)");
+      log.Append(" Success: ");
+      log.Append("(").Append(end - start).Append(" ms)");
       Connection.LogMessage(log.ToString(), 1);
 
       return count;
@@ -138,7 +138,7 @@ namespace OAuthClient {
 
           string sql = BuildMaxQuery(table, timeCheckColumn);
 
-          log.cV(
+          log.Append(
             MessageFormatter
               .G("Executing cache query: [{0}]",
               new object[] {
@@ -154,10 +154,10 @@ namespace OAuthClient {
         }
         catch (System.Exception ex) {
           if (log.G() > 0) {
-            log.cV(" ");
+            log.Append(" ");
           }
 
-          log.cV(
+          log.Append(
             MessageFormatter.G("Error: {0}",
               new object[] {
                 StringHelper.MessageOrEmpty(ex)
@@ -181,13 +181,13 @@ namespace OAuthClient {
       }
 
       long end = Timer2.L();
-      SchemaXmlBuilder builder = log.cV(" ");
+      SchemaXmlBuilder builder = log.Append(" ");
       string format = "Success: ({0} ms).";
       object[] args = new object[] {
         end - start
       };
 
-      builder.cV(MessageFormatter.G(format, args));
+      builder.Append(MessageFormatter.G(format, args));
       Connection.LogMessage(log.ToString(), 1);
 
       if (lastModified != null) {
@@ -792,7 +792,7 @@ namespace OAuthClient {
         SchemaXmlBuilder log = new SchemaXmlBuilder();
 
         log
-          .cV(MessageFormatter.G(
+          .Append(MessageFormatter.G(
             "Executed query: [{0}].  Success: {1} rows deleted {2}  rows inserted/updated ({3} ms).",
             new object[] {
               Parser.GetOriginal(),

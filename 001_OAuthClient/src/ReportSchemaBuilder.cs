@@ -171,10 +171,10 @@ namespace OAuthClient {
 
       // create the new schema file
       SchemaXmlBuilder schema = new SchemaXmlBuilder();
-      schema.cV("<rsb:script xmlns:rsb=\"urn:schemas-report-script\" xmlns:xs=\"http://www.w3.org/2001/XMLSchema\">\r\n");
+      schema.Append("<rsb:script xmlns:rsb=\"urn:schemas-report-script\" xmlns:xs=\"http://www.w3.org/2001/XMLSchema\">\r\n");
 
       // create the info section
-      schema.cV("  <rsb:info title=\"" + SecurityElement.Escape(reportName) + "\" description=\"" + SecurityElement.Escape(reportDescription) + ".\">\r\n");
+      schema.Append("  <rsb:info title=\"" + SecurityElement.Escape(reportName) + "\" description=\"" + SecurityElement.Escape(reportDescription) + ".\">\r\n");
 
       // create attributes from columns
       String attribute = "    ";
@@ -191,9 +191,9 @@ namespace OAuthClient {
           type = "double";
         string colNameXml = SecurityElement.Escape(colName);
         string colTypeXml = SecurityElement.Escape(colType);
-        schema.cV(attribute + "<attr name=\"" + colNameXml + "\" xs:type=\"" + type + "\" readonly=\"true\" desc=\"A column for " + colNameXml + " containing " + colTypeXml + " data.\" />\r\n");
+        schema.Append(attribute + "<attr name=\"" + colNameXml + "\" xs:type=\"" + type + "\" readonly=\"true\" desc=\"A column for " + colNameXml + " containing " + colTypeXml + " data.\" />\r\n");
       }
-      schema.cV("\r\n");
+      schema.Append("\r\n");
 
 
       #region Create Input Definitions for Summary Reports
@@ -214,7 +214,7 @@ namespace OAuthClient {
   || reportType.Equals("VendorBalance")
   || reportType.Equals("VendorExpenses"))) {
         //DateMacro
-        schema.cV(CreateInput(attribute + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
+        schema.Append(CreateInput(attribute + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
         if (reportType.Equals("BalanceSheet")
   || reportType.Equals("CashFlow")
   || reportType.Equals("ClassSales")
@@ -226,9 +226,9 @@ namespace OAuthClient {
   || reportType.Equals("TrialBalance")
   || reportType.Equals("VendorExpenses")) {
           //StartDate
-          schema.cV(CreateInput(attribute + "<input name=\"StartDate\"                  desc=\"The startdate of the report. StartDate must be less than EndDate.\" {0}/>\r\n", startDate));
+          schema.Append(CreateInput(attribute + "<input name=\"StartDate\"                  desc=\"The startdate of the report. StartDate must be less than EndDate.\" {0}/>\r\n", startDate));
           //EndDate
-          schema.cV(CreateInput(attribute + "<input name=\"EndDate\"                    desc=\"The enddate of the report. EndDate must be greater than StartDate.\" {0}/>\r\n", endDate));
+          schema.Append(CreateInput(attribute + "<input name=\"EndDate\"                    desc=\"The enddate of the report. EndDate must be greater than StartDate.\" {0}/>\r\n", endDate));
         }
         if (reportType.Equals("AgedPayables")
     || reportType.Equals("AgedReceivables")
@@ -236,7 +236,7 @@ namespace OAuthClient {
     || reportType.Equals("InventoryValuationSummary")
     || reportType.Equals("VendorBalance")) {
           //ReportDate
-          schema.cV(CreateInput(attribute + "<input name=\"ReportDate\"                 desc=\"Start date to use for the report.\" {0}/>\r\n", reportDate));
+          schema.Append(CreateInput(attribute + "<input name=\"ReportDate\"                 desc=\"Start date to use for the report.\" {0}/>\r\n", reportDate));
         }
         if (reportType.Equals("BalanceSheet")
     || reportType.Equals("ClassSales")
@@ -249,7 +249,7 @@ namespace OAuthClient {
     || reportType.Equals("TrialBalance")
     || reportType.Equals("VendorBalance")) {
           //AccountingMethod
-          schema.cV(CreateInput(attribute + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
+          schema.Append(CreateInput(attribute + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
         }
         if (reportType.Equals("AgedPayables")
     || reportType.Equals("AgedReceivables")
@@ -262,9 +262,9 @@ namespace OAuthClient {
     || reportType.Equals("ProfitAndLoss")
     || reportType.Equals("VendorExpenses")) {
           //Customer
-          schema.cV(CreateInput(attribute + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list of one or more Customer IDs.\" {0}/>\r\n", customer));
+          schema.Append(CreateInput(attribute + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list of one or more Customer IDs.\" {0}/>\r\n", customer));
           //Department
-          schema.cV(CreateInput(attribute + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list of one or more Department IDs.\" {0}/>\r\n", department));
+          schema.Append(CreateInput(attribute + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list of one or more Department IDs.\" {0}/>\r\n", department));
         }
         if (reportType.Equals("AgedPayables")
     || reportType.Equals("BalanceSheet")
@@ -275,7 +275,7 @@ namespace OAuthClient {
     || reportType.Equals("VendorBalance")
     || reportType.Equals("VendorExpenses")) {
           //Vendor
-          schema.cV(CreateInput(attribute + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list of one or more Vendor IDs.\" {0}/>\r\n", vendor));
+          schema.Append(CreateInput(attribute + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list of one or more Vendor IDs.\" {0}/>\r\n", vendor));
         }
         if (reportType.Equals("BalanceSheet")
     || reportType.Equals("CashFlow")
@@ -286,7 +286,7 @@ namespace OAuthClient {
     || reportType.Equals("ProfitAndLoss")
     || reportType.Equals("VendorExpenses")) {
           //Class
-          schema.cV(CreateInput(attribute + "<input name=\"Class\"                      desc=\"Filters report contents to include information for specified classes if so configured in the company file. This is a comma separated list of one or more Class IDs.\" {0}/>\r\n", class_));
+          schema.Append(CreateInput(attribute + "<input name=\"Class\"                      desc=\"Filters report contents to include information for specified classes if so configured in the company file. This is a comma separated list of one or more Class IDs.\" {0}/>\r\n", class_));
         }
         if (reportType.Equals("AgedPayables")
     || reportType.Equals("BalanceSheet")
@@ -299,32 +299,32 @@ namespace OAuthClient {
     || reportType.Equals("InventoryValuationSummary")
     || reportType.Equals("ProfitAndLoss")) {
           //Item
-          schema.cV(CreateInput(attribute + "<input name=\"Item\"                       desc=\"Filters report contents to include information for specified items. This is a comma separated list of one or more Item IDs.\" {0}/>\r\n", item));
+          schema.Append(CreateInput(attribute + "<input name=\"Item\"                       desc=\"Filters report contents to include information for specified items. This is a comma separated list of one or more Item IDs.\" {0}/>\r\n", item));
         }
         if (reportType.Equals("CustomerIncome")) {
           //Term
-          schema.cV(CreateInput(attribute + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list of one or more Term IDs.\" {0}/>\r\n", term));
+          schema.Append(CreateInput(attribute + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list of one or more Term IDs.\" {0}/>\r\n", term));
         }
         if (reportType.Equals("ItemSales")) {
           //StartDueDate
-          schema.cV(CreateInput(attribute + "<input name=\"StartDueDate\"               desc=\"The startdate of which receivables are due. StartDueDate must be less than EndDueDate.\" {0}/>\r\n", startDueDate));
+          schema.Append(CreateInput(attribute + "<input name=\"StartDueDate\"               desc=\"The startdate of which receivables are due. StartDueDate must be less than EndDueDate.\" {0}/>\r\n", startDueDate));
           //EndDueDate
-          schema.cV(CreateInput(attribute + "<input name=\"EndDueDate\"                 desc=\"The enddate in which receivables are due. EndDueDate must be greater than StartDueDate.\" {0}/>\r\n", endDueDate));
+          schema.Append(CreateInput(attribute + "<input name=\"EndDueDate\"                 desc=\"The enddate in which receivables are due. EndDueDate must be greater than StartDueDate.\" {0}/>\r\n", endDueDate));
         }
         if (reportType.Equals("AgedPayables")
     || reportType.Equals("AgedReceivables")) {
           //AgingMethod
-          schema.cV(CreateInput(attribute + "<input name=\"AgingMethod\"                desc=\"The date upon which aging is determined.\" values=\"Report_Date,Current\" {0}/>\r\n", agingMethod));
+          schema.Append(CreateInput(attribute + "<input name=\"AgingMethod\"                desc=\"The date upon which aging is determined.\" values=\"Report_Date,Current\" {0}/>\r\n", agingMethod));
           //NumPeriods
-          schema.cV(CreateInput(attribute + "<input name=\"NumPeriods\"                 desc=\"The number of periods to be shown in the report.\" {0}/>\r\n", numPeriods));
+          schema.Append(CreateInput(attribute + "<input name=\"NumPeriods\"                 desc=\"The number of periods to be shown in the report.\" {0}/>\r\n", numPeriods));
         }
         if (reportType.Equals("CustomerBalance")) {
           //ARPaid
-          schema.cV(CreateInput(attribute + "<input name=\"ARPaid\"                     desc=\"The accounts receivable paid status.\" values=\"All,Paid,Unpaid\" {0}/>\r\n", ARPaid));
+          schema.Append(CreateInput(attribute + "<input name=\"ARPaid\"                     desc=\"The accounts receivable paid status.\" values=\"All,Paid,Unpaid\" {0}/>\r\n", ARPaid));
         }
         if (reportType.Equals("VendorBalance")) {
           //APPaid
-          schema.cV(CreateInput(attribute + "<input name=\"APPaid\"                     desc=\"The status of the balance.\" values=\"Paid,Unpaid,All\"  {0}/>\r\n", APPaid));
+          schema.Append(CreateInput(attribute + "<input name=\"APPaid\"                     desc=\"The status of the balance.\" values=\"Paid,Unpaid,All\"  {0}/>\r\n", APPaid));
         }
       }
     #endregion
@@ -335,80 +335,80 @@ namespace OAuthClient {
   || reportType.Equals("VendorBalanceDetail")
   || reportType.Equals("CustomerBalanceDetail")) {
           //StartDueDate
-          schema.cV(CreateInput(attribute + "<input name=\"StartDueDate\"               desc=\"The startdate of which receivables are due. StartDueDate must be less than EndDueDate.\" {0}/>\r\n", startDueDate));
+          schema.Append(CreateInput(attribute + "<input name=\"StartDueDate\"               desc=\"The startdate of which receivables are due. StartDueDate must be less than EndDueDate.\" {0}/>\r\n", startDueDate));
           //EndDueDate
-          schema.cV(CreateInput(attribute + "<input name=\"EndDueDate\"                 desc=\"The enddate in which receivables are due. EndDueDate must be greater than StartDueDate.\" {0}/>\r\n", endDueDate));
+          schema.Append(CreateInput(attribute + "<input name=\"EndDueDate\"                 desc=\"The enddate in which receivables are due. EndDueDate must be greater than StartDueDate.\" {0}/>\r\n", endDueDate));
           //ReportDate
-          schema.cV(CreateInput(attribute + "<input name=\"ReportDate\"                 desc=\"Start date to use for the report.\" {0}/>\r\n", reportDate));
+          schema.Append(CreateInput(attribute + "<input name=\"ReportDate\"                 desc=\"Start date to use for the report.\" {0}/>\r\n", reportDate));
           if (reportType.Equals("VendorBalanceDetail")) {
             //AccountingMethod
-            schema.cV(CreateInput(attribute + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
+            schema.Append(CreateInput(attribute + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
             //APPaid
-            schema.cV(CreateInput(attribute + "<input name=\"APPaid\"                     desc=\"The status of the balance.\" values=\"Paid,Unpaid,All\"  {0}/>\r\n", APPaid));
+            schema.Append(CreateInput(attribute + "<input name=\"APPaid\"                     desc=\"The status of the balance.\" values=\"Paid,Unpaid,All\"  {0}/>\r\n", APPaid));
             //DateMacro
-            schema.cV(CreateInput(attribute + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
+            schema.Append(CreateInput(attribute + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
             //Department
-            schema.cV(CreateInput(attribute + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list of one or more Department IDs.\" {0}/>\r\n", department));
+            schema.Append(CreateInput(attribute + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list of one or more Department IDs.\" {0}/>\r\n", department));
             //DueDateMacro
-            schema.cV(CreateInput(attribute + "<input name=\"DueDateMacro\"               desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dueDateMacro));
+            schema.Append(CreateInput(attribute + "<input name=\"DueDateMacro\"               desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dueDateMacro));
             //SortBy
-            schema.cV(CreateInput(attribute + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
+            schema.Append(CreateInput(attribute + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
             //SortOrder
-            schema.cV(CreateInput(attribute + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
+            schema.Append(CreateInput(attribute + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
             //Term
-            schema.cV(CreateInput(attribute + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list of one or more Term IDs.\" {0}/>\r\n", term));
+            schema.Append(CreateInput(attribute + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list of one or more Term IDs.\" {0}/>\r\n", term));
             //Vendor
-            schema.cV(CreateInput(attribute + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list of one or more Vendor IDs.\" {0}/>\r\n", vendor));
+            schema.Append(CreateInput(attribute + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list of one or more Vendor IDs.\" {0}/>\r\n", vendor));
           }
           else if (reportType.Equals("CustomerBalanceDetail")) {
             //AgingMethod
-            schema.cV(CreateInput(attribute + "<input name=\"AgingMethod\"                desc=\"The date upon which aging is determined.\" values=\"Report_Date,Current\" {0}/>\r\n", agingMethod));
+            schema.Append(CreateInput(attribute + "<input name=\"AgingMethod\"                desc=\"The date upon which aging is determined.\" values=\"Report_Date,Current\" {0}/>\r\n", agingMethod));
             //ARPaid
-            schema.cV(CreateInput(attribute + "<input name=\"ARPaid\"                     desc=\"The accounts receivable paid status.\" values=\"All,Paid,Unpaid\" {0}/>\r\n", ARPaid));
+            schema.Append(CreateInput(attribute + "<input name=\"ARPaid\"                     desc=\"The accounts receivable paid status.\" values=\"All,Paid,Unpaid\" {0}/>\r\n", ARPaid));
             //Customer
-            schema.cV(CreateInput(attribute + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list of one or more Customer IDs.\" {0}/>\r\n", customer));
+            schema.Append(CreateInput(attribute + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list of one or more Customer IDs.\" {0}/>\r\n", customer));
             //Department
-            schema.cV(CreateInput(attribute + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list of one or more Department IDs.\" {0}/>\r\n", department));
+            schema.Append(CreateInput(attribute + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list of one or more Department IDs.\" {0}/>\r\n", department));
             //ShipVia
-            schema.cV(CreateInput(attribute + "<input name=\"ShipVia\"                    desc=\"Filter by the shipping method as specified in Invoice's ShipMethodRef. This is the name of the shipping method.\" {0}/>\r\n", shipVia));
+            schema.Append(CreateInput(attribute + "<input name=\"ShipVia\"                    desc=\"Filter by the shipping method as specified in Invoice's ShipMethodRef. This is the name of the shipping method.\" {0}/>\r\n", shipVia));
             //SortBy
-            schema.cV(CreateInput(attribute + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
+            schema.Append(CreateInput(attribute + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
             //SortOrder
-            schema.cV(CreateInput(attribute + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
+            schema.Append(CreateInput(attribute + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
             //Term
-            schema.cV(CreateInput(attribute + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list of one or more Term IDs.\" {0}/>\r\n", term));
+            schema.Append(CreateInput(attribute + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list of one or more Term IDs.\" {0}/>\r\n", term));
           }
           else if (reportType.Equals("AgedReceivableDetail")) {
             //AgingPeriod
-            schema.cV(CreateInput(attribute + "<input name=\"AgingPeriod\"                desc=\"The number of days in the aging period.\" {0}/>\r\n", agingPeriod));
+            schema.Append(CreateInput(attribute + "<input name=\"AgingPeriod\"                desc=\"The number of days in the aging period.\" {0}/>\r\n", agingPeriod));
             //AgingMethod
-            schema.cV(CreateInput(attribute + "<input name=\"AgingMethod\"                desc=\"The date upon which aging is determined.\" values=\"Report_Date,Current\" {0}/>\r\n", agingMethod));
+            schema.Append(CreateInput(attribute + "<input name=\"AgingMethod\"                desc=\"The date upon which aging is determined.\" values=\"Report_Date,Current\" {0}/>\r\n", agingMethod));
             //Customer
-            schema.cV(CreateInput(attribute + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list of one or more Customer IDs.\" {0}/>\r\n", customer));
+            schema.Append(CreateInput(attribute + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list of one or more Customer IDs.\" {0}/>\r\n", customer));
             //NumPeriods
-            schema.cV(CreateInput(attribute + "<input name=\"NumPeriods\"                 desc=\"The number of periods to be shown in the report.\" {0}/>\r\n", numPeriods));
+            schema.Append(CreateInput(attribute + "<input name=\"NumPeriods\"                 desc=\"The number of periods to be shown in the report.\" {0}/>\r\n", numPeriods));
             //PastDue
-            schema.cV(CreateInput(attribute + "<input name=\"PastDue\"                    desc=\"Filters report contents based on minimum days past due.\" {0}/>\r\n", pastDue));
+            schema.Append(CreateInput(attribute + "<input name=\"PastDue\"                    desc=\"Filters report contents based on minimum days past due.\" {0}/>\r\n", pastDue));
             //ShipVia
-            schema.cV(CreateInput(attribute + "<input name=\"ShipVia\"                    desc=\"Filter by the shipping method as specified in Invoice's ShipMethodRef. This is the name of the shipping method.\" {0}/>\r\n", shipVia));
+            schema.Append(CreateInput(attribute + "<input name=\"ShipVia\"                    desc=\"Filter by the shipping method as specified in Invoice's ShipMethodRef. This is the name of the shipping method.\" {0}/>\r\n", shipVia));
             //Term
-            schema.cV(CreateInput(attribute + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list of one or more Term IDs.\" {0}/>\r\n", term));
+            schema.Append(CreateInput(attribute + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list of one or more Term IDs.\" {0}/>\r\n", term));
           }
           else if (reportType.Equals("AgedPayableDetail")) {
             //AccountingMethod
-            schema.cV(CreateInput(attribute + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
+            schema.Append(CreateInput(attribute + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
             //AgingPeriod
-            schema.cV(CreateInput(attribute + "<input name=\"AgingPeriod\"                desc=\"The number of days in the aging period.\" {0}/>\r\n", agingPeriod));
+            schema.Append(CreateInput(attribute + "<input name=\"AgingPeriod\"                desc=\"The number of days in the aging period.\" {0}/>\r\n", agingPeriod));
             //NumPeriods
-            schema.cV(CreateInput(attribute + "<input name=\"NumPeriods\"                 desc=\"The number of periods to be shown in the report.\" {0}/>\r\n", numPeriods));
+            schema.Append(CreateInput(attribute + "<input name=\"NumPeriods\"                 desc=\"The number of periods to be shown in the report.\" {0}/>\r\n", numPeriods));
             //PastDue
-            schema.cV(CreateInput(attribute + "<input name=\"PastDue\"                    desc=\"Filters report contents based on minimum days past due.\" {0}/>\r\n", pastDue));
+            schema.Append(CreateInput(attribute + "<input name=\"PastDue\"                    desc=\"Filters report contents based on minimum days past due.\" {0}/>\r\n", pastDue));
             //ShipVia
-            schema.cV(CreateInput(attribute + "<input name=\"ShipVia\"                    desc=\"Filter by the shipping method as specified in Invoice's ShipMethodRef. This is the name of the shipping method.\" {0}/>\r\n", shipVia));
+            schema.Append(CreateInput(attribute + "<input name=\"ShipVia\"                    desc=\"Filter by the shipping method as specified in Invoice's ShipMethodRef. This is the name of the shipping method.\" {0}/>\r\n", shipVia));
             //Term
-            schema.cV(CreateInput(attribute + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list of one or more Term IDs.\" {0}/>\r\n", term));
+            schema.Append(CreateInput(attribute + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list of one or more Term IDs.\" {0}/>\r\n", term));
             //Vendor
-            schema.cV(CreateInput(attribute + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list of one or more Vendor IDs.\" {0}/>\r\n", vendor));
+            schema.Append(CreateInput(attribute + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list of one or more Vendor IDs.\" {0}/>\r\n", vendor));
           }
         }
 
@@ -416,123 +416,123 @@ namespace OAuthClient {
   || reportType.Equals("GeneralLedger")
   || reportType.Equals("TransactionList")) {
           //StartDate
-          schema.cV(CreateInput(attribute + "<input name=\"StartDate\"                  desc=\"The startdate of the report. StartDate must be less than EndDate.\" {0}/>\r\n", startDate));
+          schema.Append(CreateInput(attribute + "<input name=\"StartDate\"                  desc=\"The startdate of the report. StartDate must be less than EndDate.\" {0}/>\r\n", startDate));
           //EndDate
-          schema.cV(CreateInput(attribute + "<input name=\"EndDate\"                    desc=\"The enddate of the report. EndDate must be greater than StartDate.\" {0}/>\r\n", endDate));
+          schema.Append(CreateInput(attribute + "<input name=\"EndDate\"                    desc=\"The enddate of the report. EndDate must be greater than StartDate.\" {0}/>\r\n", endDate));
           //DateMacro
-          schema.cV(CreateInput(attribute + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
+          schema.Append(CreateInput(attribute + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
           //AccountingMethod
-          schema.cV(CreateInput(attribute + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
+          schema.Append(CreateInput(attribute + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
           //SourceAccountType
-          schema.cV(CreateInput(attribute + "<input name=\"SourceAccountType\"          desc=\"Account type from which transactions are included in the report. This is a comma separated list and may include: Bank,AccountsReceivable,OtherCurrentAsset,FixedAsset,OtherAsset,AccountsPayable,CreditCard,OtherCurrentLiability,LongTermLiability,Equity,Income,CostOfGoodsSold,Expense,OtherIncome,OtherExpense," +
+          schema.Append(CreateInput(attribute + "<input name=\"SourceAccountType\"          desc=\"Account type from which transactions are included in the report. This is a comma separated list and may include: Bank,AccountsReceivable,OtherCurrentAsset,FixedAsset,OtherAsset,AccountsPayable,CreditCard,OtherCurrentLiability,LongTermLiability,Equity,Income,CostOfGoodsSold,Expense,OtherIncome,OtherExpense," +
   "NonPosting.\" {0}/>\r\n", sourceAccountType));
           //SortBy
-          schema.cV(CreateInput(attribute + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
+          schema.Append(CreateInput(attribute + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
           //SortOrder
-          schema.cV(CreateInput(attribute + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
+          schema.Append(CreateInput(attribute + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
           //Customer
-          schema.cV(CreateInput(attribute + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list of one or more Customer IDs.\" {0}/>\r\n", customer));
+          schema.Append(CreateInput(attribute + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list of one or more Customer IDs.\" {0}/>\r\n", customer));
           //Vendor
-          schema.cV(CreateInput(attribute + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list of one or more Vendor IDs.\" {0}/>\r\n", vendor));
+          schema.Append(CreateInput(attribute + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list of one or more Vendor IDs.\" {0}/>\r\n", vendor));
           //Class
-          schema.cV(CreateInput(attribute + "<input name=\"Class\"                      desc=\"Filters report contents to include information for specified classes if so configured in the company file. This is a comma separated list of one or more Class IDs.\" {0}/>\r\n", class_));
+          schema.Append(CreateInput(attribute + "<input name=\"Class\"                      desc=\"Filters report contents to include information for specified classes if so configured in the company file. This is a comma separated list of one or more Class IDs.\" {0}/>\r\n", class_));
           //Department
-          schema.cV(CreateInput(attribute + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list of one or more Department IDs.\" {0}/>\r\n", department));
+          schema.Append(CreateInput(attribute + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list of one or more Department IDs.\" {0}/>\r\n", department));
 
           if (reportType.Equals("ProfitAndLossDetail")) {
             //Account
-            schema.cV(CreateInput(attribute + "<input name=\"Account\"                    desc=\"Filters report contents to include information for specified accounts. This is a comma separated list of one or more Item IDs.\" {0}/>\r\n", account));
+            schema.Append(CreateInput(attribute + "<input name=\"Account\"                    desc=\"Filters report contents to include information for specified accounts. This is a comma separated list of one or more Item IDs.\" {0}/>\r\n", account));
             //AccountType
-            schema.cV(CreateInput(attribute + "<input name=\"AccountType\"                desc=\"Account type from which transactions are included in the report. This is a comma separated list including: Bank, AccountsReceivable, OtherCurrentAsset, FixedAsset, OtherAsset, AccountsPayable, CreditCard, OtherCurrentLiability, LongTermLiability, Equity, Income, CostOfGoodsSold, Expense, OtherIncome, OtherExpense, NonPosting.\" {0}/>\r\n", accountType));
+            schema.Append(CreateInput(attribute + "<input name=\"AccountType\"                desc=\"Account type from which transactions are included in the report. This is a comma separated list including: Bank, AccountsReceivable, OtherCurrentAsset, FixedAsset, OtherAsset, AccountsPayable, CreditCard, OtherCurrentLiability, LongTermLiability, Equity, Income, CostOfGoodsSold, Expense, OtherIncome, OtherExpense, NonPosting.\" {0}/>\r\n", accountType));
             //Employee
-            schema.cV(CreateInput(attribute + "<input name=\"Employee\"                   desc=\"Filters report contents to include information for specified employees. This is a comma separated list of one or more Item IDs.\" {0}/>\r\n", employee));
+            schema.Append(CreateInput(attribute + "<input name=\"Employee\"                   desc=\"Filters report contents to include information for specified employees. This is a comma separated list of one or more Item IDs.\" {0}/>\r\n", employee));
             //PaymentMethod
-            schema.cV(CreateInput(attribute + "<input name=\"PaymentMethod\"              desc=\"Filter report contents based on payment method. This is a comma separated list including: Cash, Check, Dinners Club, AmericanExpress, Discover, MasterCard, Visa.\" {0}/>\r\n", paymentMethod));
+            schema.Append(CreateInput(attribute + "<input name=\"PaymentMethod\"              desc=\"Filter report contents based on payment method. This is a comma separated list including: Cash, Check, Dinners Club, AmericanExpress, Discover, MasterCard, Visa.\" {0}/>\r\n", paymentMethod));
           }
 
           else if (reportType.Equals("GeneralLedger")) {
             //Account
-            schema.cV(CreateInput(attribute + "<input name=\"Account\"                    desc=\"Filters report contents to include information for specified accounts. This is a comma separated list of one or more Item IDs.\" {0}/>\r\n", account));
+            schema.Append(CreateInput(attribute + "<input name=\"Account\"                    desc=\"Filters report contents to include information for specified accounts. This is a comma separated list of one or more Item IDs.\" {0}/>\r\n", account));
             //AccountType
-            schema.cV(CreateInput(attribute + "<input name=\"AccountType\"                desc=\"Account type from which transactions are included in the report. This is a comma separated list including: Bank, AccountsReceivable, OtherCurrentAsset, FixedAsset, OtherAsset, AccountsPayable, CreditCard, OtherCurrentLiability, LongTermLiability, Equity, Income, CostOfGoodsSold, Expense, OtherIncome, OtherExpense, NonPosting.\" {0}/>\r\n", accountType));
+            schema.Append(CreateInput(attribute + "<input name=\"AccountType\"                desc=\"Account type from which transactions are included in the report. This is a comma separated list including: Bank, AccountsReceivable, OtherCurrentAsset, FixedAsset, OtherAsset, AccountsPayable, CreditCard, OtherCurrentLiability, LongTermLiability, Equity, Income, CostOfGoodsSold, Expense, OtherIncome, OtherExpense, NonPosting.\" {0}/>\r\n", accountType));
             //SourceAccount
-            schema.cV(CreateInput(attribute + "<input name=\"SourceAccount\"              desc=\"Filters report contents to include information for specified accounts. This is a comma separated list of one or more Account IDs.\" {0}/>\r\n", sourceAccount));
+            schema.Append(CreateInput(attribute + "<input name=\"SourceAccount\"              desc=\"Filters report contents to include information for specified accounts. This is a comma separated list of one or more Account IDs.\" {0}/>\r\n", sourceAccount));
           }
           else if (reportType.Equals("TransactionList")) {
             //APPaid
-            schema.cV(CreateInput(attribute + "<input name=\"APPaid\"                     desc=\"The status of the balance.\" values=\"Paid,Unpaid,All\"  {0}/>\r\n", APPaid));
+            schema.Append(CreateInput(attribute + "<input name=\"APPaid\"                     desc=\"The status of the balance.\" values=\"Paid,Unpaid,All\"  {0}/>\r\n", APPaid));
             //ARPaid
-            schema.cV(CreateInput(attribute + "<input name=\"ARPaid\"                     desc=\"The accounts receivable paid status.\" values=\"All,Paid,Unpaid\" {0}/>\r\n", ARPaid));
+            schema.Append(CreateInput(attribute + "<input name=\"ARPaid\"                     desc=\"The accounts receivable paid status.\" values=\"All,Paid,Unpaid\" {0}/>\r\n", ARPaid));
             //BothAmount
-            schema.cV(CreateInput(attribute + "<input name=\"BothAmount\"                 desc=\"Filters report contents to include information for specified transaction amount.\" {0}/>\r\n", bothAmount));
+            schema.Append(CreateInput(attribute + "<input name=\"BothAmount\"                 desc=\"Filters report contents to include information for specified transaction amount.\" {0}/>\r\n", bothAmount));
             //Cleared
-            schema.cV(CreateInput(attribute + "<input name=\"Cleared\"                    desc=\"Filters report contents to include information for specified check status.\" values=\"Cleared,Uncleared,Reconciled,Deposited\" {0}/>\r\n", cleared));
+            schema.Append(CreateInput(attribute + "<input name=\"Cleared\"                    desc=\"Filters report contents to include information for specified check status.\" values=\"Cleared,Uncleared,Reconciled,Deposited\" {0}/>\r\n", cleared));
             //CreateDateMacro
-            schema.cV(CreateInput(attribute + "<input name=\"CreateDateMacro\"            desc=\"A predefined account create date range. Use this if you want the report to cover a standard date range when accounts were created. Otherwise, use the StartCreateDate and EndCreateDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", createDateMacro));
+            schema.Append(CreateInput(attribute + "<input name=\"CreateDateMacro\"            desc=\"A predefined account create date range. Use this if you want the report to cover a standard date range when accounts were created. Otherwise, use the StartCreateDate and EndCreateDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", createDateMacro));
             //DocNum
-            schema.cV(CreateInput(attribute + "<input name=\"DocNum\"                     desc=\"Filters report contents to include information for specified transaction number, as found in the docnum parameter of the transaction object\" {0}/>\r\n", docNum));
+            schema.Append(CreateInput(attribute + "<input name=\"DocNum\"                     desc=\"Filters report contents to include information for specified transaction number, as found in the docnum parameter of the transaction object\" {0}/>\r\n", docNum));
             //DueDateMacro
-            schema.cV(CreateInput(attribute + "<input name=\"DueDateMacro\"               desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dueDateMacro));
+            schema.Append(CreateInput(attribute + "<input name=\"DueDateMacro\"               desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dueDateMacro));
             //GroupBy
-            schema.cV(CreateInput(attribute + "<input name=\"GroupBy\"                    desc=\"The field in the transaction by which to group results.\" values=\"Name, Account, Transaction Type, Customer, Vendor, Employee, Location, Payment Method, Day, Week, Month, Quarter, Year, None\" {0}/>\r\n", groupBy));
+            schema.Append(CreateInput(attribute + "<input name=\"GroupBy\"                    desc=\"The field in the transaction by which to group results.\" values=\"Name, Account, Transaction Type, Customer, Vendor, Employee, Location, Payment Method, Day, Week, Month, Quarter, Year, None\" {0}/>\r\n", groupBy));
             //Item
-            schema.cV(CreateInput(attribute + "<input name=\"Item\"                       desc=\"Filters report contents to include information for specified items. This is a comma separated list of one or more Item IDs.\" {0}/>\r\n", item));
+            schema.Append(CreateInput(attribute + "<input name=\"Item\"                       desc=\"Filters report contents to include information for specified items. This is a comma separated list of one or more Item IDs.\" {0}/>\r\n", item));
             //Memo
-            schema.cV(CreateInput(attribute + "<input name=\"Memo\"                       desc=\"Filters report contents to include information for specified memo. One or more comma separated memo IDs\" {0}/>\r\n", memo));
+            schema.Append(CreateInput(attribute + "<input name=\"Memo\"                       desc=\"Filters report contents to include information for specified memo. One or more comma separated memo IDs\" {0}/>\r\n", memo));
             //ModDateMacro
-            schema.cV(CreateInput(attribute + "<input name=\"ModDateMacro\"               desc=\"A predefined report account modification date range. Use if you want the report to cover a standard report date range when accounts were modified; otherwise, use the StartModDate and EndModDate to cover an explicit report date range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", modDateMacro));
+            schema.Append(CreateInput(attribute + "<input name=\"ModDateMacro\"               desc=\"A predefined report account modification date range. Use if you want the report to cover a standard report date range when accounts were modified; otherwise, use the StartModDate and EndModDate to cover an explicit report date range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", modDateMacro));
             //PaymentMethod
-            schema.cV(CreateInput(attribute + "<input name=\"PaymentMethod\"              desc=\"Filter report contents based on payment method. This is a comma separated list including: Cash, Check, Dinners Club, AmericanExpress, Discover, MasterCard, Visa.\" {0}/>\r\n", paymentMethod));
+            schema.Append(CreateInput(attribute + "<input name=\"PaymentMethod\"              desc=\"Filter report contents based on payment method. This is a comma separated list including: Cash, Check, Dinners Club, AmericanExpress, Discover, MasterCard, Visa.\" {0}/>\r\n", paymentMethod));
             //Printed
-            schema.cV(CreateInput(attribute + "<input name=\"Printed\"                    desc=\"Filters report contents based on whether checks are printed or not.\" values=\"All,Printed,To_be_printed\" {0}/>\r\n", printed));
+            schema.Append(CreateInput(attribute + "<input name=\"Printed\"                    desc=\"Filters report contents based on whether checks are printed or not.\" values=\"All,Printed,To_be_printed\" {0}/>\r\n", printed));
             //StartCreateDate
-            schema.cV(CreateInput(attribute + "<input name=\"StartCreateDate\"            desc=\"The startcreatedate of account creation to include in the report. StartCreateDate must be less than EndCreateDate.\" {0}/>\r\n", startCreateDate));
+            schema.Append(CreateInput(attribute + "<input name=\"StartCreateDate\"            desc=\"The startcreatedate of account creation to include in the report. StartCreateDate must be less than EndCreateDate.\" {0}/>\r\n", startCreateDate));
             //EndCreateDate
-            schema.cV(CreateInput(attribute + "<input name=\"EndCreateDate\"              desc=\"The endcreatedate account creation to include in the report. EndCreateDate must be greater than StartCreateDate.\" {0}/>\r\n", endCreateDate));
+            schema.Append(CreateInput(attribute + "<input name=\"EndCreateDate\"              desc=\"The endcreatedate account creation to include in the report. EndCreateDate must be greater than StartCreateDate.\" {0}/>\r\n", endCreateDate));
             //StartDueDate
-            schema.cV(CreateInput(attribute + "<input name=\"StartDueDate\"               desc=\"The startdate of which receivables are due. StartDueDate must be less than EndDueDate.\" {0}/>\r\n", startDueDate));
+            schema.Append(CreateInput(attribute + "<input name=\"StartDueDate\"               desc=\"The startdate of which receivables are due. StartDueDate must be less than EndDueDate.\" {0}/>\r\n", startDueDate));
             //EndDueDate
-            schema.cV(CreateInput(attribute + "<input name=\"EndDueDate\"                 desc=\"The enddate in which receivables are due. EndDueDate must be greater than StartDueDate.\" {0}/>\r\n", endDueDate));
+            schema.Append(CreateInput(attribute + "<input name=\"EndDueDate\"                 desc=\"The enddate in which receivables are due. EndDueDate must be greater than StartDueDate.\" {0}/>\r\n", endDueDate));
             //StartModDate
-            schema.cV(CreateInput(attribute + "<input name=\"StartModDate\"               desc=\"The startdate of which accounts were modified. StartModDate must be less than EndModDate.\" {0}/>\r\n", startModDate));
+            schema.Append(CreateInput(attribute + "<input name=\"StartModDate\"               desc=\"The startdate of which accounts were modified. StartModDate must be less than EndModDate.\" {0}/>\r\n", startModDate));
             //EndModDate
-            schema.cV(CreateInput(attribute + "<input name=\"EndModDate\"                 desc=\"The enddate of which accounts were modified. EndModDate must be greater than StartModDate.\" {0}/>\r\n", endModDate));
+            schema.Append(CreateInput(attribute + "<input name=\"EndModDate\"                 desc=\"The enddate of which accounts were modified. EndModDate must be greater than StartModDate.\" {0}/>\r\n", endModDate));
             //Term
-            schema.cV(CreateInput(attribute + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list of one or more Term IDs.\" {0}/>\r\n", term));
+            schema.Append(CreateInput(attribute + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list of one or more Term IDs.\" {0}/>\r\n", term));
             //TransactionType
-            schema.cV(CreateInput(attribute + "<input name=\"TransactionType\"            desc=\"Filters report based on transaction type.\" values=\"CreditCardCharge,Check,Invoice,ReceivePayment,JournalEntry,Bill,CreditCardCredit,VendorCredit,Credit,BillPaymentCheck,BillPaymentCreditCard,Charge,Transfer,Deposit,Statement,BillableCharge,TimeActivity,CashPurchase,SalesReceipt,CreditMemo,CreditRefund,Estimate,InventoryQuantityAdjustment,PurchaseOrder,GlobalTaxPayment,GlobalTaxAdjustment,Service Tax Refund,Service Tax Gross Adjustment,Service Tax Reversal,Service Tax Defer,Service Tax Partial Utilisation\" {0}/>\r\n", transactionType));
+            schema.Append(CreateInput(attribute + "<input name=\"TransactionType\"            desc=\"Filters report based on transaction type.\" values=\"CreditCardCharge,Check,Invoice,ReceivePayment,JournalEntry,Bill,CreditCardCredit,VendorCredit,Credit,BillPaymentCheck,BillPaymentCreditCard,Charge,Transfer,Deposit,Statement,BillableCharge,TimeActivity,CashPurchase,SalesReceipt,CreditMemo,CreditRefund,Estimate,InventoryQuantityAdjustment,PurchaseOrder,GlobalTaxPayment,GlobalTaxAdjustment,Service Tax Refund,Service Tax Gross Adjustment,Service Tax Reversal,Service Tax Defer,Service Tax Partial Utilisation\" {0}/>\r\n", transactionType));
           }
         }
       }
       #endregion
       // start the rest of schema
-      schema.cV("\r\n");
-      schema.cV("  </rsb:info>\r\n");
-      schema.cV("\r\n");
-      schema.cV("  <!-- Table specific information -->\r\n");
-      schema.cV("  <rsb:set attr=\"reporttype\" value=\"" + SecurityElement.Escape(reportType) + "\"/>\r\n");
-      schema.cV("\r\n");
-      schema.cV("<!-- Operation definitions -->\r\n");
-      schema.cV("<rsb:script method=\"GET\">\r\n");
-      schema.cV("\r\n");
+      schema.Append("\r\n");
+      schema.Append("  </rsb:info>\r\n");
+      schema.Append("\r\n");
+      schema.Append("  <!-- Table specific information -->\r\n");
+      schema.Append("  <rsb:set attr=\"reporttype\" value=\"" + SecurityElement.Escape(reportType) + "\"/>\r\n");
+      schema.Append("\r\n");
+      schema.Append("<!-- Operation definitions -->\r\n");
+      schema.Append("<rsb:script method=\"GET\">\r\n");
+      schema.Append("\r\n");
       if (!StringHelper.IsNullOrEmpty(columns)) {
-        schema.cV("  <rsb:set attr=\"_input.Columns\" value=\"" + SecurityElement.Escape(columns) + "\"/>\r\n");
+        schema.Append("  <rsb:set attr=\"_input.Columns\" value=\"" + SecurityElement.Escape(columns) + "\"/>\r\n");
       }
       if (!StringHelper.IsNullOrEmpty(summarizeColumnsBy)) {
-        schema.cV("  <rsb:set attr=\"_input.SummarizeColumnsBy\" value=\"" + SecurityElement.Escape(summarizeColumnsBy) + "\"/>\r\n");
+        schema.Append("  <rsb:set attr=\"_input.SummarizeColumnsBy\" value=\"" + SecurityElement.Escape(summarizeColumnsBy) + "\"/>\r\n");
       }
-      schema.cV("  <rsb:call op=\"quickbooksonlineadoOnlineExecuteReport\">\r\n");
+      schema.Append("  <rsb:call op=\"quickbooksonlineadoOnlineExecuteReport\">\r\n");
       int count = 0;
       for (int i = 0; i < columnsResult[0].ci("columnname"); i++) {
-        schema.cV("    <rsb:set attr=\"" + SecurityElement.Escape(columnsResult[0].KD("columnname", i).ToString()) + "\" value=\"[ColumnValue" + (count + 1) + " | def()]\" />\r\n");
+        schema.Append("    <rsb:set attr=\"" + SecurityElement.Escape(columnsResult[0].KD("columnname", i).ToString()) + "\" value=\"[ColumnValue" + (count + 1) + " | def()]\" />\r\n");
         count++;
       }
-      schema.cV("    <rsb:push />\r\n");
-      schema.cV("  </rsb:call>\r\n");
-      schema.cV("</rsb:script>\r\n");
+      schema.Append("    <rsb:push />\r\n");
+      schema.Append("  </rsb:call>\r\n");
+      schema.Append("</rsb:script>\r\n");
 
-      schema.cV("\r\n");
-      schema.cV("</rsb:script>");
+      schema.Append("\r\n");
+      schema.Append("</rsb:script>");
 
       // write schema to file
       StringHelper.s(pTable, schema.ToString(), rsdFileName, false);
@@ -561,12 +561,12 @@ namespace OAuthClient {
 
     public string A() {
       SchemaXmlBuilder sb = new SchemaXmlBuilder();
-      sb.cV("<rsb:info                     desc='Searches for an entity in QuickBooks given an object type and entity name.'>");
-      sb.cV("<input name='reportname'      desc='The name of the report to execute.' />");
-      sb.cV("<input name='reporttype'      desc='The type of the report to execute.' />");
-      sb.cV("<input name='*'               desc='Inputs may vary for various operations.' />");
-      sb.cV("<output name='*'              desc='Entities may be returned with many values.' />");
-      sb.cV("</rsb:info>");
+      sb.Append("<rsb:info                     desc='Searches for an entity in QuickBooks given an object type and entity name.'>");
+      sb.Append("<input name='reportname'      desc='The name of the report to execute.' />");
+      sb.Append("<input name='reporttype'      desc='The type of the report to execute.' />");
+      sb.Append("<input name='*'               desc='Inputs may vary for various operations.' />");
+      sb.Append("<output name='*'              desc='Entities may be returned with many values.' />");
+      sb.Append("</rsb:info>");
       string strret = sb.ToString();
       return strret;
     }

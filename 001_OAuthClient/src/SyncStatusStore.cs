@@ -197,7 +197,7 @@ namespace OAuthClient
                     this.AppendSetter(t, list, this.lastRunColumn, status.LastRun);
                     this.AppendSetter(t, list, this.statusColumn, status.Status);
                     this.AppendSetter(t, list, this.infoColumn, status.Info);
-                    t.cV(" WHERE ");
+                    t.Append(" WHERE ");
                     // The WHERE value is appended last, so its placeholder number follows the SET
                     // parameters.
                     this.AppendValue(t, list, this.tableNameColumn, status.Table.GetAlias(), true);
@@ -452,12 +452,12 @@ this.provider.hV(true, 250),
             {
                 if (t.G() > 0 && !noSeparator)
                 {
-                    t.cV(",");
+                    t.Append(",");
                 }
                 list.Add(new StatusParameter(column, value));
                 // The placeholder number is the list count after adding, so it stays aligned with
                 // the numbering in Execute.
-                t.cV(column).cV("=").cV(this.FormatParameterName("p" + list.N()));
+                t.Append(column).Append("=").Append(this.FormatParameterName("p" + list.N()));
             }
         }
 
@@ -567,7 +567,7 @@ this.provider.hV(true, 250),
                 {
                     if (flag)
                     {
-                        str.cV(first ? "?" : "&").cV(key).cV("=").cV(text);
+                        str.Append(first ? "?" : "&").Append(key).Append("=").Append(text);
                         first = false;
                     }
                     else

@@ -135,7 +135,7 @@ namespace OAuthClient
 						// treats as not pushable.
 						if (sqlCollection != null && sqlCollection.Size() != 0)
 						{
-							tMa.cV(" ORDER BY ");
+							tMa.Append(" ORDER BY ");
 							bool flag = false;
 							using (SqlCollectionEnum<SqlOrderSpec> sqlCollectionEnum = sqlCollection.GetEnumerator())
 							{
@@ -144,13 +144,13 @@ namespace OAuthClient
 									SqlOrderSpec current = sqlCollectionEnum.Current;
 									if (flag)
 									{
-										tMa.cV(",");
+										tMa.Append(",");
 									}
 									flag = true;
-									tMa.cV(builder.BuildExpr(current.GetExpr()));
+									tMa.Append(builder.BuildExpr(current.GetExpr()));
 									if (current.GetOrder().Equals(SortOrder.Desc))
 									{
-										tMa.cV(" DESC");
+										tMa.Append(" DESC");
 									}
 								}
 							}
@@ -420,8 +420,8 @@ namespace OAuthClient
 					{
 						// The first non-empty condition opens WHERE and later ones are joined with
 						// AND.
-						tMa.cV((tMa.G() == 0) ? "WHERE " : " AND ");
-						tMa.cV(text);
+						tMa.Append((tMa.G() == 0) ? "WHERE " : " AND ");
+						tMa.Append(text);
 					}
 				}
 			}
@@ -430,15 +430,15 @@ namespace OAuthClient
 			string text2 = (zU.ContainsKey(key) ? zU.k(key) : "");
 			if (text2.Length > 0)
 			{
-				tMa.cV(text2);
+				tMa.Append(text2);
 			}
 			if (limit >= 0)
 			{
-				tMa.cV(" LIMIT ").cV(limit.ToString());
+				tMa.Append(" LIMIT ").Append(limit.ToString());
 			}
 			if (offset >= 0)
 			{
-				tMa.cV(" OFFSET ").cV(offset.ToString());
+				tMa.Append(" OFFSET ").Append(offset.ToString());
 			}
 			return tMa.ToString();
 		}

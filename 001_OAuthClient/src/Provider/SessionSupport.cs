@@ -601,11 +601,8 @@ namespace OAuthClient
 	/// <summary>The readable naming layer of the buffer (Append, GetLength) and o(start, end), which removes a range.</summary>
 	partial class SchemaXmlBuilder
 	{
-		public SchemaXmlBuilder Append(string value) { return cV(value); }
-		public SchemaXmlBuilder Append(char value) { return cV(value); }
-		public SchemaXmlBuilder Append(object value) { return cV(Convert.ToString(value, CultureInfo.InvariantCulture)); }
-		public SchemaXmlBuilder cV(object value) { return cV(Convert.ToString(value, CultureInfo.InvariantCulture)); }
+		public SchemaXmlBuilder Append(object value) { return Append(Convert.ToString(value, CultureInfo.InvariantCulture)); }
 		public int GetLength() { return G(); }
-		public void o(int start, int end) { string all = ToString(); k(0); cV(all.Remove(start, end - start)); }
+		public void o(int start, int end) { string all = ToString(); k(0); Append(all.Remove(start, end - start)); }
 	}
 }

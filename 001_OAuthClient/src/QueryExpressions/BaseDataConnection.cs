@@ -140,17 +140,17 @@ namespace OAuthClient {
 			} catch (Exception e) {
 				// On failure the message, with the edition if there is one, and the masked
 				// connection string are logged at level 0 before the wrapped exception is thrown.
-				message.cV("Failed to open QuickBooksOnline connection. Version: [17.0.6556.0].");
+				message.Append("Failed to open QuickBooksOnline connection. Version: [17.0.6556.0].");
 				if (!StringHelper.IsNullOrEmpty(edition)) {
-					message.cV(" Edition: [" + edition + "].");
+					message.Append(" Edition: [" + edition + "].");
 				}
 				LogMessage(message.ToString(), 0);
 				LogMessage("Connection String: " + GetConnectionStringForLog(), 0);
 				throw new CacheException("ConnectionException", ExceptionMessage.I(e));
 			}
-			message.cV(MessageFormatter.G("Opened {0} connection. Version: {1}.", new object[] { "QuickBooksOnline", "17.0.6556.0" }));
+			message.Append(MessageFormatter.G("Opened {0} connection. Version: {1}.", new object[] { "QuickBooksOnline", "17.0.6556.0" }));
 			if (!StringHelper.IsNullOrEmpty(edition)) {
-				message.cV(" ").cV(MessageFormatter.G("Edition: [{0}].", new object[] { edition }));
+				message.Append(" ").Append(MessageFormatter.G("Edition: [{0}].", new object[] { edition }));
 			}
 			LogMessage(message.ToString(), 1);
 			LogMessage(MessageFormatter.G("Connection String: {0}", new object[] { GetConnectionStringForLog() }), 1);
@@ -303,7 +303,7 @@ namespace OAuthClient {
 
 		public virtual ColumnInfo[] GetColumns(string catalogName, string schemaName, string tableName) {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
-			sb.cV(MessageFormatter.G("Executed column schema query: [{0}],", new object[] { tableName }));
+			sb.Append(MessageFormatter.G("Executed column schema query: [{0}],", new object[] { tableName }));
 
 			long startTime = Timer2.L();
 			int level = 1;
@@ -468,13 +468,13 @@ namespace OAuthClient {
 					long time = Timer2.L();
 					// The count is the number of columns fetched, which can include columns of
 					// other tables in the same response.
-					sb.cV(" ").cV(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { unfiltered.Length, time - startTime }));
+					sb.Append(" ").Append(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { unfiltered.Length, time - startTime }));
 					LogMessage(sb.ToString(), level);
 					return list;
 				}
 			}
 			catch (Exception e) {
-				sb.cV(" ").cV(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
+				sb.Append(" ").Append(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
 				LogMessage(sb.ToString(), 1);
 				throw e;
 			}
@@ -482,7 +482,7 @@ namespace OAuthClient {
 
 		public virtual IndexInfo[] GetIndexes(string catalogName, string schemaName, string tableName) {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
-			sb.cV(MessageFormatter.G("Executed indexes schema query: [{0}],", new object[] { tableName }));
+			sb.Append(MessageFormatter.G("Executed indexes schema query: [{0}],", new object[] { tableName }));
 
 			long startTime = Timer2.L();
 			try {
@@ -574,13 +574,13 @@ namespace OAuthClient {
 					}
 
 					long time = Timer2.L();
-					sb.cV(" ").cV(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { allIndexes.Length, time - startTime }));
+					sb.Append(" ").Append(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { allIndexes.Length, time - startTime }));
 					LogMessage(sb.ToString(), 1);
 					return allIndexes;
 				}
 			}
 			catch (Exception e) {
-				sb.cV(" ").cV(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
+				sb.Append(" ").Append(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
 				LogMessage(sb.ToString(), 1);
 				throw e;
 			}
@@ -593,7 +593,7 @@ namespace OAuthClient {
 
 		public virtual SpParameterInfo[] GetProcedureParameters(string catalogName, string schemaName, string procedureName) {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
-			sb.cV(MessageFormatter.G("Executed procedure parameters schema query: [{0}].", new object[] { procedureName }));
+			sb.Append(MessageFormatter.G("Executed procedure parameters schema query: [{0}].", new object[] { procedureName }));
 
 			long startTime = Timer2.L();
 			try {
@@ -650,13 +650,13 @@ namespace OAuthClient {
 					}
 
 					long time = Timer2.L();
-					sb.cV(" ").cV(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { allParameters.Length, time - startTime }));
+					sb.Append(" ").Append(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { allParameters.Length, time - startTime }));
 					LogMessage(sb.ToString(), 1);
 					return allParameters;
 				}
 			}
 			catch (Exception e) {
-				sb.cV(" ").cV(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
+				sb.Append(" ").Append(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
 				LogMessage(sb.ToString(), 1);
 				throw e;
 			}
@@ -1338,9 +1338,9 @@ namespace OAuthClient {
 
 				// Pairs are joined by ';', with no leading or trailing separator.
 				if (result.G() > 0) {
-					result.cV(";");
+					result.Append(";");
 				}
-				result.cV(StringHelper.sQ("{0}={1}", new string[] { key, valueString }));
+				result.Append(StringHelper.sQ("{0}={1}", new string[] { key, valueString }));
 			}
 
 			string resultString = result.ToString();
@@ -1441,7 +1441,7 @@ namespace OAuthClient {
 
 		internal ProcedureInfoList QueryProcedures(string catalogName, string schemaName, string procedureName, bool log) {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
-			sb.cV(MessageFormatter.G("Executing procedure schema query: [{0}],", new object[] { procedureName }));
+			sb.Append(MessageFormatter.G("Executing procedure schema query: [{0}],", new object[] { procedureName }));
 			if (log) {
 				LogMessage(sb.ToString(), 3);
 			}
@@ -1842,7 +1842,7 @@ namespace OAuthClient {
 
 		private void Connect() {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
-			sb.cV("Executed connect: ");
+			sb.Append("Executed connect: ");
 			long startTime = Timer2.L();
 			try {
 				// The data access created here is the one later reused by GetDataAccess.
@@ -1851,31 +1851,31 @@ namespace OAuthClient {
 				}
 				_dataAccessCache.Connect();
 			} catch (Exception e) {
-				sb.cV(" Error: " + StringHelper.MessageOrEmpty(e));
+				sb.Append(" Error: " + StringHelper.MessageOrEmpty(e));
 				LogMessage(sb.ToString(), 0);
 				throw new CacheException("", ExceptionMessage.I(e));
 			}
 			long time = Timer2.L();
-			sb.cV("Success: (" + (time - startTime) + " ms)");
+			sb.Append("Success: (" + (time - startTime) + " ms)");
 			LogMessage(sb.ToString(), 4);
 		}
 
 		private void Disconnect() {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
-			sb.cV("Executed sys_disconnect: ");
+			sb.Append("Executed sys_disconnect: ");
 			long startTime = Timer2.L();
 			try {
 				IDataAccess dataAccess = GetDataAccess();
 				dataAccess.Disconnect();
 			} catch (Exception e) {
-				sb.cV(" Error: " + StringHelper.MessageOrEmpty(e));
+				sb.Append(" Error: " + StringHelper.MessageOrEmpty(e));
 				LogMessage(sb.ToString(), 0);
 				// A failed disconnect is logged and ignored, so Close still resets the connection
 				// state.
 				return;
 			}
 			long time = Timer2.L();
-			sb.cV("Success: (" + (time - startTime) + " ms)");
+			sb.Append("Success: (" + (time - startTime) + " ms)");
 			LogMessage(sb.ToString(), 4);
 		}
 
@@ -2085,7 +2085,7 @@ namespace OAuthClient {
 
 		private TableInfo[] FetchTables(string catalogName, string schemaName, string tableName) {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
-			sb.cV(MessageFormatter.G("Executed table schema query: Table: [{0}],", new object[] { tableName }));
+			sb.Append(MessageFormatter.G("Executed table schema query: Table: [{0}],", new object[] { tableName }));
 
 			long startTime = Timer2.L();
 			try {
@@ -2164,13 +2164,13 @@ namespace OAuthClient {
 					}
 
 					long time = Timer2.L();
-					sb.cV(" ").cV(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { tables.Length, time - startTime }));
+					sb.Append(" ").Append(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { tables.Length, time - startTime }));
 					LogMessage(sb.ToString(), 1);
 					return tables;
 				}
 			}
 			catch (Exception e) {
-				sb.cV(" ").cV(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
+				sb.Append(" ").Append(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
 				LogMessage(sb.ToString(), 1);
 				throw e;
 			}
@@ -2178,7 +2178,7 @@ namespace OAuthClient {
 
 		private TableInfo[] FetchViews(string catalogName, string schemaName, string viewName) {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
-			sb.cV(MessageFormatter.G("Executed table schema query: Table: [{0}],", new object[] { viewName }));
+			sb.Append(MessageFormatter.G("Executed table schema query: Table: [{0}],", new object[] { viewName }));
 
 			long startTime = Timer2.L();
 			try {
@@ -2256,13 +2256,13 @@ namespace OAuthClient {
 					}
 
 					long time = Timer2.L();
-					sb.cV(" ").cV(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { views.Length, time - startTime }));
+					sb.Append(" ").Append(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { views.Length, time - startTime }));
 					LogMessage(sb.ToString(), 1);
 					return views;
 				}
 			}
 			catch (Exception e) {
-				sb.cV(" ").cV(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
+				sb.Append(" ").Append(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
 				LogMessage(sb.ToString(), 1);
 				throw e;
 			}
@@ -2270,7 +2270,7 @@ namespace OAuthClient {
 
 		private SpInfo[] FetchProcedures(string catalogName, string schemaName, string procedureName) {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
-			sb.cV(MessageFormatter.G("Executed procedure schema query: [{0}],", new object[] { procedureName }));
+			sb.Append(MessageFormatter.G("Executed procedure schema query: [{0}],", new object[] { procedureName }));
 
 			long startTime = Timer2.L();
 			try {
@@ -2327,13 +2327,13 @@ namespace OAuthClient {
 					}
 
 					long time = Timer2.L();
-					sb.cV(" ").cV(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { procedures.Length, time - startTime }));
+					sb.Append(" ").Append(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { procedures.Length, time - startTime }));
 					LogMessage(sb.ToString(), 1);
 					return procedures;
 				}
 			}
 			catch (Exception e) {
-				sb.cV(" ").cV(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
+				sb.Append(" ").Append(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
 				LogMessage(sb.ToString(), 1);
 				throw e;
 			}
