@@ -250,13 +250,13 @@ namespace OAuthClient {
 
 				int result_size = 0;
 				if (batch_result != null) {
-					result_size = batch_result.N();
+					result_size = batch_result.Count();
 				}
 
 				// Return affected counts.
 				int[] counts = new int[result_size];
 				for (int i = 0; i < result_size; i++) {
-					counts[i] = batch_result.Kt(i).GetAffectedRows();
+					counts[i] = batch_result.Get(i).GetAffectedRows();
 				}
 
 				this.batched = true;
@@ -286,8 +286,8 @@ namespace OAuthClient {
 		public int GetBatchAffectedRows(int index) {
 			// Out-of-range indexes return 0 rather than throwing. GetBatchError returns null in
 			// the same way.
-			if (index > -1 && index < batch_result.N()) {
-				return this.batch_result.Kt(index).GetAffectedRows();
+			if (index > -1 && index < batch_result.Count()) {
+				return this.batch_result.Get(index).GetAffectedRows();
 			} else {
 				return 0;
 			}
@@ -299,8 +299,8 @@ namespace OAuthClient {
 		/// <param name="index">Query index.</param>
 		/// <returns>Error for the query in[index].</returns>
 		public System.Exception GetBatchError(int index) {
-			if (index > -1 && index < batch_result.N()) {
-				return batch_result.Kt(index).GetError();
+			if (index > -1 && index < batch_result.Count()) {
+				return batch_result.Get(index).GetError();
 			} else {
 				return null;
 			}
@@ -311,7 +311,7 @@ namespace OAuthClient {
 		/// </summary>
 		/// <returns>Size of the queue.</returns>
 		public int GetBatchCount() {
-			int sz = batch_result.N();
+			int sz = batch_result.Count();
 			return sz;
 		}
 

@@ -492,7 +492,7 @@ namespace OAuthClient {
       private void AddParameters(DbCommand insertCommand, bool forInsert, object[] keyValues, object[] anyValues, bool isBatchImport) {
          int index = 0;
 
-         for (int t1 = 0; t1 < ColumnNames.N(); t1++) {
+         for (int t1 = 0; t1 < ColumnNames.Count(); t1++) {
             bool isKey = false;
 
             bool bool5 = !forInsert;
@@ -531,9 +531,9 @@ namespace OAuthClient {
 
        // A parameter gets a source column and is added only when its index is within the column
        // count.
-       bool5 = parameterIndex < ColumnNames.N();
+       bool5 = parameterIndex < ColumnNames.Count();
        if (bool5) {
-         t1.SourceColumn = ColumnNames.Kt(parameterIndex);
+         t1.SourceColumn = ColumnNames.Get(parameterIndex);
 
          CacheSchemaHelper.W(provider, t1);
 
@@ -585,16 +585,16 @@ namespace OAuthClient {
         }
 
        SqlTextBuilder anotherStringBuilder = new SqlTextBuilder();
-       KeyIndexes = new int[y.N()];
-       KeyColumnNames = new string[z.N()];
-       for (w = 0; w < z.N(); w++) {
+       KeyIndexes = new int[y.Count()];
+       KeyColumnNames = new string[z.Count()];
+       for (w = 0; w < z.Count(); w++) {
          if (anotherStringBuilder.G() > 0) {
             anotherStringBuilder.Append(" AND ");
          }
-          anotherStringBuilder.Append(provider.KK(z.Kt(w))).Append("=").Append(this.parameterPrefix + "p" + A++);
+          anotherStringBuilder.Append(provider.KK(z.Get(w))).Append("=").Append(this.parameterPrefix + "p" + A++);
 
-           KeyIndexes[w] = y.Kt(w);
-           KeyColumnNames[w] = z.Kt(w);
+           KeyIndexes[w] = y.Get(w);
+           KeyColumnNames[w] = z.Get(w);
         }
 
        this.columnList = q.ToString();
@@ -638,7 +638,7 @@ namespace OAuthClient {
             insertSql = "INSERT INTO " + dataAccess.GetCacheConnection().UU(SourceTable) + insertValuesClause;
             // When every column is a key there is nothing to update, and rows that already exist
             // are skipped.
-            updateSql = KeyIndexes.Length == ColumnNames.N() ? null : "UPDATE " + dataAccess.GetCacheConnection().UU(SourceTable) + updateClause;
+            updateSql = KeyIndexes.Length == ColumnNames.Count() ? null : "UPDATE " + dataAccess.GetCacheConnection().UU(SourceTable) + updateClause;
 
             LookupTable<string, string> nj = this.ReadExistingKeys();
             string v = "SELECT " + columnList + " FROM " + dataAccess.GetCacheConnection().UU(this.TempTable);

@@ -96,11 +96,11 @@ namespace OAuthClient {
 		public string BuildSql() {
 			SchemaXmlBuilder column_buff = new SchemaXmlBuilder();
 			int i;
-			for (i = 0; i < vcolumn.N(); i++) {
+			for (i = 0; i < vcolumn.Count(); i++) {
 				if ((column_buff.G() > 0)) {
 					column_buff.Append(", ");
 				}
-				column_buff.Append("[").Append(vcolumn.Kt(i)).Append("]");
+				column_buff.Append("[").Append(vcolumn.Get(i)).Append("]");
 			}
 			if (BATCH_OP_INSERT == batch_id) {
 				SchemaXmlBuilder query = new SchemaXmlBuilder();

@@ -52,7 +52,7 @@ namespace OAuthClient
       }
       else
       {
-        bool flag2 = this.position + 1 > this.N();
+        bool flag2 = this.position + 1 > this.Count();
         if (flag2)
         {
           result = null;
@@ -61,7 +61,7 @@ namespace OAuthClient
         {
           int index;
           this.position = (index = this.position) + 1;
-          result = this.Kt(index);
+          result = this.Get(index);
         }
       }
       return result;
@@ -83,7 +83,7 @@ namespace OAuthClient
           return this.groupIndex.GetRowCount() < this.pageSize;
         }
         this.Add(row);
-        return this.N() < this.pageSize;
+        return this.Count() < this.pageSize;
       }
       return false;
     }
@@ -99,7 +99,7 @@ namespace OAuthClient
 
     public int CountItems()
     {
-      int result = (this.groupIndex != null) ? this.groupIndex.GetRowCount() : this.N();
+      int result = (this.groupIndex != null) ? this.groupIndex.GetRowCount() : this.Count();
       return result;
     }
 
@@ -135,11 +135,11 @@ namespace OAuthClient
       public RowContext ReadNext()
       {
         this.index++;
-        bool flag = this.index < this.rows.N();
+        bool flag = this.index < this.rows.Count();
         RowContext result;
         if (flag)
         {
-          result = this.rows.Kt(this.index);
+          result = this.rows.Get(this.index);
         }
         else
         {
@@ -257,13 +257,13 @@ namespace OAuthClient
       {
         BufferedRowList.RowCursor key = new BufferedRowList.RowCursor(0);
         int num = 0;
-        using (ItemEnumerator<ComparisonCondition> enumerator = this.keyList.G())
+        using (ItemEnumerator<ComparisonCondition> enumerator = this.keyList.GetItems())
         {
           while (enumerator.MoveNext())
           {
             ComparisonCondition condition = enumerator.get_Current();
             ParameterList<IQueryChild> children = this.groups.Get(condition);
-            using (ItemEnumerator<IQueryChild> enumerator2 = children.G())
+            using (ItemEnumerator<IQueryChild> enumerator2 = children.GetItems())
             {
               while (enumerator2.MoveNext())
               {
@@ -291,7 +291,7 @@ namespace OAuthClient
       {
         BufferedRowList.RowCursor key = new BufferedRowList.RowCursor(0);
         int num = 0;
-        using (ItemEnumerator<ComparisonCondition> enumerator = this.keyList.G())
+        using (ItemEnumerator<ComparisonCondition> enumerator = this.keyList.GetItems())
         {
           while (enumerator.MoveNext())
           {

@@ -477,7 +477,7 @@ namespace OAuthClient
       if (this.cacheConnection.d()) { throw new System.Exception("You must first connect."); }
       this.cacheConnection.e(sql);
       this.cacheConnection.L(behavior);
-      ItemEnumerator<CacheParameter> argEnum = args.G();
+      ItemEnumerator<CacheParameter> argEnum = args.GetItems();
       try
       {
         while (argEnum.MoveNext())
@@ -539,7 +539,7 @@ namespace OAuthClient
       // Callers such as AlterColumn pass null for args, so the binding loop is skipped then.
       if(args != null)
       {
-      ItemEnumerator<CacheParameter> argEnum = args.G();
+      ItemEnumerator<CacheParameter> argEnum = args.GetItems();
       try
       {
         while (argEnum.MoveNext())
@@ -568,7 +568,7 @@ namespace OAuthClient
 
       if(args != null)
       {
-      ItemEnumerator<CacheParameter> argEnum = args.G();
+      ItemEnumerator<CacheParameter> argEnum = args.GetItems();
       try
       {
         while (argEnum.MoveNext())
@@ -597,7 +597,7 @@ namespace OAuthClient
 
       // Unlike the command path, args must not be null here because enumeration starts without a
       // check.
-      ItemEnumerator<CacheParameter> argEnum = args.G();
+      ItemEnumerator<CacheParameter> argEnum = args.GetItems();
       try
       {
         while (argEnum.MoveNext())
@@ -630,7 +630,7 @@ namespace OAuthClient
       if (this.cacheConnection.d()) { throw CacheErrors.Q("ExecuteException", "You must first connect.", new object[] {  }); }
       this.cacheConnection.k(sql, false);
       this.cacheConnection.L(behavior);
-      ItemEnumerator<CacheParameter> argEnum = args.G();
+      ItemEnumerator<CacheParameter> argEnum = args.GetItems();
       try
       {
         while (argEnum.MoveNext())
@@ -653,18 +653,18 @@ namespace OAuthClient
 
       // Unnamed parameters are logged by position starting at 1, e.g. the second unnamed one shows
       // as p2='value', and null values as NULL without quotes.
-      if (args != null && args.N() > 0)
+      if (args != null && args.Count() > 0)
       {
         bool first = true;
 
         SchemaXmlBuilder values = new SchemaXmlBuilder();
-        for (int x = 1; x <= args.N(); x++)
+        for (int x = 1; x <= args.Count(); x++)
         {
           if (!first)
           {
             values.Append(",");
           }
-          CacheParameter arg = args.Kt(x - 1);
+          CacheParameter arg = args.Get(x - 1);
           string name = (arg.F() == null) ? ("p" + x) : (arg.F());
           string value = (arg.s() == null) ? ("NULL") : (arg.s().ToString());
           values.Append(name).Append("=").Append("'").Append(value).Append("'");
@@ -817,21 +817,21 @@ namespace OAuthClient
 
       // Adding columns requires at least one new column and provider support for adding them; this
       // does not depend on alterSchema.
-      bool addColumns = addedColumns.N() > 0 && this.cacheConnection.SX();
+      bool addColumns = addedColumns.Count() > 0 && this.cacheConnection.SX();
       // Columns are dropped only when alterSchema is set, the provider supports dropping, and at
       // least one cached column is gone.
-      bool dropColumns = alterSchema && (removedColumns.N() > 0 && this.cacheConnection.Sd());
-      bool resizeColumns = alterSchema && resizedColumns.N() > 0;
+      bool dropColumns = alterSchema && (removedColumns.Count() > 0 && this.cacheConnection.Sd());
+      bool resizeColumns = alterSchema && resizedColumns.Count() > 0;
 
       /* Drop cached columns that are added again under the same name */
-      ItemEnumerator<EvdeFen.Sql.SqlColumn> added = addedColumns.G();
+      ItemEnumerator<EvdeFen.Sql.SqlColumn> added = addedColumns.GetItems();
       try
       {
         while (added.MoveNext())
         {
           EvdeFen.Sql.SqlColumn column = added.Current;
           string columnName = column.GetMetadata().GetInfo().GetColumnName();
-          ItemEnumerator<string> removed = removedColumns.G();
+          ItemEnumerator<string> removed = removedColumns.GetItems();
           try
           {
             while (removed.MoveNext())
@@ -869,7 +869,7 @@ namespace OAuthClient
 
         if (addColumns)
         {
-          ItemEnumerator<EvdeFen.Sql.SqlColumn> toAdd = addedColumns.G();
+          ItemEnumerator<EvdeFen.Sql.SqlColumn> toAdd = addedColumns.GetItems();
           try
           {
             while (toAdd.MoveNext())
@@ -894,7 +894,7 @@ namespace OAuthClient
 
         if (resizeColumns)
         {
-          ItemEnumerator<EvdeFen.Sql.SqlColumn> toResize = resizedColumns.G();
+          ItemEnumerator<EvdeFen.Sql.SqlColumn> toResize = resizedColumns.GetItems();
           try
           {
             while (toResize.MoveNext())
@@ -973,11 +973,11 @@ namespace OAuthClient
         {
           string alias = column.GetAlias();
           bool found = false;
-          for (int index = 0; index < cachedColumns.N(); index++)
+          for (int index = 0; index < cachedColumns.Count(); index++)
           {
             // Added columns are those in the statement with no cached column of the same name
             // under NameComparer.
-            if (NameComparer.F(cachedColumns.Kt(index), alias))
+            if (NameComparer.F(cachedColumns.Get(index), alias))
             {
               found = true;
               break;
@@ -991,7 +991,7 @@ namespace OAuthClient
           }
         }
 
-        ItemEnumerator<string> cachedEnum = cachedColumns.G();
+        ItemEnumerator<string> cachedEnum = cachedColumns.GetItems();
         try
         {
           while (cachedEnum.MoveNext())
@@ -1028,11 +1028,11 @@ namespace OAuthClient
 
       // The return is 1 if anything was added, else -1 if anything was removed, else 0; resizes do
       // not affect it.
-      if (addedColumns.N() > 0)
+      if (addedColumns.Count() > 0)
       {
         return 1;
       }
-      else if (removedColumns.N() > 0)
+      else if (removedColumns.Count() > 0)
       {
         return -1;
       }

@@ -352,9 +352,9 @@ namespace OAuthClient
 		{
 			// Comparison goes through StringHelper.sN, the same helper used elsewhere to compare
 			// names.
-			for (int i = 0; i < Structures.N(); i++)
+			for (int i = 0; i < Structures.Count(); i++)
 			{
-				string text = Structures.Kt(i);
+				string text = Structures.Get(i);
 				if (StringHelper.EqualsIgnoreCase(columnName, text))
 				{
 					return true;

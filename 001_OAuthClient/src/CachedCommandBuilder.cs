@@ -85,10 +85,10 @@ namespace OAuthClient {
 			}
 			replicator.ReadResultSet(resultSet);
 			types = replicator.GetParameters();
-			for (column = 0; column < columnIndexes.N(); column++) {
-				schemaIndex = columnIndexes.Kt(column);
+			for (column = 0; column < columnIndexes.Count(); column++) {
+				schemaIndex = columnIndexes.Get(column);
 				type = ResultSetHelper.GetColumnDbType(resultSet, schemaIndex);
-				parameterTypes.Add(new CacheParameter(type, types.Kt(schemaIndex).s()));
+				parameterTypes.Add(new CacheParameter(type, types.Get(schemaIndex).s()));
 			}
 		}
 		public String GetInsertText() {
@@ -176,18 +176,18 @@ namespace OAuthClient {
 				}
 			}
 			// No key columns means there is no way to address a single row.
-			if (primaryKeyIndexes.N() <= 0) {
+			if (primaryKeyIndexes.Count() <= 0) {
 				return null;
 			}
 			SchemaXmlBuilder orderIdOnly = new SchemaXmlBuilder();
 			string parameterMarker = connection.Su();
 			orderIdOnly.Append("SELECT * FROM ").Append(connection.UU(dataAccess.GetCurrentTable())).Append(" WHERE ");
 			int index = 0;
-			for (column = 0; column < primaryKeyIndexes.N(); column++) {
+			for (column = 0; column < primaryKeyIndexes.Count(); column++) {
 				if (column > 0) {
 					orderIdOnly.Append(" AND ");
 				}
-				int primaryKeyIndex = primaryKeyIndexes.Kt(column);
+				int primaryKeyIndex = primaryKeyIndexes.Get(column);
 				string primaryKey = ResultSetHelper.GetColumnAlias2(resultSet, primaryKeyIndex);
 				orderIdOnly.Append(ResultSetHelper.QuoteIdentifier(connection, primaryKey)).Append("=").Append(parameterMarker + "p" + index++);
 			}
@@ -221,7 +221,7 @@ namespace OAuthClient {
 			}
 			// Without a key the WHERE clause would be empty and the UPDATE would hit every cached
 			// row.
-			if (keyIndexes.N() <= 0) {
+			if (keyIndexes.Count() <= 0) {
 				throw CacheErrors.Q("QueryException", "Primary keys are required to update cached rows.", new Object[] {  });
 			}
 			// When there is nothing to SET, the builder is cleared and restarted as a SELECT. The
@@ -234,11 +234,11 @@ namespace OAuthClient {
 			}
 			first = true;
 			sqlUpdate.Append(" WHERE ");
-			for (int primaryKeyCount = 0; primaryKeyCount < keyIndexes.N(); ++primaryKeyCount) {
+			for (int primaryKeyCount = 0; primaryKeyCount < keyIndexes.Count(); ++primaryKeyCount) {
 				if (!first) {
 					sqlUpdate.Append(" AND ");
 				}
-				int primaryKeyIndex = keyIndexes.Kt(primaryKeyCount);
+				int primaryKeyIndex = keyIndexes.Get(primaryKeyCount);
 				string primaryKey = ResultSetHelper.GetColumnAlias2(resultSet, primaryKeyIndex);
 				sqlUpdate
 						.Append(ResultSetHelper.QuoteIdentifier(connection, primaryKey))
@@ -509,7 +509,7 @@ namespace OAuthClient {
 				if (stmt.IsWithRepair() && !stmt.IsSkipDeleted()) {
 					this.RepairRows(stmt.GetCacheTable(), stmt.GetTable(), columnsToRetrieve, this.cache);
 				}
-				if (this.source.N() <= 0 && this.different.N() <= 0 && this.cache.N() <= 0) {
+				if (this.source.Count() <= 0 && this.different.Count() <= 0 && this.cache.Count() <= 0) {
 					client.LogMessage("No inconsistencies found. Database is in-sync.", 1);
 				}
 				client.LogMessage("CheckCache complete.", 1);
@@ -728,8 +728,8 @@ namespace OAuthClient {
 			for (int i = 0; i < columns.Size(); i++) {
 				dataParameters.Add(new QueryParameter("p" + i, null));
 			}
-			for (int rowIndex = 0; rowIndex < rows.N(); rowIndex++) {
-				CachedRow values = rows.Kt(rowIndex);
+			for (int rowIndex = 0; rowIndex < rows.Count(); rowIndex++) {
+				CachedRow values = rows.Get(rowIndex);
 				for (int i = 0; i < dataParameters.Size(); i++) {
 					dataParameters.Get(i).SetValue(values.values[i]);
 				}
@@ -751,8 +751,8 @@ namespace OAuthClient {
 			for (int i = 0; i < columns.Size(); i++) {
 				dataParameters.Add(new QueryParameter("p" + i, null));
 			}
-			for (int rowIndex = 0; rowIndex < rows.N(); rowIndex++) {
-				CachedRow values = rows.Kt(rowIndex);
+			for (int rowIndex = 0; rowIndex < rows.Count(); rowIndex++) {
+				CachedRow values = rows.Get(rowIndex);
 				for (int i = 0; i < dataParameters.Size(); i++) {
 					dataParameters.Get(i).SetValue(values.values[i]);
 				}

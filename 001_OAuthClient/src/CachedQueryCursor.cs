@@ -254,7 +254,7 @@ namespace OAuthClient
                 LogPage(this.Connection, padding);
                 LogQuery(this.Connection, this.Query.GetQuery(), 0, padding, this.RowCount);
             } else {
-                RowCount = RowCount + padding.Rows.N();
+                RowCount = RowCount + padding.Rows.Count();
                 LogPage(this.Connection, padding);
             }
         }
@@ -264,7 +264,7 @@ namespace OAuthClient
             var lstrLog = new SchemaXmlBuilder();
 
             lstrLog.Append(MessageFormatter.G("Page successful: {0} results ({1} ms).",
-                new object[] { q.Rows.N(), q.EndTicks - q.StartTicks }));
+                new object[] { q.Rows.Count(), q.EndTicks - q.StartTicks }));
 
             if (q.NextKey != null)
                 lstrLog.Append( " ").
@@ -293,7 +293,7 @@ namespace OAuthClient
                 strBldr.Append(" ").
                       Append(
                       MessageFormatter.G("Success: {0} results ({1} ms).",
-                          new object[] { bbr + pb.Rows.N(), pb.EndTicks - pb.StartTicks }));
+                          new object[] { bbr + pb.Rows.Count(), pb.EndTicks - pb.StartTicks }));
             }
             else
             {

@@ -22,7 +22,7 @@ namespace OAuthClient
 		{
 			// The second operand holds the type name; it must be a constant comparison node that
 			// evaluates, otherwise the type is -1.
-			IQueryChild val = operands.Kt(1);
+			IQueryChild val = operands.Get(1);
 			if (val.Ji() && val is ComparisonCondition)
 			{
 				SqlExpression val2 = ((ComparisonCondition)val).GetExpression();

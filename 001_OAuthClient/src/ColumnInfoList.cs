@@ -217,7 +217,7 @@ namespace OAuthClient
 
 		public ColumnInfo[] GetItems()
 		{
-			ColumnInfo[] result = base.items.r();
+			ColumnInfo[] result = base.items.ToArray();
 			return result;
 		}
 
@@ -237,7 +237,7 @@ namespace OAuthClient
 
 				// Pseudo-column schemas are loaded once per upper-cased owner table within a call.
 				CacheDictionary<string, ParameterList<PseudoColumnInfo>> pseudoColumnsByTable = new CacheDictionary<string, ParameterList<PseudoColumnInfo>>();
-				using(ItemEnumerator<ColumnInfo> enumerator = base.items.G()){
+				using(ItemEnumerator<ColumnInfo> enumerator = base.items.GetItems()){
 					while(enumerator.MoveNext())
 					{
 						ColumnInfo column = enumerator.Current;

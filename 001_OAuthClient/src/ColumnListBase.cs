@@ -32,14 +32,14 @@ namespace OAuthClient
 
 		public int Count()
 		{
-			int count = this.items.N();
+			int count = this.items.Count();
 			return count;
 		}
 
 		public void Sort()
 		{
 			// Sorting reorders items, so the index is dropped.
-			this.items.v(new Comparison<TItem>(this.CompareItems));
+			this.items.Sort(new Comparison<TItem>(this.CompareItems));
 			this._indexTable = null;
 		}
 
@@ -51,7 +51,7 @@ namespace OAuthClient
 		{
 			keyword = keyword.ToLower();
 			ParameterList<TItem> filtered = new ParameterList<TItem>();
-			using(ItemEnumerator<TItem> enumerator = this.items.G()){		
+			using(ItemEnumerator<TItem> enumerator = this.items.GetItems()){		
 				while(enumerator.MoveNext())
 				{
 					TItem item = enumerator.Current;
@@ -116,7 +116,7 @@ namespace OAuthClient
 			}
 			else
 			{
-				this.items.I(collection.items);
+				this.items.AddRange(collection.items);
 				this._indexTable = null;
 			}
 
@@ -179,16 +179,16 @@ namespace OAuthClient
 
 		public bool IsEmpty()
 		{
-			bool empty = this.items == null || !(this.items.N() > 0);
+			bool empty = this.items == null || !(this.items.Count() > 0);
 			return empty;
 		}
 
 		public TItem GetAt(int colIdx)
 		{
 			TItem item;
-			if(colIdx > -1 && colIdx < this.items.N())
+			if(colIdx > -1 && colIdx < this.items.Count())
 			{
-				item = this.items.Kt(colIdx);
+				item = this.items.Get(colIdx);
 			}
 			else
 			{
@@ -224,7 +224,7 @@ namespace OAuthClient
 			if(this._indexTable.ContainsKey(upperKey))
 			{
 				int index = this._indexTable.k(upperKey);
-				return this.items.Kt(index);
+				return this.items.Get(index);
 			}
 			else
 			{
@@ -273,7 +273,7 @@ namespace OAuthClient
 				// Positions are counted for every item, including unnamed ones, so indexes stay
 				// aligned with the list; a repeated name keeps the last position.
 				int idx = -1;
-				using(ItemEnumerator<TItem> enumerator = this.items.G()){
+				using(ItemEnumerator<TItem> enumerator = this.items.GetItems()){
 					while(enumerator.MoveNext())
 					{
 						TItem item = enumerator.Current;

@@ -19,13 +19,13 @@ namespace OAuthClient
 			{
 				// Uses the first row that returns a non-null TableName; a null or empty name falls
 				// back to defaultTableName.
-				for (int index = 0; index < schemaRows.N(); index++)
+				for (int index = 0; index < schemaRows.Count(); index++)
 				{
 					if (name != null)
 					{
 						break;
 					}
-					name = schemaRows.Kt(index).GetValue("TableName");
+					name = schemaRows.Get(index).GetValue("TableName");
 				}
 				if (StringHelper.IsNullOrEmpty(name))
 				{
@@ -40,7 +40,7 @@ namespace OAuthClient
 					EvdeFen.Sql.ColumnInfo column = loaded[index];
 					// BaseColumnName is read from the schema row at the same index, so the loaded
 					// columns must match the schema rows one to one.
-					string baseColumnName = schemaRows.Kt(index).GetValue("BaseColumnName");
+					string baseColumnName = schemaRows.Get(index).GetValue("BaseColumnName");
 					if (baseColumnName == null)
 					{
 						baseColumnName = column.GetColumnName();

@@ -468,7 +468,7 @@ namespace OAuthClient
         private static void EnsureOptionKeys()
         {
             // The key list is static and filled lazily on first use. The fill is not synchronized.
-            if (optionKeys.N() == 0)
+            if (optionKeys.Count() == 0)
             {
                 optionKeys.Add("CacheOptions");
                 optionKeys.Add("SyncOptions");
@@ -521,7 +521,7 @@ namespace OAuthClient
                     int i = 0;
                     do
                     {
-                        string key = optionKeys.Kt(i).ToLower();
+                        string key = optionKeys.Get(i).ToLower();
                         if (ht.ContainsKey(key))
                         {
                             value = (string)ht.d(key);
@@ -537,7 +537,7 @@ namespace OAuthClient
                         }
                         i++;
                     }
-                    while (i < optionKeys.N() && StringHelper.IsNullOrEmpty(value));
+                    while (i < optionKeys.Count() && StringHelper.IsNullOrEmpty(value));
                 }
             }
             catch (Exception) { }

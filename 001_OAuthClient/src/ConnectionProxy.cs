@@ -302,7 +302,7 @@ namespace OAuthClient
 
             // Script parameters take priority; the underlying connection is asked only when no
             // script parameter was produced.
-            if (lst1.N() > 0)
+            if (lst1.Count() > 0)
             {
                 return lst1.y(typeof(EvdeFen.Sql.SpParameterInfo));
             }
@@ -464,7 +464,7 @@ namespace OAuthClient
                     if (cry || this.G().e(fn))
                     {
                         // The methods are read from the first info row of the table's .rsd script.
-                        ResultRow db = this.y(fn, true).Kt(0);
+                        ResultRow db = this.y(fn, true).Get(0);
                         methods = db.GetValue("info:methods");
                     }
                 }
@@ -489,10 +489,10 @@ namespace OAuthClient
             ParameterList<EvdeFen.Sql.ColumnInfo> dd = new ParameterList<EvdeFen.Sql.ColumnInfo>();
             int sp = 0;
             bool normalize = this.W.o("Normalizeschema", false);
-            for (int g = 0; g < cu.N(); g++)
+            for (int g = 0; g < cu.Count(); g++)
             {
                 String islist = "false";
-                ResultRow en = cu.Kt(g); bool pseudoColumn = false;
+                ResultRow en = cu.Get(g); bool pseudoColumn = false;
                 // info:type must be present, since it is upper-cased without a null check. Rows of
                 // other types are dropped silently.
                 String eo = en.GetValue("info:type").ToUpper();
@@ -1048,7 +1048,7 @@ namespace OAuthClient
                 dd.Add(new EvdeFen.Sql.SchemaInfo(u, ez, null));
             }
 
-            return dd.r();
+            return dd.ToArray();
         }
         /// <summary>
         /// Reads the info row of each built-in script, or only of the one named by procedurename,
@@ -1073,9 +1073,9 @@ namespace OAuthClient
                 ParameterList<ResultRow> no = this.U(null, null, 0, mr, lh, 1, PagingMode.Disabled);
                 ResultRow np;
 
-                if (no.N() > 0)
+                if (no.Count() > 0)
                 {
-                    np = no.Kt(0);
+                    np = no.Get(0);
                 }
                 else
                 {
@@ -1132,9 +1132,9 @@ namespace OAuthClient
             bool matched = false;
             usingProcedureName = !StringHelper.IsNullOrEmpty(procedure);
             
-            for (int n = 0; n < lmn.N(); n++)
+            for (int n = 0; n < lmn.Count(); n++)
             {
-                ResultRow p = lmn.Kt(n);
+                ResultRow p = lmn.Get(n);
                 String mu = this.GetBaseName(p.GetValue("rsb:filename"));
                 if (usingProcedureName && !mu.ToLower().Equals(procedure.ToLower()))
                 {
@@ -1193,9 +1193,9 @@ namespace OAuthClient
             {
                 String ConfigStr;
                 ParameterList<ResultRow> eN = this.GetEmbeddedScripts(procedure);
-                for (int n = 0; n < eN.N(); n++)
+                for (int n = 0; n < eN.Count(); n++)
                 {
-                    ConfigStr = eN.Kt(n).GetValue("embeddedname");
+                    ConfigStr = eN.Get(n).GetValue("embeddedname");
                     String tableName = this.GetBaseName(ConfigStr);
                     if (tableName != null && this.W.er())
                     {
@@ -1213,13 +1213,13 @@ namespace OAuthClient
                     if (tableOnly && ConfigStr.EndsWith(".RSD"))
                     {
                         ResultRow item = RowFactory.j();
-                        String re = eN.Kt(n).GetValue("info:methods");
+                        String re = eN.Get(n).GetValue("info:methods");
                         CacheObjectKind cy = ConnectionProxy.ParseMethods(re);
                         if (whichType == cy)
                         {
                             cf.Add(this.GetBaseName(ConfigStr).ToUpper());
                             item.SetValue("TableName", tableName);
-                            item.SetValue("Properties", eN.Kt(n).GetValue("info:properties"));
+                            item.SetValue("Properties", eN.Get(n).GetValue("info:properties"));
                             lst.Add(item);
                         }
                     }
@@ -1228,7 +1228,7 @@ namespace OAuthClient
                         ResultRow item = RowFactory.j();
                         cf.Add(this.GetBaseName(ConfigStr).ToUpper());
                         item.SetValue("TableName", tableName);
-                        item.SetValue("Properties", eN.Kt(n).GetValue("info:properties"));
+                        item.SetValue("Properties", eN.Get(n).GetValue("info:properties"));
                         lst.Add(item);
                     }
                 }

@@ -108,12 +108,12 @@ namespace OAuthClient
 
         public DataReplicator.ColumnDefinition GetColumn(int index)
         {
-            return this.columns.Kt(index);
+            return this.columns.Get(index);
         }
 
         public int GetColumnCount()
         {
-            return this.columns.N();
+            return this.columns.Count();
         }
 
         public void ReadResultSet(EvdeFen.Sql.IResultSet resultSet)
@@ -144,7 +144,7 @@ namespace OAuthClient
                         this.columnMap[m] = -1;
                     }
                     int num2 = 0;
-                    using (ItemEnumerator<DataReplicator.ColumnDefinition> enumerator = this.columns.G())
+                    using (ItemEnumerator<DataReplicator.ColumnDefinition> enumerator = this.columns.GetItems())
                     {
                         while (enumerator.MoveNext())
                         {
@@ -185,7 +185,7 @@ namespace OAuthClient
                         this.parameters.Add(new CacheParameter(System.Data.DbType.Object, unmatched));
                         continue;
                     }
-                    DataReplicator.ColumnDefinition column = this.columns.Kt(this.columnMap[k]);
+                    DataReplicator.ColumnDefinition column = this.columns.Get(this.columnMap[k]);
                     dbType = column.GetDbType();
                     // Stops when the map is longer than the current row's field count.
                     if (k >= num)
@@ -305,7 +305,7 @@ namespace OAuthClient
             }
             // A count of -1 means all columns. With a column map, the array follows the map's
             // length and source order instead.
-            object[] array = new object[(count == -1) ? this.columns.N() : count];
+            object[] array = new object[(count == -1) ? this.columns.Count() : count];
             int num = 0;
             object[] result;
             if (this.columnMap != null)
@@ -316,7 +316,7 @@ namespace OAuthClient
                 for (int i = 0; i < array2.Length; i++)
                 {
                     int index = array2[i];
-                    array[num++] = (index < 0) ? null : this.columns.Kt(index).GetValue();
+                    array[num++] = (index < 0) ? null : this.columns.Get(index).GetValue();
                     if (count != -1 && num >= count)
                     {
                         break;
@@ -326,7 +326,7 @@ namespace OAuthClient
             }
             else
             {
-                using (ItemEnumerator<DataReplicator.ColumnDefinition> enumerator = this.columns.G())
+                using (ItemEnumerator<DataReplicator.ColumnDefinition> enumerator = this.columns.GetItems())
                 {
                     while (enumerator.MoveNext())
                     {

@@ -85,7 +85,7 @@ namespace OAuthClient
     /// </summary>
     protected override void VisitChildren<TResult>(TTN<TResult, TConnection> visitor)
     {
-      using (ItemEnumerator<TxN<TConnection>> enumerator = this.GetChildren().G())
+      using (ItemEnumerator<TxN<TConnection>> enumerator = this.GetChildren().GetItems())
       {
         while (enumerator.MoveNext())
         {
@@ -108,7 +108,7 @@ namespace OAuthClient
     /// </summary>
     public void PropagateApply(int level, BindingContext bindingContext)
     {
-      using (ItemEnumerator<TxN<TConnection>> enumerator = this.GetChildren().G())
+      using (ItemEnumerator<TxN<TConnection>> enumerator = this.GetChildren().GetItems())
       {
         while (enumerator.MoveNext())
         {

@@ -49,9 +49,9 @@ namespace OAuthClient
 				zr.Add(newOperand);
 				return;
 			}
-			for (int i = 0; i < zr.N(); i++)
+			for (int i = 0; i < zr.Count(); i++)
 			{
-				if (zr.Kt(i) == oldOperand)
+				if (zr.Get(i) == oldOperand)
 				{
 					zr.H(i, newOperand);
 					break;
@@ -70,7 +70,7 @@ namespace OAuthClient
 
 		public override bool AllOperandsEvaluatable()
 		{
-			using (ItemEnumerator<INodeContainer> tMx = GetOperands().G())
+			using (ItemEnumerator<INodeContainer> tMx = GetOperands().GetItems())
 			{
 				while (tMx.MoveNext())
 				{
@@ -85,7 +85,7 @@ namespace OAuthClient
 
 		public override void BindOperands(BindingContext context)
 		{
-			using (ItemEnumerator<INodeContainer> tMx = GetOperands().G())
+			using (ItemEnumerator<INodeContainer> tMx = GetOperands().GetItems())
 			{
 				while (tMx.MoveNext())
 				{
@@ -105,7 +105,7 @@ namespace OAuthClient
 				return lastValue;
 			}
 			ItemList2<object> zr = new ItemList2<object>();
-			using (ItemEnumerator<INodeContainer> tMx = GetOperands().G())
+			using (ItemEnumerator<INodeContainer> tMx = GetOperands().GetItems())
 			{
 				while (tMx.MoveNext())
 				{
@@ -132,7 +132,7 @@ namespace OAuthClient
 				return lastValue;
 			}
 			ItemList2<object> zr = new ItemList2<object>();
-			using (ItemEnumerator<INodeContainer> tMx = GetOperands().G())
+			using (ItemEnumerator<INodeContainer> tMx = GetOperands().GetItems())
 			{
 				while (tMx.MoveNext())
 				{

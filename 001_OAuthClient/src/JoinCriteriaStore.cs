@@ -69,7 +69,7 @@ namespace OAuthClient
 							FlaggedRowList trS3 = secondary.Get(current);
 							if (trS3.IsFlagged())
 							{
-								using (ItemEnumerator<IQueryChild> tMx = trS3.G())
+								using (ItemEnumerator<IQueryChild> tMx = trS3.GetItems())
 								{
 									while (tMx.MoveNext())
 									{
@@ -128,7 +128,7 @@ namespace OAuthClient
 					return;
 				}
 				FlaggedRowList trS = tTJ.Get(criterion);
-				using (ItemEnumerator<IQueryChild> tMx = rows.G())
+				using (ItemEnumerator<IQueryChild> tMx = rows.GetItems())
 				{
 					while (tMx.MoveNext())
 					{

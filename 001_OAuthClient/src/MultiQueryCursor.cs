@@ -38,7 +38,7 @@ namespace OAuthClient {
 
             // Skips empty or null results and moves on through pages and queries until rows come
             // or everything is used up.
-            while ((vy==null || vy.N()==0) && this.AdvanceToNextPage()) {
+            while ((vy==null || vy.Count()==0) && this.AdvanceToNextPage()) {
                 vy = current.GetRows();
             }
 

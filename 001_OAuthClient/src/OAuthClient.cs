@@ -680,23 +680,23 @@ namespace OAuthClient {
                     }
                     if (block.F() > 1) {
                         ParameterList<UpdategramGroups> groups = UpdategramGroups.a(block);
-                        for (int groupIndex = 0; groupIndex < groups.N(); groupIndex++) {
-                            UpdategramGroups group = groups.Kt(groupIndex);
+                        for (int groupIndex = 0; groupIndex < groups.Count(); groupIndex++) {
+                            UpdategramGroups group = groups.Get(groupIndex);
                             // Each group uses a temp table named after its statement with a #Temp
                             // suffix, dropped after the group statement runs.
                             string tempTable = block.KA(groupIndex).i + "#Temp";
-                            for (int rowIndex = 0; rowIndex < group.y.N(); rowIndex++) {
-                                ParameterList<UpdategramParameters> rowValues = group.y.Kt(rowIndex);
+                            for (int rowIndex = 0; rowIndex < group.y.Count(); rowIndex++) {
+                                ParameterList<UpdategramParameters> rowValues = group.y.Get(rowIndex);
                                 // One shared parameter collection is cleared before each row, so
                                 // no values carry over between rows.
                                 parameters.Clear();
-                                using (ItemEnumerator<UpdategramParameters> values = rowValues.G()) {
+                                using (ItemEnumerator<UpdategramParameters> values = rowValues.GetItems()) {
                                     while (values.MoveNext()) {
                                         UpdategramParameters value = values.Current;
                                         parameters.Add(new EvdeFen.Sql.QueryParameter(value.w, (object) value.l));
                                     }
                                 }
-                                string rowSql = group.o.Kt(rowIndex);
+                                string rowSql = group.o.Get(rowIndex);
                                 if (OnlineOperations.OptionBuilder.GetConfigAsBoolean(EvdeFen.Sql.DbOptions.AllowNormalizeSQL, false)) {
                                     rowSql = DataStatementBase.CreateBuilder().Build(EvdeFen.Sql.SqlParser.Parse(rowSql).GetStatement());
                                 }
@@ -718,7 +718,7 @@ namespace OAuthClient {
                         }
                         ParameterList<UpdategramParameters> statementValues = statement.aqf;
                         parameters.Clear();
-                        using (ItemEnumerator<UpdategramParameters> values = statementValues.G()) {
+                        using (ItemEnumerator<UpdategramParameters> values = statementValues.GetItems()) {
                             while (values.MoveNext()) {
                                 UpdategramParameters value = values.Current;
                                 parameters.Add(new EvdeFen.Sql.QueryParameter(value.w, (object) value.l));

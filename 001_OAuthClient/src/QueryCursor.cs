@@ -113,8 +113,8 @@ namespace OAuthClient {
                 valueColumns = new ParameterList<ResultRow>();
 
                 // split schema output from schema columns
-                for (var nIndex = 0; nIndex < hh.N(); nIndex++) {
-                    var objTCH = hh.Kt(nIndex);
+                for (var nIndex = 0; nIndex < hh.Count(); nIndex++) {
+                    var objTCH = hh.Get(nIndex);
 
                     // Only the run of "@isschema" rows at the head counts as schema output; once a
                     // non-schema row follows them, later tagged rows go to the values too.
@@ -122,7 +122,7 @@ namespace OAuthClient {
                         this.FilteredRows.Add(objTCH);
                     }
                     else {
-                        if (this.FilteredRows.N() > 0) {
+                        if (this.FilteredRows.Count() > 0) {
                             isValueMetadata = false;
                         }
                         valueColumns.Add(objTCH);
@@ -133,9 +133,9 @@ namespace OAuthClient {
                 if (ColumnFlagChecks.HasFlagTwo(this.Mode)) {
                     Rows = new ParameterList<ResultRow>();
                 } else if (ColumnFlagChecks.HasFlagEight(this.Mode)) {
-                    if (valueColumns != null && valueColumns.N() > 0) {
+                    if (valueColumns != null && valueColumns.Count() > 0) {
                         ParameterList<ResultRow> resultColumns = new ParameterList<ResultRow>();
-                        resultColumns.Add(valueColumns.Kt(0));
+                        resultColumns.Add(valueColumns.Get(0));
 
                         Rows = resultColumns;
                     }
@@ -177,10 +177,10 @@ namespace OAuthClient {
                 if (ColumnFlagChecks.HasFlagTwo(this.Mode)) {
                     Rows = new ParameterList<ResultRow>();
                 } else if (ColumnFlagChecks.HasFlagEight(this.Mode)) {
-                    if (hh != null && hh.N() > 0) {
+                    if (hh != null && hh.Count() > 0) {
                         var vs = new ParameterList<ResultRow>();
 
-                        vs.Add(hh.Kt(0));
+                        vs.Add(hh.Get(0));
                         Rows = vs;
                     }
                 } else {
@@ -208,8 +208,8 @@ namespace OAuthClient {
 
             jvColl = instance.GetFailures();
 
-            if (jvColl.N() > 0) {
-                ex = jvColl.Kt(0);
+            if (jvColl.Count() > 0) {
+                ex = jvColl.Get(0);
                 throw ex;
             }
         }
@@ -228,10 +228,10 @@ namespace OAuthClient {
             b = cdsInstance.GetResults();
             vp = cdsInstance.GetFailures();
 
-            vt = vp.N() > 0;
+            vt = vp.Count() > 0;
 
             if (vt) {
-                ex = vp.Kt(0);
+                ex = vp.Get(0);
                 throw ex;
             }
             vd = b;
@@ -289,10 +289,10 @@ namespace OAuthClient {
 
             vt = q != null;
             if (vt) {
-                vt = q.N() > 0;
+                vt = q.Count() > 0;
 
                 if (vt) {
-                    var k = q.Kt(0);
+                    var k = q.Get(0);
 
                     try {
                         vt = k.GetValue("@isschema") != null;
@@ -388,10 +388,10 @@ namespace OAuthClient {
             {
                 // When the first row gives an ordered projection, that column order is used and
                 // the keys of the other rows are not read.
-                var vm = c != null && c.N() > 0 && ((IRowSource)c.Kt(0)).cK();
+                var vm = c != null && c.Count() > 0 && ((IRowSource)c.Get(0)).cK();
 
                 if (vm) {
-                    objProjs = ((IRowSource)c.Kt(0)).cJ();
+                    objProjs = ((IRowSource)c.Get(0)).cJ();
                 }
             }
 
@@ -419,7 +419,7 @@ namespace OAuthClient {
                     }
                 }
             } else {
-                ItemEnumerator<ResultRow> colObj = c.G();
+                ItemEnumerator<ResultRow> colObj = c.GetItems();
 
                 try {
                     while (colObj.MoveNext()) {
@@ -516,7 +516,7 @@ namespace OAuthClient {
         /// O(n).
         /// </summary>
         private bool ContainsName(ParameterList<string> cnv, string cnx) {
-            ItemEnumerator<string> iterCollString = cnv.G();
+            ItemEnumerator<string> iterCollString = cnv.GetItems();
             string StringC = "";
             bool vt;
 

@@ -152,7 +152,7 @@ namespace OAuthClient
       object marker = new object();
       CacheDictionary<string, object> seen = new CacheDictionary<string, object>();
       ParameterList<ComparisonCondition> result = new ParameterList<ComparisonCondition>();
-      using (ItemEnumerator<ComparisonCondition> enumerator = this.conditions.G())
+      using (ItemEnumerator<ComparisonCondition> enumerator = this.conditions.GetItems())
       {
         while (enumerator.MoveNext())
         {

@@ -53,7 +53,7 @@ namespace OAuthClient
       bool flag = items == null;
       if (!flag)
       {
-        using (ItemEnumerator<object> enumerator = items.G())
+        using (ItemEnumerator<object> enumerator = items.GetItems())
         {
           while (enumerator.MoveNext())
           {

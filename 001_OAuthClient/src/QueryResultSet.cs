@@ -137,7 +137,7 @@ namespace OAuthClient
 			bool flag = this.traceCursor;
 			if (flag)
 			{
-				int count = (this.rows == null) ? 0 : this.rows.N();
+				int count = (this.rows == null) ? 0 : this.rows.Count();
 				this.session.LogMessage("QueryRS.Cursor: " + (this.cursorIndex + 1) + " of " + count, 6);
 			}
 			bool flag2 = this.rows == null;
@@ -148,7 +148,7 @@ namespace OAuthClient
 			}
 			else
 			{
-				bool flag3 = this.cursorIndex < this.rows.N() - 1;
+				bool flag3 = this.cursorIndex < this.rows.Count() - 1;
 				if (flag3)
 				{
 					this.cursorIndex++;
@@ -194,7 +194,7 @@ namespace OAuthClient
 				// For example, with pageOffset 100 and a 50-row page, row 120 sets cursorIndex to
 				// 20, while row 99 or row 150 throws.
 				int index = row - this.pageOffset;
-				bool flag4 = index >= -1 && index < this.rows.N();
+				bool flag4 = index >= -1 && index < this.rows.Count();
 				if (flag4)
 				{
 					this.cursorIndex = index;
@@ -206,7 +206,7 @@ namespace OAuthClient
 					string text = "Index out of range: The index must be between 1 and {0}.";
 					object[] array = new object[2];
 					array[0] = 0;
-					array[1] = this.rows.N();
+					array[1] = this.rows.Count();
 					throw new CacheException(source, CacheErrors.v(text, array));
 				}
 			}
@@ -256,9 +256,9 @@ namespace OAuthClient
 
 		public void OnNextPage()
 		{
-			for (int i = 0; i < this.nextPageWatchers.N(); i++)
+			for (int i = 0; i < this.nextPageWatchers.Count(); i++)
 			{
-				this.nextPageWatchers.Kt(i).OnNextPage();
+				this.nextPageWatchers.Get(i).OnNextPage();
 			}
 		}
 
@@ -312,7 +312,7 @@ namespace OAuthClient
 			int result;
 			if (flag)
 			{
-				result = this.rows.N();
+				result = this.rows.Count();
 			}
 			else
 			{
@@ -374,7 +374,7 @@ namespace OAuthClient
 				}
 				else
 				{
-					result = this.rows.Kt(this.cursorIndex);
+					result = this.rows.Get(this.cursorIndex);
 				}
 			}
 			return result;
@@ -406,7 +406,7 @@ namespace OAuthClient
 			}
 			EvdeFen.Sql.SqlColumn sqlColumn = base.statement.GetColumns().Get(columnIndex);
 			EvdeFen.Sql.SqlColumnMeta metadata = sqlColumn.GetMetadata();
-			bool flag2 = metadata == null || this.rows == null || this.rows.Kt(this.cursorIndex) == null;
+			bool flag2 = metadata == null || this.rows == null || this.rows.Get(this.cursorIndex) == null;
 			object result;
 			if (flag2)
 			{
@@ -417,7 +417,7 @@ namespace OAuthClient
 				QueryResultSet.ColumnBinding binding = this.bindings[columnIndex];
 				int sourceIndex = binding.SourceIndex;
 				string text = null;
-				ResultRow row = this.rows.Kt(this.cursorIndex);
+				ResultRow row = this.rows.Get(this.cursorIndex);
 				// Beyond rowLimit, string reads of non-key columns return the placeholder text
 				// instead of the data. Key columns can still be read.
 				bool flag3 = this.rowLimit != -1 && this.GetRowIndex() >= this.rowLimit && targetType == 16 && !metadata.GetInfo().GetIsKey();
@@ -636,7 +636,7 @@ namespace OAuthClient
 		/// </summary>
 		public override int GetBaseOffset()
 		{
-			return (this.rows == null) ? 0 : this.rows.N();
+			return (this.rows == null) ? 0 : this.rows.Count();
 		}
 
 		/// <summary>
@@ -650,10 +650,10 @@ namespace OAuthClient
 		{
 			Hashtable columnIndexes = null;
 			// Only the first row is inspected, so the whole page is bound using that row's layout.
-			bool flag = this.rows != null && this.rows.N() > 0 && ((IRowSource)this.rows.Kt(0)).cK();
+			bool flag = this.rows != null && this.rows.Count() > 0 && ((IRowSource)this.rows.Get(0)).cK();
 			if (flag)
 			{
-				columnIndexes = ((IRowSource)this.rows.Kt(0)).cJ();
+				columnIndexes = ((IRowSource)this.rows.Get(0)).cJ();
 			}
 			bool flag2 = base.statement == null;
 			if (flag2)
@@ -764,7 +764,7 @@ namespace OAuthClient
 			if (flag)
 			{
 				QueryResultSet.CachedPage page = (QueryResultSet.CachedPage)this.pageCache.s(this.pageIndex);
-				this.pageOffset += ((this.rows == null) ? 0 : this.rows.N());
+				this.pageOffset += ((this.rows == null) ? 0 : this.rows.Count());
 				this.bindings = page.Bindings;
 				this.rows = page.Rows;
 				this.cursorIndex = 0;
@@ -773,7 +773,7 @@ namespace OAuthClient
 			else
 			{
 				ParameterList<ResultRow> nextRows = this.FetchNextPage();
-				bool flag2 = nextRows == null || nextRows.N() == 0;
+				bool flag2 = nextRows == null || nextRows.Count() == 0;
 				if (flag2)
 				{
 					// At the end of the data, rows becomes an empty page rather than null, so
@@ -786,7 +786,7 @@ namespace OAuthClient
 				{
 					// The offset grows by the size of the page being left. For example, with
 					// 100-row pages, the third page starts at 200.
-					this.pageOffset += ((this.rows == null) ? 0 : this.rows.N());
+					this.pageOffset += ((this.rows == null) ? 0 : this.rows.Count());
 					this.rows = nextRows;
 					this.BuildColumnBindings();
 					this.cursorIndex = 0;
@@ -822,9 +822,9 @@ namespace OAuthClient
 					}
 					else
 					{
-						for (int i = 0; i < this.nextPageWatchers.N(); i++)
+						for (int i = 0; i < this.nextPageWatchers.Count(); i++)
 						{
-							this.nextPageWatchers.Kt(i).OnNextPage();
+							this.nextPageWatchers.Get(i).OnNextPage();
 						}
 						result = this.cursor.xE();
 					}
@@ -971,7 +971,7 @@ namespace OAuthClient
 			{
 				this.Bindings = bindings;
 				this.Rows = rows;
-				this.count = rows.N();
+				this.count = rows.Count();
 			}
 
 			public override void ReleaseRows()

@@ -387,7 +387,7 @@ namespace OAuthClient {
         }
       }
 
-      ItemEnumerator<EvdeFen.Sql.SqlQueryStatement> enumerator = queries.G();
+      ItemEnumerator<EvdeFen.Sql.SqlQueryStatement> enumerator = queries.GetItems();
 
       try {
         while (enumerator.MoveNext()) {

@@ -109,11 +109,11 @@ namespace OAuthClient
 				}
 			}
 			// An empty merge returns null rather than an empty array, the same as a miss.
-			if (result.N() == 0)
+			if (result.Count() == 0)
 			{
 				return null;
 			}
-			return result.r();
+			return result.ToArray();
 		}
 		
 		public EvdeFen.Sql.TableInfo GetTable(string key, int ttl)
@@ -176,11 +176,11 @@ namespace OAuthClient
 				}
 				result.Add((EvdeFen.Sql.TableInfo) entry.Value);
 			}
-			if (result.N() == 0)
+			if (result.Count() == 0)
 			{
 				return null;
 			}
-			return result.r();
+			return result.ToArray();
 		}
 		
 		public EvdeFen.Sql.SpInfo[] GetAllSps(int ttl)
@@ -196,11 +196,11 @@ namespace OAuthClient
 				}
 				result.Add((EvdeFen.Sql.SpInfo) entry.Value);
 			}
-			if (result.N() == 0)
+			if (result.Count() == 0)
 			{
 				return null;
 			}
-			return result.r();
+			return result.ToArray();
 		}
 		
 		public EvdeFen.Sql.TableInfo[] GetAllViews(int ttl)
@@ -216,11 +216,11 @@ namespace OAuthClient
 				}
 				result.Add((EvdeFen.Sql.TableInfo) entry.Value);
 			}
-			if (result.N() == 0)
+			if (result.Count() == 0)
 			{
 				return null;
 			}
-			return result.r();
+			return result.ToArray();
 		}
 		
 		/// <summary>

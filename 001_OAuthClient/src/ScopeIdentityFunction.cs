@@ -47,12 +47,12 @@ namespace OAuthClient
 									{
 										g = e.GetColumnNameAt(f);
 										h = d.GetTableResults();
-										k = h == null || h.N() <= 0 || g == null;
+										k = h == null || h.Count() <= 0 || g == null;
 										if (!k)
 										{
 											// Row values are looked up by the lower-cased column
 											// name.
-											return h.Kt(0).GetValue(g.ToLower());
+											return h.Get(0).GetValue(g.ToLower());
 										}
 									}
 								}

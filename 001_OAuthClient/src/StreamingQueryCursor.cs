@@ -63,16 +63,16 @@ namespace OAuthClient
             QueryCursor.ExecuteOrThrow(resContainer);
             this.Rows = resContainer.GetResults();
 
-            vt = this.Rows.N() > 0;
+            vt = this.Rows.Count() > 0;
 
             if (vt)
             {
                 // The next-page token is read from the last row only.
-                rd = this.Rows.Kt((this.Rows.N() - 1));
+                rd = this.Rows.Get((this.Rows.Count() - 1));
                 this.nextPage = this.GetNextPage(rd);
             }
 
-            LogPageCompletion(this.nextPage, this.Rows.N());
+            LogPageCompletion(this.nextPage, this.Rows.Count());
 
             this.StartTicks = Timer2.L();
 

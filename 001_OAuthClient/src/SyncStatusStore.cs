@@ -457,7 +457,7 @@ this.provider.hV(true, 250),
                 list.Add(new StatusParameter(column, value));
                 // The placeholder number is the list count after adding, so it stays aligned with
                 // the numbering in Execute.
-                t.Append(column).Append("=").Append(this.FormatParameterName("p" + list.N()));
+                t.Append(column).Append("=").Append(this.FormatParameterName("p" + list.Count()));
             }
         }
 

@@ -205,7 +205,7 @@ namespace OAuthClient {
 						}
 					}
 				}
-				result = list.r();
+				result = list.ToArray();
 			}
 			return result;
 		}

@@ -293,7 +293,7 @@ namespace OAuthClient
 
         private static bool CriteriaContainsColumn(SqlConditionNode criteria, string columnName)
         {
-            using (ItemEnumerator<EvdeFen.Sql.SqlColumn> itor = ColumnCollector.Collect(criteria).G())
+            using (ItemEnumerator<EvdeFen.Sql.SqlColumn> itor = ColumnCollector.Collect(criteria).GetItems())
             {
                 while (itor.MoveNext())
                 {
@@ -337,7 +337,7 @@ namespace OAuthClient
         {
             ParameterList<EvdeFen.Sql.SqlColumn> criteriaColumns = ColumnCollector.Collect(criteria);
             CacheDictionary<string, EvdeFen.Sql.SqlColumn> criteriaColumnsMap = new CacheDictionary<string, EvdeFen.Sql.SqlColumn>();
-            using (ItemEnumerator<EvdeFen.Sql.SqlColumn> criteriaItor = criteriaColumns.G())
+            using (ItemEnumerator<EvdeFen.Sql.SqlColumn> criteriaItor = criteriaColumns.GetItems())
             {
                 while (criteriaItor.MoveNext())
                 {
@@ -542,9 +542,9 @@ namespace OAuthClient
             ParameterList<object[]> updatedRows = new ParameterList<object[]>();
             // The row captured by Update1 is added first, because its result set cannot be read
             // again.
-            if (dataCache != null && dataCache.N() > 0)
+            if (dataCache != null && dataCache.Count() > 0)
             {
-                updatedRows.Add(dataCache.r());
+                updatedRows.Add(dataCache.ToArray());
             }
 
             // When called from Update1 the result set is already exhausted, so this loop adds
@@ -562,7 +562,7 @@ namespace OAuthClient
             }
 
             // Updates each row by its key values.
-            for (int row = 0; row < updatedRows.N(); row++)
+            for (int row = 0; row < updatedRows.Count(); row++)
             {
                 StringBuilder updateBuilder = new StringBuilder(sqlUpdate).Append(" WHERE ");
 
@@ -575,7 +575,7 @@ namespace OAuthClient
                     cacheParameters.Add(parameter);
                 }
 
-                object[] updatedValue = updatedRows.Kt(row);
+                object[] updatedValue = updatedRows.Get(row);
                 for (int i = 0; i < resultSet.GetColumnCount(); i++)
                 {
                     // Key columns are joined with AND, so a row matches only when every key value
@@ -812,12 +812,12 @@ namespace OAuthClient
             }
 
             ParameterList<ResultRow> rows = GetCachedRows();
-            if (rows == null || rows.N() <= 0)
+            if (rows == null || rows.Count() <= 0)
             {
                 return;
             }
 
-            ResultRow firstRow = rows.Kt(0);
+            ResultRow firstRow = rows.Get(0);
             // Checking the columns needs the table's metadata and at least one selected column;
             // otherwise the query fails with a cache error.
             if (columns == null || parser.GetSelect().GetColumns().Size() <= 0)

@@ -45,11 +45,11 @@ namespace OAuthClient
 			// Sort and paging are only pushed when the partitioner reports a partial result and
 			// exactly one table is queried.
 			bool flag = partitioner != null && partitioner.GetResultInfo() == ResultInfo.Partial;
-			bool singleTable = tables.N() == 1;
+			bool singleTable = tables.Count() == 1;
 			bool pushLimit = flag && singleTable;
-			for (int num = 0; num < children.N(); num++)
+			for (int num = 0; num < children.Count(); num++)
 			{
-				IQueryChild child = children.Kt(num);
+				IQueryChild child = children.Get(num);
 				// Any child of these kinds stops LIMIT and OFFSET from being sent, because the
 				// service could no longer page the final rows correctly.
 				if (child.JO() || child.Jn() || child.JJ() || child.JK())
@@ -58,7 +58,7 @@ namespace OAuthClient
 				}
 				else if (singleTable && flag && child.Jc())
 				{
-					using (ItemEnumerator<SqlTable> tMx2 = tables.G())
+					using (ItemEnumerator<SqlTable> tMx2 = tables.GetItems())
 					{
 						while (tMx2.MoveNext())
 						{
@@ -80,7 +80,7 @@ namespace OAuthClient
 				}
 				else if (child.Jx())
 				{
-					using (ItemEnumerator<SqlTable> tMx3 = tables.G())
+					using (ItemEnumerator<SqlTable> tMx3 = tables.GetItems())
 					{
 						while (tMx3.MoveNext())
 						{
@@ -220,7 +220,7 @@ namespace OAuthClient
 			ItemList2<INodeContainer> children = node.Jh();
 			if (children != null)
 			{
-				using (ItemEnumerator<INodeContainer> tMx = children.G())
+				using (ItemEnumerator<INodeContainer> tMx = children.GetItems())
 				{
 					while (tMx.MoveNext())
 					{
@@ -267,7 +267,7 @@ namespace OAuthClient
 				// or non-equality relaxes it.
 				bool strict = nonStrict || !IsEqualComparison(((JoinCondition)node).F());
 				ItemList2<SqlTable> visitedTables = new ItemList2<SqlTable>();
-				using (ItemEnumerator<SqlTable> tMx = tables.G())
+				using (ItemEnumerator<SqlTable> tMx = tables.GetItems())
 				{
 					while (tMx.MoveNext())
 					{
@@ -335,7 +335,7 @@ namespace OAuthClient
 		private bool ReferencesTables(IQueryChild node, ItemList2<SqlTable> tables)
 		{
 			ItemList2<INodeContainer> children = node.Jh();
-			if (children == null || children.N() == 0)
+			if (children == null || children.Count() == 0)
 			{
 				if (node.Ji())
 				{
@@ -346,7 +346,7 @@ namespace OAuthClient
 					return false;
 				}
 				SqlTable nodeTable = ((ExpressionNode)node).GetTable();
-				using (ItemEnumerator<SqlTable> tMx = tables.G())
+				using (ItemEnumerator<SqlTable> tMx = tables.GetItems())
 				{
 					while (tMx.MoveNext())
 					{
@@ -359,7 +359,7 @@ namespace OAuthClient
 				}
 				return false;
 			}
-			using (ItemEnumerator<INodeContainer> tMx2 = children.G())
+			using (ItemEnumerator<INodeContainer> tMx2 = children.GetItems())
 			{
 				while (tMx2.MoveNext())
 				{
@@ -380,7 +380,7 @@ namespace OAuthClient
 			{
 				return;
 			}
-			using (ItemEnumerator<IQueryChild> tMx = children.G())
+			using (ItemEnumerator<IQueryChild> tMx = children.GetItems())
 			{
 				while (tMx.MoveNext())
 				{
@@ -409,7 +409,7 @@ namespace OAuthClient
 			tableConditions.Clear();
 			CollectConditions(children, tables, tableConditions, zU);
 			SqlTextBuilder tMa = new SqlTextBuilder();
-			using (ItemEnumerator<SqlTable> tMx = tables.G())
+			using (ItemEnumerator<SqlTable> tMx = tables.GetItems())
 			{
 				while (tMx.MoveNext())
 				{
@@ -426,7 +426,7 @@ namespace OAuthClient
 				}
 			}
 			// Only the first table's ORDER BY is used; tables must hold at least one entry.
-			SqlTable key = tables.Kt(0);
+			SqlTable key = tables.Get(0);
 			string text2 = (zU.ContainsKey(key) ? zU.k(key) : "");
 			if (text2.Length > 0)
 			{

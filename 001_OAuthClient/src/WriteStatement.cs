@@ -117,10 +117,10 @@ namespace OAuthClient
                 if (flag)
                 {
                     ParameterList<ResultRow> rows = ((CountResultSet)result).U();
-                    flag = (rows != null && rows.N() > 0);
+                    flag = (rows != null && rows.Count() > 0);
                     if (flag)
                     {
-                        ResultRow row = rows.Kt(0);
+                        ResultRow row = rows.Get(0);
                         row.SetValue("Batch", "1");
                         row.SetValue("Operation", this.GetOperationName());
                         row.SetValue("Message", this.GetResultMessage(row));

@@ -191,8 +191,8 @@ namespace OAuthClient
 	internal class UpdategramBlock
 	{
 		internal readonly ParameterList<UpdategramStatement> Statements = new ParameterList<UpdategramStatement>();
-		public int F() { return Statements.N(); }
-		public UpdategramStatement KA(int index) { return Statements.Kt(index); }
+		public int F() { return Statements.Count(); }
+		public UpdategramStatement KA(int index) { return Statements.Get(index); }
 	}
 
 	internal class UpdategramStatement

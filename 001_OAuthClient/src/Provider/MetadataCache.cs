@@ -77,7 +77,7 @@ namespace OAuthClient
 				return;
 			}
 			string key = connection.GetConnectionString(true);
-			using (ItemEnumerator<string> names = connection.ListConnectionPropertyNames().G())
+			using (ItemEnumerator<string> names = connection.ListConnectionPropertyNames().GetItems())
 			{
 				while (names.MoveNext())
 				{

@@ -277,7 +277,7 @@ namespace OAuthClient
 				else throw new CacheException("rsb:script", "Nothing to run: " + (definition == null ? "no script" : definition.GetType().Name) + ".");
 			}
 			ParameterList<ResultRow> rows = buffer.a();
-			if (sink != null && rows.N() > 0) sink.hE(args, rows.Kt(rows.N() - 1).a());
+			if (sink != null && rows.Count() > 0) sink.hE(args, rows.Get(rows.Count() - 1).a());
 			return new DataReader(rows);
 		}
 
@@ -291,13 +291,13 @@ namespace OAuthClient
 		{
 			if (ended) return false;
 			position++;
-			if (position < rows.N()) return true;
+			if (position < rows.Count()) return true;
 			ended = true;
 			if (observer != null) observer.xu(3);
 			return false;
 		}
 
-		public ResultRow Q() { return position >= 0 && position < rows.N() ? rows.Kt(position) : null; }
+		public ResultRow Q() { return position >= 0 && position < rows.Count() ? rows.Get(position) : null; }
 	}
 
 	static partial class StringHelper

@@ -60,7 +60,7 @@ namespace OAuthClient
 		public ParameterList<ResultRow> xE()
 		{
 			ParameterList<ResultRow> page = new ParameterList<ResultRow>();
-			while (next < rows.Count && page.N() < pageSize) page.Add(rows[next++]);
+			while (next < rows.Count && page.Count() < pageSize) page.Add(rows[next++]);
 			return page;
 		}
 

@@ -147,7 +147,7 @@ namespace OAuthClient
 			IResultSet result = x(query, parameters, behavior, script, inputs);
 			QueryResultSet set = result as QueryResultSet;
 			if (set != null)
-				foreach (ResultRow row in set.GetRows()) { if (maxRows > 0 && rows.N() >= maxRows) break; rows.Add(row); }
+				foreach (ResultRow row in set.GetRows()) { if (maxRows > 0 && rows.Count() >= maxRows) break; rows.Add(row); }
 			return rows;
 		}
 

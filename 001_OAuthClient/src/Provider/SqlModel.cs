@@ -19,9 +19,6 @@ namespace OAuthClient
 		public int N() { return base.Count; }
 		public T Get(int index) { return this[index]; }
 		public T Kt(int index) { return this[index]; }
-		public void I(ParameterList<T> other) { AddRange(other); }
-		public void v(Comparison<T> comparison) { Sort(comparison); }
-		public T[] r() { return ToArray(); }
 		/// <summary>The values as an array; the element type is T's.</summary>
 		public T[] y(Type elementType) { return ToArray(); }
 		public ItemEnumerator<T> GetItems() { return new ItemEnumerator<T>(this); }

@@ -261,7 +261,7 @@ namespace OAuthClient {
 												rs.Add(schema);
 											}
 										}
-										metadataCache.SetCachedSchemas(realCat, rs.r());
+										metadataCache.SetCachedSchemas(realCat, rs.ToArray());
 									}
 								} else {
 									metadataCache.SetCachedSchemas(catalogName, list);
@@ -377,14 +377,14 @@ namespace OAuthClient {
 							KeyIterator names = tables.v();
 							while (names.cR()) {
 								ParameterList<ColumnInfo> col = tables.k((string)names.cV());
-								parts.Add(col.r());
+								parts.Add(col.ToArray());
 							}
 						} else {
 							parts.Add(unfiltered);
 						}
 
 						// cache for each different table found
-						using (ItemEnumerator<ColumnInfo[]> iter = parts.G()) {
+						using (ItemEnumerator<ColumnInfo[]> iter = parts.GetItems()) {
 							while (iter.MoveNext()) {
 								ColumnInfo[] current = (ColumnInfo[])iter.Current;
 
@@ -503,7 +503,7 @@ namespace OAuthClient {
 						// the primary keys come from the key columns
 						ColumnReferenceSet columns = GetKeyColumns(catalogName, schemaName, tableName);
 						int index = 0;
-						using (ItemEnumerator<ColumnInfo> iter = columns.GetInnerList().G()) {
+						using (ItemEnumerator<ColumnInfo> iter = columns.GetInnerList().GetItems()) {
 							while (iter.MoveNext()) {
 								ColumnInfo column = iter.Current;
 								if (column.GetIsKey()) {
@@ -1797,7 +1797,7 @@ namespace OAuthClient {
 		private void LoadDynamicPropertyDefaults() {
 			if (this.options.GetHasDynamicProperty()) {
 				ParameterList<ResultRow> rows = GetDynamicPropertyRows();
-				using (ItemEnumerator<ResultRow> iter = rows.G()) {
+				using (ItemEnumerator<ResultRow> iter = rows.GetItems()) {
 					while (iter.MoveNext()) {
 						ResultRow row = iter.Current;
 						string name = row.GetValue("info:name");
@@ -1826,7 +1826,7 @@ namespace OAuthClient {
 			}
 			ParameterList<ResultRow> result = new ParameterList<ResultRow>();
 			if (rows != null) {
-				using (ItemEnumerator<ResultRow> iter = rows.G()) {
+				using (ItemEnumerator<ResultRow> iter = rows.GetItems()) {
 					while (iter.MoveNext()) {
 						ResultRow row = iter.Current;
 						string type = row.GetValue("info:type");
@@ -2386,10 +2386,10 @@ namespace OAuthClient {
 
 					tablesPassedFilter.Add(dbTable);
 				}
-				if (tablesPassedFilter.N() == 0) {
+				if (tablesPassedFilter.Count() == 0) {
 					return null;
 				}
-				return tablesPassedFilter.r();
+				return tablesPassedFilter.ToArray();
 			}
 		}
 
@@ -2424,10 +2424,10 @@ namespace OAuthClient {
 
 					proceduresPassedFilter.Add(dbSp);
 				}
-				if (proceduresPassedFilter.N() == 0) {
+				if (proceduresPassedFilter.Count() == 0) {
 					return null;
 				}
-				return proceduresPassedFilter.r();
+				return proceduresPassedFilter.ToArray();
 			}
 		}
 
@@ -2442,7 +2442,7 @@ namespace OAuthClient {
 					col.Add(cl);
 				}
 			}
-			ColumnInfoList result = new ColumnInfoList(col.r());
+			ColumnInfoList result = new ColumnInfoList(col.ToArray());
 			return result;
 		}
 
