@@ -138,9 +138,9 @@ namespace OAuthClient {
 			string key = batch_group.GetTempTableKey();
 			// Keys are upper-cased, so table names that differ only in case join the same group.
 			if (Batches.ContainsKey(key)) {
-				batch_group = Batches.k(key);
+				batch_group = Batches.Get(key);
 			} else {
-				Batches.P(key, batch_group);
+				Batches.Put(key, batch_group);
 			}
 
 			// Create batch query/result.
@@ -186,11 +186,11 @@ namespace OAuthClient {
 			// Clear queue.
 			try {
 				if (Batches != null) {
-					KeyIterator keys = Batches.v();
+					KeyIterator keys = Batches.GetKeys();
 					ResultInfoStore cache = src.GetConnectionFactory();
 					while (keys.cR()) {
 						string key = (string)keys.cV();
-						BatchStatement batch_group = Batches.k(key);
+						BatchStatement batch_group = Batches.Get(key);
 						if (batch_group != null) {
 							cache.H(batch_group.GetTempTableName());
 						}
@@ -404,10 +404,10 @@ namespace OAuthClient {
 		private BatchStatement[] GetBatchGroups(int batch_op) {
 			ParameterList<BatchStatement> tmp_batch_group = new ParameterList<BatchStatement>();
 			if (Batches != null) {
-				KeyIterator keys = Batches.v();
+				KeyIterator keys = Batches.GetKeys();
 				while (keys.cR()) {
 					string key = (string)keys.cV();
-					BatchStatement batch_group = Batches.k(key);
+					BatchStatement batch_group = Batches.Get(key);
 					if (batch_group.GetOperationType() == batch_op) {
 						tmp_batch_group.Add(batch_group);
 					}

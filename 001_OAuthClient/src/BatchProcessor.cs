@@ -750,7 +750,7 @@ namespace OAuthClient {
                     string keyText = ((IDataRecord) resultSetReader)[i].ToString();
                     keyColumns.Append(keyText.Length + ":" + keyText);
                 }
-                returnValue.P(keyColumns.ToString(), "");
+                returnValue.Put(keyColumns.ToString(), "");
             }
         } finally {
             bool bool5 = resultSetReader != null;

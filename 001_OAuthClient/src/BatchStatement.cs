@@ -69,7 +69,7 @@ namespace OAuthClient {
 			// and the SELECT list.
 			string uno = column.ToUpper();
 			if (!columns.ContainsKey(uno)) {
-				columns.P(uno, column);
+				columns.Put(uno, column);
 				vcolumn.Add(column);
 			}
 		}

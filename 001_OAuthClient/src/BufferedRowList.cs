@@ -316,11 +316,11 @@ namespace OAuthClient
         bool flag = !this.ContainsKey(hashCode);
         if (flag)
         {
-          this.P(hashCode, group);
+          this.Put(hashCode, group);
         }
         else
         {
-          group = this.k(hashCode);
+          group = this.Get(hashCode);
         }
         group.AddItem(row);
         this.rowCount++;
@@ -341,7 +341,7 @@ namespace OAuthClient
           bool flag2 = this.ContainsKey(hashCode);
           if (flag2)
           {
-            this.currentGroup = this.k(hashCode);
+            this.currentGroup = this.Get(hashCode);
             this.currentGroup.ResetCursor();
           }
           else

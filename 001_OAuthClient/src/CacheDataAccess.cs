@@ -1593,22 +1593,22 @@ namespace OAuthClient
           // replaces an earlier one only when the earlier has direction 1 and the later does not.
           string cur = parameters.s(index).ToUpper();
           if (readIndex.ContainsKey(cur)) {
-            int old = parameters.z(readIndex.k(cur));
+            int old = parameters.z(readIndex.Get(cur));
             int value = parameters.z(index);
             if (old == 1 && value != 1) {
-              readIndex.P(cur, index);
+              readIndex.Put(cur, index);
             }
           }
           else {
-            readIndex.P(cur, index);
+            readIndex.Put(cur, index);
           }
         }
 
         // One row is written per distinct name, in the dictionary's key order.
-        KeyIterator enumer = readIndex.v();
+        KeyIterator enumer = readIndex.GetKeys();
         while(enumer.cR()) {
           string cur = (string)enumer.cV();
-          this.WriteProcedureParameter(procedure, parameters, readIndex.k(cur));
+          this.WriteProcedureParameter(procedure, parameters, readIndex.Get(cur));
         }
       }
       finally
@@ -1735,12 +1735,12 @@ namespace OAuthClient
         ColumnInfoList table;
         if (ret.ContainsKey(tableAlias))
         {
-          table = ret.k(tableAlias);
+          table = ret.Get(tableAlias);
         }
         else
         {
           table = new ColumnInfoList();
-          ret.P(tableAlias, table);
+          ret.Put(tableAlias, table);
         }
 
         table.Add(col);

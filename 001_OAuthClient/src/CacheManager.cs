@@ -33,7 +33,7 @@ namespace OAuthClient
 		{
 			lock (instances)
 			{
-				return instances.k(key);
+				return instances.Get(key);
 			}
 		}
 		
@@ -53,10 +53,10 @@ namespace OAuthClient
 			{
 				if (instances.ContainsKey(key))
 				{
-					return instances.k(key);
+					return instances.Get(key);
 				}
 				CacheManager manager = new CacheManager();
-				instances.P(key, manager);
+				instances.Put(key, manager);
 				return manager;
 			}
 		}
@@ -79,7 +79,7 @@ namespace OAuthClient
 		public string[] GetCachedTableNames()
 		{
 			ParameterList<string> names = new ParameterList<string>();
-			KeyIterator keys = tableStates.v();
+			KeyIterator keys = tableStates.GetKeys();
 			while (keys.cR())
 			{
 				names.Add((string) keys.cV());
@@ -89,7 +89,7 @@ namespace OAuthClient
 		
 		public TableCacheState GetTableState(string tableName)
 		{
-			return tableStates.k(tableName.ToLower());
+			return tableStates.Get(tableName.ToLower());
 		}
 		
 		public EvdeFen.Sql.IResultSet ExecuteQuery(DataStatementBase statement)
@@ -228,7 +228,7 @@ namespace OAuthClient
 		
 		private void RegisterTable(string tableName, int ttl)
 		{
-			tableStates.P(tableName.ToLower(), new TableCacheState(ttl));
+			tableStates.Put(tableName.ToLower(), new TableCacheState(ttl));
 			// The purge timer starts only once something is cached; starting it again is a no-op.
 			cleaner.StartTimer();
 		}
@@ -309,7 +309,7 @@ namespace OAuthClient
 				{
 					this.ResetCache();
 				}
-				tableStates.I(tableName.ToLower());
+				tableStates.Remove(tableName.ToLower());
 			}
 			// Once no tables remain, the connection is closed and the timer stopped, so an
 			// in-memory store is freed.

@@ -43,16 +43,16 @@ namespace OAuthClient {
                                     string columnName = columns.GetColumnNameAt(column);
                                     string internalName = columns.GetExtraInfoByIndex(column, "internalcolumnname");
                                     if (!StringHelper.IsNullOrEmpty(columnName) && !StringHelper.IsNullOrEmpty(internalName)) {
-                                        tableNames.P(columnName, internalName);
+                                        tableNames.Put(columnName, internalName);
                                     }
                                 }
-                                internalNames.P(tableName, tableNames);
+                                internalNames.Put(tableName, tableNames);
                             }
                             // Only columns that have a known internal name are remapped. All other
                             // columns keep their reader name.
-                            if (internalNames.ContainsKey(tableName) && internalNames.k(tableName).ContainsKey(columnNames[index])) {
+                            if (internalNames.ContainsKey(tableName) && internalNames.Get(tableName).ContainsKey(columnNames[index])) {
                                 originalNames[index] = columnNames[index];
-                                columnNames[index] = internalNames.k(tableName).k(columnNames[index]);
+                                columnNames[index] = internalNames.Get(tableName).Get(columnNames[index]);
                             }
                         }
                     }
@@ -330,7 +330,7 @@ namespace OAuthClient {
                             // Transaction ids are matched in upper case, so "t1" and "T1" refer to
                             // the same open transaction. The caller's dataAccess is replaced by
                             // that transaction's database.
-                            dataAccess = transactions.k(statement.GetTransactionId().ToUpper());
+                            dataAccess = transactions.Get(statement.GetTransactionId().ToUpper());
                             if ((dataAccess == null)) {
                                 throw CacheErrors.Q("ExecutionException", 
                                             "The transaction [{0}] does not exist.", 
@@ -416,11 +416,11 @@ namespace OAuthClient {
                 string upperKey = key.ToUpper();
                 object keyLock;
                 if (keyLocks.ContainsKey(upperKey)) {
-                    keyLock = keyLocks.k(upperKey);
+                    keyLock = keyLocks.Get(upperKey);
                 }
                 else {
                     keyLock = new object();
-                    keyLocks.P(upperKey, keyLock);
+                    keyLocks.Put(upperKey, keyLock);
                 }
                 return keyLock;
             }
@@ -920,7 +920,7 @@ namespace OAuthClient {
                     try {
                         while (keys.MoveNext()) {
                             string key = keys.Current;
-                            cacheByName.k(key).PurgeExpired(maxAge);
+                            cacheByName.Get(key).PurgeExpired(maxAge);
                         }
                     }
                     finally {
@@ -950,7 +950,7 @@ namespace OAuthClient {
             CacheDataAccess dataAccess = metadataCache.CreateCacheDatabase();
             // The database is registered before its connection opens, so if OpenConnection throws,
             // the id stays in the map as if it were open.
-            transactions.P(statement.GetTransactionId().ToUpper(), dataAccess);
+            transactions.Put(statement.GetTransactionId().ToUpper(), dataAccess);
             dataAccess.autoSubmit = true;
             dataAccess.OpenConnection();
             dataAccess.GetCacheConnection().I(false);
@@ -967,7 +967,7 @@ namespace OAuthClient {
                         || (statement.GetTransactionId().Length <= 0))) {
                 throw CacheErrors.Q("ExecutionException", "Transaction Id was missing.");
             }
-            CacheDataAccess dataAccess = transactions.k(statement.GetTransactionId().ToUpper());
+            CacheDataAccess dataAccess = transactions.Get(statement.GetTransactionId().ToUpper());
             if ((dataAccess == null)) {
                 throw CacheErrors.Q("ExecutionException", 
                             "The transaction [{0}] does not exist.", 
@@ -975,7 +975,7 @@ namespace OAuthClient {
             }
             dataAccess.CommitTransaction();
             dataAccess.CloseConnection();
-            transactions.I(statement.GetTransactionId().ToUpper());
+            transactions.Remove(statement.GetTransactionId().ToUpper());
             EvdeFen.Sql.IResultSet result = new CountResultSet(0);
             return result;
         }
@@ -989,7 +989,7 @@ namespace OAuthClient {
                         || (statement.GetTransactionId().Length <= 0))) {
                 throw CacheErrors.Q("ExecutionException", "Transaction Id was missing.");
             }
-            CacheDataAccess dataAccess = transactions.k(statement.GetTransactionId().ToUpper());
+            CacheDataAccess dataAccess = transactions.Get(statement.GetTransactionId().ToUpper());
             if ((dataAccess == null)) {
                 throw CacheErrors.Q("ExecutionException", 
                             "The transaction [{0}] does not exist.", 
@@ -997,7 +997,7 @@ namespace OAuthClient {
             }
             dataAccess.RollbackTransaction();
             dataAccess.CloseConnection();
-            transactions.I(statement.GetTransactionId().ToUpper());
+            transactions.Remove(statement.GetTransactionId().ToUpper());
             EvdeFen.Sql.IResultSet result = new CountResultSet(0);
             return result;
         }
@@ -1251,10 +1251,10 @@ namespace OAuthClient {
         private static SchemaCache GetSchemaCache(string key) {
             string lowerKey = key.ToLower();
             lock (syncRoot) {
-                SchemaCache cache = cacheByName.k(lowerKey);
+                SchemaCache cache = cacheByName.Get(lowerKey);
                 if ((cache == null)) {
                     cache = new SchemaCache();
-                    cacheByName.P(lowerKey, cache);
+                    cacheByName.Put(lowerKey, cache);
                 }
                 return cache;
             }

@@ -35,7 +35,7 @@ namespace OAuthClient
 					
 					if (!this.renamedTables.Contains(alias))
 					{
-						this.renamedTables.P(alias, new EvdeFen.Sql.SqlTable((string)null, this.cacheSchema, tableName, (string)null, (EvdeFen.Sql.SqlJoin)null, (EvdeFen.Sql.SqlTable)null, (EvdeFen.Sql.SqlQueryStatement)null, (EvdeFen.Sql.SqlFormulaColumn)null));
+						this.renamedTables.Put(alias, new EvdeFen.Sql.SqlTable((string)null, this.cacheSchema, tableName, (string)null, (EvdeFen.Sql.SqlJoin)null, (EvdeFen.Sql.SqlTable)null, (EvdeFen.Sql.SqlQueryStatement)null, (EvdeFen.Sql.SqlFormulaColumn)null));
 					}
 				}
 				else
@@ -96,11 +96,11 @@ namespace OAuthClient
 				
 				if (this.columnMappings.ContainsKey(tableName))
 				{
-					CacheDictionary<string, string> mapping = this.columnMappings.k(tableName);
+					CacheDictionary<string, string> mapping = this.columnMappings.Get(tableName);
 					
 					if(mapping.ContainsKey(text))
 					{
-						text = mapping.k(text);
+						text = mapping.Get(text);
 					}
 				}
 				
@@ -153,22 +153,22 @@ namespace OAuthClient
 			
 			if (Structure != null && Structure.M() > 0)
 			{
-				KeyIterator d = Structure.v();
+				KeyIterator d = Structure.GetKeys();
 				while (d.cR())
 				{
 					string text = (string)d.cV();
-					ColumnInfoList Structure2 = Structure.k(text);
+					ColumnInfoList Structure2 = Structure.Get(text);
 					// This list of used names is not stored for statement columns, so names from
 					// the structure pass are not seen as collisions later.
 					ParameterList<string> sr = new ParameterList<string>();
 					CacheDictionary<string, string> zu2 = new CacheDictionary<string, string>();
-					zu.P(text, zu2);
+					zu.Put(text, zu2);
 					
 					for (int i = 0; i < Structure2.X(); i++)
 					{
 						EvdeFen.Sql.ColumnInfo structure = Structure2.GetColumn(i);
 						string text2 = TrimColumnName(sr, structure.GetColumnName(), this.maxColumnSize, this.includeVowels);
-						zu2.P(structure.GetColumnName(), text2);
+						zu2.Put(structure.GetColumnName(), text2);
 					}
 				}
 			}
@@ -194,27 +194,27 @@ namespace OAuthClient
 					CacheDictionary<string, string> zu2;
 					if (zu3.ContainsKey(text))
 					{
-						sr = zu3.k(text);
-						zu2 = zu.k(text);
+						sr = zu3.Get(text);
+						zu2 = zu.Get(text);
 					}
 					else
 					{
 						sr = new ParameterList<string>();
-						zu3.P(text, sr);
+						zu3.Put(text, sr);
 						if (zu.ContainsKey(text))
 						{
-							zu2 = zu.k(text);
+							zu2 = zu.Get(text);
 						}
 						else
 						{
 							zu2 = new CacheDictionary<string, string>();
-							zu.P(text, zu2);
+							zu.Put(text, zu2);
 						}
 					}
 					if (sqlColumn.HasAlias() && this.enableColumnAlias)
 					{
 						string text2 = TrimColumnName(sr, sqlColumn.GetAlias(), this.maxColumnSize, this.includeVowels);
-						zu2.P(sqlColumn.GetAlias(), text2);
+						zu2.Put(sqlColumn.GetAlias(), text2);
 					}
 					else
 					{
@@ -223,7 +223,7 @@ namespace OAuthClient
 						if (!zu2.Contains(sqlColumn.GetColumnName()))
 						{
 							string text2 = TrimColumnName(sr, sqlColumn.GetColumnName(), this.maxColumnSize, this.includeVowels);
-							zu2.P(sqlColumn.GetColumnName(), text2);
+							zu2.Put(sqlColumn.GetColumnName(), text2);
 						}
 					}
 				}

@@ -416,7 +416,7 @@ namespace OAuthClient {
 						SqlFormulaColumn formulaColumn = (SqlFormulaColumn) column;
 						for (int passThroughIndex = 0; passThroughIndex < CacheDataAccess.jsonFunctionNames.Length; ++passThroughIndex) {
 							if (StringHelper.EqualsIgnoreCase(formulaColumn.GetColumnName(), CacheDataAccess.jsonFunctionNames[passThroughIndex])) {
-								formulas.P(column.GetAlias().ToUpper(), FormulaEvaluator.E(parameter, stmt, formulaColumn, stmt.GetTableName(), null, null));
+								formulas.Put(column.GetAlias().ToUpper(), FormulaEvaluator.E(parameter, stmt, formulaColumn, stmt.GetTableName(), null, null));
 							}
 						}
 					}
@@ -430,7 +430,7 @@ namespace OAuthClient {
 		public IFormula FindFormula(String columnName) {
 			String convertColumnName = columnName.ToUpper();
 			if (formulas.ContainsKey(convertColumnName)) {
-				return (IFormula) formulas.k(convertColumnName);
+				return (IFormula) formulas.Get(convertColumnName);
 			}
 			return null;
 		}
@@ -582,7 +582,7 @@ namespace OAuthClient {
 							everything += row.values[i] == null ? "-;" : row.values[i].Length + ":" + row.values[i] + ";";
 						}
 					}
-					list.P(everything, row);
+					list.Put(everything, row);
 				}
 				result = list;
 			}
@@ -657,15 +657,15 @@ namespace OAuthClient {
 		/// only in the cache. This mutates the dictionary passed in.
 		/// </summary>
 		private Int32 CompareRows(CacheDictionary<String, CachedRow> cacheRow, CacheDictionary<String, CachedRow> sourceRow, SqlCollection<SqlColumn> columns, String timestampColumn) {
-			KeyIterator iterator = sourceRow.v();
+			KeyIterator iterator = sourceRow.GetKeys();
 			Boolean hasTimestampColumn = !StringHelper.IsNullOrEmpty(timestampColumn);
 			int numberOfUpdates = 0;
 			while (iterator.cR()) {
 				String everything = (String) iterator.cV();
-				CachedRow sourceInfo = (CachedRow) sourceRow.k(everything);
+				CachedRow sourceInfo = (CachedRow) sourceRow.Get(everything);
 				if (cacheRow.ContainsKey(everything)) {
 					if (hasTimestampColumn) {
-						CachedRow cacheInfo = (CachedRow) cacheRow.k(everything);
+						CachedRow cacheInfo = (CachedRow) cacheRow.Get(everything);
 						if (!cacheInfo.timestamp.C(sourceInfo.timestamp)) {
 							this.different.Add(sourceInfo);
 							this.LogRow("Record from source with [{0}] = '{1}' is out of date in the cache.", columns, sourceInfo,
@@ -673,7 +673,7 @@ namespace OAuthClient {
 							numberOfUpdates++;
 						}
 					}
-					cacheRow.I(everything);
+					cacheRow.Remove(everything);
 				}
 				else {
 					this.LogRow("Record from source with [{0}] = '{1}' could not be found in the cache.", columns, sourceInfo,
@@ -683,10 +683,10 @@ namespace OAuthClient {
 				}
 			}
 			if (cacheRow.M() > 0) {
-				iterator = cacheRow.v();
+				iterator = cacheRow.GetKeys();
 				while (iterator.cR()) {
 					String everything = (String) iterator.cV();
-					CachedRow cacheInfo = (CachedRow) cacheRow.k(everything);
+					CachedRow cacheInfo = (CachedRow) cacheRow.Get(everything);
 					this.cache.Add(cacheInfo);
 					this.LogRow(
 							"Record from cache with [{0}] = '{1}' could not be found in the data source.",

@@ -124,7 +124,7 @@ namespace OAuthClient
 								n = m.GetTable() == null ? null : m.GetTable().GetAlias();
 								// An unaliased column looks up the default column list, else the
 								// list for the lower-cased alias.
-								p = StringHelper.IsNullOrEmpty(n) ? c : b.k(n.ToLower());
+								p = StringHelper.IsNullOrEmpty(n) ? c : b.Get(n.ToLower());
 								s = p == null;
 								if (!s)
 								{

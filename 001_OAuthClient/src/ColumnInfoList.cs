@@ -249,12 +249,12 @@ namespace OAuthClient
 							ParameterList<PseudoColumnInfo> ownerTableSchema;
 							if(pseudoColumnsByTable.ContainsKey(ownerTableName.ToUpper()))
 							{
-								ownerTableSchema = pseudoColumnsByTable.k(ownerTableName.ToUpper());
+								ownerTableSchema = pseudoColumnsByTable.Get(ownerTableName.ToUpper());
 							}
 							else
 							{
 								ownerTableSchema = ColumnInfoFactory.X(catalog, ownerTableName);
-								pseudoColumnsByTable.P(ownerTableName.ToUpper(), ownerTableSchema);
+								pseudoColumnsByTable.Put(ownerTableName.ToUpper(), ownerTableSchema);
 							}
 
 							if(!ColumnInfoFactory.I(ownerTableSchema, column.GetColumnName()))

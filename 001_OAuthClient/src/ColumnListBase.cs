@@ -223,7 +223,7 @@ namespace OAuthClient
 			string upperKey = key == null ? "" : key.ToUpper();
 			if(this._indexTable.ContainsKey(upperKey))
 			{
-				int index = this._indexTable.k(upperKey);
+				int index = this._indexTable.Get(upperKey);
 				return this.items.Get(index);
 			}
 			else
@@ -282,7 +282,7 @@ namespace OAuthClient
 						if(!StringHelper.IsNullOrEmpty(name))
 						{
 							string key = name.ToUpper();
-							this._indexTable.P(key, idx);
+							this._indexTable.Put(key, idx);
 						}
 					}
 				}

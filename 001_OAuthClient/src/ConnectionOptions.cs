@@ -335,11 +335,11 @@ namespace OAuthClient
 
             CacheDictionary<string, string> pairs = ParsePairs(optionsString);
 
-            KeyIterator keys = pairs.v();
+            KeyIterator keys = pairs.GetKeys();
             while (keys.cR())
             {
                 string key = (string)keys.cV();
-                string value = pairs.k(key);
+                string value = pairs.Get(key);
                 if (StringHelper.EqualsIgnoreCase(key, "AutoCommit"))
                 {
                     options.SetAutoCommit(true);
@@ -579,7 +579,7 @@ namespace OAuthClient
                         value2 = StringHelper2.P(pair, equalsIndex + 1);
                     }
 
-                    pairs.P(StringHelper.da(text), StringHelper.da(value2));
+                    pairs.Put(StringHelper.da(text), StringHelper.da(value2));
                 }
             }
 

@@ -395,7 +395,7 @@ namespace OAuthClient
                                     }
                                     eg = arr;
                                 }
-                                cu.P(ef, eg);
+                                cu.Put(ef, eg);
                             }
                             query.SetSettings(cu);
                         }
@@ -802,7 +802,7 @@ namespace OAuthClient
 
                         EvdeFen.Sql.TableInfo item = new EvdeFen.Sql.TableInfo(f1, f2, n, null, null, null,false, null);
 
-                        tableMap.P(GetTableKey(item), item);
+                        tableMap.Put(GetTableKey(item), item);
                     }
                 }
             }
@@ -850,7 +850,7 @@ namespace OAuthClient
                         EvdeFen.Sql.TableInfo item = new EvdeFen.Sql.TableInfo(f1, f2, n, vt_type, ty, desc, hz, config);
                         dd.Add(item);
 
-                        tableMap.P(GetTableKey(item), item);
+                        tableMap.Put(GetTableKey(item), item);
                     }
                 }
             }
@@ -867,7 +867,7 @@ namespace OAuthClient
                         if (!tableMap.ContainsKey(GetTableKey(g)))
                         {
                             dd.Add(g);
-                            tableMap.P(GetTableKey(g), g);
+                            tableMap.Put(GetTableKey(g), g);
                         }
                     }
                 }

@@ -264,7 +264,7 @@ namespace OAuthClient
     column.GetName() + "' with size '" + value.ToString().Length +
     "' is too large for this column and " + ((this.truncate) ?
     "is" : "may be") + " truncated.'", 3);
-                    this.truncatedColumns.P(column.GetName(), value.ToString().Length);
+                    this.truncatedColumns.Put(column.GetName(), value.ToString().Length);
                 }
             }
             result = value;

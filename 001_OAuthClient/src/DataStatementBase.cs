@@ -260,16 +260,16 @@ namespace OAuthClient
 				{
 					if (value == null)
 					{
-						this.properties.I(key);
+						this.properties.Remove(key);
 					}
 					else
 					{
-						this.properties.P(key, value);
+						this.properties.Put(key, value);
 					}
 				}
 				else
 				{
-					this.properties.P(key, value);
+					this.properties.Put(key, value);
 				}
 			}
 		}
@@ -280,7 +280,7 @@ namespace OAuthClient
 			if (!StringHelper.IsNullOrEmpty(str) && this.properties != null)
 			{
 				string key = str.ToLower();
-				result = this.properties.k(key);
+				result = this.properties.Get(key);
 			}
 			else
 			{

@@ -121,7 +121,7 @@ namespace OAuthClient
 			}
 			if (ContainsKey(table))
 			{
-				ComparerSortedStore<ComparisonCondition, FlaggedRowList> tTJ = k(table);
+				ComparerSortedStore<ComparisonCondition, FlaggedRowList> tTJ = Get(table);
 				if (!tTJ.ContainsKey(criterion))
 				{
 					tTJ.Replace(criterion, rows);
@@ -147,14 +147,14 @@ namespace OAuthClient
 			{
 				ComparerSortedStore<ComparisonCondition, FlaggedRowList> tTJ = new ComparerSortedStore<ComparisonCondition, FlaggedRowList>(new OperandComparer());
 				tTJ.Replace(criterion, rows);
-				P(table, tTJ);
+				Put(table, tTJ);
 			}
 		}
 
 		public ComparerSortedStore<ComparisonCondition, FlaggedRowList> GetCriteria(SqlTable table, int positionOffset)
 		{
-			ComparerSortedStore<ComparisonCondition, FlaggedRowList> tTJ = (ContainsKey(table) ? k(table) : null);
-			ComparerSortedStore<ComparisonCondition, FlaggedRowList> secondary = ((secondaryStore != null) ? (secondaryStore.ContainsKey(table) ? secondaryStore.k(table) : null) : null);
+			ComparerSortedStore<ComparisonCondition, FlaggedRowList> tTJ = (ContainsKey(table) ? Get(table) : null);
+			ComparerSortedStore<ComparisonCondition, FlaggedRowList> secondary = ((secondaryStore != null) ? (secondaryStore.ContainsKey(table) ? secondaryStore.Get(table) : null) : null);
 			return MergeCriteria(tTJ, secondary, positionOffset);
 		}
 	}

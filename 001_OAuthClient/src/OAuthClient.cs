@@ -185,7 +185,7 @@ namespace OAuthClient {
                     columns = connection.GetColumns(table.GetCatalog(), table.GetSchema(), table.GetName());
                 }
                 if (columns != null) {
-                    columnsByTable.P(key, new ColumnInfoList(columns));
+                    columnsByTable.Put(key, new ColumnInfoList(columns));
                 }
             }
             return columnsByTable;
@@ -473,22 +473,22 @@ namespace OAuthClient {
         /// </summary>
         static ColumnModeFlags()
         {
-            modeValues.P("READASNULL", 65536);
-            modeValues.P("READASEMPTY", 131072);
-            modeValues.P("UPDATETONULL", 256);
-            modeValues.P("UPDATETOEMPTY", 512);
-            modeValues.P("IGNOREINUPDATE", 1024);
-            modeValues.P("INSERTASNULL", 1);
-            modeValues.P("INSERTASEMPTY", 2);
-            modeValues.P("IGNOREININSERT", 4);
-            modeNames.P(65536, "READASNULL");
-            modeNames.P(131072, "READASEMPTY");
-            modeNames.P(256, "UPDATETONULL");
-            modeNames.P(512, "UPDATETOEMPTY");
-            modeNames.P(1024, "IGNOREINUPDATE");
-            modeNames.P(1, "INSERTASNULL");
-            modeNames.P(2, "INSERTASEMPTY");
-            modeNames.P(4, "IGNOREININSERT");
+            modeValues.Put("READASNULL", 65536);
+            modeValues.Put("READASEMPTY", 131072);
+            modeValues.Put("UPDATETONULL", 256);
+            modeValues.Put("UPDATETOEMPTY", 512);
+            modeValues.Put("IGNOREINUPDATE", 1024);
+            modeValues.Put("INSERTASNULL", 1);
+            modeValues.Put("INSERTASEMPTY", 2);
+            modeValues.Put("IGNOREININSERT", 4);
+            modeNames.Put(65536, "READASNULL");
+            modeNames.Put(131072, "READASEMPTY");
+            modeNames.Put(256, "UPDATETONULL");
+            modeNames.Put(512, "UPDATETOEMPTY");
+            modeNames.Put(1024, "IGNOREINUPDATE");
+            modeNames.Put(1, "INSERTASNULL");
+            modeNames.Put(2, "INSERTASEMPTY");
+            modeNames.Put(4, "IGNOREININSERT");
         }
 
         private ColumnModeFlags(int value)
@@ -507,7 +507,7 @@ namespace OAuthClient {
             } else {
                 // The default array order must be read, update, insert, because ParseModes indexes
                 // it in that order.
-                return ParseModes(value, new int[] { modeValues.k("READASEMPTY"), modeValues.k("UPDATETOEMPTY"), modeValues.k("INSERTASEMPTY") });
+                return ParseModes(value, new int[] { modeValues.Get("READASEMPTY"), modeValues.Get("UPDATETOEMPTY"), modeValues.Get("INSERTASEMPTY") });
             }
         }
 
@@ -520,7 +520,7 @@ namespace OAuthClient {
             if (value == null || value.Length <= 0) {
                 return AsNull;
             } else {
-                return ParseModes(value, new int[] { modeValues.k("READASNULL"), modeValues.k("UPDATETONULL"), modeValues.k("INSERTASNULL") });
+                return ParseModes(value, new int[] { modeValues.Get("READASNULL"), modeValues.Get("UPDATETONULL"), modeValues.Get("INSERTASNULL") });
             }
         }
         /// <summary>
@@ -582,7 +582,7 @@ namespace OAuthClient {
             if (!modeValues.ContainsKey(key)) {
                 throw CacheErrors.Q("ConnectionException", "Unknown mode encountered: [{0}]", mode);
             }
-            this.flags |= modeValues.k(key);
+            this.flags |= modeValues.Get(key);
         }
         private int GetReadMode()
         {
@@ -613,7 +613,7 @@ namespace OAuthClient {
 
         public void RemoveEntry(string key)
         {
-            lock (syncRoot) { connections.I(key); }
+            lock (syncRoot) { connections.Remove(key); }
         }
 
         public void AddConnection(string key, BaseDataConnection connection)
@@ -626,7 +626,7 @@ namespace OAuthClient {
                                         maxConnections);
                 }
 
-                connections.P(key, connection);
+                connections.Put(key, connection);
             }
         }
 

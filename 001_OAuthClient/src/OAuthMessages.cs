@@ -18,31 +18,31 @@ namespace OAuthClient
 		protected internal OAuthMessages()
 		{
 			translations = new CacheDictionary<string, string>();
-			translations.P("Timeout. Please try again.", "タイムアウトしました。再度試してください。");
-			translations.P("The verifier property must be set before calling this method.", "このメソッドを呼び出す前にVerifierプロパティを設定する必要があります。");
-			translations.P("Unknown signature method.", "不明な署名方法。");
-			translations.P("Cryptographic packages not available, unable to compute HMAC.", "暗号パッケージは利用不可能です。HMACを計算できません。。");
-			translations.P("oauth signature must be specified.", "oauth_signatureを指定する必要があります。");
-			translations.P("Unable to set the oauth signature.", "oauth_signatureを設定できません。");
-			translations.P("No access token URL specified.", "アクセストークンURLは指定されていません。");
-			translations.P("No client Id specified in ClientId property.", "ClientIdプロパティにクライアントIDは指定されていません。");
-			translations.P("No client secret specified in ClientSecret property.", "ClientSecretプロパティにクライアントコードは指定されていません。");
-			translations.P("Invalid authorization grant type.", "無効な承認許可タイプ。");
-			translations.P("RefreshToken is required to refresh the access token.", "アクセストークンを更新するにはRefreshTokenが必要です。");
-			translations.P("No request token URL specified.", "リクエストトークンURLは指定されていません。");
-			translations.P("No authorization URL specified.", "承認URLは指定されていません。");
-			translations.P("No token specified in Token property.", "Tokenプロパティにトークンは指定されていません。");
-			translations.P("Invalid URL.", "無効なURL。");
-			translations.P("Invalid CallbackURL '{0}'. Protocol scheme must be specified.", "無効なCallbackURL '{0}'。プロトコルスキームを指定する必要があります。");
-			translations.P("Unknown JWT signature algorithm.", "不明なJWT署名アルゴリズム。");
-			translations.P("The OAuth JWT Issuer, OAuth JWT Scope, OAuth JWT Audience properties must be specified.", "OAuth JWT Issuer、OAuth JWT Scope、OAuth JWT Audienceプロパティを指定する必要があります。");
-			translations.P("The OAuth JWT Store Path, OAuth JWT Store Password, OAuth JWT Scope properties must be specified.", "OAuth JWT Store Path、OAuth JWT Store Password、OAuth JWT Scopeプロパティを指定する必要があります。");
+			translations.Put("Timeout. Please try again.", "タイムアウトしました。再度試してください。");
+			translations.Put("The verifier property must be set before calling this method.", "このメソッドを呼び出す前にVerifierプロパティを設定する必要があります。");
+			translations.Put("Unknown signature method.", "不明な署名方法。");
+			translations.Put("Cryptographic packages not available, unable to compute HMAC.", "暗号パッケージは利用不可能です。HMACを計算できません。。");
+			translations.Put("oauth signature must be specified.", "oauth_signatureを指定する必要があります。");
+			translations.Put("Unable to set the oauth signature.", "oauth_signatureを設定できません。");
+			translations.Put("No access token URL specified.", "アクセストークンURLは指定されていません。");
+			translations.Put("No client Id specified in ClientId property.", "ClientIdプロパティにクライアントIDは指定されていません。");
+			translations.Put("No client secret specified in ClientSecret property.", "ClientSecretプロパティにクライアントコードは指定されていません。");
+			translations.Put("Invalid authorization grant type.", "無効な承認許可タイプ。");
+			translations.Put("RefreshToken is required to refresh the access token.", "アクセストークンを更新するにはRefreshTokenが必要です。");
+			translations.Put("No request token URL specified.", "リクエストトークンURLは指定されていません。");
+			translations.Put("No authorization URL specified.", "承認URLは指定されていません。");
+			translations.Put("No token specified in Token property.", "Tokenプロパティにトークンは指定されていません。");
+			translations.Put("Invalid URL.", "無効なURL。");
+			translations.Put("Invalid CallbackURL '{0}'. Protocol scheme must be specified.", "無効なCallbackURL '{0}'。プロトコルスキームを指定する必要があります。");
+			translations.Put("Unknown JWT signature algorithm.", "不明なJWT署名アルゴリズム。");
+			translations.Put("The OAuth JWT Issuer, OAuth JWT Scope, OAuth JWT Audience properties must be specified.", "OAuth JWT Issuer、OAuth JWT Scope、OAuth JWT Audienceプロパティを指定する必要があります。");
+			translations.Put("The OAuth JWT Store Path, OAuth JWT Store Password, OAuth JWT Scope properties must be specified.", "OAuth JWT Store Path、OAuth JWT Store Password、OAuth JWT Scopeプロパティを指定する必要があります。");
 			// Repeated keys such as this one are added again; which translation wins depends on
 			// how P handles duplicates.
-			translations.P("Invalid URL.", "無効なURL。");
-			translations.P("The RSA-SHA1 oauth signature must be specified.", "RSA-SHA1 oauth_signatureを指定する必要があります。");
-			translations.P("Unable to set the oauth signature.", "OAuth署名を設定できません。");
-			translations.P("No AuthorizationCode specified.", "No AuthorizationCode specified.");
+			translations.Put("Invalid URL.", "無効なURL。");
+			translations.Put("The RSA-SHA1 oauth signature must be specified.", "RSA-SHA1 oauth_signatureを指定する必要があります。");
+			translations.Put("Unable to set the oauth signature.", "OAuth署名を設定できません。");
+			translations.Put("No AuthorizationCode specified.", "No AuthorizationCode specified.");
 		}
 
 
@@ -57,7 +57,7 @@ namespace OAuthClient
 			string result;
 			if (!skip)
 			{
-				string  translated = translations.k(message);
+				string  translated = translations.Get(message);
 				skip = translated == null;
 				if (!skip)
 				{

@@ -267,15 +267,15 @@ namespace OAuthClient {
 
 		static OnlineOperations()
 		{
-			OperationTypes.P("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEADD",typeof(AddOperation));
-			OperationTypes.P("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINECREATEREPORTSCHEMA",typeof(ReportSchemaBuilder));
-			OperationTypes.P("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEDELETE",typeof(DeleteEntityOperation));
-			OperationTypes.P("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEEXECUTEREPORT",typeof(RunReportOperation));
-			OperationTypes.P("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINESEARCH",typeof(ObjectSearchOperation));
-			OperationTypes.P("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINETESTCONNECTION",typeof(ConnectionTestOperation));
-			OperationTypes.P("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEUPDATE",typeof(OnlineUpdateOperation));
-			OperationTypes.P("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEEXECUTESTOREDPROCEDURE",typeof(StoredProcedureOperation));
-			OperationTypes.P("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEEXECUTEOAUTHOP",typeof(OAuthTokenOperation));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEADD",typeof(AddOperation));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINECREATEREPORTSCHEMA",typeof(ReportSchemaBuilder));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEDELETE",typeof(DeleteEntityOperation));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEEXECUTEREPORT",typeof(RunReportOperation));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINESEARCH",typeof(ObjectSearchOperation));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINETESTCONNECTION",typeof(ConnectionTestOperation));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEUPDATE",typeof(OnlineUpdateOperation));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEEXECUTESTOREDPROCEDURE",typeof(StoredProcedureOperation));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEEXECUTEOAUTHOP",typeof(OAuthTokenOperation));
 			// Values with a time and offset are tried first, followed by date-only values.
 			OptionBuilder.Config(EvdeFen.Sql.DbOptions.Format,new string[] {"yyyy-MM-dd'T'HH:mm:sszzz","yyyy-MM-dd"});
 			OptionBuilder.Config(EvdeFen.Sql.DbOptions.UseOAuth,"*");

@@ -194,7 +194,7 @@ namespace OAuthClient
             bool flag7 = !seen.ContainsKey(text);
             if (flag7)
             {
-              seen.P(text, marker);
+              seen.Put(text, marker);
               result.Add(condition);
             }
           }

@@ -64,7 +64,7 @@ namespace OAuthClient
             if (flag2)
             {
               list = new ParameterList<object>();
-              this.parts.P(kind, list);
+              this.parts.Put(kind, list);
             }
             list.Add(obj);
             // Keeps the smallest kind seen across all calls, by enum order.
@@ -135,7 +135,7 @@ namespace OAuthClient
     /// </summary>
     public ParameterList<object> GetPartsOfKind(QueryPartitioner.QueryPartKind kind)
     {
-      ParameterList<object> result = this.parts.ContainsKey(kind) ? this.parts.k(kind) : null;
+      ParameterList<object> result = this.parts.ContainsKey(kind) ? this.parts.Get(kind) : null;
       return result;
     }
 

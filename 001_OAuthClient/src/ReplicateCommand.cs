@@ -62,7 +62,7 @@ namespace OAuthClient
 						// GroupColumnsByTable.
 						if(excludedByTable.Contains(tableName.ToLower()))
 						{
-							SqlCollection<SqlColumn> excludedColumns = excludedByTable.k(tableName.ToLower());
+							SqlCollection<SqlColumn> excludedColumns = excludedByTable.Get(tableName.ToLower());
 							tableStatement.SetExcludedColumns(excludedColumns);
 						}
 
@@ -192,12 +192,12 @@ namespace OAuthClient
 				SqlCollection<SqlColumn> tableColumns;
 				if(newExcludedCols.Contains(tableKey))
 				{
-					tableColumns = newExcludedCols.k(tableKey);
+					tableColumns = newExcludedCols.Get(tableKey);
 				}
 				else
 				{
 					tableColumns = new SqlCollection<SqlColumn>();
-					newExcludedCols.P(tableKey, tableColumns);
+					newExcludedCols.Put(tableKey, tableColumns);
 				}
 
 				tableColumns.Add(column);

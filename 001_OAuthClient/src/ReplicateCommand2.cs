@@ -332,7 +332,7 @@ namespace OAuthClient {
       ColumnInfoList columns =
         ConnectionHelpers.CreateColumnList(Connection, sourceTable.GetCatalog(), sourceTable.GetSchema(), sourceTable.GetName());
 
-      tables.P(sourceTable.GetName().ToLower(), columns);
+      tables.Put(sourceTable.GetName().ToLower(), columns);
 
       EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn> keyColumns = new EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn>();
       EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn> otherColumns = new EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn>();
@@ -613,7 +613,7 @@ namespace OAuthClient {
       ColumnInfoList columns =
         ConnectionHelpers.CreateColumnList(Connection, sourceTable.GetCatalog(), sourceTable.GetSchema(), sourceTable.GetName());
 
-      tables.P(sourceTable.GetName().ToLower(), columns);
+      tables.Put(sourceTable.GetName().ToLower(), columns);
 
       EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn> columnList = GetColumnList(columns, statement.GetCacheStatement(), excludedColumns);
       bool storesUpperCase = CacheContext.GetCacheConnection().Sp();

@@ -43,12 +43,12 @@ namespace OAuthClient
                 // share one state object.
                 if (ConnectionReplicator.States.ContainsKey(this.key))
                 {
-                    state = ConnectionReplicator.States.k(this.key);
+                    state = ConnectionReplicator.States.Get(this.key);
                 }
                 else
                 {
                     state = new ConnectionReplicator.ReplicateState();
-                    ConnectionReplicator.States.P(this.key, state);
+                    ConnectionReplicator.States.Put(this.key, state);
                 }
                 // A new state starts as queued. The first caller for a key therefore clears the
                 // flag and returns at once without waiting. Later callers wait until Cancel pulses
@@ -89,7 +89,7 @@ namespace OAuthClient
                 string text = this.key;
                 if (ConnectionReplicator.States.ContainsKey(text))
                 {
-                    ConnectionReplicator.ReplicateState state = ConnectionReplicator.States.k(this.key);
+                    ConnectionReplicator.ReplicateState state = ConnectionReplicator.States.Get(this.key);
                     // Setting queued lets the next Execute for this key pass straight through. The
                     // pulse releases one current waiter.
                     state.queued = true;

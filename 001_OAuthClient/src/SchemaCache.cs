@@ -13,7 +13,7 @@ namespace OAuthClient
 		/// </summary>
 		public EvdeFen.Sql.ColumnInfo[] GetColumnInfo(string key, int ttl)
 		{
-			CacheEntry entry = columnInfos.k(key.ToUpper());
+			CacheEntry entry = columnInfos.Get(key.ToUpper());
 			if (entry == null || entry.IsExpired(ttl))
 			{
 				return null;
@@ -26,12 +26,12 @@ namespace OAuthClient
 			CacheEntry entry = new CacheEntry();
 			entry.Value = value;
 			entry.Timestamp = Timer2.L();
-			columnInfos.P(key.ToUpper(), entry);
+			columnInfos.Put(key.ToUpper(), entry);
 		}
 		
 		public EvdeFen.Sql.IndexInfo[] GetIndexInfo(string key, int ttl)
 		{
-			CacheEntry entry = indexes.k(key.ToUpper());
+			CacheEntry entry = indexes.Get(key.ToUpper());
 			if (entry == null || entry.IsExpired(ttl))
 			{
 				return null;
@@ -44,12 +44,12 @@ namespace OAuthClient
 			CacheEntry entry = new CacheEntry();
 			entry.Value = value;
 			entry.Timestamp = Timer2.L();
-			indexes.P(key.ToUpper(), entry);
+			indexes.Put(key.ToUpper(), entry);
 		}
 		
 		public EvdeFen.Sql.SpParameterInfo[] GetSpParameters(string key, int ttl)
 		{
-			CacheEntry entry = spParameters.k(key.ToUpper());
+			CacheEntry entry = spParameters.Get(key.ToUpper());
 			if (entry == null || entry.IsExpired(ttl))
 			{
 				return null;
@@ -62,7 +62,7 @@ namespace OAuthClient
 			CacheEntry entry = new CacheEntry();
 			entry.Value = value;
 			entry.Timestamp = Timer2.L();
-			spParameters.P(key.ToUpper(), entry);
+			spParameters.Put(key.ToUpper(), entry);
 		}
 		
 		public void SetSchemas(string key, EvdeFen.Sql.SchemaInfo[] value)
@@ -70,7 +70,7 @@ namespace OAuthClient
 			CacheEntry entry = new CacheEntry();
 			entry.Value = value;
 			entry.Timestamp = Timer2.L();
-			schemas.P(key.ToUpper(), entry);
+			schemas.Put(key.ToUpper(), entry);
 		}
 		
 		/// <summary>
@@ -81,7 +81,7 @@ namespace OAuthClient
 		{
 			if (key != null)
 			{
-				CacheEntry entry = schemas.k(key.ToUpper());
+				CacheEntry entry = schemas.Get(key.ToUpper());
 				if (entry == null || entry.IsExpired(ttl))
 				{
 					return null;
@@ -89,10 +89,10 @@ namespace OAuthClient
 				return (EvdeFen.Sql.SchemaInfo[]) entry.Value;
 			}
 			ParameterList<EvdeFen.Sql.SchemaInfo> result = new ParameterList<EvdeFen.Sql.SchemaInfo>();
-			KeyIterator keys = schemas.v();
+			KeyIterator keys = schemas.GetKeys();
 			while (keys.cR())
 			{
-				CacheEntry entry = schemas.k((string) keys.cV());
+				CacheEntry entry = schemas.Get((string) keys.cV());
 				// One expired set makes the whole merged result null, so callers never get a
 				// partial list.
 				if (entry.IsExpired(ttl))
@@ -118,7 +118,7 @@ namespace OAuthClient
 		
 		public EvdeFen.Sql.TableInfo GetTable(string key, int ttl)
 		{
-			CacheEntry entry = tables.k(key.ToUpper());
+			CacheEntry entry = tables.Get(key.ToUpper());
 			if (entry == null || entry.IsExpired(ttl))
 			{
 				return null;
@@ -131,7 +131,7 @@ namespace OAuthClient
 			CacheEntry entry = new CacheEntry();
 			entry.Value = value;
 			entry.Timestamp = Timer2.L();
-			tables.P(key.ToUpper(), entry);
+			tables.Put(key.ToUpper(), entry);
 		}
 		
 		public void SetSp(string key, EvdeFen.Sql.SpInfo value)
@@ -139,12 +139,12 @@ namespace OAuthClient
 			CacheEntry entry = new CacheEntry();
 			entry.Value = value;
 			entry.Timestamp = Timer2.L();
-			procedures.P(key.ToUpper(), entry);
+			procedures.Put(key.ToUpper(), entry);
 		}
 		
 		public EvdeFen.Sql.TableInfo GetView(string key, int ttl)
 		{
-			CacheEntry entry = this.views.k(key.ToUpper());
+			CacheEntry entry = this.views.Get(key.ToUpper());
 			if (entry == null || entry.IsExpired(ttl))
 			{
 				return null;
@@ -157,7 +157,7 @@ namespace OAuthClient
 			CacheEntry entry = new CacheEntry();
 			entry.Value = value;
 			entry.Timestamp = Timer2.L();
-			this.views.P(key.ToUpper(), entry);
+			this.views.Put(key.ToUpper(), entry);
 		}
 		
 		/// <summary>
@@ -166,10 +166,10 @@ namespace OAuthClient
 		public EvdeFen.Sql.TableInfo[] GetAllTables(int ttl)
 		{
 			ParameterList<EvdeFen.Sql.TableInfo> result = new ParameterList<EvdeFen.Sql.TableInfo>();
-			KeyIterator keys = tables.v();
+			KeyIterator keys = tables.GetKeys();
 			while (keys.cR())
 			{
-				CacheEntry entry = tables.k((string) keys.cV());
+				CacheEntry entry = tables.Get((string) keys.cV());
 				if (entry.IsExpired(ttl))
 				{
 					return null;
@@ -186,10 +186,10 @@ namespace OAuthClient
 		public EvdeFen.Sql.SpInfo[] GetAllSps(int ttl)
 		{
 			ParameterList<EvdeFen.Sql.SpInfo> result = new ParameterList<EvdeFen.Sql.SpInfo>();
-			KeyIterator keys = procedures.v();
+			KeyIterator keys = procedures.GetKeys();
 			while (keys.cR())
 			{
-				CacheEntry entry = procedures.k((string) keys.cV());
+				CacheEntry entry = procedures.Get((string) keys.cV());
 				if (entry.IsExpired(ttl))
 				{
 					return null;
@@ -206,10 +206,10 @@ namespace OAuthClient
 		public EvdeFen.Sql.TableInfo[] GetAllViews(int ttl)
 		{
 			ParameterList<EvdeFen.Sql.TableInfo> result = new ParameterList<EvdeFen.Sql.TableInfo>();
-			KeyIterator keys = this.views.v();
+			KeyIterator keys = this.views.GetKeys();
 			while (keys.cR())
 			{
-				CacheEntry entry = this.views.k((string) keys.cV());
+				CacheEntry entry = this.views.Get((string) keys.cV());
 				if (entry.IsExpired(ttl))
 				{
 					return null;
@@ -255,14 +255,14 @@ namespace OAuthClient
 		/// </summary>
 		private void PurgeMap(CacheDictionary<string, CacheEntry> map, int ttl)
 		{
-			KeyIterator keys = map.v();
+			KeyIterator keys = map.GetKeys();
 			while (keys.cR())
 			{
 				string key = (string) keys.cV();
-				CacheEntry entry = map.k(key);
+				CacheEntry entry = map.Get(key);
 				if (entry.IsExpired(ttl))
 				{
-					map.I(key);
+					map.Remove(key);
 				}
 			}
 		}

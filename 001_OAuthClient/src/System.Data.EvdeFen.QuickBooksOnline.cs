@@ -165,7 +165,7 @@ namespace OAuthClient {
 				if (entry == null)
 				{
 					entry = new CachedStatement2(statement, context);
-					StatementCache.entries.P(entry.Id, entry);
+					StatementCache.entries.Put(entry.Id, entry);
 				}
 				text = entry.Id;
 			}
@@ -192,10 +192,10 @@ namespace OAuthClient {
 				}
 				else
 				{
-					KeyIterator iterator = StatementCache.entries.v();
+					KeyIterator iterator = StatementCache.entries.GetKeys();
 					while (iterator.cR())
 					{
-						CachedStatement2 entry = StatementCache.entries.k((string)iterator.cV());
+						CachedStatement2 entry = StatementCache.entries.Get((string)iterator.cV());
 						if (fingerprint == null || StringHelper.EqualsIgnoreCase(fingerprint, entry.Fingerprint))
 						{
 							if (id == null || StringHelper.EqualsIgnoreCase(id, entry.Id))
@@ -265,7 +265,7 @@ namespace OAuthClient {
 			{
 				if (StatementCache.entries.ContainsKey(id))
 				{
-					StatementCache.entries.I(id);
+					StatementCache.entries.Remove(id);
 				}
 			}
 		}
@@ -274,10 +274,10 @@ namespace OAuthClient {
 		/// </summary>
 		public static CachedStatement2 FindByStatement(IDataStatement statement)
 		{
-			KeyIterator iterator = StatementCache.entries.v();
+			KeyIterator iterator = StatementCache.entries.GetKeys();
 			while (iterator.cR())
 			{
-				CachedStatement2 entry = StatementCache.entries.k((string)iterator.cV());
+				CachedStatement2 entry = StatementCache.entries.Get((string)iterator.cV());
 				if (statement == entry.GetStatement())
 				{
 					return entry;
@@ -292,7 +292,7 @@ namespace OAuthClient {
 			{
 				if (StatementCache.entries.ContainsKey(id))
 				{
-					return StatementCache.entries.k(id);
+					return StatementCache.entries.Get(id);
 				}
 				return null;
 			}
@@ -534,7 +534,7 @@ namespace OAuthClient {
 			// here.
 			if (OnlineOperations.CachedTypes != null && OnlineOperations.CachedTypes.ContainsKey((string)this.connectionKey))
 			{
-				this.resolvedCommand = (IOperation)CommandFactory.N(OnlineOperations.CachedTypes.k((string)this.connectionKey));
+				this.resolvedCommand = (IOperation)CommandFactory.N(OnlineOperations.CachedTypes.Get((string)this.connectionKey));
 			}
 		}
 		protected internal void PrepareRequest(SQLQuery query, QueryParameterCollection qpc, SqlParser parser, int behavior, ProviderParameter options, int method, ResultBuffer buffer)
@@ -848,11 +848,11 @@ namespace OAuthClient {
 					// At most five concurrent paged reads per connection and query id; the
 					// semaphore starts full, so the first five callers pass immediately.
 					semaphore = new Semaphore(5, 5);
-					PagedQueryRequest.semaphores.P(text + ":" + queryId, semaphore);
+					PagedQueryRequest.semaphores.Put(text + ":" + queryId, semaphore);
 				}
 				else
 				{
-					semaphore = PagedQueryRequest.semaphores.k(text + ":" + queryId);
+					semaphore = PagedQueryRequest.semaphores.Get(text + ":" + queryId);
 				}
 			}
 			object obj2 = PagedQueryRequest.slotAllocators;
@@ -862,11 +862,11 @@ namespace OAuthClient {
 				if (!PagedQueryRequest.slotAllocators.ContainsKey(text))
 				{
 					allocator = new SlotAllocator(5);
-					PagedQueryRequest.slotAllocators.P(text, allocator);
+					PagedQueryRequest.slotAllocators.Put(text, allocator);
 				}
 				else
 				{
-					allocator = PagedQueryRequest.slotAllocators.k(text);
+					allocator = PagedQueryRequest.slotAllocators.Get(text);
 				}
 				// Acquire blocks while holding the slotAllocators lock, so a caller waiting for a
 				// free slot also stalls every other connection's AcquirePage at this point.
@@ -885,7 +885,7 @@ namespace OAuthClient {
 			}
 			catch (Exception)
 			{
-				PagedQueryRequest.slotAllocators.k(text).Release(num);
+				PagedQueryRequest.slotAllocators.Get(text).Release(num);
 				throw new CacheException("rsb:iterator", "semaphore acquire failed.");
 			}
 			return num;
@@ -897,11 +897,11 @@ namespace OAuthClient {
 			// Unlike AcquirePage, these lookups take no lock on either dictionary.
 			if (PagedQueryRequest.semaphores.ContainsKey(connectionProperty + ":" + queryId))
 			{
-				semaphore = PagedQueryRequest.semaphores.k(connectionProperty + ":" + queryId);
+				semaphore = PagedQueryRequest.semaphores.Get(connectionProperty + ":" + queryId);
 			}
 			if (PagedQueryRequest.slotAllocators.ContainsKey(connectionProperty))
 			{
-				SlotAllocator allocator = PagedQueryRequest.slotAllocators.k(connectionProperty);
+				SlotAllocator allocator = PagedQueryRequest.slotAllocators.Get(connectionProperty);
 				allocator.Release(iteratorIndex);
 			}
 			// Release runs even when no semaphore was found for the key, so the semaphore
@@ -915,14 +915,14 @@ namespace OAuthClient {
 			lock (obj)
 			{
 				string text = connection.GetConnectionProperty("_userconnection");
-				KeyIterator iterator = PagedQueryRequest.semaphores.v();
+				KeyIterator iterator = PagedQueryRequest.semaphores.GetKeys();
 				while (iterator.cR())
 				{
 					string key = (string)iterator.cV();
 					// The trailing ':' keeps "conn1" from also clearing keys of "conn10".
 					if (key.StartsWith(text + ":"))
 					{
-						PagedQueryRequest.semaphores.I(key);
+						PagedQueryRequest.semaphores.Remove(key);
 					}
 				}
 			}
@@ -935,7 +935,7 @@ namespace OAuthClient {
 				string connectionProperty = connection.GetConnectionProperty("_userconnection");
 				if (PagedQueryRequest.semaphores.ContainsKey(connectionProperty + ":" + queryId))
 				{
-					PagedQueryRequest.semaphores.I(connectionProperty + ":" + queryId);
+					PagedQueryRequest.semaphores.Remove(connectionProperty + ":" + queryId);
 				}
 			}
 		}

@@ -190,7 +190,7 @@ namespace OAuthClient
             }
 
             // Gets column info from metadata
-            ColumnInfoList columns = schemaCache.k(tableName.ToLower());
+            ColumnInfoList columns = schemaCache.Get(tableName.ToLower());
 
             // Gets the key columns from query
             EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn> keyColumns = new EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn>();
@@ -255,7 +255,7 @@ namespace OAuthClient
                 return;
             }
 
-            ColumnInfoList curTab = envTables.k(statement.GetTableName().ToLower());
+            ColumnInfoList curTab = envTables.Get(statement.GetTableName().ToLower());
             if (statement.GetCriteria() != null)
             {
                 int hitColCnt = 0;
@@ -321,7 +321,7 @@ namespace OAuthClient
                 return;
             }
 
-            ColumnInfoList curTab = envTables.k(query.GetTableName().ToLower());
+            ColumnInfoList curTab = envTables.Get(query.GetTableName().ToLower());
             if (curTab == null)
             {
                 return;
@@ -343,7 +343,7 @@ namespace OAuthClient
                 {
                     EvdeFen.Sql.SqlColumn sqlColumn = criteriaItor.Current;
                     String columnName = sqlColumn.GetColumnName();
-                    criteriaColumnsMap.P(columnName.ToLower(), sqlColumn);
+                    criteriaColumnsMap.Put(columnName.ToLower(), sqlColumn);
                 }
             }
 
@@ -799,7 +799,7 @@ namespace OAuthClient
                 string key = tableName.ToLower();
                 if (schemaCache.ContainsKey(key))
                 {
-                    columns = schemaCache.k(key);
+                    columns = schemaCache.Get(key);
                 }
             }
 
@@ -998,7 +998,7 @@ namespace OAuthClient
             {
                 AuxiliaryCacheStore store = context.GetMetadataCache().GetAuxiliaryCache();
                 var tableName = rootTable.GetName();
-                result.P(tableName.ToLower(), new ColumnInfoList(store.GetColumns(null, null, rootTable.GetName())));
+                result.Put(tableName.ToLower(), new ColumnInfoList(store.GetColumns(null, null, rootTable.GetName())));
             }
 
             return result;

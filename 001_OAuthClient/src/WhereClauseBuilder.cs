@@ -66,7 +66,7 @@ namespace OAuthClient
 							string text = BuildOrderBy(child, current2, sqlBuilder);
 							if (text != null)
 							{
-								orderBys.P(current2, text);
+								orderBys.Put(current2, text);
 								// The handled child is removed and the index stepped back so the
 								// next child is not skipped.
 								children.RemoveAt(num--);
@@ -95,11 +95,11 @@ namespace OAuthClient
 							// out pushing the limit.
 							if (!condition.Equals(SqlCondition2.Unconstrained) && condition.GetSql() != null)
 							{
-								conditions.P(current3, condition);
+								conditions.Put(current3, condition);
 							}
 							else if (condition.Equals(SqlCondition2.ConstantFalse))
 							{
-								conditions.P(current3, condition);
+								conditions.Put(current3, condition);
 							}
 							else
 							{
@@ -246,12 +246,12 @@ namespace OAuthClient
 					QueryParameterCollection queryParameterCollection;
 					if (parametersByTable.ContainsKey(key))
 					{
-						queryParameterCollection = parametersByTable.k(key);
+						queryParameterCollection = parametersByTable.Get(key);
 					}
 					else
 					{
 						queryParameterCollection = new QueryParameterCollection();
-						parametersByTable.P(key, queryParameterCollection);
+						parametersByTable.Put(key, queryParameterCollection);
 					}
 					queryParameterCollection.Add(value);
 				}
@@ -414,7 +414,7 @@ namespace OAuthClient
 				while (tMx.MoveNext())
 				{
 					SqlTable current = tMx.get_Current();
-					SqlCondition2 val = (tableConditions.ContainsKey(current) ? tableConditions.k(current) : null);
+					SqlCondition2 val = (tableConditions.ContainsKey(current) ? tableConditions.Get(current) : null);
 					string text = ((val != null && val.GetSql() != null) ? val.GetSql() : "");
 					if (text.Length > 0)
 					{
@@ -427,7 +427,7 @@ namespace OAuthClient
 			}
 			// Only the first table's ORDER BY is used; tables must hold at least one entry.
 			SqlTable key = tables.Get(0);
-			string text2 = (zU.ContainsKey(key) ? zU.k(key) : "");
+			string text2 = (zU.ContainsKey(key) ? zU.Get(key) : "");
 			if (text2.Length > 0)
 			{
 				tMa.Append(text2);
@@ -446,12 +446,12 @@ namespace OAuthClient
 		public QueryParameterCollection GetParameters(SqlTable table)
 		{
 			string key = table.GetAlias().ToUpper();
-			return parametersByTable.ContainsKey(key) ? parametersByTable.k(key) : null;
+			return parametersByTable.ContainsKey(key) ? parametersByTable.Get(key) : null;
 		}
 
 		public bool IsTableHandled(SqlTable table)
 		{
-			SqlCondition2 val = (tableConditions.ContainsKey(table) ? tableConditions.k(table) : null);
+			SqlCondition2 val = (tableConditions.ContainsKey(table) ? tableConditions.Get(table) : null);
 			// A table whose condition is constant false returns no rows.
 			return val != null && val.Equals(SqlCondition2.ConstantFalse);
 		}

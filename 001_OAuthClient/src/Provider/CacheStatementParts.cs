@@ -165,7 +165,7 @@ namespace OAuthClient
 			SqlQueryStatement select = parser.GetSelect();
 			if (select == null || select.GetTable() == null || columns == null) return parser;
 			string key = select.GetTable().GetName().ToLower();
-			return columns.ContainsKey(key) ? Expand(parser, columns.k(key).ToArray()) : parser;
+			return columns.ContainsKey(key) ? Expand(parser, columns.Get(key).ToArray()) : parser;
 		}
 	}
 

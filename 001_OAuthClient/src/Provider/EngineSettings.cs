@@ -323,9 +323,6 @@ namespace OAuthClient
 
 	partial class CacheDictionary<K, V>
 	{
-		/// <summary>The keys (a copy: entries may be removed while iterating).</summary>
-		public KeyIterator v() { return GetKeys(); }
-		public void I(K key) { Remove(key); }
 		public int M() { return values.Count; }
 	}
 

@@ -436,7 +436,7 @@ namespace OAuthClient
 			SqlStatement statement = parser.GetStatement();
 			string tableName = statement.GetTableName();
 			if (string.IsNullOrEmpty(tableName) || !tables.ContainsKey(tableName.ToLower())) return;
-			ColumnInfoList columns = tables.k(tableName.ToLower());
+			ColumnInfoList columns = tables.Get(tableName.ToLower());
 			List<SqlColumn> list = statement.GetColumns();
 			for (int i = 0; i < list.Count; i++)
 			{

@@ -144,12 +144,12 @@ namespace OAuthClient
 				object keyLock;
 				if (keyLocks.ContainsKey(upperKey))
 				{
-					keyLock = keyLocks.k(upperKey);
+					keyLock = keyLocks.Get(upperKey);
 				}
 				else
 				{
 					keyLock = new object();
-					keyLocks.P(upperKey, keyLock);
+					keyLocks.Put(upperKey, keyLock);
 				}
 				return keyLock;
 			}
@@ -546,10 +546,10 @@ namespace OAuthClient
 			{
 				if (maxAge > 0)
 				{
-					KeyIterator keys = cacheByName.v();
+					KeyIterator keys = cacheByName.GetKeys();
 					while (keys.cR())
 					{
-						cacheByName.k((string)keys.cV()).PurgeExpired(maxAge);
+						cacheByName.Get((string)keys.cV()).PurgeExpired(maxAge);
 					}
 				}
 				this.SchemaCache.PurgeExpired(7200);
@@ -565,11 +565,11 @@ namespace OAuthClient
 			string lowerKey = key.ToLower();
 			lock (syncRoot)
 			{
-				SchemaCache cache = cacheByName.k(lowerKey);
+				SchemaCache cache = cacheByName.Get(lowerKey);
 				if (cache == null)
 				{
 					cache = new SchemaCache();
-					cacheByName.P(lowerKey, cache);
+					cacheByName.Put(lowerKey, cache);
 				}
 				return cache;
 			}

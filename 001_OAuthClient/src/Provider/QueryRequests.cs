@@ -317,7 +317,7 @@ namespace OAuthClient
 	partial class LookupCache
 	{
 		/// <summary>The text kept under a name, or null.</summary>
-		public string P(string name) { return entries.ContainsKey(name) ? entries.k(name) : null; }
+		public string P(string name) { return entries.ContainsKey(name) ? entries.Get(name) : null; }
 	}
 
 	/// <summary>Creates an instance of a type (an operation's, from OnlineOperations.CachedTypes).</summary>

@@ -162,11 +162,10 @@ namespace OAuthClient
 	{
 		private readonly Dictionary<K, V> values = new Dictionary<K, V>();
 		public void Put(K key, V value) { values[key] = value; }
-		public void P(K key, V value) { values[key] = value; }
 		public V Get(K key) { V v; return values.TryGetValue(key, out v) ? v : default(V); }
-		public V k(K key) { return Get(key); }
 		public bool ContainsKey(K key) { return values.ContainsKey(key); }
 		public void Remove(K key) { values.Remove(key); }
+		/// <summary>The keys (a copy: entries may be removed while iterating).</summary>
 		public KeyIterator GetKeys() { return new KeyIterator(values.Keys.ToList()); }
 	}
 

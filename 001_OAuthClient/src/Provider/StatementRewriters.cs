@@ -164,7 +164,7 @@ namespace OAuthClient
 				string key = t.GetName().ToLower();
 				if (Tables.ContainsKey(key)) continue;
 				ColumnInfo[] columns = connection.GetColumns(t.GetCatalog(), t.GetSchema(), t.GetName());
-				if (columns != null) Tables.P(key, new ColumnInfoList(columns));
+				if (columns != null) Tables.Put(key, new ColumnInfoList(columns));
 			}
 		}
 
@@ -172,7 +172,7 @@ namespace OAuthClient
 		internal ColumnInfo Find(string table, string column)
 		{
 			if (Tables == null || table == null || !Tables.ContainsKey(table.ToLower())) return null;
-			foreach (ColumnInfo c in Tables.k(table.ToLower()).ToArray())
+			foreach (ColumnInfo c in Tables.Get(table.ToLower()).ToArray())
 				if (string.Equals(c.GetColumnName(), column, StringComparison.OrdinalIgnoreCase)) return c;
 			return null;
 		}
@@ -201,7 +201,7 @@ namespace OAuthClient
 			if (column.GetMetadata() != null) return;
 			ColumnInfo info = binder == null ? null : binder.Find(table, column.GetColumnName());
 			if (info == null && columns != null && table != null && columns.ContainsKey(table.ToLower()))
-				foreach (ColumnInfo c in columns.k(table.ToLower()).ToArray())
+				foreach (ColumnInfo c in columns.Get(table.ToLower()).ToArray())
 					if (string.Equals(c.GetColumnName(), column.GetColumnName(), StringComparison.OrdinalIgnoreCase)) info = c;
 			if (info == null) info = new ColumnInfo(column.GetColumnName(), column.GetAlias()) { TableName = table, CatalogName = catalog, SchemaName = schema };
 			column.SetMetadata(new SqlColumnMeta(info));

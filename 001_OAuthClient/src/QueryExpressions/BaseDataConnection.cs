@@ -110,7 +110,7 @@ namespace OAuthClient {
 		}
 
 		protected internal void RemovePropertiesWithPrefix(string prefix) {
-			KeyIterator keys = connectionStringProperties.v();
+			KeyIterator keys = connectionStringProperties.GetKeys();
 			while (keys.cR()) {
 				string propertyName = (string)keys.cV();
 				// An empty or null prefix removes every property. Otherwise only names starting
@@ -118,7 +118,7 @@ namespace OAuthClient {
 				if (!StringHelper.IsNullOrEmpty(prefix) && !propertyName.StartsWith(prefix))
 					continue;
 
-				connectionStringProperties.I(propertyName);
+				connectionStringProperties.Remove(propertyName);
 			}
 		}
 
@@ -248,12 +248,12 @@ namespace OAuthClient {
 										// Schemas without a catalog are not cached under any
 										// catalog.
 										if (catalog != null) {
-											catalogs.P(catalog.ToUpper(), catalog);
+											catalogs.Put(catalog.ToUpper(), catalog);
 										}
 									}
-									KeyIterator keys = catalogs.v();
+									KeyIterator keys = catalogs.GetKeys();
 									while (keys.cR()) {
-										string realCat = catalogs.k((string)keys.cV());
+										string realCat = catalogs.Get((string)keys.cV());
 										ParameterList<SchemaInfo> rs = new ParameterList<SchemaInfo>();
 										foreach (SchemaInfo schema in list) {
 											string cat = schema.GetCatalogName();
@@ -365,18 +365,18 @@ namespace OAuthClient {
 								string key = tName.ToLower();
 								ParameterList<ColumnInfo> current;
 								if (tables.ContainsKey(key)) {
-									current = tables.k(key);
+									current = tables.Get(key);
 								} else {
 									current = new ParameterList<ColumnInfo>();
-									tables.P(key, current);
+									tables.Put(key, current);
 									index = 0;
 								}
 
 								current.Add(new ColumnInfo(index++, col));
 							}
-							KeyIterator names = tables.v();
+							KeyIterator names = tables.GetKeys();
 							while (names.cR()) {
-								ParameterList<ColumnInfo> col = tables.k((string)names.cV());
+								ParameterList<ColumnInfo> col = tables.Get((string)names.cV());
 								parts.Add(col.ToArray());
 							}
 						} else {
@@ -825,7 +825,7 @@ namespace OAuthClient {
 
 		public ParameterList<string> ListConnectionPropertyNames() {
 			ParameterList<string> names = new ParameterList<string>();
-			KeyIterator keys = connectionStringProperties.v();
+			KeyIterator keys = connectionStringProperties.GetKeys();
 			while (keys.cR()) {
 				string key = (string)keys.cV();
 				names.Add(key);
@@ -856,7 +856,7 @@ namespace OAuthClient {
 			string key = StringHelper.dK(propertyName);
 			object result;
 			if (connectionStringProperties.ContainsKey(key)) {
-				result = connectionStringProperties.k(key);
+				result = connectionStringProperties.Get(key);
 			} else if (StringHelper.EqualsIgnoreCase("_userconnection", propertyName)) {
 				result = connectionId;
 			} else if (StringHelper.EqualsIgnoreCase("_defaultlocation", propertyName)) {
@@ -1252,13 +1252,13 @@ namespace OAuthClient {
 			// The groups are loaded in this order, and a later group overwrites the same key from
 			// an earlier one, so "profilesettings" wins.
 			if (connectionStringProperties.ContainsKey("other")) {
-				LoadSettings((string)connectionStringProperties.k("other"));
+				LoadSettings((string)connectionStringProperties.Get("other"));
 			}
 			if (connectionStringProperties.ContainsKey("applicationsettings")) {
-				LoadSettings((string)connectionStringProperties.k("applicationsettings"));
+				LoadSettings((string)connectionStringProperties.Get("applicationsettings"));
 			}
 			if (connectionStringProperties.ContainsKey("profilesettings")) {
-				LoadSettings((string)connectionStringProperties.k("profilesettings"));
+				LoadSettings((string)connectionStringProperties.Get("profilesettings"));
 			}
 		}
 
@@ -1285,7 +1285,7 @@ namespace OAuthClient {
 			SchemaXmlBuilder result = new SchemaXmlBuilder();
 			StringList sort = new StringList();
 
-			KeyIterator keys = connectionStringProperties.v();
+			KeyIterator keys = connectionStringProperties.GetKeys();
 			while (keys.cR()) {
 				string key = (string)keys.cV();
 				sort.Add(key);
@@ -1297,7 +1297,7 @@ namespace OAuthClient {
 
 			for (int index = 0; index < sort.X(); index++) {
 				string key = (string)sort.y(index);
-				object value = connectionStringProperties.k(key);
+				object value = connectionStringProperties.Get(key);
 				// Only string values are written. Non-string values, and the "connectionobject"
 				// entry below, never appear in the built string.
 				if (!(value is string)) {
@@ -1566,7 +1566,7 @@ namespace OAuthClient {
 			metadataCache.ReadConnectionSettings();
 
 			// check the max connection setting
-			string maxConnectionsString = (string)connectionStringProperties.k("maxconnections");
+			string maxConnectionsString = (string)connectionStringProperties.Get("maxconnections");
 			// An empty or missing value leaves the pool limit unchanged. A value that is not an
 			// integer, such as "ten", fails the open with a ConnectionException.
 			if (maxConnectionsString != null && maxConnectionsString.Length > 0) {
@@ -1612,20 +1612,20 @@ namespace OAuthClient {
 				// GetSchemaName can find it either way.
 				if (!StringHelper.IsNullOrEmpty(specialProperty) && StringHelper.EqualsIgnoreCase(propertyName, specialProperty)) {
 					// the mapped catalog property is also stored as catalog
-					connectionStringProperties.P("catalog", propertyValue);
+					connectionStringProperties.Put("catalog", propertyValue);
 				} else if (!StringHelper.IsNullOrEmpty(specialProperty2) && StringHelper.EqualsIgnoreCase(propertyName, specialProperty2)) {
 					// the mapped schema property is also stored as schema
-					connectionStringProperties.P("schema", propertyValue);
+					connectionStringProperties.Put("schema", propertyValue);
 				}
 
-				connectionStringProperties.P(propertyName, propertyValue);
+				connectionStringProperties.Put(propertyName, propertyValue);
 
 				// backwards compatibility
 				if (propName.Equals("uid")) {
-					connectionStringProperties.P("user", propertyValue);
+					connectionStringProperties.Put("user", propertyValue);
 				}
 				if (propName.Equals("pwd")) {
-					connectionStringProperties.P("password", propertyValue);
+					connectionStringProperties.Put("password", propertyValue);
 				}
 			}
 			// The cache key is rebuilt after every store, so cached metadata is always keyed by
@@ -1766,7 +1766,7 @@ namespace OAuthClient {
 		}
 
 		private void LoadRuntimeSettings() {
-			string runtimeSettings = (string)connectionStringProperties.k("runtimesettings");
+			string runtimeSettings = (string)connectionStringProperties.Get("runtimesettings");
 			if (runtimeSettings != null && runtimeSettings.Length > 0) {
 				FileHelper file = new FileHelper(runtimeSettings);
 				// A runtime settings file that is named but missing fails the open.
@@ -1807,7 +1807,7 @@ namespace OAuthClient {
 							// missing default is stored as "".
 							if (!connectionStringProperties.ContainsKey(name)) {
 								string defaultValue = row.GetValue("info:default");
-								connectionStringProperties.P(name, defaultValue == null ? "" : defaultValue);
+								connectionStringProperties.Put(name, defaultValue == null ? "" : defaultValue);
 							}
 						}
 					}
@@ -1894,10 +1894,10 @@ namespace OAuthClient {
 
 		private void SetValueModes() {
 			if (connectionStringProperties.ContainsKey("emptyvaluemode")) {
-				emptyValueMode = ColumnModeFlags.ParseEmpty((string)connectionStringProperties.k("emptyvaluemode"));
+				emptyValueMode = ColumnModeFlags.ParseEmpty((string)connectionStringProperties.Get("emptyvaluemode"));
 			}
 			if (connectionStringProperties.ContainsKey("nullvaluemode")) {
-				nullValueMode = ColumnModeFlags.ParseNull((string)connectionStringProperties.k("nullvaluemode"));
+				nullValueMode = ColumnModeFlags.ParseNull((string)connectionStringProperties.Get("nullvaluemode"));
 			}
 		}
 
@@ -1924,10 +1924,10 @@ namespace OAuthClient {
 		// combine the columns of all tables into one list
 		private ColumnInfoList ResolveStarColumns(CacheDictionary<string, ColumnInfoList> tableColumns) {
 			ColumnInfoList result = new ColumnInfoList();
-			KeyIterator iterator = tableColumns.v();
+			KeyIterator iterator = tableColumns.GetKeys();
 			while (iterator.cR()) {
 				string key = iterator.cV().ToString();
-				ColumnInfoList temp = tableColumns.k(key);
+				ColumnInfoList temp = tableColumns.Get(key);
 				for (int index = 0; index < temp.Count(); index++) {
 					ColumnInfo column = temp.GetColumn(index);
 					// Combining the columns of several tables fails on the first column name and
@@ -1958,11 +1958,11 @@ namespace OAuthClient {
 						if (!tableColumns.ContainsKey(tableName.ToLower())) {
 							subcolumns = ResolveStarColumns(tableColumns);
 						} else {
-							subcolumns = tableColumns.k(tableName.ToLower());
+							subcolumns = tableColumns.Get(tableName.ToLower());
 						}
 					} else {
 						if (tableColumns.ContainsKey(columnTable.GetName().ToLower())) {
-							subcolumns = tableColumns.k(columnTable.GetName().ToLower());
+							subcolumns = tableColumns.Get(columnTable.GetName().ToLower());
 						}
 					}
 				} else {
@@ -1975,7 +1975,7 @@ namespace OAuthClient {
 						if (queryTable == null || !tableColumns.ContainsKey(queryTable.GetName().ToLower())) {
 							continue;
 						}
-						ColumnInfoList tableColumnss = tableColumns.k(queryTable.GetName().ToLower());
+						ColumnInfoList tableColumnss = tableColumns.Get(queryTable.GetName().ToLower());
 						if (tableColumnss.ContainsColumn(column.GetColumnName(), column.GetAlias())) {
 							subcolumns.Add(tableColumnss.FindColumn(column.GetColumnName(), column.GetAlias()));
 						}
@@ -1987,7 +1987,7 @@ namespace OAuthClient {
 					if (!tableColumns.ContainsKey(key.ToLower())) {
 						continue;
 					}
-					ColumnInfoList namedTableColumns = tableColumns.k(key.ToLower());
+					ColumnInfoList namedTableColumns = tableColumns.Get(key.ToLower());
 					if (namedTableColumns.ContainsColumn(query.GetResolvedColumn(key, column.GetColumnName()).GetColumnName(), column.GetAlias())) {
 						subcolumns.Add(namedTableColumns.FindColumn(query.GetResolvedColumn(key, column.GetColumnName()).GetColumnName(), column.GetAlias()));
 					}
@@ -2005,7 +2005,7 @@ namespace OAuthClient {
 				foreach (SqlTable name in query.GetWithClause()) {
 					if (name.GetQuery() != null) {
 						LoadTableColumns(name.GetQuery(), tableColumns);
-						tableColumns.P(name.GetValidName().ToLower(), ResolveColumns(name.GetQuery(), tableColumns));
+						tableColumns.Put(name.GetValidName().ToLower(), ResolveColumns(name.GetQuery(), tableColumns));
 					}
 				}
 			}
@@ -2050,7 +2050,7 @@ namespace OAuthClient {
 				// A derived table's own columns are loaded first, then its result columns are
 				// stored under its name.
 				LoadTableColumns(t.GetQuery(), tableColumns);
-				tableColumns.P(t.GetValidName().ToLower(), ResolveColumns(t.GetQuery(), tableColumns));
+				tableColumns.Put(t.GetValidName().ToLower(), ResolveColumns(t.GetQuery(), tableColumns));
 			}
 			if (t.GetJoin() != null) {
 				SqlTable join = t.GetJoin().GetTable();
@@ -2077,7 +2077,7 @@ namespace OAuthClient {
 							// with its reference dropped.
 							list = RemoveHideWildcard(list);
 						}
-						tableColumns.P(tableName, list);
+						tableColumns.Put(tableName, list);
 					}
 				}
 			}
