@@ -188,8 +188,8 @@ namespace OAuthClient {
 				if (Batches != null) {
 					KeyIterator keys = Batches.GetKeys();
 					ResultInfoStore cache = src.GetConnectionFactory();
-					while (keys.cR()) {
-						string key = (string)keys.cV();
+					while (keys.HasNext()) {
+						string key = (string)keys.Next();
 						BatchStatement batch_group = Batches.Get(key);
 						if (batch_group != null) {
 							cache.H(batch_group.GetTempTableName());
@@ -405,8 +405,8 @@ namespace OAuthClient {
 			ParameterList<BatchStatement> tmp_batch_group = new ParameterList<BatchStatement>();
 			if (Batches != null) {
 				KeyIterator keys = Batches.GetKeys();
-				while (keys.cR()) {
-					string key = (string)keys.cV();
+				while (keys.HasNext()) {
+					string key = (string)keys.Next();
 					BatchStatement batch_group = Batches.Get(key);
 					if (batch_group.GetOperationType() == batch_op) {
 						tmp_batch_group.Add(batch_group);

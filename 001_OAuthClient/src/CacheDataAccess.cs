@@ -1606,8 +1606,8 @@ namespace OAuthClient
 
         // One row is written per distinct name, in the dictionary's key order.
         KeyIterator enumer = readIndex.GetKeys();
-        while(enumer.cR()) {
-          string cur = (string)enumer.cV();
+        while(enumer.HasNext()) {
+          string cur = (string)enumer.Next();
           this.WriteProcedureParameter(procedure, parameters, readIndex.Get(cur));
         }
       }

@@ -80,9 +80,9 @@ namespace OAuthClient
 		{
 			ParameterList<string> names = new ParameterList<string>();
 			KeyIterator keys = tableStates.GetKeys();
-			while (keys.cR())
+			while (keys.HasNext())
 			{
-				names.Add((string) keys.cV());
+				names.Add((string) keys.Next());
 			}
 			return names.y(typeof(string));
 		}

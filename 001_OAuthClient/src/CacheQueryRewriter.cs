@@ -154,9 +154,9 @@ namespace OAuthClient
 			if (Structure != null && Structure.M() > 0)
 			{
 				KeyIterator d = Structure.GetKeys();
-				while (d.cR())
+				while (d.HasNext())
 				{
-					string text = (string)d.cV();
+					string text = (string)d.Next();
 					ColumnInfoList Structure2 = Structure.Get(text);
 					// This list of used names is not stored for statement columns, so names from
 					// the structure pass are not seen as collisions later.

@@ -660,8 +660,8 @@ namespace OAuthClient {
 			KeyIterator iterator = sourceRow.GetKeys();
 			Boolean hasTimestampColumn = !StringHelper.IsNullOrEmpty(timestampColumn);
 			int numberOfUpdates = 0;
-			while (iterator.cR()) {
-				String everything = (String) iterator.cV();
+			while (iterator.HasNext()) {
+				String everything = (String) iterator.Next();
 				CachedRow sourceInfo = (CachedRow) sourceRow.Get(everything);
 				if (cacheRow.ContainsKey(everything)) {
 					if (hasTimestampColumn) {
@@ -684,8 +684,8 @@ namespace OAuthClient {
 			}
 			if (cacheRow.M() > 0) {
 				iterator = cacheRow.GetKeys();
-				while (iterator.cR()) {
-					String everything = (String) iterator.cV();
+				while (iterator.HasNext()) {
+					String everything = (String) iterator.Next();
 					CachedRow cacheInfo = (CachedRow) cacheRow.Get(everything);
 					this.cache.Add(cacheInfo);
 					this.LogRow(

@@ -336,9 +336,9 @@ namespace OAuthClient
             CacheDictionary<string, string> pairs = ParsePairs(optionsString);
 
             KeyIterator keys = pairs.GetKeys();
-            while (keys.cR())
+            while (keys.HasNext())
             {
-                string key = (string)keys.cV();
+                string key = (string)keys.Next();
                 string value = pairs.Get(key);
                 if (StringHelper.EqualsIgnoreCase(key, "AutoCommit"))
                 {

@@ -654,9 +654,9 @@ namespace OAuthClient
                 {
                     KeyIterator ate;
                     for (ate = paso.g.B();
-                        ate.cR();)
+                        ate.HasNext();)
                     {
-                        string opts = (String)ate.cV();
+                        string opts = (String)ate.Next();
                         configuration.SetValue("other:" + opts, (String)paso.g.d(opts));
                     }
                 }
@@ -750,9 +750,9 @@ namespace OAuthClient
                         {
                             KeyIterator ate;
                             for (ate = paso.g.B();
-                                ate.cR();)
+                                ate.HasNext();)
                             {
-                                string opts = (String)ate.cV();
+                                string opts = (String)ate.Next();
                                 item.SetValue("other:" + opts, (String)paso.g.d(opts));
                             }
                         }

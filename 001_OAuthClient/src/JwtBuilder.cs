@@ -56,9 +56,9 @@ namespace OAuthClient
 			KeyIterator  keys = headers.B();
 			// Extra header entries are appended after typ and alg, so one with the same name
 			// yields a duplicate key rather than replacing it.
-			while (keys.cR())
+			while (keys.HasNext())
 			{
-				string  key = keys.cV().ToString();
+				string  key = keys.Next().ToString();
 				AppendProperty(builder, key, headers.d(key));
 			}
 			this.CloseObject(builder);
@@ -94,9 +94,9 @@ namespace OAuthClient
 			ProviderParameter  claims = settings.BodyParameters();
 
 			KeyIterator  keys = claims.B();
-			while (keys.cR())
+			while (keys.HasNext())
 			{
-				string  key = keys.cV().ToString();
+				string  key = keys.Next().ToString();
 				AppendProperty(builder, key, claims.d(key));
 			}
 			this.CloseObject(builder);

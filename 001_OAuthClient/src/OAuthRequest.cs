@@ -921,9 +921,9 @@ namespace OAuthClient
       if (headers != null)
       {
         KeyIterator  headerKeys = headers.B();
-        while (headerKeys.cR())
+        while (headerKeys.HasNext())
         {
-          string  headerName = headerKeys.cV().ToString();
+          string  headerName = headerKeys.Next().ToString();
           session.AddHeader(headerName, headers.d(headerName).ToString());
         }
       }
@@ -1077,9 +1077,9 @@ namespace OAuthClient
           }
 
           KeyIterator  overrideKeys = overrides.B();
-          while (overrideKeys.cR())
+          while (overrideKeys.HasNext())
           {
-            string  name = (string)overrideKeys.cV();
+            string  name = (string)overrideKeys.Next();
             if (used.Contains(name))
             {
               continue;
@@ -1230,9 +1230,9 @@ namespace OAuthClient
       if (paramValues.W() > 0)
       {
         keys = paramValues.B();
-        while (keys.cR())
+        while (keys.HasNext())
         {
-          key = keys.cV();
+          key = keys.Next();
           value = (string)paramValues.d(key);
           if (key.Equals("token") && value.Equals("fromresponse"))
           {
@@ -1321,9 +1321,9 @@ namespace OAuthClient
       // through StringHelper.UrlEncode, while the extra names are not.
       body.Append("grant_type=password&username="+StringHelper.UrlEncode(userName)+"&password="+StringHelper.UrlEncode(password)+(StringHelper.IsNullOrEmpty(scope) ? "" : "&scope="+StringHelper.UrlEncode(scope)));
       keys = extra.B();
-      while (keys.cR())
+      while (keys.HasNext())
       {
-        name = (string)keys.cV();
+        name = (string)keys.Next();
         body.Append("&"+name+"="+StringHelper.UrlEncode((string)extra.d(name)));
       }
 

@@ -194,9 +194,9 @@ namespace OAuthClient
 			string i;
 			object m;
 			string s, t;
-			while (h.cR())
+			while (h.HasNext())
 			{
-				i = (string) h.cV();
+				i = (string) h.Next();
 				c.Add((object) i);
 			}
 
@@ -224,9 +224,9 @@ namespace OAuthClient
 		private void ApplyProperties(BaseDataConnection a, ProviderParameter b)
 		{
 			KeyIterator c = b.B();
-			while (c.cR())
+			while (c.HasNext())
 			{
-				string h = (string) c.cV();
+				string h = (string) c.Next();
 				string i = (string) b.d(h);
 				a.SetConnectionProperty(h, i);
 			}

@@ -258,8 +258,8 @@ namespace OAuthClient {
 
             vs = sp.B();
 
-            while (vs.cR()) {
-                vz = vs.cV();
+            while (vs.HasNext()) {
+                vz = vs.Next();
 
                 vb.H(vz, sp.d(vz));
             }

@@ -90,9 +90,9 @@ namespace OAuthClient
 			}
 			ParameterList<EvdeFen.Sql.SchemaInfo> result = new ParameterList<EvdeFen.Sql.SchemaInfo>();
 			KeyIterator keys = schemas.GetKeys();
-			while (keys.cR())
+			while (keys.HasNext())
 			{
-				CacheEntry entry = schemas.Get((string) keys.cV());
+				CacheEntry entry = schemas.Get((string) keys.Next());
 				// One expired set makes the whole merged result null, so callers never get a
 				// partial list.
 				if (entry.IsExpired(ttl))
@@ -167,9 +167,9 @@ namespace OAuthClient
 		{
 			ParameterList<EvdeFen.Sql.TableInfo> result = new ParameterList<EvdeFen.Sql.TableInfo>();
 			KeyIterator keys = tables.GetKeys();
-			while (keys.cR())
+			while (keys.HasNext())
 			{
-				CacheEntry entry = tables.Get((string) keys.cV());
+				CacheEntry entry = tables.Get((string) keys.Next());
 				if (entry.IsExpired(ttl))
 				{
 					return null;
@@ -187,9 +187,9 @@ namespace OAuthClient
 		{
 			ParameterList<EvdeFen.Sql.SpInfo> result = new ParameterList<EvdeFen.Sql.SpInfo>();
 			KeyIterator keys = procedures.GetKeys();
-			while (keys.cR())
+			while (keys.HasNext())
 			{
-				CacheEntry entry = procedures.Get((string) keys.cV());
+				CacheEntry entry = procedures.Get((string) keys.Next());
 				if (entry.IsExpired(ttl))
 				{
 					return null;
@@ -207,9 +207,9 @@ namespace OAuthClient
 		{
 			ParameterList<EvdeFen.Sql.TableInfo> result = new ParameterList<EvdeFen.Sql.TableInfo>();
 			KeyIterator keys = this.views.GetKeys();
-			while (keys.cR())
+			while (keys.HasNext())
 			{
-				CacheEntry entry = this.views.Get((string) keys.cV());
+				CacheEntry entry = this.views.Get((string) keys.Next());
 				if (entry.IsExpired(ttl))
 				{
 					return null;
@@ -256,9 +256,9 @@ namespace OAuthClient
 		private void PurgeMap(CacheDictionary<string, CacheEntry> map, int ttl)
 		{
 			KeyIterator keys = map.GetKeys();
-			while (keys.cR())
+			while (keys.HasNext())
 			{
-				string key = (string) keys.cV();
+				string key = (string) keys.Next();
 				CacheEntry entry = map.Get(key);
 				if (entry.IsExpired(ttl))
 				{

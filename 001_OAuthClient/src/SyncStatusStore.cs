@@ -558,9 +558,9 @@ this.provider.hV(true, 250),
             ConnectionStringBuilder builder = new ConnectionStringBuilder();
             KeyIterator iterator = properties.B();
             bool first = true;
-            while (iterator.cR())
+            while (iterator.HasNext())
             {
-                string key = iterator.cV().ToString();
+                string key = iterator.Next().ToString();
                 string text = key.ToLower().Equals(name.ToLower()) ? value : (string)properties.d(key);
                 // A matching key with an empty value is dropped rather than written as empty.
                 if (!(key.ToLower().Equals(name.ToLower()) && string.IsNullOrEmpty(value)))

@@ -193,9 +193,9 @@ namespace OAuthClient {
 				else
 				{
 					KeyIterator iterator = StatementCache.entries.GetKeys();
-					while (iterator.cR())
+					while (iterator.HasNext())
 					{
-						CachedStatement2 entry = StatementCache.entries.Get((string)iterator.cV());
+						CachedStatement2 entry = StatementCache.entries.Get((string)iterator.Next());
 						if (fingerprint == null || StringHelper.EqualsIgnoreCase(fingerprint, entry.Fingerprint))
 						{
 							if (id == null || StringHelper.EqualsIgnoreCase(id, entry.Id))
@@ -275,9 +275,9 @@ namespace OAuthClient {
 		public static CachedStatement2 FindByStatement(IDataStatement statement)
 		{
 			KeyIterator iterator = StatementCache.entries.GetKeys();
-			while (iterator.cR())
+			while (iterator.HasNext())
 			{
-				CachedStatement2 entry = StatementCache.entries.Get((string)iterator.cV());
+				CachedStatement2 entry = StatementCache.entries.Get((string)iterator.Next());
 				if (statement == entry.GetStatement())
 				{
 					return entry;
@@ -916,9 +916,9 @@ namespace OAuthClient {
 			{
 				string text = connection.GetConnectionProperty("_userconnection");
 				KeyIterator iterator = PagedQueryRequest.semaphores.GetKeys();
-				while (iterator.cR())
+				while (iterator.HasNext())
 				{
-					string key = (string)iterator.cV();
+					string key = (string)iterator.Next();
 					// The trailing ':' keeps "conn1" from also clearing keys of "conn10".
 					if (key.StartsWith(text + ":"))
 					{

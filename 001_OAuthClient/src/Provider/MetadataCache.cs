@@ -547,9 +547,9 @@ namespace OAuthClient
 				if (maxAge > 0)
 				{
 					KeyIterator keys = cacheByName.GetKeys();
-					while (keys.cR())
+					while (keys.HasNext())
 					{
-						cacheByName.Get((string)keys.cV()).PurgeExpired(maxAge);
+						cacheByName.Get((string)keys.Next()).PurgeExpired(maxAge);
 					}
 				}
 				this.SchemaCache.PurgeExpired(7200);

@@ -111,8 +111,8 @@ namespace OAuthClient {
 
 		protected internal void RemovePropertiesWithPrefix(string prefix) {
 			KeyIterator keys = connectionStringProperties.GetKeys();
-			while (keys.cR()) {
-				string propertyName = (string)keys.cV();
+			while (keys.HasNext()) {
+				string propertyName = (string)keys.Next();
 				// An empty or null prefix removes every property. Otherwise only names starting
 				// with the prefix are removed.
 				if (!StringHelper.IsNullOrEmpty(prefix) && !propertyName.StartsWith(prefix))
@@ -252,8 +252,8 @@ namespace OAuthClient {
 										}
 									}
 									KeyIterator keys = catalogs.GetKeys();
-									while (keys.cR()) {
-										string realCat = catalogs.Get((string)keys.cV());
+									while (keys.HasNext()) {
+										string realCat = catalogs.Get((string)keys.Next());
 										ParameterList<SchemaInfo> rs = new ParameterList<SchemaInfo>();
 										foreach (SchemaInfo schema in list) {
 											string cat = schema.GetCatalogName();
@@ -375,8 +375,8 @@ namespace OAuthClient {
 								current.Add(new ColumnInfo(index++, col));
 							}
 							KeyIterator names = tables.GetKeys();
-							while (names.cR()) {
-								ParameterList<ColumnInfo> col = tables.Get((string)names.cV());
+							while (names.HasNext()) {
+								ParameterList<ColumnInfo> col = tables.Get((string)names.Next());
 								parts.Add(col.ToArray());
 							}
 						} else {
@@ -826,8 +826,8 @@ namespace OAuthClient {
 		public ParameterList<string> ListConnectionPropertyNames() {
 			ParameterList<string> names = new ParameterList<string>();
 			KeyIterator keys = connectionStringProperties.GetKeys();
-			while (keys.cR()) {
-				string key = (string)keys.cV();
+			while (keys.HasNext()) {
+				string key = (string)keys.Next();
 				names.Add(key);
 			}
 			return names;
@@ -1265,8 +1265,8 @@ namespace OAuthClient {
 		internal void LoadSettings(string settingsString) {
 			ProviderParameter settings = ConnectionHelpers.ParseKeyValues(settingsString);
 			KeyIterator iterator = settings.B();
-			while (iterator.cR()) {
-				string key = (string)iterator.cV();
+			while (iterator.HasNext()) {
+				string key = (string)iterator.Next();
 				StoreConnectionProperty(key, (string)settings.d(key));
 			}
 		}
@@ -1286,8 +1286,8 @@ namespace OAuthClient {
 			StringList sort = new StringList();
 
 			KeyIterator keys = connectionStringProperties.GetKeys();
-			while (keys.cR()) {
-				string key = (string)keys.cV();
+			while (keys.HasNext()) {
+				string key = (string)keys.Next();
 				sort.Add(key);
 			}
 
@@ -1787,8 +1787,8 @@ namespace OAuthClient {
 				content = StringHelper2.a(content, start, end + 1).Replace("\r\n", "\n").Replace("\n", ";");
 				ProviderParameter settings = ConnectionHelpers.ParseKeyValues(content);
 				KeyIterator keys = settings.B();
-				while (keys.cR()) {
-					string key = (string)keys.cV();
+				while (keys.HasNext()) {
+					string key = (string)keys.Next();
 					StoreConnectionProperty(key, (string)settings.d(key));
 				}
 			}
@@ -1925,8 +1925,8 @@ namespace OAuthClient {
 		private ColumnInfoList ResolveStarColumns(CacheDictionary<string, ColumnInfoList> tableColumns) {
 			ColumnInfoList result = new ColumnInfoList();
 			KeyIterator iterator = tableColumns.GetKeys();
-			while (iterator.cR()) {
-				string key = iterator.cV().ToString();
+			while (iterator.HasNext()) {
+				string key = iterator.Next().ToString();
 				ColumnInfoList temp = tableColumns.Get(key);
 				for (int index = 0; index < temp.Count(); index++) {
 					ColumnInfo column = temp.GetColumn(index);
