@@ -34,7 +34,7 @@ namespace OAuthClient
 				}
 			}
 			string url = baseUrl + "/v3/company/" + StringHelper.UrlEncode(Settings.GetInput("realmid")) + "/" + Settings.GetInput("entityname").ToLower();
-			parameters.H("minorversion","8");
+			parameters.Put("minorversion","8");
 			string body = "<" + Settings.GetInput("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n" + BuildColumnXml() + "</" + Settings.GetInput("entityname") + ">\r\n";
 			session.SetHeader("application/xml");
 			RequestClient.SessionId("application/xml");

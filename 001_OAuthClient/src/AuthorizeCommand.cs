@@ -58,12 +58,12 @@ namespace OAuthClient
 			{
 				if (extraParameters!=null && extraParameters.ContainsKey("refresh_token"))
 				{
-					context.SetOutput("oauthrefreshtoken",(String)extraParameters.d("refresh_token"));
+					context.SetOutput("oauthrefreshtoken",(String)extraParameters.Get("refresh_token"));
 				}
 			}
 			if (settings.QueryParameters().ContainsKey("realmId"))
 			{
-				context.SetOutput("companyid",(String)settings.QueryParameters().d("realmId"));
+				context.SetOutput("companyid",(String)settings.QueryParameters().Get("realmId"));
 			}
 			else
 			{

@@ -214,7 +214,7 @@ namespace OAuthClient
 
                         // The copy carries the previous slot's token, so the original bound
                         // parameters keep no paging token.
-                        sblok.H("rows@next", prevrun.NextKey);
+                        sblok.Put("rows@next", prevrun.NextKey);
 
                         run.NextKey = null;
 

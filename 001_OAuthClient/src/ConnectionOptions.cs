@@ -524,15 +524,15 @@ namespace OAuthClient
                         string key = optionKeys.Get(i).ToLower();
                         if (ht.ContainsKey(key))
                         {
-                            value = (string)ht.d(key);
+                            value = (string)ht.Get(key);
                         }
 
                         if (ht.ContainsKey("other"))
                         {
-                            ProviderParameter ht2 = ConnectionHelpers.ParseKeyValues((string)ht.d("other"));
+                            ProviderParameter ht2 = ConnectionHelpers.ParseKeyValues((string)ht.Get("other"));
                             if (ht2.ContainsKey(key))
                             {
-                                value = (string)ht2.d(key);
+                                value = (string)ht2.Get(key);
                             }
                         }
                         i++;

@@ -183,7 +183,7 @@ namespace OAuthClient
                     string description = item.GetValue("Description");
                     
                     ProviderParameter config = new ProviderParameter();
-                    config.H("Properties", item.GetValue("Properties"));
+                    config.Put("Properties", item.GetValue("Properties"));
 
                     // A null filter or a null name counts as a match. The catalog argument is
                     // compared with the catalog name and the procedure argument with the schema
@@ -292,7 +292,7 @@ namespace OAuthClient
                     string[] array = item.cx("other:*");
                     foreach (string text in array)
                     {
-                        config.H(text, item.GetValue(text));
+                        config.Put(text, item.GetValue(text));
                     }
 
                     lst1.Add(ColumnInfoFactory.Q(this.W.GetCatalogName(), this.W.GetSchemaName(), procedureName, pname, direction,
@@ -564,26 +564,26 @@ namespace OAuthClient
                     }
 
                     ProviderParameter config = new ProviderParameter();
-                    config.H("islist", islist);
-                    config.H("info:type", eo);
+                    config.Put("islist", islist);
+                    config.Put("info:type", eo);
                     if (pseudoColumn)
                     {
-                        config.H("IsPseudoColumn", "true");
+                        config.Put("IsPseudoColumn", "true");
                     }
                     String stc_name2 = en.GetValue("info:other");
                     if (stc_name2 != null)
                     {
-                        config.H("other", stc_name2);
+                        config.Put("other", stc_name2);
                     }
                     stc_name2 = en.GetValue("info:alias");
                     if (stc_name2 != null)
                     {
-                        config.H("alias", stc_name2);
+                        config.Put("alias", stc_name2);
                     }
                     stc_name2 = en.GetValue("info:required");
                     if (stc_name2 != null)
                     {
-                        config.H("required", stc_name2);
+                        config.Put("required", stc_name2);
                     }
 
                     string[] array = en.cx("info:*");
@@ -610,12 +610,12 @@ namespace OAuthClient
                         {
                             val = en.GetValue(text);
                         }
-                        config.H(text, val);
+                        config.Put(text, val);
                     }
                     string[] cy = en.cx("other:*");
                     foreach (string xa in cy)
                     {
-                        config.H(xa, en.GetValue(xa));
+                        config.Put(xa, en.GetValue(xa));
                     }
 
                     String references = en.GetValue("info:references");
@@ -650,14 +650,14 @@ namespace OAuthClient
                 configuration.SetValue("rsb:methods", paso.bbz);
                 configuration.SetValue("rsb:properties", paso.E);
                 configuration.SetValue("rsb:description", paso.V);
-                if (paso.g != null && paso.g.W() > 0)
+                if (paso.g != null && paso.g.GetCount() > 0)
                 {
                     KeyIterator ate;
-                    for (ate = paso.g.B();
+                    for (ate = paso.g.GetKeys();
                         ate.HasNext();)
                     {
                         string opts = (String)ate.Next();
-                        configuration.SetValue("other:" + opts, (String)paso.g.d(opts));
+                        configuration.SetValue("other:" + opts, (String)paso.g.Get(opts));
                     }
                 }
             }
@@ -746,14 +746,14 @@ namespace OAuthClient
                         item.SetValue("rsb:methods", paso.bbz);
                         item.SetValue("rsb:properties", paso.E);
                         item.SetValue("rsb:description", paso.V);
-                        if (paso.g != null && paso.g.W() > 0)
+                        if (paso.g != null && paso.g.GetCount() > 0)
                         {
                             KeyIterator ate;
-                            for (ate = paso.g.B();
+                            for (ate = paso.g.GetKeys();
                                 ate.HasNext();)
                             {
                                 string opts = (String)ate.Next();
-                                item.SetValue("other:" + opts, (String)paso.g.d(opts));
+                                item.SetValue("other:" + opts, (String)paso.g.Get(opts));
                             }
                         }
                     }
@@ -835,7 +835,7 @@ namespace OAuthClient
                     ProviderParameter config = new ProviderParameter();
                     foreach (string text in names)
                     {
-                        config.H(text, m.GetValue(text));
+                        config.Put(text, m.GetValue(text));
                     }
 
                     bool hz = StringHelper.Q(m.GetValue("IsHidden"), false);
@@ -1060,7 +1060,7 @@ namespace OAuthClient
             String[] ts = this.G().X();
             ParameterList<ResultRow> lmn = new ParameterList<ResultRow>();
 
-            lh.H("@info", "1");
+            lh.Put("@info", "1");
             bool usingProcedureName = !StringHelper.IsNullOrEmpty(procedurename);
 
             foreach (string mr in ts)

@@ -34,7 +34,7 @@ namespace OAuthClient
 				}
 			}
 			string url = baseUrl + "/v3/company/" + StringHelper.UrlEncode(Settings.GetInput("realmid")) + "/" + Settings.GetInput("entityname").ToLower() + "/" + StringHelper.dQ(Settings.GetInput("id"));
-			parameters.H("minorversion","8");
+			parameters.Put("minorversion","8");
 			String body = "";
 			String syncToken = Settings.GetInput("synctoken");
 			if (StringHelper.IsNullOrEmpty(syncToken))
@@ -67,7 +67,7 @@ namespace OAuthClient
 			{
 				body = "<" + Settings.GetInput("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n  <Id>" + StringHelper.dQ(Settings.GetInput("id")) + "</Id>\r\n  <SyncToken>" + StringHelper.dQ(Settings.GetInput("synctoken")) + "</SyncToken>\r\n</" + Settings.GetInput("entityname") + ">\r\n";
 			}
-			parameters.H("operation","delete");
+			parameters.Put("operation","delete");
 			url = baseUrl + "/v3/company/" + StringHelper.UrlEncode(Settings.GetInput("realmid")) + "/" + Settings.GetInput("entityname").ToLower();
 			session.SetHeader("application/xml");
 			RequestClient.SessionId("application/xml");

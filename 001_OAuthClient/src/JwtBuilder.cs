@@ -53,13 +53,13 @@ namespace OAuthClient
 			// before the signature is made.
 			AppendProperty(builder, "alg", settings.Description());
 			ProviderParameter  headers = settings.ResponseHeaders();
-			KeyIterator  keys = headers.B();
+			KeyIterator  keys = headers.GetKeys();
 			// Extra header entries are appended after typ and alg, so one with the same name
 			// yields a duplicate key rather than replacing it.
 			while (keys.HasNext())
 			{
 				string  key = keys.Next().ToString();
-				AppendProperty(builder, key, headers.d(key));
+				AppendProperty(builder, key, headers.Get(key));
 			}
 			this.CloseObject(builder);
 			string  result = builder.ToString();
@@ -93,11 +93,11 @@ namespace OAuthClient
 			AppendProperty(builder, "sub", settings.BaseUrl());
 			ProviderParameter  claims = settings.BodyParameters();
 
-			KeyIterator  keys = claims.B();
+			KeyIterator  keys = claims.GetKeys();
 			while (keys.HasNext())
 			{
 				string  key = keys.Next().ToString();
-				AppendProperty(builder, key, claims.d(key));
+				AppendProperty(builder, key, claims.Get(key));
 			}
 			this.CloseObject(builder);
 			string  result = builder.ToString();

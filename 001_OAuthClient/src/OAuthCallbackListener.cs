@@ -225,7 +225,7 @@ byte[] key = new byte[] { 0, 0, 0, 0, 0, 0, 0 };
 					catch (CacheException )
 					{
 					}
-					settings.QueryParameters().H(pair[0], pair[1]);
+					settings.QueryParameters().Put(pair[0], pair[1]);
 				}
 			}
 		}

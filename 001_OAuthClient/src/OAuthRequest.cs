@@ -920,11 +920,11 @@ namespace OAuthClient
 
       if (headers != null)
       {
-        KeyIterator  headerKeys = headers.B();
+        KeyIterator  headerKeys = headers.GetKeys();
         while (headerKeys.HasNext())
         {
           string  headerName = headerKeys.Next().ToString();
-          session.AddHeader(headerName, headers.d(headerName).ToString());
+          session.AddHeader(headerName, headers.Get(headerName).ToString());
         }
       }
 
@@ -1064,7 +1064,7 @@ namespace OAuthClient
             // unencoded.
             if (overrides.ContainsKey(name))
             {
-              value = (string)overrides.d(name);
+              value = (string)overrides.Get(name);
               used.Add(name);
             }
             else
@@ -1076,7 +1076,7 @@ namespace OAuthClient
             body.Append('&');
           }
 
-          KeyIterator  overrideKeys = overrides.B();
+          KeyIterator  overrideKeys = overrides.GetKeys();
           while (overrideKeys.HasNext())
           {
             string  name = (string)overrideKeys.Next();
@@ -1087,7 +1087,7 @@ namespace OAuthClient
 
             body.Append(name);
             body.Append('=');
-            body.Append(overrides.d(name));
+            body.Append(overrides.Get(name));
             body.Append('&');
           }
 
@@ -1227,13 +1227,13 @@ namespace OAuthClient
       builder = new SchemaXmlBuilder();
       builder.Append(url);
       builder.Append(url.IndexOf('?') < 0 ? '?' : '&');
-      if (paramValues.W() > 0)
+      if (paramValues.GetCount() > 0)
       {
-        keys = paramValues.B();
+        keys = paramValues.GetKeys();
         while (keys.HasNext())
         {
           key = keys.Next();
-          value = (string)paramValues.d(key);
+          value = (string)paramValues.Get(key);
           if (key.Equals("token") && value.Equals("fromresponse"))
           {
             value = f_token;
@@ -1320,11 +1320,11 @@ namespace OAuthClient
       // Resource-owner password body. The user name, password, scope and extra values are passed
       // through StringHelper.UrlEncode, while the extra names are not.
       body.Append("grant_type=password&username="+StringHelper.UrlEncode(userName)+"&password="+StringHelper.UrlEncode(password)+(StringHelper.IsNullOrEmpty(scope) ? "" : "&scope="+StringHelper.UrlEncode(scope)));
-      keys = extra.B();
+      keys = extra.GetKeys();
       while (keys.HasNext())
       {
         name = (string)keys.Next();
-        body.Append("&"+name+"="+StringHelper.UrlEncode((string)extra.d(name)));
+        body.Append("&"+name+"="+StringHelper.UrlEncode((string)extra.Get(name)));
       }
 
       session.SetPostDataFromFile(body.ToString());

@@ -33,7 +33,7 @@ namespace OAuthClient
 		public IDataConnection Acquire(string a)
 		{
 			ProviderParameter b = ConnectionHelpers.ParseKeyValues(a);
-			bool c = StringHelper.Q((string) b.d(UseConnectionPooling), false);
+			bool c = StringHelper.Q((string) b.Get(UseConnectionPooling), false);
 			int h;
 			long i;
 			string k;
@@ -42,11 +42,11 @@ namespace OAuthClient
 			{
 				// Defaults: 100 connections, no wait limit, 60 s idle timeout; seconds are scaled
 				// by 1000, e.g. poolwaittime=5 gives 5000.
-				h = StringHelper.v((string) b.d(PoolMaxSizeKey), 100);
-				i = StringHelper.v((string) b.d(PoolWaitTimeKey), 0) * 1000;
+				h = StringHelper.v((string) b.Get(PoolMaxSizeKey), 100);
+				i = StringHelper.v((string) b.Get(PoolWaitTimeKey), 0) * 1000;
 				// Stored on the instance, so the last Acquire decides the timeout later used by
 				// ReleaseConn.
-				this.idleTimeout = StringHelper.v((string) b.d(PoolIdleTimeoutKey), 60) * 1000;
+				this.idleTimeout = StringHelper.v((string) b.Get(PoolIdleTimeoutKey), 60) * 1000;
 				k = BuildPoolKey(b);
 				lock (SyncRoot)
 				{
@@ -190,7 +190,7 @@ namespace OAuthClient
 		{
 			ConnectionStringBuilder b = new ConnectionStringBuilder();
 			StringList c = new StringList();
-			KeyIterator h = a.B();
+			KeyIterator h = a.GetKeys();
 			string i;
 			object m;
 			string s, t;
@@ -204,7 +204,7 @@ namespace OAuthClient
 			for (int k = 0; k < c.X(); k++)
 			{
 				i = (string) c.y(k);
-				m = a.d(i);
+				m = a.Get(i);
 				if (m is string)
 				{
 					s = (string) m;
@@ -223,11 +223,11 @@ namespace OAuthClient
 
 		private void ApplyProperties(BaseDataConnection a, ProviderParameter b)
 		{
-			KeyIterator c = b.B();
+			KeyIterator c = b.GetKeys();
 			while (c.HasNext())
 			{
 				string h = (string) c.Next();
-				string i = (string) b.d(h);
+				string i = (string) b.Get(h);
 				a.SetConnectionProperty(h, i);
 			}
 		}

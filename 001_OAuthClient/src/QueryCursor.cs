@@ -256,12 +256,12 @@ namespace OAuthClient {
 
             vb = new ProviderParameter();
 
-            vs = sp.B();
+            vs = sp.GetKeys();
 
             while (vs.HasNext()) {
                 vz = vs.Next();
 
-                vb.H(vz, sp.d(vz));
+                vb.Put(vz, sp.Get(vz));
             }
 
             return vb;

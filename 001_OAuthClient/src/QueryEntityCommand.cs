@@ -51,8 +51,8 @@ namespace OAuthClient
 				}
 				url = baseUrl + "/v3/company/" + StringHelper.UrlEncode(Settings.GetInput("realmid")) + "/query";
 				query = OAuthUtility.UrlEncode(Settings.GetInput("query"));
-				queryParameters.H("query", query);
-				queryParameters.H("minorversion", "8");
+				queryParameters.Put("query", query);
+				queryParameters.Put("minorversion", "8");
 			}
 			string rowPath = responsePath + Settings.GetInput("xpath");
 			ProviderParameter attributeColumns = new ProviderParameter();
@@ -60,14 +60,14 @@ namespace OAuthClient
 			if (query.ToLower().Contains("count%28"))
 			{
 				rowPath = "/IntuitResponse/QueryResponse";
-				attributeColumns.H("/IntuitResponse/QueryResponse@totalCount","count");
+				attributeColumns.Put("/IntuitResponse/QueryResponse@totalCount","count");
 				wholeResponse = true;
 			}
 			else
 			{
 				for (int index = 0; index < Settings.GetOptionCount("aggregatename"); index++)
 				{
-					aggregateColumns.H(rowPath + "/" + Settings.GetIndexedOption("aggregatexpath", index), Settings.GetIndexedOption("aggregatename", index));
+					aggregateColumns.Put(rowPath + "/" + Settings.GetIndexedOption("aggregatexpath", index), Settings.GetIndexedOption("aggregatename", index));
 				}
 			}
 			PushHandler handler = new PushHandler(Settings, rowPath, responsePath, entityName, session, attributeColumns, aggregateColumns, wholeResponse);

@@ -41,7 +41,7 @@ namespace OAuthClient
             {
                 sblok = QueryCursor.CopyParameters(this.BoundParameters);
 
-                sblok.H("rows@next", this.nextPage); // Page fetch requests update NextPage
+                sblok.Put("rows@next", this.nextPage); // Page fetch requests update NextPage
                 this.requestedPage = this.nextPage;
             }
             else

@@ -556,12 +556,12 @@ this.provider.hV(true, 250),
             bool flag = prefix != null;
             SchemaXmlBuilder str = new SchemaXmlBuilder(flag ? prefix : "");
             ConnectionStringBuilder builder = new ConnectionStringBuilder();
-            KeyIterator iterator = properties.B();
+            KeyIterator iterator = properties.GetKeys();
             bool first = true;
             while (iterator.HasNext())
             {
                 string key = iterator.Next().ToString();
-                string text = key.ToLower().Equals(name.ToLower()) ? value : (string)properties.d(key);
+                string text = key.ToLower().Equals(name.ToLower()) ? value : (string)properties.Get(key);
                 // A matching key with an empty value is dropped rather than written as empty.
                 if (!(key.ToLower().Equals(name.ToLower()) && string.IsNullOrEmpty(value)))
                 {

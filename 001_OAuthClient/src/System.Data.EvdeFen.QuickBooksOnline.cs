@@ -549,19 +549,19 @@ namespace OAuthClient {
 			switch (method)
 			{
 			case 0:
-				options.H("@x-http-method", "GET");
+				options.Put("@x-http-method", "GET");
 				break;
 			case 1:
-				options.H("@x-http-method", "POST");
+				options.Put("@x-http-method", "POST");
 				break;
 			case 2:
-				options.H("@x-http-method", "MERGE");
+				options.Put("@x-http-method", "MERGE");
 				break;
 			case 3:
-				options.H("@x-http-method", "DELETE");
+				options.Put("@x-http-method", "DELETE");
 				break;
 			case 4:
-				options.H("@x-http-method", "GETDELETED");
+				options.Put("@x-http-method", "GETDELETED");
 				break;
 			}
 			this.channel.a(options);
@@ -871,7 +871,7 @@ namespace OAuthClient {
 				// Acquire blocks while holding the slotAllocators lock, so a caller waiting for a
 				// free slot also stalls every other connection's AcquirePage at this point.
 				num = allocator.Acquire();
-				options.H("iterator@key", string.Concat(num));
+				options.Put("iterator@key", string.Concat(num));
 			}
 			try
 			{

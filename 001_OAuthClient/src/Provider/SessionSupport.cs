@@ -145,17 +145,13 @@ namespace OAuthClient
 
 		public void Put(object key, object value) { if (!values.ContainsKey(key)) order.Add(key); values[key] = value; }
 		public void Add(object key, object value) { Put(key, value); }
-		public void H(object key, object value) { Put(key, value); }
 		public object Get(object key) { object v; return values.TryGetValue(key, out v) ? v : null; }
-		public object d(object key) { return Get(key); }
 		public bool ContainsKey(object key) { return values.ContainsKey(key); }
 		public void Remove(object key) { if (values.Remove(key)) order.Remove(key); }
 		public void Clear() { order.Clear(); values.Clear(); }
 		public int GetCount() { return order.Count; }
-		public int W() { return order.Count; }
 		public int Size() { return order.Count; }
 		public KeyIterator GetKeys() { return new KeyIterator(order); }
-		public KeyIterator B() { return GetKeys(); }
 	}
 
 	partial class CacheDictionary<K, V>

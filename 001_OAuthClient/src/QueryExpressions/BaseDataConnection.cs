@@ -1264,10 +1264,10 @@ namespace OAuthClient {
 
 		internal void LoadSettings(string settingsString) {
 			ProviderParameter settings = ConnectionHelpers.ParseKeyValues(settingsString);
-			KeyIterator iterator = settings.B();
+			KeyIterator iterator = settings.GetKeys();
 			while (iterator.HasNext()) {
 				string key = (string)iterator.Next();
-				StoreConnectionProperty(key, (string)settings.d(key));
+				StoreConnectionProperty(key, (string)settings.Get(key));
 			}
 		}
 
@@ -1786,10 +1786,10 @@ namespace OAuthClient {
 				// "a=1\r\nb=2\n" becomes "a=1;b=2".
 				content = StringHelper2.a(content, start, end + 1).Replace("\r\n", "\n").Replace("\n", ";");
 				ProviderParameter settings = ConnectionHelpers.ParseKeyValues(content);
-				KeyIterator keys = settings.B();
+				KeyIterator keys = settings.GetKeys();
 				while (keys.HasNext()) {
 					string key = (string)keys.Next();
-					StoreConnectionProperty(key, (string)settings.d(key));
+					StoreConnectionProperty(key, (string)settings.Get(key));
 				}
 			}
 		}
