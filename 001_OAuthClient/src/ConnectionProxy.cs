@@ -945,7 +945,7 @@ namespace OAuthClient
                 }
                 if (fy.Contains("GET"))
                 {
-                    if (fy.X() > 1)
+                    if (fy.Count > 1)
                     {
                         return CacheObjectKind.Table;
                     }

@@ -81,11 +81,11 @@ namespace OAuthClient
 		public override void SetAttributeValues(string name, StringList values)
 		{
 			// Only the first value is stored. The rest are ignored.
-			if (values != null && values.X() > 0)
+			if (values != null && values.Count > 0)
 			{
 				try
 				{
-					this.item.hx(name, (string)values.y(0));
+					this.item.hx(name, (string)values[0]);
 				}
 				catch (CacheException)
 				{

@@ -357,10 +357,10 @@ namespace OAuthClient
 							StringList values = item.GetAttributeValues(mapping.Q, true);
 							if (values != null)
 							{
-								for (int j = 0; j < values.X(); j++)
+								for (int j = 0; j < values.Count; j++)
 								{
 									keyword.enumItem.SetAttribute("_attr", new StringBuilder().Append(attr).Append("#").Append(j + 1).ToString());
-									keyword.enumItem.SetAttribute("_value", (string)values.y(j));
+									keyword.enumItem.SetAttribute("_value", (string)values[j]);
 									keyword.enumItem.SetAttribute("_index", new StringBuilder().Append("").Append(j + 1).ToString());
 									EnumKeyword.EnumerateItem(keyword, context);
 								}
@@ -386,9 +386,9 @@ namespace OAuthClient
 							delimiter = keyword.separator.Evaluate(context);
 						}
 						int index = 0;
-						for (int j = 0; j < names.X(); j++)
+						for (int j = 0; j < names.Count; j++)
 						{
-							string attrName = (string)names.y(j);
+							string attrName = (string)names[j];
 							string joined = "";
 							if (!attrName.StartsWith("_"))
 							{
@@ -402,28 +402,28 @@ namespace OAuthClient
 										// When expand is on, multi-valued attributes give one pass
 										// per value, all sharing the same _index. Otherwise the
 										// values are joined with the separator into a single pass.
-										if (keyword.expand && values.X() > 1)
+										if (keyword.expand && values.Count > 1)
 										{
-											for (int k = 0; k < values.X(); k++)
+											for (int k = 0; k < values.Count; k++)
 											{
-												keyword.enumItem.SetAttributeOrThrow("_count", new StringBuilder().Append("").Append(values.X()).ToString());
+												keyword.enumItem.SetAttributeOrThrow("_count", new StringBuilder().Append("").Append(values.Count).ToString());
 												keyword.enumItem.SetAttribute("_attr", new StringBuilder().Append(attrName).Append("#").Append(k + 1).ToString());
-												keyword.enumItem.SetAttribute("_value", (string)values.y(k));
+												keyword.enumItem.SetAttribute("_value", (string)values[k]);
 												keyword.enumItem.SetAttribute("_index", new StringBuilder().Append("").Append(index).ToString());
 												EnumKeyword.EnumerateItem(keyword, context);
 											}
 										}
 										else
 										{
-											for (int k = 0; k < values.X(); k++)
+											for (int k = 0; k < values.Count; k++)
 											{
 												if (k != 0)
 												{
 													joined += delimiter;
 												}
-												joined += (string)values.y(k);
+												joined += (string)values[k];
 											}
-											keyword.enumItem.SetAttributeOrThrow("_count", new StringBuilder().Append("").Append(values.X()).ToString());
+											keyword.enumItem.SetAttributeOrThrow("_count", new StringBuilder().Append("").Append(values.Count).ToString());
 											keyword.enumItem.SetAttributeOrThrow("_attr", attrName);
 											keyword.enumItem.SetAttributeOrThrow("_value", joined);
 											keyword.enumItem.SetAttributeOrThrow("_index", new StringBuilder().Append("").Append(index).ToString());
@@ -539,7 +539,7 @@ namespace OAuthClient
 			writer.v("RSBEnumKeyWord.Exec(");
 			writer.B("RSBEnumKeyWord", new object[]{this.itemName, this.attrPattern, this.nsTemplate, this.separator, this.listSeparator, this.range, this.list, this.recurse, this.expand});
 			StringList children = this.element.d();
-			if (this.firstHandler != null || children.X() > 0 || this.lastHandler != null)
+			if (this.firstHandler != null || children.Count > 0 || this.lastHandler != null)
 			{
 				writer.H(1).v("/*@*/) {/*@*/").y().Q();
 				if (this.firstHandler != null)
@@ -553,7 +553,7 @@ namespace OAuthClient
 				{
 					writer.v("/*#, null#*/");
 				}
-				if (children.X() > 0)
+				if (children.Count > 0)
 				{
 					writer.v("/*@*/protected void execChildren/*@*//*#, delegate#*/(RSBIntContext ").v(writer.k()).v(") throws RSBException {").y().Q();
 					var iterator = children.F();

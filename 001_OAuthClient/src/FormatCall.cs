@@ -24,9 +24,9 @@ namespace OAuthClient
 		public string Render(ExecutionEventArgs context, Element owner)
 		{
 			string str = "";
-			for (int i = 0; i < Steps.X(); i++)
+			for (int i = 0; i < Steps.Count; i++)
 			{
-				FormatterStep step = (FormatterStep)Steps.y(i);
+				FormatterStep step = (FormatterStep)Steps[i];
 				if (i == 0)
 				{
 					string str2 = Source == null ? null : Source.Evaluate(context);

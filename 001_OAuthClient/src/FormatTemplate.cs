@@ -471,9 +471,9 @@ namespace OAuthClient
 			{
 				return constantValue;
 			}
-			for (int i = 0; i < parts.X(); i++)
+			for (int i = 0; i < parts.Count; i++)
 			{
-				object part = parts.y(i);
+				object part = parts[i];
 				if (part is string)
 				{
 					result += part;
@@ -484,7 +484,7 @@ namespace OAuthClient
 					//If this element is the only element, 
 					// then return it "unchanged".  Otherwise
 					// it's skipped if it's null and we just continue
-					if (parts.X() == 1)
+					if (parts.Count == 1)
 					{
 						result = value;
 					}

@@ -88,19 +88,19 @@ namespace OAuthClient
 
     public int ParameterCount()
     {
-      int  count = f_extraParams.X();
+      int  count = f_extraParams.Count;
       return  count;
     }
 
     public string ParameterName(int index)
     {
-      string  name = ((NameValueEntry)f_extraParams.k(index)).GetName();
+      string  name = ((NameValueEntry)f_extraParams[index]).GetName();
       return  name;
     }
 
     public string ParameterValue(int index)
     {
-      string  value = ((NameValueEntry)f_extraParams.k(index)).GetValue();
+      string  value = ((NameValueEntry)f_extraParams[index]).GetValue();
       return  value;
     }
 
@@ -377,9 +377,9 @@ namespace OAuthClient
     {
       key = key.ToLower();
       int index = 0;
-      while (index < f_extraParams.X())
+      while (index < f_extraParams.Count)
       {
-        NameValueEntry  entry = (NameValueEntry)f_extraParams.k(index);
+        NameValueEntry  entry = (NameValueEntry)f_extraParams[index];
         if (entry.IsSecret() == isSecret && entry.GetName().Equals(key))
         {
           return  index;
@@ -409,13 +409,13 @@ namespace OAuthClient
     /// </summary>
     private void SortStrings(StringList list)
     {
-      int count = list.X();
+      int count = list.Count;
       for (int i = 0; i < count; i++)
       {
         for (int j = count-1; j > i; j--)
         {
-          string  s1 = (string)list.k(j-1);
-          string  s2 = (string)list.k(j);
+          string  s1 = (string)list[j-1];
+          string  s2 = (string)list[j];
           if (string.CompareOrdinal(s1, s2) > 0)
           {
             list.H(s2, j-1);
@@ -515,9 +515,9 @@ namespace OAuthClient
 
       builder.Append('&');
       StringList  pairs = new StringList();
-      for (int i = 0; i < f_extraParams.X(); i = i+1)
+      for (int i = 0; i < f_extraParams.Count; i = i+1)
       {
-        NameValueEntry  entry = (NameValueEntry)f_extraParams.k(i);
+        NameValueEntry  entry = (NameValueEntry)f_extraParams[i];
         // Only entries flagged IsSecret are signed. Entries stored by ParseResponse carry false
         // and never reach the signature.
         if (!entry.IsSecret())
@@ -553,32 +553,32 @@ namespace OAuthClient
         StringList  items = new StringList();
         Split(query, "&", items);
         StringList  item = new StringList();
-        for (int i = 0; i < items.X(); i = i+1)
+        for (int i = 0; i < items.Count; i = i+1)
         {
           item.Clear();
           // Query and body pairs are used as already encoded and are not encoded again. A bare "a"
           // with no '=' becomes "a=".
-          Split((string)items.k(i), "=", item);
-          if (item.X() < 1)
+          Split((string)items[i], "=", item);
+          if (item.Count < 1)
           {
             continue;
           }
 
-          pairs.Add((string)item.k(0)+"="+(item.X() < 2 ? "" : (string)item.k(1)));
+          pairs.Add((string)item[0]+"="+(item.Count < 2 ? "" : (string)item[1]));
         }
       }
 
-      if (pairs.X() > 0)
+      if (pairs.Count > 0)
       {
         SchemaXmlBuilder  joined = new SchemaXmlBuilder();
         // Pairs are sorted by ordinal comparison of the encoded "name=value" strings, so a name
         // sorts together with its value.
         SortStrings(pairs);
-        for (int i = 0; i < pairs.X(); i = i+1)
+        for (int i = 0; i < pairs.Count; i = i+1)
         {
           // A '+' left from form encoding becomes %20, so "a+b" and "a b" sign the same way.
-          joined.Append(StringHelper.X((string)pairs.k(i), "+", "%20"));
-          if (i < pairs.X()-1)
+          joined.Append(StringHelper.X((string)pairs[i], "+", "%20"));
+          if (i < pairs.Count-1)
           {
             joined.Append('&');
           }
@@ -683,9 +683,9 @@ namespace OAuthClient
         }
       }
 
-      for (int i = 0; i < f_extraParams.X(); i = i+1)
+      for (int i = 0; i < f_extraParams.Count; i = i+1)
       {
-        NameValueEntry  entry = (NameValueEntry)f_extraParams.k(i);
+        NameValueEntry  entry = (NameValueEntry)f_extraParams[i];
         if (!entry.IsSecret())
         {
           continue;
@@ -793,10 +793,10 @@ namespace OAuthClient
           StringList  items = new StringList();
           Split(response, "&", items);
           StringList  pair = new StringList();
-          for (int i = 0; i < items.X(); i = i+1)
+          for (int i = 0; i < items.Count; i = i+1)
           {
             pair.Clear();
-            string  item = (string)items.k(i);
+            string  item = (string)items[i];
             // Only "name=value" with a non-empty name and value is split. "a=" or "=b" is kept
             // whole as the name with an empty value.
             if (item.IndexOf('=') > 0 && item.IndexOf('=') < item.Length - 1)
@@ -820,14 +820,14 @@ namespace OAuthClient
               }
             }
 
-            f_extraParams.Add(new NameValueEntry((string)pair.k(0), (string)pair.k(1), false));
+            f_extraParams.Add(new NameValueEntry((string)pair[0], (string)pair[1], false));
           }
         }
       }
 
-      for (int i = 0; i < f_extraParams.X(); i = i+1)
+      for (int i = 0; i < f_extraParams.Count; i = i+1)
       {
-        NameValueEntry  entry = (NameValueEntry)f_extraParams.k(i);
+        NameValueEntry  entry = (NameValueEntry)f_extraParams[i];
         if (entry.IsSecret())
         {
           continue;
@@ -860,7 +860,7 @@ namespace OAuthClient
       int  index = FindParameter(name, true);
       if (index >= 0)
       {
-        ((NameValueEntry)f_extraParams.k(index)).SetValue(value);
+        ((NameValueEntry)f_extraParams[index]).SetValue(value);
       }
       else
       {
@@ -1047,9 +1047,9 @@ namespace OAuthClient
           }
 
           NodeList<string>  used = new NodeList<string>();
-          for (int i = 0; i < f_extraParams.X(); i = i+1)
+          for (int i = 0; i < f_extraParams.Count; i = i+1)
           {
-            NameValueEntry  entry = (NameValueEntry)f_extraParams.k(i);
+            NameValueEntry  entry = (NameValueEntry)f_extraParams[i];
             if (!entry.IsSecret())
             {
               continue;
@@ -1283,9 +1283,9 @@ namespace OAuthClient
               AddParameterIfMissing("redirect_uri", f_callback);
             }
 
-            for (int i = 0; i < f_extraParams.X(); i = i+1)
+            for (int i = 0; i < f_extraParams.Count; i = i+1)
             {
-              entry = (NameValueEntry)f_extraParams.k(i);
+              entry = (NameValueEntry)f_extraParams[i];
               if (!entry.IsSecret())
               {
                 continue;

@@ -201,9 +201,9 @@ namespace OAuthClient
 			}
 
 			c.Sort();
-			for (int k = 0; k < c.X(); k++)
+			for (int k = 0; k < c.Count; k++)
 			{
-				i = (string) c.y(k);
+				i = (string) c[k];
 				m = a.Get(i);
 				if (m is string)
 				{

@@ -326,11 +326,6 @@ namespace OAuthClient
 		public int M() { return values.Count; }
 	}
 
-	partial class StringList
-	{
-		public object y(int index) { return this[index]; }
-	}
-
 }
 
 namespace EvdeFen.Sql

@@ -1295,8 +1295,8 @@ namespace OAuthClient {
 			// they were set in.
 			sort.Sort();
 
-			for (int index = 0; index < sort.X(); index++) {
-				string key = (string)sort.y(index);
+			for (int index = 0; index < sort.Count; index++) {
+				string key = (string)sort[index];
 				object value = connectionStringProperties.Get(key);
 				// Only string values are written. Non-string values, and the "connectionobject"
 				// entry below, never appear in the built string.
