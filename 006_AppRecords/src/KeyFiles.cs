@@ -180,7 +180,7 @@ namespace App.Records {
       else if (encryption != "none") throw new ProductException(280, "Unsupported PuTTY key encryption " + encryption + ".");
       if (mac != null) {
         SftpPacket macData = new SftpPacket();
-        macData.rf(type); macData.rf(encryption); macData.rf(comment); macData.rL(pub); macData.rL(priv);
+        macData.WriteString(type); macData.WriteString(encryption); macData.WriteString(comment); macData.WriteBlob(pub); macData.WriteBlob(priv);
         byte[] macKey;
         using (SHA1 sha = SHA1.Create()) macKey = sha.ComputeHash(Concat(Encoding.ASCII.GetBytes("putty-private-key-file-mac-key"), pass));
         using (HMACSHA1 h = new HMACSHA1(macKey)) {

@@ -416,7 +416,7 @@ namespace App.Records
 
             //Client send the Diffie-Hellman e to server
             packet = SshTransport.CreatePacket(30);
-            packet.rL(GetClientExchangeValue().Q());
+            packet.WriteBlob(GetClientExchangeValue().Q());
 
             SendPacketInternal(packet, true);
         }
@@ -428,9 +428,9 @@ namespace App.Records
 
             // Group exchange asks for a prime size as minimum, preferred and maximum bits; the
             // preferred value comes from the setting and defaults to 1024 from the constructor.
-            request.rm(1024);
-            request.rm(kexReserved);
-            request.rm(8192);
+            request.WriteInt(1024);
+            request.WriteInt(kexReserved);
+            request.WriteInt(8192);
 
             SendPacketInternal(request, true);
         }
@@ -464,7 +464,7 @@ namespace App.Records
 
             //Client send the Diffie-Hellman group exchange e to server
             packet = SshTransport.CreatePacket(32);
-            packet.rL(clientExchangeValue.Q());
+            packet.WriteBlob(clientExchangeValue.Q());
 
             SendPacketInternal(packet, true);
         }
@@ -614,8 +614,8 @@ namespace App.Records
             }
             else
             {
-                authPacket.rf("");
-                authPacket.rk(false);
+                authPacket.WriteString("");
+                authPacket.WriteBoolean(false);
             }
 
             LogMessage("Requesting user's authentication mechanism list from SSH host.");
@@ -657,9 +657,9 @@ namespace App.Records
                         String[] method = new String[1] { BytesToText(reply.rs()) };
                         NotifyCustomAuth(method);
                         authPacket = new SftpPacket();
-                        authPacket.rm(0);
-                        authPacket.rv(0);
-                        authPacket.ru(TextToBytes(method[0]));
+                        authPacket.WriteInt(0);
+                        authPacket.WriteByte(0);
+                        authPacket.WriteRaw(TextToBytes(method[0]));
                         reply = SendAndWaitForAny(authPacket, ProtocolConstants.EmptyBytes);
                         if (SshTransport.GetMessageType(reply) == 52 || SshTransport.GetMessageType(reply) == 51) break;
                     }
@@ -684,9 +684,9 @@ namespace App.Records
                     }
 
                     authPacket.s("publickey", EncodingHelper2.AsciiCharset);
-                    authPacket.rk(false);
-                    authPacket.rf(sigAlgo);
-                    authPacket.rL(hostKeyBlob);
+                    authPacket.WriteBoolean(false);
+                    authPacket.WriteString(sigAlgo);
+                    authPacket.WriteBlob(hostKeyBlob);
 
                     // The key is first offered without a signature; only when the server answers
                     // that it will take the key is the signed request built.
@@ -697,15 +697,15 @@ namespace App.Records
                         authPacket.s(userName, EncodingHelper2.Utf8Charset);
                         authPacket.s(s, EncodingHelper2.AsciiCharset);
                         authPacket.s("publickey", EncodingHelper2.AsciiCharset);
-                        authPacket.rk(true);
-                        authPacket.rf(sigAlgo);
-                        authPacket.rL(hostKeyBlob);
+                        authPacket.WriteBoolean(true);
+                        authPacket.WriteString(sigAlgo);
+                        authPacket.WriteBlob(hostKeyBlob);
 
                         SftpPacket signaturePacket = new SftpPacket();
-                        signaturePacket.rL(GetSessionId());
+                        signaturePacket.WriteBlob(GetSessionId());
                         // The signed data is the session id followed by the request from byte 5
                         // on, which drops the packet framing ahead of the message.
-                        signaturePacket.ru(authPacket.rH(5));
+                        signaturePacket.WriteRaw(authPacket.rH(5));
 
                         SignData(authPacket, signaturePacket.rs());
 
@@ -737,12 +737,12 @@ namespace App.Records
                     {
                         //Request mechanisms
                         string[] mechs = SshAlgorithms.GetGssMechanisms(GetMacAlgorithms());
-                        authPacket.rm(mechs.Length);
+                        authPacket.WriteInt(mechs.Length);
                         for (int i = 0; i < mechs.Length; ++i)
                         {
                             GssContext mechanism = new GssContext();
                             mechanism.t(mechs[i]);
-                            authPacket.rL(mechanism.rI());
+                            authPacket.WriteBlob(mechanism.rI());
                         }
 
                         reply = SendAndWaitForAny(authPacket, new byte[] { 60, 51 });
@@ -792,7 +792,7 @@ namespace App.Records
                                 success = kInterface.Authenticate(spn, kerberosDelegation, false, serverToken, out clientToken);
                                 if (!success) break;
                                 authPacket = SshTransport.CreatePacket(61);
-                                authPacket.rL(clientToken);
+                                authPacket.WriteBlob(clientToken);
                                 reply = SendAndWaitForAny(authPacket, new byte[] { 61, 51 });
                                 if (SshTransport.GetMessageType(reply) != 61)
                                 {
@@ -806,23 +806,23 @@ namespace App.Records
                             if (clientToken != null && clientToken.Length > 0)
                             {
                                 authPacket = SshTransport.CreatePacket(61);
-                                authPacket.rL(clientToken);
+                                authPacket.WriteBlob(clientToken);
                                 SendPacket(authPacket);
                             }
 
                             LogMessage("Authenticating with username '" + kInterface.GetUserName() + "'.");
                             //Generate MIC
                             var payload = new SftpPacket();
-                            payload.rL(GetSessionId());
-                            payload.rP(50);
+                            payload.WriteBlob(GetSessionId());
+                            payload.WriteByte(50);
                             payload.s(GetCompressionAlgorithms(), EncodingHelper2.Utf8Charset);
                             payload.s(s, EncodingHelper2.AsciiCharset);
-                            payload.rf("gssapi-with-mic");
+                            payload.WriteString("gssapi-with-mic");
                             LogMessage("Signing GSSAPI MIC packet.");
                             var signature = kInterface.Sign(payload.rs());
 
                             authPacket = SshTransport.CreatePacket(66);
-                            authPacket.rL(signature);
+                            authPacket.WriteBlob(signature);
                             reply = SendAndWaitForAny(authPacket, new byte[] { 52, 51, 64 });
                         }
                     }
@@ -843,7 +843,7 @@ namespace App.Records
                     LogMessage("Attempting password authentication.");
 
                     authPacket.s("password", EncodingHelper2.AsciiCharset);
-                    authPacket.rk(false);
+                    authPacket.WriteBoolean(false);
                     authPacket.s(password, EncodingHelper2.Utf8Charset);
 
                     reply = SendAndWaitForAny(authPacket, new byte[] { 52, 51, 60 });
@@ -870,7 +870,7 @@ namespace App.Records
                         authPacket.s(userName, EncodingHelper2.Utf8Charset);
                         authPacket.s(s, EncodingHelper2.AsciiCharset);
                         authPacket.s("password", EncodingHelper2.AsciiCharset);
-                        authPacket.rk(true);
+                        authPacket.WriteBoolean(true);
                         authPacket.s(password, EncodingHelper2.Utf8Charset);
                         authPacket.s(newpassword, EncodingHelper2.Utf8Charset);
 
@@ -893,8 +893,8 @@ namespace App.Records
                     LogMessage("Attempting keyboard-interactive authentication.");
 
                     authPacket.s("keyboard-interactive", EncodingHelper2.AsciiCharset);
-                    authPacket.rf("");
-                    authPacket.rf("");
+                    authPacket.WriteString("");
+                    authPacket.WriteString("");
 
                     reply = SendAndWaitForAny(authPacket, new byte[] { 52, 60, 51 });
                     while (SshTransport.GetMessageType(reply) == 60)
@@ -907,7 +907,7 @@ namespace App.Records
                         // empty strings.
                         string[] responseList = new String[1] { "" };
                         authPacket = SshTransport.CreatePacket(61);
-                        authPacket.rm(numPrompts);
+                        authPacket.WriteInt(numPrompts);
                         // A round with no prompts still raises the event once so the instruction
                         // can be shown, and sends a zero count.
                         if (numPrompts == 0)
@@ -925,7 +925,7 @@ namespace App.Records
                                 {
                                     responseList[0] = "";
                                 }
-                                authPacket.rf(responseList[0]);
+                                authPacket.WriteString(responseList[0]);
                             }
                         }
                         reply = SendAndWaitForAny(authPacket, new byte[] { 52, 60, 51 });
@@ -977,17 +977,17 @@ namespace App.Records
             LogMessage("Attempting to open " + termType + " terminal for channel [" + ch + "].");
 
             SftpPacket lpData = SshTransport.CreatePacket(98);
-            lpData.rm(channel.GetRemoteChannelId());
-            lpData.rf("pty-req");
-            lpData.rk(true);
-            lpData.rf(termType);
+            lpData.WriteInt(channel.GetRemoteChannelId());
+            lpData.WriteString("pty-req");
+            lpData.WriteBoolean(true);
+            lpData.WriteString(termType);
             // Pixel mode sends zero character sizes and uses the given width and height as pixels;
             // character mode does the reverse.
-            lpData.rm(pixelDimensions ? 0 : terminalWidthChars);
-            lpData.rm(pixelDimensions ? 0 : terminalHeightRows);
-            lpData.rm(pixelDimensions ? terminalWidthChars : 0);
-            lpData.rm(pixelDimensions ? terminalHeightRows : 0);
-            lpData.rf(encodedTermModesString);
+            lpData.WriteInt(pixelDimensions ? 0 : terminalWidthChars);
+            lpData.WriteInt(pixelDimensions ? 0 : terminalHeightRows);
+            lpData.WriteInt(pixelDimensions ? terminalWidthChars : 0);
+            lpData.WriteInt(pixelDimensions ? terminalHeightRows : 0);
+            lpData.WriteString(encodedTermModesString);
 
             // Replies 99 and 100 are channel success and failure; failure throws so the terminal
             // is never assumed open.
@@ -1016,9 +1016,9 @@ namespace App.Records
             LogMessage("Attempting to start service \"" + s + "\" on channel [" + ch + "].");
 
             SftpPacket data = SshTransport.CreatePacket(98);
-            data.rm(channel.GetRemoteChannelId());
-            data.rf(type);
-            data.rk(true);
+            data.WriteInt(channel.GetRemoteChannelId());
+            data.WriteString(type);
+            data.WriteBoolean(true);
 
             if (lpData != null && lpData.Length > 0)
             {

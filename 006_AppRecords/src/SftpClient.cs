@@ -52,8 +52,8 @@ namespace App.Records {
           StartSubsystem("" + sftpChannel.GetLocalChannelId(), "subsystem", "sftp");
 
           SftpPacket init = new SftpPacket();
-          init.rP(FXP_INIT);
-          init.rm(3);
+          init.WriteByte(FXP_INIT);
+          init.WriteInt(3);
           SendSftp(init);
           SftpPacket version = ReadSftp();
           if (version.ReadByte() != FXP_VERSION)
@@ -114,9 +114,9 @@ namespace App.Records {
       using (FileStream input = new FileStream(localFile, FileMode.Open, FileAccess.Read, FileShare.Read)) {
         lock (pm) {
           SftpPacket open = Request(FXP_OPEN);
-          open.rf(target);
-          open.rm(FXF_WRITE | FXF_CREAT | FXF_TRUNC);
-          open.rm(0);
+          open.WriteString(target);
+          open.WriteInt(FXF_WRITE | FXF_CREAT | FXF_TRUNC);
+          open.WriteInt(0);
           SendSftp(open);
           byte[] handle = ReadHandle();
           if (transferEvents != null) transferEvents.FireStartTransfer(0, localFile, target);
@@ -127,7 +127,7 @@ namespace App.Records {
             int n;
             while ((n = input.Read(buffer, 0, buffer.Length)) > 0) {
               SftpPacket write = Request(FXP_WRITE);
-              write.rL(handle);
+              write.WriteBlob(handle);
               write.WriteLong(offset);
               write.u(buffer, 0, n);
               SendSftp(write);
@@ -141,7 +141,7 @@ namespace App.Records {
           }
           finally {
             SftpPacket close = Request(FXP_CLOSE);
-            close.rL(handle);
+            close.WriteBlob(handle);
             SendSftp(close);
             CheckStatus(ReadSftp(), "close " + target);
           }
@@ -154,7 +154,7 @@ namespace App.Records {
 
     private string RealPath(string path) {
       SftpPacket request = Request(FXP_REALPATH);
-      request.rf(path);
+      request.WriteString(path);
       SendSftp(request);
       SftpPacket reply = ReadSftp();
       int type = reply.ReadByte();
@@ -166,7 +166,7 @@ namespace App.Records {
 
     private SftpPacket Stat(string path) {
       SftpPacket request = Request(FXP_STAT);
-      request.rf(path);
+      request.WriteString(path);
       SendSftp(request);
       SftpPacket reply = ReadSftp();
       int type = reply.ReadByte();
@@ -204,15 +204,15 @@ namespace App.Records {
 
     private SftpPacket Request(byte type) {
       SftpPacket p = new SftpPacket();
-      p.rP(type);
-      p.rm(++requestId);
+      p.WriteByte(type);
+      p.WriteInt(++requestId);
       return p;
     }
 
     /// <summary>Sends one SFTP packet (length-prefixed) as channel data.</summary>
     private void SendSftp(SftpPacket body) {
       SftpPacket framed = new SftpPacket();
-      framed.rL(body.rs());
+      framed.WriteBlob(body.rs());
       WriteChannelData(sftpChannel, framed.rs());
     }
 

@@ -30,33 +30,26 @@ namespace App.Records {
 
     // ---- writing ----
     /// <summary>Writes a uint32.</summary>
-    public void rm(int value) { Ensure(4); EncodingHelper2.WriteBigEndian((uint)value, buf, count, 4); count += 4; }
-    public void WriteInt(int value) { rm(value); }
+    public void WriteInt(int value) { Ensure(4); EncodingHelper2.WriteBigEndian((uint)value, buf, count, 4); count += 4; }
     public void WriteLong(long value) { Ensure(8); EncodingHelper2.WriteBigEndian(value, buf, count, 8); count += 8; }
     /// <summary>Writes a byte.</summary>
-    public void rP(byte value) { Ensure(1); buf[count++] = value; }
-    public void rv(byte value) { rP(value); }
-    public void WriteByte(byte value) { rP(value); }
+    public void WriteByte(byte value) { Ensure(1); buf[count++] = value; }
     /// <summary>Writes a boolean.</summary>
-    public void rk(bool value) { rP((byte)(value ? 1 : 0)); }
-    public void WriteBoolean(bool value) { rk(value); }
+    public void WriteBoolean(bool value) { WriteByte((byte)(value ? 1 : 0)); }
     /// <summary>Writes raw bytes.</summary>
-    public void ru(byte[] data) { if (data != null) r(data, 0, data.Length); }
-    public void WriteRaw(byte[] data) { ru(data); }
+    public void WriteRaw(byte[] data) { if (data != null) r(data, 0, data.Length); }
     /// <summary>Writes count raw bytes from offset.</summary>
     public void r(byte[] data, int offset, int length) { Ensure(length); Array.Copy(data, offset, buf, count, length); count += length; }
     /// <summary>Writes an SSH string from bytes (length, then bytes).</summary>
-    public void rL(byte[] data) { if (data == null) data = ProtocolConstants.EmptyBytes; rm(data.Length); ru(data); }
-    public void WriteBlob(byte[] data) { rL(data); }
+    public void WriteBlob(byte[] data) { if (data == null) data = ProtocolConstants.EmptyBytes; WriteInt(data.Length); WriteRaw(data); }
     /// <summary>Writes an SSH string from part of an array.</summary>
-    public void u(byte[] data, int offset, int length) { rm(length); r(data, offset, length); }
+    public void u(byte[] data, int offset, int length) { WriteInt(length); r(data, offset, length); }
     /// <summary>Writes an SSH string in UTF-8.</summary>
-    public void rf(string text) { rL(Encoding.UTF8.GetBytes(text ?? "")); }
-    public void WriteString(string text) { rf(text); }
+    public void WriteString(string text) { WriteBlob(Encoding.UTF8.GetBytes(text ?? "")); }
     /// <summary>Writes an SSH string in the given charset.</summary>
-    public void s(string text, string charset) { rL(EncodingHelper2.GetBytes(text ?? "", charset)); }
+    public void s(string text, string charset) { WriteBlob(EncodingHelper2.GetBytes(text ?? "", charset)); }
     /// <summary>Writes count random bytes (the KEXINIT cookie).</summary>
-    public void rc(int length) { ru(CryptoHelper.f(length)); }
+    public void rc(int length) { WriteRaw(CryptoHelper.f(length)); }
 
     // ---- whole buffer ----
     /// <summary>Length written.</summary>

@@ -200,8 +200,8 @@ namespace App.Records {
 
     private SftpPacket CreateResponse(byte type) {
       SftpPacket ret = new SftpPacket();
-      ret.rm(0); //Reserved for Length
-      ret.rP(type);
+      ret.WriteInt(0); //Reserved for Length
+      ret.WriteByte(type);
       return ret;
     }
 
@@ -261,10 +261,10 @@ namespace App.Records {
 
     private void SendStatus(int requestId, int status) {
       SftpPacket req = CreateResponse(PacketStatus);
-      req.rm(requestId);
-      req.rm(status);
+      req.WriteInt(requestId);
+      req.WriteInt(status);
       req.s(GetStatusMessage(status), EncodingHelper2.Utf8Charset);
-      req.rf(languageTag);
+      req.WriteString(languageTag);
       SendResponse(req);
     }
 
@@ -356,11 +356,11 @@ namespace App.Records {
       protocolVersion = Math.Min(clientversion, maxVersion);
       LogMessage("Negotiated SFTP protocol draft version: " + protocolVersion);
       SftpPacket req = CreateResponse(PacketVersion);
-      req.rm(protocolVersion);
+      req.WriteInt(protocolVersion);
 
       if (server != null && protocolVersion > 3) {
-        req.rf(SftpSession.NewlineValue);
-        req.rf(server.GetServerIdentification());
+        req.WriteString(SftpSession.NewlineValue);
+        req.WriteString(server.GetServerIdentification());
       }
       SendResponse(req);
     }
@@ -385,8 +385,8 @@ namespace App.Records {
       if (errcode[0] == StatusOk) {
         CreateFileWithAttributes(handle[0], false, 0, attributes, errcode);
         SftpPacket resp = CreateResponse(PacketName);
-        resp.rm(reqid);
-        resp.rm(1);
+        resp.WriteInt(reqid);
+        resp.WriteInt(1);
         WriteName(resp, handle[0]);
         SendResponse(resp);
       }
@@ -403,8 +403,8 @@ namespace App.Records {
       ListDirectory(path, realpath, errcode);
       if (errcode[0] == StatusOk) {
         SftpPacket resp = CreateResponse(PacketHandle);
-        resp.rm(reqid);
-        resp.rf(realpath[0]);
+        resp.WriteInt(reqid);
+        resp.WriteString(realpath[0]);
         SendResponse(resp);
       }
       else {
@@ -431,8 +431,8 @@ namespace App.Records {
       ReadDirectoryEntries(path, handle, attributes, errcode);
       if (errcode[0] == StatusOk) {
         SftpPacket resp = CreateResponse(PacketName);
-        resp.rm(reqid);
-        resp.rm(1);
+        resp.WriteInt(reqid);
+        resp.WriteInt(1);
         WriteName(resp, handle[0]);
         SendResponse(resp);
       }
@@ -455,7 +455,7 @@ namespace App.Records {
       CreateFileWithAttributes(handle, follows, attrflags, attributes, errcode);
       if (errcode[0] == StatusOk) {
         SftpPacket resp = CreateResponse(PacketAttrs);
-        resp.rm(reqid);
+        resp.WriteInt(reqid);
         attributes.rk(resp, protocolVersion);
         SendResponse(resp);
       }
@@ -536,8 +536,8 @@ namespace App.Records {
 
       if (errcode[0] == StatusOk) {
         SftpPacket resp = CreateResponse(PacketHandle);
-        resp.rm(reqid);
-        resp.rf(newpath[0]);
+        resp.WriteInt(reqid);
+        resp.WriteString(newpath[0]);
         SendResponse(resp);
       }
       else {
@@ -557,8 +557,8 @@ namespace App.Records {
 
       if (errcode[0] == StatusOk) {
         SftpPacket resp = CreateResponse(PacketData);
-        resp.rm(reqid);
-        resp.rL(transferData);
+        resp.WriteInt(reqid);
+        resp.WriteBlob(transferData);
         SendResponse(resp);
       }
       else {

@@ -160,8 +160,8 @@ internal class SshConnection : SshTransport, ICloneable {
     SetDhGroupBits(dhPrime.b( ));
     LogMessage("Sending Diffie-Hellman group exchange init message. Server selected safe prime with order of "+bits+" bits.");
     SftpPacket reply = SshTransport.CreatePacket((byte)31);
-    reply.rL(dhPrime.Q( ));
-    reply.rL(dhGenerator.Q( ));
+    reply.WriteBlob(dhPrime.Q( ));
+    reply.WriteBlob(dhGenerator.Q( ));
     SendPacketInternal(reply,true);
   }
   protected internal void SetDhGroupBits(int bits) {
@@ -196,8 +196,8 @@ internal class SshConnection : SshTransport, ICloneable {
         replyType = 33;
       }
       SftpPacket reply = SshTransport.CreatePacket(replyType);
-      reply.rL(hostKey);
-      reply.rL(GetServerExchangeValue( ).Q());
+      reply.WriteBlob(hostKey);
+      reply.WriteBlob(GetServerExchangeValue( ).Q());
       SignData(reply, GetExchangeHash( ));
       LogMessage("Sending Diffie-Hellman key exchange reply.");
       SendPacketInternal(reply, true);
@@ -274,10 +274,10 @@ internal class SshConnection : SshTransport, ICloneable {
       // 92 is a refusal with reason 2. The reply carries the client's channel id because no local
       // channel was created.
       packet = SshTransport.CreatePacket((byte)92);
-      packet.rm(remoteId);
-      packet.rm(2);
-      packet.rf("Connection denied by software.");
-      packet.rf("");
+      packet.WriteInt(remoteId);
+      packet.WriteInt(2);
+      packet.WriteString("Connection denied by software.");
+      packet.WriteString("");
     }
     else {
       SshChannel channel = new SshChannel(this, channelType, fullId);
@@ -285,10 +285,10 @@ internal class SshConnection : SshTransport, ICloneable {
       channel.SetRemoteLimits(remoteId, remoteWindow, remoteMaxPacket);
       CollectionUtil.Put(channels, channelKey, channel);
       packet = SshTransport.CreatePacket((byte)91);
-      packet.rm(channel.GetRemoteChannelId());
-      packet.rm(channel.GetLocalChannelId());
-      packet.rm(channel.GetLocalWindow());
-      packet.rm(channel.GetLocalMaxPacket());
+      packet.WriteInt(channel.GetRemoteChannelId());
+      packet.WriteInt(channel.GetLocalChannelId());
+      packet.WriteInt(channel.GetLocalWindow());
+      packet.WriteInt(channel.GetLocalMaxPacket());
       OnChannelOpened(channel);
     }
     SendPacket(packet);
@@ -299,7 +299,7 @@ internal class SshConnection : SshTransport, ICloneable {
     server.OnServiceRequest(connectionKey, service, accept);
     if (accept[0]) {
       SftpPacket reply = SshTransport.CreatePacket((byte)6);
-      reply.rf(service);
+      reply.WriteString(service);
       SendPacket(reply);
     }
     else {
@@ -357,8 +357,8 @@ internal class SshConnection : SshTransport, ICloneable {
               // the handler again.
               if (!hasSignature) {
                 SftpPacket keyOk = SshTransport.CreatePacket((byte)60);
-                keyOk.rf(keyAlgorithm);
-                keyOk.rL(keyBlob);
+                keyOk.WriteString(keyAlgorithm);
+                keyOk.WriteBlob(keyBlob);
                 String queriedUser = user;
                 String queriedService = service;
                 String queriedAlgorithm = keyAlgorithm;
@@ -386,8 +386,8 @@ internal class SshConnection : SshTransport, ICloneable {
                 // current read position, which is just before the signature field.
                 SshCertificate certificate = new SshCertificate(10, keyBlob, ProtocolConstants.Empty, "*");
                 SftpPacket signedData = new SftpPacket();
-                signedData.rL(GetSessionId());
-                signedData.ru(request.L(0, request.rL()));
+                signedData.WriteBlob(GetSessionId());
+                signedData.WriteRaw(request.L(0, request.rL()));
                 byte[] signedBytes = signedData.rs();
                 byte[] signature = request.rO();
                 accept[0] = VerifySignature(certificate, keyAlgorithm, signature, signedBytes);
@@ -401,13 +401,13 @@ internal class SshConnection : SshTransport, ICloneable {
             SftpPacket infoRequest = SshTransport.CreatePacket((byte)60);
             infoRequest.s(ProtocolConstants.Empty, EncodingHelper2.Utf8Charset);
             infoRequest.s(GetMacAlgorithms( ), EncodingHelper2.Utf8Charset);
-            infoRequest.rf(ProtocolConstants.Empty);
+            infoRequest.WriteString(ProtocolConstants.Empty);
             ObjectList prompts = GetHostKeyAlgorithms();
-            infoRequest.rm(prompts.Count);
+            infoRequest.WriteInt(prompts.Count);
             for (int index = 0; index < prompts.Count; index++) {
               ScpPathFlag prompt = (ScpPathFlag)prompts.Xr(index);
               infoRequest.s(prompt.GetPath(), EncodingHelper2.Utf8Charset);
-              infoRequest.rk(prompt.IsEnabled());
+              infoRequest.WriteBoolean(prompt.IsEnabled());
             }
             request = SendAndWaitFor(infoRequest, 61);
             int responseCount = request.rt();
@@ -450,7 +450,7 @@ internal class SshConnection : SshTransport, ICloneable {
     String oid = authenticator.IsKerberos() ? SshAlgorithms.KerberosOid : SshAlgorithms.NtlmOid;
     GssContext context = new GssContext();
     context.t(oid);
-    reply.rL(context.rI());
+    reply.WriteBlob(context.rI());
     String target = authenticator.IsKerberos( ) ? GetKexAlgorithms( ) : ProtocolConstants.Empty;
     bool continueNeeded = true;
     // Tokens are exchanged until the authenticator reports completion. The last server token is
@@ -463,7 +463,7 @@ internal class SshConnection : SshTransport, ICloneable {
       continueNeeded = authenticator.Authenticate(target, false, true, clientToken, out serverToken);
       if (serverToken != null && serverToken.Length > 0) {
         reply = SshTransport.CreatePacket((byte)61);
-        reply.rL(serverToken);
+        reply.WriteBlob(serverToken);
         if (!continueNeeded) {
           SendPacket(reply);
         }
@@ -471,11 +471,11 @@ internal class SshConnection : SshTransport, ICloneable {
     }
     packet = WaitForPacketOfType((byte)66);
     SftpPacket micData = new SftpPacket();
-    micData.rL(GetSessionId());
-    micData.rP(50);
+    micData.WriteBlob(GetSessionId());
+    micData.WriteByte(50);
     micData.s(user, EncodingHelper2.Utf8Charset);
     micData.s(service, EncodingHelper2.AsciiCharset);
-    micData.rf("gssapi-with-mic");
+    micData.WriteString("gssapi-with-mic");
     LogMessage("Processing GSSAPI MIC packet.");
     authenticator.VerifySignature(micData.rs( ), packet.rO( ));
     // The user name comes from the security context rather than from the request.
@@ -495,8 +495,8 @@ internal class SshConnection : SshTransport, ICloneable {
   }
   private void SendAuthFailure(String[] methods, bool partialSuccess) {
     SftpPacket packet = SshTransport.CreatePacket((byte)51);
-    packet.rf(methods[0]);
-    packet.rk(partialSuccess);
+    packet.WriteString(methods[0]);
+    packet.WriteBoolean(partialSuccess);
     SendPacket(packet);
   }
   protected internal override void OnChannelDataSize(SshChannel channel, int size) {
@@ -588,7 +588,7 @@ internal class SshConnection : SshTransport, ICloneable {
       if (accept[0]) {
         if (wantReply) {
           SftpPacket reply = SshTransport.CreatePacket((byte)81);
-          reply.rm(port[0]);
+          reply.WriteInt(port[0]);
           SendPacket(reply);
         }
         return;
@@ -621,7 +621,7 @@ internal class SshConnection : SshTransport, ICloneable {
         chunk = Math.Min(length - sent,channel.GetRemoteMaxPacket( ) - 48);
         chunk = (int)Math.Min(chunk, channel.GetRemoteWindow( ));
         SftpPacket packet = SshTransport.CreatePacket((byte)94);
-        packet.rm(channel.GetRemoteChannelId( ));
+        packet.WriteInt(channel.GetRemoteChannelId( ));
         packet.u(data, offset + sent, chunk);
         SendPacket(packet);
         channel.ConsumeRemoteWindow(chunk);

@@ -298,10 +298,10 @@ namespace App.Records {
 
             if (!channelId.Equals("")) {
                 SshChannel channel = this.GetChannel(channelId);
-                packet.rm(channel.GetRemoteChannelId());
+                packet.WriteInt(channel.GetRemoteChannelId());
             }
 
-            packet.ru(payload);
+            packet.WriteRaw(payload);
             this.SendPacket(packet);
         }
 
@@ -317,9 +317,9 @@ namespace App.Records {
         public static SftpPacket CreatePacket(byte messageType) {
             SftpPacket packet = new SftpPacket();
 
-            packet.rm(0);
-            packet.rv(0);
-            packet.rP(messageType);
+            packet.WriteInt(0);
+            packet.WriteByte(0);
+            packet.WriteByte(messageType);
 
             return packet;
         }
@@ -528,9 +528,9 @@ namespace App.Records {
             this.LogMessage(@"Disconnecting: [" + reasonCode + @"] " + description);
             SftpPacket packet = CreatePacket((byte) 1);
 
-            packet.rm(reasonCode);
-            packet.rf(description);
-            packet.rf("");
+            packet.WriteInt(reasonCode);
+            packet.WriteString(description);
+            packet.WriteString("");
             this.SendPacket(packet);
             this.f(false, false);
         }
@@ -707,9 +707,9 @@ namespace App.Records {
 
                 // The blob length is the algorithm name plus the signature plus two 4-byte length
                 // prefixes.
-                packet.rm((algorithm.Length + signature.Length + 8));
-                packet.rf(algorithm);
-                packet.rL(signature);
+                packet.WriteInt((algorithm.Length + signature.Length + 8));
+                packet.WriteString(algorithm);
+                packet.WriteBlob(signature);
             }
             catch (System.Security.Cryptography.CryptographicException error) {
                 string message = "Cannot sign data: " + ProductException.uL(error);
@@ -748,7 +748,7 @@ namespace App.Records {
 
                     SftpPacket dataPacket = CreatePacket((byte) 94);
 
-                    dataPacket.rm(channel.GetRemoteChannelId());
+                    dataPacket.WriteInt(channel.GetRemoteChannelId());
                     dataPacket.u(data, offset + sent, chunk);
                     this.SendPacket(dataPacket);
                     // The window is reduced only after the packet is sent, and while still inside
@@ -949,23 +949,23 @@ namespace App.Records {
             // The 16-byte field goes first and is skipped on receive at the matching step.
             packet.rc(16);
 
-            packet.rf(EncodingHelper2.Join(kexAlgorithms, ","));
-            packet.rf(EncodingHelper2.Join(hostKeyAlgorithms, ","));
-            packet.rf(EncodingHelper2.Join(cipherAlgorithms, ","));
+            packet.WriteString(EncodingHelper2.Join(kexAlgorithms, ","));
+            packet.WriteString(EncodingHelper2.Join(hostKeyAlgorithms, ","));
+            packet.WriteString(EncodingHelper2.Join(cipherAlgorithms, ","));
             // Each list is written twice, once for each direction, in the order the peer reads
             // them.
-            packet.rf(EncodingHelper2.Join(cipherAlgorithms, ","));
-            packet.rf(EncodingHelper2.Join(macAlgorithms, ","));
-            packet.rf(EncodingHelper2.Join(macAlgorithms, ","));
-            packet.rf(EncodingHelper2.Join(compressionAlgorithms, ","));
-            packet.rf(EncodingHelper2.Join(compressionAlgorithms, ","));
+            packet.WriteString(EncodingHelper2.Join(cipherAlgorithms, ","));
+            packet.WriteString(EncodingHelper2.Join(macAlgorithms, ","));
+            packet.WriteString(EncodingHelper2.Join(macAlgorithms, ","));
+            packet.WriteString(EncodingHelper2.Join(compressionAlgorithms, ","));
+            packet.WriteString(EncodingHelper2.Join(compressionAlgorithms, ","));
             // The two language lists are empty.
-            packet.rf("");
-            packet.rf("");
+            packet.WriteString("");
+            packet.WriteString("");
 
             // No guessed kex packet follows, which matches the rejection of guesses on receive.
-            packet.rk(false);
-            packet.rL(ProtocolConstants.EmptyBytes);
+            packet.WriteBoolean(false);
+            packet.WriteBlob(ProtocolConstants.EmptyBytes);
             // The payload from offset 5 on, without the framing slots, is given to SendHostKey.
             this.SendHostKey(packet.rH(5));
 
@@ -1117,11 +1117,11 @@ namespace App.Records {
             SftpPacket packet = new SftpPacket();
             // Banner text before "SSH-" is removed so that only the version line goes into the
             // hash.
-            packet.rf(this.StripBannerPrefix(clientBanner));
-            packet.rf(this.StripBannerPrefix(serverBanner));
-            packet.rL(clientKexInit);
-            packet.rL(serverKexInit);
-            packet.rL(extraKexData);
+            packet.WriteString(this.StripBannerPrefix(clientBanner));
+            packet.WriteString(this.StripBannerPrefix(serverBanner));
+            packet.WriteBlob(clientKexInit);
+            packet.WriteBlob(serverKexInit);
+            packet.WriteBlob(extraKexData);
 
             // Group exchange adds the requested size fields, prime and generator in front of the
             // exchange values.
@@ -1129,22 +1129,22 @@ namespace App.Records {
                 // When skipGuessedKex is set, only the middle size field is hashed. The two around
                 // it are left out.
                 if (!skipGuessedKex) {
-                    packet.rm(initialWindowSize);
+                    packet.WriteInt(initialWindowSize);
                 }
-                packet.rm(kexReserved);
+                packet.WriteInt(kexReserved);
 
                 if (!skipGuessedKex) {
-                    packet.rm(initialPacketSize);
+                    packet.WriteInt(initialPacketSize);
                 }
-                packet.rL(dhPrime.Q());
-                packet.rL(dhGenerator.Q());
-                packet.rL(clientExchangeValue.Q());
-                packet.rL(serverExchangeValue.Q());
-                packet.rL(hostKeyBlob.Q());
+                packet.WriteBlob(dhPrime.Q());
+                packet.WriteBlob(dhGenerator.Q());
+                packet.WriteBlob(clientExchangeValue.Q());
+                packet.WriteBlob(serverExchangeValue.Q());
+                packet.WriteBlob(hostKeyBlob.Q());
             } else {
-                packet.rL(clientExchangeValue.Q());
-                packet.rL(serverExchangeValue.Q());
-                packet.rL(hostKeyBlob.Q());
+                packet.WriteBlob(clientExchangeValue.Q());
+                packet.WriteBlob(serverExchangeValue.Q());
+                packet.WriteBlob(hostKeyBlob.Q());
             }
             
 
@@ -1208,10 +1208,10 @@ namespace App.Records {
                 byte[] secret = hostKeyBlob.Q();
 
                 SftpPacket buffer = new SftpPacket();
-                buffer.rL(secret);
-                buffer.ru(hash);
-                buffer.rP((byte) letter);
-                buffer.ru(sessionId); 
+                buffer.WriteBlob(secret);
+                buffer.WriteRaw(hash);
+                buffer.WriteByte((byte) letter);
+                buffer.WriteRaw(sessionId); 
 
                 byte[] digest = exchangeHashAlgorithm.ComputeHash( buffer.rs());
                 int filled = Math.Min(digest.Length, length);
@@ -1219,8 +1219,8 @@ namespace App.Records {
 
                 while (filled < key.Length) {
                     buffer = new SftpPacket();
-                    buffer.rL(secret);
-                    buffer.ru(hash);
+                    buffer.WriteBlob(secret);
+                    buffer.WriteRaw(hash);
                     buffer.r(key, 0, filled);
 
                     digest = exchangeHashAlgorithm.ComputeHash( buffer.rs());
@@ -1482,16 +1482,16 @@ namespace App.Records {
             if (keyParameters is System.Security.Cryptography.RSAParameters) {
                 System.Security.Cryptography.RSAParameters rsaParameters = (System.Security.Cryptography.RSAParameters)keyParameters;
 
-                packet.rf(SshAlgorithms.SshRsa);
-                packet.rL(new BigNumber(1, rsaParameters.Exponent).Q());
-                packet.rL(new BigNumber(1, rsaParameters.Modulus).Q());
+                packet.WriteString(SshAlgorithms.SshRsa);
+                packet.WriteBlob(new BigNumber(1, rsaParameters.Exponent).Q());
+                packet.WriteBlob(new BigNumber(1, rsaParameters.Modulus).Q());
             } else {
                 System.Security.Cryptography.DSAParameters dsaParameters = (System.Security.Cryptography.DSAParameters)keyParameters;
-                packet.rf(SshAlgorithms.SshDss);
-                packet.rL(new BigNumber(1, dsaParameters.P).Q());
-                packet.rL(new BigNumber(1, dsaParameters.Q).Q());
-                packet.rL(new BigNumber(1, dsaParameters.G).Q());
-                packet.rL(new BigNumber(1, dsaParameters.Y).Q());
+                packet.WriteString(SshAlgorithms.SshDss);
+                packet.WriteBlob(new BigNumber(1, dsaParameters.P).Q());
+                packet.WriteBlob(new BigNumber(1, dsaParameters.Q).Q());
+                packet.WriteBlob(new BigNumber(1, dsaParameters.G).Q());
+                packet.WriteBlob(new BigNumber(1, dsaParameters.Y).Q());
             }
             return packet.rs();
         }
@@ -1562,16 +1562,16 @@ namespace App.Records {
             string channelType = channel.GetChannelType();
 
             SftpPacket packet = CreatePacket((byte) 90);
-            packet.rf(channelType);
-            packet.rm(channel.GetLocalChannelId());
-            packet.rm(channel.GetLocalWindow());
-            packet.rm(channel.GetLocalMaxPacket());
+            packet.WriteString(channelType);
+            packet.WriteInt(channel.GetLocalChannelId());
+            packet.WriteInt(channel.GetLocalWindow());
+            packet.WriteInt(channel.GetLocalMaxPacket());
 
             if (EncodingHelper2.EqualsIgnoreCase(channelType, "direct-tcpip") || EncodingHelper2.EqualsIgnoreCase(channelType, "forwarded-tcpip")) {
-                packet.rf((string)args[0]);
-                packet.rm((int)args[1]);
-                packet.rf((string)args[2]);
-                packet.rm((int)args[3]);
+                packet.WriteString((string)args[0]);
+                packet.WriteInt((int)args[1]);
+                packet.WriteString((string)args[2]);
+                packet.WriteInt((int)args[3]);
             }
 
             SftpPacket request = packet;
@@ -1658,11 +1658,11 @@ namespace App.Records {
 
             if (!accept[0]) {
                 packet = CreatePacket((byte) 92);
-                packet.rm(remoteId);
+                packet.WriteInt(remoteId);
                 // Reason code 2 is sent with the refusal text and an empty language tag.
-                packet.rm(2);
-                packet.rf("Connection denied by software.");
-                packet.rf("");
+                packet.WriteInt(2);
+                packet.WriteString("Connection denied by software.");
+                packet.WriteString("");
             } else {
                 SshChannel channel = new SshChannel(this, channelType, "" + id);
                 // Channels opened by the peer use fixed local limits, not maxWindowSize and
@@ -1672,10 +1672,10 @@ namespace App.Records {
                 CollectionUtil.Put( channels, "" + id, channel);
 
                 packet = CreatePacket((byte) 91);
-                packet.rm(channel.GetRemoteChannelId());
-                packet.rm(channel.GetLocalChannelId());
-                packet.rm(channel.GetLocalWindow());
-                packet.rm(channel.GetLocalMaxPacket());
+                packet.WriteInt(channel.GetRemoteChannelId());
+                packet.WriteInt(channel.GetLocalChannelId());
+                packet.WriteInt(channel.GetLocalWindow());
+                packet.WriteInt(channel.GetLocalMaxPacket());
 
                 this.OnChannelOpened(channel);
             }
@@ -1739,8 +1739,8 @@ namespace App.Records {
             // remaining sends an increase of 1048576.
             int increase = maxWindowSize - channel.GetLocalWindow();
             SftpPacket packet = CreatePacket((byte) 93);
-            packet.rm(channel.GetRemoteChannelId());
-            packet.rm(increase);
+            packet.WriteInt(channel.GetRemoteChannelId());
+            packet.WriteInt(increase);
             this.SendPacket(packet);
 
             // The local count is raised only after the adjust has been sent.
@@ -1762,7 +1762,7 @@ namespace App.Records {
         protected internal void RequestService(String  serviceName) {
             this.LogMessage("Requesting service: \"" + serviceName + "\".");
             SftpPacket packet = CreatePacket((byte) 5);
-            packet.rf(serviceName);
+            packet.WriteString(serviceName);
 
             SendAndWaitFor(packet, 6);
             this.LogMessage("Service request \"" + serviceName + "\" accepted.");
@@ -1956,7 +1956,7 @@ namespace App.Records {
                         else
                                 reply = CreatePacket((byte) 100);
 
-                        reply.rm(channel.GetRemoteChannelId());
+                        reply.WriteInt(channel.GetRemoteChannelId());
                         channel.SendPacket(reply);
                     }
                     // The follow-up callback runs only for accepted requests, after any reply.
