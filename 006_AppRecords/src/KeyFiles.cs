@@ -114,14 +114,14 @@ namespace App.Records {
       byte[] magic = Encoding.ASCII.GetBytes("openssh-key-v1\0");
       for (int i = 0; i < magic.Length; i++) if (data.Length <= i || data[i] != magic[i]) throw new ProductException(280, "Not an OpenSSH private key.");
       SftpPacket p = new SftpPacket(EncodingHelper2.SubArray(data, magic.Length, data.Length - magic.Length));
-      string cipher = p.rj(); p.rj(); p.rO();
+      string cipher = p.ReadString(); p.ReadString(); p.ReadBlob();
       if (cipher != "none")
         throw new ProductException(280, "OpenSSH-format keys with a passphrase are not supported; convert the key with ssh-keygen -p -m PEM.");
-      if (p.rt() != 1) throw new ProductException(280, "Only OpenSSH key files with one key are supported.");
-      p.rO();
-      SftpPacket s = new SftpPacket(p.rO());
-      if (s.rt() != s.rt()) throw WrongPassword();
-      string type = s.rj();
+      if (p.ReadInt() != 1) throw new ProductException(280, "Only OpenSSH key files with one key are supported.");
+      p.ReadBlob();
+      SftpPacket s = new SftpPacket(p.ReadBlob());
+      if (s.ReadInt() != s.ReadInt()) throw WrongPassword();
+      string type = s.ReadString();
       if (type == SshAlgorithms.SshRsa) {
         BigNumber n = Num(s), e = Num(s), d = Num(s), qinv = Num(s), pp = Num(s), q = Num(s);
         return new RsaKeyFromParts(n, e, d, pp, q, qinv);
@@ -133,7 +133,7 @@ namespace App.Records {
       throw new ProductException(280, "Unsupported OpenSSH key type \"" + type + "\".");
     }
 
-    private static BigNumber Num(SftpPacket p) { return new BigNumber(1, p.rO()); }
+    private static BigNumber Num(SftpPacket p) { return new BigNumber(1, p.ReadBlob()); }
 
     /// <summary>PuTTY .ppk version 2 (none or aes256-cbc), with its MAC checked.</summary>
     private static AsymmetricKeyBase FromPpk(string text, string password) {
@@ -184,12 +184,12 @@ namespace App.Records {
         byte[] macKey;
         using (SHA1 sha = SHA1.Create()) macKey = sha.ComputeHash(Concat(Encoding.ASCII.GetBytes("putty-private-key-file-mac-key"), pass));
         using (HMACSHA1 h = new HMACSHA1(macKey)) {
-          string actual = EncodingHelper2.BytesToText(EncodingHelper2.Encode(8, h.ComputeHash(macData.rs())));
+          string actual = EncodingHelper2.BytesToText(EncodingHelper2.Encode(8, h.ComputeHash(macData.ToArray())));
           if (!EncodingHelper2.EqualsIgnoreCase(actual, mac)) throw WrongPassword();
         }
       }
       SftpPacket pubReader = new SftpPacket(pub), privReader = new SftpPacket(priv);
-      pubReader.rj();
+      pubReader.ReadString();
       if (type == SshAlgorithms.SshRsa) {
         BigNumber e = Num(pubReader), n = Num(pubReader);
         BigNumber d = Num(privReader), p = Num(privReader), q = Num(privReader), qinv = Num(privReader);

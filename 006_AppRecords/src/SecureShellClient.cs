@@ -437,8 +437,8 @@ namespace App.Records
 
         protected internal void HandleDhGroupReply(SftpPacket packet)
         {
-            dhPrime = new BigNumber(1, packet.rO());
-            dhGenerator = new BigNumber(1, packet.rO());
+            dhPrime = new BigNumber(1, packet.ReadBlob());
+            dhGenerator = new BigNumber(1, packet.ReadBlob());
             int bitLen = dhPrime.b();
 
             try
@@ -473,7 +473,7 @@ namespace App.Records
         {
             LogMessage("Verifying server's Diffie-Hellman key exchange response.");
 
-            byte[] qs = packet.rO();
+            byte[] qs = packet.ReadBlob();
 
             SetExtraKexData(qs);
 
@@ -554,8 +554,8 @@ namespace App.Records
 
             // Fields are read in wire order: host key, then the server's exchange value, then the
             // signature; reading them out of order would misparse the reply.
-            this.ReceiveDhPublicValue(new BigNumber(1, packet.rO()));
-            byte[] value = packet.rO();
+            this.ReceiveDhPublicValue(new BigNumber(1, packet.ReadBlob()));
+            byte[] value = packet.ReadBlob();
 
             // The exchange hash needs the server value set above, so it must be computed after
             // that and before the signature check that signs it.
@@ -625,7 +625,7 @@ namespace App.Records
             string methods = "";
             if (SshTransport.GetMessageType(reply) != 52)
             {
-                methods = reply.rj();
+                methods = reply.ReadString();
             }
 
             // One flag per method, indexed 2 for password, 3 for public key, 4 for keyboard
@@ -654,7 +654,7 @@ namespace App.Records
                     LogMessage("Attempting custom authentication.");
                     while (true)
                     {
-                        String[] method = new String[1] { BytesToText(reply.rs()) };
+                        String[] method = new String[1] { BytesToText(reply.ToArray()) };
                         NotifyCustomAuth(method);
                         authPacket = new SftpPacket();
                         authPacket.WriteInt(0);
@@ -707,7 +707,7 @@ namespace App.Records
                         // on, which drops the packet framing ahead of the message.
                         signaturePacket.WriteRaw(authPacket.rH(5));
 
-                        SignData(authPacket, signaturePacket.rs());
+                        SignData(authPacket, signaturePacket.ToArray());
 
                         reply = SendAndWaitForAny(authPacket, new byte[] { 52, 51 });
                         // With the rejected-signature setting on, a failure here is replaced by a
@@ -750,7 +750,7 @@ namespace App.Records
                         if (SshTransport.GetMessageType(reply) == 60)
                         {
                             //Parse response
-                            kInterface.SetProtocol(SshAlgorithms.ParseGssMechanism(reply.rO()));
+                            kInterface.SetProtocol(SshAlgorithms.ParseGssMechanism(reply.ReadBlob()));
                             var useDelegCreds = kInterface.IsKerberos();
                             var realm = kerberosRealm;
                             var defaultCredentials = (GetCipherAlgorithms() == null || GetCipherAlgorithms().Length == 0);
@@ -799,7 +799,7 @@ namespace App.Records
                                     LogMessage("GSSAPI-WITH-MIC authentication failed - invalid server response");
                                     break;
                                 }
-                                serverToken = reply.rO();
+                                serverToken = reply.ReadBlob();
                             }
 
                             // Send error token if exists
@@ -819,7 +819,7 @@ namespace App.Records
                             payload.s(s, EncodingHelper2.AsciiCharset);
                             payload.WriteString("gssapi-with-mic");
                             LogMessage("Signing GSSAPI MIC packet.");
-                            var signature = kInterface.Sign(payload.rs());
+                            var signature = kInterface.Sign(payload.ToArray());
 
                             authPacket = SshTransport.CreatePacket(66);
                             authPacket.WriteBlob(signature);
@@ -899,10 +899,10 @@ namespace App.Records
                     reply = SendAndWaitForAny(authPacket, new byte[] { 52, 60, 51 });
                     while (SshTransport.GetMessageType(reply) == 60)
                     {
-                        var name = reply.rj();
-                        var instruction = reply.rj();
-                        var language = reply.rj();
-                        int numPrompts = reply.rt();
+                        var name = reply.ReadString();
+                        var instruction = reply.ReadString();
+                        var language = reply.ReadString();
+                        int numPrompts = reply.ReadInt();
                         // One response slot is reused for every prompt; null answers are sent as
                         // empty strings.
                         string[] responseList = new String[1] { "" };
@@ -918,8 +918,8 @@ namespace App.Records
                         {
                             for (int i = 0; i < numPrompts; ++i)
                             {
-                                string prompt = reply.rj();
-                                bool prompt_echo = reply.re();
+                                string prompt = reply.ReadString();
+                                bool prompt_echo = reply.ReadBoolean();
                                 NotifyKeyboardInteractive(name, instruction, prompt, responseList, prompt_echo);
                                 if (responseList[0] == null)
                                 {
@@ -947,8 +947,8 @@ namespace App.Records
                 // is in use.
                 if (SshTransport.GetMessageType(reply) == 51)
                 {
-                    methods = reply.rj();
-                    bool partial_success = reply.re();
+                    methods = reply.ReadString();
+                    bool partial_success = reply.ReadBoolean();
                     if (!partial_success && (!doNotRepeatAuthMethods || GetKexAlgorithms() == 6))
                     {
                         string o = authMethod + " authentication failed. The following authentication methods are available for this user: " + methods + ".";
@@ -1057,7 +1057,7 @@ namespace App.Records
                     break;
                 case 64:
                     //Userauth failure
-                    String reason = "(" + data.rt() + "." + data.rt() + ") " + data.re(EncodingHelper2.Utf8Charset);
+                    String reason = "(" + data.ReadInt() + "." + data.ReadInt() + ") " + data.re(EncodingHelper2.Utf8Charset);
                     NotifyError(1032, reason);
                     break;
                 default:
@@ -1203,7 +1203,7 @@ namespace App.Records
         {
             if (connectionEvents != null)
             {
-                connectionEvents.FireSSHChannelData(channel.GetChannelArgs(), data.rO());
+                connectionEvents.FireSSHChannelData(channel.GetChannelArgs(), data.ReadBlob());
             }
         }
 
@@ -1211,7 +1211,7 @@ namespace App.Records
         {
             if (connectionEvents != null)
             {
-                connectionEvents.FireSSHChannelRequest(channel.GetChannelArgs(), requestType, data.rs(), accept);
+                connectionEvents.FireSSHChannelRequest(channel.GetChannelArgs(), requestType, data.ToArray(), accept);
             }
         }
 
@@ -1219,7 +1219,7 @@ namespace App.Records
         {
             if (connectionEvents != null)
             {
-                connectionEvents.FireSSHChannelRequested(channel.GetChannelArgs(), requestType, data.rs());
+                connectionEvents.FireSSHChannelRequested(channel.GetChannelArgs(), requestType, data.ToArray());
             }
         }
 

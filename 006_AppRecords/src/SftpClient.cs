@@ -58,7 +58,7 @@ namespace App.Records {
           SftpPacket version = ReadSftp();
           if (version.ReadByte() != FXP_VERSION)
             throw new ProductException(1101, "SFTP server did not answer the version request.");
-          serverVersion = version.rt();
+          serverVersion = version.ReadInt();
           LogMessage("SFTP protocol version " + serverVersion + " agreed.");
           remotePath = RealPath(".");
           if (initialPath != null && initialPath.Length > 0) ChangeRemotePath(initialPath);
@@ -91,11 +91,11 @@ namespace App.Records {
     public void ChangeRemotePath(string path) {
       string resolved = RealPath(Combine(remotePath, path));
       SftpPacket attrs = Stat(resolved);
-      uint flags = (uint)attrs.rt();
+      uint flags = (uint)attrs.ReadInt();
       if ((flags & 4) != 0) {
         if ((flags & 1) != 0) attrs.rQ(8);
-        if ((flags & 2) != 0) { attrs.rt(); attrs.rt(); }
-        int permissions = attrs.rt();
+        if ((flags & 2) != 0) { attrs.ReadInt(); attrs.ReadInt(); }
+        int permissions = attrs.ReadInt();
         if ((permissions & 0xF000) != 0x4000)
           throw new ProductException(1102, "Remote path \"" + resolved + "\" is not a directory.");
       }
@@ -158,10 +158,10 @@ namespace App.Records {
       SendSftp(request);
       SftpPacket reply = ReadSftp();
       int type = reply.ReadByte();
-      reply.rt();
+      reply.ReadInt();
       if (type == FXP_STATUS) { ThrowStatus(reply, "resolve " + path); }
-      if (type != FXP_NAME || reply.rt() < 1) throw new ProductException(1101, "Unexpected SFTP reply " + type + " to REALPATH.");
-      return reply.rj();
+      if (type != FXP_NAME || reply.ReadInt() < 1) throw new ProductException(1101, "Unexpected SFTP reply " + type + " to REALPATH.");
+      return reply.ReadString();
     }
 
     private SftpPacket Stat(string path) {
@@ -170,7 +170,7 @@ namespace App.Records {
       SendSftp(request);
       SftpPacket reply = ReadSftp();
       int type = reply.ReadByte();
-      reply.rt();
+      reply.ReadInt();
       if (type == FXP_STATUS) ThrowStatus(reply, "stat " + path);
       if (type != FXP_ATTRS) throw new ProductException(1101, "Unexpected SFTP reply " + type + " to STAT.");
       return reply;
@@ -179,24 +179,24 @@ namespace App.Records {
     private byte[] ReadHandle() {
       SftpPacket reply = ReadSftp();
       int type = reply.ReadByte();
-      reply.rt();
+      reply.ReadInt();
       if (type == FXP_STATUS) ThrowStatus(reply, "open");
       if (type != FXP_HANDLE) throw new ProductException(1101, "Unexpected SFTP reply " + type + " to OPEN.");
-      return reply.rO();
+      return reply.ReadBlob();
     }
 
     private void CheckStatus(SftpPacket reply, string what) {
       int type = reply.ReadByte();
-      reply.rt();
+      reply.ReadInt();
       if (type != FXP_STATUS) throw new ProductException(1101, "Unexpected SFTP reply " + type + ".");
       ThrowStatus(reply, what);
     }
 
     /// <summary>Throws for any status but SSH_FX_OK; the code is 1100 + the SFTP status code.</summary>
     private static void ThrowStatus(SftpPacket reply, string what) {
-      int status = reply.rt();
+      int status = reply.ReadInt();
       if (status == 0) return;
-      string message = reply.Remaining() >= 4 ? reply.rj() : "";
+      string message = reply.Remaining() >= 4 ? reply.ReadString() : "";
       string[] names = { "OK", "EOF", "No such file", "Permission denied", "Failure", "Bad message", "No connection", "Connection lost", "Operation unsupported" };
       if (message.Length == 0) message = status < names.Length ? names[status] : "Error";
       throw new ProductException(1100 + status, "SFTP server could not " + what + ": " + message + " (status " + status + ").");
@@ -212,8 +212,8 @@ namespace App.Records {
     /// <summary>Sends one SFTP packet (length-prefixed) as channel data.</summary>
     private void SendSftp(SftpPacket body) {
       SftpPacket framed = new SftpPacket();
-      framed.WriteBlob(body.rs());
-      WriteChannelData(sftpChannel, framed.rs());
+      framed.WriteBlob(body.ToArray());
+      WriteChannelData(sftpChannel, framed.ToArray());
     }
 
     /// <summary>Waits for one whole SFTP packet from the channel; returns its body.</summary>
@@ -237,7 +237,7 @@ namespace App.Records {
 
     protected internal override void OnChannelRequest(SshChannel channel, SftpPacket data) {
       if (sftpChannel != null && channel.GetLocalChannelId() == sftpChannel.GetLocalChannelId()) {
-        byte[] chunk = data.rO();
+        byte[] chunk = data.ReadBlob();
         byte[] joined = new byte[pending.Length + chunk.Length];
         Array.Copy(pending, joined, pending.Length);
         Array.Copy(chunk, 0, joined, pending.Length, chunk.Length);
@@ -248,8 +248,8 @@ namespace App.Records {
     }
 
     protected internal override void OnChannelExtended(SshChannel channel, SftpPacket data) {
-      data.rt();
-      LogMessage("SFTP server error output: " + EncodingHelper2.GetString(data.rO()));
+      data.ReadInt();
+      LogMessage("SFTP server error output: " + EncodingHelper2.GetString(data.ReadBlob()));
     }
 
     protected internal override void OnChannelClosed(SshChannel channel) {

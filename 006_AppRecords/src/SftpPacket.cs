@@ -57,8 +57,7 @@ namespace App.Records {
     /// <summary>The backing array (may be longer than rf()).</summary>
     public byte[] rb() { return buf; }
     /// <summary>A copy of all bytes written.</summary>
-    public byte[] rs() { return EncodingHelper2.SubArray(buf, 0, count); }
-    public byte[] ToArray() { return rs(); }
+    public byte[] ToArray() { return EncodingHelper2.SubArray(buf, 0, count); }
     /// <summary>A copy of the bytes from offset to the end.</summary>
     public byte[] rH(int offset) { return EncodingHelper2.SubArray(buf, offset, count - offset); }
     /// <summary>A copy of length bytes from offset.</summary>
@@ -78,24 +77,20 @@ namespace App.Records {
     public int Remaining() { return count - pos; }
     public byte ReadByte() { Need(1); return buf[pos++]; }
     /// <summary>Reads a uint32 as int.</summary>
-    public int rt() { return (int)rQ(4); }
-    public int ReadInt() { return rt(); }
+    public int ReadInt() { return (int)rQ(4); }
     /// <summary>Reads length bytes as an unsigned big-endian number.</summary>
     public long rQ(int length) { Need(length); long v = EncodingHelper2.ReadBigEndian(buf, pos, length); pos += length; return v; }
     public long ReadLong() { return rQ(8); }
     /// <summary>Reads a boolean.</summary>
-    public bool re() { return ReadByte() != 0; }
-    public bool ReadBoolean() { return re(); }
+    public bool ReadBoolean() { return ReadByte() != 0; }
     /// <summary>Reads an SSH string as bytes.</summary>
-    public byte[] rO() { int n = rt(); Need(n); byte[] r = EncodingHelper2.SubArray(buf, pos, n); pos += n; return r; }
-    public byte[] ReadBlob() { return rO(); }
-    public byte[] ReadBytes() { return rO(); }
-    public byte[] ReadMpint() { return rO(); }
+    public byte[] ReadBlob() { int n = ReadInt(); Need(n); byte[] r = EncodingHelper2.SubArray(buf, pos, n); pos += n; return r; }
+    public byte[] ReadBytes() { return ReadBlob(); }
+    public byte[] ReadMpint() { return ReadBlob(); }
     /// <summary>Reads an SSH string as UTF-8 text.</summary>
-    public string rj() { return Encoding.UTF8.GetString(rO()); }
-    public string ReadString() { return rj(); }
+    public string ReadString() { return Encoding.UTF8.GetString(ReadBlob()); }
     /// <summary>Reads an SSH string in the given charset.</summary>
-    public string re(string charset) { return EncodingHelper2.GetString(rO(), charset); }
+    public string re(string charset) { return EncodingHelper2.GetString(ReadBlob(), charset); }
     /// <summary>Reads count raw bytes.</summary>
     public byte[] ReadRaw(int length) { Need(length); byte[] r = EncodingHelper2.SubArray(buf, pos, length); pos += length; return r; }
   }

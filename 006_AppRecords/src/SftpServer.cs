@@ -192,10 +192,10 @@ internal sealed class SftpServer : SshServerHost {
       // payload, so that rj() below returns the name. Their order must match the packet layout.
       SftpPacket packet = new SftpPacket(data);
       packet.ra();
-      packet.rt();
-      packet.rj();
-      packet.re();
-      String subsystem = packet.rj();
+      packet.ReadInt();
+      packet.ReadString();
+      packet.ReadBoolean();
+      String subsystem = packet.ReadString();
       SftpSession2 session = FindSession(connectionId);
       OnStatusMessage(connectionId, "Received channel request for subsystem " + subsystem + ".");
       // The sftp subsystem is accepted only while the session's GetSendWindowSize() string is

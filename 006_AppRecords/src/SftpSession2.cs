@@ -337,7 +337,7 @@ namespace App.Records {
           case PacketWrite: HandleWrite(packet); break;
           default:
             LogMessage("Received unsupported SFTP packet type: "+ ReadPacketType(packet) + ".");
-            SendStatus(packet.rt(), StatusOpUnsupported);
+            SendStatus(packet.ReadInt(), StatusOpUnsupported);
             break;
         }
       }
@@ -350,7 +350,7 @@ namespace App.Records {
 
     //4.2 Protocol Initialization
     protected internal void HandleInit(SftpPacket packet) {
-      int clientversion = packet.rt();
+      int clientversion = packet.ReadInt();
       if (clientversion <= 0)
         clientversion = 1;
       protocolVersion = Math.Min(clientversion, maxVersion);
@@ -366,7 +366,7 @@ namespace App.Records {
     }
 
     protected internal void HandleRealPath(SftpPacket packet) {
-      int reqid = packet.rt();
+      int reqid = packet.ReadInt();
       string path = packet.re(EncodingHelper2.Utf8Charset);
       int flags = 0;
       string[] attrs = EmptyStrings;
@@ -396,7 +396,7 @@ namespace App.Records {
     }
 
     protected internal void HandleOpenDir(SftpPacket packet) {
-      int reqid = packet.rt();
+      int reqid = packet.ReadInt();
       string path = packet.re(EncodingHelper2.Utf8Charset);
       string[] realpath = {""};
       int[] errcode = {StatusOk};
@@ -413,16 +413,16 @@ namespace App.Records {
     }
 
     protected internal void HandleClose(SftpPacket packet) {
-      int reqid = packet.rt();
-      string handle = packet.rj();
+      int reqid = packet.ReadInt();
+      string handle = packet.ReadString();
       int[] errcode = {StatusOk};
       CloseHandle(handle, errcode);
       SendStatus(reqid, errcode[0]);
     }
 
     protected internal void HandleReadDir(SftpPacket packet) {
-      int reqid = packet.rt();
-      string path = packet.rj();
+      int reqid = packet.ReadInt();
+      string path = packet.ReadString();
       int[] errcode = {StatusOk};
       string[] handle = {""};
 
@@ -442,11 +442,11 @@ namespace App.Records {
     }
 
     protected internal void HandleStat(SftpPacket packet) {
-      int reqid = packet.rt();
+      int reqid = packet.ReadInt();
       string handle = packet.re(EncodingHelper2.Utf8Charset);
       int attrflags = 0xFFFF; //all
       if (protocolVersion > 3)
-        attrflags = packet.rt();
+        attrflags = packet.ReadInt();
 
       bool follows = (ReadPacketType(packet) == PacketFstat);
       int[] errcode = {StatusOk};
@@ -465,7 +465,7 @@ namespace App.Records {
     }
 
     protected internal void HandleSetStat(SftpPacket packet) {
-      int reqid = packet.rt();
+      int reqid = packet.ReadInt();
       string handle = packet.re(EncodingHelper2.Utf8Charset);
       bool setstat = (ReadPacketType(packet) == PacketFsetstat);
       attributes = new FileAttributes(packet, protocolVersion);
@@ -478,7 +478,7 @@ namespace App.Records {
     }
 
     protected internal void HandleMakeDirectory(SftpPacket packet) {
-      int reqid = packet.rt();
+      int reqid = packet.ReadInt();
       string path = packet.re(EncodingHelper2.Utf8Charset);
       attributes = new FileAttributes(packet, protocolVersion);
       int[] errcode = {StatusOk};
@@ -487,12 +487,12 @@ namespace App.Records {
     }
 
     protected internal void HandleRename(SftpPacket packet) {
-      int reqid = packet.rt();
+      int reqid = packet.ReadInt();
       string oldpath = packet.re(EncodingHelper2.Utf8Charset);
       string newpath = packet.re(EncodingHelper2.Utf8Charset);
       int flags = 0;
       if (protocolVersion > 3)
-        flags = packet.rt();
+        flags = packet.ReadInt();
       int[] errcode = {StatusOk};
 
       RenameFile(oldpath, newpath, flags, errcode);
@@ -501,7 +501,7 @@ namespace App.Records {
     }
 
     protected internal void HandleRemoveFile(SftpPacket packet) {
-      int reqid = packet.rt();
+      int reqid = packet.ReadInt();
       string path = packet.re(EncodingHelper2.Utf8Charset);
       int[] errcode = {StatusOk};
 
@@ -511,7 +511,7 @@ namespace App.Records {
     }
 
     protected internal void HandleRemoveDirectory(SftpPacket packet) {
-      int reqid = packet.rt();
+      int reqid = packet.ReadInt();
       string path = packet.re(EncodingHelper2.Utf8Charset);
 
       int[] errcode = {StatusOk};
@@ -521,12 +521,12 @@ namespace App.Records {
     }
 
     protected internal void HandleOpenFile(SftpPacket packet) {
-      int reqid = packet.rt();
+      int reqid = packet.ReadInt();
       string path = packet.re(EncodingHelper2.Utf8Charset);
       int linkpath = 0;
       if (protocolVersion >= 5)
-        linkpath = packet.rt();
-      int follow = packet.rt();
+        linkpath = packet.ReadInt();
+      int follow = packet.ReadInt();
       attributes = new FileAttributes(packet, protocolVersion);
 
       int[] errcode = {StatusOk};
@@ -546,10 +546,10 @@ namespace App.Records {
     }
 
     protected internal void HandleRead(SftpPacket packet) {
-      int reqid = packet.rt();
-      string handle = packet.rj();
+      int reqid = packet.ReadInt();
+      string handle = packet.ReadString();
       long offset = packet.rW();
-      int length = packet.rt();
+      int length = packet.ReadInt();
 
       transferData = App.Records.ProtocolConstants.EmptyBytes;
       int[] errcode = {StatusOk};
@@ -567,10 +567,10 @@ namespace App.Records {
     }
 
     protected internal void HandleWrite(SftpPacket packet) {
-      int reqid = packet.rt();
-      string handle = packet.rj();
+      int reqid = packet.ReadInt();
+      string handle = packet.ReadString();
       long offset = packet.rW();
-      transferData = packet.rO();
+      transferData = packet.ReadBlob();
 
       int[] errcode = {StatusOk};
       WriteFileData(handle, offset, errcode);
@@ -588,7 +588,7 @@ namespace App.Records {
     protected internal override void OnChannelRequest(SshChannel channel, SftpPacket packet) {
       if (!homePath.Equals(channel.GetChannelArgs()))
         base.OnChannelRequest(channel, packet);
-      else ReceiveData(packet.rO());
+      else ReceiveData(packet.ReadBlob());
     }
 
     private int CopyBytes(byte[] source, int sourceOffset, byte[] target, int targetOffset, int count) {

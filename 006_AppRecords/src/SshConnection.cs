@@ -133,9 +133,9 @@ internal class SshConnection : SshTransport, ICloneable {
   /// </summary>
   protected internal void HandleGroupExchangeRequest(SftpPacket packet, bool oldStyle) {
     skipGuessedKex = oldStyle;
-    initialWindowSize = oldStyle ? 1024: packet.rt( );
-    kexReserved = packet.rt( );
-    initialPacketSize = oldStyle ? 8192 : packet.rt( );
+    initialWindowSize = oldStyle ? 1024: packet.ReadInt( );
+    kexReserved = packet.ReadInt( );
+    initialPacketSize = oldStyle ? 8192 : packet.ReadInt( );
     int groupIndex = -1;
     LogMessage("Received Diffie-Hellman group exchange request (" + initialWindowSize+"<"+kexReserved+"<"+initialPacketSize+").");
     for (int index = 0; index < SshAlgorithms.DhGroupSizes.Length; index++) {
@@ -187,7 +187,7 @@ internal class SshConnection : SshTransport, ICloneable {
     // already the group message there.
     byte replyType = 31;
     SetExtraKexData(hostKey);
-    ReceiveDhPublicValue(new BigNumber(1, packet.rO()));
+    ReceiveDhPublicValue(new BigNumber(1, packet.ReadBlob()));
     // The client's public value must be stored before the exchange hash is computed, because the
     // hash covers it.
     ComputeExchangeHash();
@@ -262,10 +262,10 @@ internal class SshConnection : SshTransport, ICloneable {
     lastChannelId = channelId;
     String channelKey = ProtocolConstants.Empty + lastChannelId;
     String fullId = connectionKey + "." + channelKey;
-    String channelType = packet.rj();
-    int remoteId = packet.rt();
-    long remoteWindow = packet.rt();
-    int remoteMaxPacket = packet.rt();
+    String channelType = packet.ReadString();
+    int remoteId = packet.ReadInt();
+    long remoteWindow = packet.ReadInt();
+    int remoteMaxPacket = packet.ReadInt();
     // Everything after the fixed fields is passed on as type-specific extra data. It may be empty.
     byte[] extraData = packet.L(packet.rL(), packet.rf() - packet.rL());
     bool[] accept = new bool[1];
@@ -294,7 +294,7 @@ internal class SshConnection : SshTransport, ICloneable {
     SendPacket(packet);
   }
   private void HandleServiceRequest(SftpPacket packet) {
-    String service = packet.rj();
+    String service = packet.ReadString();
     bool[] accept = new bool[1];
     server.OnServiceRequest(connectionKey, service, accept);
     if (accept[0]) {
@@ -313,9 +313,9 @@ internal class SshConnection : SshTransport, ICloneable {
   private void AuthenticateClient() {
     for (int attempts = 0; true; ) {
       SftpPacket request = WaitForPacketOfType((byte)50);
-      String user = request.rj();
-      String service = request.rj();
-      String method = request.rj().ToLower();
+      String user = request.ReadString();
+      String service = request.ReadString();
+      String method = request.ReadString().ToLower();
       String[] methods = {GetCipherAlgorithms()};
       bool[] accept = new bool[1];
       bool[] partialSuccess = new bool[1];
@@ -326,9 +326,9 @@ internal class SshConnection : SshTransport, ICloneable {
         if (!accept[0]) {
           SendAuthFailure(methods, false);
           request = WaitForPacketOfType((byte)50);
-          user = request.rj();
-          service = request.rj();
-          method = request.rj();
+          user = request.ReadString();
+          service = request.ReadString();
+          method = request.ReadString();
         }
       }
       if (!EncodingHelper2.EqualsIgnoreCase(method, "none")) {
@@ -341,13 +341,13 @@ internal class SshConnection : SshTransport, ICloneable {
         }
         else {
           if (EncodingHelper2.EqualsIgnoreCase(method, "password")) {
-            hasSignature = request.re();
-						server.ProcessUserAuth( connectionKey,user,service,method,request.rj(),accept,partialSuccess,methods);
+            hasSignature = request.ReadBoolean();
+						server.ProcessUserAuth( connectionKey,user,service,method,request.ReadString(),accept,partialSuccess,methods);
           }
           else if (EncodingHelper2.EqualsIgnoreCase(method, "publickey")) {
-            hasSignature = request.re();
-            String keyAlgorithm = request.rj();
-            byte[] keyBlob = request.rO();
+            hasSignature = request.ReadBoolean();
+            String keyAlgorithm = request.ReadString();
+            byte[] keyBlob = request.ReadBlob();
             String publicKey = EncodingHelper2.uy(EncodingHelper2.c(keyBlob, "SSH2 PUBLIC KEY", 4));
             ForwardUserAuth(user, service, method, publicKey, accept, partialSuccess, methods);
             if (accept[0]) {
@@ -363,12 +363,12 @@ internal class SshConnection : SshTransport, ICloneable {
                 String queriedService = service;
                 String queriedAlgorithm = keyAlgorithm;
                 request = SendAndWaitFor(keyOk, 50);
-                user = request.rj();
-                service = request.rj();
-                method = request.rj().ToLower();
-                hasSignature = request.re();
-                keyAlgorithm = request.rj();
-                keyBlob = request.rO();
+                user = request.ReadString();
+                service = request.ReadString();
+                method = request.ReadString().ToLower();
+                hasSignature = request.ReadBoolean();
+                keyAlgorithm = request.ReadString();
+                keyBlob = request.ReadBlob();
                 if (!EncodingHelper2.EqualsIgnoreCase(method, "publickey")) {
                   accept[0] = false;
                 }
@@ -388,8 +388,8 @@ internal class SshConnection : SshTransport, ICloneable {
                 SftpPacket signedData = new SftpPacket();
                 signedData.WriteBlob(GetSessionId());
                 signedData.WriteRaw(request.L(0, request.rL()));
-                byte[] signedBytes = signedData.rs();
-                byte[] signature = request.rO();
+                byte[] signedBytes = signedData.ToArray();
+                byte[] signature = request.ReadBlob();
                 accept[0] = VerifySignature(certificate, keyAlgorithm, signature, signedBytes);
               }
               else {
@@ -410,7 +410,7 @@ internal class SshConnection : SshTransport, ICloneable {
               infoRequest.WriteBoolean(prompt.IsEnabled());
             }
             request = SendAndWaitFor(infoRequest, 61);
-            int responseCount = request.rt();
+            int responseCount = request.ReadInt();
             // Each answer goes to the handler as "keyboard-interactive-N", starting at N = 1. The
             // first refusal ends the loop. A final call with the plain method name runs only when
             // every answer was accepted.
@@ -457,7 +457,7 @@ internal class SshConnection : SshTransport, ICloneable {
     // sent without waiting, and the MIC packet (66) is read after the loop.
     while (continueNeeded) {
       packet = SendAndWaitFor(reply, 61);
-      byte[] clientToken = packet.rO( );
+      byte[] clientToken = packet.ReadBlob( );
       byte[] serverToken = null;
       LogMessage("Calling AcceptSecurityContext. Client token has " + clientToken.Length + " bytes.");
       continueNeeded = authenticator.Authenticate(target, false, true, clientToken, out serverToken);
@@ -477,7 +477,7 @@ internal class SshConnection : SshTransport, ICloneable {
     micData.s(service, EncodingHelper2.AsciiCharset);
     micData.WriteString("gssapi-with-mic");
     LogMessage("Processing GSSAPI MIC packet.");
-    authenticator.VerifySignature(micData.rs( ), packet.rO( ));
+    authenticator.VerifySignature(micData.ToArray( ), packet.ReadBlob( ));
     // The user name comes from the security context rather than from the request.
     user = authenticator.GetUserName( );
     LogMessage("GSSAPI authentication for user " + user + " was successful.");
@@ -578,11 +578,11 @@ internal class SshConnection : SshTransport, ICloneable {
   }
 
   protected internal void HandleGlobalRequest(SftpPacket packet) {
-    String requestName = packet.rj();
-    bool wantReply = packet.re();
+    String requestName = packet.ReadString();
+    bool wantReply = packet.ReadBoolean();
     if (requestName.Equals("tcpip-forward")) {
-      String address = packet.rj();
-      int[] port = {packet.rt()};
+      String address = packet.ReadString();
+      int[] port = {packet.ReadInt()};
       bool[] accept = new bool[1];
       ForwardTcpipForward(address, port, accept);
       if (accept[0]) {
@@ -595,8 +595,8 @@ internal class SshConnection : SshTransport, ICloneable {
       }
     }
     else if (requestName.Equals("cancel-tcpip-forward")) {
-      String cancelAddress = packet.rj();
-      int cancelPort = packet.rt();
+      String cancelAddress = packet.ReadString();
+      int cancelPort = packet.ReadInt();
       ForwardCancelTcpip(cancelAddress, cancelPort);
       if (wantReply) {
         SendPacket(SshTransport.CreatePacket((byte)81));
@@ -650,13 +650,13 @@ internal class SshConnection : SshTransport, ICloneable {
     server.OnChannelOpened(connectionKey, channel);
   }
   protected internal override void OnChannelRequest(SshChannel channel, SftpPacket packet) {
-    server.OnChannelData(connectionKey, channel.GetChannelArgs(), packet.rO());
+    server.OnChannelData(connectionKey, channel.GetChannelArgs(), packet.ReadBlob());
   }
   protected internal override void OnChannelRequestReceived(SshChannel channel, String requestType, SftpPacket packet, bool[] accept) {
-    server.OnChannelRequest(connectionKey, channel.GetChannelArgs(), requestType, packet.rs(), accept);
+    server.OnChannelRequest(connectionKey, channel.GetChannelArgs(), requestType, packet.ToArray(), accept);
   }
   protected internal override void OnChannelRequestNoReply(SshChannel channel, String requestType, SftpPacket packet) {
-    server.OnChannelSignal(connectionKey, channel.GetChannelArgs(), requestType, packet.rs());
+    server.OnChannelSignal(connectionKey, channel.GetChannelArgs(), requestType, packet.ToArray());
   }
   protected internal override void LogMessage(String message) {
     server.OnStatusMessage(connectionKey, message);

@@ -693,14 +693,14 @@ namespace App.Records
 						this.awaitingStatus
 					})[0])
 					{
-						packet.rt();
+						packet.ReadInt();
 						int num = packet.ra();
 						if ((new bool[]
 						{
 							num == 99
 						})[0])
 						{
-							string text = "Could not download file: " + packet.rj();
+							string text = "Could not download file: " + packet.ReadString();
 							this.pj = new ProductException(1504, text);
 							this.commandDone = true;
 						}
@@ -708,7 +708,7 @@ namespace App.Records
 					}
 					else
 					{
-						byte[] array = packet.rO();
+						byte[] array = packet.ReadBlob();
 						this.downloadSink.m(array, 0, array.Length);
 					}
 				}
@@ -724,14 +724,14 @@ namespace App.Records
 							this.awaitingStatus
 						})[0])
 						{
-							packet.rt();
+							packet.ReadInt();
 							int num2 = packet.ra();
 							if ((new bool[]
 							{
 								num2 == 99
 							})[0])
 							{
-								string text2 = "Could not upload file: " + packet.rj();
+								string text2 = "Could not upload file: " + packet.ReadString();
 								this.pj = new ProductException(1504, text2);
 								this.commandDone = true;
 							}
@@ -740,7 +740,7 @@ namespace App.Records
 					}
 					else
 					{
-						byte[] array2 = packet.rO();
+						byte[] array2 = packet.ReadBlob();
 						bool[] hasData = new bool[1];
 						hasData[0] = (array2 != null && array2.Length > 0);
 						if (!hasData[0])

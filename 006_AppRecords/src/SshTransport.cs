@@ -551,13 +551,13 @@ namespace App.Records {
                 signature = signatureBlob;
             } else {
                 SftpPacket packet = new SftpPacket(signatureBlob);
-                string foundAlgorithm = packet.rj();
+                string foundAlgorithm = packet.ReadString();
                 // An empty expected algorithm accepts whatever name the blob holds.
                 if (algorithm.Length > 0 && !algorithm.Equals(foundAlgorithm)) {
                     string message = "Cannot verify signature: found public key algorithm \"" + foundAlgorithm + "\" while parsing signature blob; expected \"" + algorithm + "\".";
                     throw new ProductException(1010, message);
                 }
-                signature = packet.rO();
+                signature = packet.ReadBlob();
             }
 
             Object keyParameters = GetHostKeyParameters(certificate, true);
@@ -1035,27 +1035,27 @@ namespace App.Records {
 
         protected internal virtual void ProcessRemoteAlgorithms(SftpPacket packet) {
             this.LogMessage("Reading remote enabled algorithm list.");
-            this.ReceiveHostKey(packet.rs());
+            this.ReceiveHostKey(packet.ToArray());
             // The peer's 16-byte field is skipped.
             packet.rb(16);
 
-            this.negotiatedKexAlgorithm = SelectAlgorithm(kexAlgorithms, EncodingHelper2.Split(packet.rj(), ","), "key exchange");
-            this.negotiatedHostKeyAlgorithm = SelectAlgorithm(hostKeyAlgorithms, EncodingHelper2.Split(packet.rj(), ","), "server host key");
+            this.negotiatedKexAlgorithm = SelectAlgorithm(kexAlgorithms, EncodingHelper2.Split(packet.ReadString(), ","), "key exchange");
+            this.negotiatedHostKeyAlgorithm = SelectAlgorithm(hostKeyAlgorithms, EncodingHelper2.Split(packet.ReadString(), ","), "server host key");
 
             // Each direction is negotiated on its own, against the same local preference list.
-            this.clientCipherAlgorithm = SelectAlgorithm(cipherAlgorithms, EncodingHelper2.Split(packet.rj(), ","), "client encryption");
-            this.serverCipherAlgorithm = SelectAlgorithm(cipherAlgorithms, EncodingHelper2.Split(packet.rj(), ","), "server encryption");
+            this.clientCipherAlgorithm = SelectAlgorithm(cipherAlgorithms, EncodingHelper2.Split(packet.ReadString(), ","), "client encryption");
+            this.serverCipherAlgorithm = SelectAlgorithm(cipherAlgorithms, EncodingHelper2.Split(packet.ReadString(), ","), "server encryption");
 
-            this.clientMacAlgorithm = SelectAlgorithm(macAlgorithms, EncodingHelper2.Split(packet.rj(), ","), "client MAC");
-            this.serverMacAlgorithm = SelectAlgorithm(macAlgorithms, EncodingHelper2.Split(packet.rj(), ","), "server MAC");
+            this.clientMacAlgorithm = SelectAlgorithm(macAlgorithms, EncodingHelper2.Split(packet.ReadString(), ","), "client MAC");
+            this.serverMacAlgorithm = SelectAlgorithm(macAlgorithms, EncodingHelper2.Split(packet.ReadString(), ","), "server MAC");
 
-            this.clientCompression = SelectAlgorithm(compressionAlgorithms, EncodingHelper2.Split(packet.rj(), ","), "client compression");
-            this.serverCompression = SelectAlgorithm(compressionAlgorithms, EncodingHelper2.Split(packet.rj(), ","), "server compression");
+            this.clientCompression = SelectAlgorithm(compressionAlgorithms, EncodingHelper2.Split(packet.ReadString(), ","), "client compression");
+            this.serverCompression = SelectAlgorithm(compressionAlgorithms, EncodingHelper2.Split(packet.ReadString(), ","), "server compression");
 
-            packet.rj();
-            packet.rj();
+            packet.ReadString();
+            packet.ReadString();
 
-            bool guessFollows = packet.re();
+            bool guessFollows = packet.ReadBoolean();
             // A peer that sends a guessed kex packet is refused, because that packet cannot be
             // discarded here.
             if (guessFollows) {
@@ -1149,7 +1149,7 @@ namespace App.Records {
             
 
             try{
-                exchangeHash = exchangeHashAlgorithm.ComputeHash(packet.rs());
+                exchangeHash = exchangeHashAlgorithm.ComputeHash(packet.ToArray());
             }
             catch (System.Security.Cryptography.CryptographicException error) {
                 string message = "Failed to generate exchange hash: " + ProductException.uL(error);
@@ -1213,7 +1213,7 @@ namespace App.Records {
                 buffer.WriteByte((byte) letter);
                 buffer.WriteRaw(sessionId); 
 
-                byte[] digest = exchangeHashAlgorithm.ComputeHash( buffer.rs());
+                byte[] digest = exchangeHashAlgorithm.ComputeHash( buffer.ToArray());
                 int filled = Math.Min(digest.Length, length);
                 ArrayUtil.Copy(digest, 0, key, 0, filled);
 
@@ -1223,7 +1223,7 @@ namespace App.Records {
                     buffer.WriteRaw(hash);
                     buffer.r(key, 0, filled);
 
-                    digest = exchangeHashAlgorithm.ComputeHash( buffer.rs());
+                    digest = exchangeHashAlgorithm.ComputeHash( buffer.ToArray());
                     ArrayUtil.Copy(digest, 0, key, filled, Math.Min(length - filled, digest.Length));
                     // filled may pass length on the last round. That only ends the loop, because
                     // the copy above is already clamped.
@@ -1493,7 +1493,7 @@ namespace App.Records {
                 packet.WriteBlob(new BigNumber(1, dsaParameters.G).Q());
                 packet.WriteBlob(new BigNumber(1, dsaParameters.Y).Q());
             }
-            return packet.rs();
+            return packet.ToArray();
         }
 
 
@@ -1582,7 +1582,7 @@ namespace App.Records {
                     SshChannel opened = GetChannelFromMessage(reply, false);
                     // The confirmation holds the peer's channel id, its window read through rQ(4),
                     // and its maximum packet size, in that order.
-                    opened.SetRemoteLimits(reply.rt(), reply.rQ(4), reply.rt());
+                    opened.SetRemoteLimits(reply.ReadInt(), reply.rQ(4), reply.ReadInt());
                     this.LogMessage("Successfully opened \"" + opened.GetChannelType() + "\" channel [" + opened.GetChannelArgs() + "].");
                     this.OnChannelOpened(opened);
                     break;
@@ -1642,10 +1642,10 @@ namespace App.Records {
             while (CollectionUtil.Get(channels, "" + id) != null);
 
             lastChannelId = id;
-            string channelType = packet.rj();
-            int remoteId = packet.rt();
-            long remoteWindow = packet.rt();
-            int remoteMaxPacket = packet.rt();
+            string channelType = packet.ReadString();
+            int remoteId = packet.ReadInt();
+            long remoteWindow = packet.ReadInt();
+            int remoteMaxPacket = packet.ReadInt();
             // Whatever follows the four fixed fields is passed unparsed to OnChannelOpening.
             byte[] extraData = packet.L(packet.rL(), packet.rf() - packet.rL());
 
@@ -1707,7 +1707,7 @@ namespace App.Records {
 
 
         protected internal SshChannel GetChannelFromMessage(SftpPacket packet, Boolean consumeWindow) {
-            string channelId = "" + packet.rt();
+            string channelId = "" + packet.ReadInt();
 
             if (!channels.ContainsKey(channelId)) {
                 string message = "Received channel message with an invalid channel id.";
@@ -1845,9 +1845,9 @@ namespace App.Records {
             }
             switch(GetMessageType(packet)) {
                 case (byte) 1:
-                    int reasonCode = packet.rt();
-                    string description = packet.rj();
-                    packet.rj();
+                    int reasonCode = packet.ReadInt();
+                    string description = packet.ReadString();
+                    packet.ReadString();
                     this.LogMessage("Disconnected: [" + reasonCode + "] " + description);
                     this.f(false, false);
                     break;
@@ -1911,7 +1911,7 @@ namespace App.Records {
                     break;
                 case (byte) 93:
                     channel = GetChannelFromMessage(packet, false);
-                    this.OnChannelDataSize(channel, packet.rt());
+                    this.OnChannelDataSize(channel, packet.ReadInt());
                     break;
                 case (byte) 94:
                     // Channel data is not handled during a renegotiation. Returning false leaves
@@ -1937,8 +1937,8 @@ namespace App.Records {
                     break;
                 case (byte) 98:
                     channel = GetChannelFromMessage(packet, false);
-                    string requestType = packet.rj();
-                    bool wantReply = packet.re();
+                    string requestType = packet.ReadString();
+                    bool wantReply = packet.ReadBoolean();
                     bool[] success = { false };
                     // This request turns off threshold rekeying, because the check on receive
                     // requires a threshold above 0. The request is not passed to
