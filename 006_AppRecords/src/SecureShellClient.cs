@@ -603,14 +603,14 @@ namespace App.Records
             LogMessage("Authenticating user for service \"" + s + "\".");
 
             SftpPacket authPacket = SshTransport.CreatePacket(50);
-            authPacket.s(userName, EncodingHelper2.Utf8Charset);
-            authPacket.s(s, EncodingHelper2.AsciiCharset);
+            authPacket.WriteString(userName, EncodingHelper2.Utf8Charset);
+            authPacket.WriteString(s, EncodingHelper2.AsciiCharset);
 
             // With the setting off, the first request carries an empty method name; either way the
             // reply only serves to fetch the method list unless the server accepts at once.
             if (useNone)
             {
-                authPacket.s("none", EncodingHelper2.AsciiCharset);
+                authPacket.WriteString("none", EncodingHelper2.AsciiCharset);
             }
             else
             {
@@ -645,8 +645,8 @@ namespace App.Records
                 
                 //Build auth packet
                 authPacket = SshTransport.CreatePacket(50);
-                authPacket.s(userName, EncodingHelper2.Utf8Charset);
-                authPacket.s(s, EncodingHelper2.AsciiCharset);
+                authPacket.WriteString(userName, EncodingHelper2.Utf8Charset);
+                authPacket.WriteString(s, EncodingHelper2.AsciiCharset);
                 // Type 6 bypasses the method list: raw payloads are swapped with the handler until
                 // the server answers with success or failure.
                 if (GetKexAlgorithms() == 6)
@@ -683,7 +683,7 @@ namespace App.Records
                         sigAlgo = SshAlgorithms.SshDss;
                     }
 
-                    authPacket.s("publickey", EncodingHelper2.AsciiCharset);
+                    authPacket.WriteString("publickey", EncodingHelper2.AsciiCharset);
                     authPacket.WriteBoolean(false);
                     authPacket.WriteString(sigAlgo);
                     authPacket.WriteBlob(hostKeyBlob);
@@ -694,9 +694,9 @@ namespace App.Records
                     if (SshTransport.GetMessageType(reply) == 60)
                     {
                         authPacket = SshTransport.CreatePacket(50);
-                        authPacket.s(userName, EncodingHelper2.Utf8Charset);
-                        authPacket.s(s, EncodingHelper2.AsciiCharset);
-                        authPacket.s("publickey", EncodingHelper2.AsciiCharset);
+                        authPacket.WriteString(userName, EncodingHelper2.Utf8Charset);
+                        authPacket.WriteString(s, EncodingHelper2.AsciiCharset);
+                        authPacket.WriteString("publickey", EncodingHelper2.AsciiCharset);
                         authPacket.WriteBoolean(true);
                         authPacket.WriteString(sigAlgo);
                         authPacket.WriteBlob(hostKeyBlob);
@@ -705,7 +705,7 @@ namespace App.Records
                         signaturePacket.WriteBlob(GetSessionId());
                         // The signed data is the session id followed by the request from byte 5
                         // on, which drops the packet framing ahead of the message.
-                        signaturePacket.WriteRaw(authPacket.rH(5));
+                        signaturePacket.WriteRaw(authPacket.ToArray(5));
 
                         SignData(authPacket, signaturePacket.ToArray());
 
@@ -730,7 +730,7 @@ namespace App.Records
                     authMethod = "GSS-API with MIC";
                     LogMessage("Attempting GSS-API with MIC authentication.");
 
-                    authPacket.s("gssapi-with-mic", EncodingHelper2.AsciiCharset);
+                    authPacket.WriteString("gssapi-with-mic", EncodingHelper2.AsciiCharset);
                     KerberosAuthenticator kInterface = new KerberosAuthenticator();
 
                     try
@@ -815,8 +815,8 @@ namespace App.Records
                             var payload = new SftpPacket();
                             payload.WriteBlob(GetSessionId());
                             payload.WriteByte(50);
-                            payload.s(GetCompressionAlgorithms(), EncodingHelper2.Utf8Charset);
-                            payload.s(s, EncodingHelper2.AsciiCharset);
+                            payload.WriteString(GetCompressionAlgorithms(), EncodingHelper2.Utf8Charset);
+                            payload.WriteString(s, EncodingHelper2.AsciiCharset);
                             payload.WriteString("gssapi-with-mic");
                             LogMessage("Signing GSSAPI MIC packet.");
                             var signature = kInterface.Sign(payload.ToArray());
@@ -842,9 +842,9 @@ namespace App.Records
                     authMethod = "Password";
                     LogMessage("Attempting password authentication.");
 
-                    authPacket.s("password", EncodingHelper2.AsciiCharset);
+                    authPacket.WriteString("password", EncodingHelper2.AsciiCharset);
                     authPacket.WriteBoolean(false);
-                    authPacket.s(password, EncodingHelper2.Utf8Charset);
+                    authPacket.WriteString(password, EncodingHelper2.Utf8Charset);
 
                     reply = SendAndWaitForAny(authPacket, new byte[] { 52, 51, 60 });
 
@@ -867,12 +867,12 @@ namespace App.Records
                         LogMessage("Requesting new user password.");
                         //Build new password request packet
                         authPacket = SshTransport.CreatePacket(50);
-                        authPacket.s(userName, EncodingHelper2.Utf8Charset);
-                        authPacket.s(s, EncodingHelper2.AsciiCharset);
-                        authPacket.s("password", EncodingHelper2.AsciiCharset);
+                        authPacket.WriteString(userName, EncodingHelper2.Utf8Charset);
+                        authPacket.WriteString(s, EncodingHelper2.AsciiCharset);
+                        authPacket.WriteString("password", EncodingHelper2.AsciiCharset);
                         authPacket.WriteBoolean(true);
-                        authPacket.s(password, EncodingHelper2.Utf8Charset);
-                        authPacket.s(newpassword, EncodingHelper2.Utf8Charset);
+                        authPacket.WriteString(password, EncodingHelper2.Utf8Charset);
+                        authPacket.WriteString(newpassword, EncodingHelper2.Utf8Charset);
 
                         reply = SendAndWaitForAny(authPacket, new byte[] { 52, 51 });
 
@@ -892,7 +892,7 @@ namespace App.Records
                     authMethod = "Keyboard-Interactive";
                     LogMessage("Attempting keyboard-interactive authentication.");
 
-                    authPacket.s("keyboard-interactive", EncodingHelper2.AsciiCharset);
+                    authPacket.WriteString("keyboard-interactive", EncodingHelper2.AsciiCharset);
                     authPacket.WriteString("");
                     authPacket.WriteString("");
 
@@ -1022,7 +1022,7 @@ namespace App.Records
 
             if (lpData != null && lpData.Length > 0)
             {
-                data.s(lpData, uW());
+                data.WriteString(lpData, uW());
             }
 
             SftpPacket reply = SendAndWaitForAny(data, new byte[] { 99, 100 });
@@ -1053,11 +1053,11 @@ namespace App.Records
             switch (type)
             {
                 case 53:
-                    LogMessage("Userauth banner: " + data.re(EncodingHelper2.Utf8Charset));
+                    LogMessage("Userauth banner: " + data.ReadString(EncodingHelper2.Utf8Charset));
                     break;
                 case 64:
                     //Userauth failure
-                    String reason = "(" + data.ReadInt() + "." + data.ReadInt() + ") " + data.re(EncodingHelper2.Utf8Charset);
+                    String reason = "(" + data.ReadInt() + "." + data.ReadInt() + ") " + data.ReadString(EncodingHelper2.Utf8Charset);
                     NotifyError(1032, reason);
                     break;
                 default:

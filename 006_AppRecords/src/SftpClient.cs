@@ -93,7 +93,7 @@ namespace App.Records {
       SftpPacket attrs = Stat(resolved);
       uint flags = (uint)attrs.ReadInt();
       if ((flags & 4) != 0) {
-        if ((flags & 1) != 0) attrs.rQ(8);
+        if ((flags & 1) != 0) attrs.ReadUnsigned(8);
         if ((flags & 2) != 0) { attrs.ReadInt(); attrs.ReadInt(); }
         int permissions = attrs.ReadInt();
         if ((permissions & 0xF000) != 0x4000)
@@ -129,7 +129,7 @@ namespace App.Records {
               SftpPacket write = Request(FXP_WRITE);
               write.WriteBlob(handle);
               write.WriteLong(offset);
-              write.u(buffer, 0, n);
+              write.WriteBlob(buffer, 0, n);
               SendSftp(write);
               CheckStatus(ReadSftp(), "write " + target);
               offset += n;

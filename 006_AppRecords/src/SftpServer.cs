@@ -191,7 +191,7 @@ internal sealed class SftpServer : SshServerHost {
       // The four reads advance past the fields that come before the subsystem name in the request
       // payload, so that rj() below returns the name. Their order must match the packet layout.
       SftpPacket packet = new SftpPacket(data);
-      packet.ra();
+      packet.SkipMessageType();
       packet.ReadInt();
       packet.ReadString();
       packet.ReadBoolean();

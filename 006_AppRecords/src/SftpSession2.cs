@@ -175,8 +175,8 @@ namespace App.Records {
         sending = true;
       }
       try {
-        packet.f(0, packet.rf() - 4);
-        WriteChannelDataChunked(GetMaxPacketSize(), packet.rb(), 0, packet.rf());
+        packet.f(0, packet.GetLength() - 4);
+        WriteChannelDataChunked(GetMaxPacketSize(), packet.GetBuffer(), 0, packet.GetLength());
       }
       finally {
         LogPacket(packet, true);
@@ -195,7 +195,7 @@ namespace App.Records {
 
     //packet is everything after the 4-byte length
     protected internal byte ReadPacketType(SftpPacket packet) {
-      return packet.y(0);
+      return packet.ByteAt(0);
     }
 
     private SftpPacket CreateResponse(byte type) {
@@ -207,8 +207,8 @@ namespace App.Records {
 
     private string[] ReadStringList(SftpPacket packet) {
       int c = 0;
-      int pos = packet.rL();
-      while (pos < packet.rf()) {
+      int pos = packet.GetPosition();
+      while (pos < packet.GetLength()) {
         int ss = packet.Z(pos);
         pos += 4 + ss;
         ++c;
@@ -216,7 +216,7 @@ namespace App.Records {
 
       string[] ret = new string[c];
       for (int i = 0; i < c; i++)
-        ret[i] = packet.re(EncodingHelper2.Utf8Charset);
+        ret[i] = packet.ReadString(EncodingHelper2.Utf8Charset);
 
       return ret;
     }
@@ -263,14 +263,14 @@ namespace App.Records {
       SftpPacket req = CreateResponse(PacketStatus);
       req.WriteInt(requestId);
       req.WriteInt(status);
-      req.s(GetStatusMessage(status), EncodingHelper2.Utf8Charset);
+      req.WriteString(GetStatusMessage(status), EncodingHelper2.Utf8Charset);
       req.WriteString(languageTag);
       SendResponse(req);
     }
 
     //7 Scheme-Independent File Attributes and Status
     private void WriteName(SftpPacket packet, string name) {
-      packet.s(name, EncodingHelper2.Utf8Charset);
+      packet.WriteString(name, EncodingHelper2.Utf8Charset);
       if (protocolVersion <= 3) {
         string x = name;
         if (attributes != null) {
@@ -282,7 +282,7 @@ namespace App.Records {
           x = x + " "+ SftpTimestamp.k(new DateTime(UnixTimeConverter.uy(attributes.kX())), "MMM d HH:mm");
           x = x + " "+ name;
         }
-        packet.s(x, EncodingHelper2.Utf8Charset);
+        packet.WriteString(x, EncodingHelper2.Utf8Charset);
       }
       if (attributes == null)
         attributes = new FileAttributes();
@@ -367,7 +367,7 @@ namespace App.Records {
 
     protected internal void HandleRealPath(SftpPacket packet) {
       int reqid = packet.ReadInt();
-      string path = packet.re(EncodingHelper2.Utf8Charset);
+      string path = packet.ReadString(EncodingHelper2.Utf8Charset);
       int flags = 0;
       string[] attrs = EmptyStrings;
 
@@ -397,7 +397,7 @@ namespace App.Records {
 
     protected internal void HandleOpenDir(SftpPacket packet) {
       int reqid = packet.ReadInt();
-      string path = packet.re(EncodingHelper2.Utf8Charset);
+      string path = packet.ReadString(EncodingHelper2.Utf8Charset);
       string[] realpath = {""};
       int[] errcode = {StatusOk};
       ListDirectory(path, realpath, errcode);
@@ -443,7 +443,7 @@ namespace App.Records {
 
     protected internal void HandleStat(SftpPacket packet) {
       int reqid = packet.ReadInt();
-      string handle = packet.re(EncodingHelper2.Utf8Charset);
+      string handle = packet.ReadString(EncodingHelper2.Utf8Charset);
       int attrflags = 0xFFFF; //all
       if (protocolVersion > 3)
         attrflags = packet.ReadInt();
@@ -466,7 +466,7 @@ namespace App.Records {
 
     protected internal void HandleSetStat(SftpPacket packet) {
       int reqid = packet.ReadInt();
-      string handle = packet.re(EncodingHelper2.Utf8Charset);
+      string handle = packet.ReadString(EncodingHelper2.Utf8Charset);
       bool setstat = (ReadPacketType(packet) == PacketFsetstat);
       attributes = new FileAttributes(packet, protocolVersion);
 
@@ -479,7 +479,7 @@ namespace App.Records {
 
     protected internal void HandleMakeDirectory(SftpPacket packet) {
       int reqid = packet.ReadInt();
-      string path = packet.re(EncodingHelper2.Utf8Charset);
+      string path = packet.ReadString(EncodingHelper2.Utf8Charset);
       attributes = new FileAttributes(packet, protocolVersion);
       int[] errcode = {StatusOk};
       CreateDirectory(path, attributes, errcode);
@@ -488,8 +488,8 @@ namespace App.Records {
 
     protected internal void HandleRename(SftpPacket packet) {
       int reqid = packet.ReadInt();
-      string oldpath = packet.re(EncodingHelper2.Utf8Charset);
-      string newpath = packet.re(EncodingHelper2.Utf8Charset);
+      string oldpath = packet.ReadString(EncodingHelper2.Utf8Charset);
+      string newpath = packet.ReadString(EncodingHelper2.Utf8Charset);
       int flags = 0;
       if (protocolVersion > 3)
         flags = packet.ReadInt();
@@ -502,7 +502,7 @@ namespace App.Records {
 
     protected internal void HandleRemoveFile(SftpPacket packet) {
       int reqid = packet.ReadInt();
-      string path = packet.re(EncodingHelper2.Utf8Charset);
+      string path = packet.ReadString(EncodingHelper2.Utf8Charset);
       int[] errcode = {StatusOk};
 
       RemoveDirectory(path, errcode);
@@ -512,7 +512,7 @@ namespace App.Records {
 
     protected internal void HandleRemoveDirectory(SftpPacket packet) {
       int reqid = packet.ReadInt();
-      string path = packet.re(EncodingHelper2.Utf8Charset);
+      string path = packet.ReadString(EncodingHelper2.Utf8Charset);
 
       int[] errcode = {StatusOk};
 
@@ -522,7 +522,7 @@ namespace App.Records {
 
     protected internal void HandleOpenFile(SftpPacket packet) {
       int reqid = packet.ReadInt();
-      string path = packet.re(EncodingHelper2.Utf8Charset);
+      string path = packet.ReadString(EncodingHelper2.Utf8Charset);
       int linkpath = 0;
       if (protocolVersion >= 5)
         linkpath = packet.ReadInt();
@@ -634,7 +634,7 @@ namespace App.Records {
           sz -= toadd;
           if (packetBytesRead == packetLength) {
             SftpPacket packet = new SftpPacket(packetBuffer ,0, packetLength);
-            packet.ra();
+            packet.SkipMessageType();
             lengthBytesRead = 0;
             readState = 0;
             SendPacket(packet);

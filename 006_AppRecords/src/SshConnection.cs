@@ -267,7 +267,7 @@ internal class SshConnection : SshTransport, ICloneable {
     long remoteWindow = packet.ReadInt();
     int remoteMaxPacket = packet.ReadInt();
     // Everything after the fixed fields is passed on as type-specific extra data. It may be empty.
-    byte[] extraData = packet.L(packet.rL(), packet.rf() - packet.rL());
+    byte[] extraData = packet.ToArray(packet.GetPosition(), packet.GetLength() - packet.GetPosition());
     bool[] accept = new bool[1];
     OnChannelOpening(fullId, channelType, extraData, accept);
     if (!accept[0]) {
@@ -387,7 +387,7 @@ internal class SshConnection : SshTransport, ICloneable {
                 SshCertificate certificate = new SshCertificate(10, keyBlob, ProtocolConstants.Empty, "*");
                 SftpPacket signedData = new SftpPacket();
                 signedData.WriteBlob(GetSessionId());
-                signedData.WriteRaw(request.L(0, request.rL()));
+                signedData.WriteRaw(request.ToArray(0, request.GetPosition()));
                 byte[] signedBytes = signedData.ToArray();
                 byte[] signature = request.ReadBlob();
                 accept[0] = VerifySignature(certificate, keyAlgorithm, signature, signedBytes);
@@ -399,14 +399,14 @@ internal class SshConnection : SshTransport, ICloneable {
           }
           else if (EncodingHelper2.EqualsIgnoreCase(method, "keyboard-interactive")) {
             SftpPacket infoRequest = SshTransport.CreatePacket((byte)60);
-            infoRequest.s(ProtocolConstants.Empty, EncodingHelper2.Utf8Charset);
-            infoRequest.s(GetMacAlgorithms( ), EncodingHelper2.Utf8Charset);
+            infoRequest.WriteString(ProtocolConstants.Empty, EncodingHelper2.Utf8Charset);
+            infoRequest.WriteString(GetMacAlgorithms( ), EncodingHelper2.Utf8Charset);
             infoRequest.WriteString(ProtocolConstants.Empty);
             ObjectList prompts = GetHostKeyAlgorithms();
             infoRequest.WriteInt(prompts.Count);
             for (int index = 0; index < prompts.Count; index++) {
               ScpPathFlag prompt = (ScpPathFlag)prompts.Xr(index);
-              infoRequest.s(prompt.GetPath(), EncodingHelper2.Utf8Charset);
+              infoRequest.WriteString(prompt.GetPath(), EncodingHelper2.Utf8Charset);
               infoRequest.WriteBoolean(prompt.IsEnabled());
             }
             request = SendAndWaitFor(infoRequest, 61);
@@ -415,7 +415,7 @@ internal class SshConnection : SshTransport, ICloneable {
             // first refusal ends the loop. A final call with the plain method name runs only when
             // every answer was accepted.
             for (int index = 0; index < responseCount; index++) {
-              String response = request.re(EncodingHelper2.Utf8Charset);
+              String response = request.ReadString(EncodingHelper2.Utf8Charset);
               ForwardUserAuth(user, service,"keyboard-interactive-"+(index+1),response, accept, partialSuccess, methods);
               if (!accept[0]) {
                 break;
@@ -473,8 +473,8 @@ internal class SshConnection : SshTransport, ICloneable {
     SftpPacket micData = new SftpPacket();
     micData.WriteBlob(GetSessionId());
     micData.WriteByte(50);
-    micData.s(user, EncodingHelper2.Utf8Charset);
-    micData.s(service, EncodingHelper2.AsciiCharset);
+    micData.WriteString(user, EncodingHelper2.Utf8Charset);
+    micData.WriteString(service, EncodingHelper2.AsciiCharset);
     micData.WriteString("gssapi-with-mic");
     LogMessage("Processing GSSAPI MIC packet.");
     authenticator.VerifySignature(micData.ToArray( ), packet.ReadBlob( ));
@@ -622,7 +622,7 @@ internal class SshConnection : SshTransport, ICloneable {
         chunk = (int)Math.Min(chunk, channel.GetRemoteWindow( ));
         SftpPacket packet = SshTransport.CreatePacket((byte)94);
         packet.WriteInt(channel.GetRemoteChannelId( ));
-        packet.u(data, offset + sent, chunk);
+        packet.WriteBlob(data, offset + sent, chunk);
         SendPacket(packet);
         channel.ConsumeRemoteWindow(chunk);
         sent += chunk;

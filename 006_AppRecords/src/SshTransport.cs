@@ -362,7 +362,7 @@ namespace App.Records {
             LogPacket(packet, true);
 
             byte[] buffer = null;
-            int length = packet.rf(), paddedLength = 0, paddingLength = 0;
+            int length = packet.GetLength(), paddedLength = 0, paddingLength = 0;
 
             try {
                 if (deflater != null) {
@@ -375,7 +375,7 @@ namespace App.Records {
                         deflateHeaderWritten = true;
                     }
 
-                    Byte[] data = packet.rb();
+                    Byte[] data = packet.GetBuffer();
                     // The first 5 bytes are skipped because they are the length and padding slots,
                     // which are filled later.
                     deflater.e(data, 5, length - 5);
@@ -408,7 +408,7 @@ namespace App.Records {
                 if (deflater != null)
                     ArrayUtil.Copy(deflateBuffer, 0, buffer, 5, length - 5);
                 else
-                    packet.u(5, length - 5, buffer, 5);
+                    packet.CopyTo(5, length - 5, buffer, 5);
 
                 // This fills only the padding region, which starts right after the payload.
                 CryptoHelper.H(buffer, paddedLength - paddingLength, paddingLength);
@@ -749,7 +749,7 @@ namespace App.Records {
                     SftpPacket dataPacket = CreatePacket((byte) 94);
 
                     dataPacket.WriteInt(channel.GetRemoteChannelId());
-                    dataPacket.u(data, offset + sent, chunk);
+                    dataPacket.WriteBlob(data, offset + sent, chunk);
                     this.SendPacket(dataPacket);
                     // The window is reduced only after the packet is sent, and while still inside
                     // the lock.
@@ -947,7 +947,7 @@ namespace App.Records {
             this.LogMessage("Preparing algorithm negotiation.");
             SftpPacket packet = CreatePacket((byte) 20);
             // The 16-byte field goes first and is skipped on receive at the matching step.
-            packet.rc(16);
+            packet.WriteRandom(16);
 
             packet.WriteString(EncodingHelper2.Join(kexAlgorithms, ","));
             packet.WriteString(EncodingHelper2.Join(hostKeyAlgorithms, ","));
@@ -967,7 +967,7 @@ namespace App.Records {
             packet.WriteBoolean(false);
             packet.WriteBlob(ProtocolConstants.EmptyBytes);
             // The payload from offset 5 on, without the framing slots, is given to SendHostKey.
-            this.SendHostKey(packet.rH(5));
+            this.SendHostKey(packet.ToArray(5));
 
             // The state is reset before sending. DispatchMessage then moves to 1 when the peer's
             // KEXINIT arrives.
@@ -1037,7 +1037,7 @@ namespace App.Records {
             this.LogMessage("Reading remote enabled algorithm list.");
             this.ReceiveHostKey(packet.ToArray());
             // The peer's 16-byte field is skipped.
-            packet.rb(16);
+            packet.Skip(16);
 
             this.negotiatedKexAlgorithm = SelectAlgorithm(kexAlgorithms, EncodingHelper2.Split(packet.ReadString(), ","), "key exchange");
             this.negotiatedHostKeyAlgorithm = SelectAlgorithm(hostKeyAlgorithms, EncodingHelper2.Split(packet.ReadString(), ","), "server host key");
@@ -1221,7 +1221,7 @@ namespace App.Records {
                     buffer = new SftpPacket();
                     buffer.WriteBlob(secret);
                     buffer.WriteRaw(hash);
-                    buffer.r(key, 0, filled);
+                    buffer.WriteRaw(key, 0, filled);
 
                     digest = exchangeHashAlgorithm.ComputeHash( buffer.ToArray());
                     ArrayUtil.Copy(digest, 0, key, filled, Math.Min(length - filled, digest.Length));
@@ -1582,7 +1582,7 @@ namespace App.Records {
                     SshChannel opened = GetChannelFromMessage(reply, false);
                     // The confirmation holds the peer's channel id, its window read through rQ(4),
                     // and its maximum packet size, in that order.
-                    opened.SetRemoteLimits(reply.ReadInt(), reply.rQ(4), reply.ReadInt());
+                    opened.SetRemoteLimits(reply.ReadInt(), reply.ReadUnsigned(4), reply.ReadInt());
                     this.LogMessage("Successfully opened \"" + opened.GetChannelType() + "\" channel [" + opened.GetChannelArgs() + "].");
                     this.OnChannelOpened(opened);
                     break;
@@ -1647,7 +1647,7 @@ namespace App.Records {
             long remoteWindow = packet.ReadInt();
             int remoteMaxPacket = packet.ReadInt();
             // Whatever follows the four fixed fields is passed unparsed to OnChannelOpening.
-            byte[] extraData = packet.L(packet.rL(), packet.rf() - packet.rL());
+            byte[] extraData = packet.ToArray(packet.GetPosition(), packet.GetLength() - packet.GetPosition());
 
             // This is a one-element array so that the callback can set the result. Leaving it
             // false refuses the open.
@@ -1718,7 +1718,7 @@ namespace App.Records {
 
             if (consumeWindow) {
                 // The local window is charged with the whole packet size, header bytes included.
-                int size = packet.rf();
+                int size = packet.GetLength();
                 channel.ConsumeLocalWindow(size);
 
                 // The window is refilled only once it is used up and keys are active. Otherwise
@@ -1827,7 +1827,7 @@ namespace App.Records {
         /// Received packets start with the type byte at offset 0, because the framing bytes were
         /// already removed.
         /// </summary>
-        public static int GetMessageType(SftpPacket packet) { return packet.y(0); }
+        public static int GetMessageType(SftpPacket packet) { return packet.ByteAt(0); }
 
 
 
@@ -2179,7 +2179,7 @@ namespace App.Records {
 						receiveState = 0;
 
 						SftpPacket packet = new SftpPacket(payload);
-						packet.ra();
+						packet.SkipMessageType();
 
 						LogPacket(packet, false);
 
@@ -2237,8 +2237,8 @@ namespace App.Records {
             // Outgoing packets still carry the 5 unfilled framing bytes, so the dump starts after
             // them.
             int start = outgoing ? 5 : 0;
-            byte[] buffer = packet.rb();
-            int length = packet.rf() - start;
+            byte[] buffer = packet.GetBuffer();
+            int length = packet.GetLength() - start;
             // The dump rounds up to full 16-byte rows. A length that is already a multiple of 16
             // adds one blank row. Example: 32 gives 48, and 20 gives 32.
             int total = length + (16 - length % 16);
