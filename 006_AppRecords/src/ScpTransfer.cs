@@ -154,37 +154,37 @@ internal sealed class ScpTransfer : SecureShellClient {
   /// read.
   /// </summary>
   protected internal override string ApplySetting(SettingsReader setting) {
-    if ( setting.uL("RecursiveMode") ) {
-      if ( setting.uy() ) {
+    if ( setting.IsNamed("RecursiveMode") ) {
+      if ( setting.IsQuery() ) {
         return "" + recursiveMode;
       }
-      recursiveMode = setting.Xu();
+      recursiveMode = setting.GetBoolValue();
     }
-    else if ( setting.uL("DirectoryPermissions") ) {
-      if ( setting.uy() ) {
+    else if ( setting.IsNamed("DirectoryPermissions") ) {
+      if ( setting.IsQuery() ) {
         return this.directoryPermissions;
       }
-      this.directoryPermissions = setting.XH();
+      this.directoryPermissions = setting.GetValue();
     }
-    else if ( setting.uL("IgnoreWarning") ) {
-      if ( setting.uy() ) {
+    else if ( setting.IsNamed("IgnoreWarning") ) {
+      if ( setting.IsQuery() ) {
         return "" + ignoreWarning;
       }
-      ignoreWarning = setting.Xu();
+      ignoreWarning = setting.GetBoolValue();
     }
-    else if ( setting.uL("ServerResponseWindow") ) {
-      if ( setting.uy() ) return "" + serverResponseWindow;
-      serverResponseWindow = setting.XX();
+    else if ( setting.IsNamed("ServerResponseWindow") ) {
+      if ( setting.IsQuery() ) return "" + serverResponseWindow;
+      serverResponseWindow = setting.GetIntValue();
     }
-    else if ( setting.uL("LastModifiedTime") && setting.uy() ) {
+    else if ( setting.IsNamed("LastModifiedTime") && setting.IsQuery() ) {
       return this.FormatTime(lastModifiedTime);
     }
-    else if ( setting.uL("LastAccessedTime") && setting.uy() ) {
+    else if ( setting.IsNamed("LastAccessedTime") && setting.IsQuery() ) {
       return this.FormatTime(lastAccessedTime);
     }
-    else if ( setting.uL("PreserveFileTime") ) {
-      if ( setting.uy() ) return "" + preserveFileTime;
-      preserveFileTime = setting.Xu();
+    else if ( setting.IsNamed("PreserveFileTime") ) {
+      if ( setting.IsQuery() ) return "" + preserveFileTime;
+      preserveFileTime = setting.GetBoolValue();
     }
     else {
       return base.ApplySetting(setting);

@@ -122,105 +122,105 @@ namespace App.Records
 
         protected internal override String ApplySetting(SettingsReader lpSetParam)
         {
-            if (lpSetParam.uL("UseNone"))
+            if (lpSetParam.IsNamed("UseNone"))
             {
-                if (lpSetParam.uy())
+                if (lpSetParam.IsQuery())
                     return "" + useNone;
-                useNone = lpSetParam.Xu();
+                useNone = lpSetParam.GetBoolValue();
                 return ProtocolConstants.Empty;
             }
 
-            if (lpSetParam.uL("AcceptAnyServerCert") || lpSetParam.uL("SSHAcceptAnyServerHostKey"))
+            if (lpSetParam.IsNamed("AcceptAnyServerCert") || lpSetParam.IsNamed("SSHAcceptAnyServerHostKey"))
             {
-                if (lpSetParam.uy())
+                if (lpSetParam.IsQuery())
                     return ProtocolConstants.Empty + this.GetSendWindowSize();
-                this.SetHostKeyAccepted(lpSetParam.Xu());
+                this.SetHostKeyAccepted(lpSetParam.GetBoolValue());
                 return ProtocolConstants.Empty;
             }
 
-            if (lpSetParam.uL("SSHAcceptServerHostKeyFingerPrint"))
+            if (lpSetParam.IsNamed("SSHAcceptServerHostKeyFingerPrint"))
             {
-                if (lpSetParam.uy())
+                if (lpSetParam.IsQuery())
                     return acceptedFingerprint;
-                acceptedFingerprint = lpSetParam.XH();
+                acceptedFingerprint = lpSetParam.GetValue();
                 return ProtocolConstants.Empty;
             }
 
-            if (lpSetParam.uL("DoNotRepeatAuthMethods"))
+            if (lpSetParam.IsNamed("DoNotRepeatAuthMethods"))
             {
-                if (lpSetParam.uy())
+                if (lpSetParam.IsQuery())
                     return "" + doNotRepeatAuthMethods;
-                doNotRepeatAuthMethods = lpSetParam.Xu();
+                doNotRepeatAuthMethods = lpSetParam.GetBoolValue();
                 return ProtocolConstants.Empty;
             }
 
-            if (lpSetParam.uL("ClientSSHVersion") || lpSetParam.uL("ClientSSHVersionString"))
+            if (lpSetParam.IsNamed("ClientSSHVersion") || lpSetParam.IsNamed("ClientSSHVersionString"))
             {
-                if (lpSetParam.uy())
+                if (lpSetParam.IsQuery())
                     return base.GetLocalVersion();
-                SetLocalVersion(lpSetParam.XH());
+                SetLocalVersion(lpSetParam.GetValue());
                 return ProtocolConstants.Empty;
             }
 
-            if (lpSetParam.uL("KerberosRealm"))
+            if (lpSetParam.IsNamed("KerberosRealm"))
             {
-                if (lpSetParam.uy())
+                if (lpSetParam.IsQuery())
                     return this.kerberosRealm;
-                this.kerberosRealm = lpSetParam.Xr();
+                this.kerberosRealm = lpSetParam.GetTextOrNull();
                 return ProtocolConstants.Empty;
             }
 
-            if (lpSetParam.uL("KerberosDelegation"))
+            if (lpSetParam.IsNamed("KerberosDelegation"))
             {
-                if (lpSetParam.uy())
+                if (lpSetParam.IsQuery())
                     return "" + kerberosDelegation;
-                kerberosDelegation = lpSetParam.Xu();
+                kerberosDelegation = lpSetParam.GetBoolValue();
                 return ProtocolConstants.Empty;
             }
 
-            if (lpSetParam.uL("GSSAPIMechanisms"))
+            if (lpSetParam.IsNamed("GSSAPIMechanisms"))
             {
-                if (lpSetParam.uy())
+                if (lpSetParam.IsQuery())
                     return "" + this.GetMacAlgorithms();
-                this.SetGssapiMechanism(lpSetParam.XX());
+                this.SetGssapiMechanism(lpSetParam.GetIntValue());
                 return ProtocolConstants.Empty;
             }
 
-            if (lpSetParam.uL("KerberosCacheCredentials"))
+            if (lpSetParam.IsNamed("KerberosCacheCredentials"))
             {
-                if (lpSetParam.uy())
+                if (lpSetParam.IsQuery())
                     return "" + KerberosAuthenticator.GetCacheCredentials();
-                KerberosAuthenticator.SetCacheCredentials(lpSetParam.Xu());
+                KerberosAuthenticator.SetCacheCredentials(lpSetParam.GetBoolValue());
                 return ProtocolConstants.Empty;
             }
 
-            if (lpSetParam.uL("KerberosCacheExpiration"))
+            if (lpSetParam.IsNamed("KerberosCacheExpiration"))
             {
-                if (lpSetParam.uy())
+                if (lpSetParam.IsQuery())
                     return "" + KerberosAuthenticator.GetCredentialExpiration();
-                KerberosAuthenticator.SetCredentialExpiration(lpSetParam.XX());
+                KerberosAuthenticator.SetCredentialExpiration(lpSetParam.GetIntValue());
                 return ProtocolConstants.Empty;
             }
 
-            if (lpSetParam.uL("KerberosReleaseCachedCredentials"))
+            if (lpSetParam.IsNamed("KerberosReleaseCachedCredentials"))
             {
                 KerberosAuthenticator.ReleaseCachedCredentials();
                 return ProtocolConstants.Empty;
             }
 
-            if (lpSetParam.uL("PreferredDHGroupBits"))
+            if (lpSetParam.IsNamed("PreferredDHGroupBits"))
             {
-                if (lpSetParam.uy())
+                if (lpSetParam.IsQuery())
                     return "" + kexReserved;
-                kexReserved = SshAlgorithms.NormalizeDhSize(lpSetParam.XX());
+                kexReserved = SshAlgorithms.NormalizeDhSize(lpSetParam.GetIntValue());
                 return ProtocolConstants.Empty;
             }
 
-            if (lpSetParam.uL("AllowRejectedSignature"))
+            if (lpSetParam.IsNamed("AllowRejectedSignature"))
             {
-                if (lpSetParam.uy())
+                if (lpSetParam.IsQuery())
                     return "" + allowRejectedSignature;
-                allowRejectedSignature = lpSetParam.Xu();
+                allowRejectedSignature = lpSetParam.GetBoolValue();
                 return ProtocolConstants.Empty;
             }
 

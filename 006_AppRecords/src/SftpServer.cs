@@ -94,19 +94,19 @@ internal sealed class SftpServer : SshServerHost {
   /// ProtocolConstants.Empty. Names it does not handle go to the base class.
   /// </summary>
   protected internal override String GetProtocolSetting(SettingsReader setting) {
-    if (setting.uL("ProtocolVersion")) {
-      if (setting.uy()) {
+    if (setting.IsNamed("ProtocolVersion")) {
+      if (setting.IsQuery()) {
         return ProtocolConstants.Empty + GetVerbosity();
       }
       // The value goes through SetVerbosity, so values written through settings are clamped to
       // 1..6 in the same way.
-      SetVerbosity(setting.XX());
+      SetVerbosity(setting.GetIntValue());
     }
-    else if (setting.uL("ServerEOL")) {
-      if (setting.uy()) {
+    else if (setting.IsNamed("ServerEOL")) {
+      if (setting.IsQuery()) {
         return ProtocolConstants.Empty + GetServerIdentification();
       }
-      SetServerIdentification(setting.XH());
+      SetServerIdentification(setting.GetValue());
     }
     else {
       return base.GetProtocolSetting(setting);

@@ -21,7 +21,7 @@ namespace App.Records
 		{
             checked
             {
-                if (setting.NameEquals("BindExclusively"))
+                if (setting.IsNamed("BindExclusively"))
                 {
                     if (setting.IsQuery())
                     {
@@ -31,7 +31,7 @@ namespace App.Records
                     SetBindExclusively(setting.GetBoolValue());
                     return ProtocolConstants.Empty;
                 }
-                else if (setting.NameEquals("ServerSocketHandle") && setting.IsQuery())
+                else if (setting.IsNamed("ServerSocketHandle") && setting.IsQuery())
                 {
                     if (serverSocket != null && serverSocket.Handle != IntPtr.Zero)
                     {

@@ -315,49 +315,49 @@ namespace App.Records
 		{
 			if ((new bool[]
 			{
-				setting.uL("StreamingMode")
+				setting.IsNamed("StreamingMode")
 			})[0])
 			{
 				if ((new bool[]
 				{
-					setting.uy()
+					setting.IsQuery()
 				})[0])
 				{
 					return "" + this.streamingMode;
 				}
-				this.streamingMode = setting.Xu();
+				this.streamingMode = setting.GetBoolValue();
 			}
 			else
 			{
 				if ((new bool[]
 				{
-					setting.uL("Encoding")
+					setting.IsNamed("Encoding")
 				})[0])
 				{
 					if ((new bool[]
 					{
-						setting.uy()
+						setting.IsQuery()
 					})[0])
 					{
 						return this.GetVersionString();
 					}
-					this.SetEncoding(setting.Xr());
+					this.SetEncoding(setting.GetTextOrNull());
 				}
 				else
 				{
 					if ((new bool[]
 					{
-						setting.uL("OEMSerialNumber")
+						setting.IsNamed("OEMSerialNumber")
 					})[0])
 					{
 						if ((new bool[]
 						{
-							setting.uy()
+							setting.IsQuery()
 						})[0])
 						{
 							return this.oemSerialNumber;
 						}
-						this.oemSerialNumber = setting.Xr();
+						this.oemSerialNumber = setting.GetTextOrNull();
 					}
 					else
 					{

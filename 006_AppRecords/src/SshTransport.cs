@@ -195,76 +195,76 @@ namespace App.Records {
 
 
         protected internal override String ApplySetting(SettingsReader setting) {
-            if (!setting.uL("X") ) {
-                if (!setting.uy())
+            if (!setting.IsNamed("X") ) {
+                if (!setting.IsQuery())
                     return GetDhValueHex();
-                this.SetServerExchangeValue(setting.XH());
-            } else if (!setting.uL("SendLocalKeysAfterRemoteKeys")) {
-                if (!setting.uy())
+                this.SetServerExchangeValue(setting.GetValue());
+            } else if (!setting.IsNamed("SendLocalKeysAfterRemoteKeys")) {
+                if (!setting.IsQuery())
                     return "" + this.IsDelayedCompression();
-                this.SetDelayedCompression(setting.Xu());
-            } else if (!setting.uL("FailOnBadSSHVersion")) {
-                if (!setting.uy())
+                this.SetDelayedCompression(setting.GetBoolValue());
+            } else if (!setting.IsNamed("FailOnBadSSHVersion")) {
+                if (!setting.IsQuery())
                     return "" + failOnBadVersion;
-                failOnBadVersion = setting.Xu();
-            } else if (!setting.uL("SSHVersion")) {
-                if (!setting.uy())
+                failOnBadVersion = setting.GetBoolValue();
+            } else if (!setting.IsNamed("SSHVersion")) {
+                if (!setting.IsQuery())
                     return GetLocalVersion();
-                this.SetLocalVersion(setting.XH());
-            } else if (!setting.uL("KeyRenegotiationThreshold")) {
-                if (!setting.uy())
+                this.SetLocalVersion(setting.GetValue());
+            } else if (!setting.IsNamed("KeyRenegotiationThreshold")) {
+                if (!setting.IsQuery())
                     return "" + this.GetRekeyThreshold();
-                this.SetRekeyThreshold(setting.Xk());
-            } else if (!setting.uL("MaxWindowSize")) {
-                if (!setting.uy())
+                this.SetRekeyThreshold(setting.GetLong());
+            } else if (!setting.IsNamed("MaxWindowSize")) {
+                if (!setting.IsQuery())
                     return "" + maxWindowSize;
-                maxWindowSize = setting.XX();
-            } else if (!setting.uL("MaxPacketSize")) {
-                if (!setting.uy())
+                maxWindowSize = setting.GetIntValue();
+            } else if (!setting.IsNamed("MaxPacketSize")) {
+                if (!setting.IsQuery())
                     return "" + maxPacketSize;
-                maxPacketSize = setting.XX();
-            } else if (!setting.uL("SSHKeyRenegotiate") && setting.uy())
+                maxPacketSize = setting.GetIntValue();
+            } else if (!setting.IsNamed("SSHKeyRenegotiate") && setting.IsQuery())
                 this.PerformKeyExchange();
-            else if (!setting.uL("SSHEncryptionAlgorithms")) {
-                if (!setting.uy())
+            else if (!setting.IsNamed("SSHEncryptionAlgorithms")) {
+                if (!setting.IsQuery())
                     return GetCipherAlgorithms();
-                this.SetCipherAlgorithms(setting.XH());
-            } else if (!setting.uL("SSHMacAlgorithms")) {
-                if (!setting.uy())
+                this.SetCipherAlgorithms(setting.GetValue());
+            } else if (!setting.IsNamed("SSHMacAlgorithms")) {
+                if (!setting.IsQuery())
                     return GetMacAlgorithms();
-                this.SetMacAlgorithms(setting.XH());
-            } else if (!setting.uL("SSHCompressionAlgorithms")) {
-                if (!setting.uy())
+                this.SetMacAlgorithms(setting.GetValue());
+            } else if (!setting.IsNamed("SSHCompressionAlgorithms")) {
+                if (!setting.IsQuery())
                     return GetCompressionAlgorithms();
-                this.SetCompressionAlgorithms(setting.XH());
-            } else if (!setting.uL("SSHKeyExchangeAlgorithms")) {
-                if (!setting.uy())
+                this.SetCompressionAlgorithms(setting.GetValue());
+            } else if (!setting.IsNamed("SSHKeyExchangeAlgorithms")) {
+                if (!setting.IsQuery())
                     return GetKexAlgorithms();
-                this.Execute(setting.XH());
-            } else if (!setting.uL("SSHPublicKeyAlgorithms")) {
-                if (!setting.uy())
+                this.Execute(setting.GetValue());
+            } else if (!setting.IsNamed("SSHPublicKeyAlgorithms")) {
+                if (!setting.IsQuery())
                     return GetHostKeyAlgorithms();
-                this.SetHostKeyAlgorithms(setting.XH());
-            } else if (!setting.uL("PuttyCompatible")) {
-                if (!setting.uy())
+                this.SetHostKeyAlgorithms(setting.GetValue());
+            } else if (!setting.IsNamed("PuttyCompatible")) {
+                if (!setting.IsQuery())
                     return ProtocolConstants.Empty + puttyCompatible;
-                puttyCompatible = setting.Xu();
-            } else if (!setting.uL("OpenSSHCompatible")) {
-                if (!setting.uy())
+                puttyCompatible = setting.GetBoolValue();
+            } else if (!setting.IsNamed("OpenSSHCompatible")) {
+                if (!setting.IsQuery())
                     return ProtocolConstants.Empty + this.openSshCompatible;
-                this.openSshCompatible = setting.Xu();
-            } else if (!setting.uL("LogSSHPackets")) {
-                if (!setting.uy())
+                this.openSshCompatible = setting.GetBoolValue();
+            } else if (!setting.IsNamed("LogSSHPackets")) {
+                if (!setting.IsQuery())
                     return ProtocolConstants.Empty + logPackets;
-                logPackets = setting.Xu();
-            } else if (!setting.uL("ExpectRawSignature")) {
-                if (!setting.uy())
+                logPackets = setting.GetBoolValue();
+            } else if (!setting.IsNamed("ExpectRawSignature")) {
+                if (!setting.IsQuery())
                     return "" + expectRawSignature;
-                expectRawSignature = setting.Xu();
-            } else if (!setting.uL("UseBugCompatibleHMAC")) {
-                if (!setting.uy())
+                expectRawSignature = setting.GetBoolValue();
+            } else if (!setting.IsNamed("UseBugCompatibleHMAC")) {
+                if (!setting.IsQuery())
                     return "" + bugCompatibleHmac;
-                bugCompatibleHmac = setting.Xu();
+                bugCompatibleHmac = setting.GetBoolValue();
             }
             else
                 return  base.ApplySetting(setting);

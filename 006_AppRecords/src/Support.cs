@@ -53,19 +53,19 @@ namespace App.Records {
     }
     public string Name { get { return name; } }
     /// <summary>Whether the entry names this setting.</summary>
-    public bool uL(string settingName) { return EncodingHelper2.EqualsIgnoreCase(name, settingName); }
+    public bool IsNamed(string settingName) { return EncodingHelper2.EqualsIgnoreCase(name, settingName); }
     /// <summary>A query (no value given).</summary>
-    public bool uy() { return query; }
+    public bool IsQuery() { return query; }
     /// <summary>Value as text.</summary>
-    public string XH() { return value ?? ""; }
+    public string GetValue() { return value ?? ""; }
     /// <summary>Value as text, null when empty.</summary>
-    public string Xr() { return string.IsNullOrEmpty(value) ? null : value; }
+    public string GetTextOrNull() { return string.IsNullOrEmpty(value) ? null : value; }
     /// <summary>Value as a boolean ("true" or a non-zero number).</summary>
-    public bool Xu() { string v = XH().Trim(); int n; return int.TryParse(v, out n) ? n != 0 : EncodingHelper2.EqualsIgnoreCase(v, "true"); }
+    public bool GetBoolValue() { string v = GetValue().Trim(); int n; return int.TryParse(v, out n) ? n != 0 : EncodingHelper2.EqualsIgnoreCase(v, "true"); }
     /// <summary>Value as an int.</summary>
-    public int XX() { return int.Parse(XH().Trim()); }
+    public int GetIntValue() { return int.Parse(GetValue().Trim()); }
     /// <summary>Value as a long.</summary>
-    public long Xk() { return long.Parse(XH().Trim()); }
+    public long GetLong() { return long.Parse(GetValue().Trim()); }
   }
 
   /// <summary>A byte stream wrapper (file or memory) used by the transfer helpers.</summary>
