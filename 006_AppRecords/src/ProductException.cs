@@ -16,18 +16,15 @@ namespace App.Records {
 
     /// <summary>Wraps another error: a ProductException keeps its code and message.</summary>
     public ProductException(Exception inner)
-      : base(inner is ProductException ? inner.Message : uL(inner), inner) {
+      : base(inner is ProductException ? inner.Message : MessageOrEmpty(inner), inner) {
       code = inner is ProductException ? ((ProductException)inner).code : 1000;
     }
 
     /// <summary>Error code.</summary>
-    public int uy() { return code; }
-
-    /// <summary>Error message.</summary>
-    public string uZ() { return Message; }
+    public int GetCode() { return code; }
 
     /// <summary>The message of any exception, for building a longer message.</summary>
-    public static string uL(Exception e) {
+    public static string MessageOrEmpty(Exception e) {
       if (e == null) return "";
       return e.Message;
     }

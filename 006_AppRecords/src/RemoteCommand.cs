@@ -130,7 +130,7 @@ namespace App.Records {
 					}
 				}
 				catch (ProductException ex) {
-					this.NotifyError(ex.GetCode(), ex.GetDescription());
+					this.NotifyError(ex.GetCode(), ex.Message);
 				}
 				finally {
 					// Cleared even if closing fails, so later input is buffered rather than sent

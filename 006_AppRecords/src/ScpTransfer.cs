@@ -326,7 +326,7 @@ internal sealed class ScpTransfer : SecureShellClient {
       directory = new FileSource(localDirectory).Xd();
     }
     catch(IOException ex) {
-      message = "Cannot open LocalFile: " + ProductException.uL(ex);
+      message = "Cannot open LocalFile: " + ProductException.MessageOrEmpty(ex);
       this.NotifyError(303, message, localDirectory, ProtocolConstants.Empty, remoteDirectory);
       return;
     }
@@ -366,10 +366,10 @@ internal sealed class ScpTransfer : SecureShellClient {
         }
       }
       catch(ProductException ex) {
-        if ( ex.uy() == 1001 ) {
+        if ( ex.GetCode() == 1001 ) {
           throw ex;
         }
-        this.NotifyError(ex.uy(), ex.uZ(), localEntryPath, name, remoteDirectory);
+        this.NotifyError(ex.GetCode(), ex.Message, localEntryPath, name, remoteDirectory);
       }
     }
   }
@@ -384,7 +384,7 @@ internal sealed class ScpTransfer : SecureShellClient {
       stream = new FileBackedStream(localPath);
     }
     catch(IOException ex) {
-      string message = "Cannot open LocalFile: " + ProductException.uL(ex);
+      string message = "Cannot open LocalFile: " + ProductException.MessageOrEmpty(ex);
       throw new ProductException(303, message);
     }
     try {
@@ -473,7 +473,7 @@ internal sealed class ScpTransfer : SecureShellClient {
       this.ReadResponse();
     }
     catch(IOException ex) {
-      message = "Cannot read file: " + ProductException.uL(ex);
+      message = "Cannot read file: " + ProductException.MessageOrEmpty(ex);
       throw new ProductException(305, message);
     }
     catch(ProductException ex) {
@@ -621,7 +621,7 @@ internal sealed class ScpTransfer : SecureShellClient {
             catch(ProductException ex) {
               // A warning (1104) is reported and skipped only when IgnoreWarning is set and
               // several files are expected. Every other error is thrown.
-              this.ReportOrThrow(ex, ProtocolConstants.Empty, ProtocolConstants.Empty, ProtocolConstants.Empty, ignoreWarning && multipleFiles && ex.uy() == 1104);
+              this.ReportOrThrow(ex, ProtocolConstants.Empty, ProtocolConstants.Empty, ProtocolConstants.Empty, ignoreWarning && multipleFiles && ex.GetCode() == 1104);
             }
           }
           if ( !(commandActive) ) {
@@ -629,7 +629,7 @@ internal sealed class ScpTransfer : SecureShellClient {
               this.ReadResponse(true);
             }
             catch(ProductException ex) {
-              this.ReportOrThrow(ex, ProtocolConstants.Empty, ProtocolConstants.Empty, ProtocolConstants.Empty, ignoreWarning && multipleFiles && ex.uy() == 1104);
+              this.ReportOrThrow(ex, ProtocolConstants.Empty, ProtocolConstants.Empty, ProtocolConstants.Empty, ignoreWarning && multipleFiles && ex.GetCode() == 1104);
             }
             break;
           }
@@ -738,7 +738,7 @@ internal sealed class ScpTransfer : SecureShellClient {
                   outputStream = new LP(this.currentLocalPath, !(overwrite));
                 }
                 catch(IOException ex) {
-                  message = "Cannot create file: " + ProductException.uL(ex);
+                  message = "Cannot create file: " + ProductException.MessageOrEmpty(ex);
                   this.ReportOrThrow(new ProductException(306, message), ProtocolConstants.Empty, ProtocolConstants.Empty, ProtocolConstants.Empty, multipleFiles);
                   this.SendErrorMessage(message);
                   continue;
@@ -793,7 +793,7 @@ internal sealed class ScpTransfer : SecureShellClient {
               this.UpdateFileTimes(this.currentLocalPath, false);
               // Error 201 ends the whole download. Other stored errors leave pj set, and the loop
               // goes on to the next entry.
-              if ( pj != null && pj.uy() == 201 ) {
+              if ( pj != null && pj.GetCode() == 201 ) {
                 throw pj;
               }
             }
@@ -932,7 +932,7 @@ internal sealed class ScpTransfer : SecureShellClient {
   private bool ReportOrThrow(ProductException error, string localPath, string fileName, string remoteDirectory, bool reportOnly) {
     if ( error != null ) {
       if ( reportOnly ) {
-        this.NotifyError(error.uy(), error.uZ(), localPath, fileName, remoteDirectory);
+        this.NotifyError(error.GetCode(), error.Message, localPath, fileName, remoteDirectory);
       }
       else {
         throw error;
@@ -1014,7 +1014,7 @@ internal sealed class ScpTransfer : SecureShellClient {
         }
       }
       catch(IOException ex) {
-        message = "Cannot write LocalFile: " + ProductException.uL(ex);
+        message = "Cannot write LocalFile: " + ProductException.MessageOrEmpty(ex);
         pj = new ProductException(304, message);
         receivingData = false;
       }

@@ -279,7 +279,7 @@ namespace App.Records
                         }
                         else
                         {
-                            message = "SSH connection failed: " + ProductException.uL(ex);
+                            message = "SSH connection failed: " + ProductException.MessageOrEmpty(ex);
                             throw new ProductException(ex, 1036, message);
                         }
 
@@ -452,7 +452,7 @@ namespace App.Records
             }
             catch (CryptographicException ex)
             {
-                string x = "Cannot set diffie-hellman group: " + ProductException.uL(ex);
+                string x = "Cannot set diffie-hellman group: " + ProductException.MessageOrEmpty(ex);
                 throw new ProductException(1034, x);
             }
 

@@ -684,7 +684,7 @@ namespace App.Records {
 
     public void LogError(ProductException error) {
       if (server != null)
-        server.OnError(base.GetVersionString(), error.uy(), error.uZ());
+        server.OnError(base.GetVersionString(), error.GetCode(), error.Message);
     }
 
     public override void OnDisconnectReason(int code, string message) {
@@ -781,7 +781,7 @@ namespace App.Records {
           ApplyHandleAttributes(path, false, attrs, errorCode);
         }
         catch (Exception e) {
-          string emsg = "Could not create directory \""+path+"\": "+ProductException.uL(e);
+          string emsg = "Could not create directory \""+path+"\": "+ProductException.MessageOrEmpty(e);
           errorCode[0] = StatusNoSuchFile;
           k(2002, emsg);
         }
@@ -832,11 +832,11 @@ namespace App.Records {
       }
       catch (ProductException pfe) {
         errorCode[0] = StatusFailure;
-        SetHostKeyAlgorithms(pfe.uZ());
-        k(pfe.uy(), pfe.uZ());
+        SetHostKeyAlgorithms(pfe.Message);
+        k(pfe.GetCode(), pfe.Message);
       }
       catch (Exception e) {
-        string emsg = "Could not get directory listing: "+ ProductException.uL(e);
+        string emsg = "Could not get directory listing: "+ ProductException.MessageOrEmpty(e);
         errorCode[0] = StatusFailure;
         SetHostKeyAlgorithms(emsg);
         k(-1, emsg);
@@ -882,11 +882,11 @@ namespace App.Records {
       }
       catch (ProductException pfe) {
         errorCode[0] = StatusFailure;
-        SetHostKeyAlgorithms(pfe.uZ());
-        k(pfe.uy(), pfe.uZ());
+        SetHostKeyAlgorithms(pfe.Message);
+        k(pfe.GetCode(), pfe.Message);
       }
       catch (Exception e) {
-        string emsg = "Could not open file: "+ProductException.uL(e);
+        string emsg = "Could not open file: "+ProductException.MessageOrEmpty(e);
         SetHostKeyAlgorithms(emsg);
         errorCode[0] = StatusFailure;
         k(-1, emsg);
@@ -954,7 +954,7 @@ namespace App.Records {
               transferData = collected.ToArray();
             }
           } catch (IOException ioe) {
-            string omsg = "Can't read from file \""+ x.Xs() +"\": "+ ProductException.uL(ioe);
+            string omsg = "Can't read from file \""+ x.Xs() +"\": "+ ProductException.MessageOrEmpty(ioe);
             k(305, omsg);
             errorCode[0] = StatusFailure;
             SetHostKeyAlgorithms(omsg);
@@ -979,7 +979,7 @@ namespace App.Records {
           try {
             x.rm(transferData, offset);
           } catch (IOException ioe) {
-            string omsg = "Can't write to file \""+ x.Xs() +"\": "+ ProductException.uL(ioe);
+            string omsg = "Can't write to file \""+ x.Xs() +"\": "+ ProductException.MessageOrEmpty(ioe);
             k(304, omsg);
             errorCode[0] = StatusFailure;
             SetHostKeyAlgorithms(omsg);
@@ -1024,7 +1024,7 @@ namespace App.Records {
         }
         catch (ProductException pfe) {
           errorCode[0] = StatusFailure;
-          SetHostKeyAlgorithms(pfe.uZ());
+          SetHostKeyAlgorithms(pfe.Message);
           LogError(pfe);
         }
       }

@@ -91,12 +91,12 @@ namespace App.Records {
     /// <summary>Stores an error raised while processing received data and drops the connection.</summary>
     protected internal void un(ProductException error) {
       if (pendingError == null) pendingError = error;
-      NotifyError(error.uy(), error.uZ());
+      NotifyError(error.GetCode(), error.Message);
       f(false, false);
     }
 
     /// <summary>Reports an error that does not stop the connection.</summary>
-    protected internal void Xs(ProductException error) { NotifyError(error.uy(), error.uZ()); }
+    protected internal void Xs(ProductException error) { NotifyError(error.GetCode(), error.Message); }
 
     /// <summary>Connects (true) or disconnects (false).</summary>
     protected internal void rc(bool connect) { f(connect, false); }

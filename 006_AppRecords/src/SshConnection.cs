@@ -73,7 +73,7 @@ internal class SshConnection : SshTransport, ICloneable {
       rs();
     }
     catch(Exception aw) {
-      String message = "SSH handshake failed: " + ProductException.uL(aw);
+      String message = "SSH handshake failed: " + ProductException.MessageOrEmpty(aw);
       LogMessage(message);
       try {
         f(false, false);
@@ -177,7 +177,7 @@ internal class SshConnection : SshTransport, ICloneable {
       SetLocalDhValue(new BigNumber(CryptoHelper.f(bits / 8)));
     }
     catch (System.Security.Cryptography.CryptographicException aw) {
-      String message = "Cannot set diffie-hellman group: " + ProductException.uL(aw);
+      String message = "Cannot set diffie-hellman group: " + ProductException.MessageOrEmpty(aw);
       throw new ProductException(1006, message);
     }
   }
@@ -210,7 +210,7 @@ internal class SshConnection : SshTransport, ICloneable {
       }
     }
     catch (System.Exception aw) {
-      String message = "Diffie-Hellman key exchange failed: " + ProductException.uL(aw);
+      String message = "Diffie-Hellman key exchange failed: " + ProductException.MessageOrEmpty(aw);
       throw new ProductException(1000, message);
     }
   }

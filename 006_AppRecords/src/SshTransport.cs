@@ -432,7 +432,7 @@ namespace App.Records {
                     this.TransformBlocks(encryptor, this.encryptIv, buffer, 0, paddedLength, buffer, 0);
 
             } catch (Exception error) {
-                string message = "Error encrypting packet: " + ProductException.uL(error);
+                string message = "Error encrypting packet: " + ProductException.MessageOrEmpty(error);
                 try {
                     // On a failure the sending flag is cleared and waiters are woken before the
                     // error is thrown. Otherwise other senders would wait forever.
@@ -457,7 +457,7 @@ namespace App.Records {
                     finally {
                         sending = false;
                     }
-                    string message = "Error sending packet: " + ProductException.uL(error);
+                    string message = "Error sending packet: " + ProductException.MessageOrEmpty(error);
                     throw new ProductException(error, 1000, message);
                 }
                 // The sequence number goes up only after the bytes are handed off. The receiver
@@ -712,7 +712,7 @@ namespace App.Records {
                 packet.WriteBlob(signature);
             }
             catch (System.Security.Cryptography.CryptographicException error) {
-                string message = "Cannot sign data: " + ProductException.uL(error);
+                string message = "Cannot sign data: " + ProductException.MessageOrEmpty(error);
                 throw new ProductException(1013, message);
             }
         }
@@ -1011,7 +1011,7 @@ namespace App.Records {
                 }
             }
             catch (System.Security.Cryptography.CryptographicException error) {
-                string message = "Cannot generate X: " + ProductException.uL(error);
+                string message = "Cannot generate X: " + ProductException.MessageOrEmpty(error);
                 throw new ProductException(1006, message);
             }
 
@@ -1152,7 +1152,7 @@ namespace App.Records {
                 exchangeHash = exchangeHashAlgorithm.ComputeHash(packet.ToArray());
             }
             catch (System.Security.Cryptography.CryptographicException error) {
-                string message = "Failed to generate exchange hash: " + ProductException.uL(error);
+                string message = "Failed to generate exchange hash: " + ProductException.MessageOrEmpty(error);
                 throw new ProductException(1011, message);
             }
 
@@ -1233,7 +1233,7 @@ namespace App.Records {
                 return key;
             }
             catch (System.Security.Cryptography.CryptographicException error) {
-                string message = "Failed to calculate key '" + letter + "': " + ProductException.uL(error);
+                string message = "Failed to calculate key '" + letter + "': " + ProductException.MessageOrEmpty(error);
                 throw new ProductException(1012, message);
             }
         }
@@ -1291,7 +1291,7 @@ namespace App.Records {
                 deflateHeaderWritten = false;
             }
             catch (System.Security.Cryptography.CryptographicException error) {
-                string message = "Error calculating encryption keyset: " + ProductException.uL(error);
+                string message = "Error calculating encryption keyset: " + ProductException.MessageOrEmpty(error);
                 throw new ProductException(1006, message);
             }
         }
@@ -1397,7 +1397,7 @@ namespace App.Records {
                 inflateHeaderChecked = false;
             }
             catch (System.Security.Cryptography.CryptographicException error) {
-                string message = "Error calculating decryption keyset: " + ProductException.uL(error);
+                string message = "Error calculating decryption keyset: " + ProductException.MessageOrEmpty(error);
                 throw new ProductException(1006, message);
             }
         }
@@ -2004,7 +2004,7 @@ namespace App.Records {
             }
             catch (Exception error) {
                 Exception cause = error;
-                string message = "Packet processing failed: " + ProductException.uL(cause);
+                string message = "Packet processing failed: " + ProductException.MessageOrEmpty(cause);
 				throw new ProductException(cause, 1015, message);
             }
 
@@ -2020,7 +2020,7 @@ namespace App.Records {
                     }
                     catch (Exception error) {
                         Exception cause = error;
-                        string message = "Packet decryption failed: " + ProductException.uL(cause);
+                        string message = "Packet decryption failed: " + ProductException.MessageOrEmpty(cause);
                         throw new ProductException(1015, message);
                     }
                 }

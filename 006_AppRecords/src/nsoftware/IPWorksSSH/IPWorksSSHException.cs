@@ -37,13 +37,13 @@ namespace nsoftware.IPWorksSSH {
     // Constructor that takes a single argument.
     public IPWorksSSHException(String msg) : this(msg, null) { }
     // This constructor is used when the exception is created internally by the component.
-    internal IPWorksSSHException(ProductException e) : this(e.uZ(), e) { }
+    internal IPWorksSSHException(ProductException e) : this(e.Message, e) { }
     // Constructor that takes two arguments.
     public IPWorksSSHException(String msg, Exception e)
       : base(msg, GetOriginalException(e)) {
       // The code is read from the wrapper passed in, not from the unwrapped inner exception.
       if((e != null) && (e is ProductException)) {
-        code = ((ProductException)e).uy();
+        code = ((ProductException)e).GetCode();
       }
     }
 
