@@ -39,10 +39,10 @@ internal sealed class SshVersionMatcher {
             // Flags 0 means case-sensitive, with no line mode, but still culture-invariant.
             SshVersionMatcher matcher = new SshVersionMatcher(pattern, 0);
             MatchSet matches = matcher.Matches(input);
-            if (!matches.uy()) {
+            if (!matches.HasMatch()) {
                 return input;
             }
-            return matches.uc(replacement);
+            return matches.ReplaceAll(replacement);
         }
 
     }

@@ -59,9 +59,9 @@ namespace App.Records {
     private readonly MatchCollection matches;
     public MatchSet(string input, MatchCollection matches) { this.input = input; this.matches = matches; }
     /// <summary>Any match.</summary>
-    public bool uy() { return matches.Count > 0; }
+    public bool HasMatch() { return matches.Count > 0; }
     /// <summary>The input with every match replaced.</summary>
-    public string uc(string replacement) {
+    public string ReplaceAll(string replacement) {
       StringBuilder sb = new StringBuilder();
       int last = 0;
       foreach (Match m in matches) {
