@@ -247,14 +247,14 @@ namespace App.Records
                     RSAParameters parameters = ((RSA)match.PrivateKey).ExportParameters(true);
                     RsaPrivateKeyInfo keyInfo = new RsaPrivateKeyInfo();
                     keyInfo.H.H = 0;
-                    keyInfo.agv.nt = new BigNumber(1, parameters.Modulus).Q();
-                    keyInfo.r.nt = new BigNumber(1, parameters.Exponent).Q();
-                    keyInfo.u.nt = new BigNumber(1, parameters.D).Q();
-                    keyInfo.agw.nt = new BigNumber(1, parameters.P).Q();
-                    keyInfo.k.nt = new BigNumber(1, parameters.Q).Q();
-                    keyInfo.v.nt = new BigNumber(1, parameters.DP).Q();
-                    keyInfo.P.nt = new BigNumber(1, parameters.DQ).Q();
-                    keyInfo.g.nt = new BigNumber(1, parameters.InverseQ).Q();
+                    keyInfo.agv.nt = new BigNumber(1, parameters.Modulus).ToByteArray();
+                    keyInfo.r.nt = new BigNumber(1, parameters.Exponent).ToByteArray();
+                    keyInfo.u.nt = new BigNumber(1, parameters.D).ToByteArray();
+                    keyInfo.agw.nt = new BigNumber(1, parameters.P).ToByteArray();
+                    keyInfo.k.nt = new BigNumber(1, parameters.Q).ToByteArray();
+                    keyInfo.v.nt = new BigNumber(1, parameters.DP).ToByteArray();
+                    keyInfo.P.nt = new BigNumber(1, parameters.DQ).ToByteArray();
+                    keyInfo.g.nt = new BigNumber(1, parameters.InverseQ).ToByteArray();
                     keyInfo.agx.r = false;
                     PrivateKeyInfo privateKeyInfo = new PrivateKeyInfo();
                     privateKeyInfo.H.H = 0;
@@ -270,11 +270,11 @@ namespace App.Records
                     // implementation, unlike the plain DSA cast in CreateSigningKey.
                     DSAParameters parameters = ((DSACryptoServiceProvider)match.PrivateKey).ExportParameters(true);
                     DsaParameters dsaParameters = new DsaParameters();
-                    dsaParameters.H.nt = new BigNumber(1, parameters.P).Q();
-                    dsaParameters.r.nt = new BigNumber(1, parameters.Q).Q();
-                    dsaParameters.u.nt = new BigNumber(1, parameters.G).Q();
+                    dsaParameters.H.nt = new BigNumber(1, parameters.P).ToByteArray();
+                    dsaParameters.r.nt = new BigNumber(1, parameters.Q).ToByteArray();
+                    dsaParameters.u.nt = new BigNumber(1, parameters.G).ToByteArray();
                     DsaPrivateKey privateKey = new DsaPrivateKey();
-                    privateKey.nt = new BigNumber(1, parameters.X).Q();
+                    privateKey.nt = new BigNumber(1, parameters.X).ToByteArray();
                     PrivateKeyInfo privateKeyInfo = new PrivateKeyInfo();
                     privateKeyInfo.H.H = 0;
                     privateKeyInfo.aem.H.H = Oids.H;
@@ -784,7 +784,7 @@ namespace App.Records
             version.H = 2;
             TbsCertificate certificate = new TbsCertificate();
             certificate.H.H.H = version;
-            certificate.H.afj.nt = new BigNumber(1, EncodingHelper2.Xm(serialNumber)).Q();
+            certificate.H.afj.nt = new BigNumber(1, EncodingHelper2.Xm(serialNumber)).ToByteArray();
             certificate.H.afk.H.H = Oids.P;
             certificate.H.afl.H = CertificateHelper.y(searchSubject);
             certificate.H.afm.H.H = CertificateHelper.rr(DateTime.UtcNow);
@@ -888,7 +888,7 @@ namespace App.Records
                 return null;
             }
 
-            return value.Q();
+            return value.ToByteArray();
         }
 
 

@@ -35,7 +35,6 @@ namespace App.Records {
     }
 
     /// <summary>this^exponent mod modulus.</summary>
-    public BigNumber f(BigNumber exponent, BigNumber modulus) { return ModPow(exponent, modulus); }
     public BigNumber ModPow(BigNumber exponent, BigNumber modulus) { return new BigNumber(BigInteger.ModPow(v, exponent.v, modulus.v)); }
     public BigNumber Mod(BigNumber m) { BigInteger r = BigInteger.Remainder(v, m.v); if (r.Sign < 0) r += m.v; return new BigNumber(r); }
     public BigNumber Subtract(BigNumber o) { return new BigNumber(v - o.v); }
@@ -47,7 +46,7 @@ namespace App.Records {
     }
 
     /// <summary>Bit length.</summary>
-    public int b() {
+    public int BitLength() {
       BigInteger a = BigInteger.Abs(v); int n = 0;
       byte[] le = a.ToByteArray(); int top = le.Length - 1;
       while (top > 0 && le[top] == 0) top--;
@@ -57,11 +56,10 @@ namespace App.Records {
     }
 
     /// <summary>Two's complement big-endian bytes, shortest form (the SSH mpint body).</summary>
-    public byte[] Q() { byte[] le = v.ToByteArray(); Array.Reverse(le); return le; }
-    public byte[] ToByteArray() { return Q(); }
+    public byte[] ToByteArray() { byte[] le = v.ToByteArray(); Array.Reverse(le); return le; }
 
     /// <summary>Text in radix 16 or 10.</summary>
-    public string rP(int radix) {
+    public string ToString(int radix) {
       if (radix == 16) { string s = v.ToString("x"); s = s.TrimStart('0'); return s.Length == 0 ? "0" : s; }
       return v.ToString(CultureInfo.InvariantCulture);
     }

@@ -377,7 +377,7 @@ namespace App.Records
 
         public override void BeginExchangeHash()
         {
-            hostKeyBlob = serverExchangeValue.f(dhLocalValue, dhPrime);
+            hostKeyBlob = serverExchangeValue.ModPow(dhLocalValue, dhPrime);
         }
 
         public override void SendLocalVersion(String value)
@@ -416,7 +416,7 @@ namespace App.Records
 
             //Client send the Diffie-Hellman e to server
             packet = SshTransport.CreatePacket(30);
-            packet.WriteBlob(GetClientExchangeValue().Q());
+            packet.WriteBlob(GetClientExchangeValue().ToByteArray());
 
             SendPacketInternal(packet, true);
         }
@@ -439,7 +439,7 @@ namespace App.Records
         {
             dhPrime = new BigNumber(1, packet.ReadBlob());
             dhGenerator = new BigNumber(1, packet.ReadBlob());
-            int bitLen = dhPrime.b();
+            int bitLen = dhPrime.BitLength();
 
             try
             {
@@ -464,7 +464,7 @@ namespace App.Records
 
             //Client send the Diffie-Hellman group exchange e to server
             packet = SshTransport.CreatePacket(32);
-            packet.WriteBlob(clientExchangeValue.Q());
+            packet.WriteBlob(clientExchangeValue.ToByteArray());
 
             SendPacketInternal(packet, true);
         }

@@ -89,7 +89,7 @@ internal class SshConnection : SshTransport, ICloneable {
     clientExchangeValue = value;
   }
   public override void BeginExchangeHash() {
-    hostKeyBlob = clientExchangeValue.f(dhLocalValue, dhPrime);
+    hostKeyBlob = clientExchangeValue.ModPow(dhLocalValue, dhPrime);
   }
   public override void SendLocalVersion(String version) {
     serverBanner = version;
@@ -156,12 +156,12 @@ internal class SshConnection : SshTransport, ICloneable {
     dhGenerator = new BigNumber("2",10);
     // bits is the bit length of the selected prime. The private value below is built from bits / 8
     // bytes, so for a 2048-bit prime that is 256 bytes.
-    int bits = dhPrime.b();
-    SetDhGroupBits(dhPrime.b( ));
+    int bits = dhPrime.BitLength();
+    SetDhGroupBits(dhPrime.BitLength( ));
     LogMessage("Sending Diffie-Hellman group exchange init message. Server selected safe prime with order of "+bits+" bits.");
     SftpPacket reply = SshTransport.CreatePacket((byte)31);
-    reply.WriteBlob(dhPrime.Q( ));
-    reply.WriteBlob(dhGenerator.Q( ));
+    reply.WriteBlob(dhPrime.ToByteArray( ));
+    reply.WriteBlob(dhGenerator.ToByteArray( ));
     SendPacketInternal(reply,true);
   }
   protected internal void SetDhGroupBits(int bits) {
@@ -197,7 +197,7 @@ internal class SshConnection : SshTransport, ICloneable {
       }
       SftpPacket reply = SshTransport.CreatePacket(replyType);
       reply.WriteBlob(hostKey);
-      reply.WriteBlob(GetServerExchangeValue( ).Q());
+      reply.WriteBlob(GetServerExchangeValue( ).ToByteArray());
       SignData(reply, GetExchangeHash( ));
       LogMessage("Sending Diffie-Hellman key exchange reply.");
       SendPacketInternal(reply, true);

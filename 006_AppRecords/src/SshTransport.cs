@@ -578,7 +578,7 @@ namespace App.Records {
         private static byte[] TrimLeadingZero(BigNumber value) {
             if (value == null) return null;
 
-            byte[] bytes = value.Q();
+            byte[] bytes = value.ToByteArray();
 
 
             if (bytes[0] == 0)
@@ -988,7 +988,7 @@ namespace App.Records {
 
         public void SetServerExchangeValue(String  hex) { SetLocalDhValue(new BigNumber(hex, 16)); }
 
-        public String GetDhValueHex() { return dhLocalValue != null ? dhLocalValue.rP(16) : ""; }
+        public String GetDhValueHex() { return dhLocalValue != null ? dhLocalValue.ToString(16) : ""; }
 
 
 
@@ -1027,7 +1027,7 @@ namespace App.Records {
             dhLocalValue = value;
             // The value sent is generator^x mod prime, so dhGenerator and dhPrime must be set
             // before this is called.
-            this.SendDhPublicValue(dhGenerator.f(dhLocalValue, dhPrime));
+            this.SendDhPublicValue(dhGenerator.ModPow(dhLocalValue, dhPrime));
         }
 
 
@@ -1136,15 +1136,15 @@ namespace App.Records {
                 if (!skipGuessedKex) {
                     packet.WriteInt(initialPacketSize);
                 }
-                packet.WriteBlob(dhPrime.Q());
-                packet.WriteBlob(dhGenerator.Q());
-                packet.WriteBlob(clientExchangeValue.Q());
-                packet.WriteBlob(serverExchangeValue.Q());
-                packet.WriteBlob(hostKeyBlob.Q());
+                packet.WriteBlob(dhPrime.ToByteArray());
+                packet.WriteBlob(dhGenerator.ToByteArray());
+                packet.WriteBlob(clientExchangeValue.ToByteArray());
+                packet.WriteBlob(serverExchangeValue.ToByteArray());
+                packet.WriteBlob(hostKeyBlob.ToByteArray());
             } else {
-                packet.WriteBlob(clientExchangeValue.Q());
-                packet.WriteBlob(serverExchangeValue.Q());
-                packet.WriteBlob(hostKeyBlob.Q());
+                packet.WriteBlob(clientExchangeValue.ToByteArray());
+                packet.WriteBlob(serverExchangeValue.ToByteArray());
+                packet.WriteBlob(hostKeyBlob.ToByteArray());
             }
             
 
@@ -1205,7 +1205,7 @@ namespace App.Records {
             try {
                 byte[] key = new byte[length];
                 byte[] hash = this.GetExchangeHash();
-                byte[] secret = hostKeyBlob.Q();
+                byte[] secret = hostKeyBlob.ToByteArray();
 
                 SftpPacket buffer = new SftpPacket();
                 buffer.WriteBlob(secret);
@@ -1483,15 +1483,15 @@ namespace App.Records {
                 System.Security.Cryptography.RSAParameters rsaParameters = (System.Security.Cryptography.RSAParameters)keyParameters;
 
                 packet.WriteString(SshAlgorithms.SshRsa);
-                packet.WriteBlob(new BigNumber(1, rsaParameters.Exponent).Q());
-                packet.WriteBlob(new BigNumber(1, rsaParameters.Modulus).Q());
+                packet.WriteBlob(new BigNumber(1, rsaParameters.Exponent).ToByteArray());
+                packet.WriteBlob(new BigNumber(1, rsaParameters.Modulus).ToByteArray());
             } else {
                 System.Security.Cryptography.DSAParameters dsaParameters = (System.Security.Cryptography.DSAParameters)keyParameters;
                 packet.WriteString(SshAlgorithms.SshDss);
-                packet.WriteBlob(new BigNumber(1, dsaParameters.P).Q());
-                packet.WriteBlob(new BigNumber(1, dsaParameters.Q).Q());
-                packet.WriteBlob(new BigNumber(1, dsaParameters.G).Q());
-                packet.WriteBlob(new BigNumber(1, dsaParameters.Y).Q());
+                packet.WriteBlob(new BigNumber(1, dsaParameters.P).ToByteArray());
+                packet.WriteBlob(new BigNumber(1, dsaParameters.Q).ToByteArray());
+                packet.WriteBlob(new BigNumber(1, dsaParameters.G).ToByteArray());
+                packet.WriteBlob(new BigNumber(1, dsaParameters.Y).ToByteArray());
             }
             return packet.ToArray();
         }
