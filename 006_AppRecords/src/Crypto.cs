@@ -73,12 +73,12 @@ namespace App.Records {
     private static readonly RandomNumberGenerator rng = RandomNumberGenerator.Create();
 
     /// <summary>count random bytes.</summary>
-    public static byte[] f(int count) { byte[] r = new byte[count]; rng.GetBytes(r); return r; }
+    public static byte[] RandomBytes(int count) { byte[] r = new byte[count]; rng.GetBytes(r); return r; }
     /// <summary>Fills part of a buffer with random bytes.</summary>
-    public static void H(byte[] buffer, int offset, int count) { byte[] r = f(count); Array.Copy(r, 0, buffer, offset, count); }
+    public static void FillRandom(byte[] buffer, int offset, int count) { byte[] r = RandomBytes(count); Array.Copy(r, 0, buffer, offset, count); }
 
     /// <summary>A hash algorithm by name ("SHA1", "SHA256", "MD5").</summary>
-    public static HashAlgorithm g(string name) {
+    public static HashAlgorithm CreateHash(string name) {
       switch (name.ToUpperInvariant().Replace("-", "")) {
         case "SHA1": return SHA1.Create();
         case "SHA256": return SHA256.Create();
@@ -89,7 +89,7 @@ namespace App.Records {
     }
 
     /// <summary>An HMAC by its joined name ("hmacsha1", "hmacmd5").</summary>
-    public static KeyedHashAlgorithm m(string name) {
+    public static KeyedHashAlgorithm CreateMac(string name) {
       switch (name.ToLowerInvariant()) {
         case "hmacsha1": return new HMACSHA1();
         case "hmacmd5": return new HMACMD5();
@@ -105,7 +105,7 @@ namespace App.Records {
     public static byte[] k(KeyedHashAlgorithm mac) { return mac.Hash; }
 
     /// <summary>A block cipher by SSH name, with or without its mode suffix ("aes256-cbc", "aes256", "3des").</summary>
-    public static SymmetricAlgorithm v(string name) {
+    public static SymmetricAlgorithm CreateCipher(string name) {
       string n = name.ToLowerInvariant();
       int dash = n.IndexOf('-');
       if (dash > 0) n = n.Substring(0, dash);
@@ -124,7 +124,7 @@ namespace App.Records {
     public static int u(ICryptoTransform t) { return t.InputBlockSize; }
 
     /// <summary>Verifies an RSA (PKCS#1 v1.5) or DSA signature of data.</summary>
-    public static bool u(object keyParameters, byte[] signature, byte[] data, string hash) {
+    public static bool VerifySignature(object keyParameters, byte[] signature, byte[] data, string hash) {
       if (keyParameters is RSAParameters) {
         using (RSACryptoServiceProvider rsa = new RSACryptoServiceProvider()) {
           rsa.ImportParameters((RSAParameters)keyParameters);
@@ -141,7 +141,7 @@ namespace App.Records {
     }
 
     /// <summary>Signs data with an RSA (PKCS#1 v1.5) or DSA private key.</summary>
-    public static byte[] r(object keyParameters, byte[] data, string hash) {
+    public static byte[] Sign(object keyParameters, byte[] data, string hash) {
       if (keyParameters is RSAParameters) {
         RSAParameters p = (RSAParameters)keyParameters;
         if (p.D == null) throw new NamedRecord("The key has no private part.");

@@ -446,9 +446,9 @@ namespace App.Records
                 // The exchange hash follows the negotiated method: SHA-256 only for the SHA-256
                 // group exchange, SHA-1 for every other one.
                 if (negotiatedKexAlgorithm.Equals(SshAlgorithms.DhGroupExchangeSha256))
-                    exchangeHashAlgorithm = CryptoHelper.g("SHA256");
+                    exchangeHashAlgorithm = CryptoHelper.CreateHash("SHA256");
                 else
-                    exchangeHashAlgorithm = CryptoHelper.g("SHA1");
+                    exchangeHashAlgorithm = CryptoHelper.CreateHash("SHA1");
             }
             catch (CryptographicException ex)
             {
@@ -458,7 +458,7 @@ namespace App.Records
 
             // The private value is taken as random bytes the width of the prime, e.g. a 2048-bit
             // prime gives 256 random bytes.
-            SetLocalDhValue(new BigNumber(CryptoHelper.f(bitLen / 8)));
+            SetLocalDhValue(new BigNumber(CryptoHelper.RandomBytes(bitLen / 8)));
 
             LogMessage("Sending Diffie-Hellman group exchange init message. Server selected safe prime with order of " + bitLen + " bits.");
 

@@ -49,7 +49,7 @@ namespace App.Records {
     /// <summary>Writes an SSH string in the given charset.</summary>
     public void WriteString(string text, string charset) { WriteBlob(EncodingHelper2.GetBytes(text ?? "", charset)); }
     /// <summary>Writes count random bytes (the KEXINIT cookie).</summary>
-    public void WriteRandom(int length) { WriteRaw(CryptoHelper.f(length)); }
+    public void WriteRandom(int length) { WriteRaw(CryptoHelper.RandomBytes(length)); }
 
     // ---- whole buffer ----
     /// <summary>Length written.</summary>

@@ -169,12 +169,12 @@ internal class SshConnection : SshTransport, ICloneable {
       // The exchange hash is SHA-256 only for DhGroupExchangeSha256. Every other group exchange
       // variant uses SHA-1.
       if (negotiatedKexAlgorithm.Equals(SshAlgorithms.DhGroupExchangeSha256)) {
-        all = CryptoHelper.g("SHA256");
+        all = CryptoHelper.CreateHash("SHA256");
       }
       else {
-        all = CryptoHelper.g("SHA1");
+        all = CryptoHelper.CreateHash("SHA1");
       }
-      SetLocalDhValue(new BigNumber(CryptoHelper.f(bits / 8)));
+      SetLocalDhValue(new BigNumber(CryptoHelper.RandomBytes(bits / 8)));
     }
     catch (System.Security.Cryptography.CryptographicException aw) {
       String message = "Cannot set diffie-hellman group: " + ProductException.MessageOrEmpty(aw);

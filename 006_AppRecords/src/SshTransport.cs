@@ -411,7 +411,7 @@ namespace App.Records {
                     packet.CopyTo(5, length - 5, buffer, 5);
 
                 // This fills only the padding region, which starts right after the payload.
-                CryptoHelper.H(buffer, paddedLength - paddingLength, paddingLength);
+                CryptoHelper.FillRandom(buffer, paddedLength - paddingLength, paddingLength);
 
                 // The MAC covers the 4-byte sequence number followed by the whole unencrypted
                 // packet. It must be computed before encryption. The peer checks the MAC against
@@ -563,7 +563,7 @@ namespace App.Records {
             Object keyParameters = GetHostKeyParameters(certificate, true);
 
 
-            return CryptoHelper.u(keyParameters, signature, data, "SHA1");
+            return CryptoHelper.VerifySignature(keyParameters, signature, data, "SHA1");
         }
 
 
@@ -679,7 +679,7 @@ namespace App.Records {
 
                 try {
                     keyParameters = GetHostKeyParameters(this.hostCertificate, false);
-                    signature = CryptoHelper.r(keyParameters, hash, "SHA1");
+                    signature = CryptoHelper.Sign(keyParameters, hash, "SHA1");
                 }
                 catch (NamedRecord error) {
                     if (!ProtocolConstants.WindowsSecurity)
@@ -1001,13 +1001,13 @@ namespace App.Records {
                     dhPrime = new BigNumber(SshAlgorithms.Group1Prime, 16);
                     dhGenerator = new BigNumber("2", 10);
                     bits = 1024;
-                    exchangeHashAlgorithm = CryptoHelper.g("SHA1");
+                    exchangeHashAlgorithm = CryptoHelper.CreateHash("SHA1");
                 }
                 else if (negotiatedKexAlgorithm.Equals(SshAlgorithms.DhGroup14Sha1)) {
                     dhPrime = new BigNumber(SshAlgorithms.Group14Prime, 16);
                     dhGenerator = new BigNumber("2", 10);
                     bits = 2048;
-                    exchangeHashAlgorithm = CryptoHelper.g("SHA1");
+                    exchangeHashAlgorithm = CryptoHelper.CreateHash("SHA1");
                 }
             }
             catch (System.Security.Cryptography.CryptographicException error) {
@@ -1018,7 +1018,7 @@ namespace App.Records {
 
             // The private exponent is random with the group size in bytes. Example: group 1 uses
             // 1024/8 = 128 bytes.
-            this.SetLocalDhValue(new BigNumber(CryptoHelper.f(bits / 8)));
+            this.SetLocalDhValue(new BigNumber(CryptoHelper.RandomBytes(bits / 8)));
         }
 
 
@@ -1261,7 +1261,7 @@ namespace App.Records {
                     sendMac = null;
                     sendMacLength = 0;
                 } else {
-                    sendMac = CryptoHelper.m(EncodingHelper2.JoinWith("", EncodingHelper2.Split(mac, "-"), 0, 2));
+                    sendMac = CryptoHelper.CreateMac(EncodingHelper2.JoinWith("", EncodingHelper2.Split(mac, "-"), 0, 2));
                     CryptoHelper.g(sendMac, macKey);
 
                     sendMacLength = CryptoHelper.X(sendMac);
@@ -1319,12 +1319,12 @@ namespace App.Records {
                     throw new ProductException(702, "Could not create symmetric algorithm: " + name + ". Not supported in FIPS mode.");
 
                 name = EncodingHelper2.Substring(name, 0, name.Length - 4);
-                algorithm = CryptoHelper.v(name);
+                algorithm = CryptoHelper.CreateCipher(name);
                 CryptoHelper.X(algorithm, System.Security.Cryptography.CipherMode.ECB);
                 initVector = null;
                 counterMode = true;
             } else {
-                algorithm = CryptoHelper.v(name);
+                algorithm = CryptoHelper.CreateCipher(name);
                 CryptoHelper.X(algorithm, System.Security.Cryptography.CipherMode.CBC);
             }
             // Padding is off because every call passes whole blocks. The packet layer pads packets
@@ -1371,7 +1371,7 @@ namespace App.Records {
                     receiveMac = null;
                     receiveMacLength = 0;
                 } else {
-                    receiveMac = CryptoHelper.m(EncodingHelper2.JoinWith("", EncodingHelper2.Split(mac, "-"), 0, 2));
+                    receiveMac = CryptoHelper.CreateMac(EncodingHelper2.JoinWith("", EncodingHelper2.Split(mac, "-"), 0, 2));
                     CryptoHelper.g(receiveMac, macKey);
 
                     receiveMacLength = CryptoHelper.X(receiveMac);
