@@ -89,7 +89,6 @@ namespace App.Records {
 
     /// <summary>Latin-1, which maps bytes 0-255 to chars one to one.</summary>
     public static Encoding Latin1() { return Encoding.GetEncoding(28591); }
-    public static Encoding uy(string charset) { return Enc(charset); }
 
     public static byte[] GetBytes(string text, string charset) { return Enc(charset).GetBytes(text ?? ""); }
     public static string GetString(byte[] data, string charset) { return Enc(charset).GetString(data); }
