@@ -96,14 +96,14 @@ namespace OAuthClient
 			{
 				if (dataType == 16)
 				{
-					return primaryConverter.N(value);
+					return primaryConverter.Format(value);
 				}
 				if (dataType == -99)
 				{
 					return value;
 				}
-				string text = ValueFormatter.n.N(value);
-				return ValueFormatter.n.I(text, dataType, scale);
+				string text = ValueFormatter.n.Format(value);
+				return ValueFormatter.n.Parse(text, dataType, scale);
 			}
 			catch (System.Exception ex)
 			{

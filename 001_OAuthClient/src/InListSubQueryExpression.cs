@@ -77,7 +77,7 @@ namespace OAuthClient
               }
               // Each value is formatted, then single quotes are doubled so it cannot end the
               // literal early; for example, O'Neil becomes 'O''Neil'.
-              builder.Append("'").Append(InListSubQueryExpression.EscapeLiteral(QueryExecutor.GetFormatter(false).N(value.GetValue()))).Append("'");
+              builder.Append("'").Append(InListSubQueryExpression.EscapeLiteral(QueryExecutor.GetFormatter(false).Format(value.GetValue()))).Append("'");
               flag2 = true;
             }
           }

@@ -477,7 +477,7 @@ namespace OAuthClient
 						{
 							return value;
 						}
-						text = base.secondaryConverter.N(value);
+						text = base.secondaryConverter.Format(value);
 					}
 					catch (System.Exception ex)
 					{
@@ -530,23 +530,23 @@ namespace OAuthClient
 								if (flag18)
 								{
 									KeyGenerator independentValue = (KeyGenerator)base.secondaryConverter.T(text, dataType, options, false);
-									return this.primaryConverter.N(independentValue);
+									return this.primaryConverter.Format(independentValue);
 								}
-								KeyGenerator dateTimeValue = (KeyGenerator)base.secondaryConverter.I(text, dataType, options);
-								return this.primaryConverter.N(dateTimeValue);
+								KeyGenerator dateTimeValue = (KeyGenerator)base.secondaryConverter.Parse(text, dataType, options);
+								return this.primaryConverter.Format(dateTimeValue);
 							}
 							else
 							{
 								bool flag19 = dataType == 5;
 								if (flag19)
 								{
-									KeyGenerator dateValue = (KeyGenerator)base.secondaryConverter.I(text, dataType, options);
-									return this.primaryConverter.Q(dateValue, "yyyy-MM-dd");
+									KeyGenerator dateValue = (KeyGenerator)base.secondaryConverter.Parse(text, dataType, options);
+									return this.primaryConverter.Format(dateValue, "yyyy-MM-dd");
 								}
 								bool flag20 = dataType == 17;
 								if (flag20)
 								{
-									KeyGenerator timeValue = (KeyGenerator)base.secondaryConverter.I(text, dataType, options);
+									KeyGenerator timeValue = (KeyGenerator)base.secondaryConverter.Parse(text, dataType, options);
 									string format;
 									bool flag21 = timeValue.hP() > 0;
 									if (flag21)
@@ -559,15 +559,15 @@ namespace OAuthClient
 									{
 										format = "HH:mm:ss";
 									}
-									return this.primaryConverter.Q(timeValue, format);
+									return this.primaryConverter.Format(timeValue, format);
 								}
 								bool flag22 = dataType == 1;
 								if (flag22)
 								{
 									return text;
 								}
-								object value2 = base.secondaryConverter.I(text, dataType, options);
-								return this.primaryConverter.N(value2);
+								object value2 = base.secondaryConverter.Parse(text, dataType, options);
+								return this.primaryConverter.Format(value2);
 							}
 						}
 					}
@@ -596,12 +596,12 @@ namespace OAuthClient
 								bool flag28 = dataType2 == 5 || dataType2 == 6;
 								if (flag28)
 								{
-									return base.secondaryConverter.I(text, dataType2, options);
+									return base.secondaryConverter.Parse(text, dataType2, options);
 								}
 							}
 						}
 					}
-					return base.secondaryConverter.I(text, targetType, options);
+					return base.secondaryConverter.Parse(text, targetType, options);
 				}
 				catch (System.Exception ex2)
 				{

@@ -283,18 +283,18 @@ namespace OAuthClient
               {
                 KeyGenerator timeValue = (KeyGenerator)obj;
                 string format = (timeValue.hP() > 0) ? "HH:mm:ss.fff" : "HH:mm:ss";
-                result = QueryExecutor.GetFormatter(true).Q(obj, format);
+                result = QueryExecutor.GetFormatter(true).Format(obj, format);
               }
               else
               {
-                result = QueryExecutor.GetFormatter(true).N(obj);
+                result = QueryExecutor.GetFormatter(true).Format(obj);
               }
             }
             else
             {
               int scale = columns[column].GetScale();
               string text = Convert.ToString(obj, QueryExecutor.GetFormatter(true).P());
-              result = QueryExecutor.GetFormatter(true).I(text, targetType, scale);
+              result = QueryExecutor.GetFormatter(true).Parse(text, targetType, scale);
             }
           }
         }

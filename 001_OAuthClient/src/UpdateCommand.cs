@@ -405,7 +405,7 @@ namespace OAuthClient
                     EvdeFen.Sql.SqlValue sqlValue = column.EvaluateValue();
                     // A missing value and a value the formatter cannot render are both stored as
                     // the literal NULL.
-                    String val = sqlValue == null ? "NULL" : map.N(sqlValue.GetOriginalValue());
+                    String val = sqlValue == null ? "NULL" : map.Format(sqlValue.GetOriginalValue());
                     String key = StringHelper.dg(column.GetColumnName());
                     column_data_map.SetValue(key, val == null ? "NULL" : val);
                 }
@@ -494,7 +494,7 @@ namespace OAuthClient
                     {
                         object value = resultSet.GetValue(i);
                         lastRow.Add(value);
-                        String literal = formatter.N(value);
+                        String literal = formatter.Format(value);
                         String key = StringHelper.dg(metaData[i].GetColumnName());
                         row.SetValue(key, literal);
                     }

@@ -35,7 +35,7 @@ namespace OAuthClient
             {
                 // Strings are parsed by the formatter with a type code that differs per target
                 // type, so text and non-text inputs follow separate parsing rules.
-                return (double)GetFormatter().I(o.ToString(), 8, 0);
+                return (double)GetFormatter().Parse(o.ToString(), 8, 0);
             }
             NJ = o is DateTimeValue;
             if (NJ)
@@ -67,7 +67,7 @@ namespace OAuthClient
             NJ = o is string;
             if (NJ)
             {
-                return (float)GetFormatter().I(o.ToString(), 15, 0);
+                return (float)GetFormatter().Parse(o.ToString(), 15, 0);
             }
             NJ = o is DateTimeValue;
             if (NJ)
@@ -97,7 +97,7 @@ namespace OAuthClient
             NJ = o is string;
             if (NJ)
             {
-                return (int)GetFormatter().I(o.ToString(), 11, 0);
+                return (int)GetFormatter().Parse(o.ToString(), 11, 0);
             }
             NJ = o is DateTimeValue;
             if (NJ)
@@ -130,7 +130,7 @@ namespace OAuthClient
             NJ = o is string;
             if (NJ)
             {
-                return (long)GetFormatter().I(o.ToString(), 12, 0);
+                return (long)GetFormatter().Parse(o.ToString(), 12, 0);
             }
             NJ = o is DateTimeValue;
             if (NJ)
@@ -164,7 +164,7 @@ namespace OAuthClient
             {
                 // Strings are parsed by the formatter rather than Convert.ToBoolean, so accepted
                 // spellings follow the formatter.
-                return (bool)GetFormatter().I(o.ToString(), 3, 0);
+                return (bool)GetFormatter().Parse(o.ToString(), 3, 0);
             }
             NJ = o is DateTimeValue;
             if (NJ)
@@ -244,7 +244,7 @@ namespace OAuthClient
             {
                 return "";
             }
-            return GetFormatter().N(o);
+            return GetFormatter().Format(o);
         }
 
         private static ValueFormatter formatter = null;

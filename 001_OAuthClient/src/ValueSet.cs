@@ -30,7 +30,7 @@ namespace OAuthClient
       {
         if (this.compareAsText && !value.IsNull())
         {
-          value = new TypedValue(QueryExecutor.GetFormatter(false).N(value.GetValue()));
+          value = new TypedValue(QueryExecutor.GetFormatter(false).Format(value.GetValue()));
         }
         this.Replace(value, ValueSet.placeholder);
       }
@@ -41,7 +41,7 @@ namespace OAuthClient
       bool flag = this.compareAsText && !value.IsNull();
       if (flag)
       {
-        value = new TypedValue(QueryExecutor.GetFormatter(false).N(value.GetValue()));
+        value = new TypedValue(QueryExecutor.GetFormatter(false).Format(value.GetValue()));
       }
       bool result = this.ContainsKey(value);
       return result;

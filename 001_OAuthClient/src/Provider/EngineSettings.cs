@@ -82,7 +82,7 @@ namespace OAuthClient
 		}
 
 		/// <summary>A value as text (null stays null).</summary>
-		public string N(object value)
+		public string Format(object value)
 		{
 			if (value == null || value is DBNull) return null;
 			if (value is string) return (string)value;
@@ -105,7 +105,7 @@ namespace OAuthClient
 		}
 
 		/// <summary>Text as a value of a type code; scale rounds a decimal. Empty text is null for every type but string.</summary>
-		public object I(string text, int dataType, int scale)
+		public object Parse(string text, int dataType, int scale)
 		{
 			if (text == null) return null;
 			if (dataType == 16) return text;

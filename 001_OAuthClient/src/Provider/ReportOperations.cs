@@ -176,13 +176,10 @@ namespace OAuthClient
 	{
 	}
 
-	/// <summary>Parse(text, type, scale) reads a value (I), Format(value) writes it (N), Default the default
-	/// formatter (n).</summary>
+	/// <summary>Default: the default formatter (n).</summary>
 	partial class ValueFormatter
 	{
 		public static ValueFormatter Default { get { return n; } }
-		public object Parse(string text, int dataType, int scale) { return I(text, dataType, scale); }
-		public string Format(object value) { return N(value); }
 	}
 
 	/// <summary>Errors raised with a code and a message to format (CacheErrors.CreateException).</summary>

@@ -128,18 +128,18 @@ namespace OAuthClient
 			string s = text.Trim();
 			if (DateTimeOffset.TryParse(s, CultureInfo.InvariantCulture, DateTimeStyles.None, out withZone) && (s.EndsWith("Z") || s.LastIndexOfAny(new[] { '+', '-' }) > 10))
 				return utc ? withZone.UtcDateTime : withZone.DateTime;
-			return I(text, dataType, scale);
+			return Parse(text, dataType, scale);
 		}
 
 		/// <summary>A date value written in a pattern.</summary>
-		public string Q(object value, string pattern)
+		public string Format(object value, string pattern)
 		{
 			if (value == null) return null;
 			KeyGenerator key = value as KeyGenerator;
 			if (key != null) return key.Format(pattern);
 			if (value is DateTime) return ((DateTime)value).ToString(pattern, CultureInfo.InvariantCulture);
 			if (value is DateTimeOffset) return ((DateTimeOffset)value).ToString(pattern, CultureInfo.InvariantCulture);
-			return N(value);
+			return Format(value);
 		}
 	}
 
