@@ -107,7 +107,7 @@ namespace OAuthClient {
             string connectionString = this.GetCacheConnectionString();
             // Throws only when the provider is not the SQLite client and the connection string is
             // empty. For example, provider "X" with an empty "cacheconnection" fails here.
-            if (!(StringHelper2.v(provider, "Community.CsharpSqlite.SQLiteClient.SqliteConnection") || !StringHelper.IsNullOrEmpty(connectionString))) {
+            if (!(StringHelper2.EqualsIgnoreCase(provider, "Community.CsharpSqlite.SQLiteClient.SqliteConnection") || !StringHelper.IsNullOrEmpty(connectionString))) {
                 throw CacheErrors.Q("ConnectionException", "The Cache Connection property was not set.");
             }
             if (!StringHelper.IsNullOrEmpty(connectionString)) {
@@ -1216,23 +1216,23 @@ namespace OAuthClient {
                         || (value.Length <= 0))) {
                 return kind;
             }
-            if (StringHelper2.v(value, "MySQL")) {
+            if (StringHelper2.EqualsIgnoreCase(value, "MySQL")) {
                 return CacheDriverKind.MySQL;
             }
             else {
-                if (StringHelper2.v(value, "SQLServer")) {
+                if (StringHelper2.EqualsIgnoreCase(value, "SQLServer")) {
                     return CacheDriverKind.SQLServer;
                 }
                 else {
-                    if (StringHelper2.v(value, "Oracle")) {
+                    if (StringHelper2.EqualsIgnoreCase(value, "Oracle")) {
                         return CacheDriverKind.Oracle;
                     }
                     else {
-                        if (StringHelper2.v(value, "PostgreSQL")) {
+                        if (StringHelper2.EqualsIgnoreCase(value, "PostgreSQL")) {
                             return CacheDriverKind.PostgreSQL;
                         }
                         else {
-                            if (StringHelper2.v(value, "Generic")) {
+                            if (StringHelper2.EqualsIgnoreCase(value, "Generic")) {
                                 return CacheDriverKind.Generic;
                             }
                             else {

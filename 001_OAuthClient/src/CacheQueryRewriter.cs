@@ -243,15 +243,15 @@ namespace OAuthClient
 			{
 				if (text.LastIndexOf('_') > 0)
 				{
-					string text3 = StringHelper2.a(text, 0, text.LastIndexOf('_'));
+					string text3 = StringHelper2.Substring(text, 0, text.LastIndexOf('_'));
 					
-					string s = StringHelper2.P(text, text.LastIndexOf('_'));
+					string s = StringHelper2.Substring(text, text.LastIndexOf('_'));
 
-					text2 = StringHelper2.a(text3, 0, this.maxColumnSize - s.Length) + s;
+					text2 = StringHelper2.Substring(text3, 0, this.maxColumnSize - s.Length) + s;
 				}
 				else
 				{
-					text2 = StringHelper2.a(text, 0, this.maxColumnSize);
+					text2 = StringHelper2.Substring(text, 0, this.maxColumnSize);
 				}
 			}
 			
@@ -305,7 +305,7 @@ namespace OAuthClient
 			
 			if (MaxColumnSize != -1 && text.Length > num)
 			{
-				text = StringHelper2.a(text, 0, num);
+				text = StringHelper2.Substring(text, 0, num);
 			}
 			
 			while (CacheQueryRewriter.ContainsName(Structures, text))
@@ -324,7 +324,7 @@ namespace OAuthClient
 				// "99" is tried.
 				num--;
 				
-				text = StringHelper2.a(text, 0, num);
+				text = StringHelper2.Substring(text, 0, num);
 				
 				int num2 = 1;
 				while ((double)num2 < Math.Pow(10.0, (double)(MaxColumnSize - num)))

@@ -183,24 +183,24 @@ namespace OAuthClient
 			bool colAliasFirst;
 			try
 			{
-				colAliasFirst = !StringHelper.IsNullOrEmpty(colAlias) && !StringHelper2.v(colAlias, colNameOrAlias);
+				colAliasFirst = !StringHelper.IsNullOrEmpty(colAlias) && !StringHelper2.EqualsIgnoreCase(colAlias, colNameOrAlias);
 				for(int i = 0; i < this.Count(); i++)
 				{
 					ColumnInfo t = this.GetAt(i);
-					if(false == StringHelper.IsNullOrEmpty(tableOrAlias) && false == StringHelper2.v(tableOrAlias, t.GetTableAlias()))
+					if(false == StringHelper.IsNullOrEmpty(tableOrAlias) && false == StringHelper2.EqualsIgnoreCase(tableOrAlias, t.GetTableAlias()))
 					{
 						continue;
 					}
 
 					if(colAliasFirst)
 					{
-						if(StringHelper2.v(colAlias, t.GetColumnAlias()))
+						if(StringHelper2.EqualsIgnoreCase(colAlias, t.GetColumnAlias()))
 						{
 							return i;
 						}
 
 					}
-					else if((colNameOrAlias != null && StringHelper2.v(colNameOrAlias, t.GetColumnName())))
+					else if((colNameOrAlias != null && StringHelper2.EqualsIgnoreCase(colNameOrAlias, t.GetColumnName())))
 					{
 						return i;
 					}

@@ -67,7 +67,7 @@ namespace OAuthClient
 					{
 	
 						case (int)SqlCollection.Condition.EqualsTo:
-							matches = StringHelper2.v(name, keyword);
+							matches = StringHelper2.EqualsIgnoreCase(name, keyword);
 							break;
 	
 						case (int)SqlCollection.Condition.Contains:

@@ -575,8 +575,8 @@ namespace OAuthClient
                     }
                     else
                     {
-                        text = StringHelper2.a(pair, 0, equalsIndex);
-                        value2 = StringHelper2.P(pair, equalsIndex + 1);
+                        text = StringHelper2.Substring(pair, 0, equalsIndex);
+                        value2 = StringHelper2.Substring(pair, equalsIndex + 1);
                     }
 
                     pairs.Put(StringHelper.da(text), StringHelper.da(value2));

@@ -24,7 +24,7 @@ namespace OAuthClient
 			else
 			{
 				// "connectionobject" yields the connection string from GetConnectionString(false).
-				e = !StringHelper2.v(a, "connectionobject");
+				e = !StringHelper2.EqualsIgnoreCase(a, "connectionobject");
 				if (!e)
 				{
 					b = connection.GetConnectionString(false);

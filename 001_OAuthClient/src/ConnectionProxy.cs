@@ -188,7 +188,7 @@ namespace OAuthClient
                     // A null filter or a null name counts as a match. The catalog argument is
                     // compared with the catalog name and the procedure argument with the schema
                     // name.
-                    bool found = ((schema == null || catalogName == null || StringHelper2.v(schema, catalogName)) && (procedure == null || schemaName == null || StringHelper2.v(procedure, schemaName)));
+                    bool found = ((schema == null || catalogName == null || StringHelper2.EqualsIgnoreCase(schema, catalogName)) && (procedure == null || schemaName == null || StringHelper2.EqualsIgnoreCase(procedure, schemaName)));
                     if (found)
                     {
                         dd.Add(new EvdeFen.Sql.SpInfo(catalogName, schemaName, procedureName, "PROCEDURE", description, config));
@@ -255,7 +255,7 @@ namespace OAuthClient
                 // A row of type "summary" carries the procedure title rather than a parameter; its
                 // title replaces the name used for every parameter after it.
                 String type = item.GetValue("info:type");
-                if (type != null && StringHelper2.v(type, "summary"))
+                if (type != null && StringHelper2.EqualsIgnoreCase(type, "summary"))
                 {
                     procedureName = item.GetValue("info:title");
                 }
@@ -274,7 +274,7 @@ namespace OAuthClient
                     // "ids".
                     if (pname.EndsWith("#"))
                     {
-                        pname = StringHelper2.a(pname, 0, pname.Length - 1);
+                        pname = StringHelper2.Substring(pname, 0, pname.Length - 1);
                     }
 
                     string datasize = item.GetValue("info:columnsize");
@@ -287,7 +287,7 @@ namespace OAuthClient
                     string direction = (type == null) ? null : type.ToUpper();
                     // Only the type "input" (any case) maps to "IN"; every other type, including a
                     // missing one, becomes "OUT".
-                    direction = StringHelper2.v(direction, "input") ? "IN" : "OUT";
+                    direction = StringHelper2.EqualsIgnoreCase(direction, "input") ? "IN" : "OUT";
                     ProviderParameter config = new ProviderParameter();
                     string[] array = item.cx("other:*");
                     foreach (string text in array)
@@ -378,7 +378,7 @@ namespace OAuthClient
                                 // settings key "pagesize".
                                 if (eh > -1)
                                 {
-                                    ef = StringHelper2.P(dw, eh + 1);
+                                    ef = StringHelper2.Substring(dw, eh + 1);
                                 }
                                 // A key with one value is stored as a string; a key with several
                                 // values is stored as a string array in their order.
@@ -509,13 +509,13 @@ namespace OAuthClient
                     }
                     string name = en.GetValue("info:name");
                     // The "rows@next" entry is left out of the column list.
-                    if (StringHelper2.v(name, "rows@next"))
+                    if (StringHelper2.EqualsIgnoreCase(name, "rows@next"))
                     {
                         continue;
                     }
                     else if (name.EndsWith("#"))
                     {
-                        name = StringHelper2.a(name, 0, name.Length - 1);
+                        name = StringHelper2.Substring(name, 0, name.Length - 1);
                         // A trailing "#" marks a list column: "tags#" becomes "tags" with islist
                         // "true".
                         islist = "true";
@@ -842,8 +842,8 @@ namespace OAuthClient
 
                     // A null filter or a null name counts as a match; the name is compared without
                     // regard to case.
-                    bool vc1 = (c == null || f1 == null || StringHelper2.v(c, f1));
-                    bool vc2 = (d == null || f2 == null || StringHelper2.v(d, f2));
+                    bool vc1 = (c == null || f1 == null || StringHelper2.EqualsIgnoreCase(c, f1));
+                    bool vc2 = (d == null || f2 == null || StringHelper2.EqualsIgnoreCase(d, f2));
                     if (vc1 && vc2)
                     {
                         String vt_type = (ft == CacheObjectKind.Table) ? "TABLE" : "VIEW";
@@ -906,7 +906,7 @@ namespace OAuthClient
             int n = s.LastIndexOf('.');
             // The extension includes the dot, so "A.rsd" gives ".rsd". A name without a dot gives
             // "".
-            String extension = (n == (-1)) ? "" : StringHelper2.a(s, n, s.Length);
+            String extension = (n == (-1)) ? "" : StringHelper2.Substring(s, n, s.Length);
             
             return extension;
         }
@@ -961,7 +961,7 @@ namespace OAuthClient
             }
             else
             {
-                if (StringHelper2.v(fw, "GET"))
+                if (StringHelper2.EqualsIgnoreCase(fw, "GET"))
                 {
                     return CacheObjectKind.View;
                 }

@@ -317,7 +317,7 @@ namespace OAuthClient
 			{
 			}
 
-			string key = StringHelper2.v(holder, 0, end);
+			string key = StringHelper2.Substring(holder, 0, end);
 			return key;
 		}
 
@@ -345,7 +345,7 @@ namespace OAuthClient
 
 			}
 
-			string value = StringHelper2.v(holder, start, end);
+			string value = StringHelper2.Substring(holder, start, end);
 			return value;
 		}
 

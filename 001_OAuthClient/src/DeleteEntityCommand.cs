@@ -53,9 +53,9 @@ namespace OAuthClient
 					{
 						start = response.IndexOf("<" + Settings.GetInput("entityname") + ">");
 					}
-					start = StringHelper2.P(response, start+1).IndexOf(">") + start + 2;
+					start = StringHelper2.Substring(response, start+1).IndexOf(">") + start + 2;
 					int end = response.IndexOf("</" + Settings.GetInput("entityname") + ">");
-					String content = StringHelper2.a(response, start, end); 
+					String content = StringHelper2.Substring(response, start, end); 
 					body = "<" + Settings.GetInput("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n" + content + "</" + Settings.GetInput("entityname") + ">\r\n";
 				}
 				catch (Exception e1)

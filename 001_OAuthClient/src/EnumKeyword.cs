@@ -62,15 +62,15 @@ namespace OAuthClient
 				var attribute = (ElementAttribute) attributes.cV();
 				string name = attribute.r();
 				string value = attribute.B();
-				if (StringHelper2.v(name, "item"))
+				if (StringHelper2.EqualsIgnoreCase(name, "item"))
 				{
 					itemName = new FormatTemplate(value, element);
 				}
-				else if (StringHelper2.v(name, "attr") || StringHelper2.v(name, "prefix"))
+				else if (StringHelper2.EqualsIgnoreCase(name, "attr") || StringHelper2.EqualsIgnoreCase(name, "prefix"))
 				{
 					attrPattern = new FormatTemplate(value, element);
 				}
-				else if (StringHelper2.v(name, "ns"))
+				else if (StringHelper2.EqualsIgnoreCase(name, "ns"))
 				{
 					nsTemplate = new FormatTemplate(value, element);
 				}
@@ -82,21 +82,21 @@ namespace OAuthClient
 				{
 					listSeparator = new FormatTemplate(value, element);
 				}
-				else if (StringHelper2.v(name, "range"))
+				else if (StringHelper2.EqualsIgnoreCase(name, "range"))
 				{
 					range = new FormatTemplate(value, element);
 				}
-				else if (StringHelper2.v(name, "list"))
+				else if (StringHelper2.EqualsIgnoreCase(name, "list"))
 				{
 					list = new FormatTemplate(value, element);
 				}
-				else if (StringHelper2.v(name, "recurse"))
+				else if (StringHelper2.EqualsIgnoreCase(name, "recurse"))
 				{
 					recurse = new FormatTemplate(value, element);
 				}
-				else if (StringHelper2.v(name, "expand"))
+				else if (StringHelper2.EqualsIgnoreCase(name, "expand"))
 				{
-					expand = StringHelper2.v(value, "true");
+					expand = StringHelper2.EqualsIgnoreCase(value, "true");
 				}
 				else
 				{
@@ -187,8 +187,8 @@ namespace OAuthClient
 			// "N" alone means 1..N for numbers and "a".."x" for a single letter.
 			if ((num = text.IndexOf("..")) != -1)
 			{
-				from = StringHelper2.a(text, 0, num);
-				to = StringHelper2.P(text, num + 2);
+				from = StringHelper2.Substring(text, 0, num);
+				to = StringHelper2.Substring(text, num + 2);
 			}
 			else
 			{
@@ -291,8 +291,8 @@ namespace OAuthClient
 					{
 						throw new TemplateException("rsb:enum", "The attr parameter should not end in '.'", keyword.element);
 					}
-					item = context.iB(StringHelper2.a(attr, 0, dot));
-					attr = StringHelper2.P(attr, dot + 1).ToLower();
+					item = context.iB(StringHelper2.Substring(attr, 0, dot));
+					attr = StringHelper2.Substring(attr, dot + 1).ToLower();
 				}
 			}
 			if (keyword.itemName != null)
@@ -349,7 +349,7 @@ namespace OAuthClient
 					{
 						if (attr.EndsWith("#"))
 						{
-							attr = StringHelper2.a(attr, 0, attr.Length - 1);
+							attr = StringHelper2.Substring(attr, 0, attr.Length - 1);
 						}
 						AttrMapping mapping = TextUtil.xm(attr, item.M());
 						if (mapping != null)

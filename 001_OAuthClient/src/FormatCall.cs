@@ -66,7 +66,7 @@ namespace OAuthClient
 						}
 						if (depth == 4)
 						{
-							str = step.E(context, item, is_synthetic_item, StringHelper2.P(str2, 1), depth);
+							str = step.E(context, item, is_synthetic_item, StringHelper2.Substring(str2, 1), depth);
 						}
 						else 
 						{

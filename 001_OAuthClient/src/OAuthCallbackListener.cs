@@ -172,7 +172,7 @@ byte[] key = new byte[] { 0, 0, 0, 0, 0, 0, 0 };
 			bool skip = queryStart <= 0;
 			if (!skip)
 			{
-				string query = StringHelper2.a(request, request.IndexOf('?') + 1, request.IndexOf(' ', queryStart));
+				string query = StringHelper2.Substring(request, request.IndexOf('?') + 1, request.IndexOf(' ', queryStart));
 				string[] pairs = StringHelper.sg(query, '&');
 				for (int index = 0; index < pairs.Length; index++)
 				{
@@ -209,7 +209,7 @@ byte[] key = new byte[] { 0, 0, 0, 0, 0, 0, 0 };
 			bool skip = queryStart <= 0;
 			if (!skip)
 			{
-				string query = StringHelper2.a(request, request.IndexOf('?') + 1, request.IndexOf(' ', queryStart));
+				string query = StringHelper2.Substring(request, request.IndexOf('?') + 1, request.IndexOf(' ', queryStart));
 				string[] pairs = StringHelper.sg(query, '&');
 				for (int index = 0; index < pairs.Length; index++)
 				{
@@ -246,7 +246,7 @@ byte[] key = new byte[] { 0, 0, 0, 0, 0, 0, 0 };
 				skip = queryStart <= 0;
 				if (!skip)
 				{
-					string query = StringHelper2.a(request, request.IndexOf('?') + 1, request.IndexOf(' ', queryStart));
+					string query = StringHelper2.Substring(request, request.IndexOf('?') + 1, request.IndexOf(' ', queryStart));
 					string[] pairs = StringHelper.sg(query, '&');
 					for (int index = 0; index < pairs.Length; index++)
 					{

@@ -457,14 +457,14 @@ namespace OAuthClient
       }
 
       pos = pos+3;
-      string  scheme = StringHelper2.a(url, 0, pos).ToLower();
+      string  scheme = StringHelper2.Substring(url, 0, pos).ToLower();
       if (!scheme.Equals("http://") && !scheme.Equals("https://"))
       {
         throw OAuthMessages.CreateException("OAuthException", "Invalid URL.", new object[0]);
       }
 
       builder.Append(OAuthUtility.UrlEncode(scheme));
-      url = StringHelper2.P(url, pos);
+      url = StringHelper2.Substring(url, pos);
       // The host ends at the first '/', or else at the first '?', or else at the end of the
       // string.
       pos = url.IndexOf('/');
@@ -478,22 +478,22 @@ namespace OAuthClient
         pos = url.Length;
       }
 
-      string  host = StringHelper2.a(url, 0, pos).ToLower();
+      string  host = StringHelper2.Substring(url, 0, pos).ToLower();
       if (host.Length <= 0)
       {
         throw OAuthMessages.CreateException("OAuthException", "Invalid URL.", new object[0]);
       }
 
-      url = pos < url.Length ? StringHelper2.P(url, pos) : "";
+      url = pos < url.Length ? StringHelper2.Substring(url, pos) : "";
       pos = host.IndexOf(':');
       // A default port is dropped so the signed host matches what the server sees. "HOST:443"
       // under https signs as "HOST", while "HOST:8443" is kept.
       if (pos > 0)
       {
-        if (scheme.Equals("http://") && StringHelper2.P(host, pos+1).Equals("80") || scheme.Equals("https://") &&
-           StringHelper2.P(host, pos+1).Equals("443"))
+        if (scheme.Equals("http://") && StringHelper2.Substring(host, pos+1).Equals("80") || scheme.Equals("https://") &&
+           StringHelper2.Substring(host, pos+1).Equals("443"))
         {
-          host = StringHelper2.a(host, 0, pos);
+          host = StringHelper2.Substring(host, 0, pos);
         }
       }
 
@@ -508,8 +508,8 @@ namespace OAuthClient
         }
         else
         {
-          builder.Append(OAuthUtility.UrlEncode(StringHelper2.a(url, 0, pos)));
-          query = StringHelper2.P(url, pos+1);
+          builder.Append(OAuthUtility.UrlEncode(StringHelper2.Substring(url, 0, pos)));
+          query = StringHelper2.Substring(url, pos+1);
         }
       }
 
@@ -699,7 +699,7 @@ namespace OAuthClient
 
       // Drops the final separator character. It assumes at least one parameter was written; for
       // location 0 with none, it would cut into "OAuth ".
-      string  result = StringHelper2.v(header, 0, header.G()-1);
+      string  result = StringHelper2.Substring(header, 0, header.G()-1);
       return  result;
     }
 
@@ -732,7 +732,7 @@ namespace OAuthClient
       string  result;
       if (!StringHelper.IsNullOrEmpty(value) && value.StartsWith("\"") && value.EndsWith("\""))
       {
-        result = StringHelper2.a(value, 1, value.Length - 1);
+        result = StringHelper2.Substring(value, 1, value.Length - 1);
       }
       else
       {
@@ -801,8 +801,8 @@ namespace OAuthClient
             // whole as the name with an empty value.
             if (item.IndexOf('=') > 0 && item.IndexOf('=') < item.Length - 1)
             {
-              string  name = StringHelper2.a(item, 0, item.IndexOf('='));
-              string  value = StringHelper2.P(item, item.IndexOf('=') + 1);
+              string  name = StringHelper2.Substring(item, 0, item.IndexOf('='));
+              string  value = StringHelper2.Substring(item, item.IndexOf('=') + 1);
               pair.Add(name);
               pair.Add(value);
             }
@@ -1094,7 +1094,7 @@ namespace OAuthClient
           // Removes the trailing '&'.
           if (body.G() > 0)
           {
-            session.SetPostDataFromFile(StringHelper2.v(body, 0, body.G()-1));
+            session.SetPostDataFromFile(StringHelper2.Substring(body, 0, body.G()-1));
           }
           else
           {

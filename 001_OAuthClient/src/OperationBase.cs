@@ -105,8 +105,8 @@ namespace OAuthClient
 					if (dataType.Equals("attr"))
 					{
 						// Splits at the last underscore: "Address_City" becomes "Address.City".
-						string parent = StringHelper2.a(name, 0, name.LastIndexOf("_"));
-						string child = StringHelper2.a(name, name.LastIndexOf("_") + 1, name.Length);
+						string parent = StringHelper2.Substring(name, 0, name.LastIndexOf("_"));
+						string child = StringHelper2.Substring(name, name.LastIndexOf("_") + 1, name.Length);
 
 						name = parent + "." + child;
 					}

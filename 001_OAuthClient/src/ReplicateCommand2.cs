@@ -118,7 +118,7 @@ namespace OAuthClient {
       long start;
       SyncStatusStore store;
 
-      if (StringHelper2.v(timeCheckColumn, "*")) {
+      if (StringHelper2.EqualsIgnoreCase(timeCheckColumn, "*")) {
         return null;
       }
 
@@ -207,7 +207,7 @@ namespace OAuthClient {
       string sql;
       EvdeFen.Sql.IResultSet results;
 
-      if (StringHelper2.v(timeCheckColumn, "*")) {
+      if (StringHelper2.EqualsIgnoreCase(timeCheckColumn, "*")) {
         return null;
       }
 
@@ -669,7 +669,7 @@ namespace OAuthClient {
         // a time-check column, or with WithTruncate, the table is truncated here.
         CreateCacheSchema(cacheKey, statement, destinationTable, selectQuery, timeCheckColumn);
 
-        if (!StringHelper2.v(timeCheckColumn, "*")) {
+        if (!StringHelper2.EqualsIgnoreCase(timeCheckColumn, "*")) {
           // A missing cache table means any stored checkpoint is stale, so the copy starts again
           // from the configured start date, the source minimum, or with no lower bound.
           if (!cacheExists) {
@@ -890,7 +890,7 @@ namespace OAuthClient {
       if (connection.Sp()) {
         if (maxLength > 0) {
           if (result.Length >= maxLength) {
-            result = StringHelper2.a(name, 0, maxLength - suffix.Length) + suffix;
+            result = StringHelper2.Substring(name, 0, maxLength - suffix.Length) + suffix;
           }
         }
       }

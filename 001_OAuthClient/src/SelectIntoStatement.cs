@@ -160,7 +160,7 @@ namespace OAuthClient
         private static IDataAccess CreateExportDataAccess(string provider, string connectionString)
         {
             IDataAccess csv;
-            bool flag = StringHelper2.v(provider, "csv");
+            bool flag = StringHelper2.EqualsIgnoreCase(provider, "csv");
             if (flag)
             {
                 csv = new CsvDataAccess(null);
@@ -208,8 +208,8 @@ namespace OAuthClient
                 {
                     result = new string[]
                     {
-                        StringHelper2.a(url, 0, num),
-                        StringHelper2.a(url, num + 3, url.Length)
+                        StringHelper2.Substring(url, 0, num),
+                        StringHelper2.Substring(url, num + 3, url.Length)
                     };
                     return result;
                 }

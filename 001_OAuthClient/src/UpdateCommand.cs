@@ -297,7 +297,7 @@ namespace OAuthClient
             {
                 while (itor.MoveNext())
                 {
-                    if (StringHelper2.v(itor.Current.GetColumnName(), columnName))
+                    if (StringHelper2.EqualsIgnoreCase(itor.Current.GetColumnName(), columnName))
                     {
                         return true;
                     }
@@ -379,7 +379,7 @@ namespace OAuthClient
                     foreach (EvdeFen.Sql.SqlColumn column in columns)
                     {
                         String columnName = column.GetColumnName();
-                        if (StringHelper2.v(columnName, columnInfo.GetColumnName()))
+                        if (StringHelper2.EqualsIgnoreCase(columnName, columnInfo.GetColumnName()))
                         {
                             pkColumnList.Add(columnInfo);
                             break;
@@ -428,7 +428,7 @@ namespace OAuthClient
                 System.Boolean isPKColumn = false;
                 for (int i = 0; i < PKColumns.Length; i++)
                 {
-                    isPKColumn = StringHelper2.v(columnName, PKColumns[i].GetColumnName());
+                    isPKColumn = StringHelper2.EqualsIgnoreCase(columnName, PKColumns[i].GetColumnName());
                     if (isPKColumn)
                     {
                         break;

@@ -85,7 +85,7 @@ namespace OAuthClient {
     public bool Matches(string value) {
       // The checks short-circuit from left to right, so BuildPath runs only when neither Location
       // nor Path matched. The full path is passed as the second argument, not the first.
-      return StringHelper2.v (this.Location, value) || StringHelper2.v (this.Path, value) || StringHelper2.v (value, this.BuildPath ());
+      return StringHelper2.EqualsIgnoreCase (this.Location, value) || StringHelper2.EqualsIgnoreCase (this.Path, value) || StringHelper2.EqualsIgnoreCase (value, this.BuildPath ());
     }
 
   } //class

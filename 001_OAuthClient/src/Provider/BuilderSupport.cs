@@ -27,7 +27,7 @@ namespace OAuthClient
 	static partial class StringHelper2
 	{
 		/// <summary>The text of the buffer from start up to, not including, end.</summary>
-		public static string v(SchemaXmlBuilder buffer, int start, int end) { return buffer.Substring(start, end); }
+		public static string Substring(SchemaXmlBuilder buffer, int start, int end) { return buffer.Substring(start, end); }
 	}
 
 	static partial class StringHelper

@@ -153,12 +153,6 @@ namespace OAuthClient
 		}
 	}
 
-	static partial class StringHelper2
-	{
-		/// <summary>Whether two names are equal whatever their case.</summary>
-		public static bool v(string a, string b) { return StringHelper.EqualsIgnoreCase(a, b); }
-	}
-
 	partial class SchemaXmlBuilder
 	{
 		public int Length() { return G(); }

@@ -318,8 +318,6 @@ namespace OAuthClient
 		public static string Substring(string s, int start) { return s.Substring(start); }
 		public static string SubstringFrom(string s, int start) { return s.Substring(start); }
 		public static string Substring(string s, int start, int end) { return s.Substring(start, end - start); }
-		public static string a(string s, int start, int end) { return s.Substring(start, end - start); }
-		public static string P(string s, int start) { return s.Substring(start); }
 		public static string[] Split(string s, string separator) { return StringHelper.Split(s, separator); }
 		public static bool EqualsIgnoreCase(string a, string b) { return StringHelper.EqualsIgnoreCase(a, b); }
 		/// <summary>The character of a buffer at an index, as text.</summary>

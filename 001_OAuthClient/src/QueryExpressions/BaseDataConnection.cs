@@ -1180,7 +1180,7 @@ namespace OAuthClient {
 				string schemaName = GetSchemaName();
 				// The schema name is appended as a subfolder only when it differs from the fixed
 				// default schema.
-				if (schemaName == null || StringHelper2.v(schemaName, "QuickBooksOnline")) {
+				if (schemaName == null || StringHelper2.EqualsIgnoreCase(schemaName, "QuickBooksOnline")) {
 					result = GetLocation();
 				} else {
 					result = StringHelper.e(GetLocation(), schemaName);
@@ -1398,7 +1398,7 @@ namespace OAuthClient {
 					}
 
 					// exact table name match required when a table name is specified
-					if (tableName != null && !StringHelper2.v(tableName, table.GetTableName())) {
+					if (tableName != null && !StringHelper2.EqualsIgnoreCase(tableName, table.GetTableName())) {
 						continue;
 					}
 
@@ -1456,7 +1456,7 @@ namespace OAuthClient {
 			if (procedures != null && procedureName != null) {
 				ParameterList<SpInfo> filtered = new ParameterList<SpInfo>();
 				foreach (SpInfo procedure in procedures) {
-					if (procedureName == null || StringHelper2.v(procedureName, procedure.GetProcedureName())) {
+					if (procedureName == null || StringHelper2.EqualsIgnoreCase(procedureName, procedure.GetProcedureName())) {
 						filtered.Add(procedure);
 					}
 				}
@@ -1645,13 +1645,13 @@ namespace OAuthClient {
 				escapeMode = 0;
 			} else if (tableName.StartsWith("%") && tableName.EndsWith("%")) {
 				escapeMode = 4;
-				tableName = StringHelper2.a(tableName, 1, tableName.Length - 1);
+				tableName = StringHelper2.Substring(tableName, 1, tableName.Length - 1);
 			} else if (tableName.EndsWith("%")) {
 				escapeMode = 2;
-				tableName = StringHelper2.a(tableName, 0, tableName.Length - 1);
+				tableName = StringHelper2.Substring(tableName, 0, tableName.Length - 1);
 			} else if (tableName.StartsWith("%")) {
 				escapeMode = 3;
-				tableName = StringHelper2.P(tableName, 1);
+				tableName = StringHelper2.Substring(tableName, 1);
 			} else {
 				escapeMode = 1;
 				// Only an exact name is passed on as the table name. That allows the single-table
@@ -1784,7 +1784,7 @@ namespace OAuthClient {
 				}
 				// After trimming, each line becomes one key/value pair. For example,
 				// "a=1\r\nb=2\n" becomes "a=1;b=2".
-				content = StringHelper2.a(content, start, end + 1).Replace("\r\n", "\n").Replace("\n", ";");
+				content = StringHelper2.Substring(content, start, end + 1).Replace("\r\n", "\n").Replace("\n", ";");
 				ProviderParameter settings = ConnectionHelpers.ParseKeyValues(content);
 				KeyIterator keys = settings.GetKeys();
 				while (keys.HasNext()) {
