@@ -130,7 +130,7 @@ namespace OAuthClient {
 				batch_query.Append("INSERT INTO [").Append(tmp_table_name).Append("] (").Append(columns.ToString()).Append(")").Append(" VALUES (").Append(values.ToString()).Append(")");
 				batch_query_parser = SqlParser.Parse(batch_query.ToString());
 			} catch (Exception e) {
-				throw new Exception(ExceptionMessage.I(e));
+				throw new Exception(ExceptionMessage.GetMessage(e));
 			}
 
 			// Get batch group.
@@ -160,7 +160,7 @@ namespace OAuthClient {
 			try {
 				stmt.Execute(param);
 			} catch (Exception e) {
-				throw new Exception(ExceptionMessage.I(e));
+				throw new Exception(ExceptionMessage.GetMessage(e));
 			} finally {
 				stmt.Reset();
 			}
@@ -266,7 +266,7 @@ namespace OAuthClient {
 				src.RollbackTransaction();
 
 				// throw batch exception
-				throw new CacheException("Batch", ExceptionMessage.I(e));
+				throw new CacheException("Batch", ExceptionMessage.GetMessage(e));
 			} finally {
 				// The batch id is incremented after every attempt, successful or not. Each apply
 				// query binds the current value as @batchid.
@@ -338,7 +338,7 @@ namespace OAuthClient {
 				} catch (System.Exception e) {
 					no_exception = e;
 					if (log_level > 0) {
-						src.LogMessage(ExceptionMessage.I(e), 0);
+						src.LogMessage(ExceptionMessage.GetMessage(e), 0);
 					}
 				} finally {
 					if (work_statment != null) {
@@ -390,7 +390,7 @@ namespace OAuthClient {
 
 					// Log the error.
 					if (log_level > 0 && (exception != null)) {
-						src.LogMessage(ExceptionMessage.I(exception), 0);
+						src.LogMessage(ExceptionMessage.GetMessage(exception), 0);
 					}
 				}
 			}

@@ -22,7 +22,7 @@ namespace OAuthClient
 			{
 				// Any failure while reading the schema table is reported as a cache schema error
 				// rather than the underlying provider exception.
-				throw new CacheException("CacheSchemaMgr", ExceptionMessage.I(ex));
+				throw new CacheException("CacheSchemaMgr", ExceptionMessage.GetMessage(ex));
 			}
 			this.columnCollection = new ColumnInfoList(structures.y(typeof(EvdeFen.Sql.ColumnInfo)));
 		}

@@ -241,7 +241,7 @@ namespace OAuthClient
             } catch (Exception ex) {
 				Connection.LogMessage("Error: " + StringHelper.MessageOrEmpty(ex), 0);
                 // Every failure is logged and rethrown as a CacheException.
-                throw new CacheException("", ExceptionMessage.I(ex));
+                throw new CacheException("", ExceptionMessage.GetMessage(ex));
             }
         }
 

@@ -55,7 +55,7 @@ namespace OAuthClient
 			}
 			catch (System.Exception ex)
 			{
-				throw new CacheException("CacheResultSet", ExceptionMessage.I(ex));
+				throw new CacheException("CacheResultSet", ExceptionMessage.GetMessage(ex));
 			}
 		}
 		
@@ -72,7 +72,7 @@ namespace OAuthClient
 			}
 			catch (System.Exception ex)
 			{
-				throw new CacheException("CacheResultSet", ExceptionMessage.I(ex));
+				throw new CacheException("CacheResultSet", ExceptionMessage.GetMessage(ex));
 			}
 		}
 		
@@ -113,7 +113,7 @@ namespace OAuthClient
 				{
 					if (session != null)
 					{
-						session.LogMessage(ExceptionMessage.I(ex), 0);
+						session.LogMessage(ExceptionMessage.GetMessage(ex), 0);
 					}
 					return null;
 				}
@@ -140,7 +140,7 @@ namespace OAuthClient
 			}
 			catch (System.Exception ex)
 			{
-				throw new CacheException("CacheResultSet", ExceptionMessage.I(ex));
+				throw new CacheException("CacheResultSet", ExceptionMessage.GetMessage(ex));
 			}
 			base.Close();
 		}
@@ -213,7 +213,7 @@ namespace OAuthClient
 			}
 			catch (System.Exception ex)
 			{
-				throw new CacheException("CacheResultSet", ExceptionMessage.I(ex));
+				throw new CacheException("CacheResultSet", ExceptionMessage.GetMessage(ex));
 			}
 		}
 	}

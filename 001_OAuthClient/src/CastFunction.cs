@@ -164,7 +164,7 @@ namespace OAuthClient
 			}
 			catch (System.Exception b)
 			{
-				throw new System.Exception(ExceptionMessage.I(b));
+				throw new System.Exception(ExceptionMessage.GetMessage(b));
 			}
 
 			return c;
@@ -187,7 +187,7 @@ namespace OAuthClient
 			}
 			catch (System.Exception b)
 			{
-				throw new System.Exception(ExceptionMessage.I(b));
+				throw new System.Exception(ExceptionMessage.GetMessage(b));
 			}
 
 			return c;

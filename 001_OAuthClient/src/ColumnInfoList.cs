@@ -279,7 +279,7 @@ namespace OAuthClient
 			{
 				// Any failure while filtering, including schema loading, is wrapped as a
 				// connection exception.
-				throw new CacheException("ConnectionException", ExceptionMessage.I(ex));
+				throw new CacheException("ConnectionException", ExceptionMessage.GetMessage(ex));
 			}
 
 			ColumnInfoList result = new ColumnInfoList(visible.y(typeof(ColumnInfo)));

@@ -113,11 +113,11 @@ namespace OAuthClient
 			{
 				string text = (this.parser == null) ? "<NULL>" : this.parser.GetOriginal();
 
-				this.context.LogMessage("Query Failed: [" + text + "]. Error: " + ExceptionMessage.I(ex), 0);
+				this.context.LogMessage("Query Failed: [" + text + "]. Error: " + ExceptionMessage.GetMessage(ex), 0);
 
 				// Every failure is logged at level 0 with the original SQL and rethrown as a
 				// CacheException.
-				throw new CacheException("CDataStatement", ExceptionMessage.I(ex));
+				throw new CacheException("CDataStatement", ExceptionMessage.GetMessage(ex));
 			}
 
 			return resultSet;
@@ -375,7 +375,7 @@ namespace OAuthClient
 			}
 			catch (System.Exception ex)
 			{
-				throw new CacheException("", ExceptionMessage.I(ex));
+				throw new CacheException("", ExceptionMessage.GetMessage(ex));
 			}
 			return result;
 		}

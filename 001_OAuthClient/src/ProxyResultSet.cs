@@ -64,7 +64,7 @@ namespace OAuthClient
 				catch (System.Exception)
 				{
 				}
-				throw new CacheException("ProxyResultSet", ExceptionMessage.I(ex));
+				throw new CacheException("ProxyResultSet", ExceptionMessage.GetMessage(ex));
 			}
 			return flag;
 		}
@@ -89,7 +89,7 @@ namespace OAuthClient
 			}
 			catch (System.Exception ex)
 			{
-				throw new CacheException("ProxyResultSet", ExceptionMessage.I(ex));
+				throw new CacheException("ProxyResultSet", ExceptionMessage.GetMessage(ex));
 			}
 		}
 

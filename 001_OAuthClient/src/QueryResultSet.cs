@@ -481,7 +481,7 @@ namespace OAuthClient
 					}
 					catch (System.Exception ex)
 					{
-						throw new CacheException("", ExceptionMessage.I(ex));
+						throw new CacheException("", ExceptionMessage.GetMessage(ex));
 					}
 				}
 				else
@@ -613,7 +613,7 @@ namespace OAuthClient
 						bool flag30 = this.session != null;
 						if (flag30)
 						{
-							this.session.LogMessage(ExceptionMessage.I(ex2), 0);
+							this.session.LogMessage(ExceptionMessage.GetMessage(ex2), 0);
 						}
 						result = null;
 					}
@@ -832,7 +832,7 @@ namespace OAuthClient
 				catch (System.Exception ex)
 				{
 					this.session.LogMessage("Error: " + StringHelper.MessageOrEmpty(ex), 0);
-					throw new CacheException("", ExceptionMessage.I(ex));
+					throw new CacheException("", ExceptionMessage.GetMessage(ex));
 				}
 			}
 			return result;

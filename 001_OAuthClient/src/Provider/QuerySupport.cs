@@ -96,8 +96,6 @@ namespace OAuthClient
 	partial class ExceptionMessage : Exception
 	{
 		public ExceptionMessage(string message) : base(message) { }
-
-		public static string I(Exception e) { return e.Message; }
 	}
 
 	/// <summary>A column that a table accepts as an input without listing it among its columns.</summary>

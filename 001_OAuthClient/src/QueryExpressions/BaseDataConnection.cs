@@ -146,7 +146,7 @@ namespace OAuthClient {
 				}
 				LogMessage(message.ToString(), 0);
 				LogMessage("Connection String: " + GetConnectionStringForLog(), 0);
-				throw new CacheException("ConnectionException", ExceptionMessage.I(e));
+				throw new CacheException("ConnectionException", ExceptionMessage.GetMessage(e));
 			}
 			message.Append(MessageFormatter.G("Opened {0} connection. Version: {1}.", new object[] { "QuickBooksOnline", "17.0.6556.0" }));
 			if (!StringHelper.IsNullOrEmpty(edition)) {
@@ -173,7 +173,7 @@ namespace OAuthClient {
 				}
 			} catch (Exception e) {
 				LogMessage("Failed to close QuickBooksOnline connection. " + StringHelper.MessageOrEmpty(e), 1);
-				throw new CacheException("ConnectionException", ExceptionMessage.I(e));
+				throw new CacheException("ConnectionException", ExceptionMessage.GetMessage(e));
 			}
 			// The close is logged before the logger is released, so the last message still reaches
 			// the log file.
@@ -195,7 +195,7 @@ namespace OAuthClient {
 				throw ap;
 			}
 			catch (Exception e) {
-				throw new CacheException("ConnectionException", ExceptionMessage.I(e));
+				throw new CacheException("ConnectionException", ExceptionMessage.GetMessage(e));
 			}
 		}
 
@@ -695,7 +695,7 @@ namespace OAuthClient {
 				try {
 					result = QueryProcedureParameters(catalogName, schemaName, procedureName, true);
 				} catch (Exception e) {
-					throw new CacheException("ConnectionException", ExceptionMessage.I(e));
+					throw new CacheException("ConnectionException", ExceptionMessage.GetMessage(e));
 				}
 			} else {
 				ProcedureInfoList procedures = ListProcedures(catalogName, schemaName, null);
@@ -727,7 +727,7 @@ namespace OAuthClient {
 				try {
 					result = QueryColumns(catalogName, schemaName, resolvedTableName, false, joinable);
 				} catch (Exception e) {
-					throw new CacheException("ConnectionException", ExceptionMessage.I(e));
+					throw new CacheException("ConnectionException", ExceptionMessage.GetMessage(e));
 				}
 			} else {
 				TableInfoList tables = new TableInfoList();
@@ -755,7 +755,7 @@ namespace OAuthClient {
 					IndexInfo[] indexes = GetIndexes(catalogName, schemaName, resolvedTableName);
 					result = new IndexInfoList(indexes);
 				} catch (Exception e) {
-					throw new CacheException("ConnectionException", ExceptionMessage.I(e));
+					throw new CacheException("ConnectionException", ExceptionMessage.GetMessage(e));
 				}
 			} else {
 				TableInfoList tables = new TableInfoList();
@@ -926,7 +926,7 @@ namespace OAuthClient {
 			try {
 				dataAccess.BeginTransaction();
 			} catch (Exception e) {
-				throw new CacheException("ConnectionException", ExceptionMessage.I(e));
+				throw new CacheException("ConnectionException", ExceptionMessage.GetMessage(e));
 			}
 		}
 
@@ -935,7 +935,7 @@ namespace OAuthClient {
 			try {
 				dataAccess.CommitTransaction();
 			} catch (Exception e) {
-				throw new CacheException("ConnectionException", ExceptionMessage.I(e));
+				throw new CacheException("ConnectionException", ExceptionMessage.GetMessage(e));
 			}
 		}
 
@@ -944,7 +944,7 @@ namespace OAuthClient {
 			try {
 				dataAccess.RollbackTransaction();
 			} catch (Exception e) {
-				throw new CacheException("ConnectionException", ExceptionMessage.I(e));
+				throw new CacheException("ConnectionException", ExceptionMessage.GetMessage(e));
 			}
 		}
 
@@ -953,7 +953,7 @@ namespace OAuthClient {
 			try {
 				dataAccess.SetIsolationLevel(isolationLevel);
 			} catch (Exception e) {
-				throw new CacheException("ConnectionException", ExceptionMessage.I(e));
+				throw new CacheException("ConnectionException", ExceptionMessage.GetMessage(e));
 			}
 		}
 
@@ -1383,7 +1383,7 @@ namespace OAuthClient {
 						list = FetchTables(catalogName, schemaName, tableName);
 					}
 				} catch (Exception e) {
-					throw new CacheException("ConnectionException", ExceptionMessage.I(e));
+					throw new CacheException("ConnectionException", ExceptionMessage.GetMessage(e));
 				}
 			}
 
@@ -1432,7 +1432,7 @@ namespace OAuthClient {
 					columns = visible.y(typeof(ColumnInfo));
 				}
 			} catch (Exception e) {
-				throw new CacheException("ConnectionException", ExceptionMessage.I(e));
+				throw new CacheException("ConnectionException", ExceptionMessage.GetMessage(e));
 			}
 
 			ColumnInfoList columnList = new ColumnInfoList(columns);
@@ -1450,7 +1450,7 @@ namespace OAuthClient {
 			try {
 				procedures = FetchProcedures(catalogName, schemaName, procedureName);
 			} catch (Exception e) {
-				throw new CacheException("ConnectionException", ExceptionMessage.I(e));
+				throw new CacheException("ConnectionException", ExceptionMessage.GetMessage(e));
 			}
 
 			if (procedures != null && procedureName != null) {
@@ -1474,7 +1474,7 @@ namespace OAuthClient {
 			try {
 				parameters = GetProcedureParameters(catalogName, schemaName, procedureName);
 			} catch (Exception e) {
-				throw new CacheException("ConnectionException", ExceptionMessage.I(e));
+				throw new CacheException("ConnectionException", ExceptionMessage.GetMessage(e));
 			}
 
 			ProcedureMetadata result = new ProcedureMetadata(parameters);
@@ -1853,7 +1853,7 @@ namespace OAuthClient {
 			} catch (Exception e) {
 				sb.Append(" Error: " + StringHelper.MessageOrEmpty(e));
 				LogMessage(sb.ToString(), 0);
-				throw new CacheException("", ExceptionMessage.I(e));
+				throw new CacheException("", ExceptionMessage.GetMessage(e));
 			}
 			long time = Timer2.L();
 			sb.Append("Success: (" + (time - startTime) + " ms)");
