@@ -11,7 +11,7 @@ namespace OAuthClient
 		
 		public bool IsExpired(int seconds)
 		{
-			long elapsed = Timer2.L() - this.Timestamp;
+			long elapsed = Timer2.ClockMillis() - this.Timestamp;
 			// TTL is in seconds and scaled to milliseconds, so 30 means older than 30000 ms; an
 			// age of exactly the TTL still counts as fresh.
 			bool expired = elapsed > seconds * 1000;

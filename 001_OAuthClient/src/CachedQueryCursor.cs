@@ -75,7 +75,7 @@ namespace OAuthClient
                     try {
                         slot.NextKey = null;
 
-                        slot.StartTicks = Timer2.L();
+                        slot.StartTicks = Timer2.ClockMillis();
 
                         resContainer = this.Executor.n(this.Query, this.Parameters, this.CommandTimeout, this.Mode, this.State, this.BoundParameters, this.ExecutionOptions, slot);
                         slot.Task = new RetryingExecutor(this.Connection, resContainer);
@@ -208,7 +208,7 @@ namespace OAuthClient
                     bool lt2 = false;
                     try {
                         System.Threading.Monitor.Enter(run, ref lt2);
-                        this.StartTicks = Timer2.L();
+                        this.StartTicks = Timer2.ClockMillis();
 
                         sblok = QueryCursor.CopyParameters(this.BoundParameters);
 
@@ -218,7 +218,7 @@ namespace OAuthClient
 
                         run.NextKey = null;
 
-                        run.StartTicks=Timer2.L();
+                        run.StartTicks=Timer2.ClockMillis();
 
                         pageStore = this.Executor.n(this.Query, this.Parameters, this.CommandTimeout, this.Mode, this.State, sblok, this.ExecutionOptions, run);
                         run.Task = new RetryingExecutor(this.Connection, pageStore);
@@ -350,7 +350,7 @@ namespace OAuthClient
                 vt = rl == 3;
 
                 if (vt) {
-                    this.EndTicks = Timer2.L();
+                    this.EndTicks = Timer2.ClockMillis();
                 }
             }
 

@@ -34,7 +34,7 @@ namespace OAuthClient
 			// otherwise.
 			if (this.context.GetVerbosity() >= 2)
 			{
-				num = Timer2.L();
+				num = Timer2.ClockMillis();
 				
 				this.context.LogMessage(MessageFormatter.G("Executing query: [{0}].", new object[]
 				{
@@ -389,7 +389,7 @@ namespace OAuthClient
 
 		protected internal virtual void StampStart()
 		{
-			startTicks = Timer2.L();
+			startTicks = Timer2.ClockMillis();
 		}
 
 		protected internal virtual EvdeFen.Sql.IResultSet WrapResult(EvdeFen.Sql.IResultSet ds)

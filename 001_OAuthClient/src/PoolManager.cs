@@ -54,10 +54,10 @@ namespace OAuthClient
 					{
 						// Turns the wait into an absolute deadline; zero or negative means wait
 						// forever.
-						i += Timer2.L();
+						i += Timer2.ClockMillis();
 					}
 
-					while (i <= 0L || Timer2.L() < i)
+					while (i <= 0L || Timer2.ClockMillis() < i)
 					{
 						RemoveExpired();
 						for (int m = 0; m < pool.I(); m++)
@@ -66,7 +66,7 @@ namespace OAuthClient
 							// Only idle connections with an identical settings key are reused.
 							if (s.GetState() == IdleState && k.Equals(s.GetKey()))
 							{
-								s.SetExpiresAt(this.idleTimeout + Timer2.L());
+								s.SetExpiresAt(this.idleTimeout + Timer2.ClockMillis());
 								s.SetState(InUseState);
 								return s;
 							}
@@ -76,7 +76,7 @@ namespace OAuthClient
 						if (h <= 0 || pool.I() < h)
 						{
 							s = new PooledConnection(providerName);
-							s.SetExpiresAt(this.idleTimeout + Timer2.L());
+							s.SetExpiresAt(this.idleTimeout + Timer2.ClockMillis());
 							s.SetState(InUseState);
 							s.SetKey(k);
 							this.ApplyProperties(s, b);
@@ -120,7 +120,7 @@ namespace OAuthClient
 					{
 						// Restarting the expiry here means an idle connection lives idleTimeout
 						// after its last release.
-						b.SetExpiresAt(this.idleTimeout + Timer2.L());
+						b.SetExpiresAt(this.idleTimeout + Timer2.ClockMillis());
 						b.SetState(IdleState);
 						CommandFactory.v(SyncRoot);
 					}
@@ -140,7 +140,7 @@ namespace OAuthClient
 					b = pool.Q(a);
 					// Only idle, expired connections are closed; in-use ones stay despite the name
 					// ClearAll.
-					if (b.GetState() == IdleState && b.BeginTransaction() <= Timer2.L())
+					if (b.GetState() == IdleState && b.BeginTransaction() <= Timer2.ClockMillis())
 					{
 						// Decrementing the index keeps the loop from skipping the element shifted
 						// into this slot.
@@ -166,7 +166,7 @@ namespace OAuthClient
 				for (int a = 0; a < pool.I(); a++)
 				{
 					b = pool.Q(a);
-					if (b.GetState() == IdleState && b.BeginTransaction() <= Timer2.L())
+					if (b.GetState() == IdleState && b.BeginTransaction() <= Timer2.ClockMillis())
 					{
 						pool.d(a);
 						a--;

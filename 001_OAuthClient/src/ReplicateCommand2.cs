@@ -63,7 +63,7 @@ namespace OAuthClient {
       int count = 0;
       EvdeFen.Sql.IResultSet results = null;
       SchemaXmlBuilder log = new SchemaXmlBuilder();
-      long start = Timer2.L();
+      long start = Timer2.ClockMillis();
 
       try {
         CacheContext.OpenConnection();
@@ -97,7 +97,7 @@ namespace OAuthClient {
         }
       }
 
-      long end = Timer2.L();
+      long end = Timer2.ClockMillis();
 
       log.Append(" Success: ");
       log.Append("(").Append(end - start).Append(" ms)");
@@ -124,7 +124,7 @@ namespace OAuthClient {
 
       results = null;
       log = new SchemaXmlBuilder();
-      start = Timer2.L();
+      start = Timer2.ClockMillis();
       store = new SyncStatusStore(CacheContext);
       lastModified = store.GetLastModified(table, tableName);
 
@@ -180,7 +180,7 @@ namespace OAuthClient {
         }
       }
 
-      long end = Timer2.L();
+      long end = Timer2.ClockMillis();
       SchemaXmlBuilder builder = log.Append(" ");
       string format = "Success: ({0} ms).";
       object[] args = new object[] {

@@ -25,7 +25,7 @@ namespace OAuthClient
 		{
 			CacheEntry entry = new CacheEntry();
 			entry.Value = value;
-			entry.Timestamp = Timer2.L();
+			entry.Timestamp = Timer2.ClockMillis();
 			columnInfos.Put(key.ToUpper(), entry);
 		}
 		
@@ -43,7 +43,7 @@ namespace OAuthClient
 		{
 			CacheEntry entry = new CacheEntry();
 			entry.Value = value;
-			entry.Timestamp = Timer2.L();
+			entry.Timestamp = Timer2.ClockMillis();
 			indexes.Put(key.ToUpper(), entry);
 		}
 		
@@ -61,7 +61,7 @@ namespace OAuthClient
 		{
 			CacheEntry entry = new CacheEntry();
 			entry.Value = value;
-			entry.Timestamp = Timer2.L();
+			entry.Timestamp = Timer2.ClockMillis();
 			spParameters.Put(key.ToUpper(), entry);
 		}
 		
@@ -69,7 +69,7 @@ namespace OAuthClient
 		{
 			CacheEntry entry = new CacheEntry();
 			entry.Value = value;
-			entry.Timestamp = Timer2.L();
+			entry.Timestamp = Timer2.ClockMillis();
 			schemas.Put(key.ToUpper(), entry);
 		}
 		
@@ -130,7 +130,7 @@ namespace OAuthClient
 		{
 			CacheEntry entry = new CacheEntry();
 			entry.Value = value;
-			entry.Timestamp = Timer2.L();
+			entry.Timestamp = Timer2.ClockMillis();
 			tables.Put(key.ToUpper(), entry);
 		}
 		
@@ -138,7 +138,7 @@ namespace OAuthClient
 		{
 			CacheEntry entry = new CacheEntry();
 			entry.Value = value;
-			entry.Timestamp = Timer2.L();
+			entry.Timestamp = Timer2.ClockMillis();
 			procedures.Put(key.ToUpper(), entry);
 		}
 		
@@ -156,7 +156,7 @@ namespace OAuthClient
 		{
 			CacheEntry entry = new CacheEntry();
 			entry.Value = value;
-			entry.Timestamp = Timer2.L();
+			entry.Timestamp = Timer2.ClockMillis();
 			this.views.Put(key.ToUpper(), entry);
 		}
 		

@@ -53,7 +53,7 @@ namespace OAuthClient
 
             if (vt)
             {
-                this.StartTicks = Timer2.L();
+                this.StartTicks = Timer2.ClockMillis();
             }
 
             // Cleared before the request so that a failed fetch leaves no stale token.
@@ -74,7 +74,7 @@ namespace OAuthClient
 
             LogPageCompletion(this.nextPage, this.Rows.Count());
 
-            this.StartTicks = Timer2.L();
+            this.StartTicks = Timer2.ClockMillis();
 
             return Rows;
         }

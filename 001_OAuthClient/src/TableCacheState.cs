@@ -11,7 +11,7 @@ namespace OAuthClient
 		
 		public TableCacheState(int ttlSeconds)
 		{
-			createdTicks = Timer2.L();
+			createdTicks = Timer2.ClockMillis();
 			this.ttlSeconds = ttlSeconds;
 		}
 		
@@ -22,7 +22,7 @@ namespace OAuthClient
 			{
 				return false;
 			}
-			long now = Timer2.L();
+			long now = Timer2.ClockMillis();
 			return now - createdTicks > ttlSeconds * 1000;
 		}
 		
@@ -36,7 +36,7 @@ namespace OAuthClient
 			{
 				return false;
 			}
-			long now = Timer2.L();
+			long now = Timer2.ClockMillis();
 			return now - createdTicks > seconds * 1000;
 		}
 	}

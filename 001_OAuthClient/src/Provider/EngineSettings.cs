@@ -311,7 +311,7 @@ namespace OAuthClient
 	static partial class Timer2
 	{
 		/// <summary>The clock in milliseconds (timings and pool expiry times).</summary>
-		public static long L() { return DateTime.UtcNow.Ticks / TimeSpan.TicksPerMillisecond; }
+		public static long ClockMillis() { return DateTime.UtcNow.Ticks / TimeSpan.TicksPerMillisecond; }
 	}
 
 	partial class FileHelper

@@ -305,7 +305,7 @@ namespace OAuthClient {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
 			sb.Append(MessageFormatter.G("Executed column schema query: [{0}],", new object[] { tableName }));
 
-			long startTime = Timer2.L();
+			long startTime = Timer2.ClockMillis();
 			int level = 1;
 			try {
 				// The lock is taken per table name, so column lookups for different tables can run
@@ -465,7 +465,7 @@ namespace OAuthClient {
 						throw CacheErrors.Q("ConnectionException", "Unable to retrieve columns for table [{0}].", new object[] { tableName });
 					}
 
-					long time = Timer2.L();
+					long time = Timer2.ClockMillis();
 					// The count is the number of columns fetched, which can include columns of
 					// other tables in the same response.
 					sb.Append(" ").Append(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { unfiltered.Length, time - startTime }));
@@ -484,7 +484,7 @@ namespace OAuthClient {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
 			sb.Append(MessageFormatter.G("Executed indexes schema query: [{0}],", new object[] { tableName }));
 
-			long startTime = Timer2.L();
+			long startTime = Timer2.ClockMillis();
 			try {
 				lock (SyncRoot) {
 					IndexInfo[] allIndexes = null;
@@ -573,7 +573,7 @@ namespace OAuthClient {
 						}
 					}
 
-					long time = Timer2.L();
+					long time = Timer2.ClockMillis();
 					sb.Append(" ").Append(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { allIndexes.Length, time - startTime }));
 					LogMessage(sb.ToString(), 1);
 					return allIndexes;
@@ -595,7 +595,7 @@ namespace OAuthClient {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
 			sb.Append(MessageFormatter.G("Executed procedure parameters schema query: [{0}].", new object[] { procedureName }));
 
-			long startTime = Timer2.L();
+			long startTime = Timer2.ClockMillis();
 			try {
 				lock (SyncRoot) {
 					SpParameterInfo[] allParameters = null;
@@ -649,7 +649,7 @@ namespace OAuthClient {
 						}
 					}
 
-					long time = Timer2.L();
+					long time = Timer2.ClockMillis();
 					sb.Append(" ").Append(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { allParameters.Length, time - startTime }));
 					LogMessage(sb.ToString(), 1);
 					return allParameters;
@@ -1843,7 +1843,7 @@ namespace OAuthClient {
 		private void Connect() {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
 			sb.Append("Executed connect: ");
-			long startTime = Timer2.L();
+			long startTime = Timer2.ClockMillis();
 			try {
 				// The data access created here is the one later reused by GetDataAccess.
 				if (_dataAccessCache == null) {
@@ -1855,7 +1855,7 @@ namespace OAuthClient {
 				LogMessage(sb.ToString(), 0);
 				throw new CacheException("", ExceptionMessage.GetMessage(e));
 			}
-			long time = Timer2.L();
+			long time = Timer2.ClockMillis();
 			sb.Append("Success: (" + (time - startTime) + " ms)");
 			LogMessage(sb.ToString(), 4);
 		}
@@ -1863,7 +1863,7 @@ namespace OAuthClient {
 		private void Disconnect() {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
 			sb.Append("Executed sys_disconnect: ");
-			long startTime = Timer2.L();
+			long startTime = Timer2.ClockMillis();
 			try {
 				IDataAccess dataAccess = GetDataAccess();
 				dataAccess.Disconnect();
@@ -1874,7 +1874,7 @@ namespace OAuthClient {
 				// state.
 				return;
 			}
-			long time = Timer2.L();
+			long time = Timer2.ClockMillis();
 			sb.Append("Success: (" + (time - startTime) + " ms)");
 			LogMessage(sb.ToString(), 4);
 		}
@@ -2087,7 +2087,7 @@ namespace OAuthClient {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
 			sb.Append(MessageFormatter.G("Executed table schema query: Table: [{0}],", new object[] { tableName }));
 
-			long startTime = Timer2.L();
+			long startTime = Timer2.ClockMillis();
 			try {
 				lock (SyncRoot) {
 					LogMessage(MessageFormatter.G("Executing table schema query: [{0}].", new object[] { tableName }), 2);
@@ -2163,7 +2163,7 @@ namespace OAuthClient {
 						tables = tableList.GetInnerList().y(typeof(TableInfo));
 					}
 
-					long time = Timer2.L();
+					long time = Timer2.ClockMillis();
 					sb.Append(" ").Append(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { tables.Length, time - startTime }));
 					LogMessage(sb.ToString(), 1);
 					return tables;
@@ -2180,7 +2180,7 @@ namespace OAuthClient {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
 			sb.Append(MessageFormatter.G("Executed table schema query: Table: [{0}],", new object[] { viewName }));
 
-			long startTime = Timer2.L();
+			long startTime = Timer2.ClockMillis();
 			try {
 				lock (SyncRoot) {
 					IDataAccess dataAccess = GetDataAccess();
@@ -2255,7 +2255,7 @@ namespace OAuthClient {
 						views = viewList.GetInnerList().y(typeof(TableInfo));
 					}
 
-					long time = Timer2.L();
+					long time = Timer2.ClockMillis();
 					sb.Append(" ").Append(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { views.Length, time - startTime }));
 					LogMessage(sb.ToString(), 1);
 					return views;
@@ -2272,7 +2272,7 @@ namespace OAuthClient {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
 			sb.Append(MessageFormatter.G("Executed procedure schema query: [{0}],", new object[] { procedureName }));
 
-			long startTime = Timer2.L();
+			long startTime = Timer2.ClockMillis();
 			try {
 				lock (SyncRoot) {
 					IDataAccess dataAccess = GetDataAccess();
@@ -2326,7 +2326,7 @@ namespace OAuthClient {
 						}
 					}
 
-					long time = Timer2.L();
+					long time = Timer2.ClockMillis();
 					sb.Append(" ").Append(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { procedures.Length, time - startTime }));
 					LogMessage(sb.ToString(), 1);
 					return procedures;
