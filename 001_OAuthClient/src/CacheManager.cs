@@ -313,7 +313,7 @@ namespace OAuthClient
 			}
 			// Once no tables remain, the connection is closed and the timer stopped, so an
 			// in-memory store is freed.
-			if (tableStates.M() <= 0)
+			if (tableStates.Count() <= 0)
 			{
 				this.ResetCache();
 			}

@@ -151,7 +151,7 @@ namespace OAuthClient
 		{
 			CacheDictionary<string, CacheDictionary<string, string>> zu = new CacheDictionary<string, CacheDictionary<string, string>>();
 			
-			if (Structure != null && Structure.M() > 0)
+			if (Structure != null && Structure.Count() > 0)
 			{
 				KeyIterator d = Structure.GetKeys();
 				while (d.HasNext())

@@ -682,7 +682,7 @@ namespace OAuthClient {
 					numberOfUpdates++;
 				}
 			}
-			if (cacheRow.M() > 0) {
+			if (cacheRow.Count() > 0) {
 				iterator = cacheRow.GetKeys();
 				while (iterator.HasNext()) {
 					String everything = (String) iterator.Next();

@@ -134,7 +134,7 @@ namespace OAuthClient {
                 EvdeFen.Sql.IResultSet result = source.ExecuteQuery(new EvdeFen.Sql.SQLQuery(query, 1), parameters, behavior);
                 // Column aliases are applied only for SELECT statements whose source tables
                 // produced column metadata.
-                if (parser.GetSelect() != null && sourceColumns != null && sourceColumns.M() > 0) {
+                if (parser.GetSelect() != null && sourceColumns != null && sourceColumns.Count() > 0) {
                     EvdeFen.Sql.SqlParser aliasQuery = (EvdeFen.Sql.SqlParser) parser.Clone();
                     // A star query is first expanded with the known source columns.
                     if (parser.GetSelect().IsAsteriskQuery()) {
@@ -620,7 +620,7 @@ namespace OAuthClient {
         {
             lock (syncRoot) {
                 // New entries are refused once the count reaches the limit, which defaults to 255.
-                if (connections.M() >= maxConnections) {
+                if (connections.Count() >= maxConnections) {
                     throw CacheErrors.Q("ConnectionException",
                                         "Too many open connections. You have configured the provider to have no more than {0} connections open at a time. Ensure that connections are closed after use.",
                                         maxConnections);

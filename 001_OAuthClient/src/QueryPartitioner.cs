@@ -126,7 +126,7 @@ namespace OAuthClient
     /// </summary>
     public bool IsEmpty()
     {
-      bool result = this.parts.M() == 0;
+      bool result = this.parts.Count() == 0;
       return result;
     }
 

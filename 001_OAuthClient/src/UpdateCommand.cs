@@ -357,7 +357,7 @@ namespace OAuthClient
 
             // The sizes are compared so that criteria which also name a non-key column are not
             // treated as key-only; names are compared in lower case.
-            return (keyColumns.Size() == criteriaColumnsMap.M());
+            return (keyColumns.Size() == criteriaColumnsMap.Count());
         }
 
         private EvdeFen.Sql.ColumnInfo[] GetPKColumns(EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn> columns, EvdeFen.Sql.ColumnInfo[] columnInfos)

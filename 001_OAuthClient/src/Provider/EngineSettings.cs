@@ -323,7 +323,7 @@ namespace OAuthClient
 
 	partial class CacheDictionary<K, V>
 	{
-		public int M() { return values.Count; }
+		public int Count() { return values.Count; }
 	}
 
 }
