@@ -418,8 +418,8 @@ namespace OAuthClient
           string  s2 = (string)list[j];
           if (string.CompareOrdinal(s1, s2) > 0)
           {
-            list.H(s2, j-1);
-            list.H(s1, j);
+            list[j-1] = s2;
+            list[j] = s1;
           }
         }
       }

@@ -2,8 +2,8 @@
 // OAuthCallbackListener, OAuthMessages, JwtBuilder, HttpSession) and its report and data-service
 // classes (QuickBooksReport, DataServiceConnector, IntuitResponseParser) call and that are missing
 // from the part, written from those callers with only the members they use. Several classes are
-// called through two or three naming layers (machine-renamed members such as StringList.H(value, i)
-// for setting an item); each name is given the meaning its uses show.
+// called through two or three naming layers (machine-renamed members such as StringHelper2.W(buffer, i)
+// for a buffer's character); each name is given the meaning its uses show.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -104,10 +104,9 @@ namespace OAuthClient
 		public object Current() { return current; }
 	}
 
-	/// <summary>A list of strings or entries: H(value, i) sets the item at i.</summary>
+	/// <summary>A list of strings or entries.</summary>
 	partial class StringList : ArrayList
 	{
-		public void H(object value, int index) { this[index] = value; }
 	}
 
 	/// <summary>A list called through several naming layers: Count()/Size()/GetCount() the count, Get/GetAt/ItemAt
