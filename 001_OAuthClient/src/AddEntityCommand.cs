@@ -28,7 +28,7 @@ namespace OAuthClient
 			}
 			else
 			{
-				if (!StringHelper.IsNullOrEmpty(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
+				if (!StringHelper.IsNullOrEmpty(Settings.GetInput("usesandbox")) && StringHelper.ToBool(Settings.GetInput("usesandbox"),false))
 				{
 					baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 				}

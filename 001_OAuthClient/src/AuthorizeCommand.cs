@@ -15,7 +15,7 @@ namespace OAuthClient
 				StringHelper.NO(context, null);
 			}
 			bool useOAuth1=false;
-			useOAuth1 = StringHelper.Q(context.GetInput("UseOauth1"),useOAuth1);
+			useOAuth1 = StringHelper.ToBool(context.GetInput("UseOauth1"),useOAuth1);
 			OAuthSettingsLoader settings = new OAuthSettingsLoader(context);
 			if (StringHelper.IsNullOrEmpty(context.GetInput("oauth_client_id")) || StringHelper.IsNullOrEmpty(context.GetInput("oauth_client_secret")))
 			{

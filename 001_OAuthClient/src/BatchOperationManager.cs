@@ -366,7 +366,7 @@ namespace OAuthClient {
 					if (i < info.Length) {
 						ResultRow result_info = info[i];
 						if (result_info != null) {
-							if (StringHelper.Q(result_info.GetValue("Success"), false)) {
+							if (StringHelper.ToBool(result_info.GetValue("Success"), false)) {
 								success = 1;
 							}
 							string error_message = result_info.GetValue("ErrorMessage");

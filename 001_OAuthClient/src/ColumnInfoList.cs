@@ -241,7 +241,7 @@ namespace OAuthClient
 					while(enumerator.MoveNext())
 					{
 						ColumnInfo column = enumerator.Current;
-						if(StringHelper.Q(column.GetExtraInfo("IsPseudoColumn"), false))
+						if(StringHelper.ToBool(column.GetExtraInfo("IsPseudoColumn"), false))
 						{
 							// A pseudo column without its own table name is checked against the
 							// table passed in, or the empty name when that is null.

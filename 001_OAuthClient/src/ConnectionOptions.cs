@@ -481,7 +481,7 @@ namespace OAuthClient
         /// </summary>
         private static int ParseIntOption(string value)
         {
-            int result = StringHelper.v(value, -1);
+            int result = StringHelper.ParseInt(value, -1);
             if (result == 0)
             {
                 result = -1;
@@ -499,7 +499,7 @@ namespace OAuthClient
                 return true;
             }
 
-            return StringHelper.Q(value, false);
+            return StringHelper.ToBool(value, false);
         }
 
         /// <summary>

@@ -527,8 +527,8 @@ namespace OAuthClient
                     }
                     datatype = this.a(datatype);
 
-                    bool isKeyColumn = StringHelper.Q(en.GetValue("info:iskey"), false);
-                    bool isReadOnly = StringHelper.Q(en.GetValue("info:isreadonly"), false);
+                    bool isKeyColumn = StringHelper.ToBool(en.GetValue("info:iskey"), false);
+                    bool isReadOnly = StringHelper.ToBool(en.GetValue("info:isreadonly"), false);
                     
                     String isNullable = en.GetValue("info:isnullable");
                     String description = en.GetValue("info:description");
@@ -550,7 +550,7 @@ namespace OAuthClient
                         String stc_name = en.GetValue("info:normalized");
                         // Under schema normalization, a column is dropped only when
                         // info:normalized is set and is not true.
-                        if (!(StringHelper.IsNullOrEmpty(stc_name) || StringHelper.Q(stc_name, true)))
+                        if (!(StringHelper.IsNullOrEmpty(stc_name) || StringHelper.ToBool(stc_name, true)))
                         {
                             continue;
                         }
@@ -838,7 +838,7 @@ namespace OAuthClient
                         config.Put(text, m.GetValue(text));
                     }
 
-                    bool hz = StringHelper.Q(m.GetValue("IsHidden"), false);
+                    bool hz = StringHelper.ToBool(m.GetValue("IsHidden"), false);
 
                     // A null filter or a null name counts as a match; the name is compared without
                     // regard to case.

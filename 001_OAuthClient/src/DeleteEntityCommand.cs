@@ -28,12 +28,12 @@ namespace OAuthClient
 			}
 			else
 			{
-				if (!StringHelper.IsNullOrEmpty(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
+				if (!StringHelper.IsNullOrEmpty(Settings.GetInput("usesandbox")) && StringHelper.ToBool(Settings.GetInput("usesandbox"),false))
 				{
 					baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 				}
 			}
-			string url = baseUrl + "/v3/company/" + StringHelper.UrlEncode(Settings.GetInput("realmid")) + "/" + Settings.GetInput("entityname").ToLower() + "/" + StringHelper.dQ(Settings.GetInput("id"));
+			string url = baseUrl + "/v3/company/" + StringHelper.UrlEncode(Settings.GetInput("realmid")) + "/" + Settings.GetInput("entityname").ToLower() + "/" + StringHelper.UrlEncodeSegment(Settings.GetInput("id"));
 			parameters.Put("minorversion","8");
 			String body = "";
 			String syncToken = Settings.GetInput("synctoken");
@@ -65,7 +65,7 @@ namespace OAuthClient
 			}
 			else
 			{
-				body = "<" + Settings.GetInput("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n  <Id>" + StringHelper.dQ(Settings.GetInput("id")) + "</Id>\r\n  <SyncToken>" + StringHelper.dQ(Settings.GetInput("synctoken")) + "</SyncToken>\r\n</" + Settings.GetInput("entityname") + ">\r\n";
+				body = "<" + Settings.GetInput("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n  <Id>" + StringHelper.UrlEncodeSegment(Settings.GetInput("id")) + "</Id>\r\n  <SyncToken>" + StringHelper.UrlEncodeSegment(Settings.GetInput("synctoken")) + "</SyncToken>\r\n</" + Settings.GetInput("entityname") + ">\r\n";
 			}
 			parameters.Put("operation","delete");
 			url = baseUrl + "/v3/company/" + StringHelper.UrlEncode(Settings.GetInput("realmid")) + "/" + Settings.GetInput("entityname").ToLower();

@@ -35,7 +35,7 @@ namespace OAuthClient
 			bool useOAuth=true;
 			if (!StringHelper.IsNullOrEmpty(Settings.GetInput("useoauth")))
 			{
-				useOAuth = StringHelper.Q(Settings.GetInput("useoauth"),useOAuth);
+				useOAuth = StringHelper.ToBool(Settings.GetInput("useoauth"),useOAuth);
 			}
 			string url = baseUrl + "/api/v1/connection/disconnect";
 			response = SendRequest(session,"GET",url,new ProviderParameter(),Settings.GetInput("qbedition"),"",useOAuth);

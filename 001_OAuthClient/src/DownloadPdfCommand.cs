@@ -33,7 +33,7 @@ namespace OAuthClient
 			}
 			else
 			{
-				if (!StringHelper.IsNullOrEmpty(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
+				if (!StringHelper.IsNullOrEmpty(Settings.GetInput("usesandbox")) && StringHelper.ToBool(Settings.GetInput("usesandbox"),false))
 				{
 					baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 				}
@@ -41,7 +41,7 @@ namespace OAuthClient
 			bool useOAuth=true;
 			if (!StringHelper.IsNullOrEmpty(Settings.GetInput("useoauth")))
 			{
-				useOAuth = StringHelper.Q(Settings.GetInput("useoauth"),useOAuth);
+				useOAuth = StringHelper.ToBool(Settings.GetInput("useoauth"),useOAuth);
 			}
 			string realmId = Settings.GetInput("realmid");
 			baseUrl = baseUrl + "/v3/company/" + realmId + "/";

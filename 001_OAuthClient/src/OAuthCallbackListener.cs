@@ -282,7 +282,7 @@ byte[] key = new byte[] { 0, 0, 0, 0, 0, 0, 0 };
 							{
 								// expires_in is parsed with -1 as the fallback when it isn't a
 								// number.
-								settings.RetryLimit(StringHelper.v(StringHelper.UrlDecode(pair[1]), -1));
+								settings.RetryLimit(StringHelper.ParseInt(StringHelper.UrlDecode(pair[1]), -1));
 							}
 							catch (Exception )
 							{
@@ -314,7 +314,7 @@ byte[] key = new byte[] { 0, 0, 0, 0, 0, 0, 0 };
 				bool skip = data.Length <= 0;
 				if (!skip)
 				{
-					string request = StringHelper.Nh(data, "UTF-8");
+					string request = StringHelper.DecodeBytes(data, "UTF-8");
 					skip = !request.StartsWith("GET ") || responded;
 					if (!skip)
 					{

@@ -373,7 +373,7 @@ namespace OAuthClient {
                 EvdeFen.Sql.ColumnInfo[] columnInfos = this.context.GetColumns(table.GetCatalog(), table.GetSchema(), table.GetName
                                                                                                                    ());
                 foreach (EvdeFen.Sql.ColumnInfo columnInfo in columnInfos) {
-                    if (columnInfo.GetIsHidden() || StringHelper.Q(columnInfo.GetExtraInfo("IsPseudoColumn"), false)) {
+                    if (columnInfo.GetIsHidden() || StringHelper.ToBool(columnInfo.GetExtraInfo("IsPseudoColumn"), false)) {
                         continue;
                     }
                     EvdeFen.Sql.SqlGeneralColumn generalColumn = new EvdeFen.Sql.SqlGeneralColumn(columnInfo.GetColumnName());
@@ -778,7 +778,7 @@ namespace OAuthClient {
             string setting = this.context.GetConnectionProperty("enablemultiplesyncs");
             bool enabled = true;
             if (setting != null && setting.Length > 0) {
-                enabled = StringHelper.Q(setting, false);
+                enabled = StringHelper.ToBool(setting, false);
             }
             return enabled;
         }

@@ -577,7 +577,7 @@ namespace OAuthClient
         for (int i = 0; i < pairs.Count; i = i+1)
         {
           // A '+' left from form encoding becomes %20, so "a+b" and "a b" sign the same way.
-          joined.Append(StringHelper.X((string)pairs[i], "+", "%20"));
+          joined.Append(StringHelper.Replace((string)pairs[i], "+", "%20"));
           if (i < pairs.Count-1)
           {
             joined.Append('&');

@@ -179,7 +179,7 @@ namespace OAuthClient
 
 			foreach (EvdeFen.Sql.ColumnInfo column in columnInfos)
 			{
-				bool isList = StringHelper.Q(column.GetExtraInfo("islist"), false);
+				bool isList = StringHelper.ToBool(column.GetExtraInfo("islist"), false);
 				string name = "";
 
 				if (isList)

@@ -33,7 +33,7 @@ namespace OAuthClient
 		public IDataConnection Acquire(string a)
 		{
 			ProviderParameter b = ConnectionHelpers.ParseKeyValues(a);
-			bool c = StringHelper.Q((string) b.Get(UseConnectionPooling), false);
+			bool c = StringHelper.ToBool((string) b.Get(UseConnectionPooling), false);
 			int h;
 			long i;
 			string k;
@@ -42,11 +42,11 @@ namespace OAuthClient
 			{
 				// Defaults: 100 connections, no wait limit, 60 s idle timeout; seconds are scaled
 				// by 1000, e.g. poolwaittime=5 gives 5000.
-				h = StringHelper.v((string) b.Get(PoolMaxSizeKey), 100);
-				i = StringHelper.v((string) b.Get(PoolWaitTimeKey), 0) * 1000;
+				h = StringHelper.ParseInt((string) b.Get(PoolMaxSizeKey), 100);
+				i = StringHelper.ParseInt((string) b.Get(PoolWaitTimeKey), 0) * 1000;
 				// Stored on the instance, so the last Acquire decides the timeout later used by
 				// ReleaseConn.
-				this.idleTimeout = StringHelper.v((string) b.Get(PoolIdleTimeoutKey), 60) * 1000;
+				this.idleTimeout = StringHelper.ParseInt((string) b.Get(PoolIdleTimeoutKey), 60) * 1000;
 				k = BuildPoolKey(b);
 				lock (SyncRoot)
 				{

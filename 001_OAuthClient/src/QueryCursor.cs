@@ -91,7 +91,7 @@ namespace OAuthClient {
             // Command type 1 with QueryPassthrough set turns off metadata building, because the
             // raw query is not parsed to a table here.
             dr = (CommandType == 1);
-            dr = dr && StringHelper.Q(Connection.GetConnectionProperty("QueryPassthrough"), false);
+            dr = dr && StringHelper.ToBool(Connection.GetConnectionProperty("QueryPassthrough"), false);
 
             // Metadata is derived from rows only for EXEC, callable or unparsed statements; other
             // statements do not reach BuildMetadata from here.

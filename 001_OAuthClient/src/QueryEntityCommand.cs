@@ -30,7 +30,7 @@ namespace OAuthClient
 				responsePath = "/EntitlementsResponse";
 				url = "https://qbo.sbfinance.intuit.com/manage/entitlements/v3/" + StringHelper.UrlEncode(Settings.GetInput("realmid"));
 				wholeResponse=true;
-				if (!StringHelper.IsNullOrEmpty(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
+				if (!StringHelper.IsNullOrEmpty(Settings.GetInput("usesandbox")) && StringHelper.ToBool(Settings.GetInput("usesandbox"),false))
 				{
 					throw new CacheException("500","Entitlements are only available to production accounts.");
 				}
@@ -44,7 +44,7 @@ namespace OAuthClient
 				}
 				else
 				{
-					if (!StringHelper.IsNullOrEmpty(Settings.GetInput("usesandbox")) && StringHelper.Q(Settings.GetInput("usesandbox"),false))
+					if (!StringHelper.IsNullOrEmpty(Settings.GetInput("usesandbox")) && StringHelper.ToBool(Settings.GetInput("usesandbox"),false))
 					{
 						baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 					}

@@ -114,7 +114,7 @@ namespace OAuthClient
       bool result;
       try
       {
-        result = StringHelper.Q(connection.GetConnectionProperty(name), false);
+        result = StringHelper.ToBool(connection.GetConnectionProperty(name), false);
       }
       catch (CacheException)
       {

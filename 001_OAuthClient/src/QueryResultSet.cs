@@ -526,7 +526,7 @@ namespace OAuthClient
 							bool flag17 = dataType == 6;
 							if (flag17)
 							{
-								bool flag18 = StringHelper.Q(info.GetExtraInfo("useIndependentTime"), false);
+								bool flag18 = StringHelper.ToBool(info.GetExtraInfo("useIndependentTime"), false);
 								if (flag18)
 								{
 									KeyGenerator independentValue = (KeyGenerator)base.secondaryConverter.T(text, dataType, options, false);
@@ -586,7 +586,7 @@ namespace OAuthClient
 								bool flag26 = dataType2 == 6;
 								if (flag26)
 								{
-									flag25 = StringHelper.Q(info.GetExtraInfo("useIndependentTime"), false);
+									flag25 = StringHelper.ToBool(info.GetExtraInfo("useIndependentTime"), false);
 								}
 								bool flag27 = flag25;
 								if (flag27)

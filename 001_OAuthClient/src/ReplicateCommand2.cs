@@ -288,7 +288,7 @@ namespace OAuthClient {
         // a warning.
         ignoreErrors =
           StringHelper
-            .Q(Connection.GetConnectionProperty("ReplicateIgnoreDeletedErrors"),
+            .ToBool(Connection.GetConnectionProperty("ReplicateIgnoreDeletedErrors"),
           false) ||
           CacheContext.GetOptions().GetIgnoreDeletedErrors();
 
@@ -1108,7 +1108,7 @@ namespace OAuthClient {
         if (tableInfo != null && !StringHelper.IsNullOrEmpty(tableInfo.GetExtraInfo("SupportGetDeleted"))) {
           result =
             StringHelper
-              .Q(tableInfo.GetExtraInfo("SupportGetDeleted"),
+              .ToBool(tableInfo.GetExtraInfo("SupportGetDeleted"),
               false);
         }
         else {

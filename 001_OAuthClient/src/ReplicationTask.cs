@@ -29,7 +29,7 @@ namespace OAuthClient
             this.key = BuildKey(connection, catalog, schema, table);
             // The default wait is 1200000 ms, which is 20 minutes, unless the connection sets
             // ReplicateWaitTime.
-            this.waitTime = StringHelper.v(connection.GetConnectionProperty("ReplicateWaitTime"), 1200000);
+            this.waitTime = StringHelper.ParseInt(connection.GetConnectionProperty("ReplicateWaitTime"), 1200000);
         }
 
         public override void Execute()

@@ -8,7 +8,7 @@ namespace OAuthClient {
     public void Execute(IRequestContext pTable) {
       pProperties = pTable.ng();
       pResource = pTable;
-      StringHelper.a(pProperties, FaultPaths.ErrorMessagePaths, FaultPaths.ErrorCodePaths);
+      StringHelper.SetErrorPaths(pProperties, FaultPaths.ErrorMessagePaths, FaultPaths.ErrorCodePaths);
       OAuthConnectionBuilder.ApplyOAuthSettings(pProperties, (BaseDataConnection)pTable.nf("connection"));
 
       String reportName = pTable.GetInput("ReportName");

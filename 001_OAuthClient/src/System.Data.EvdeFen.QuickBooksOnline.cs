@@ -448,7 +448,7 @@ namespace OAuthClient {
 			int num = 0;
 			try
 			{
-				num = StringHelper.v(this.connection.GetConnectionProperty("RetryWaitTime"), -1);
+				num = StringHelper.ParseInt(this.connection.GetConnectionProperty("RetryWaitTime"), -1);
 			}
 			catch (CacheException)
 			{
@@ -476,7 +476,7 @@ namespace OAuthClient {
 			int num = 0;
 			try
 			{
-				num = StringHelper.v(this.connection.GetConnectionProperty("MaximumRequestRetries"), -1);
+				num = StringHelper.ParseInt(this.connection.GetConnectionProperty("MaximumRequestRetries"), -1);
 			}
 			catch (CacheException)
 			{

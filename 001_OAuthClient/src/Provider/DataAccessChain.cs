@@ -105,9 +105,9 @@ namespace OAuthClient
 		/// <summary>A whole-number setting: the connection property, else the provider's option, else the default.</summary>
 		private int Setting(string property, DbOptions option, int fallback)
 		{
-			int value = connection == null ? -1 : StringHelper.v(connection.GetConnectionProperty(property), -1);
+			int value = connection == null ? -1 : StringHelper.ParseInt(connection.GetConnectionProperty(property), -1);
 			if (value > -1) return value;
-			value = StringHelper.v(OnlineOperations.OptionBuilder.GetConfigAsString(option), -1);
+			value = StringHelper.ParseInt(OnlineOperations.OptionBuilder.GetConfigAsString(option), -1);
 			return value > -1 ? value : fallback;
 		}
 

@@ -153,7 +153,6 @@ namespace OAuthClient
 	static partial class StringHelper
 	{
 		/// <summary>A value as one segment of a URL's path (an entity's id), escaped.</summary>
-		public static string dQ(string value) { return FormatPathValue(value); }
 		public static string UrlEncodeSegment(string value) { return FormatPathValue(value); }
 
 		/// <summary>Writes the bytes of a download to the file given (its folder is made when missing).</summary>

@@ -75,7 +75,7 @@ namespace OAuthClient
 			SpParameterInfo p = new SpParameterInfo(name, output)
 			{
 				DataType = Definitions.ParseType(dataType), CatalogName = catalog, SchemaName = schema, ProcedureName = procedure,
-				ColumnSize = StringHelper.v(size, 2000), Description = description, Ordinal = ordinal, DefaultValue = defaultValue
+				ColumnSize = StringHelper.ParseInt(size, 2000), Description = description, Ordinal = ordinal, DefaultValue = defaultValue
 			};
 			return p;
 		}
@@ -93,8 +93,8 @@ namespace OAuthClient
 				string key = Convert.ToString(keys.Next(), CultureInfo.InvariantCulture);
 				if (key.StartsWith("other:") && !info.ContainsKey(key.Substring(6))) info.Put(key.Substring(6), extra.Get(key));
 			}
-			ColumnInfo c = new ColumnInfo(ordinal, id, catalog, schema, table, name, Definitions.ParseTypeCode(dataType), StringHelper.v(columnSize, 2000), 0, StringHelper.v(scale, 0), dataType,
-				isDbGenerated, false, isHidden, isNullable == null || StringHelper.Q(isNullable, true), isReadonly, isKey, isAutoIncrement, description, reference, info);
+			ColumnInfo c = new ColumnInfo(ordinal, id, catalog, schema, table, name, Definitions.ParseTypeCode(dataType), StringHelper.ParseInt(columnSize, 2000), 0, StringHelper.ParseInt(scale, 0), dataType,
+				isDbGenerated, false, isHidden, isNullable == null || StringHelper.ToBool(isNullable, true), isReadonly, isKey, isAutoIncrement, description, reference, info);
 			return c;
 		}
 	}
@@ -160,7 +160,7 @@ namespace EvdeFen.Sql
 
 		/// <summary>How a binary column's value is read: 3 through the statement's binary handler (a column that
 		/// names a download); the provider's columns are read as they are stored (0).</summary>
-		public int GetBinaryDataType() { return OAuthClient.StringHelper.v(GetExtraInfo("binarydatatype"), 0); }
+		public int GetBinaryDataType() { return OAuthClient.StringHelper.ParseInt(GetExtraInfo("binarydatatype"), 0); }
 	}
 
 	public partial class SqlStatement

@@ -344,6 +344,6 @@ namespace EvdeFen.Sql
 	public partial class DbOptionBuilder
 	{
 		/// <summary>A whole-number option, or -1 when it is not set.</summary>
-		public int GetConfigAsInteger(DbOptions key) { return OAuthClient.StringHelper.v(GetConfigAsString(key), -1); }
+		public int GetConfigAsInteger(DbOptions key) { return OAuthClient.StringHelper.ParseInt(GetConfigAsString(key), -1); }
 	}
 }

@@ -138,7 +138,6 @@ namespace OAuthClient
 			}
 		}
 
-		public static bool Q(string s, bool fallback) { return ToBool(s, fallback); }
 		public static int ToInt(string s, int fallback) { return ParseInt(s, fallback); }
 		public static string dP(string s) { return s == null ? null : s.ToLowerInvariant(); }
 

@@ -31,7 +31,7 @@ namespace OAuthClient
 		{
 			ValidateAuthSettings(true);
 			string baseUrl = StringHelper.IsNullOrEmpty(Settings.GetInput("baseurl")) ? "https://appcenter.intuit.com" : Settings.GetInput("baseurl");
-			bool useOAuth = StringHelper.IsNullOrEmpty(Settings.GetInput("useoauth")) || StringHelper.Q(Settings.GetInput("useoauth"), true);
+			bool useOAuth = StringHelper.IsNullOrEmpty(Settings.GetInput("useoauth")) || StringHelper.ToBool(Settings.GetInput("useoauth"), true);
 			string response = SendRequest(session, "GET", baseUrl + "/api/v1/connection/reconnect", new ProviderParameter(), Settings.GetInput("qbedition"), "", useOAuth);
 			ValueMap answer = new ValueMap();
 			answer.SetInput(response);

@@ -135,7 +135,6 @@ namespace OAuthClient
 	static partial class StringHelper
 	{
 		/// <summary>Sets the paths of the service's error messages and codes in a request's settings.</summary>
-		public static void a(ResultRow settings, string[] messagePaths, string[] codePaths) { SetFaultPaths(settings, messagePaths, codePaths); }
 		public static void SetErrorPaths(ResultRow settings, string[] messagePaths, string[] codePaths) { SetFaultPaths(settings, messagePaths, codePaths); }
 
 		/// <summary>Writes a schema file: the text to the file of the name given in the folder the context's

@@ -186,7 +186,6 @@ namespace OAuthClient
 		public static bool EqualsIgnoreCase(string a, string b) { return string.Equals(a, b, StringComparison.OrdinalIgnoreCase); }
 		public static string Format(string format, string[] args) { return string.Format(CultureInfo.InvariantCulture, format, args); }
 		public static string Replace(string s, string from, string to) { return s.Replace(from, to); }
-		public static string X(string s, string from, string to) { return s.Replace(from, to); }
 		public static string RegexReplace(string s, string pattern, string replacement) { return System.Text.RegularExpressions.Regex.Replace(s ?? "", pattern, replacement); }
 		public static string[] Split(string s, string separator) { return (s ?? "").Split(new[] { separator }, StringSplitOptions.None); }
 		public static string[] sM(string s, string separator) { return s == null ? null : Split(s, separator); }
@@ -220,7 +219,6 @@ namespace OAuthClient
 		public static bool ToBoolean(string s, bool fallback) { return ParseBool(s, fallback); }
 		public static int ParseInt(string s, int fallback) { int i; return int.TryParse(s, NumberStyles.Integer, CultureInfo.InvariantCulture, out i) ? i : fallback; }
 		public static int ToInt32(string s, int fallback) { return ParseInt(s, fallback); }
-		public static int v(string s, int fallback) { return ParseInt(s, fallback); }
 		public static int ToInt(string s) { return int.Parse(s.Trim(), CultureInfo.InvariantCulture); }
 		public static string GetMessage(Exception e) { return e.Message; }
 		public static bool IsTestMode() { return false; }
@@ -236,7 +234,6 @@ namespace OAuthClient
 		// encodings
 		public static byte[] GetBytes(string s, string charset) { return s == null ? null : Encoding.GetEncoding(charset).GetBytes(s); }
 		public static string DecodeBytes(byte[] data, string charset) { return data == null ? null : Encoding.GetEncoding(charset).GetString(data); }
-		public static string Nh(byte[] data, string charset) { return DecodeBytes(data, charset); }
 		public static string BytesToString(byte[] data) { return data == null ? null : Encoding.UTF8.GetString(data); }
 		public static byte[] StringToBytes(string s) { return s == null ? null : Encoding.UTF8.GetBytes(s); }
 		public static byte[] my(string s) { return Encoding.UTF8.GetBytes(s ?? ""); }

@@ -876,7 +876,7 @@ namespace OAuthClient {
 
 		public bool GetBoolConnectionProperty(string propertyName, bool defaultValue) {
 			try {
-				return StringHelper.Q(GetConnectionProperty(propertyName), defaultValue);
+				return StringHelper.ToBool(GetConnectionProperty(propertyName), defaultValue);
 			} catch (CacheException) {
 				return defaultValue;
 			}
@@ -884,7 +884,7 @@ namespace OAuthClient {
 
 		public int GetIntConnectionProperty(string propertyName, int defaultValue) {
 			try {
-				return StringHelper.v(GetConnectionProperty(propertyName), defaultValue);
+				return StringHelper.ParseInt(GetConnectionProperty(propertyName), defaultValue);
 			} catch (CacheException) {
 				return defaultValue;
 			}
@@ -1223,7 +1223,7 @@ namespace OAuthClient {
 				string verbos = GetConnectionProperty("Verbosity");
 				// A missing, empty or unreadable "Verbosity" gives level 1.
 				if (verbos != null && !verbos.Equals("")) {
-					verbosity = StringHelper.v(GetConnectionProperty("Verbosity"), 1);
+					verbosity = StringHelper.ParseInt(GetConnectionProperty("Verbosity"), 1);
 				}
 			} catch (CacheException) {
 				verbosity = 1;
@@ -1422,7 +1422,7 @@ namespace OAuthClient {
 				if (!includeHidden || !joinable) {
 					ParameterList<ColumnInfo> visible = new ParameterList<ColumnInfo>();
 					foreach (ColumnInfo column in columns) {
-						if (!joinable && StringHelper.Q(column.GetExtraInfo("IsPseudoColumn"), false))
+						if (!joinable && StringHelper.ToBool(column.GetExtraInfo("IsPseudoColumn"), false))
 							continue;
 
 						if (!column.GetIsHidden()) {
@@ -1703,7 +1703,7 @@ namespace OAuthClient {
 				if (logFile != null && logFile.Length > 0) {
 					if (logSink != null) {
 						StoreConnectionProperty("logfile", logFile);
-						int sinkVerbosity = StringHelper.v(GetConnectionProperty("Verbosity"), 3);
+						int sinkVerbosity = StringHelper.ParseInt(GetConnectionProperty("Verbosity"), 3);
 						// When a sink is set, verbosity is raised to at least 3. For example, a
 						// setting of 1 is stored as 3.
 						if (sinkVerbosity < 3) {
