@@ -79,7 +79,7 @@ namespace OAuthClient {
 			// Every public batch entry point checks the same bulk-mode option first, so nothing is
 			// queued or cleared when bulk mode is off.
 			if (!OnlineOperations.OptionBuilder.GetConfigAsBoolean(DbOptions.IsBulkModeSupport)) {
-				throw new Exception(CacheErrors.v("Batch operations are not supported.", new object[0]));
+				throw new Exception(CacheErrors.Format("Batch operations are not supported.", new object[0]));
 			}
 
 			// Queuing after a completed ExecuteBatch first drops the old queue, its results and
@@ -105,7 +105,7 @@ namespace OAuthClient {
 				batch_op = BATCH_OP_UPSERT;
 				op_tag = BATCH_OP_UPSERT_QUERY;
 			} else {
-				throw new Exception(CacheErrors.v("The query cannot be executed: {0} is not supported.", new object[] { parser.GetOriginal() }));
+				throw new Exception(CacheErrors.Format("The query cannot be executed: {0} is not supported.", new object[] { parser.GetOriginal() }));
 			}
 
 			// Get table name.
@@ -180,7 +180,7 @@ namespace OAuthClient {
 		public void ClearBatch() {
 			// Not support if the connection does not support batching.
 			if (!OnlineOperations.OptionBuilder.GetConfigAsBoolean(DbOptions.IsBulkModeSupport)) {
-				throw new Exception(CacheErrors.v("Batch operations are not supported.", new object[0]));
+				throw new Exception(CacheErrors.Format("Batch operations are not supported.", new object[0]));
 			}
 
 			// Clear queue.
@@ -213,7 +213,7 @@ namespace OAuthClient {
 		public int[] ExecuteBatch() {
 			// Not support if the connection does not support batching.
 			if (!OnlineOperations.OptionBuilder.GetConfigAsBoolean(DbOptions.IsBulkModeSupport)) {
-				throw new Exception(CacheErrors.v("Batch operations are not supported.", new object[0]));
+				throw new Exception(CacheErrors.Format("Batch operations are not supported.", new object[0]));
 			}
 
 			// Nothing to return if already executed.

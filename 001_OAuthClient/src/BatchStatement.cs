@@ -125,7 +125,7 @@ namespace OAuthClient {
 				query.Append("SELECT ").Append(column_buff.ToString()).Append(" FROM [").Append(tempTable).Append("]");
 				return query.ToString();
 			} else {
-				throw new Exception(CacheErrors.v("Invalid query [{0}].", new object[] { baseTable }));
+				throw new Exception(CacheErrors.Format("Invalid query [{0}].", new object[] { baseTable }));
 			}
 		}
 

@@ -137,7 +137,7 @@ namespace OAuthClient {
                     string message = ("Temp database failed to close. Error: " 
                                 + StringHelper.MessageOrEmpty(ex));
                     connection.LogMessage(message, 3);
-                    throw new System.Exception(CacheErrors.v("Temp database creation failed. Error: {0}", StringHelper.MessageOrEmpty(ex)));
+                    throw new System.Exception(CacheErrors.Format("Temp database creation failed. Error: {0}", StringHelper.MessageOrEmpty(ex)));
                 }
                 connection.LogMessage("Temp database closed successfully.", 3);
             }

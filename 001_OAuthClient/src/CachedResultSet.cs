@@ -61,7 +61,7 @@ namespace OAuthClient
 		
 		public override bool Absolute(int position)
 		{
-			throw new CacheException("CacheResultSet", CacheErrors.v("Moving absolute is not supported by current cursor.", new object[0]));
+			throw new CacheException("CacheResultSet", CacheErrors.Format("Moving absolute is not supported by current cursor.", new object[0]));
 		}
 		
 		public override int GetRowIndex()

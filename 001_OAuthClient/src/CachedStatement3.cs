@@ -62,7 +62,7 @@ namespace OAuthClient
             bool b = this.CacheMode != 2 || !StringHelper.IsNullOrEmpty(OnlineOperations.OptionBuilder.GetConfigAsString(DbOptions.ReplicationTimeCheckColumn));
             if (!b)
             {
-                this.context.LogMessage(CacheErrors.v("Auto Cache is not supported in this provider unless you also set CacheQueryResult. This is because incremental updates are not possible.", new object[0]), 1);
+                this.context.LogMessage(CacheErrors.Format("Auto Cache is not supported in this provider unless you also set CacheQueryResult. This is because incremental updates are not possible.", new object[0]), 1);
                 throw new CacheException("SelectStatement", "Auto Cache is not supported in this provider unless you also set CacheQueryResult. This is because incremental updates are not possible.");
             }
             base.PrepareStatement();

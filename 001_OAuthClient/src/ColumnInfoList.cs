@@ -339,11 +339,11 @@ namespace OAuthClient
 		{
 			if(this.Count() > 0)
 			{
-				throw new CacheException("SqlException", CacheErrors.v("Invalid column index [{0}] for table '{1}'.", new object[] { idx, this.GetTableNameAt(0) }));
+				throw new CacheException("SqlException", CacheErrors.Format("Invalid column index [{0}] for table '{1}'.", new object[] { idx, this.GetTableNameAt(0) }));
 			}
 			else
 			{
-				throw new CacheException("SqlException", CacheErrors.v("Invalid column index [{0}]", new object[] { idx }));
+				throw new CacheException("SqlException", CacheErrors.Format("Invalid column index [{0}]", new object[] { idx }));
 			}
 
 		}
@@ -352,11 +352,11 @@ namespace OAuthClient
 		{
 			if(this.Count() > 0)
 			{
-				throw new CacheException("SqlException", CacheErrors.v("Invalid column name '{0}' for table '{1}'.", new object[] { key, this.GetTableNameAt(0) }));
+				throw new CacheException("SqlException", CacheErrors.Format("Invalid column name '{0}' for table '{1}'.", new object[] { key, this.GetTableNameAt(0) }));
 			}
 			else
 			{
-				throw new CacheException("SqlException", CacheErrors.v("Invalid column name '{0}'.", new object[] { key }));
+				throw new CacheException("SqlException", CacheErrors.Format("Invalid column name '{0}'.", new object[] { key }));
 			}
 
 		}

@@ -207,7 +207,7 @@ namespace OAuthClient
 					object[] array = new object[2];
 					array[0] = 0;
 					array[1] = this.rows.Count();
-					throw new CacheException(source, CacheErrors.v(text, array));
+					throw new CacheException(source, CacheErrors.Format(text, array));
 				}
 			}
 			return result;
@@ -402,7 +402,7 @@ namespace OAuthClient
 			bool flag = this.cursorIndex == -1;
 			if (flag)
 			{
-				throw new CacheException("CBaseResultSet", CacheErrors.v("You must iterate through the result set and check for the next row before reading from it.", new object[0]));
+				throw new CacheException("CBaseResultSet", CacheErrors.Format("You must iterate through the result set and check for the next row before reading from it.", new object[0]));
 			}
 			EvdeFen.Sql.SqlColumn sqlColumn = base.statement.GetColumns().Get(columnIndex);
 			EvdeFen.Sql.SqlColumnMeta metadata = sqlColumn.GetMetadata();

@@ -167,7 +167,7 @@ namespace OAuthClient
             }
             else
             {
-                throw new CacheException("", CacheErrors.v("Invalid database URL: '{0}'", new object[] { provider }));
+                throw new CacheException("", CacheErrors.Format("Invalid database URL: '{0}'", new object[] { provider }));
             }
             BaseDataConnection connection = new PooledConnection("Data Export Provider");
             connection.SetConnectionProperty("_connection", connectionString);

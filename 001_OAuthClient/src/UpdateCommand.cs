@@ -822,7 +822,7 @@ namespace OAuthClient
             // otherwise the query fails with a cache error.
             if (columns == null || parser.GetSelect().GetColumns().Size() <= 0)
             {
-                throw new CacheException("", CacheErrors.v("The table '{0}' was not found in the metadata database.", new object[] { tableName }));
+                throw new CacheException("", CacheErrors.Format("The table '{0}' was not found in the metadata database.", new object[] { tableName }));
             }
 
             foreach (EvdeFen.Sql.SqlColumn column in parser.GetSelect().GetColumns())

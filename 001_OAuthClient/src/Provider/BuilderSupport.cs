@@ -43,8 +43,6 @@ namespace OAuthClient
 			return string.Format(CultureInfo.InvariantCulture, format, args);
 		}
 
-		public static string v(string format, object[] args) { return Format(format, args); }
-
 		/// <summary>An error of the provider's engine: the code names where it arose.</summary>
 		public static CacheException CreateException(string code, string format, object[] args) { return new CacheException(code, Format(format, args)); }
 
