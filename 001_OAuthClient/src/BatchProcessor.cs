@@ -212,14 +212,14 @@ namespace OAuthClient {
            IConnectionContext  var = this.logger;
            string fmt = "Batch Processor: Preparing statement: [{0}].";
            object[] bample = new object[] { insertSql };
-           var.hi(MessageFormatter.G(fmt, bample), 4);
+           var.hi(MessageFormatter.Format(fmt, bample), 4);
 
          replicator.ReadResultSet(aResultSet);
 
            var = this.logger;
            fmt = "Batch Processor: Prepared Parameters: {0}.";
            object[] sample = new object[] { replicator.GetValueLog() };
-           var.hi(MessageFormatter.G(fmt, sample), 4);
+           var.hi(MessageFormatter.Format(fmt, sample), 4);
 
          object[] anyValues = replicator.GetAllValues();
          AddParameters(adapter.InsertCommand, true, null, anyValues, true);
@@ -356,7 +356,7 @@ namespace OAuthClient {
                     // if that fails it falls back to an empty CREATE ... SELECT copy.
                     returnValue.Append(BuildMySqlCreateTable(connection, originalTableName, tempTableName));
                   } catch (Exception ee) {
-                    this.logger.hi(MessageFormatter.G("Error: {0}", new object[] { ee.Message }), 1);
+                    this.logger.hi(MessageFormatter.Format("Error: {0}", new object[] { ee.Message }), 1);
                     returnValue.Append("CREATE TABLE ").Append(tempTableName)
                        .Append(" SELECT * FROM ").Append(originalTableName)
                        .Append(" WHERE 1=0");
@@ -383,7 +383,7 @@ namespace OAuthClient {
           ExecuteSql(returnValue.ToString());
 
          string fmt = "Executed query: [{0}].";
-          this.logger.hi(MessageFormatter.G(fmt, returnValue.ToString()), 3);
+          this.logger.hi(MessageFormatter.Format(fmt, returnValue.ToString()), 3);
         } else {
           dataAccess.EnsureSchema(this.TempTable, statement, columns, aDropTempTableFirst);
         }
@@ -690,7 +690,7 @@ namespace OAuthClient {
 
               string fmt = "Batch Processor: Prepared Parameters: {0}.";
               object[] sample = new object[] { replicator.GetValueLog() };
-              this.logger.hi(MessageFormatter.G(fmt, sample), 4);
+              this.logger.hi(MessageFormatter.Format(fmt, sample), 4);
 
               object[] anyValues = replicator.GetAllValues();
               execInsert = doExists ? runSQL : queryUpdate;

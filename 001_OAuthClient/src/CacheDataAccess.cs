@@ -649,7 +649,7 @@ namespace OAuthClient
     private string FormatCommandLog(string sql, ParameterList<CacheParameter> args)
     {
       SchemaXmlBuilder message = new SchemaXmlBuilder();
-      message.Append(MessageFormatter.G("Executing cache query: [{0}]", new object[] { sql }));
+      message.Append(MessageFormatter.Format("Executing cache query: [{0}]", new object[] { sql }));
 
       // Unnamed parameters are logged by position starting at 1, e.g. the second unnamed one shows
       // as p2='value', and null values as NULL without quotes.
@@ -670,7 +670,7 @@ namespace OAuthClient
           values.Append(name).Append("=").Append("'").Append(value).Append("'");
           first = false;
         }
-        message.Append(" ").Append(MessageFormatter.G("Args: [{0}].", new object[] { values.ToString() }));
+        message.Append(" ").Append(MessageFormatter.Format("Args: [{0}].", new object[] { values.ToString() }));
       }
 
       return message.ToString();
@@ -958,12 +958,12 @@ namespace OAuthClient
 
             if (!typeMatches)
             {
-              this.Log(MessageFormatter.G("Column {0} datatype '{1}' does not match the datatype found in the cache.", new object[] { column.GetAlias(), typeName }), 1);
+              this.Log(MessageFormatter.Format("Column {0} datatype '{1}' does not match the datatype found in the cache.", new object[] { column.GetAlias(), typeName }), 1);
             }
             else if (dataType == 16 && cached.GetSize() < size && !isOdbc)
             {
               resizedColumns.Add(column);
-              this.Log(MessageFormatter.G("Column {0} size ({1}) does not match the column size found in the cache ({2}).", new object[] { column.GetAlias(), size, cached.GetSize() }), 1);
+              this.Log(MessageFormatter.Format("Column {0} size ({1}) does not match the column size found in the cache ({2}).", new object[] { column.GetAlias(), size, cached.GetSize() }), 1);
             }
           }
         }

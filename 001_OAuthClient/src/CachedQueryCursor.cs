@@ -263,13 +263,13 @@ namespace OAuthClient
 
             var lstrLog = new SchemaXmlBuilder();
 
-            lstrLog.Append(MessageFormatter.G("Page successful: {0} results ({1} ms).",
+            lstrLog.Append(MessageFormatter.Format("Page successful: {0} results ({1} ms).",
                 new object[] { q.Rows.Count(), q.EndTicks - q.StartTicks }));
 
             if (q.NextKey != null)
                 lstrLog.Append( " ").
                     Append(
-                        MessageFormatter.G("NextPage: [{0}].", new object[] { q.NextKey }));
+                        MessageFormatter.Format("NextPage: [{0}].", new object[] { q.NextKey }));
 
             rp.LogMessage(lstrLog.ToString(), 2);
         }
@@ -277,13 +277,13 @@ namespace OAuthClient
         private static void LogQuery(BaseDataConnection rConn, SqlParser p, int nCommandMode, PageSlot pb, int bbr)
         {
             var strBldr = new SchemaXmlBuilder();
-            strBldr.Append(MessageFormatter.G("Executed query: [{0}].", new object[] { p.GetOriginal() }));
+            strBldr.Append(MessageFormatter.Format("Executed query: [{0}].", new object[] { p.GetOriginal() }));
             
             bool vt = ColumnFlagChecks.HasFlagTwo(nCommandMode);
 
             if (vt)
             {
-                strBldr.Append(" ").Append(MessageFormatter.G("Mode: [Schema Only].", new object[0]));
+                strBldr.Append(" ").Append(MessageFormatter.Format("Mode: [Schema Only].", new object[0]));
             }
 
             var hasSelect = (p.GetSelect() != null);
@@ -292,14 +292,14 @@ namespace OAuthClient
             {
                 strBldr.Append(" ").
                       Append(
-                      MessageFormatter.G("Success: {0} results ({1} ms).",
+                      MessageFormatter.Format("Success: {0} results ({1} ms).",
                           new object[] { bbr + pb.Rows.Count(), pb.EndTicks - pb.StartTicks }));
             }
             else
             {
                 strBldr.Append(" ").
                       Append(
-                      MessageFormatter.G("Success: ({0} ms).",
+                      MessageFormatter.Format("Success: ({0} ms).",
                           new object[] { pb.EndTicks - pb.StartTicks }));
             }
 

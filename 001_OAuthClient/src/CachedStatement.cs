@@ -101,7 +101,7 @@ namespace OAuthClient
 			
 			if (this.isCacheQuery)
 			{
-				this.context.LogMessage(MessageFormatter.G("Cache: {0} rows inserted or updated.", new object[]
+				this.context.LogMessage(MessageFormatter.Format("Cache: {0} rows inserted or updated.", new object[]
 				{
 					rowsAffected
 				}), 1);

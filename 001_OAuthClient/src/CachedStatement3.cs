@@ -104,7 +104,7 @@ namespace OAuthClient
                         }
                         catch (Exception ex)
                         {
-                            this.context.LogMessage(MessageFormatter.G("Cache failed: {0}", new object[] { StringHelper.MessageOrEmpty(ex) }), 1);
+                            this.context.LogMessage(MessageFormatter.Format("Cache failed: {0}", new object[] { StringHelper.MessageOrEmpty(ex) }), 1);
                         }
                     }
                     if (!cached)

@@ -230,7 +230,7 @@ namespace OAuthClient
                     {
                         this.valueLog.Append(", ");
                     }
-                    this.valueLog.Append(MessageFormatter.G("[Parameter Column:{0}, DataType:{1}, Value:{2}]", new object[]
+                    this.valueLog.Append(MessageFormatter.Format("[Parameter Column:{0}, DataType:{1}, Value:{2}]", new object[]
                     {
                         column.GetName(),
                         column.GetTypeCode(),

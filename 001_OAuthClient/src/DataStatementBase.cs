@@ -36,7 +36,7 @@ namespace OAuthClient
 			{
 				num = Timer2.ClockMillis();
 				
-				this.context.LogMessage(MessageFormatter.G("Executing query: [{0}].", new object[]
+				this.context.LogMessage(MessageFormatter.Format("Executing query: [{0}].", new object[]
 				{
 					this.parser.GetOriginal()
 				}), 2);
@@ -59,7 +59,7 @@ namespace OAuthClient
 						builder.Append((queryParameter.GetOriginalValue() == null) ? "null" : queryParameter.GetOriginalValue());
 					}
 
-					this.context.LogMessage(MessageFormatter.G("Parameter: {0}", new object[]
+					this.context.LogMessage(MessageFormatter.Format("Parameter: {0}", new object[]
 					{
 						builder.ToString()
 					}), 2);
@@ -462,7 +462,7 @@ namespace OAuthClient
 			catch (System.Exception ex)
 			{
 				// Normalization errors are only logged as warnings and never stop execution.
-				this.context.LogMessage(MessageFormatter.G("Warning: {0}", new object[]
+				this.context.LogMessage(MessageFormatter.Format("Warning: {0}", new object[]
 				{
 					StringHelper.MessageOrEmpty(ex)
 				}), 2);

@@ -140,7 +140,7 @@ namespace OAuthClient {
 
           log.Append(
             MessageFormatter
-              .G("Executing cache query: [{0}]",
+              .Format("Executing cache query: [{0}]",
               new object[] {
                 sql
               })
@@ -158,7 +158,7 @@ namespace OAuthClient {
           }
 
           log.Append(
-            MessageFormatter.G("Error: {0}",
+            MessageFormatter.Format("Error: {0}",
               new object[] {
                 StringHelper.MessageOrEmpty(ex)
               })
@@ -187,7 +187,7 @@ namespace OAuthClient {
         end - start
       };
 
-      builder.Append(MessageFormatter.G(format, args));
+      builder.Append(MessageFormatter.Format(format, args));
       Connection.LogMessage(log.ToString(), 1);
 
       if (lastModified != null) {
@@ -295,7 +295,7 @@ namespace OAuthClient {
         if (!ignoreErrors) {
           throw error;
         } else {
-          Connection.LogMessage(MessageFormatter.G("Warning: ReplicateIgnoreDeletedErrors is set to true, an error occured in GETDELETED but was ignored.", new object[0]), 1);
+          Connection.LogMessage(MessageFormatter.Format("Warning: ReplicateIgnoreDeletedErrors is set to true, an error occured in GETDELETED but was ignored.", new object[0]), 1);
         }
       }
       finally {
@@ -637,7 +637,7 @@ namespace OAuthClient {
 
         Connection.LogMessage(
           MessageFormatter
-            .G("Executed query: [{0}].",
+            .Format("Executed query: [{0}].",
             new object[] {
               Parser.GetOriginal()
             }
@@ -792,7 +792,7 @@ namespace OAuthClient {
         SchemaXmlBuilder log = new SchemaXmlBuilder();
 
         log
-          .Append(MessageFormatter.G(
+          .Append(MessageFormatter.Format(
             "Executed query: [{0}].  Success: {1} rows deleted {2}  rows inserted/updated ({3} ms).",
             new object[] {
               Parser.GetOriginal(),

@@ -436,7 +436,7 @@ namespace OAuthClient {
 			if (this.connection is BaseDataConnection)
 			{
 				BaseDataConnection baseConnection = (BaseDataConnection)this.connection;
-				baseConnection.LogMessage(MessageFormatter.G("Retrying the request attempt number [{0}] after finding error: {1}", new object[]
+				baseConnection.LogMessage(MessageFormatter.Format("Retrying the request attempt number [{0}] after finding error: {1}", new object[]
 				{
 					this.attempts,
 					StringHelper.MessageOrEmpty(error)
@@ -652,7 +652,7 @@ namespace OAuthClient {
 					{
 						objectName
 					};
-					connection.LogMessage(MessageFormatter.G(strMessage, args), 2);
+					connection.LogMessage(MessageFormatter.Format(strMessage, args), 2);
 				}
 				else
 				{
@@ -756,7 +756,7 @@ namespace OAuthClient {
 							{
 								objectName
 							};
-							connection.LogMessage(MessageFormatter.G(strMessage, args), 2);
+							connection.LogMessage(MessageFormatter.Format(strMessage, args), 2);
 							// Logs the missing object and returns with no reader, so GetResults
 							// then yields an empty list.
 							return;

@@ -972,7 +972,7 @@ namespace OAuthClient
                 }
                 catch (Exception ex)
                 {
-                    context.LogMessage(MessageFormatter.G("Cache failed: {0}", new object[] { StringHelper.MessageOrEmpty(ex) }), 1);
+                    context.LogMessage(MessageFormatter.Format("Cache failed: {0}", new object[] { StringHelper.MessageOrEmpty(ex) }), 1);
                 }
             }
 

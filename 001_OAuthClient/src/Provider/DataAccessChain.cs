@@ -121,7 +121,7 @@ namespace OAuthClient
 				catch (Exception e)
 				{
 					if (attempt >= attempts || !Retriable(e)) throw;
-					if (connection != null) connection.LogMessage(MessageFormatter.G("Retrying the request attempt number [{0}] after finding error: {1}", new object[] { attempt, StringHelper.MessageOrEmpty(e) }), 2);
+					if (connection != null) connection.LogMessage(MessageFormatter.Format("Retrying the request attempt number [{0}] after finding error: {1}", new object[] { attempt, StringHelper.MessageOrEmpty(e) }), 2);
 					if (wait > 0) Thread.Sleep(wait);
 					wait *= 2;
 				}

@@ -274,8 +274,7 @@ namespace OAuthClient
 	/// <summary>Formats the engine's messages (invariant culture).</summary>
 	static class MessageFormatter
 	{
-		public static string G(string format, object[] args) { return args == null || args.Length == 0 ? format : string.Format(CultureInfo.InvariantCulture, format, args); }
-		public static string Format(string format, object[] args) { return G(format, args); }
+		public static string Format(string format, object[] args) { return args == null || args.Length == 0 ? format : string.Format(CultureInfo.InvariantCulture, format, args); }
 	}
 
 	/// <summary>Ids that name a connection instance (its pool entry, its sink log).</summary>

@@ -148,12 +148,12 @@ namespace OAuthClient {
 				LogMessage("Connection String: " + GetConnectionStringForLog(), 0);
 				throw new CacheException("ConnectionException", ExceptionMessage.GetMessage(e));
 			}
-			message.Append(MessageFormatter.G("Opened {0} connection. Version: {1}.", new object[] { "QuickBooksOnline", "17.0.6556.0" }));
+			message.Append(MessageFormatter.Format("Opened {0} connection. Version: {1}.", new object[] { "QuickBooksOnline", "17.0.6556.0" }));
 			if (!StringHelper.IsNullOrEmpty(edition)) {
-				message.Append(" ").Append(MessageFormatter.G("Edition: [{0}].", new object[] { edition }));
+				message.Append(" ").Append(MessageFormatter.Format("Edition: [{0}].", new object[] { edition }));
 			}
 			LogMessage(message.ToString(), 1);
-			LogMessage(MessageFormatter.G("Connection String: {0}", new object[] { GetConnectionStringForLog() }), 1);
+			LogMessage(MessageFormatter.Format("Connection String: {0}", new object[] { GetConnectionStringForLog() }), 1);
 			// With ConnectOnOpen set, Open also runs a connection test. Without it, a wrong
 			// setting may show up only at the first request.
 			if (GetBoolConnectionProperty("ConnectOnOpen", false)) {
@@ -177,7 +177,7 @@ namespace OAuthClient {
 			}
 			// The close is logged before the logger is released, so the last message still reaches
 			// the log file.
-			LogMessage(MessageFormatter.G("Closed {0} connection.", new object[] { "QuickBooksOnline" }), 1);
+			LogMessage(MessageFormatter.Format("Closed {0} connection.", new object[] { "QuickBooksOnline" }), 1);
 			if (log != null) {
 				log.r();
 				log = null;
@@ -209,7 +209,7 @@ namespace OAuthClient {
 					list = GetDataAccess().GetCatalogs();
 				}
 				catch (Exception e) {
-					LogMessage(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }), 1);
+					LogMessage(MessageFormatter.Format("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }), 1);
 					throw e;
 				}
 			} else {
@@ -271,7 +271,7 @@ namespace OAuthClient {
 					}
 				}
 				catch (Exception e) {
-					LogMessage(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }), 1);
+					LogMessage(MessageFormatter.Format("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }), 1);
 					throw e;
 				}
 			} else {
@@ -303,7 +303,7 @@ namespace OAuthClient {
 
 		public virtual ColumnInfo[] GetColumns(string catalogName, string schemaName, string tableName) {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
-			sb.Append(MessageFormatter.G("Executed column schema query: [{0}],", new object[] { tableName }));
+			sb.Append(MessageFormatter.Format("Executed column schema query: [{0}],", new object[] { tableName }));
 
 			long startTime = Timer2.ClockMillis();
 			int level = 1;
@@ -322,7 +322,7 @@ namespace OAuthClient {
 						unfiltered = metadataCache.GetCachedColumns(GetTable(catalogName, schemaName, tableName));
 					}
 					if (unfiltered == null) {
-						LogMessage(MessageFormatter.G("Executing column schema query: [{0}].", new object[] { tableName }), 2);
+						LogMessage(MessageFormatter.Format("Executing column schema query: [{0}].", new object[] { tableName }), 2);
 						if (!StringHelper.IsNullOrEmpty(tableName)) {
 							// Some table names are served by MetadataDataAccess instead of the
 							// data source. Their columns are never stored in the column cache (see
@@ -457,7 +457,7 @@ namespace OAuthClient {
 						// A cache hit is logged only at level 4. A fresh query is logged at level
 						// 1.
 						level = 4;
-						LogMessage(MessageFormatter.G("Executing column schema query: [{0}].", new object[] { tableName }), level);
+						LogMessage(MessageFormatter.Format("Executing column schema query: [{0}].", new object[] { tableName }), level);
 					}
 
 					// if there was no data, the table doesn't exist, so raise an error
@@ -468,13 +468,13 @@ namespace OAuthClient {
 					long time = Timer2.ClockMillis();
 					// The count is the number of columns fetched, which can include columns of
 					// other tables in the same response.
-					sb.Append(" ").Append(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { unfiltered.Length, time - startTime }));
+					sb.Append(" ").Append(MessageFormatter.Format("Success: {0} results ({1} ms).", new object[] { unfiltered.Length, time - startTime }));
 					LogMessage(sb.ToString(), level);
 					return list;
 				}
 			}
 			catch (Exception e) {
-				sb.Append(" ").Append(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
+				sb.Append(" ").Append(MessageFormatter.Format("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
 				LogMessage(sb.ToString(), 1);
 				throw e;
 			}
@@ -482,7 +482,7 @@ namespace OAuthClient {
 
 		public virtual IndexInfo[] GetIndexes(string catalogName, string schemaName, string tableName) {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
-			sb.Append(MessageFormatter.G("Executed indexes schema query: [{0}],", new object[] { tableName }));
+			sb.Append(MessageFormatter.Format("Executed indexes schema query: [{0}],", new object[] { tableName }));
 
 			long startTime = Timer2.ClockMillis();
 			try {
@@ -574,13 +574,13 @@ namespace OAuthClient {
 					}
 
 					long time = Timer2.ClockMillis();
-					sb.Append(" ").Append(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { allIndexes.Length, time - startTime }));
+					sb.Append(" ").Append(MessageFormatter.Format("Success: {0} results ({1} ms).", new object[] { allIndexes.Length, time - startTime }));
 					LogMessage(sb.ToString(), 1);
 					return allIndexes;
 				}
 			}
 			catch (Exception e) {
-				sb.Append(" ").Append(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
+				sb.Append(" ").Append(MessageFormatter.Format("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
 				LogMessage(sb.ToString(), 1);
 				throw e;
 			}
@@ -593,7 +593,7 @@ namespace OAuthClient {
 
 		public virtual SpParameterInfo[] GetProcedureParameters(string catalogName, string schemaName, string procedureName) {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
-			sb.Append(MessageFormatter.G("Executed procedure parameters schema query: [{0}].", new object[] { procedureName }));
+			sb.Append(MessageFormatter.Format("Executed procedure parameters schema query: [{0}].", new object[] { procedureName }));
 
 			long startTime = Timer2.ClockMillis();
 			try {
@@ -650,13 +650,13 @@ namespace OAuthClient {
 					}
 
 					long time = Timer2.ClockMillis();
-					sb.Append(" ").Append(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { allParameters.Length, time - startTime }));
+					sb.Append(" ").Append(MessageFormatter.Format("Success: {0} results ({1} ms).", new object[] { allParameters.Length, time - startTime }));
 					LogMessage(sb.ToString(), 1);
 					return allParameters;
 				}
 			}
 			catch (Exception e) {
-				sb.Append(" ").Append(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
+				sb.Append(" ").Append(MessageFormatter.Format("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
 				LogMessage(sb.ToString(), 1);
 				throw e;
 			}
@@ -1441,7 +1441,7 @@ namespace OAuthClient {
 
 		internal ProcedureInfoList QueryProcedures(string catalogName, string schemaName, string procedureName, bool log) {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
-			sb.Append(MessageFormatter.G("Executing procedure schema query: [{0}],", new object[] { procedureName }));
+			sb.Append(MessageFormatter.Format("Executing procedure schema query: [{0}],", new object[] { procedureName }));
 			if (log) {
 				LogMessage(sb.ToString(), 3);
 			}
@@ -2085,12 +2085,12 @@ namespace OAuthClient {
 
 		private TableInfo[] FetchTables(string catalogName, string schemaName, string tableName) {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
-			sb.Append(MessageFormatter.G("Executed table schema query: Table: [{0}],", new object[] { tableName }));
+			sb.Append(MessageFormatter.Format("Executed table schema query: Table: [{0}],", new object[] { tableName }));
 
 			long startTime = Timer2.ClockMillis();
 			try {
 				lock (SyncRoot) {
-					LogMessage(MessageFormatter.G("Executing table schema query: [{0}].", new object[] { tableName }), 2);
+					LogMessage(MessageFormatter.Format("Executing table schema query: [{0}].", new object[] { tableName }), 2);
 					IDataAccess dataAccess = GetDataAccess();
 					if (GetBoolConnectionProperty("cachemetadata", false)) {
 						dataAccess = new CachingDataAccess(this, dataAccess);
@@ -2164,13 +2164,13 @@ namespace OAuthClient {
 					}
 
 					long time = Timer2.ClockMillis();
-					sb.Append(" ").Append(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { tables.Length, time - startTime }));
+					sb.Append(" ").Append(MessageFormatter.Format("Success: {0} results ({1} ms).", new object[] { tables.Length, time - startTime }));
 					LogMessage(sb.ToString(), 1);
 					return tables;
 				}
 			}
 			catch (Exception e) {
-				sb.Append(" ").Append(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
+				sb.Append(" ").Append(MessageFormatter.Format("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
 				LogMessage(sb.ToString(), 1);
 				throw e;
 			}
@@ -2178,7 +2178,7 @@ namespace OAuthClient {
 
 		private TableInfo[] FetchViews(string catalogName, string schemaName, string viewName) {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
-			sb.Append(MessageFormatter.G("Executed table schema query: Table: [{0}],", new object[] { viewName }));
+			sb.Append(MessageFormatter.Format("Executed table schema query: Table: [{0}],", new object[] { viewName }));
 
 			long startTime = Timer2.ClockMillis();
 			try {
@@ -2256,13 +2256,13 @@ namespace OAuthClient {
 					}
 
 					long time = Timer2.ClockMillis();
-					sb.Append(" ").Append(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { views.Length, time - startTime }));
+					sb.Append(" ").Append(MessageFormatter.Format("Success: {0} results ({1} ms).", new object[] { views.Length, time - startTime }));
 					LogMessage(sb.ToString(), 1);
 					return views;
 				}
 			}
 			catch (Exception e) {
-				sb.Append(" ").Append(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
+				sb.Append(" ").Append(MessageFormatter.Format("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
 				LogMessage(sb.ToString(), 1);
 				throw e;
 			}
@@ -2270,7 +2270,7 @@ namespace OAuthClient {
 
 		private SpInfo[] FetchProcedures(string catalogName, string schemaName, string procedureName) {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder();
-			sb.Append(MessageFormatter.G("Executed procedure schema query: [{0}],", new object[] { procedureName }));
+			sb.Append(MessageFormatter.Format("Executed procedure schema query: [{0}],", new object[] { procedureName }));
 
 			long startTime = Timer2.ClockMillis();
 			try {
@@ -2327,13 +2327,13 @@ namespace OAuthClient {
 					}
 
 					long time = Timer2.ClockMillis();
-					sb.Append(" ").Append(MessageFormatter.G("Success: {0} results ({1} ms).", new object[] { procedures.Length, time - startTime }));
+					sb.Append(" ").Append(MessageFormatter.Format("Success: {0} results ({1} ms).", new object[] { procedures.Length, time - startTime }));
 					LogMessage(sb.ToString(), 1);
 					return procedures;
 				}
 			}
 			catch (Exception e) {
-				sb.Append(" ").Append(MessageFormatter.G("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
+				sb.Append(" ").Append(MessageFormatter.Format("Error: {0}", new object[] { StringHelper.MessageOrEmpty(e) }));
 				LogMessage(sb.ToString(), 1);
 				throw e;
 			}
