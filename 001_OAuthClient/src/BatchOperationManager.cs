@@ -425,7 +425,7 @@ namespace OAuthClient {
 
 		private static void MakeBatchQuery(SqlCollection<SqlColumn> cols, SchemaXmlBuilder column, SchemaXmlBuilder value) {
 			foreach (SqlColumn col in cols) {
-				if (column.G() > 0) {
+				if (column.Length() > 0) {
 					column.Append(", ");
 					value.Append(", ");
 				}
@@ -476,7 +476,7 @@ namespace OAuthClient {
 
 				// Criteria with no plain column on either side add nothing to the staged row.
 				if (!StringHelper.IsNullOrEmpty(columnName)) {
-					if ((column.G() > 0)) {
+					if ((column.Length() > 0)) {
 						column.Append(", ");
 						value.Append(", ");
 					}

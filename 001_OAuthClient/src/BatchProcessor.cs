@@ -563,12 +563,12 @@ namespace OAuthClient {
            string aColumnAlias = columns[w].GetColumnAlias();
            ColumnNames.Add(aColumnAlias);
 
-         if (q.G() > 0) {
+         if (q.Length() > 0) {
             q.Append(",");
          }
          q.Append(provider.KK(aColumnAlias));
 
-         if (r.G() > 0) {
+         if (r.Length() > 0) {
             r.Append(",");
          }
          r.Append(this.parameterPrefix + "p" + w);
@@ -578,7 +578,7 @@ namespace OAuthClient {
              z.Add(aColumnAlias);
              y.Add(w);
            } else {
-             if (t.G() > 0) t.Append(",");
+             if (t.Length() > 0) t.Append(",");
              t.Append(provider.KK(aColumnAlias)).Append("=").Append(this.parameterPrefix + "p" + A++);
            }
            w++;
@@ -588,7 +588,7 @@ namespace OAuthClient {
        KeyIndexes = new int[y.Count()];
        KeyColumnNames = new string[z.Count()];
        for (w = 0; w < z.Count(); w++) {
-         if (anotherStringBuilder.G() > 0) {
+         if (anotherStringBuilder.Length() > 0) {
             anotherStringBuilder.Append(" AND ");
          }
           anotherStringBuilder.Append(provider.KK(z.Get(w))).Append("=").Append(this.parameterPrefix + "p" + A++);
@@ -730,7 +730,7 @@ namespace OAuthClient {
         try {
             SqlTextBuilder aPreviousStringBuilder = new SqlTextBuilder();
             for (var i = 0; i < KeyColumnNames.Length; i++) {
-                if (aPreviousStringBuilder.G() > 0) {
+                if (aPreviousStringBuilder.Length() > 0) {
                     aPreviousStringBuilder.Append(",");
                 }
                 aPreviousStringBuilder.Append(provider.KK(KeyColumnNames[i]));

@@ -97,7 +97,7 @@ namespace OAuthClient {
 			SchemaXmlBuilder column_buff = new SchemaXmlBuilder();
 			int i;
 			for (i = 0; i < vcolumn.Count(); i++) {
-				if ((column_buff.G() > 0)) {
+				if ((column_buff.Length() > 0)) {
 					column_buff.Append(", ");
 				}
 				column_buff.Append("[").Append(vcolumn.Get(i)).Append("]");

@@ -775,7 +775,7 @@ namespace OAuthClient
           sqlCommand.Append(ResultSetHelper.QuoteIdentifier(this.cacheConnection, columnName)).Append(" ").Append(columnType);
           if (columns[index].GetIsKey())
           {
-            if (keys.G() > 0)
+            if (keys.Length() > 0)
             {
               keys.Append(", ");
             }
@@ -786,7 +786,7 @@ namespace OAuthClient
 
         // A PRIMARY KEY clause is added only when at least one key column exists and primary keys
         // are enforced; otherwise the list is simply closed.
-        if (keys.G() > 0 && this.options.GetEnforcePrimaryKeys())
+        if (keys.Length() > 0 && this.options.GetEnforcePrimaryKeys())
         {
           // The key list is appended and the clause closes both the key list and the column list
           // with "))".

@@ -1120,7 +1120,7 @@ namespace OAuthClient {
                     rowCount++;
                     StatementCache.IncrementCount(requestId, 1L);
                 }
-                if ((errors.G() > 0)) {
+                if ((errors.Length() > 0)) {
                     throw new System.Exception(errors.ToString());
                 }
                 failed = false;

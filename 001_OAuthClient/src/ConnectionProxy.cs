@@ -598,7 +598,7 @@ namespace OAuthClient
                             SchemaXmlBuilder db = new SchemaXmlBuilder();
                             for (int sq = 0; sq < ct; sq++)
                             {
-                                if (db.G() > 0)
+                                if (db.Length() > 0)
                                 {
                                     db.Append(",");
                                 }

@@ -34,7 +34,7 @@ namespace OAuthClient
 			}
 
 			// A separator is added only when the text does not already end with one.
-			if(builder.G() > 0 && builder.F(builder.G() - 1) != ';')
+			if(builder.Length() > 0 && builder.F(builder.Length() - 1) != ';')
 			{
 				builder.Append(";");
 			}

@@ -36,7 +36,7 @@ namespace OAuthClient
 			}
 
 			ConnectionStringPair pair = new ConnectionStringPair();
-			this.buffer.k(0);
+			this.buffer.SetLength(0);
 			int state = 1;
 			int length = this.text.Length;
 			char current = '\0';
@@ -103,7 +103,7 @@ namespace OAuthClient
 								throw CacheErrors.Q("ConnectionStringException", "Invalid connection string key name [{0}]", pair.NormalizedKey);
 							}
 
-							this.buffer.k(0);
+							this.buffer.SetLength(0);
 							state = 4;
 						}
 
@@ -312,7 +312,7 @@ namespace OAuthClient
 
 		private static string TrimKey(SchemaXmlBuilder holder)
 		{
-			int end = holder.G();
+			int end = holder.Length();
 			for(; 0 < end && char.IsWhiteSpace(holder.F(end - 1)); end--)
 			{
 			}
@@ -326,7 +326,7 @@ namespace OAuthClient
 		/// </summary>
 		private static string TrimValue(SchemaXmlBuilder holder, bool trimStart)
 		{
-			int end = holder.G();
+			int end = holder.Length();
 			int start = 0;
 			if(trimStart)
 			{

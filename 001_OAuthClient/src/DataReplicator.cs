@@ -226,7 +226,7 @@ namespace OAuthClient
                     this.parameters.Add(new CacheParameter(dbType, value));
                     // Entries in the log are comma-separated. The first one gets no leading
                     // separator.
-                    if (this.valueLog.G() > 0)
+                    if (this.valueLog.Length() > 0)
                     {
                         this.valueLog.Append(", ");
                     }

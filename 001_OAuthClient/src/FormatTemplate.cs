@@ -110,7 +110,7 @@ namespace OAuthClient
 						if (this.nestedBrackets == 0)
 						{
 							//Found an unescaped '|'. It ends the specification of the item value.
-							if (this.buffer.G() == 0)
+							if (this.buffer.Length() == 0)
 							{
 								throw new TemplateException("rsb:format", "Invalid formatter, attribute name must be specified.", this.element);
 							}
@@ -118,7 +118,7 @@ namespace OAuthClient
 							// The value name is parsed as a template of its own, so it may hold
 							// nested formatters.
 							this.currentCall.Source = new FormatTemplate(text, this.element, false);
-							this.buffer.k(0);
+							this.buffer.SetLength(0);
 							this.state = 7;
 							continue;
 						}
@@ -132,7 +132,7 @@ namespace OAuthClient
 							this.currentCall.Steps.o(new FormatterStep(text, this.parameters, block, this.element));
 						}
 						this.parameters = new StringList();
-						this.buffer.k(0);
+						this.buffer.SetLength(0);
 						this.state = 7;
 						continue;
 					}
@@ -176,14 +176,14 @@ namespace OAuthClient
 					if (this.state == 1)
 					{
 						this.hasFormatters = true;
-						if (this.buffer.G() > 0)
+						if (this.buffer.Length() > 0)
 						{
 							//In case it is something like this that doesn't need ${this}
 							//foo[bar]
 							parts.o(this.buffer.ToString());
 						}
 						this.currentCall = new FormatCall();
-						this.buffer.k(0);
+						this.buffer.SetLength(0);
 						this.state = 8;
 						continue;
 					}
@@ -223,7 +223,7 @@ namespace OAuthClient
 						this.parts.o(this.currentCall);
 						this.currentCall = new FormatCall();
 						this.parameters = new StringList();
-						this.buffer.k(0);
+						this.buffer.SetLength(0);
 						this.state = 1;
 						continue;
 					}
@@ -234,7 +234,7 @@ namespace OAuthClient
 					{
 						if (this.nestedBrackets == 0)
 						{
-							if (this.buffer.G() == 0)
+							if (this.buffer.Length() == 0)
 							{
 								throw new TemplateException("rsb:format", "Invalid formatter, attribute name must be specified.", this.element);
 							}
@@ -244,7 +244,7 @@ namespace OAuthClient
 							this.currentCall.Steps.o(new FormatterStep(this.element, block));
 							this.parts.o(this.currentCall);
 							this.currentCall = new FormatCall();
-							this.buffer.k(0);
+							this.buffer.SetLength(0);
 							this.state = 1;
 						}
 						else
@@ -292,7 +292,7 @@ namespace OAuthClient
 					if (this.state == 7)
 					{
 						this.formatterName = this.buffer.ToString().Trim();
-						this.buffer.k(0);
+						this.buffer.SetLength(0);
 						this.state = 5;
 						continue;
 					}
@@ -300,14 +300,14 @@ namespace OAuthClient
 					// parameters that follow are gathered under the step name "FUNC".
 					if ((this.state == 3 || this.state == 8) && this.nestedBrackets == 0)
 					{
-						if (this.buffer.G() == 0)
+						if (this.buffer.Length() == 0)
 						{
 							throw new TemplateException("rsb:format", "Invalid formatter, class and function name must be specified.", this.element);
 						}
 						text = this.buffer.ToString().Trim();
 						this.currentCall.Kind = 1;
 						this.currentCall.Source = new FormatTemplate(text, this.element, false);
-						this.buffer.k(0);
+						this.buffer.SetLength(0);
 						this.formatterName = "FUNC";
 						this.state = 5;
 						continue;
@@ -320,7 +320,7 @@ namespace OAuthClient
 					// throws.
 					if (this.state == 8 && this.nestedBrackets == 0)
 					{
-						if (this.buffer.G() == 0)
+						if (this.buffer.Length() == 0)
 						{
 							throw new TemplateException("rsb:format", "Invalid formatter, the item name is empty.", this.element);
 						}
@@ -329,7 +329,7 @@ namespace OAuthClient
 							throw new TemplateException("rsb:format", "Invalid formatter", this.element);
 						}
 						this.currentCall.ItemName = new FormatTemplate(this.buffer.ToString().Trim(), this.element, false);
-						this.buffer.k(0);
+						this.buffer.SetLength(0);
 						this.state = 3;
 						continue;
 					}
@@ -340,7 +340,7 @@ namespace OAuthClient
 					if (this.state == 5)
 					{
 						this.parameters.o(new FormatTemplate(this.buffer.ToString().Trim(), this.element, false));
-						this.buffer.k(0);
+						this.buffer.SetLength(0);
 						this.state = 5;
 						continue;
 					}
@@ -353,7 +353,7 @@ namespace OAuthClient
 						{
 							throw new TemplateException("rsb:format", new StringBuilder().Append("Parameter to an evaluator if quoted, should not have any other characters following it. Evaluating ").Append(this.sourceText).ToString(), this.element);
 						}
-						this.buffer.k(0);
+						this.buffer.SetLength(0);
 						this.state = 5;
 						continue;
 					}
@@ -373,7 +373,7 @@ namespace OAuthClient
 						this.currentCall.Steps.o(new FormatterStep(this.formatterName, this.parameters, block, this.element));
 						this.formatterName = "";
 						this.parameters = new StringList();
-						this.buffer.k(0);
+						this.buffer.SetLength(0);
 						this.state = 7;
 						continue;
 					}
@@ -386,7 +386,7 @@ namespace OAuthClient
 						{
 							throw new TemplateException("rsb:format", new StringBuilder().Append("Parameter to an evaluator if quoted, should not have any other characters following it. Evaluating ").Append(this.sourceText).ToString(), this.element);
 						}
-						this.buffer.k(0);
+						this.buffer.SetLength(0);
 						this.state = 7;
 						continue;
 					}
@@ -395,7 +395,7 @@ namespace OAuthClient
 				case '\'':
 					if (this.state == 5)
 					{
-						this.buffer.k(0);
+						this.buffer.SetLength(0);
 						this.state = 6;
 						continue;
 					}
@@ -411,7 +411,7 @@ namespace OAuthClient
 						// Quoted text is not trimmed, unlike unquoted parameters, so leading and
 						// trailing spaces stay part of the value.
 						this.parameters.o(new FormatTemplate(this.buffer.ToString(), this.element, false));
-						this.buffer.k(0);
+						this.buffer.SetLength(0);
 						this.state = 4;
 						continue;
 					}
@@ -420,7 +420,7 @@ namespace OAuthClient
 				case '"':
 					if (this.state == 5)
 					{
-						this.buffer.k(0);
+						this.buffer.SetLength(0);
 						this.state = 9;
 						continue;
 					}
@@ -434,7 +434,7 @@ namespace OAuthClient
 					if (this.state == 9)
 					{
 						this.parameters.o(new FormatTemplate(this.buffer.ToString(), this.element, false));
-						this.buffer.k(0);
+						this.buffer.SetLength(0);
 						this.state = 4;
 						continue;
 					}
@@ -511,7 +511,7 @@ namespace OAuthClient
 			{
 				constantValue = this.buffer.ToString();
 			}
-			if (this.buffer.G() > 0)
+			if (this.buffer.Length() > 0)
 			{
 				parts.o(this.buffer.ToString());
 			}

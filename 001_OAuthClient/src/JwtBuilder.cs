@@ -142,12 +142,12 @@ namespace OAuthClient
 		/// </summary>
 		private string CloseObject(SchemaXmlBuilder builder)
 		{
-			bool skip = !StringHelper2.W(builder, builder.G() - 1).Equals(",");
+			bool skip = !StringHelper2.W(builder, builder.Length() - 1).Equals(",");
 			if (!skip)
 			{
-				builder.o(builder.G() - 1, builder.G());
+				builder.o(builder.Length() - 1, builder.Length());
 			}
-			skip = StringHelper2.W(builder, builder.G() - 1).Equals("}");
+			skip = StringHelper2.W(builder, builder.Length() - 1).Equals("}");
 			if (!skip)
 			{
 				builder.Append("}");

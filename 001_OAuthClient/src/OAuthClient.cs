@@ -284,7 +284,7 @@ namespace OAuthClient {
                                 dataType = cacheConnection.v(false, 16, 65535, -1, -1);
                             }
                             // Puts a comma before every definition except the first.
-                            if (columnDefinitions.G() > 0) {
+                            if (columnDefinitions.Length() > 0) {
                                 columnDefinitions.Append(", ");
                             }
                             columnDefinitions.Append(cacheConnection.B(column.GetColumnName())).Append(" ").Append(dataType);
@@ -731,14 +731,14 @@ namespace OAuthClient {
                         }
                     }
                 } catch (System.Exception ex) {
-                    if (errors.G() > 0) {
+                    if (errors.Length() > 0) {
                         errors.Append(System.Environment.NewLine);
                     }
                     errors.Append("Sync[" + syncIndex + "]: " + StringHelper.MessageOrEmpty(ex));
                 }
                 syncIndex++;
             }
-            if (errors.G() > 0) {
+            if (errors.Length() > 0) {
                 throw CacheErrors.Q("ExecutionException", "Updategrams error: {0}", errors.ToString
                                                                                           ());
             }

@@ -699,7 +699,7 @@ namespace OAuthClient
 
       // Drops the final separator character. It assumes at least one parameter was written; for
       // location 0 with none, it would cut into "OAuth ".
-      string  result = StringHelper2.Substring(header, 0, header.G()-1);
+      string  result = StringHelper2.Substring(header, 0, header.Length()-1);
       return  result;
     }
 
@@ -1092,9 +1092,9 @@ namespace OAuthClient
           }
 
           // Removes the trailing '&'.
-          if (body.G() > 0)
+          if (body.Length() > 0)
           {
-            session.SetPostDataFromFile(StringHelper2.Substring(body, 0, body.G()-1));
+            session.SetPostDataFromFile(StringHelper2.Substring(body, 0, body.Length()-1));
           }
           else
           {
@@ -1303,7 +1303,7 @@ namespace OAuthClient
       // Removes the trailing '&', or a '?' left with no parameters is kept.
       if (builder.ToString().EndsWith("&"))
       {
-        builder.k(builder.G()-1);
+        builder.SetLength(builder.Length()-1);
       }
 
       result = builder.ToString();

@@ -127,7 +127,7 @@ namespace OAuthClient
 
 				if (!name.Equals(""))
 				{
-					if (builder.G() == 0)
+					if (builder.Length() == 0)
 					{
 						builder.Append(name);
 					}
@@ -189,7 +189,7 @@ namespace OAuthClient
 
 				if (!name.Equals(""))
 				{
-					if (builder.G() == 0)
+					if (builder.Length() == 0)
 					{
 						builder.Append(name);
 					}

@@ -153,7 +153,7 @@ namespace OAuthClient {
           }
         }
         catch (System.Exception ex) {
-          if (log.G() > 0) {
+          if (log.Length() > 0) {
             log.Append(" ");
           }
 

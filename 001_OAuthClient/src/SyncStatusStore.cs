@@ -450,7 +450,7 @@ this.provider.hV(true, 250),
         {
             if (value != null)
             {
-                if (t.G() > 0 && !noSeparator)
+                if (t.Length() > 0 && !noSeparator)
                 {
                     t.Append(",");
                 }

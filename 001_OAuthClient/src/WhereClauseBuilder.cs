@@ -420,7 +420,7 @@ namespace OAuthClient
 					{
 						// The first non-empty condition opens WHERE and later ones are joined with
 						// AND.
-						tMa.Append((tMa.G() == 0) ? "WHERE " : " AND ");
+						tMa.Append((tMa.Length() == 0) ? "WHERE " : " AND ");
 						tMa.Append(text);
 					}
 				}

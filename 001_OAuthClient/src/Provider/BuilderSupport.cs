@@ -10,15 +10,14 @@ using System.Windows.Forms;
 
 namespace OAuthClient
 {
-	/// <summary>A growable character buffer: G() its length, F(i) the character at i, Append appends, k sets the length.</summary>
+	/// <summary>A growable character buffer: Length() its length, F(i) the character at i, Append appends, SetLength sets the length.</summary>
 	partial class SchemaXmlBuilder
 	{
 		private readonly StringBuilder text = new StringBuilder();
-		public int G() { return text.Length; }
+		public int Length() { return text.Length; }
 		public char F(int index) { return text[index]; }
 		public SchemaXmlBuilder Append(string value) { text.Append(value); return this; }
 		public SchemaXmlBuilder Append(char value) { text.Append(value); return this; }
-		public void k(int length) { text.Length = length; }
 		public void SetLength(int length) { text.Length = length; }
 		public override string ToString() { return text.ToString(); }
 		public string Substring(int start, int end) { return text.ToString(start, end - start); }

@@ -279,7 +279,7 @@ namespace OAuthClient
 	/// <summary>j(index, text) inserts text at index.</summary>
 	partial class SchemaXmlBuilder
 	{
-		public void j(int index, string value) { string all = ToString(); k(0); Append(all.Insert(index, value)); }
+		public void j(int index, string value) { string all = ToString(); SetLength(0); Append(all.Insert(index, value)); }
 	}
 
 	static partial class StringHelper

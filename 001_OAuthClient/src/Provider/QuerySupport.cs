@@ -150,11 +150,6 @@ namespace OAuthClient
 		}
 	}
 
-	partial class SchemaXmlBuilder
-	{
-		public int Length() { return G(); }
-	}
-
 	static class QueryContextExtensions
 	{
 		/// <summary>Sets the single value of a setting.</summary>

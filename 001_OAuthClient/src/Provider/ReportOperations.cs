@@ -202,10 +202,9 @@ namespace OAuthClient
 		}
 	}
 
-	/// <summary>The text of a statement's value list being built (Length its length so far).</summary>
+	/// <summary>The text of a statement's value list being built.</summary>
 	class SqlTextBuilder : SchemaXmlBuilder
 	{
-		public int Length() { return G(); }
 	}
 }
 

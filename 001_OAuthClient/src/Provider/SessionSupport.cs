@@ -589,7 +589,7 @@ namespace OAuthClient
 	partial class SchemaXmlBuilder
 	{
 		public SchemaXmlBuilder Append(object value) { return Append(Convert.ToString(value, CultureInfo.InvariantCulture)); }
-		public int GetLength() { return G(); }
-		public void o(int start, int end) { string all = ToString(); k(0); Append(all.Remove(start, end - start)); }
+		public int GetLength() { return Length(); }
+		public void o(int start, int end) { string all = ToString(); SetLength(0); Append(all.Remove(start, end - start)); }
 	}
 }

@@ -1337,7 +1337,7 @@ namespace OAuthClient {
 				valueString = "\"" + valueString.Replace("\"", "\"\"") + "\"";
 
 				// Pairs are joined by ';', with no leading or trailing separator.
-				if (result.G() > 0) {
+				if (result.Length() > 0) {
 					result.Append(";");
 				}
 				result.Append(StringHelper.sQ("{0}={1}", new string[] { key, valueString }));
