@@ -91,28 +91,28 @@ namespace OAuthClient {
 
       // fix date format
       if (!StringHelper.IsNullOrEmpty(endCreateDate)) {
-        endCreateDate = KeyGenerator.M(endCreateDate, false, true).N("yyyy-MM-dd");
+        endCreateDate = KeyGenerator.Parse(endCreateDate, false, true).Format("yyyy-MM-dd");
       }
       if (!StringHelper.IsNullOrEmpty(endDate)) {
-        endDate = KeyGenerator.M(endDate, false, true).N("yyyy-MM-dd");
+        endDate = KeyGenerator.Parse(endDate, false, true).Format("yyyy-MM-dd");
       }
       if (!StringHelper.IsNullOrEmpty(endDueDate)) {
-        endDueDate = KeyGenerator.M(endDueDate, false, true).N("yyyy-MM-dd");
+        endDueDate = KeyGenerator.Parse(endDueDate, false, true).Format("yyyy-MM-dd");
       }
       if (!StringHelper.IsNullOrEmpty(endModDate)) {
-        endModDate = KeyGenerator.M(endModDate, false, true).N("yyyy-MM-dd");
+        endModDate = KeyGenerator.Parse(endModDate, false, true).Format("yyyy-MM-dd");
       }
       if (!StringHelper.IsNullOrEmpty(startCreateDate)) {
-        startCreateDate = KeyGenerator.M(startCreateDate, false, true).N("yyyy-MM-dd");
+        startCreateDate = KeyGenerator.Parse(startCreateDate, false, true).Format("yyyy-MM-dd");
       }
       if (!StringHelper.IsNullOrEmpty(startDate)) {
-        startDate = KeyGenerator.M(startDate, false, true).N("yyyy-MM-dd");
+        startDate = KeyGenerator.Parse(startDate, false, true).Format("yyyy-MM-dd");
       }
       if (!StringHelper.IsNullOrEmpty(startDueDate)) {
-        startDueDate = KeyGenerator.M(startDueDate, false, true).N("yyyy-MM-dd");
+        startDueDate = KeyGenerator.Parse(startDueDate, false, true).Format("yyyy-MM-dd");
       }
       if (!StringHelper.IsNullOrEmpty(startModDate)) {
-        startModDate = KeyGenerator.M(startModDate, false, true).N("yyyy-MM-dd");
+        startModDate = KeyGenerator.Parse(startModDate, false, true).Format("yyyy-MM-dd");
       }
 
       // set SQL language inputs

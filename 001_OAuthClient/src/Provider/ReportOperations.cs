@@ -154,13 +154,6 @@ namespace OAuthClient
 		}
 	}
 
-	/// <summary>M(text, utc, lenient) reads a date (Parse), N(pattern) writes it (Format).</summary>
-	partial class KeyGenerator
-	{
-		public static KeyGenerator M(string text, bool utc, bool lenient) { return Parse(text, utc, lenient); }
-		public string N(string pattern) { return Format(pattern); }
-	}
-
 	// ---- ParameterBuilder
 
 	/// <summary>The parameters of a request by name, in the order they were first set (a name of several
