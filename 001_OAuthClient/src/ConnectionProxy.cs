@@ -382,16 +382,16 @@ namespace OAuthClient
                                 }
                                 // A key with one value is stored as a string; a key with several
                                 // values is stored as a string array in their order.
-                                if (ci.ci(dw) <= 1)
+                                if (ci.GetCount(dw) <= 1)
                                 {
                                     eg = ci.GetValue(dw);
                                 }
                                 else
                                 {
-                                    string[] arr = new string[ci.ci(dw)];
-                                    for (int g = 0; g < ci.ci(dw); g++)
+                                    string[] arr = new string[ci.GetCount(dw)];
+                                    for (int g = 0; g < ci.GetCount(dw); g++)
                                     {
-                                        arr[g] = ci.KD(dw, g);
+                                        arr[g] = ci.GetValueAt(dw, g);
                                     }
                                     eg = arr;
                                 }
@@ -590,7 +590,7 @@ namespace OAuthClient
                     foreach (string text in array)
                     {
                         String val;
-                        int ct = en.ci(text);
+                        int ct = en.GetCount(text);
                         // An info key with several values is joined with commas, so values "a" and
                         // "b" become "a,b".
                         if (ct > 1)
@@ -602,7 +602,7 @@ namespace OAuthClient
                                 {
                                     db.Append(",");
                                 }
-                                db.Append(en.KD(text, sq));
+                                db.Append(en.GetValueAt(text, sq));
                             }
                             val = db.ToString();
                         }

@@ -432,7 +432,7 @@ namespace OAuthClient {
                             // A key that holds several values becomes "key#" plus
                             // "key#1".."key#n"; for example 3 values give key#, key#1, key#2,
                             // key#3. In bypass mode every key counts as a single value.
-                            ln = objProjs == null ? handle.ci(key) : 1;
+                            ln = objProjs == null ? handle.GetCount(key) : 1;
                             {
                                 var dc = this.Connection.IsBypassed();
 

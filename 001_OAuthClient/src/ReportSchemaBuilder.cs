@@ -179,9 +179,9 @@ namespace OAuthClient {
       // create attributes from columns
       String attribute = "    ";
       NodeList<String> columnNames = new NodeList<String>();
-      for (int i = 0; i < columnsResult[0].ci("columnname"); i++) {
-        string colName = columnsResult[0].KD("columnname", i).ToString();
-        string colType = columnsResult[0].KD("columntype", i).ToString();
+      for (int i = 0; i < columnsResult[0].GetCount("columnname"); i++) {
+        string colName = columnsResult[0].GetValueAt("columnname", i).ToString();
+        string colType = columnsResult[0].GetValueAt("columntype", i).ToString();
 
         colName = GetUniqueName(columnNames, colName);
         columnNames.Add(colName);
@@ -523,8 +523,8 @@ namespace OAuthClient {
       }
       schema.Append("  <rsb:call op=\"quickbooksonlineadoOnlineExecuteReport\">\r\n");
       int count = 0;
-      for (int i = 0; i < columnsResult[0].ci("columnname"); i++) {
-        schema.Append("    <rsb:set attr=\"" + SecurityElement.Escape(columnsResult[0].KD("columnname", i).ToString()) + "\" value=\"[ColumnValue" + (count + 1) + " | def()]\" />\r\n");
+      for (int i = 0; i < columnsResult[0].GetCount("columnname"); i++) {
+        schema.Append("    <rsb:set attr=\"" + SecurityElement.Escape(columnsResult[0].GetValueAt("columnname", i).ToString()) + "\" value=\"[ColumnValue" + (count + 1) + " | def()]\" />\r\n");
         count++;
       }
       schema.Append("    <rsb:push />\r\n");
@@ -540,7 +540,7 @@ namespace OAuthClient {
       // return success and the number of columns
       pTable.SetOutput("result", "success");
       pTable.SetOutput("schemafile", schemaLocation);
-      pTable.SetOutput("columns", columnsResult[0].ci("columnname") + "");
+      pTable.SetOutput("columns", columnsResult[0].GetCount("columnname") + "");
       pTable.xf("Schema: " + reportName + ".rsd", "The schema " + schemaLocation + " was created.");
     }
 

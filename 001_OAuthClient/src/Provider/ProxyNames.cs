@@ -41,12 +41,6 @@ namespace OAuthClient
 			}
 			return Names().Where(n => StringHelper.EqualsIgnoreCase(n, pattern)).ToArray();
 		}
-
-		/// <summary>How many values a name holds.</summary>
-		public int ci(string name) { return GetCount(name); }
-
-		/// <summary>The value of a name at an index.</summary>
-		public string KD(string name, int index) { return GetValueAt(name, index); }
 	}
 
 	static partial class ColumnInfoFactory
