@@ -98,11 +98,11 @@ namespace App.Records {
       throw new CryptographicException("Unsupported MAC " + name + ".");
     }
     /// <summary>Sets the MAC key.</summary>
-    public static void g(KeyedHashAlgorithm mac, byte[] key) { mac.Key = key; }
+    public static void SetMacKey(KeyedHashAlgorithm mac, byte[] key) { mac.Key = key; }
     /// <summary>MAC size in bits.</summary>
-    public static int X(KeyedHashAlgorithm mac) { return mac.HashSize; }
+    public static int MacSizeInBits(KeyedHashAlgorithm mac) { return mac.HashSize; }
     /// <summary>The finished MAC value.</summary>
-    public static byte[] k(KeyedHashAlgorithm mac) { return mac.Hash; }
+    public static byte[] MacValue(KeyedHashAlgorithm mac) { return mac.Hash; }
 
     /// <summary>A block cipher by SSH name, with or without its mode suffix ("aes256-cbc", "aes256", "3des").</summary>
     public static SymmetricAlgorithm CreateCipher(string name) {
@@ -118,10 +118,10 @@ namespace App.Records {
       }
       throw new CryptographicException("Cipher " + name + " is not supported.");
     }
-    public static void X(SymmetricAlgorithm a, CipherMode mode) { a.Mode = mode; }
-    public static void k(SymmetricAlgorithm a, PaddingMode padding) { a.Padding = padding; }
+    public static void SetMode(SymmetricAlgorithm a, CipherMode mode) { a.Mode = mode; }
+    public static void SetPadding(SymmetricAlgorithm a, PaddingMode padding) { a.Padding = padding; }
     /// <summary>Block size of a cipher transform in bytes.</summary>
-    public static int u(ICryptoTransform t) { return t.InputBlockSize; }
+    public static int BlockSize(ICryptoTransform t) { return t.InputBlockSize; }
 
     /// <summary>Verifies an RSA (PKCS#1 v1.5) or DSA signature of data.</summary>
     public static bool VerifySignature(object keyParameters, byte[] signature, byte[] data, string hash) {

@@ -423,7 +423,7 @@ namespace App.Records {
                     sendMac.TransformBlock(buffer, 0, paddedLength, buffer, 0);
                     sendMac.TransformFinalBlock(new byte[0], 0, 0);
                     // The MAC is appended after the padded packet, truncated to sendMacLength.
-                    ArrayUtil.Copy(CryptoHelper.k(sendMac), 0, buffer, paddedLength, sendMacLength);
+                    ArrayUtil.Copy(CryptoHelper.MacValue(sendMac), 0, buffer, paddedLength, sendMacLength);
                 }
 
                 // Only the first paddedLength bytes are encrypted. The MAC bytes stay in the clear
@@ -1246,7 +1246,7 @@ namespace App.Records {
                 encryptIv = null;
 
                 encryptor = this.CreateCipher(cipher, 1, key, iv);
-                encryptBlockSize = CryptoHelper.u(encryptor);
+                encryptBlockSize = CryptoHelper.BlockSize(encryptor);
 				// For these two cipher names, the first 1536 bytes of keystream are thrown away so
 				// that both ends start from the same point. Errors from that step are ignored.
 				if(cipher.Equals(SshAlgorithms.ArcFour128) || cipher.Equals(SshAlgorithms.ArcFour256))
@@ -1262,9 +1262,9 @@ namespace App.Records {
                     sendMacLength = 0;
                 } else {
                     sendMac = CryptoHelper.CreateMac(EncodingHelper2.JoinWith("", EncodingHelper2.Split(mac, "-"), 0, 2));
-                    CryptoHelper.g(sendMac, macKey);
+                    CryptoHelper.SetMacKey(sendMac, macKey);
 
-                    sendMacLength = CryptoHelper.X(sendMac);
+                    sendMacLength = CryptoHelper.MacSizeInBits(sendMac);
                     // A "-96" algorithm keeps 96 bits, which is 12 bytes. Otherwise the full
                     // digest size in bits is used, divided by 8. Example: 160 bits gives 20 bytes.
                     int truncated = mac.IndexOf("-96");
@@ -1320,16 +1320,16 @@ namespace App.Records {
 
                 name = EncodingHelper2.Substring(name, 0, name.Length - 4);
                 algorithm = CryptoHelper.CreateCipher(name);
-                CryptoHelper.X(algorithm, System.Security.Cryptography.CipherMode.ECB);
+                CryptoHelper.SetMode(algorithm, System.Security.Cryptography.CipherMode.ECB);
                 initVector = null;
                 counterMode = true;
             } else {
                 algorithm = CryptoHelper.CreateCipher(name);
-                CryptoHelper.X(algorithm, System.Security.Cryptography.CipherMode.CBC);
+                CryptoHelper.SetMode(algorithm, System.Security.Cryptography.CipherMode.CBC);
             }
             // Padding is off because every call passes whole blocks. The packet layer pads packets
             // itself.
-            CryptoHelper.k(algorithm, System.Security.Cryptography.PaddingMode.None);
+            CryptoHelper.SetPadding(algorithm, System.Security.Cryptography.PaddingMode.None);
 
             if (direction == 0) {
                 if (counterMode) {
@@ -1358,7 +1358,7 @@ namespace App.Records {
                 decryptIv = null;
 
                 decryptor = this.CreateCipher(cipher, 0, key, iv);
-                decryptBlockSize = CryptoHelper.u(decryptor);
+                decryptBlockSize = CryptoHelper.BlockSize(decryptor);
 				if(cipher.Equals(SshAlgorithms.ArcFour128) || cipher.Equals(SshAlgorithms.ArcFour256))
 				{
 					try{
@@ -1372,9 +1372,9 @@ namespace App.Records {
                     receiveMacLength = 0;
                 } else {
                     receiveMac = CryptoHelper.CreateMac(EncodingHelper2.JoinWith("", EncodingHelper2.Split(mac, "-"), 0, 2));
-                    CryptoHelper.g(receiveMac, macKey);
+                    CryptoHelper.SetMacKey(receiveMac, macKey);
 
-                    receiveMacLength = CryptoHelper.X(receiveMac);
+                    receiveMacLength = CryptoHelper.MacSizeInBits(receiveMac);
                     int truncated = mac.IndexOf("-96");
                     if (truncated > -1) {
                         receiveMacLength = 96;
@@ -2120,7 +2120,7 @@ namespace App.Records {
 							receiveMac.TransformBlock(receiveBuffer, 0, packetLength, receiveBuffer, 0);
 							receiveMac.TransformFinalBlock(ProtocolConstants.EmptyBytes, 0, 0);
 
-							byte[] expectedMac = CryptoHelper.k(receiveMac);
+							byte[] expectedMac = CryptoHelper.MacValue(receiveMac);
 							// Only the first receiveMacLength bytes are compared, which covers
 							// truncated "-96" MACs.
 							for (int index = 0; index < receiveMacLength; index++) {
