@@ -198,11 +198,11 @@ internal sealed class ScpTransfer : SecureShellClient {
   /// RunAction's finally block, which lets this wait end.
   /// </summary>
   internal override void CheckForData() {
-    lock(pm) {
+    lock(SyncRoot) {
       if ( interrupted ) return;
       interrupted = true;
       if ( ReferenceEquals(((SshChannelBase)this).rc(), CollectionUtil.uy()) ) return;
-      CollectionUtil.PulseAll(pm);
+      CollectionUtil.PulseAll(SyncRoot);
     }
     while ( this.IsTransferring() ) {
       ((SshChannelBase)this).uH();
@@ -210,13 +210,13 @@ internal sealed class ScpTransfer : SecureShellClient {
   }
   
   private bool IsTransferring() {
-    lock(pm) {
+    lock(SyncRoot) {
       return currentAction == 3 || currentAction == 4;
     }
   }
   
   private void CheckInterrupted() {
-    lock(pm) {
+    lock(SyncRoot) {
       if ( interrupted ) {
         throw new ProductException(301, "Interrupted.");
       }
@@ -238,7 +238,7 @@ internal sealed class ScpTransfer : SecureShellClient {
   /// </summary>
   private void RunAction(int action) {
     int previousAction;
-    lock(pm) {
+    lock(SyncRoot) {
       previousAction = currentAction;
       if ( action == 0 ) {
         this.CheckForData();
@@ -252,10 +252,10 @@ internal sealed class ScpTransfer : SecureShellClient {
         case 2:
           break;
         default:
-          // Every action except 1 and 2 first runs action 1 when ry() is false. At that point
+          // Every action except 1 and 2 first runs action 1 when IsConnected() is false. At that point
           // currentAction is still 0, and the lock on pm is re-entrant, so the nested RunAction
           // passes the busy check.
-          if ( !(this.ry()) ) {
+          if ( !(this.IsConnected()) ) {
             this.SetGssapiMechanism(1);
           }
           break;
@@ -265,13 +265,13 @@ internal sealed class ScpTransfer : SecureShellClient {
       currentAction = action;
       interrupted = false;
     }
-    this.rO();
+    this.ClearPendingError();
     try {
       switch (action) {
         case 1:
           this.CloseScpChannel();
           base.ResetState();
-          this.rO();
+          this.ClearPendingError();
           break;
         case 3:
           this.Download();
@@ -282,11 +282,11 @@ internal sealed class ScpTransfer : SecureShellClient {
       }
     }
     catch(ProductException ex) {
-      this.un(ex);
+      this.StoreErrorAndDisconnect(ex);
     }
     finally {
-      this.rs();
-      lock(pm) {
+      this.ThrowPendingError();
+      lock(SyncRoot) {
         currentAction = previousAction;
         ((ProtocolConstants) this).uO();
       }
@@ -441,7 +441,7 @@ internal sealed class ScpTransfer : SecureShellClient {
       this.WaitForServerResponse();
       ((SshChannelBase)this).rd(0);
       while ( sent < length ) {
-        if ( !(this.ry()) ) {
+        if ( !(this.IsConnected()) ) {
           message = "Encountered error while waiting for packet: server disconnected.";
           throw new ProductException(1001, message);
         }
@@ -489,7 +489,7 @@ internal sealed class ScpTransfer : SecureShellClient {
     long length;
     string localDirectory, pattern;
     FileSource localEntry;
-    lock(pm) {
+    lock(SyncRoot) {
       if ( IsNullOrEmpty(remoteFile) && IsNullOrEmpty(remotePath) ) {
         message = "You must set RemoteFile or RemotePath before attempting a download or upload.";
         throw new ProductException(1101, message);
@@ -583,7 +583,7 @@ internal sealed class ScpTransfer : SecureShellClient {
     FileSource localEntry;
     bool localIsDirectory, createdStream;
     string[] modes;
-    lock(pm) {
+    lock(SyncRoot) {
       if ( downloadStream == null && IsNullOrEmpty(localFile) ) {
         message = "You must set LocalFile or DownloadStream before attempting to download.";
         throw new ProductException(1101, message);
@@ -603,7 +603,7 @@ internal sealed class ScpTransfer : SecureShellClient {
       WriteChannelData(scpChannel, ZeroByte);
       try {
         directories = new ObjectList();
-        while ( this.ry() && commandActive ) {
+        while ( this.IsConnected() && commandActive ) {
           // Per-entry state is reset so values from the previous file do not leak into the next
           // one.
           this.currentLocalPath = ProtocolConstants.Empty;
@@ -754,7 +754,7 @@ internal sealed class ScpTransfer : SecureShellClient {
                   // also depends on it.
                   while ( receivingData && pj == null ) {
                     ((SshChannelBase)this).uH();
-                    if ( !(this.ry()) ) {
+                    if ( !(this.IsConnected()) ) {
                       message = "Encountered error while waiting for packet: server disconnected.";
                       throw new ProductException(1001, message);
                     }
@@ -861,7 +861,7 @@ internal sealed class ScpTransfer : SecureShellClient {
       string text;
       int code;
       string message;
-      lock(pm) {
+      lock(SyncRoot) {
         ((SshChannelBase)this).uH();
         if ( responseBuffer.Xv() > 0 ) {
           if ( responseBuffer.Xr(0) == 0 ) {
@@ -890,7 +890,7 @@ internal sealed class ScpTransfer : SecureShellClient {
         }
       }
       if ( returnEarly ) return line;
-      if ( !(this.ry()) ) {
+      if ( !(this.IsConnected()) ) {
         message = "Encountered error while waiting for packet: server disconnected.";
         throw new ProductException(1001, message);
       }

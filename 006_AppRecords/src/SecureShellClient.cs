@@ -232,7 +232,7 @@ namespace App.Records
 
         public void ConnectTo(string host, int port)
         {
-            lock (pm)
+            lock (SyncRoot)
             {
                 try
                 {
@@ -242,14 +242,14 @@ namespace App.Records
                 }
                 finally
                 {
-                    rs();
+                    ThrowPendingError();
                 }
             }
         }
 
         public void SetConnectionState(bool connect)
         {
-            lock (pm)
+            lock (SyncRoot)
             {
                 string message;
 
@@ -257,7 +257,7 @@ namespace App.Records
                 {
                     // Connecting twice is refused; the caller must close the current connection
                     // first.
-                    if (ry())
+                    if (IsConnected())
                     {
                         message = "Already connected. If you want to reconnect, close the current connection first.";
                         throw new ProductException(104, message);
@@ -271,7 +271,7 @@ namespace App.Records
                     {
                         // Any failure during setup drops the connection before the error is
                         // rethrown, so no half-open state remains.
-                        rc(false);
+                        SetConnected(false);
 
                         if (ex is ProductException)
                         {
@@ -287,10 +287,10 @@ namespace App.Records
                     return;
                 }
 
-                if (ry())
+                if (IsConnected())
                 {
                     channels.Clear();
-                    rc(false);
+                    SetConnected(false);
                 }
             }
         }
@@ -301,7 +301,7 @@ namespace App.Records
         /// </summary>
         protected internal override void ResetState()
         {
-            rO();
+            ClearPendingError();
 
             serverHostKey = null;
 
@@ -311,7 +311,7 @@ namespace App.Records
 
             AuthenticateUser("ssh-connection");
 
-            rs();
+            ThrowPendingError();
         }
 
         public void GetHostKeyAlgorithms()
@@ -358,7 +358,7 @@ namespace App.Records
 
         protected internal override void OnInitialize()
         {
-            rL(22);
+            SetRemotePort(22);
         }
 
         #endregion
@@ -757,7 +757,7 @@ namespace App.Records
                             // A default realm is looked up for Kerberos when none is configured
                             // and either no principal name is given or explicit credentials are in
                             // use.
-                            if (useDelegCreds && (realm == null || realm.Length == 0) && (ra() == null || ra().Length == 0 || !defaultCredentials))
+                            if (useDelegCreds && (realm == null || realm.Length == 0) && (GetServicePrincipalName() == null || GetServicePrincipalName().Length == 0 || !defaultCredentials))
                             {
                                 LogMessage("Looking up default Kerberos Realm.");
                                 realm = kInterface.GetDefaultRealm(null);
@@ -770,7 +770,7 @@ namespace App.Records
                                 kInterface.SetCredentials(GetCompressionAlgorithms() + (useDelegCreds ? ("@" + realm) : ""), null, GetCipherAlgorithms());
 
                             //Set target SPN via concatenation ('host/server@REALM')
-                            var spn = ra();
+                            var spn = GetServicePrincipalName();
                             // Without a configured principal the name is built as
                             // host/server@realm, e.g. "host/example@REALM".
                             if (useDelegCreds && (spn == null || spn.Length == 0))
@@ -1022,7 +1022,7 @@ namespace App.Records
 
             if (lpData != null && lpData.Length > 0)
             {
-                data.WriteString(lpData, uW());
+                data.WriteString(lpData, GetCharset());
             }
 
             SftpPacket reply = SendAndWaitForAny(data, new byte[] { 99, 100 });

@@ -39,14 +39,14 @@ namespace App.Records {
       base.AssignEventTargets(host);
     }
 
-    public bool IsOpen() { return ry() && sftpChannel != null; }
+    public bool IsOpen() { return IsConnected() && sftpChannel != null; }
     public int GetServerVersion() { return serverVersion; }
 
     /// <summary>Connects, authenticates, starts the sftp subsystem and agrees on version 3.</summary>
     public void Logon(string host, int port, string initialPath) {
       ConnectTo(host, port);
       try {
-        lock (pm) {
+        lock (SyncRoot) {
           sftpChannel = OpenChannelOfType("session");
           pending = ProtocolConstants.EmptyBytes;
           StartSubsystem("" + sftpChannel.GetLocalChannelId(), "subsystem", "sftp");
@@ -72,8 +72,8 @@ namespace App.Records {
 
     /// <summary>Closes the channel and the connection.</summary>
     public void Logoff() {
-      lock (pm) {
-        if (ry()) {
+      lock (SyncRoot) {
+        if (IsConnected()) {
           try {
             if (sftpChannel != null) CloseChannelResources(sftpChannel);
             SendDisconnect(11, "Client disconnecting.");
@@ -112,7 +112,7 @@ namespace App.Records {
       if (!IsOpen()) throw new ProductException(1103, "Not logged on: call SSHLogon first.");
       string target = Combine(remotePath, remoteFile);
       using (FileStream input = new FileStream(localFile, FileMode.Open, FileAccess.Read, FileShare.Read)) {
-        lock (pm) {
+        lock (SyncRoot) {
           SftpPacket open = Request(FXP_OPEN);
           open.WriteString(target);
           open.WriteInt(FXF_WRITE | FXF_CREAT | FXF_TRUNC);
@@ -218,7 +218,7 @@ namespace App.Records {
 
     /// <summary>Waits for one whole SFTP packet from the channel; returns its body.</summary>
     private SftpPacket ReadSftp() {
-      lock (pm) {
+      lock (SyncRoot) {
         while (true) {
           if (pending.Length >= 4) {
             int length = EncodingHelper2.ReadInt32(pending, 0);
@@ -229,7 +229,7 @@ namespace App.Records {
               return new SftpPacket(body);
             }
           }
-          if (!ry() || sftpChannel == null) throw new ProductException(1001, "Remote end disconnected while waiting for an SFTP reply.");
+          if (!IsConnected() || sftpChannel == null) throw new ProductException(1001, "Remote end disconnected while waiting for an SFTP reply.");
           uH();
         }
       }

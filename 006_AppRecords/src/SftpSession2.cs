@@ -151,7 +151,7 @@ namespace App.Records {
 
     //Handle ids only need to be unique.
     private string NextHandleId() {
-      lock(pm) {
+      lock(SyncRoot) {
         return "" + (++handleCounter);
       }
     }
@@ -165,7 +165,7 @@ namespace App.Records {
     }
 
     private void SendResponse(SftpPacket packet) {
-      lock(pm) {
+      lock(SyncRoot) {
         while (sending) {
           uH();
         }
@@ -180,9 +180,9 @@ namespace App.Records {
       }
       finally {
         LogPacket(packet, true);
-        lock(pm) {
+        lock(SyncRoot) {
           sending = false;
-          CollectionUtil.PulseAll(pm);
+          CollectionUtil.PulseAll(SyncRoot);
         }
       }
     }
@@ -306,7 +306,7 @@ namespace App.Records {
 
     protected internal void SendPacket(SftpPacket packet) {
       while (true) {
-        lock(pm) {
+        lock(SyncRoot) {
           if (!processing) {
             processing = true;
             break;
@@ -342,7 +342,7 @@ namespace App.Records {
         }
       }
       finally {
-        lock(pm) {
+        lock(SyncRoot) {
           processing = false;
         }
       }
@@ -645,7 +645,7 @@ namespace App.Records {
 
 
     private void AddHandle(OpenHandle handle) {
-      lock(pm) {
+      lock(SyncRoot) {
         handle.XW(NextHandleId());
         App.Records.CollectionUtil.Put(openHandles, handle.Xc(), handle);
       }
@@ -657,7 +657,7 @@ namespace App.Records {
       openHandles.Remove(handle.Xc());
     }
     private void CloseAllHandles() {
-      lock (pm) {
+      lock (SyncRoot) {
         IEnumerator files = CollectionUtil.EnumerateKeys(openHandles);
         try {
           while (files.MoveNext()) {
@@ -843,7 +843,7 @@ namespace App.Records {
       }
     }
     protected internal void ReadDirectoryEntries(string handle, string[] name, FileAttributes attrs, int[] errorCode) {
-      lock(pm) {
+      lock(SyncRoot) {
         OpenHandle x = GetOpenHandle(handle);
         if (x == null || !x.XI()) {
           errorCode[0] = StatusInvalidHandle;
@@ -906,7 +906,7 @@ namespace App.Records {
     }
 
     protected internal void CloseHandle(string handle, int[] errorCode) {
-      lock(pm) {
+      lock(SyncRoot) {
         OpenHandle x = GetOpenHandle(handle);
         if (x == null) {
           errorCode[0] = StatusInvalidHandle;
@@ -923,7 +923,7 @@ namespace App.Records {
     }
 
     protected internal void ReadFileData(string handle, long offset, int length, int[] errorCode) {
-      lock(pm) {
+      lock(SyncRoot) {
         OpenHandle x = GetOpenHandle(handle);
         if (x == null || x.XI()) {
           errorCode[0] = StatusInvalidHandle;
@@ -965,7 +965,7 @@ namespace App.Records {
     }
 
     protected internal void WriteFileData(string handle, long offset, int[] errorCode) {
-      lock(pm) {
+      lock(SyncRoot) {
         OpenHandle x = GetOpenHandle(handle);
         if (x == null || x.XI()) {
           errorCode[0] = StatusInvalidHandle;

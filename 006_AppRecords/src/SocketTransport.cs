@@ -9,13 +9,13 @@ namespace App.Records {
   /// TCP base of the SSH transport: connects, sends, and reads on the caller's thread. Every wait
   /// in the transport is a loop around uH(), which reads what the socket has (up to the timeout)
   /// and hands it to OnDataReceived, so events are raised on the thread that called the component.
-  /// Calls from the derived classes keep their machine-given names (see each member).
+  /// uH, f and ru keep their machine-given names: out-of-build callers reach them through missing types.
   /// </summary>
   internal abstract class SocketTransport {
     /// <summary>Lock and wait object of the connection.</summary>
-    protected internal readonly object pm = new object();
-    /// <summary>Socket options holder (rl.rf(true) turns Nagle off).</summary>
-    protected internal readonly SocketOptions rl = new SocketOptions();
+    protected internal readonly object SyncRoot = new object();
+    /// <summary>Socket options holder (Options.SetNoDelay(true) turns Nagle off).</summary>
+    protected internal readonly SocketOptions Options = new SocketOptions();
 
     private Socket socket;
     private string remoteHost = "";
@@ -39,67 +39,65 @@ namespace App.Records {
 
     internal sealed class SocketOptions {
       internal bool NoDelay;
-      internal void rf(bool noDelay) { NoDelay = noDelay; }
+      internal void SetNoDelay(bool noDelay) { NoDelay = noDelay; }
     }
 
     // ---- settings (names as the transport calls them) ----
     /// <summary>Sets the remote host.</summary>
-    protected internal void rf(string host) { remoteHost = host ?? ""; }
+    protected internal void SetRemoteHost(string host) { remoteHost = host ?? ""; }
     /// <summary>Sets the remote port.</summary>
-    protected internal void rL(int port) { remotePort = port; }
+    protected internal void SetRemotePort(int port) { remotePort = port; }
     /// <summary>Remote host.</summary>
-    protected internal string rW() { return remoteHost; }
+    protected internal string GetRemoteHost() { return remoteHost; }
     /// <summary>Timeout in seconds.</summary>
-    protected internal void a(int seconds) { timeoutSeconds = seconds; }
+    protected internal void SetTimeout(int seconds) { timeoutSeconds = seconds; }
     protected internal int GetTimeout() { return timeoutSeconds; }
     /// <summary>Receive buffer size.</summary>
-    protected internal void ra(int size) { bufferSize = size; }
+    protected internal void SetBufferSize(int size) { bufferSize = size; }
     /// <summary>Kerberos service principal name; none is configured here.</summary>
-    protected internal string ra() { return null; }
+    protected internal string GetServicePrincipalName() { return null; }
     /// <summary>Linger on close (kept as a flag).</summary>
     protected internal void ru(bool linger) { }
     /// <summary>Keep-alive flag.</summary>
-    protected internal void rj(bool keepAlive) { keepAliveFlag = keepAlive; }
+    protected internal void SetKeepAlive(bool keepAlive) { keepAliveFlag = keepAlive; }
     private bool keepAliveFlag;
     /// <summary>Send buffer size of the socket.</summary>
-    protected internal int rj() { return socket != null ? socket.SendBufferSize : bufferSize; }
+    protected internal int GetSendBufferSize() { return socket != null ? socket.SendBufferSize : bufferSize; }
     /// <summary>Charset of text sent in requests.</summary>
-    protected internal string uW() { return EncodingHelper2.Utf8Charset; }
+    protected internal string GetCharset() { return EncodingHelper2.Utf8Charset; }
     /// <summary>Turns delivery of received data to OnDataReceived on or off.</summary>
-    protected internal void rs(bool accept) { acceptData = accept; }
+    protected internal void SetAcceptData(bool accept) { acceptData = accept; }
     /// <summary>Line mode for the version exchange.</summary>
-    protected internal void rv(bool on) { lineMode = on; }
+    protected internal void SetLineMode(bool on) { lineMode = on; }
     /// <summary>End-of-line bytes used in line mode.</summary>
-    protected internal void rb(byte[] eol) { endOfLine = eol ?? new byte[0]; }
+    protected internal void SetEndOfLine(byte[] eol) { endOfLine = eol ?? new byte[0]; }
 
     // ---- state ----
-    /// <summary>Connected.</summary>
-    protected internal bool ry() { return connected; }
     public bool IsConnected() { return connected; }
     /// <summary>True while the connection is being torn down; received data is then dropped.</summary>
-    protected internal bool rQ() { return closing; }
+    protected internal bool IsClosing() { return closing; }
 
     /// <summary>Clears a stored error before a new connection or exchange.</summary>
-    protected internal void rO() { pendingError = null; }
+    protected internal void ClearPendingError() { pendingError = null; }
 
     /// <summary>Rethrows an error raised while received data was processed.</summary>
-    protected internal void rs() {
+    protected internal void ThrowPendingError() {
       ProductException e = pendingError;
       if (e != null) { pendingError = null; throw e; }
     }
 
     /// <summary>Stores an error raised while processing received data and drops the connection.</summary>
-    protected internal void un(ProductException error) {
+    protected internal void StoreErrorAndDisconnect(ProductException error) {
       if (pendingError == null) pendingError = error;
       NotifyError(error.GetCode(), error.Message);
       f(false, false);
     }
 
     /// <summary>Reports an error that does not stop the connection.</summary>
-    protected internal void Xs(ProductException error) { NotifyError(error.GetCode(), error.Message); }
+    protected internal void ReportError(ProductException error) { NotifyError(error.GetCode(), error.Message); }
 
     /// <summary>Connects (true) or disconnects (false).</summary>
-    protected internal void rc(bool connect) { f(connect, false); }
+    protected internal void SetConnected(bool connect) { f(connect, false); }
 
     /// <summary>Opens the socket to the host and port set before (connect true) or closes it.</summary>
     protected internal void f(bool connect, bool notify) {
@@ -107,7 +105,7 @@ namespace App.Records {
         if (connected) return;
         try {
           Socket s = new Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp);
-          s.NoDelay = rl.NoDelay;
+          s.NoDelay = Options.NoDelay;
           s.ReceiveBufferSize = bufferSize;
           if (keepAliveFlag) s.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.KeepAlive, true);
           IAsyncResult ar = s.BeginConnect(remoteHost, remotePort, null, null);
@@ -137,12 +135,12 @@ namespace App.Records {
       socket = null;
       NotifyDisconnected(0, "Connection closed.");
       closing = false;
-      CollectionUtil.PulseAll(pm);
+      CollectionUtil.PulseAll(SyncRoot);
     }
 
     // ---- sending ----
     /// <summary>Sends count bytes of buffer from offset (the last argument is a flags word).</summary>
-    protected internal void u(byte[] buffer, int offset, int count, int flags) {
+    protected internal void Send(byte[] buffer, int offset, int count, int flags) {
       if (!connected) throw new ProductException(1001, "Not connected.");
       int sent = 0;
       while (sent < count) {
@@ -151,13 +149,13 @@ namespace App.Records {
     }
 
     /// <summary>Sends one text line followed by CR LF.</summary>
-    protected internal void rm(string line) {
+    protected internal void SendLine(string line) {
       byte[] data = Encoding.ASCII.GetBytes(line + "\r\n");
-      u(data, 0, data.Length, 0);
+      Send(data, 0, data.Length, 0);
     }
 
     /// <summary>Reads one line (line mode): up to the end-of-line bytes, without them and without CR.</summary>
-    protected internal string rI() {
+    protected internal string ReadLine() {
       StringBuilder sb = new StringBuilder();
       byte last = endOfLine.Length > 0 ? endOfLine[endOfLine.Length - 1] : (byte)10;
       byte[] one = new byte[1];
@@ -180,16 +178,16 @@ namespace App.Records {
     /// if processing failed, and a timeout error if nothing arrived.
     /// </summary>
     protected internal void uH() {
-      rs();
+      ThrowPendingError();
       if (!connected) return;
-      if (lineMode || !acceptData) { Monitor.Wait(pm, 10); return; }
+      if (lineMode || !acceptData) { Monitor.Wait(SyncRoot, 10); return; }
       int waitMicro = timeoutSeconds > 0 ? timeoutSeconds * 1000000 : -1;
       bool ready;
       try { ready = socket.Poll(waitMicro, SelectMode.SelectRead); }
       catch (Exception ex) { f(false, false); throw new ProductException(ex, 1001, "Connection lost: " + ex.Message); }
       if (!ready) throw new ProductException(301, "Timeout.");
       ReadAvailable();
-      rs();
+      ThrowPendingError();
     }
 
     /// <summary>

@@ -65,12 +65,12 @@ internal class SshConnection : SshTransport, ICloneable {
   /// </summary>
   protected internal override void ResetState() {
     try {
-      rc(true);
+      SetConnected(true);
       base.ResetState();
-      lock (pm) {
+      lock (SyncRoot) {
         AuthenticateClient();
       }
-      rs();
+      ThrowPendingError();
     }
     catch(Exception aw) {
       String message = "SSH handshake failed: " + ProductException.MessageOrEmpty(aw);
@@ -617,7 +617,7 @@ internal class SshConnection : SshTransport, ICloneable {
     // 32768 maximum and a 10000 window, the first chunk is 10000. Whatever cannot be sent is
     // queued, and nothing new is sent while older data is still queued, so ordering is kept.
     while (channel.GetRemoteWindow() != 0 && !channel.HasPendingData() && (length - sent) > 0) {
-      lock (pm) {
+      lock (SyncRoot) {
         chunk = Math.Min(length - sent,channel.GetRemoteMaxPacket( ) - 48);
         chunk = (int)Math.Min(chunk, channel.GetRemoteWindow( ));
         SftpPacket packet = SshTransport.CreatePacket((byte)94);

@@ -250,7 +250,7 @@ namespace App.Records
 			bool connectedHere = false;
 			if ((new bool[]
 			{
-				!this.ry()
+				!this.IsConnected()
 			})[0])
 			{
 				this.AuthenticateAndOpenShell(base.GetVersionString(), base.GetSendWindowSize());
@@ -419,7 +419,7 @@ namespace App.Records
 				this.uH();
 				if ((new bool[]
 				{
-					!this.ry()
+					!this.IsConnected()
 				})[0])
 				{
 					// There is no other exit besides completion or disconnect, which throws 1502.

@@ -104,21 +104,21 @@ namespace App.Records {
 
 
         public SshTransport(object owner, System.Net.Sockets.Socket socket, object context) : base(owner, socket, context) {
-			rl.rf(true);
+			Options.SetNoDelay(true);
 			this.ru(false);
-			this.ra(65536);
-			this.rs(false);
-			this.rj(true);
-			this.a(60);
+			this.SetBufferSize(65536);
+			this.SetAcceptData(false);
+			this.SetKeepAlive(true);
+			this.SetTimeout(60);
 			this.OnInitialize();
 		}
 
 
 
 
-        public String GetVersionString() { return this.rW(); }
+        public String GetVersionString() { return this.GetRemoteHost(); }
 
-        public int GetSendWindowSize() { return this.rj(); }
+        public int GetSendWindowSize() { return this.GetSendBufferSize(); }
 
         public string GetCompressionAlgorithms() { return EncodingHelper2.JoinWith(",", compressionAlgorithms); }
 
@@ -146,12 +146,12 @@ namespace App.Records {
 
 
         public void SetDescription(String  description) {
-                this.rf(description);
+                this.SetRemoteHost(description);
 
             }
 
         public void SetCompressionLevel(int level) {
-                this.rL(level);
+                this.SetRemotePort(level);
         }
 
         public void SetCompressionAlgorithms(String  list) { SetCompressionAlgorithms(EncodingHelper2.Split(list, ",", true)); }
@@ -344,7 +344,7 @@ namespace App.Records {
 
 
         protected internal void SendPacketInternal(SftpPacket packet, bool duringKeyExchange) {
-            lock (this.pm) {
+            lock (this.SyncRoot) {
                 // Only one packet is encrypted at a time, because the sequence number and cipher
                 // state depend on order.
                 while (this.sending)
@@ -439,17 +439,17 @@ namespace App.Records {
                     this.f(false, false);
                 }
                 finally {
-                    lock(this.pm) {
+                    lock(this.SyncRoot) {
                         sending = false;
-                        CollectionUtil.PulseAll( this.pm);
+                        CollectionUtil.PulseAll( this.SyncRoot);
                     }
                 }
                 throw new ProductException(error, 1014, message);
             }
 
-            lock (this.pm) {
+            lock (this.SyncRoot) {
                 try {
-					this.u(buffer, 0, paddedLength + sendMacLength, 1);
+					this.Send(buffer, 0, paddedLength + sendMacLength, 1);
                 } catch (Exception error) {
                     try {
                         this.f(false, false);
@@ -470,14 +470,14 @@ namespace App.Records {
                     bytesSinceRekey += paddedLength;
                 }
 
-                CollectionUtil.PulseAll( this.pm);
+                CollectionUtil.PulseAll( this.SyncRoot);
             }
         }
 
         internal override void CheckForData() {
-            if (!this.ry()) return;
+            if (!this.IsConnected()) return;
 
-            lock (this.pm) {
+            lock (this.SyncRoot) {
                 if(!this.isRekeying)
                 {
                     this.isRekeying = true;
@@ -487,7 +487,7 @@ namespace App.Records {
                 base.CheckForData();
                 this.isRekeying = false;
 
-                CollectionUtil.PulseAll( this.pm);
+                CollectionUtil.PulseAll( this.SyncRoot);
             }
         }
 
@@ -496,12 +496,12 @@ namespace App.Records {
         protected internal SftpPacket ReceivePacket() {
             String message;
 
-            lock (this.pm) {
+            lock (this.SyncRoot) {
                 // The loop waits until a packet is queued. A dropped connection ends the wait with
                 // error 1001.
                 while (pendingPackets.Count == 0) {
                     this.uH();
-                    if (!this.ry()) {
+                    if (!this.IsConnected()) {
                         message = "Encountered error while waiting for packet: remote end disconnected.";
                         throw new ProductException(1001, message);
                     }
@@ -733,13 +733,13 @@ namespace App.Records {
                 while (channel.GetRemoteWindow() == 0) {
                     this.uH();
 
-                    if (!this.ry() || channel.IsCloseSent()) {
+                    if (!this.IsConnected() || channel.IsCloseSent()) {
                         String message = "Cannot send channel data: remote end disconnected before adjusting window.";
                         throw new ProductException(1001, message);
                     }
                 }
 
-                lock (this.pm) {
+                lock (this.SyncRoot) {
                     // Each chunk is capped by the remote maximum packet size less 48 bytes of
                     // headroom, then by the remaining window. Example: a max packet of 32768 and a
                     // window of 10000 gives a chunk of 10000.
@@ -778,7 +778,7 @@ namespace App.Records {
             waitingForPacket = true;
             SftpPacket packet = null;
 
-            lock (this.pm) {
+            lock (this.SyncRoot) {
                 try {
                     while (waitingForPacket) {
                         packet = this.ReceivePacket();
@@ -802,7 +802,7 @@ namespace App.Records {
                     // The flag is cleared even on an exception, so that CheckForData and other
                     // senders are not left waiting.
                     waitingForPacket = false;
-                    CollectionUtil.PulseAll( this.pm);
+                    CollectionUtil.PulseAll( this.SyncRoot);
                 }
             }
 
@@ -844,7 +844,7 @@ namespace App.Records {
 
 
         protected internal SftpPacket SendAndWaitForAny(SftpPacket packet, byte[]  messageTypes) {
-            lock(this.pm) {
+            lock(this.SyncRoot) {
                 this.SendPacket(packet);
                 return this.WaitForPacketMatch(messageTypes);
             }
@@ -893,7 +893,7 @@ namespace App.Records {
 
             // Order matters here: rO, then the version exchange, then a full key exchange, all on
             // a clean state.
-            rO();
+            ClearPendingError();
             ExchangeVersions();
             PerformKeyExchange();
         }
@@ -903,14 +903,14 @@ namespace App.Records {
         protected internal void ExchangeVersions() {
             this.SendLocalVersion(this.localVersion);
             this.LogMessage(@"Sending local version: """ + localVersion + @""".");
-            this.rm(this.localVersion);
-            this.rb(ProtocolConstants.DefaultEol);
-            this.rv(true);
+            this.SendLine(this.localVersion);
+            this.SetEndOfLine(ProtocolConstants.DefaultEol);
+            this.SetLineMode(true);
 
             String  line = null;
             String  banner = "";
             while (true) {
-                line = this.rI();
+                line = this.ReadLine();
                 banner += line;
 
                 // Lines before the version line are kept in the banner, with CRLF added back after
@@ -930,15 +930,15 @@ namespace App.Records {
                         throw error;
                     }
                     else
-                        this.Xs(error);
+                        this.ReportError(error);
                 }
             }
 
             this.LogMessage(@"Read remote version string: """ + line + @""".");
             this.ReceiveRemoteVersion(banner);
 
-            this.rv(false);
-            this.rb(ProtocolConstants.EmptyBytes);
+            this.SetLineMode(false);
+            this.SetEndOfLine(ProtocolConstants.EmptyBytes);
         }
 
 
@@ -1079,13 +1079,13 @@ namespace App.Records {
 
 
         protected internal void PerformKeyExchange() {
-            lock (this.pm) {
+            lock (this.SyncRoot) {
                 this.LogMessage("Beginning key exchange.");
                 this.SendKexInit();
-                this.rs(true);
+                this.SetAcceptData(true);
 
                 while (kexState != 4) {
-                    if (!this.ry()) {
+                    if (!this.IsConnected()) {
                         string message = "Other end disconnected during key negotiation.";
                         throw new ProductException(1001, message);
                     }
@@ -1978,7 +1978,7 @@ namespace App.Records {
         /// unhandled packet ends the pass.
         /// </summary>
         private void ProcessQueuedPackets() {
-            lock (this.pm) {
+            lock (this.SyncRoot) {
                 while(pendingPackets.Count > 0)
                 {
                         try {
@@ -2037,7 +2037,7 @@ namespace App.Records {
 				// next packet.
 				int remaining;
 
-				if (this.rQ())
+				if (this.IsClosing())
 					return;
 
 				remaining = data.Length;
@@ -2190,7 +2190,7 @@ namespace App.Records {
 							pendingPackets.Add(packet);
 						}
 
-						CollectionUtil.PulseAll( pm);
+						CollectionUtil.PulseAll( SyncRoot);
 
 						// Rekeying by volume counts received packets only when keys are active and
 						// no renegotiation is running. The state is set back to 4 so that traffic
@@ -2210,7 +2210,7 @@ namespace App.Records {
 			}catch(Exception error) {
                // Every error, including ones that are not ProductException, goes to un instead of
                // escaping the receive callback.
-               this.un( (error is ProductException) ? ((ProductException)error) : (new ProductException(error)));
+               this.StoreErrorAndDisconnect( (error is ProductException) ? ((ProductException)error) : (new ProductException(error)));
 			}
         }
 
