@@ -741,8 +741,8 @@ namespace App.Records
                         for (int i = 0; i < mechs.Length; ++i)
                         {
                             GssContext mechanism = new GssContext();
-                            mechanism.t(mechs[i]);
-                            authPacket.WriteBlob(mechanism.rI());
+                            mechanism.WriteOid(mechs[i]);
+                            authPacket.WriteBlob(mechanism.GetBytes());
                         }
 
                         reply = SendAndWaitForAny(authPacket, new byte[] { 60, 51 });

@@ -449,8 +449,8 @@ internal class SshConnection : SshTransport, ICloneable {
     SftpPacket reply = SshTransport.CreatePacket((byte)60);
     String oid = authenticator.IsKerberos() ? SshAlgorithms.KerberosOid : SshAlgorithms.NtlmOid;
     GssContext context = new GssContext();
-    context.t(oid);
-    reply.WriteBlob(context.rI());
+    context.WriteOid(oid);
+    reply.WriteBlob(context.GetBytes());
     String target = authenticator.IsKerberos( ) ? GetKexAlgorithms( ) : ProtocolConstants.Empty;
     bool continueNeeded = true;
     // Tokens are exchanged until the authenticator reports completion. The last server token is
