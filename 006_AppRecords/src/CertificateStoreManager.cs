@@ -810,25 +810,25 @@ namespace App.Records
             RSAParameters parameters = new RSAParameters();
             if (ExportPublicKeyPem(searchSubject, searchData).Length > 0)
             {
-                parameters.Modulus = ToBytes(publicKey.f());
-                parameters.Exponent = ToBytes(publicKey.L());
+                parameters.Modulus = ToBytes(publicKey.GetModulus());
+                parameters.Exponent = ToBytes(publicKey.GetPublicExponent());
             }
 
             // Private key fields override the modulus taken from the public key, so the signature
             // uses the private key.
             if (HasPrivateKey(selectedCertificate.Xm()))
             {
-                parameters.Modulus = ToBytes(privateKey.f());
-                parameters.D = ToBytes(privateKey.c());
+                parameters.Modulus = ToBytes(privateKey.GetModulus());
+                parameters.D = ToBytes(privateKey.GetPrivateExponent());
                 if (privateKey is RsaPrivateKeyData)
                 {
                     RsaPrivateKeyData keyData = (RsaPrivateKeyData)privateKey;
-                    parameters.Exponent = ToBytes(keyData.s());
-                    parameters.P = ToBytes(keyData.b());
-                    parameters.Q = ToBytes(keyData.Q());
-                    parameters.DP = ToBytes(keyData.e());
-                    parameters.DQ = ToBytes(keyData.a());
-                    parameters.InverseQ = ToBytes(keyData.I());
+                    parameters.Exponent = ToBytes(keyData.GetPublicExponent());
+                    parameters.P = ToBytes(keyData.GetP());
+                    parameters.Q = ToBytes(keyData.GetQ());
+                    parameters.DP = ToBytes(keyData.GetDP());
+                    parameters.DQ = ToBytes(keyData.GetDQ());
+                    parameters.InverseQ = ToBytes(keyData.GetInverseQ());
                 }
             }
 

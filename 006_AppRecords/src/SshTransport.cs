@@ -606,25 +606,25 @@ namespace App.Records {
                 System.Security.Cryptography.RSAParameters parameters = new System.Security.Cryptography.RSAParameters();
 
                 if (publicKey != null) {
-                    parameters.Modulus = TrimLeadingZero(publicKey.f());
-                    parameters.Exponent = TrimLeadingZero(publicKey.L());
+                    parameters.Modulus = TrimLeadingZero(publicKey.GetModulus());
+                    parameters.Exponent = TrimLeadingZero(publicKey.GetPublicExponent());
                 }
 
                 // The private key's modulus replaces the public one. The public exponent and CRT
                 // values are available only from RsaPrivateKeyData.
                 if (privateKey != null) {
-                    parameters.Modulus = TrimLeadingZero(privateKey.f());
-                    parameters.D = TrimLeadingZero(privateKey.c());
+                    parameters.Modulus = TrimLeadingZero(privateKey.GetModulus());
+                    parameters.D = TrimLeadingZero(privateKey.GetPrivateExponent());
 
                     if (privateKey is RsaPrivateKeyData) {
                         RsaPrivateKeyData fullKey = (RsaPrivateKeyData)privateKey;
 
-                        parameters.Exponent = TrimLeadingZero(fullKey.s());
-                        parameters.P = TrimLeadingZero(fullKey.b());
-                        parameters.Q = TrimLeadingZero(fullKey.Q());
-                        parameters.DP = TrimLeadingZero(fullKey.e());
-                        parameters.DQ = TrimLeadingZero(fullKey.a());
-                        parameters.InverseQ = TrimLeadingZero(fullKey.I());
+                        parameters.Exponent = TrimLeadingZero(fullKey.GetPublicExponent());
+                        parameters.P = TrimLeadingZero(fullKey.GetP());
+                        parameters.Q = TrimLeadingZero(fullKey.GetQ());
+                        parameters.DP = TrimLeadingZero(fullKey.GetDP());
+                        parameters.DQ = TrimLeadingZero(fullKey.GetDQ());
+                        parameters.InverseQ = TrimLeadingZero(fullKey.GetInverseQ());
                     }
                 }
 
@@ -644,24 +644,24 @@ namespace App.Records {
                 DsaKeyData keyData = null;
 
                 if(publicKey != null) {
-                    parameters.Y = TrimLeadingZero(publicKey.y());
-                    keyData = publicKey.O();
+                    parameters.Y = TrimLeadingZero(publicKey.GetY());
+                    keyData = publicKey.GetParameters();
                 }
 
                 if(privateKey != null) {
-                    parameters.X = TrimLeadingZero(privateKey.n());
+                    parameters.X = TrimLeadingZero(privateKey.GetX());
 
                     // The domain parameters come from the public key when there is one. Otherwise
                     // they come from the private key.
                     if (publicKey == null) {
-                        keyData = privateKey.O();
+                        keyData = privateKey.GetParameters();
                     }
                 }
 
                 if(keyData != null) {
-                    parameters.P = TrimLeadingZero(keyData.t());
-                    parameters.G = TrimLeadingZero(keyData.j());
-                    parameters.Q = TrimLeadingZero(keyData.W());
+                    parameters.P = TrimLeadingZero(keyData.GetP());
+                    parameters.G = TrimLeadingZero(keyData.GetG());
+                    parameters.Q = TrimLeadingZero(keyData.GetQ());
                 }
 
                 return parameters;
