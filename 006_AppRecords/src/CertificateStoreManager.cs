@@ -474,7 +474,7 @@ namespace App.Records
             {
                 byte[] pem = EncodingHelper2.t(store.Certificates[index].RawData, "CERTIFICATE");
                 SshCertificate certificate = new SshCertificate(pem);
-                visitor.m(pem, certificate.rO(), certificate.rn(), certificate.uv(), certificate.rZ());
+                visitor.m(pem, certificate.rO(), certificate.rn(), certificate.uv(), certificate.HasPrivateKey());
             }
         }
 

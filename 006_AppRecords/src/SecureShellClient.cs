@@ -492,8 +492,8 @@ namespace App.Records
                 bool[] flag = { acceptAnyHostKey };
                 if (configuredHostKey != null)
                 {
-                    PublicKeyEncoder ufirst = configuredHostKey.us();
-                    PublicKeyEncoder usecond = serverHostKey.us();
+                    PublicKeyEncoder ufirst = configuredHostKey.GetPublicKey();
+                    PublicKeyEncoder usecond = serverHostKey.GetPublicKey();
                     // If either key cannot be decoded, the flag stays at the accept-any value
                     // instead of being forced to false.
                     if (ufirst != null && usecond != null)
@@ -538,8 +538,8 @@ namespace App.Records
                 //User already accepted host key during first key exchange
                 //Verify that the key matches
                 SshCertificate hostKey = new SshCertificate(10, qs, "", "");
-                PublicKeyEncoder ufirst = hostKey.us();
-                PublicKeyEncoder usecond = serverHostKey.us();
+                PublicKeyEncoder ufirst = hostKey.GetPublicKey();
+                PublicKeyEncoder usecond = serverHostKey.GetPublicKey();
 
                 bool eq = false;
                 if (ufirst != null && usecond != null)

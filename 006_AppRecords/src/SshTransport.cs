@@ -180,7 +180,7 @@ namespace App.Records {
         /// A host certificate must include a private key because it signs the exchange. Null clears
         /// it.
         /// </summary>
-        public void SetHostCertificate(SshCertificate certificate) { if (certificate != null && !certificate.rZ()) throw new ProductException(223, "SSHCert must have a private key."); hostCertificate = certificate; }
+        public void SetHostCertificate(SshCertificate certificate) { if (certificate != null && !certificate.HasPrivateKey()) throw new ProductException(223, "SSHCert must have a private key."); hostCertificate = certificate; }
 
 
         public void SetLocalVersion(String version) {
@@ -593,11 +593,11 @@ namespace App.Records {
 
 
         protected internal static Object GetHostKeyParameters(SshCertificate certificate, Boolean publicOnly) {
-            if (certificate.uu() == 1) {
+            if (certificate.GetKind() == 1) {
                 RsaPrivateKey privateKey = null;
                 if (!publicOnly)
-                    privateKey = (RsaPrivateKey)certificate.uc();
-                RsaPublicKey publicKey = (RsaPublicKey)certificate.us();
+                    privateKey = (RsaPrivateKey)certificate.GetPrivateKey();
+                RsaPublicKey publicKey = (RsaPublicKey)certificate.GetPublicKey();
 
                 // If the certificate has neither key, this returns null.
                 if (privateKey == null && publicKey == null)
@@ -633,8 +633,8 @@ namespace App.Records {
             else {
                 DsaPrivateKey privateKey = null;
                 if (!publicOnly)
-                    privateKey = (DsaPrivateKey)certificate.uc();
-                DsaPublicKey publicKey = (DsaPublicKey)certificate.us();
+                    privateKey = (DsaPrivateKey)certificate.GetPrivateKey();
+                DsaPublicKey publicKey = (DsaPublicKey)certificate.GetPublicKey();
 
                 if (privateKey == null && publicKey == null)
                     return null;
@@ -690,8 +690,8 @@ namespace App.Records {
                         // The fallback is used only when the flag in ProtocolConstants is set and
                         // ub returns a non-zero handle. Any failure there throws the original
                         // error again.
-                        if (this.hostCertificate.ub() != IntPtr.Zero) {
-                            signature = Oy.SystemCrypto.SignHash(hash, this.hostCertificate.ub(), 32772);
+                        if (this.hostCertificate.GetKeyHandle() != IntPtr.Zero) {
+                            signature = Oy.SystemCrypto.SignHash(hash, this.hostCertificate.GetKeyHandle(), 32772);
                         }
                     }
                     catch{
@@ -1467,7 +1467,7 @@ namespace App.Records {
         /// The result is 0 when there is no certificate or it has no private key.
         /// </summary>
         protected internal int GetHostKeySize() {
-            if (hostCertificate == null || !hostCertificate.rZ()) return 0; else return hostCertificate.uu();
+            if (hostCertificate == null || !hostCertificate.HasPrivateKey()) return 0; else return hostCertificate.GetKind();
         }
 
 

@@ -45,9 +45,9 @@ namespace nsoftware.IPWorksSSH {
     public string Store { get { return store; } }
     public string StorePassword { get { return storePassword; } }
     public string Subject { get { return subject; } }
-    public bool PrivateKeyAvailable { get { return Key != null && Key.rZ(); } }
+    public bool PrivateKeyAvailable { get { return Key != null && Key.HasPrivateKey(); } }
     /// <summary>Key algorithm: "ssh-rsa" or "ssh-dss".</summary>
-    public string PublicKeyAlgorithm { get { return Key == null ? "" : (Key.uu() == 1 ? SshAlgorithms.SshRsa : SshAlgorithms.SshDss); } }
+    public string PublicKeyAlgorithm { get { return Key == null ? "" : (Key.GetKind() == 1 ? SshAlgorithms.SshRsa : SshAlgorithms.SshDss); } }
     /// <summary>MD5 fingerprint of the public key, "xx:xx:...".</summary>
     public string Fingerprint {
       get {
