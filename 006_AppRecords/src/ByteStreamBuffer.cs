@@ -7,19 +7,19 @@ namespace App.Records
     {
         public long GetLength()
         {
-            return H.Length;
+            return BaseStream.Length;
         }
 
         public byte[] ToByteArray()
         {
-            return uy();
+            return GetMemoryBytes();
         }
 
         public void Reset()
         {
             // The position is set first so that later writes start at zero after truncation.
-            H.Position = 0L;
-            H.SetLength(0L);
+            BaseStream.Position = 0L;
+            BaseStream.SetLength(0L);
         }
 
     }

@@ -15,7 +15,7 @@ namespace App.Records
         {
             try
             {
-                this.H = FileSource.d(path, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite);
+                this.BaseStream = FileSource.d(path, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite);
             }
             catch (System.IO.IOException)
             {

@@ -70,13 +70,13 @@ namespace App.Records {
 
   /// <summary>A byte stream wrapper (file or memory) used by the transfer helpers.</summary>
   internal class ByteSink {
-    protected internal Stream H;
-    protected ByteSink() { H = new MemoryStream(); }
-    protected ByteSink(Stream stream) { H = stream; }
-    public Stream GetStream() { return H; }
+    protected internal Stream BaseStream;
+    protected ByteSink() { BaseStream = new MemoryStream(); }
+    protected ByteSink(Stream stream) { BaseStream = stream; }
+    public Stream GetStream() { return BaseStream; }
     /// <summary>The bytes of a memory stream.</summary>
-    protected byte[] uy() { MemoryStream m = H as MemoryStream; if (m != null) return m.ToArray(); throw new IOException("Not a memory stream."); }
-    public void Close() { H.Close(); }
+    protected byte[] GetMemoryBytes() { MemoryStream m = BaseStream as MemoryStream; if (m != null) return m.ToArray(); throw new IOException("Not a memory stream."); }
+    public void Close() { BaseStream.Close(); }
   }
 
   /// <summary>A local file named by path.</summary>
