@@ -7,7 +7,7 @@ namespace App.Records
     /// </summary>
     sealed class FileBackedStream : ByteSink
     {
-        internal FileBackedStream(FileSource source) : this(source.Xf())
+        internal FileBackedStream(FileSource source) : this(source.GetPath())
         {
         }
 
@@ -15,7 +15,7 @@ namespace App.Records
         {
             try
             {
-                this.BaseStream = FileSource.d(path, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite);
+                this.BaseStream = FileSource.Open(path, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite);
             }
             catch (System.IO.IOException)
             {

@@ -16,7 +16,7 @@ namespace App.Records
         {
             try
             {
-                this.BaseStream = FileSource.d(path, append ? FileMode.Append : FileMode.Create, FileAccess.Write, share);
+                this.BaseStream = FileSource.Open(path, append ? FileMode.Append : FileMode.Create, FileAccess.Write, share);
             }
             catch (Exception e)
             {

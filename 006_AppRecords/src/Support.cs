@@ -84,9 +84,9 @@ namespace App.Records {
     private readonly string path;
     public FileSource(string path) { this.path = path; }
     /// <summary>The path.</summary>
-    public string Xf() { return path; }
+    public string GetPath() { return path; }
     /// <summary>Opens a file.</summary>
-    public static Stream d(string path, FileMode mode, FileAccess access, FileShare share) { return new FileStream(path, mode, access, share); }
+    public static Stream Open(string path, FileMode mode, FileAccess access, FileShare share) { return new FileStream(path, mode, access, share); }
   }
 
   /// <summary>
