@@ -688,7 +688,7 @@ namespace App.Records {
                     try {
                         keyParameters = GetHostKeyParameters(this.hostCertificate, true);
                         // The fallback is used only when the flag in ProtocolConstants is set and
-                        // ub returns a non-zero handle. Any failure there throws the original
+                        // GetKeyHandle returns a non-zero handle. Any failure there throws the original
                         // error again.
                         if (this.hostCertificate.GetKeyHandle() != IntPtr.Zero) {
                             signature = Oy.SystemCrypto.SignHash(hash, this.hostCertificate.GetKeyHandle(), 32772);
@@ -891,7 +891,7 @@ namespace App.Records {
 
             pendingPackets.Clear();
 
-            // Order matters here: rO, then the version exchange, then a full key exchange, all on
+            // Order matters here: ClearPendingError, then the version exchange, then a full key exchange, all on
             // a clean state.
             ClearPendingError();
             ExchangeVersions();
@@ -924,7 +924,7 @@ namespace App.Records {
                     string message = "Unrecognized remote SSH version string format: " + line;
                     ProductException error = new ProductException(1002, message);
 
-                    // When failOnBadVersion is false, the error is reported through Xs and reading
+                    // When failOnBadVersion is false, the error is reported through ReportError and reading
                     // continues.
                     if (failOnBadVersion) {
                         throw error;
@@ -2208,7 +2208,7 @@ namespace App.Records {
 					}
 				}
 			}catch(Exception error) {
-               // Every error, including ones that are not ProductException, goes to un instead of
+               // Every error, including ones that are not ProductException, goes to StoreErrorAndDisconnect instead of
                // escaping the receive callback.
                this.StoreErrorAndDisconnect( (error is ProductException) ? ((ProductException)error) : (new ProductException(error)));
 			}
