@@ -169,14 +169,15 @@ namespace OAuthClient
                 ProviderBase provider = this.dataAccess.GetCacheConnection().k();
                 for (int k = 0; k < this.columnMap.Length; k++)
                 {
+                    // Stops when the map is longer than the current row's field count.
+                    if (k >= num)
+                    {
+                        break;
+                    }
                     if (this.columnMap[k] < 0)
                     {
                         // An unmatched source column sets no cache column, but its value keeps its
                         // place in the parameter list, which callers index by source column.
-                        if (k >= num)
-                        {
-                            break;
-                        }
                         object unmatched = (resultSet != null) ? resultSet.GetValue(k) : DataReplicator.GetFieldValue(reader, k + 1);
                         if (unmatched is KeyGenerator)
                         {
@@ -187,11 +188,6 @@ namespace OAuthClient
                     }
                     DataReplicator.ColumnDefinition column = this.columns.Get(this.columnMap[k]);
                     dbType = column.GetDbType();
-                    // Stops when the map is longer than the current row's field count.
-                    if (k >= num)
-                    {
-                        break;
-                    }
                     object obj = "";
                     if (resultSet != null)
                     {
