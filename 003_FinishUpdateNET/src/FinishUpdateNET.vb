@@ -262,24 +262,24 @@ Public Class FinishUpdateNET
 625:
                 File.Copy(strAppPath & "\PRINEREX.dll", strAppPath & "\PRINEREX_orig.dll", True)
 630:
-                File.Copy(strAppPath & "\PRINEREX.xml", strAppPath & "\PRINEREX_orig.xml", True)
+                If File.Exists(strAppPath & "\PRINEREX.xml") Then File.Copy(strAppPath & "\PRINEREX.xml", strAppPath & "\PRINEREX_orig.xml", True)
 635:
-                File.Copy(strAppPath & "\PRINEREX.pdb", strAppPath & "\PRINEREX_orig.pdb", True)
+                If File.Exists(strAppPath & "\PRINEREX.pdb") Then File.Copy(strAppPath & "\PRINEREX.pdb", strAppPath & "\PRINEREX_orig.pdb", True)
 640:
-                File.Copy(strAppPath & "\PRINEREX.tlb", strAppPath & "\PRINEREX_orig.tlb", True)
+                If File.Exists(strAppPath & "\PRINEREX.tlb") Then File.Copy(strAppPath & "\PRINEREX.tlb", strAppPath & "\PRINEREX_orig.tlb", True)
 642:
-                File.Copy(strAppPath & "\daldalix_email.exe", strAppPath & "\daldalix_email_orig.exe", True)
+                If File.Exists(strAppPath & "\daldalix_email.exe") Then File.Copy(strAppPath & "\daldalix_email.exe", strAppPath & "\daldalix_email_orig.exe", True)
 645:
 
                 File.Copy(strAppPath & "\PRINEREX_" & strversion & ".dll", strAppPath & "\PRINEREX.dll", True)
 650:
-                File.Copy(strAppPath & "\PRINEREX_" & strversion & ".xml", strAppPath & "\PRINEREX.xml", True)
+                If File.Exists(strAppPath & "\PRINEREX_" & strversion & ".xml") Then File.Copy(strAppPath & "\PRINEREX_" & strversion & ".xml", strAppPath & "\PRINEREX.xml", True)
 655:
-                File.Copy(strAppPath & "\PRINEREX_" & strversion & ".pdb", strAppPath & "\PRINEREX.pdb", True)
+                If File.Exists(strAppPath & "\PRINEREX_" & strversion & ".pdb") Then File.Copy(strAppPath & "\PRINEREX_" & strversion & ".pdb", strAppPath & "\PRINEREX.pdb", True)
 660:
-                File.Copy(strAppPath & "\PRINEREX_" & strversion & ".tlb", strAppPath & "\PRINEREX.tlb", True)
+                If File.Exists(strAppPath & "\PRINEREX_" & strversion & ".tlb") Then File.Copy(strAppPath & "\PRINEREX_" & strversion & ".tlb", strAppPath & "\PRINEREX.tlb", True)
 662:
-                File.Copy(strAppPath & "\daldalix_email_" & strversion & ".exe", strAppPath & "\daldalix_email.exe", True)
+                If File.Exists(strAppPath & "\daldalix_email_" & strversion & ".exe") Then File.Copy(strAppPath & "\daldalix_email_" & strversion & ".exe", strAppPath & "\daldalix_email.exe", True)
 665:
             End If
 
