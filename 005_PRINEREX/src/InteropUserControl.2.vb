@@ -185,7 +185,7 @@ Partial Public Class InteropUserControl
                                     lngThisPeriod & ", " & _
                                     lngPeriodMatch & ", " & _
                                     LngAmount & ", #" & _
-                                    dtmRecDate & "#, " & _
+                                    dtmRecDate.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#, " & _
                                     curAmount & ", " & _
                                     strDescription & ", " & _
                                     bolSummary & ", '" & _
@@ -354,7 +354,7 @@ Partial Public Class InteropUserControl
                                     lngThisPeriod & ", " & _
                                     lngPeriodMatch & ", " & _
                                     LngAmount & ", #" & _
-                                    dtmRecDate & "#, " & _
+                                    dtmRecDate.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#, " & _
                                     curAmount & ", " & _
                                     strDescription & ", " & _
                                     bolSummary & ", '" & _
@@ -515,7 +515,7 @@ Partial Public Class InteropUserControl
                                     lngThisPeriod & ", " & _
                                     lngPeriodMatch & ", " & _
                                     LngAmount & ", #" & _
-                                    dtmRecDate & "#, " & _
+                                    dtmRecDate.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#, " & _
                                     curAmount & ", " & _
                                     strDescription & ", " & _
                                     bolSummary & ", '" & _
@@ -687,7 +687,7 @@ Partial Public Class InteropUserControl
                                     lngThisPeriod & ", " & _
                                     lngPeriodMatch & ", " & _
                                     LngAmount & ", #" & _
-                                    dtmRecDate & "#, " & _
+                                    dtmRecDate.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#, " & _
                                     curAmount & ", " & _
                                     strDescription & ", " & _
                                     bolSummary & ", '" & _
@@ -850,7 +850,7 @@ Partial Public Class InteropUserControl
                                     lngThisPeriod & ", " & _
                                     lngPeriodMatch & ", " & _
                                     LngAmount & ", #" & _
-                                    dtmRecDate & "#, " & _
+                                    dtmRecDate.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#, " & _
                                     curAmount & ", " & _
                                     strDescription & ", " & _
                                     bolSummary & ", '" & _
@@ -1008,7 +1008,7 @@ Partial Public Class InteropUserControl
                                     lngThisPeriod & ", " & _
                                     lngPeriodMatch & ", " & _
                                     LngAmount & ", #" & _
-                                    dtmRecDate & "#, " & _
+                                    dtmRecDate.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#, " & _
                                     curAmount & ", " & _
                                     strDescription & ", " & _
                                     bolSummary & ", '" & _
@@ -1238,7 +1238,7 @@ Partial Public Class InteropUserControl
                                     lngThisPeriod & ", " & _
                                     lngPeriodMatch & ", " & _
                                     LngAmount & ", #" & _
-                                    dtmRecDate & "#, " & _
+                                    dtmRecDate.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#, " & _
                                     curAmount & ", " & _
                                     strDescription & ", " & _
                                     bolSummary & ", '" & _
@@ -1406,7 +1406,7 @@ Partial Public Class InteropUserControl
                                     lngThisPeriod & ", " & _
                                     lngPeriodMatch & ", " & _
                                     LngAmount & ", #" & _
-                                    dtmRecDate & "#, " & _
+                                    dtmRecDate.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#, " & _
                                     curAmount & ", " & _
                                     strDescription & ", " & _
                                     bolSummary & ", '" & _
