@@ -297,12 +297,14 @@ Partial Public Class InteropUserControl
 38095:                              strRole = rstldapRolesAssociatedToUsers.Fields("fldRole").Value
 38100:                              If strCellValue = strRole Then
 38105:                                  MsgBox("Cannot delete a role in use ('" & strRole & "').  Change the user's role in the 'Security - Users' report.")
+                                        rstldapRolesAssociatedToUsers.Close()
 38110:                                  Exit Sub
                                     End If
 38120:                              rstldapRolesAssociatedToUsers.MoveNext()
                                 Loop
                             Next 'End Role Check
                         End If
+                        rstldapRolesAssociatedToUsers.Close()
 
 38140:                  UltraGrid1.DeleteSelectedRows()
 38145:                  Select Case intDatabase
@@ -443,8 +445,8 @@ Partial Public Class InteropUserControl
 38560:                                              Dim lusourceseq As Long
 38565:                                              Select Case intDatabase
                                                         ' Access/Jet needs the date as a #...# literal.
-                                                        ' Date.Now is turned into text with the current
-                                                        ' culture's format.
+                                                        ' Date.Now is written month-first with the
+                                                        ' invariant culture.
                                                         Case 1
 
 38570:                                                      commandbrd.CommandType = CommandType.Text
@@ -454,7 +456,7 @@ Partial Public Class InteropUserControl
 38585:                                                      commandbrd.CommandText = "Select max(sourceseq) from tbldeletedrecords"
 38590:                                                      lusourceseq = CLng(commandbrd.ExecuteScalar)
 
-38595:                                                      commandbrd.CommandText = "Update tbldeletedrecords set fldLastModify_Date = #" & Date.Now & "#,fldLastModify_UserName = '" & Replace(Environment.UserName, "'", "''") & "' ,fldLastModify_Computername = '" & Environment.MachineName & "' where sourceseq = " & lusourceseq & ";"
+38595:                                                      commandbrd.CommandText = "Update tbldeletedrecords set fldLastModify_Date = #" & Date.Now.ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#,fldLastModify_UserName = '" & Replace(Environment.UserName, "'", "''") & "' ,fldLastModify_Computername = '" & Environment.MachineName & "' where sourceseq = " & lusourceseq & ";"
 38600:                                                      commandbrd.ExecuteNonQuery()
 
 38605:                                                      commandbrd.CommandText = "Delete from tblmasterboth where sourceseq = " & luimportsourceseq & ";"
@@ -472,7 +474,7 @@ Partial Public Class InteropUserControl
 38635:                                                      command2.CommandText = "Select max(sourceseq) from tbldeletedrecords"
 38640:                                                      lusourceseq = CLng(command2.ExecuteScalar)
 
-38645:                                                      command2.CommandText = "Update tbldeletedrecords set fldLastModify_Date = '" & Date.Now & "',fldLastModify_UserName = '" & Replace(Environment.UserName, "'", "''") & "' ,fldLastModify_Computername = '" & Environment.MachineName & "' where sourceseq = " & lusourceseq & ""
+38645:                                                      command2.CommandText = "Update tbldeletedrecords set fldLastModify_Date = '" & Date.Now.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "',fldLastModify_UserName = '" & Replace(Environment.UserName, "'", "''") & "' ,fldLastModify_Computername = '" & Environment.MachineName & "' where sourceseq = " & lusourceseq & ""
 38650:                                                      command2.ExecuteNonQuery()
 
 38655:                                                      command2.CommandText = "Delete from tblmasterboth where sourceseq = " & luimportsourceseq & ""
@@ -610,6 +612,13 @@ Partial Public Class InteropUserControl
 39115:                      VARSCount = UltraGrid1.Selected.Rows.Count
 
 
+                            For Each chkRow As UltraGridRow In UltraGrid1.Selected.Rows
+                                If chkRow.Cells("ACH_Log").Value = 1 Then
+                                    MsgBox("You have selected an ACH Record that has been transmitted.  These records cannot be deleted")
+                                    Exit Sub
+                                End If
+                            Next
+
 39125:                      For Each ctxRow As UltraGridRow In UltraGrid1.Selected.Rows
 39130:                          If ctxRow.Cells("ACH_Log").Value = 1 Then
 39135:                              MsgBox("You have selected an ACH Record that has been transmitted.  These records cannot be deleted")
@@ -693,7 +702,7 @@ Partial Public Class InteropUserControl
 39375:                                      commandbrd.CommandText = "Select max(sourceseq) from tbldeletedrecords"
 39380:                                      luACHsourceseq = CLng(commandbrd.ExecuteScalar)
 
-39385:                                      commandbrd.CommandText = "Update tbldeletedrecords set fldLastModify_Date = #" & Date.Now & "#,fldLastModify_UserName = '" & Replace(Environment.UserName, "'", "''") & "' ,fldLastModify_Computername = '" & Environment.MachineName & "' where sourceseq = " & luACHsourceseq & ";"
+39385:                                      commandbrd.CommandText = "Update tbldeletedrecords set fldLastModify_Date = #" & Date.Now.ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#,fldLastModify_UserName = '" & Replace(Environment.UserName, "'", "''") & "' ,fldLastModify_Computername = '" & Environment.MachineName & "' where sourceseq = " & luACHsourceseq & ";"
 39390:                                      commandbrd.ExecuteNonQuery()
 
 39395:                                      commandbrd.CommandText = "Delete from tblmasterboth where sourceseq = " & lumastersourceseq & ";"
@@ -709,7 +718,7 @@ Partial Public Class InteropUserControl
 39425:                                      command2.CommandText = "Select max(sourceseq) from tbldeletedrecords"
 39430:                                      luACHsourceseq = CLng(command2.ExecuteScalar)
 
-39435:                                      command2.CommandText = "Update tbldeletedrecords set fldLastModify_Date = '" & Date.Now & "',fldLastModify_UserName = '" & Replace(Environment.UserName, "'", "''") & "' ,fldLastModify_Computername = '" & Environment.MachineName & "' where sourceseq = " & luACHsourceseq & ""
+39435:                                      command2.CommandText = "Update tbldeletedrecords set fldLastModify_Date = '" & Date.Now.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "',fldLastModify_UserName = '" & Replace(Environment.UserName, "'", "''") & "' ,fldLastModify_Computername = '" & Environment.MachineName & "' where sourceseq = " & luACHsourceseq & ""
 39440:                                      command2.ExecuteNonQuery()
 
 39445:                                      command2.CommandText = "Delete from tblmasterboth where sourceseq = " & lumastersourceseq & ""
@@ -840,7 +849,7 @@ Partial Public Class InteropUserControl
 39865:                                      For Each row In dsRecords.Tables("Table").Rows
 
 39870:                                          If row.Item("ACH_Log") > 0 Then
-39875:                                              If rsttblPersistent.Fields("UFileNameGL").Value = "ALLOWDELETE45256" Then
+39875:                                              If rsttblPersistent.Fields("UFileNameGL").Value & "" = "ALLOWDELETE45256" Then
 
                                                     Else
 39885:                                                  MessageBox.Show("You have selected an import which has records that have been transmitted.  This import cannot be deleted")
@@ -1011,13 +1020,13 @@ zdeletelogsection:
 40410:                                  cmdadodb.ActiveConnection = Nothing
 40415:                                  Select Case intDatabase
                                             ' GROUP BY on Audit together with the col2 filter puts
-                                            ' each Audit number of the flagged rows into tblTemp
-                                            ' once. This keeps the unmatch join below from
+                                            ' each nonzero Audit number of the flagged rows into
+                                            ' tblTemp once. This keeps the unmatch join below from
                                             ' matching a row several times.
                                             Case 1
-40420:                                          strSQL = "INSERT INTO tblTemp ( Audit ) SELECT tblmasterboth.Audit From tblmasterboth GROUP BY tblmasterboth.Audit, tblmasterboth.col2 HAVING (((tblmasterboth.col2)=True));"
+40420:                                          strSQL = "INSERT INTO tblTemp ( Audit ) SELECT tblmasterboth.Audit From tblmasterboth GROUP BY tblmasterboth.Audit, tblmasterboth.col2 HAVING (((tblmasterboth.col2)=True) AND ((tblmasterboth.Audit)<>0));"
                                             Case 2
-40430:                                          strSQL = "INSERT INTO tblTemp ( Audit ) SELECT tblmasterboth.Audit From tblmasterboth GROUP BY tblmasterboth.Audit, convert(int, tblmasterboth.col2)HAVING (convert(int, tblmasterboth.col2)=1)"
+40430:                                          strSQL = "INSERT INTO tblTemp ( Audit ) SELECT tblmasterboth.Audit From tblmasterboth GROUP BY tblmasterboth.Audit, convert(int, tblmasterboth.col2)HAVING (convert(int, tblmasterboth.col2)=1 AND tblmasterboth.Audit <> 0)"
                                         End Select
 
 40440:                                  cmdadodb = New ADODB.Command
@@ -1173,7 +1182,7 @@ zdeletelogsection:
 40850:                                              cmdDeleteBrd.CommandText = "Select max(sourceseq) from tbldeletedrecords"
 40855:                                              ludeletedsourceseq = CLng(cmdDeleteBrd.ExecuteScalar)
 
-40860:                                              cmdDeleteBrd.CommandText = "Update tbldeletedrecords set fldLastModify_Date = #" & Date.Now & "#,fldLastModify_UserName = '" & Replace(Environment.UserName, "'", "''") & "' ,fldLastModify_Computername = '" & Environment.MachineName & "' where sourceseq = " & ludeletedsourceseq & ";"
+40860:                                              cmdDeleteBrd.CommandText = "Update tbldeletedrecords set fldLastModify_Date = #" & Date.Now.ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#,fldLastModify_UserName = '" & Replace(Environment.UserName, "'", "''") & "' ,fldLastModify_Computername = '" & Environment.MachineName & "' where sourceseq = " & ludeletedsourceseq & ";"
 40865:                                              cmdDeleteBrd.ExecuteNonQuery()
 
 40870:                                              rowbrd.Delete()
@@ -1245,7 +1254,7 @@ zdeletelogsection:
 41080:                                              cmdDeleteSql.CommandText = "Select max(sourceseq) from tbldeletedrecords"
 41085:                                              ludeletedsourceseq = CLng(cmdDeleteSql.ExecuteScalar)
 
-41090:                                              cmdDeleteSql.CommandText = "Update tbldeletedrecords set fldLastModify_Date = '" & Date.Now & "',fldLastModify_UserName = '" & Replace(Environment.UserName, "'", "''") & "' ,fldLastModify_Computername = '" & Environment.MachineName & "' where sourceseq = " & ludeletedsourceseq & ""
+41090:                                              cmdDeleteSql.CommandText = "Update tbldeletedrecords set fldLastModify_Date = '" & Date.Now.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "',fldLastModify_UserName = '" & Replace(Environment.UserName, "'", "''") & "' ,fldLastModify_Computername = '" & Environment.MachineName & "' where sourceseq = " & ludeletedsourceseq & ""
 41095:                                              cmdDeleteSql.ExecuteNonQuery()
 
 41100:                                              row.Delete()

@@ -64,7 +64,7 @@ namespace SqlServerStandIn
 
         static readonly Regex Literal = new Regex(@"(?<n>\bN)?'(?<v>(?:[^']|'')*)'", I);
         static readonly Regex UsDate = new Regex(@"^\d{1,2}/\d{1,2}/\d{4}( \d{1,2}:\d{2}(:\d{2})?( ?[AP]M)?)?$", I);
-        static readonly Regex IsoDay = new Regex(@"^\d{4}-\d{2}-\d{2}$");
+        static readonly Regex IsoDay = new Regex(@"^\d{4}-\d{2}-\d{2}(T\d{2}:\d{2}:\d{2})?$");
         static readonly Regex ConvertCall = new Regex(@"\bconvert\s*\(\s*([a-z_0-9]+(?:\s*\(\s*\w+\s*(?:,\s*\d+\s*)?\))?)\s*,", I);
         static readonly Regex Top = new Regex(@"\bTOP\s*(?:\(\s*(\d+|@\w+)\s*\)|(\d+|@\w+))", I);
 
@@ -93,7 +93,7 @@ namespace SqlServerStandIn
                 if (at > 0)
                     code = code.Substring(0, join.Index) + "FROM " + join.Groups[at].Value + " WHERE (" + join.Groups[3].Value + ")" + (join.Groups[4].Success ? " AND (" + join.Groups[4].Value + ")" : "");
             }
-            // Put the literals back; US and ISO day literals become the stored date form, except where
+            // Put the literals back; US and ISO day (or day and time) literals become the stored date form, except where
             // CONVERT reads them with its own style.
             var sb = new StringBuilder();
             int last = 0;
