@@ -62,6 +62,8 @@ Partial Public Class frmMainNET
 51065:      MsgBox((strGlobalErrorString & vbNewLine & _
                 "Procedure: " & _
                 "PRINEREX.frmMainNET.ByOutlookTransmitFile " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd))
+            If rsmail IsNot Nothing AndAlso rsmail.State <> 0 Then rsmail.Close()
+            If rsmail2 IsNot Nothing AndAlso rsmail2.State <> 0 Then rsmail2.Close()
 
         End Try
 
@@ -227,6 +229,7 @@ Partial Public Class frmMainNET
 51470:      MsgBox((strGlobalErrorString & vbNewLine & _
                 "Procedure: " & _
                 "PRINEREX.frmMainNET.frmSQLConfigurationEventHandler " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd))
+            If cnnSysRprts IsNot Nothing Then cnnSysRprts.Dispose()
 
         End Try
 
