@@ -297,6 +297,7 @@ Public Class frmABAUpdate
 465:
                 MessageBox.Show("An Error occurred while connecting to the server.  Please contact us on the webpage that opens for assistance", "FTP Connection Failure")
 470:
+                boloktodownload = False
                 Me.Cursor = Cursors.Default
 475:
                 System.Diagnostics.Process.Start("iexplore.exe", "http://www.northwindledger.example/contact.aspx")
@@ -318,18 +319,22 @@ Public Class frmABAUpdate
 510:
             Ftp1.RemoteFile = "TSABA.txt"
 515:
-            Ftp1.Download()
-520:
-            Ftp1.Logoff()
+            Try
+                Ftp1.Download()
+            Finally
 525:
-            ' The stream is closed before the file is read through Jet in the next step.
-            FStream.Close()
+                ' The stream is closed before the file is read through Jet in the next step.
+                FStream.Close()
+520:
+                Ftp1.Logoff()
+            End Try
 530:
             Ftp1.Dispose()
 535:
             CheckBox1.Checked = True
 540:
         Catch ex As Exception
+            boloktodownload = False
 
 545:
             MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmABAUpdate.ABADownloadFile " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & CStr(Err.Number) & vbNewLine & "Line #: " & CStr(Err.Erl) & vbNewLine & strGlobalErrorStringEnd)
@@ -348,6 +353,8 @@ Public Class frmABAUpdate
 560:
             Dim ocnnDatatxt As OleDbConnection
             Dim odaSelect As OleDbDataAdapter
+            Dim tranaba As OleDbTransaction = Nothing
+            Dim tranabasql As SqlTransaction = Nothing
 565:
             If bolABAAutomated Then
 570:
@@ -417,8 +424,10 @@ Public Class frmABAUpdate
                     cnnaba.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strsamplelocation & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
 740:
                     cnnaba.Open()
+                    tranaba = cnnaba.BeginTransaction()
 745:
                     cmdaba.Connection = cnnaba
+                    cmdaba.Transaction = tranaba
 750:
                     ' Runs at once, ahead of the adapter fill, so the DataSet starts with no rows
                     ' and every row added below is sent as an insert.
@@ -485,8 +494,10 @@ Public Class frmABAUpdate
                     cnnabasql.ConnectionString = connstr
 885:
                     cnnabasql.Open()
+                    tranabasql = cnnabasql.BeginTransaction()
 890:
                     cmdabasql.Connection = cnnabasql
+                    cmdabasql.Transaction = tranabasql
 895:
                     cmdabasql.CommandType = CommandType.Text
 
@@ -620,7 +631,7 @@ Public Class frmABAUpdate
             dtabaupdate = Date.Today
 
 1180:
-            dtabaupdate = Format(dtabaupdate, "MM/dd/yyyy")
+            dtabaupdate = dtabaupdate.Date
 
 1185:
             Select Case intDatabase
@@ -630,7 +641,7 @@ Public Class frmABAUpdate
 1195:
                     ' Access needs # around date literals, SQL Server a quoted string. Only the
                     ' row with sourceseq 1 is changed.
-                    cmdaba.CommandText = "Update tblPersistent2 set fldabalastupdate = #" & dtabaupdate & "# WHERE sourceseq = 1"
+                    cmdaba.CommandText = "Update tblPersistent2 set fldabalastupdate = #" & dtabaupdate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# WHERE sourceseq = 1"
 1200:
                     cmdaba.ExecuteNonQuery()
 1205:
@@ -638,11 +649,13 @@ Public Class frmABAUpdate
 1210:
                     cmdabasql.CommandType = CommandType.Text
 1215:
-                    cmdabasql.CommandText = "Update tblPersistent2 set fldabalastupdate = '" & dtabaupdate & "' WHERE sourceseq = 1"
+                    cmdabasql.CommandText = "Update tblPersistent2 set fldabalastupdate = '" & dtabaupdate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' WHERE sourceseq = 1"
 1220:
                     cmdabasql.ExecuteNonQuery()
 1225:
             End Select
+            If tranaba IsNot Nothing Then tranaba.Commit()
+            If tranabasql IsNot Nothing Then tranabasql.Commit()
 1230:
             CheckBox3.Checked = True
 
@@ -683,6 +696,9 @@ Public Class frmABAUpdate
             RaiseEvent frmTransmitNET2(0, "REFRESHP2", "")
 1310:
         Catch ex As Exception
+            ' Closing a connection rolls back any transaction still pending on it.
+            If cnnaba.State <> ConnectionState.Closed Then cnnaba.Close()
+            If cnnabasql.State <> ConnectionState.Closed Then cnnabasql.Close()
 1315:
             MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmABAUpdate.ABAParseAndUpdateDB " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & CStr(Err.Number) & vbNewLine & "Line #: " & CStr(Err.Erl) & vbNewLine & strGlobalErrorStringEnd)
 1320:
