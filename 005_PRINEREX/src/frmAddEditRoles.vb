@@ -160,7 +160,7 @@ Public Class frmAddEditRoles
 370:
                 Else
 
-375:                rsUsers.Find("fldGroupName='" & strNewRoleName & "'")
+375:                rsUsers.Find("fldGroupName='" & Replace(strNewRoleName, "'", "''") & "'")
 
 380:                If rsUsers.EOF Then
 
@@ -206,7 +206,7 @@ Public Class frmAddEditRoles
 490:                If rsquery.BOF And rsquery.EOF Then
 495:
                     Else
-500:                    rsquery.Find("fldRole='" & strOrigRoleName & "'")
+500:                    rsquery.Find("fldRole='" & Replace(strOrigRoleName, "'", "''") & "'")
 
                         'If no other users are using the old value or if a user is using it and you select to change the name to the new role name the system will let you do so. 
 505:                    If rsquery.EOF Then
@@ -291,6 +291,10 @@ Public Class frmAddEditRoles
         Catch ex As Exception
 730:        MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PrineRex.frmAddEditRoles.cmdSave_Click" & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
 735:
+        Finally
+            If rsUsers IsNot Nothing AndAlso rsUsers.State <> 0 Then
+                rsUsers.Close()
+            End If
         End Try
     End Sub
 
