@@ -117,6 +117,7 @@ Public Class frmAddEditUsers
                     Loop
 335:
                 End If
+                rst.Close()
 340:            ComboBox1.Text = "Select..."
 345:            If bolAdd_or_Edit = True Then
 350:
@@ -198,6 +199,10 @@ Public Class frmAddEditUsers
 545:            If Len(txtUser.Text) < 1 Then
 550:                MessageBox.Show("Please enter a User Name")
 555:                Exit Sub
+                End If
+                If ComboBox1.SelectedItem Is Nothing Then
+                    MessageBox.Show("Please select a role")
+                    Exit Sub
                 End If
 565:            If ComboBox1.SelectedItem = "Admin" Then
 570:                If Len(txtPassword.Text) < 1 Then
@@ -294,7 +299,7 @@ Public Class frmAddEditUsers
 920:                lngValue1 += 1
 925:
                 Loop
-930:            If bolisRHF Then
+930:            If bolisRHF Or bolRequireStrongPWD Then
 935:
                 Else
 
@@ -417,6 +422,7 @@ Public Class frmAddEditUsers
 
                         Else
 1320:                       MsgBox("A user already exists with this name")
+                            rst.Close()
 1325:                       Exit Sub
                         End If
 1335:
