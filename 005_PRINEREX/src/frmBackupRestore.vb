@@ -282,6 +282,7 @@ Public Class frmBackupRestore
     Public Sub BackupAndCompress(ByVal strdatabasebackup As String)
         Dim inttime As String
         Dim intdate As String
+        Dim bolDetached As Boolean = False
         Dim interrorlinenum As Integer = 395
         Try
             interrorlinenum = 400
@@ -334,14 +335,14 @@ Public Class frmBackupRestore
             interrorlinenum = 500
 
             ' Reads the first row's file name, which assumes sysdatabases returned a row for this
-            ' name. If no row came back, control goes to the outer Catch while the database is
-            ' still in single-user mode.
+            ' name. If no row came back, control goes to the outer Catch, which sets the database
+            ' back to Multi_User.
             strMdfFileLocation = dsSqlExpressBackup.Tables(0).Rows(0).Item("filename").ToString
             interrorlinenum = 505
             ' The log path is built from the data file path, so C:\Data\Acme.mdf gives
-            ' C:\Data\Acme_log.ldf. VB Replace compares case-sensitively by default, so only a
-            ' lowercase ".mdf" is rewritten.
-            strLdfFileLocation = Replace(strMdfFileLocation, ".mdf", "_log.ldf")
+            ' C:\Data\Acme_log.ldf. The comparison ignores case, so ".MDF" is rewritten as
+            ' well.
+            strLdfFileLocation = Replace(strMdfFileLocation, ".mdf", "_log.ldf", 1, -1, CompareMethod.Text)
             interrorlinenum = 510
 
             cmdSqlExpressBackup.Parameters.Clear()
@@ -356,6 +357,7 @@ Public Class frmBackupRestore
             ' runs. Every branch below that leaves with Exit Sub reattaches the database and sets
             ' Multi_User first.
             cmdSqlExpressBackup.ExecuteNonQuery()
+            bolDetached = True
             interrorlinenum = 535
 
             interrorlinenum = 540
@@ -386,7 +388,7 @@ Public Class frmBackupRestore
                 Catch ex As nsoftware.IPWorksZip.IPWorksZipException
                     interrorlinenum = 585
                     ' Only code 112 gets the message and the early reattach. Any other zip error
-                    ' is absorbed here, and the routine carries on to the normal reattach below.
+                    ' is passed on to the outer Catch, which reattaches the database.
                     If ex.Code = 112 Then
                         interrorlinenum = 590
                         MessageBox.Show("Unable to save the backup file to the specified location.  Please check you permissions to the directory and try again.  The backup was not completed." & vbCrLf & "Procedure: PRINEREX.frmBackupRestore.BackupAndCompress " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd, "Permission Denied")
@@ -417,6 +419,7 @@ Public Class frmBackupRestore
                         interrorlinenum = 655
                         Exit Sub
                     End If
+                    Throw
                     interrorlinenum = 665
                 End Try
                 interrorlinenum = 670
@@ -489,8 +492,28 @@ Public Class frmBackupRestore
 
         Catch ex As Exception
             interrorlinenum = 815
+            bolBackupSuccess = False
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmBackupRestore.BackupAndCompress " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
             interrorlinenum = 820
+            If bolDetached Then
+                Try
+                    cmdSqlExpressBackup.Parameters.Clear()
+                    cmdSqlExpressBackup.CommandType = CommandType.StoredProcedure
+                    cmdSqlExpressBackup.CommandText = "sp_attach_db"
+                    cmdSqlExpressBackup.Parameters.AddWithValue("@dbname", strdbtobackup)
+                    cmdSqlExpressBackup.Parameters.AddWithValue("@filename1", strMdfFileLocation)
+                    cmdSqlExpressBackup.Parameters.AddWithValue("@filename2", strLdfFileLocation)
+                    cmdSqlExpressBackup.ExecuteNonQuery()
+                Catch
+                End Try
+            End If
+            Try
+                cmdSqlExpressBackup.Parameters.Clear()
+                cmdSqlExpressBackup.CommandType = CommandType.Text
+                cmdSqlExpressBackup.CommandText = "Alter Database [" & Replace(strdbtobackup, "]", "]]") & "] set Multi_User"
+                cmdSqlExpressBackup.ExecuteNonQuery()
+            Catch
+            End Try
         End Try
     End Sub
 End Class
