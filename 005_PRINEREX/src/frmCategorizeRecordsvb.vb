@@ -1056,6 +1056,9 @@ Public Class frmCategorizeRecordsvb
         Catch er As Exception
 2625:       MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmCategorizeRecordsvb.cmdSave_Click " & vbCrLf & Err.Description _
 & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+            Cursor.Current = Cursors.Default
+            CloseSaveRecordset(rsttblcreditcards)
+            CloseSaveRecordset(rsttblcreditcardtypes)
 2630:
         End Try
     End Sub
@@ -1156,6 +1159,13 @@ Public Class frmCategorizeRecordsvb
 & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
 2820:
         End Try
+    End Sub
+
+    Private Sub CloseSaveRecordset(ByVal rst As ADODB.Recordset)
+        If rst Is Nothing Then Exit Sub
+        If rst.State = 0 Then Exit Sub
+        If rst.EditMode <> ADODB.EditModeEnum.adEditNone Then rst.CancelUpdate()
+        rst.Close()
     End Sub
 
     Private Sub ugCCBank_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles ugCCBank.Resize

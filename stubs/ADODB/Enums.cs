@@ -13,5 +13,7 @@ namespace ADODB
 
     public enum ParameterDirectionEnum { adParamUnknown = 0, adParamInput = 1, adParamOutput = 2, adParamInputOutput = 3, adParamReturnValue = 4 }
 
+    public enum EditModeEnum { adEditNone = 0, adEditInProgress = 1, adEditAdd = 2 }
+
     public enum SearchDirectionEnum { adSearchBackward = -1, adSearchForward = 1 }
 }

@@ -258,6 +258,29 @@ namespace ADODB
             dirty = new bool[Names.Count];
         }
 
+        public EditModeEnum EditMode
+        {
+            get
+            {
+                RequireOpen();
+                if (isNew) return EditModeEnum.adEditAdd;
+                return dirty != null && dirty.Any(d => d) ? EditModeEnum.adEditInProgress : EditModeEnum.adEditNone;
+            }
+        }
+
+        public void CancelUpdate()
+        {
+            RequireOpen();
+            if (isNew)
+            {
+                rows.RemoveAt(pos); originals.RemoveAt(pos); rowids.RemoveAt(pos);
+                pos = rows.Count - 1;
+            }
+            else if (pos >= 0 && pos < rows.Count) rows[pos] = (object[])originals[pos].Clone();
+            isNew = false;
+            dirty = new bool[Names.Count];
+        }
+
         void Insert(object[] row, List<int> changed)
         {
             var values = changed.Select(i => row[i]).ToList();
