@@ -32,7 +32,7 @@ Public Class frmChangePeriod
                 ' Uses a #-delimited date literal here; with intDatabase 2, style 103 reads the
                 ' text as day/month/year, and other values of intDatabase leave strSQL as it was.
                 Case 1
-25:                 strSQL = "SELECT * From tblPeriods Where (((tblPeriods.Month) >= #" & FormatDateTime(dtPeriodEnding2, DateFormat.ShortDate) & "#)) ORDER BY tblPeriods.Month;"
+25:                 strSQL = "SELECT * From tblPeriods Where (((tblPeriods.Month) >= #" & dtPeriodEnding2.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "#)) ORDER BY tblPeriods.Month;"
 30:             Case 2
 35:                 If bolisnotUSdate Then
 40:                     strSQL = "Select * from tblPeriods Where (tblPeriods.Month) >= convert(datetime,'" & FormatDateTime(dtPeriodEnding2, DateFormat.ShortDate) & "',103) ORDER BY tblPeriods.Month"
@@ -130,7 +130,7 @@ Public Class frmChangePeriod
                 ' With an intDatabase other than 1 or 2 nothing is written, but dtPeriodEnding is
                 ' still set and the form closes.
                 Case 1
-485:                cmdGetPeriodBRD.CommandText = "Update tbllngperiod set fldlngperiod = '" & intPeriod & "', fldmonth = #" & dtMonth & "#"
+485:                cmdGetPeriodBRD.CommandText = "Update tbllngperiod set fldlngperiod = '" & intPeriod & "', fldmonth = #" & dtMonth.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "#"
 490:                cmdGetPeriodBRD.ExecuteNonQuery()
 495:            Case 2
 500:                If bolisnotUSdate Then
