@@ -3,8 +3,8 @@ Partial Public Class frmEmailMarkUnmarkNet
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' The close is never cancelled. Choosing Cancel leaves without saving, and an error during the
-    ''' save is only reported, so the form closes either way. The prompt appears only while
+    ''' The close is cancelled only by an error. Choosing Cancel leaves without saving, and an error
+    ''' during the save is reported and keeps the form open. The prompt appears only while
     ''' bolCellChanged is True.
     ''' </summary>
     Private Sub frmEmailMarkUnmarkNet_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
@@ -46,6 +46,7 @@ Partial Public Class frmEmailMarkUnmarkNet
      "Error Number: " & Err.Number & vbCrLf & _
      "Line #: " & Err.Erl & _
      vbCrLf & strGlobalErrorStringEnd, MsgBoxStyle.OkOnly)
+            e.Cancel = True
 80:
         End Try
     End Sub
