@@ -243,7 +243,7 @@ Partial Public Class frmEmailMarkUnmarkNet
             ' The suffix is eight date digits, an underscore and six time digits. It is built once
             ' and reused for both the export and the message, so the reported path matches the
             ' written file.
-            strtimesuffix = Format(Date.Now, "yyyyMMdd") & "_" & Format(Date.Now, "hhmmss")
+            strtimesuffix = Format(Date.Now, "yyyyMMdd") & "_" & Format(Date.Now, "HHmmss")
             intcollastord = 2295
             ' The report root is the remote directory when remote report directories are enabled,
             ' otherwise strdefaultdir. The file goes in its Reports subfolder in both cases.
@@ -275,7 +275,7 @@ Partial Public Class frmEmailMarkUnmarkNet
             intcollastord = 2350
             Dim strtimesuffix As String
             intcollastord = 2355
-            strtimesuffix = Format(Date.Now, "yyyyMMdd") & "_" & Format(Date.Now, "hhmmss")
+            strtimesuffix = Format(Date.Now, "yyyyMMdd") & "_" & Format(Date.Now, "HHmmss")
             intcollastord = 2360
             If boluseRemoteReportsDirectories = True Then
                 intcollastord = 2365
@@ -307,7 +307,7 @@ Partial Public Class frmEmailMarkUnmarkNet
             Dim strtimesuffix As String
 
             intcollastord = 2420
-            strtimesuffix = Format(Date.Now, "yyyyMMdd") & "_" & Format(Date.Now, "hhmmss")
+            strtimesuffix = Format(Date.Now, "yyyyMMdd") & "_" & Format(Date.Now, "HHmmss")
             intcollastord = 2425
             If boluseRemoteReportsDirectories = True Then
                 intcollastord = 2430
