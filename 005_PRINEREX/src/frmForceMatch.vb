@@ -4,9 +4,9 @@ Public Class frmForceMatch
 5:
         Try
 10:
-            ' The check runs on the raw text, so input made only of removed characters, such as
-            ' "';", still saves an empty description.
-            If Len(txtOffsetDescription.Text) < 1 Then
+            ' The check runs on the text with the removed characters already taken out, so input
+            ' made only of those characters, such as "';", is treated as empty.
+            If Len(Replace(Replace(Replace(txtOffsetDescription.Text, "'", ""), Chr(34), ""), ";", "")) < 1 Then
 15:
                 MessageBox.Show("You must enter in a description for the Offset Record.", "Offset Description Required")
 20:
