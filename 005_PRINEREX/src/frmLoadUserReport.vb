@@ -26,7 +26,7 @@ Public Class frmLoadUserReport
     Dim boldatechoice As Boolean
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim rsttest As ADODB.Recordset
+        Dim rsttest As ADODB.Recordset = Nothing
         Dim cmdrpt As ADODB.Command
         Dim intstartline As Integer = 5
         Try
@@ -74,12 +74,14 @@ Public Class frmLoadUserReport
                     If rsttest.Fields("flddaterange").Value = False Then
                         intstartline = 90
                         strflddatechoice = rsttest.Fields("fldDateChoice").Value
+                        bolloaduserrptdate = False
                         intstartline = 95
                     Else
                         intstartline = 100
                         datefrom = rsttest.Fields("fldDatefrom").Value
                         intstartline = 105
                         dateto = rsttest.Fields("fldDateto").Value
+                        bolloaduserrptdate = True
                         intstartline = 110
                     End If
                     intstartline = 115
@@ -148,6 +150,10 @@ Public Class frmLoadUserReport
             intstartline = 240
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PrineRex.FrmLoadUserReport.cmdLoadUserReport_Click" & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
             intstartline = 245
+        Finally
+            If rsttest IsNot Nothing AndAlso rsttest.State <> ADODB.ObjectStateEnum.adStateClosed Then
+                rsttest.Close()
+            End If
         End Try
     End Sub
 
@@ -219,6 +225,10 @@ Public Class frmLoadUserReport
             intstartline = 380
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmLoadUserReport.frmLoadUserReport_Load " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
             intstartline = 385
+        Finally
+            If rstCheckReportName.State <> ADODB.ObjectStateEnum.adStateClosed Then
+                rstCheckReportName.Close()
+            End If
         End Try
     End Sub
 
