@@ -15,10 +15,10 @@ Partial Public Class frmMainNET
     ''' </summary>
     Public Sub RefreshListofAccounts()
         ' The numeric line labels are what Err.Erl reports in the error message at the end.
+        Dim rst3 As Recordset = Nothing
+        Dim cnn3 As Connection = Nothing
         Try
 
-            Dim rst3 As Recordset
-            Dim cnn3 As Connection
             Dim bolDefaultAccount As Boolean
 
 48545:      rst3 = New Recordset
@@ -34,13 +34,14 @@ Partial Public Class frmMainNET
 48595:      bolDefaultAccount = False
 
 48600:      If bolSortAccountAlphabeticallyGlobal Then
-                ' If the alphabetical query fails, the user only sees guidance on changing the
-                ' sort order, and the recordset stays unopened.
+                ' If the alphabetical query fails, the user sees guidance on changing the
+                ' sort order, and the list is read in FieldOrderBy order.
                 Try
 48610:              rst3.Open("Select * from accountmaster ORDER BY [Name]", cnn3, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockBatchOptimistic)
 
                 Catch ex As Exception
 48620:              MsgBox("This computer does not support alphabetic sorting of account names.  To fix - from the main menu select File > Maintenance > List of Accounts > Edit Sort Order")
+                    rst3.Open("Select * from accountmaster ORDER BY FieldOrderBy", cnn3, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockBatchOptimistic)
                 End Try
             Else
 48635:          rst3.Open("Select * from accountmaster ORDER BY FieldOrderBy", cnn3, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockBatchOptimistic)
@@ -48,6 +49,8 @@ Partial Public Class frmMainNET
 
 48645:      If rst3.BOF And rst3.EOF = True Then
 48650:          MessageBox.Show("Error accessing account listing.  If you recently changed your account sort order, please revert back.  Otherwise, contact support.")
+                intacctcounter = 0
+                Exit Sub
             End If
 
 48665:      rst3.MoveFirst()
@@ -76,6 +79,9 @@ Partial Public Class frmMainNET
 48770:      MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmMainNET.RefreshListofAccounts " & vbNewLine & Err.Description _
                & vbNewLine & "Error Number: " & Err.Number _
                & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
+        Finally
+            If rst3 IsNot Nothing AndAlso rst3.State <> 0 Then rst3.Close()
+            If cnn3 IsNot Nothing AndAlso cnn3.State <> 0 Then cnn3.Close()
         End Try
 
     End Sub
@@ -205,7 +211,7 @@ AllowEdit:
 
 49185:                  For Each row As DataRow In dsRecords.Tables("Table").Rows
 49190:                      If row.Item("ACH_Log") > 0 Then
-49195:                          If rsttblPersistent.Fields("UFileNameGL").Value = "ALLOWDELETE45256" Then
+49195:                          If rsttblPersistent.Fields("UFileNameGL").Value & "" = "ALLOWDELETE45256" Then
                                 Else
 49205:                              MessageBox.Show("You have selected an import which has records that have been transmitted.  This import cannot be deleted")
 49210:                              Exit Sub
