@@ -84,11 +84,13 @@ Partial Public Class frmMainNET
 44815:      proc.WaitForExit()
 44820:
 44825:      iExitCode = proc.ExitCode
+            proc.Dispose()
 
 44830:      RaiseEvent frmMainEvent2(iExitCode, "WS_FTP_Results", "")
 44835:      Exit Sub
         Catch ex As Exception
 44840:      MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMainNET.actionfromvb6Pass_WS_FTP " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & CStr(Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
+            RaiseEvent frmMainEvent2(Err.Number, "WS_FTP_Results", "")
 44845:      Exit Sub
         End Try
 
