@@ -58,6 +58,8 @@ Partial Public Class frmMainNET
 10195:          rstpopulateaccounts2.Open("Select * from tblsystempersistent", cnnpopulateaccounts, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockBatchOptimistic)
 10200:          If rstpopulateaccounts2.BOF = True And rstpopulateaccounts2.EOF = True Then
 10205:              MessageBox.Show("Error when accessing Account information")
+                    rstpopulateaccounts2.Close()
+                    cnnpopulateaccounts.Close()
 10210:              Exit Sub
 10215:          Else
 
@@ -127,6 +129,7 @@ Partial Public Class frmMainNET
 10515:                  rstpopulateaccounts.Open("Select * from accountmaster ORDER BY [Name]", cnnpopulateaccounts, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockBatchOptimistic)
 10520:              Catch ex As Exception
 10525:                  MsgBox("This computer does not support alphabetic sorting of account names.  To fix - from the main menu select File > Maintenance > List of Accounts > Edit Sort Order")
+                        rstpopulateaccounts.Open("Select * from accountmaster ORDER BY FieldOrderBy", cnnpopulateaccounts, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockBatchOptimistic)
 10530:              End Try
 10535:          Else
 10540:              rstpopulateaccounts.Open("Select * from accountmaster ORDER BY FieldOrderBy", cnnpopulateaccounts, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockBatchOptimistic)
@@ -136,7 +139,7 @@ Partial Public Class frmMainNET
 10560:          Else
 
 10565:          End If
-10570:          rstpopulateaccounts.MoveFirst()
+10570:          If Not (rstpopulateaccounts.BOF = True And rstpopulateaccounts.EOF = True) Then rstpopulateaccounts.MoveFirst()
 10575:          intacctcounter = 0
 10580:          Do While Not rstpopulateaccounts.EOF
 10585:              If intSystemCustomCode = 321 Then
@@ -250,6 +253,9 @@ Partial Public Class frmMainNET
                           "Error Number: " & CStr(Err.Number) & vbNewLine & _
                           "Line #: " & CStr(Err.Erl) & vbNewLine & _
                           strGlobalErrorStringEnd)
+            If rstpopulateaccounts.State <> ADODB.ObjectStateEnum.adStateClosed Then rstpopulateaccounts.Close()
+            If rstpopulateaccounts2.State <> ADODB.ObjectStateEnum.adStateClosed Then rstpopulateaccounts2.Close()
+            If cnnpopulateaccounts.State <> ADODB.ObjectStateEnum.adStateClosed Then cnnpopulateaccounts.Close()
 11010:  End Try
     End Sub
 
