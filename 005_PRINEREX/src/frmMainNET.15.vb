@@ -246,7 +246,7 @@ Partial Public Class frmMainNET
     Private Sub TransmitToBankToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TransmitToBankToolStripMenuItem1.Click
 
 14475:  Try
-14480:      If rsttblPersistent.Fields("CustomCode").Value = 245 Then
+14480:      If Not IsDBNull(rsttblPersistent.Fields("CustomCode").Value) AndAlso rsttblPersistent.Fields("CustomCode").Value = 245 Then
 14485:          RaiseEvent frmMainEvent2(0, "FIDELITYTRANSMIT", "")
 14490:      Else
 14495:          ShowTransmit()
