@@ -119,7 +119,7 @@ Partial Public Class frmMainNET
                 strFileUniqueTime = Format(dtmTimeStart, "yyyyMMdd")
                 ' The stamp is 8 date digits, an underscore, then 6 time digits. A file name
                 ' "Sales" becomes "Sales_<8 digits>_<6 digits>.xls".
-                strFileUniqueTime = strFileUniqueTime & "_" & Format(dtmTimeStart, "hhmmss")
+                strFileUniqueTime = strFileUniqueTime & "_" & Format(dtmTimeStart, "HHmmss")
             Else
                 bolUseUniqueFilename = False
                 strFileUniqueTime = ""
@@ -199,6 +199,8 @@ Partial Public Class frmMainNET
             intEL = Erl()
             MsgBox(strGlobalErrorString & (vbNewLine & "Procedure: PRINEREX.frmMainNET.AutoReportCIM ") & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
 
+        Finally
+            bolRunningAutomatedReports = False
         End Try
     End Sub
 
@@ -319,7 +321,7 @@ Partial Public Class frmMainNET
             ' builds a name from the upper bound and writes nothing.
             Select Case intImportnumber
                 Case 0
-                    strFileName = strFileDirectory & "\" & strComLineParameterAccountName & "_" & strFileName & "_" & lngMinImportNumberUnimportable & "_" & lngMaxImportNumberUnimportable & "_" & Format(Now(), "MMddyyyy_hhmmss").ToString & ".xls"
+                    strFileName = strFileDirectory & "\" & strComLineParameterAccountName & "_" & strFileName & "_" & lngMinImportNumberUnimportable & "_" & lngMaxImportNumberUnimportable & "_" & Format(Now(), "MMddyyyy_HHmmss").ToString & ".xls"
                     frmrpts.UltraGridExcelExporter1.Export(frmrpts.UltraGrid1, strFileName)
 
                 Case 1
@@ -338,7 +340,7 @@ Partial Public Class frmMainNET
                     End Select
 
                 Case Else
-                    strFileName = strFileDirectory & "\" & strComLineParameterAccountName & "_" & strFileName & "_" & lngMaxImportNumberUnimportable & "_" & Format(Now(), "MMddyyyy_hhmmss").ToString & ".csv"
+                    strFileName = strFileDirectory & "\" & strComLineParameterAccountName & "_" & strFileName & "_" & lngMaxImportNumberUnimportable & "_" & Format(Now(), "MMddyyyy_HHmmss").ToString & ".csv"
 
             End Select
             ' Opens the file with the program registered for its extension, only for the cases
@@ -373,6 +375,8 @@ Partial Public Class frmMainNET
             Dim intEL As Integer
             intEL = Erl()
             MsgBox(strGlobalErrorString & (vbNewLine & "Procedure: PRINEREX.frmMainNET.AutoExportUnimportable ") & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
+        Finally
+            bolRunningAutomatedReports = False
         End Try
     End Sub
 #End Region
