@@ -115,10 +115,12 @@ Partial Public Class frmMainNET
 18690:          strfilename = strfilename & strfilenameend
 18695:
 18700:          Try
-18705:              swConfirmationFile = New StreamWriter(strfilepath & strfilename, False)
+18705:              swConfirmationFile = New StreamWriter(Path.Combine(strfilepath, strfilename), False)
 18710:          Catch ex As Exception
 18715:              swConfirmationFile = New StreamWriter(globalstrdefaultdirVB & "\" & strfilename, False)
 18720:          End Try
+
+                Try
 
                 ' create rejected transaction
 18725:          cmd2.Connection = cnnhome
@@ -311,7 +313,9 @@ Partial Public Class frmMainNET
 19490:              swConfirmationFile.WriteLine()
 19495:          Next
 
-19500:          swConfirmationFile.Close()
+                Finally
+19500:              swConfirmationFile.Close()
+                End Try
 19505:      Next
 19510:
 19515:      cmd1.Dispose()
