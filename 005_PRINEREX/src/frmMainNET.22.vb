@@ -21,9 +21,8 @@ Partial Public Class frmMainNET
 20295:
         Try
 20300:
-            Dim PeriodDate As Date
+            Dim PeriodDate As Date = dtPeriodEnding
 20305:
-            lngperiod = lngvb6period
 20310:
             Dim RSperiod As New ADODB.Recordset
 20315:
@@ -35,12 +34,12 @@ Partial Public Class frmMainNET
 20330:
             RSperiod.Open("SELECT * FROM tblPeriods", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 20335:
-            ' The recordset was just opened, so Find searches from the first row. lngperiod was
-            ' already set above, so it keeps the new value even when no row matches.
-            RSperiod.Find("period=" & lngperiod)
+            ' The recordset was just opened, so Find searches from the first row. lngperiod is
+            ' set only once a row matches, so it keeps its old value when none does.
+            RSperiod.Find("period=" & lngvb6period)
 20340:
-            ' With no matching row, PeriodDate keeps its Date default, and that is the value
-            ' written to dtPeriodEnding below.
+            ' With no matching row, PeriodDate keeps the current dtPeriodEnding, and that is the
+            ' value written to dtPeriodEnding below.
             If RSperiod.EOF Then
                 MsgBox("Reselect an ending period. DaldaLix #4001")
 20345:
@@ -49,6 +48,7 @@ Partial Public Class frmMainNET
                 ' Month holds a period's ending date. The row before it supplies the ending date
                 ' of the period before.
                 PeriodDate = RSperiod("Month").Value
+                lngperiod = lngvb6period
 20355:
                 dtMonth = RSperiod("Month").Value
 20360:
