@@ -647,7 +647,7 @@ Partial Public Class frmMainNET
                     ' bolShowQBTabonRestart held True only during the build.
                     System.Threading.Thread.Sleep(3000)
                     Cursor.Current = Cursors.Default
-                    If rsttblPersistent2.Fields("fldPers2bool48").Value = True Then
+                    If rsttblPersistent2.Fields("fldPers2bool48").Value IsNot System.DBNull.Value AndAlso rsttblPersistent2.Fields("fldPers2bool48").Value = True Then
                         bolShowQBTabonRestart = True
                         BuildACHRibbonBar()
                         bolShowQBTabonRestart = False
@@ -809,6 +809,7 @@ Partial Public Class frmMainNET
                     ' either case and raises the exit event.
                     Dim frmSecurityLoginX As New frmSecurityLogin
                     frmSecurityLoginX.ShowDialog()
+                    frmSecurityLoginX.Dispose()
                     If bolPassedLogin = True Then
                         frmSecurity2.ShowDialog()
                     Else
