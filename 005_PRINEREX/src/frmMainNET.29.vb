@@ -188,6 +188,8 @@ Partial Public Class frmMainNET
             'Pipe the stream to a higher level stream reader with the required encoding format.
 45705:      Dim readStream As StreamReader = New StreamReader(receiveStream)
 45710:      Dim newupdatenumber As String = readStream.ReadToEnd
+            readStream.Close()
+            r.Close()
 45715:      Dim updatenumber As Integer = newupdatenumber
 
 45720:      If updatenumber <= intServicePackNumberGlobal Then
