@@ -10,16 +10,15 @@ Partial Public Class frmMainNET
     ''' </summary>
     Sub SendEmails()
 
-        Try
+        Dim rsCount As New ADODB.Recordset
+        Dim rsMasterBoth As New ADODB.Recordset
+        Dim rsDetail As New ADODB.Recordset
+        Dim rsEmail_ACH_Recipients As ADODB.Recordset = Nothing
 
-            Dim rsCount As New ADODB.Recordset
-            Dim rsMasterBoth As New ADODB.Recordset
+        Try
 
             Dim cmdmaster As ADODB.Command
 
-            Dim rsDetail As New ADODB.Recordset
-
-            Dim rsEmail_ACH_Recipients As ADODB.Recordset
             Dim imasterbothcountemail As Double
             Dim strSendTo As String
             Dim strSendbcc As String
@@ -85,8 +84,8 @@ Partial Public Class frmMainNET
 
             Else
                 ' The paid-only filter, which requires ACH_Log > 0, is on when the flag is present
-                ' and not True. A null flag leaves it off.
-                If rsEmail_ACH_Recipients.Fields("fldEmail_ACH_Recipients_Send_Only_Processed").Value = True Then
+                ' and True. A null flag leaves it off.
+                If rsEmail_ACH_Recipients.Fields("fldEmail_ACH_Recipients_Send_Only_Processed").Value <> True Then
 
                 Else
                     blnSendOnlyPaid = True
@@ -181,7 +180,7 @@ Partial Public Class frmMainNET
 
             strstatus = rsEmail_ACH_Recipients.Fields("fldEmail_ACH_Recipients_Message").Value & ""
 
-            strRecipientName = rsEmail_ACH_Recipients.Fields("emailMailServer").Value
+            strRecipientName = rsEmail_ACH_Recipients.Fields("emailMailServer").Value & ""
 
             strstatus = rsEmail_ACH_Recipients.Fields("fldEmail_ACH_Recipients_Message").Value & ""
 
@@ -195,12 +194,12 @@ Partial Public Class frmMainNET
             If rsx.State <> ADODB.ObjectStateEnum.adStateClosed Then rsx.Close()
             rsx.Open("SELECT * FROM tblCounterEmailLog", cnnhomeADODB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic, CommandTypeEnum.adCmdText)
 
-            ' The batch number comes from a counter row. An empty table creates the row with 100,
-            ' and a null stored value also gives 100. Otherwise the stored value is used and one
-            ' more is saved, so a stored 105 gives this batch 105 and leaves 106.
+            ' The batch number comes from a counter row. An empty table gives this batch 100 and
+            ' creates the row with 101, and a null stored value also gives 100. Otherwise the stored
+            ' value is used and one more is saved, so a stored 105 gives this batch 105 and leaves 106.
             If rsx.BOF And rsx.EOF Then
                 rsx.AddNew()
-                rsx.Fields("EmailLog").Value = 100
+                rsx.Fields("EmailLog").Value = 101
                 lngLog = 100
 
                 rsx.Update()
@@ -224,7 +223,7 @@ Partial Public Class frmMainNET
             lngEmailedSent = 0
 
             ' Each record is updated in place through the keyset cursor, with status 3 for sent
-            ' and 4 for failed. Only status 1 rows are selected, so a record is never picked up by
+            ' (6 for a sent prenote) and 4 for failed. Only status 1 rows are selected, so a record is never picked up by
             ' a later batch.
             Do While Not rsMasterBoth.EOF
 
@@ -235,10 +234,12 @@ Partial Public Class frmMainNET
                 End If
 
 
-                ' A positive amount uses the standard message template. A zero or negative amount
-                ' uses the CREDIT template.
+                ' A positive amount uses the standard message template, a zero amount uses the
+                ' PRENOTE template, and a negative amount uses the CREDIT template.
                 If rsMasterBoth.Fields("Amount").Value > 0 Then
                     strSendTo = strstatus
+                ElseIf rsMasterBoth.Fields("Amount").Value = 0 Then
+                    strSendTo = strSelect2
                 Else
                     strSendTo = strSelect
                 End If
@@ -286,9 +287,9 @@ Partial Public Class frmMainNET
                 intSemiColonAdd = 0
                 intFinalPosition = 0
                 intLenEmail = 0
-                ' CC is cleared for every record so that one payee's extra addresses never carry
-                ' over to the next payee.
-                strSendCC = ""
+                ' CC is reset to the configured value for every record so that one payee's extra
+                ' addresses never carry over to the next payee.
+                strSendCC = rsEmail_ACH_Recipients.Fields("fldEmail_ACH_Recipients_CC").Value & ""
 
                 If IsDBNull(rsMasterBoth.Fields("Text3").Value) Or (Len(rsMasterBoth.Fields("Text3").Value) < 1) Then
 
@@ -480,7 +481,7 @@ Partial Public Class frmMainNET
 
                 Else
 
-                    rsMasterBoth.Fields("Email_Status").Value = 3
+                    If rsMasterBoth.Fields("Amount").Value <> 0 Then rsMasterBoth.Fields("Email_Status").Value = 3
 
 
                 End If
@@ -497,10 +498,10 @@ Partial Public Class frmMainNET
                 'update legacy control with 3 
                 If intcustomcode = 268 Then
                     ' For client 268, detail rows with status 268 that share this record's Text20
-                    ' move to status 3. This runs after every master record, whether the send
-                    ' succeeded or not.
+                    ' move to status 3, or to 4 when the send failed. This runs after every master
+                    ' record.
                     strItem = rsMasterBoth.Fields("Text20").Value & ""
-                    strSQL = "UPDATE tblmasterboth SET tblmasterboth.Email_Status = 3 WHERE (((tblmasterboth.Email_Status)=268) AND ((tblmasterboth.Text20)=?));"
+                    strSQL = "UPDATE tblmasterboth SET tblmasterboth.Email_Status = " & If(blnEmailFailed, "4", "3") & " WHERE (((tblmasterboth.Email_Status)=268) AND ((tblmasterboth.Text20)=?));"
 
                     cmdmaster = New ADODB.Command
                     With cmdmaster
@@ -566,6 +567,11 @@ Partial Public Class frmMainNET
             ' Any other error ends the batch here. Records already updated keep their new status,
             ' and no batch log rows are written, because logging happens after the loop.
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMainNET.SendEmails " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+        Finally
+            If rsCount.State <> 0 Then rsCount.Close()
+            If rsMasterBoth.State <> 0 Then rsMasterBoth.Close()
+            If rsDetail.State <> 0 Then rsDetail.Close()
+            If rsEmail_ACH_Recipients IsNot Nothing AndAlso rsEmail_ACH_Recipients.State <> 0 Then rsEmail_ACH_Recipients.Close()
         End Try
 
     End Sub

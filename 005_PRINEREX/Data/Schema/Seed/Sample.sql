@@ -66,9 +66,9 @@ INSERT INTO [tblABANumbers2] ([fldABANumber], [fldOfficeCode], [fldServicingFRB]
 VALUES ('091000019', 'O', '091000080', '1', '010124', '000000000', 'SAMPLE BANK', '100 MAIN STREET', 'MINNEAPOLIS', 'MN', '55401', '0000', '612', '555', '0100', '1'),
        ('011000015', 'O', '011000015', '0', '010124', '000000000', 'FEDERAL RESERVE BANK', '600 ATLANTIC AVENUE', 'BOSTON', 'MA', '02210', '0000', '617', '555', '0200', '1'),
        ('021000021', 'O', '021001208', '1', '010124', '000000000', 'CITY TRUST BANK', '270 PARK AVENUE', 'NEW YORK', 'NY', '10017', '0000', '212', '555', '0300', '1');
--- Payment notices by email (as the host's Email Setup leaves them): on, sent through Outlook, with the message
+-- Payment notices by email: on, for every marked record (not only processed ones), sent through Outlook, with the message
 -- templates for payments and for credits/collections; two payees of the ACH records have an address and are on hold.
-UPDATE [tblPersistent2] SET [fldEmail_ACH_Recipients_Active] = 1, [fldEmail_ACH_Recipients_Send_Only_Processed] = 1,
+UPDATE [tblPersistent2] SET [fldEmail_ACH_Recipients_Active] = 1, [fldEmail_ACH_Recipients_Send_Only_Processed] = 0,
   [fldEmail_ACH_Recipients_From] = 'payables@sample.example', [fldEmail_ACH_Recipients_From_Display] = 'Sample Company',
   [fldEmail_ACH_Recipients_Subject] = 'Payment notice', [emailMailServer] = 'Outlook',
   [fldEmail_ACH_Recipients_Message] = 'Dear [NAME], a payment of [AMOUNT] will be deposited on [DATE] to your account ending [ACCOUNT_LAST4].',
