@@ -193,6 +193,7 @@ Partial Public Class frmMainNET
 6360:       ReportsToolStripMenuItem.Enabled = True
 6365:       ControlPanelToolStripMenuItem.Enabled = True
 6370:       QuickBooksToolStripMenuItem.Enabled = True
+            mnuEmail.Enabled = True
 6375:       EncryptionToolStripMenuItem.Visible = False
 
 6385:       If bolisregistered Then
@@ -217,9 +218,8 @@ Partial Public Class frmMainNET
 6450:       EmailToolStripMenuItem.Visible = False
 6455:       mnuEmail.Visible = False
 
-            ' Unlike the CustomCode 273 block below, a failure here exits the routine. All the
-            ' menu setup that follows is then skipped with no message. Email items stay hidden
-            ' unless the code is exactly 245.
+            ' As with the CustomCode 273 block below, a failure here is swallowed and the routine
+            ' carries on. Email items stay hidden unless the code is exactly 245.
             Try
                 'Works for testing as well as for customers
 6465:           If rsttblPersistent.Fields("CustomCode").Value = 245 Then
@@ -227,7 +227,7 @@ Partial Public Class frmMainNET
 6475:               mnuEmail.Visible = True
                 End If
             Catch ex As Exception
-6490:           Exit Sub
+                'nothing - no custom code assigned
             End Try
 
             'Import QuickBooks
@@ -321,7 +321,7 @@ Partial Public Class frmMainNET
 6825:       BAIFileConversionToolStripMenuItem.Visible = True
 
 
-6830:       If rsttblPersistent.Fields("CustomCode").Value = 245 Then
+6830:       If Not IsDBNull(rsttblPersistent.Fields("CustomCode").Value) AndAlso rsttblPersistent.Fields("CustomCode").Value = 245 Then
 6835:           BAIFileConversionToolStripMenuItem.Visible = True
             End If
 
@@ -329,7 +329,7 @@ Partial Public Class frmMainNET
 6850:       frmrpts.btnUndo.ToolTipText = "Unmark records as transmitted"
 6855:       frmrpts.ReversalsToolStripMenuItem.Visible = False
 
-6860:       If rsttblPersistent.Fields("CustomCode").Value = 245 Then
+6860:       If Not IsDBNull(rsttblPersistent.Fields("CustomCode").Value) AndAlso rsttblPersistent.Fields("CustomCode").Value = 245 Then
 6865:           TransmitToBankToolStripMenuItem1.Text = "Contoso - Transmit to Users"
             Else
 6875:           TransmitToBankToolStripMenuItem1.Text = "Create a File"
@@ -338,10 +338,10 @@ Partial Public Class frmMainNET
 6890:       QuickBooksToolStripMenuItem.Visible = True
 6895:       ImportACHReturnFileToolStripMenuItem.Visible = False
 6900:       ACHFilesforMergingACHFilesToolStripMenuItem.Visible = False
-            ' Error 3265 is passed over without a message, but the Exit Sub after the If runs
-            ' either way. So any failure reading fldPers2bool23 skips the ribbon, the menu and
-            ' splitter settings, the EDI check and every later step. A null flag hides the global
-            ' batch item, and so does False.
+            ' Error 3265 is passed over without a message and the routine carries on. Any other
+            ' failure reading fldPers2bool23 skips the ribbon, the menu and splitter settings, the
+            ' EDI check and every later step. A null flag hides the global batch item, and so
+            ' does False.
             Try
 
 6910:           If rsttblPersistent2.Fields("fldPers2bool23").Value Is DBNull.Value Then
@@ -358,10 +358,10 @@ Partial Public Class frmMainNET
 6960:           If Err.Number = 3265 Then
                 Else
 6975:               MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMainNET.BPPEASYSTEPS " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+                    ' This exit ends the whole routine, not just this block. The silent 3265
+                    ' case carries on to the steps after this Try.
+                    Exit Sub
                 End If
-                ' This exit ends the whole routine, not just this block, even for the silent 3265
-                ' case. Steps after this Try only run when the field read succeeds.
-                Exit Sub
             End Try
 6995:       mnuABANumbersToolStripMenuItem.Visible = False
 
@@ -387,7 +387,6 @@ Partial Public Class frmMainNET
                 Else
 7075:               UltraExplorerBar1.Visible = True
 7080:               SplitContainer1.Panel1Collapsed = False
-7085:               intSecondSplitter = frmhomebpp2.SplitContainer1.SplitterDistance
 7090:               frmhomebpp2.SplitContainer1.SplitterDistance = intSecondSplitter
                 End If
             Else
@@ -422,11 +421,11 @@ Partial Public Class frmMainNET
 7220:           If Err.Number = 3265 Then
                 Else
 7235:               MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMainNET.BPPEASYSTEPS " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+                    ' Any failure here other than 3265 skips the rest of the routine. That means
+                    ' Periods and the recurring, prenote and reversal items keep their previous
+                    ' visibility, and the migration items keep their previous enabled state.
+                    Exit Sub
                 End If
-                ' Any failure here, including 3265, skips the rest of the routine. That means
-                ' Periods and the recurring, prenote and reversal items keep their previous
-                ' visibility, and the migration items keep their previous enabled state.
-                Exit Sub
             End Try
 7255:       mnuImportOriginationAccounts.Visible = False
 7260:       ACHMergeToolStripMenuItem.Visible = False
