@@ -150,7 +150,7 @@ Partial Class frmManualMatchingNET
 6165:                   Exit Sub
                     End If
 
-6175:               If dblRoundingAmount = 0 Then
+6175:               If Round(dblRoundingAmount, 2) = 0 Then
 6180:                   MessageBox.Show("The Out of Balance Matching is only for differences between Bank and GL Totals.  Please use the Match Bank to GL Button instead", "No Out of Balance Total")
 
 6185:                   Exit Sub
@@ -179,6 +179,8 @@ Partial Class frmManualMatchingNET
 6285:           bolPassingBankOnlyGF = False
 6290:           bolPassingGLOnlyGF = False
             Else
+                bolIsBankOnlyMatch = False
+                bolIsGLOnlyMatch = False
 6300:           Exit Sub
             End If
 
