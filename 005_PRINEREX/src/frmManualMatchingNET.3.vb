@@ -180,6 +180,7 @@ procerr:
         dlg.Size = New System.Drawing.Size(195, 300)
         dlg.Text = "Bank Hide/Display Columns"
         dlg.ShowDialog()
+        dlg.Dispose()
 
         Exit Sub
 procerr:
@@ -208,7 +209,7 @@ procerr:
 
                 ' Inside Try/Catch, Err is filled from the caught exception. Number 5 is treated
                 ' as the file being exported but unable to open, so the message gives its path.
-                ' Any other number shows nothing.
+                ' Any other number is passed to the outer handler, which reports it.
                 Select Case Err.Number
 
 
@@ -218,6 +219,8 @@ procerr:
                         Else
                             MessageBox.Show("It appears you do not have the appropriate software to open the Excel file.  Your export file can be found at: " & globalstrdefaultdirVB & "\Reports\Unmatched_Bank_" & Format(Date.Today, "yyyyMMdd") & ".xls", "Error Opening File")
                         End If
+                    Case Else
+                        Throw
 
                 End Select
 
@@ -246,6 +249,7 @@ procerr:
         dlg.Size = New System.Drawing.Size(195, 300)
         dlg.Text = "GL Hide/Display Columns"
         dlg.ShowDialog()
+        dlg.Dispose()
         Exit Sub
 procerr:
         MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmManualMatchingNET.btnToolStripUGColumnsGL_Click " & vbCrLf & _
