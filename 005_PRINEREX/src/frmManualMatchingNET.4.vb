@@ -35,7 +35,7 @@ Partial Friend Class frmManualMatchingNET
             'If the system is set NOT to show the filter row...
 1150:       If rsttblSystemPersistent.Fields("fldSysPersBoolean01").Value = False Then
 1155:           ugBankGrid.DisplayLayout.Override.FilterUIProvider = UltraGridFilterUIProvider2
-1160:
+1160:           ugBankGrid.DisplayLayout.Override.FilterUIType = Infragistics.Win.UltraWinGrid.FilterUIType.HeaderIcons
             Else
                 'Display the filter row...
 1165:           ugBankGrid.DisplayLayout.Override.FilterUIType = Infragistics.Win.UltraWinGrid.FilterUIType.FilterRow
