@@ -26,6 +26,7 @@ Partial Friend Class frmManualMatchingNET
 
 1820:    If rsttblSystemPersistent.Fields("fldSysPersBoolean01").Value = False Then
 1825:       ugGLGrid.DisplayLayout.Override.FilterUIProvider = UltraGridFilterUIProvider1
+           ugGLGrid.DisplayLayout.Override.FilterUIType = Infragistics.Win.UltraWinGrid.FilterUIType.HeaderIcons
 1830:    Else
 1835:       ugGLGrid.DisplayLayout.Override.FilterUIType = Infragistics.Win.UltraWinGrid.FilterUIType.FilterRow
 1840:       ugGLGrid.DisplayLayout.Override.FilterOperandStyle = Infragistics.Win.UltraWinGrid.FilterOperandStyle.Edit
@@ -146,8 +147,7 @@ Partial Friend Class frmManualMatchingNET
    ''' A second export on the same day writes to the same path. The remote path adds "\Reports\"
    ''' itself. The local path appends "Reports\" directly, so globalstrdefaultdirVB must end with a
    ''' separator. The inner catch shows the file location only when Err.Number is 5. Any other error
-   ''' from the export or the open is caught there and shows nothing. The outer handler runs only
-   ''' for errors outside the inner block.
+   ''' from the export or the open is passed on from there to the outer handler, which shows it.
    ''' </summary>
    Private Sub btnToolStripExcelGL_Click(sender As System.Object, e As System.EventArgs) Handles btnToolStripExcelGL.Click
 2345: Try
@@ -170,6 +170,8 @@ Partial Friend Class frmManualMatchingNET
 2415:             MessageBox.Show("It appears you do not have the appropriate software to open the Excel file.  " & _
                                   "Your export file can be found at: " & globalstrdefaultdirVB & "Reports\Unmatched_GL_" & Format(Date.Today(), "yyyyMMdd") & ".xls", "Error Opening File")
 2420:          End If
+            Else
+               Throw
 2425:       End If
 2430:    End Try
 2435: Catch ex As Exception
