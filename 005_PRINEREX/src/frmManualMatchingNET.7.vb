@@ -46,6 +46,7 @@ Partial Friend Class frmManualMatchingNET
 			' row comes back for the group, Rows(0) below throws and the outer Catch reports it.
 			cmdCheckPermissions.Parameters.AddWithValue("@GroupName", If(strVB6RoleName, ""))
 2680:			daCheckPermissions.SelectCommand = cmdCheckPermissions
+			dsCheckPermissions.Clear()
 2685:			daCheckPermissions.Fill(dsCheckPermissions)
 
 2690:			If dsCheckPermissions.Tables(0).Rows(0).Item("DisableFeature11") = True Then
@@ -181,38 +182,7 @@ Partial Friend Class frmManualMatchingNET
 3220:		dbMaxPeriodBank = dbLatestPeriodBank
 3225:		dbMaxPeriodGL = dbLatestPeriodGL
 
-3230:		Select Case intDatabase
-			' intDatabase picks the store. 1 works through cnnhomebrd and the BRD adapters, 2
-			' through cnnhome with an explicit transaction. For any other value no new audit
-			' number is taken and nothing is saved, though the grid rows are still stamped and
-			' hidden. The value read becomes this match's audit number and the table is set one
-			' higher. Example: with Audit at 1200 the match is stamped 1200 and the table then
-			' holds 1201.
-			Case 1
-				'modified 11/14/2016 to add 'brd' to SQL queries and end the command using '
-3235:				cmdtblAuditCounterBRD.Connection = cnnhomebrd
-3240:				cmdtblAuditCounterBRD.CommandType = CommandType.Text
-3245:				cmdtblAuditCounterBRD.CommandText = "SELECT Audit from tblAuditCounter"
-3250:				dblLastAudit = CDbl(cmdtblAuditCounterBRD.ExecuteScalar)
-3255:				cmdtblAuditCounterBRD.CommandText = "Update tblAuditCounter set Audit = '" & dblLastAudit + 1 & "'"
-3260:				cmdtblAuditCounterBRD.ExecuteNonQuery()
-3265:			Case 2
-3270:				cmdtblAuditCounter.Connection = cnnhome
-3275:				cmdtblAuditCounter.CommandType = CommandType.Text
-3280:				cmdtblAuditCounter.CommandText = "SELECT Audit FROM tblAuditCounter"
-3285:				dblLastAudit = CDbl(cmdtblAuditCounter.ExecuteScalar)
-3290:				cmdtblAuditCounter.CommandText = "Update tblAuditCounter set Audit = '" & dblLastAudit + 1 & "'"
-3295:				cmdtblAuditCounter.ExecuteNonQuery()
-3300:		End Select
-
-3305:		Me.Cursor = Cursors.WaitCursor
-
-3310:		Dim lngmatchedbank(ugBankGrid.Selected.Rows.Count - 1) As Integer
-3315:		Dim lngmatchedgl(ugGLGrid.Selected.Rows.Count - 1) As Integer
-
-3320:		Dim strSQLinsertoffsetrecord As String = ""
-3325:		If bolContinueForceMatch = True Then
-
+		If bolContinueForceMatch = True Then
 3330:			If dbLatestPeriodBOTH > lngperiod Then
 3335:				MessageBox.Show("The system cannot complete this match, as your current period is set to a period PRIOR to the period of the records you are attempting match.  Please change your current period." & vbCrLf & vbCrLf & "Tip:  You can change the current period at the 'Reports' sub-menu by clicking on the 'Current Period' menu option.")
 3340:				Me.Cursor = Cursors.Default
@@ -269,6 +239,37 @@ Partial Friend Class frmManualMatchingNET
 3470:					roundPeriod = lngperiod
 3485:				End If
 3490:			Next
+		End If
+
+3230:		Select Case intDatabase
+			' intDatabase picks the store. 1 works through cnnhomebrd and the BRD adapters, 2
+			' through cnnhome with an explicit transaction. For any other value no new audit
+			' number is taken and nothing is saved, though the grid rows are still stamped and
+			' hidden. The value read becomes this match's audit number and the table is set one
+			' higher. Example: with Audit at 1200 the match is stamped 1200 and the table then
+			' holds 1201.
+			Case 1
+				'modified 11/14/2016 to add 'brd' to SQL queries and end the command using '
+3235:				cmdtblAuditCounterBRD.Connection = cnnhomebrd
+3240:				cmdtblAuditCounterBRD.CommandType = CommandType.Text
+3245:				cmdtblAuditCounterBRD.CommandText = "SELECT Audit from tblAuditCounter"
+3250:				dblLastAudit = CDbl(cmdtblAuditCounterBRD.ExecuteScalar)
+3255:				cmdtblAuditCounterBRD.CommandText = "Update tblAuditCounter set Audit = '" & dblLastAudit + 1 & "'"
+3260:				cmdtblAuditCounterBRD.ExecuteNonQuery()
+3265:			Case 2
+3270:				cmdtblAuditCounter.Connection = cnnhome
+3275:				cmdtblAuditCounter.CommandType = CommandType.Text
+3280:				cmdtblAuditCounter.CommandText = "BEGIN TRANSACTION; UPDATE tblAuditCounter SET Audit = Audit + 1; SELECT Audit - 1 FROM tblAuditCounter; COMMIT TRANSACTION"
+3285:				dblLastAudit = CDbl(cmdtblAuditCounter.ExecuteScalar)
+3300:		End Select
+
+3305:		Me.Cursor = Cursors.WaitCursor
+
+3310:		Dim lngmatchedbank(ugBankGrid.Selected.Rows.Count - 1) As Integer
+3315:		Dim lngmatchedgl(ugGLGrid.Selected.Rows.Count - 1) As Integer
+
+3320:		Dim strSQLinsertoffsetrecord As String = ""
+3325:		If bolContinueForceMatch = True Then
 
 			'Saves the offest record asis it may be prepared it bothersome if importing bank > moves to top > only offest records remail unmatched in bank grid. 
 3495:			strSQLinsertoffsetrecord = "Insert INTO tblmasterboth (BankorGL, fldOrigin, Audit, fldStatus, Amount, MatchStatus, PeriodMatch, Date, CheckNumber, Period, dtPeriod, amountreport, description, Site, recstmtcat, levelfld, Parent, fldAbsoluteAmount, SiteAN, Text5, RecordType) VALUES ('G', 'G/L', " & dblLastAudit & ", 'Matched', " & dblRoundingAmount & ", 'R', " & dbLatestPeriodBOTH & ", '" & roundDate.Month.ToString & "/" & roundDate.Day.ToString & "/" & roundDate.Year.ToString & "', " & roundCheck & ", " & roundPeriod & ", '" & rounddtPeriod.Month.ToString & "/" & rounddtPeriod.Day.ToString & "/" & rounddtPeriod.Year.ToString & "', " & dblRoundingAmount & ", @Description, " & roundSite & ", 490, 3, 994, " & Math.Abs(dblRoundingAmount) & ", @SiteAN, @Text5, " & roundRecordType & ")"
