@@ -37,6 +37,7 @@ Partial Friend Class frmManualMatchingNET
                 ' always gets a string value.
                 cmdCheckPermissions.Parameters.AddWithValue("@GroupName", strVB6RoleName & "")
 4050:           daCheckPermissions.SelectCommand = cmdCheckPermissions
+                dsCheckPermissions.Clear()
 4055:           daCheckPermissions.Fill(dsCheckPermissions)
 4060:           If dsCheckPermissions.Tables(0).Rows(0).Item("DisableFeature11") = True Then
 4065:               GoTo PassPermissions
@@ -82,14 +83,11 @@ PassPermissions:
                     With cmdtblAuditCounter
 4175:                   .Connection = cnnhome
 4180:                   .CommandType = CommandType.Text
-4185:                   .CommandText = "SELECT Audit FROM tblAuditCounter"
-                        ' Same reset as on the BRD path; the SqlCommand field keeps the @Audit
-                        ' parameter from the last click.
+4185:                   .CommandText = "BEGIN TRANSACTION; UPDATE tblAuditCounter SET Audit = Audit + 1; SELECT Audit - 1 FROM tblAuditCounter; COMMIT TRANSACTION"
+                        ' Same reset as on the BRD path; the batch, which advances the counter and
+                        ' reads the value before it in one transaction, takes no parameter.
                         .Parameters.Clear()
 4190:                   dblLastAudit = .ExecuteScalar
-4195:                   .CommandText = "Update tblAuditCounter set Audit = @Audit"
-                        .Parameters.AddWithValue("@Audit", CStr(dblLastAudit + 1))
-4200:                   .ExecuteNonQuery()
                     End With
             End Select
 
@@ -210,6 +208,7 @@ PassPermissions:
                 ' a string.
                 cmdCheckPermissions.Parameters.AddWithValue("@GroupName", strVB6RoleName & "")
 4535:           daCheckPermissions.SelectCommand = cmdCheckPermissions
+                dsCheckPermissions.Clear()
 4540:           daCheckPermissions.Fill(dsCheckPermissions)
 4545:           If dsCheckPermissions.Tables(0).Rows(0).Item("DisableFeature11") = True Then
 4550:               GoTo PassPermissions
@@ -249,14 +248,11 @@ PassPermissions:
                     With cmdtblAuditCounter
 4660:                   .Connection = cnnhome
 4665:                   .CommandType = CommandType.Text
-4670:                   .CommandText = "SELECT Audit from tblAuditCounter"
+4670:                   .CommandText = "BEGIN TRANSACTION; UPDATE tblAuditCounter SET Audit = Audit + 1; SELECT Audit - 1 FROM tblAuditCounter; COMMIT TRANSACTION"
                         .Parameters.Clear()
-4675:                   dblLastAudit = .ExecuteScalar
-4680:                   .CommandText = "Update tblAuditCounter set Audit = @Audit"
                         ' Rows get dblLastAudit, while the counter holds dblLastAudit + 1 for the
                         ' next match.
-                        .Parameters.AddWithValue("@Audit", CStr(dblLastAudit + 1))
-4685:                   .ExecuteNonQuery()
+4675:                   dblLastAudit = .ExecuteScalar
                     End With
 
             End Select
