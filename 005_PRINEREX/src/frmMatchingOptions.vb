@@ -490,9 +490,9 @@ Public Class frmMatchingOptions
 
     ''' <summary>
     ''' This is the only shown handler that clears the picture and text set by
-    ''' cmdFuture2_MouseEnter. It runs when the pointer leaves the checkbox, not the button.
+    ''' cmdFuture2_MouseEnter. It runs when the pointer leaves the button.
     ''' </summary>
-    Private Sub chkfuture2_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkfuture2.MouseLeave
+    Private Sub chkfuture2_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdFuture2.MouseLeave
 1510:   Try
 1515:       UltraPictureBox1.Image = Nothing
 1520:       lblMatchRuleDesc.Text = ""
