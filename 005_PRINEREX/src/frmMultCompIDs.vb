@@ -423,12 +423,11 @@ Public Class frmMultCompIDs
             lngThisRow = 284
 
         Catch ex As Exception
-            lngThisRow = 286
             MsgBox(strGlobalErrorString & vbCr & _
           "Procedure: PRINEREX.frmMultCompIDs.frmCategoryTypes_Load " & vbCr & _
           Err.Description & vbCr & _
           "Error Number: " & Err.Number & vbCr & _
-          "Line #: " & Err.Erl & vbCr & _
+          "Line #: " & lngThisRow & vbCr & _
           strGlobalErrorStringEnd)
 
             lngThisRow = 288
@@ -499,12 +498,11 @@ Public Class frmMultCompIDs
             lngThisRow = 314
 
         Catch ex As Exception
-            lngThisRow = 316
             MsgBox(strGlobalErrorString & vbCr & _
           "Procedure: PRINEREX.frmMultCompIDs.cmdSave_Click " & vbCr & _
           Err.Description & vbCr & _
           "Error Number: " & Err.Number & vbCr & _
-          "Line #: " & Err.Erl & vbCr & _
+          "Line #: " & lngThisRow & vbCr & _
           strGlobalErrorStringEnd)
 
             lngThisRow = 318
