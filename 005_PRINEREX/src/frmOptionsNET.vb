@@ -3,8 +3,10 @@ Public Class frmOptionsNET
     Public Event frmOptionsNet As frmOptionsNeteventhandler
 
     Private Sub frmOptionsNET_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        rsttblACH.Fields("fldDestination").Value = UltraTextEditor1.Text
-        rsttblACH.Update()
+        If Not (rsttblACH.BOF Or rsttblACH.EOF) Then
+            rsttblACH.Fields("fldDestination").Value = UltraTextEditor1.Text
+            rsttblACH.Update()
+        End If
         rsttblPersistent.Update()
         rsttblPersistent2.Update()
 
@@ -31,8 +33,14 @@ Public Class frmOptionsNET
             rsttblPersistent2.Open("SELECT * FROM tblPersistent2", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
         End If
 
-        ' Reads the first row. An empty tblACH leaves no current record, and the field read fails.
-        UltraTextEditor1.Text = rsttblACH.Fields("fldDestination").Value
+        ' Reads the first row. An empty tblACH leaves no current record, so the field is read only when one exists.
+        If Not (rsttblACH.BOF Or rsttblACH.EOF) Then
+            If IsDBNull(rsttblACH.Fields("fldDestination").Value) Then
+                UltraTextEditor1.Text = ""
+            Else
+                UltraTextEditor1.Text = rsttblACH.Fields("fldDestination").Value
+            End If
+        End If
 
         Select Case strProductforSetupForm
             Case Is = "ACH"
