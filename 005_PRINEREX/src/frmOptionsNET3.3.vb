@@ -148,6 +148,7 @@ Partial Public Class frmOptionsNET3
         ' ShowDialog is modal, so this handler waits until the category-types editor is closed.
         Dim objfrmCategoryTypes As New frmCategoryTypes
         objfrmCategoryTypes.ShowDialog()
+        objfrmCategoryTypes.Dispose()
     End Sub
 
     Private Sub cmdOffset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOffset.Click
