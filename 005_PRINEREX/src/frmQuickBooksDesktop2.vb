@@ -24,6 +24,7 @@ Public Class frmQuickBooksDesktop2
         rs.Open(strSQL, cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset,
            ADODB.LockTypeEnum.adLockOptimistic, -1)
 
+        Try
         Dim intSeed As Integer
         ' The text is converted implicitly, so a non-numeric entry throws here, before any record
         ' is changed.
@@ -54,6 +55,9 @@ Public Class frmQuickBooksDesktop2
         Loop
 
         MessageBox.Show("Done checks " & intCounter)
+        Finally
+            rs.Close()
+        End Try
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
@@ -88,6 +92,7 @@ Public Class frmQuickBooksDesktop2
             If intCounter > 3 Then
                 MessageBox.Show(intCounter)
                 test.Update()
+                rs.Close()
                 Exit Sub
             End If
             test.Reset()
@@ -103,6 +108,7 @@ Public Class frmQuickBooksDesktop2
             rs.MoveNext()
 
         Loop
+        rs.Close()
 
         MessageBox.Show("Done checks " & intCounter)
     End Sub
@@ -138,6 +144,7 @@ Public Class frmQuickBooksDesktop2
             If intCounter > 3 Then
                 MessageBox.Show(intCounter)
                 test.Update()
+                rs.Close()
                 Exit Sub
             End If
 
@@ -154,6 +161,7 @@ Public Class frmQuickBooksDesktop2
             rs.MoveNext()
 
         Loop
+        rs.Close()
 
         MessageBox.Show("Done checks " & intCounter)
     End Sub
