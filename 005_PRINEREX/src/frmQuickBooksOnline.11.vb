@@ -444,7 +444,7 @@ Partial Public Class frmQuickBooksOnline
 5434:               daRecords12.FillSchema(dsQBOE12, SchemaType.Source)
 5436:               daRecords12.Fill(dsQBOE12)
 
-5438:               Dim cobv As New SqlClient.SqlCommandBuilder(daRecords)
+5438:               Dim cobv As New SqlClient.SqlCommandBuilder(daRecords12)
 
 5440:               ugProfiles4.DisplayLayout.ClearGroupByColumns()
 5442:               ugProfiles4.DataSource = Nothing
