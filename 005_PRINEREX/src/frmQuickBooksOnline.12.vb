@@ -105,7 +105,7 @@ Partial Public Class frmQuickBooksOnline
     ''' </summary>
     Private Sub btnProfilesExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnProfilesExcel.Click
 5576:   Try
-5580:       Dim strnow As String = Format(DateTime.Now, "yyyyMMdd") & "_" & Format(Date.Now, "hhmmss")
+5580:       Dim strnow As String = Format(DateTime.Now, "yyyyMMdd") & "_" & Format(Date.Now, "HHmmss")
 5582:       If boluseRemoteReportsDirectories = True Then
 5584:           UltraGridExcelExporter1.Export(ugProfiles4, strRemoteReportsDirectory & "Reports\" & "QuickBooks_Profiles_Created_Locally_" & strnow & ".xlsx")
 5586:           MessageBox.Show("File exported to: " & strRemoteReportsDirectory & "Reports\" & "QuickBooks_Profiles_Created_Locally_" & strnow & ".xlsx")
