@@ -541,7 +541,7 @@ Partial Public Class frmQuickBooksOnline
 402:
                         daRecords12.Fill(dsQBOE12)
 404:
-                        Dim cb As New SqlCommandBuilder(daRecords)
+                        Dim cb As New SqlCommandBuilder(daRecords12)
 406:
                         ' Grouping is cleared and the old source detached before the new data set
                         ' is bound.
