@@ -387,11 +387,11 @@ Partial Public Class frmQuickBooksOnline
                                     ' routing check below.
                                     If bolIncludeSampleABA_AccountNumbers = True Then
                                         bolInvalidABA = False
-                                        strcheckdigit = drRecord("ACH_Routing_ABA") & ""
+                                        strcheckdigit = Trim(drRecord("ACH_Routing_ABA") & "")
                                         If Len(Trim(strcheckdigit)) <> 9 Then
                                             bolInvalidABA = True
                                         Else
-                                            If IsNumeric(strcheckdigit) Then
+                                            If strcheckdigit Like "#########" Then
                                             Else
                                                 bolInvalidABA = True
                                             End If
@@ -531,11 +531,11 @@ Partial Public Class frmQuickBooksOnline
                             Else
                                 If bolIncludeSampleABA_AccountNumbers = True Then
                                     bolInvalidABA = False
-                                    strcheckdigit = drRecordSS("ACH_Routing_ABA") & ""
+                                    strcheckdigit = Trim(drRecordSS("ACH_Routing_ABA") & "")
                                     If Len(Trim(strcheckdigit)) <> 9 Then
                                         bolInvalidABA = True
                                     Else
-                                        If IsNumeric(strcheckdigit) Then
+                                        If strcheckdigit Like "#########" Then
                                         Else
                                             bolInvalidABA = True
                                         End If
@@ -686,11 +686,11 @@ SkipSQLServerProfiles:
                                 ' A routing number must be exactly nine characters after
                                 ' trimming and must be numeric. A null value becomes an empty
                                 ' string through & "" and fails the length test.
-                                strcheckdigit = drRecord("ACH_Routing_ABA") & ""
+                                strcheckdigit = Trim(drRecord("ACH_Routing_ABA") & "")
                                 If Len(Trim(strcheckdigit)) <> 9 Then
                                     bolInvalidRouting = True
                                 Else
-                                    If IsNumeric(strcheckdigit) Then
+                                    If strcheckdigit Like "#########" Then
                                     Else
                                         bolInvalidRouting = True
                                     End If
@@ -795,11 +795,11 @@ SkipSQLServerProfiles:
                                 daRecords.Update(dsRecords)
                             End If
                         Else
-                            strcheckdigit = drRecordSS("ACH_Routing_ABA") & ""
+                            strcheckdigit = Trim(drRecordSS("ACH_Routing_ABA") & "")
                             If Len(Trim(strcheckdigit)) <> 9 Then
                                 bolInvalidRouting = True
                             Else
-                                If IsNumeric(strcheckdigit) Then
+                                If strcheckdigit Like "#########" Then
                                 Else
                                     bolInvalidRouting = True
                                 End If
