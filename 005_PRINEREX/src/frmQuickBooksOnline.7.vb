@@ -253,7 +253,7 @@ Partial Public Class frmQuickBooksOnline
 2908:           Dim ord As QuickBooksOnlineDataReader = oCmd.ExecuteReader()
 2910:           While ord.Read()
 2912:               For p = 0 To ord.FieldCount - 1
-2914:                   Console.WriteLine(ord.GetName(p) + " --> " + ord(p))
+2914:                   Console.WriteLine(ord.GetName(p) & " --> " & ord(p))
                     Next
 2918:               Console.WriteLine()
                 End While
