@@ -295,6 +295,10 @@ ErrorToString() & vbCrLf & strGlobalErrorStringEnd)
 ProcError:
         MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PrineRex.frmQuickBooksOnline.btnHoldPerm_Click" & vbCrLf & _
 ErrorToString() & vbCrLf & strGlobalErrorStringEnd)
+        If rsHoldPerm.State <> 0 Then
+            If rsHoldPerm.EditMode <> 0 Then rsHoldPerm.CancelUpdate()
+            rsHoldPerm.Close()
+        End If
         Exit Sub
     End Sub
 
