@@ -109,13 +109,13 @@ Public Class frmQuickFind
     ''' <summary>
     ''' Criteria are written group by group: date, amount, check, description, then Text1. If the
     ''' user cancels a reversal prompt, the sub exits with the form still open and bolranquickfind
-    ''' still True. Groups already processed keep their new values.
+    ''' left False. Groups already processed keep their new values.
     ''' </summary>
     Private Sub cmdRunQF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRunQF.Click
 290:
         Try
-            'initialize it to true so the routine will run.
-295:        bolranquickfind = True
+            'initialize it to false; it is set to true only once every group has been written.
+295:        bolranquickfind = False
 300:        strrecordtypeqf = OptionRecordType.Value
 305:        If intSystemBRBAFSetting = 2 And Not bolTransmittingwithACHorPosPay Then
 310:            strrecordtypeqf = "G"
@@ -361,6 +361,7 @@ Public Class frmQuickFind
 1160:
             End Select
 
+1162:       bolranquickfind = True
 1165:       Me.Close()
 1170:
 
