@@ -442,7 +442,7 @@ Public Class frmQuickPay
                 ' From here on, dtmTransactionDate is concatenated into SQL and messages in its
                 ' default string form. The OleDb branch wraps it in #...# and the SqlClient branch
                 ' in quotes, so both queries depend on that text form.
-                dtmTransactionDate = Format(dtmTransactionDate, "MM/dd/yyyy")
+                dtmTransactionDate = Date.ParseExact(Format(dtmTransactionDate, "MM/dd/yyyy"), "MM/dd/yyyy", System.Globalization.CultureInfo.CurrentCulture)
 
                 Dim dlgProcessRecordsAnswer As DialogResult
                 ' This count still includes CTX and IAT profiles. They are dropped, and subtracted
@@ -478,7 +478,7 @@ Public Class frmQuickPay
                                 ' effective date. If no such period exists, Rows(0) throws and the
                                 ' outer handler reports it, after earlier rows have already been
                                 ' committed.
-                                cmdGetPeriodBRD.CommandText = "select * from tblperiods where month >= #" & dtmTransactionDate & "#"
+                                cmdGetPeriodBRD.CommandText = "select * from tblperiods where month >= #" & dtmTransactionDate & "# order by month"
                                 daGetPeriodBRD.SelectCommand = cmdGetPeriodBRD
                                 daGetPeriodBRD.Fill(dsGetPeriod)
 
@@ -568,8 +568,8 @@ Public Class frmQuickPay
                                         End If
                                         CHK_SAV = "CHK"
                                     Case Else
-                                        CHK_SAV = "0"
-                                        CheckSav = "CHK"
+                                        CheckSav = "0"
+                                        CHK_SAV = "CHK"
                                 End Select
                                 strTextConcat8 = dstblachcev.Tables(0).Rows(0).Item("Text1") & ""
                                 strTextConcat4 = dstblachcev.Tables(0).Rows(0).Item("Description") & ""
@@ -643,6 +643,9 @@ Public Class frmQuickPay
                                 End If
                                 bolfldCTX_Print_4 = dstblachcev.Tables(0).Rows(0).Item("fldCTX_Print_4") & ""
                                 strDocs = ""
+                                bolfldCEVBool5 = False
+                                strText6 = ""
+                                strText7 = ""
                                 If bolfldCTX_Print_4 = True Then
                                     strText8 = dstblachcev.Tables(0).Rows(0).Item("fldCTX_Data_4") & ""
                                     strDateFormat = dstblachcev.Tables(0).Rows(0).Item("fldCTX_Data_5") & ""
@@ -757,7 +760,7 @@ Public Class frmQuickPay
                                     ' The date goes to SQL Server as quoted text, so the server
                                     ' reads it under the session's date format settings. The OleDb
                                     ' branch uses #...# literals instead.
-                                    cmdGetPeriodSQL.CommandText = "select * from tblperiods where month >= '" & dtmTransactionDate & "'"
+                                    cmdGetPeriodSQL.CommandText = "select * from tblperiods where month >= '" & dtmTransactionDate & "' order by month"
                                     daGetPeriodSQL.SelectCommand = cmdGetPeriodSQL
                                     daGetPeriodSQL.Fill(dsGetPeriod)
 
@@ -829,8 +832,8 @@ Public Class frmQuickPay
                                             End If
                                             CHK_SAV = "CHK"
                                         Case Else
-                                            CHK_SAV = "0"
-                                            CheckSav = "CHK"
+                                            CheckSav = "0"
+                                            CHK_SAV = "CHK"
                                     End Select
                                     strTextConcat8 = dstblachcev.Tables(0).Rows(0).Item("Text1") & ""
                                     strTextConcat4 = dstblachcev.Tables(0).Rows(0).Item("Description") & ""
@@ -895,6 +898,9 @@ Public Class frmQuickPay
                                     strDocs = ""
                                     Dim intReturnedFromCBSQLDatabase As Integer
                                     intReturnedFromCBSQLDatabase = 0
+                                    bolfldCEVBool5 = False
+                                    strText6 = ""
+                                    strText7 = ""
 
                                     If bolfldCTX_Print_4 = True Then
                                         strText8 = dstblachcev.Tables(0).Rows(0).Item("fldCTX_Data_4") & ""
@@ -1069,7 +1075,7 @@ Public Class frmQuickPay
             ugQuickPay.PerformAction(UltraGridAction.ExitEditMode)
             If bolBypassCloseCheck = False Then
                 For Each ugr As Infragistics.Win.UltraWinGrid.UltraGridRow In ugQuickPay.Rows
-                    If ugr.Cells("fldCEVCurrency6").Value <> 0 Or ugr.Cells("fldCEVCurrency7").Value <> 0 Then
+                    If (ugr.Cells("fldCEVCurrency6").Value IsNot DBNull.Value AndAlso ugr.Cells("fldCEVCurrency6").Value <> 0) OrElse (ugr.Cells("fldCEVCurrency7").Value IsNot DBNull.Value AndAlso ugr.Cells("fldCEVCurrency7").Value <> 0) Then
                         ans = MessageBox.Show("You have entered values in one or more cells but not created transactions.  Do you wish to close the form?", "Data Changed", MessageBoxButtons.YesNo)
                         If ans = Windows.Forms.DialogResult.Yes Then
                             'close 
