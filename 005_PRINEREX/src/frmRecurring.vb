@@ -602,7 +602,7 @@ Public Class frmRecurring
             ' Monday. The date is then concatenated into the message and the SQL text, rendered
             ' with the current culture's short date format.
             dtRecurDate = CalcBusinessDays(intRecurDays, Date.Today)
-            dtRecurDate = Format(dtRecurDate, "MM/dd/yyyy")
+            dtRecurDate = dtRecurDate.Date
 
             ' The count covers every selected row, including CTX-print and IAT rows that are
             ' skipped later. The total is the net figure from the validation loop.
@@ -637,7 +637,7 @@ Public Class frmRecurring
                         ' such period, Rows(0) throws and the outer Catch ends the run, leaving
                         ' earlier rows committed. dsGetPeriod is cleared right after, so the next
                         ' Fill does not add to these rows.
-                        cmdGetPeriodBRD.CommandText = "select * from tblperiods where month >= #" & dtRecurDate & "#"
+                        cmdGetPeriodBRD.CommandText = "select * from tblperiods where month >= #" & dtRecurDate & "# order by month"
                         daGetPeriodBRD.SelectCommand = cmdGetPeriodBRD
                         daGetPeriodBRD.Fill(dsGetPeriod)
                         longPeriod = dsGetPeriod.Tables(0).Rows(0).Item("Period")
@@ -841,6 +841,9 @@ Public Class frmRecurring
                             End If
                         End If
                         strReplaceDefaultEntry = ""
+                        bolprintctx = False
+                        strCTXID = ""
+                        strAchCTXCompanyDiscretionaryData = ""
                         ' The field goes through a string on its way to Boolean. "True" and
                         ' "False" convert, but a null becomes "", which throws and ends the run
                         ' through the outer Catch. Rows before it are already committed.
@@ -965,7 +968,7 @@ Public Class frmRecurring
                         cmdGetPeriodSQL.Connection = cnnhome
                         ' Same period lookup as the OLE DB branch, with the date in quotes instead
                         ' of #.
-                        cmdGetPeriodSQL.CommandText = "select * from tblperiods where month >= '" & dtRecurDate & "'"
+                        cmdGetPeriodSQL.CommandText = "select * from tblperiods where month >= '" & dtRecurDate & "' order by month"
                         daGetPeriodSQL.SelectCommand = cmdGetPeriodSQL
                         daGetPeriodSQL.Fill(dsGetPeriod)
                         longPeriod = dsGetPeriod.Tables(0).Rows(0).Item("Period")
@@ -1155,6 +1158,9 @@ Public Class frmRecurring
 
                         'Recurring
                         sqlParameter_ = 0
+                        bolprintctx = False
+                        strCTXID = ""
+                        strAchCTXCompanyDiscretionaryData = ""
                         If bolletters = True Then
 
                             strFutureDate = dstblachcev.Tables(0).Rows(0).Item("fldCTX_Data_5") & ""
