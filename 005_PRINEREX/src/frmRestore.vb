@@ -192,10 +192,10 @@ Public Class frmRestore
                 intFileNum = 310
                 Zip1.Scan()
                 intFileNum = 315
-                ' Only one or two entries pass this check. A one-entry zip still reaches the
-                ' attach, which needs both the .mdf and the _log.ldf.
-                If Zip1.Files.Count > 2 Then
-                    'More than 2 files - 1 is the MDF, the other is the LDF - this indicates an invalid file.
+                ' Only a two-entry zip passes this check, because the attach needs both the .mdf
+                ' and the _log.ldf.
+                If Zip1.Files.Count > 2 Or Zip1.Files.Count = 1 Then
+                    'One file or more than 2 files - 1 is the MDF, the other is the LDF - this indicates an invalid file.
                     intFileNum = 320
                     Cursor.Current = Cursors.Default
                     intFileNum = 325
@@ -346,6 +346,8 @@ Public Class frmRestore
     ''' </summary>
     Public Sub RestoreSQLDB()
         Dim intFileNum As Integer = 630
+        Dim bolDetached As Boolean = False
+        Dim bolSingleUser As Boolean = False
         Try
             intFileNum = 635
             Cursor.Current = Cursors.WaitCursor
@@ -452,8 +454,8 @@ Public Class frmRestore
                     intFileNum = 850
                     Dim strExceptionType As String = exFile.GetType.Name.ToString
                     intFileNum = 855
-                    ' Only an UnauthorizedAccessException stops the restore here. Other copy
-                    ' exceptions are not reported in this block, and the steps below still run.
+                    ' An UnauthorizedAccessException gets its own message here. Other copy
+                    ' exceptions are passed on to the outer handler, which reports them.
                     If strExceptionType = "UnauthorizedAccessException" Then
                         intFileNum = 860
                         Cursor.Current = Cursors.Default
@@ -465,6 +467,8 @@ Public Class frmRestore
                         Exit Sub
                     Else
                         intFileNum = 885
+                        bolRestoreSuccess = False
+                        Throw
                     End If
                 End Try
                 intFileNum = 890
@@ -525,6 +529,7 @@ Public Class frmRestore
                 Cursor.Current = Cursors.WaitCursor
                 intFileNum = 1015
                 cmdSQLExpressRestore.ExecuteNonQuery()
+                bolSingleUser = True
                 intFileNum = 1020
                 Cursor.Current = Cursors.WaitCursor
                 intFileNum = 1025
@@ -543,6 +548,7 @@ Public Class frmRestore
                 Cursor.Current = Cursors.WaitCursor
                 intFileNum = 1055
                 cmdSQLExpressRestore.ExecuteNonQuery()
+                bolDetached = True
                 intFileNum = 1060
                 Zip1.ArchiveFile = strMDFParentDirectory + "\" + strSQLCopyName
                 intFileNum = 1065
@@ -572,6 +578,7 @@ Public Class frmRestore
                 Cursor.Current = Cursors.WaitCursor
                 intFileNum = 1120
                 cmdSQLExpressRestore.ExecuteNonQuery()
+                bolDetached = False
                 intFileNum = 1125
                 cmdSQLExpressRestore.Parameters.Clear()
                 intFileNum = 1130
@@ -586,6 +593,7 @@ Public Class frmRestore
                 Cursor.Current = Cursors.WaitCursor
                 intFileNum = 1150
                 cmdSQLExpressRestore.ExecuteNonQuery()
+                bolSingleUser = False
                 intFileNum = 1155
                 bolRestoreSuccess = True
                 intFileNum = 1160
@@ -607,6 +615,31 @@ Public Class frmRestore
             intFileNum = 1195
             MsgBox(strGlobalErrorString & vbNewLine & "Procedure: " & _
                    "PRINEREX.frmRestore.RestoreSQLDB " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
+            ' A database detached above is attached again from its original primary file, and
+            ' returned to multi-user access.
+            If bolDetached Then
+                Try
+                    cmdSQLExpressRestore.Parameters.Clear()
+                    cmdSQLExpressRestore.CommandType = CommandType.StoredProcedure
+                    cmdSQLExpressRestore.CommandText = "sp_attach_db"
+                    cmdSQLExpressRestore.Parameters.AddWithValue("@dbname", strSQLDBToRestore)
+                    cmdSQLExpressRestore.Parameters.AddWithValue("@filename1", strMDFFiletoRestore)
+                    cmdSQLExpressRestore.ExecuteNonQuery()
+                    bolDetached = False
+                Catch exAttach As Exception
+                    MessageBox.Show("The database " + strSQLDBToRestore + " could not be attached again.  Its files remain in " + strMDFParentDirectory + "\.", "Database not attached")
+                End Try
+            End If
+            If bolSingleUser And Not bolDetached Then
+                Try
+                    cmdSQLExpressRestore.Parameters.Clear()
+                    cmdSQLExpressRestore.CommandType = CommandType.Text
+                    cmdSQLExpressRestore.CommandText = "Alter Database [" + Replace(strSQLDBToRestore, "]", "]]") + "] set Multi_User"
+                    cmdSQLExpressRestore.ExecuteNonQuery()
+                Catch exMulti As Exception
+                    MessageBox.Show("The database " + strSQLDBToRestore + " could not be returned to multi-user access.", "Database in single-user mode")
+                End Try
+            End If
             intFileNum = 1200
         End Try
     End Sub
