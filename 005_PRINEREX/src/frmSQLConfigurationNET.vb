@@ -333,6 +333,7 @@ intStep = 585
 intStep = 595
 
         strSelectedTab = UltraTabControl1.SelectedTab.Key
+        bolTestedConnection = False
         If strSelectedTab = "Start" Then
 intStep = 600
         ElseIf strSelectedTab = "SelectServer" Then
