@@ -72,6 +72,7 @@ Public Class frmSSHTransmit2
 130:            rsttrans.AddNew()
 135:            rsttrans.Update()
 140:            rsttrans.Close()
+                rst.Close()
 145:            Exit Sub
 150:        Else
 155:
@@ -170,8 +171,11 @@ Public Class frmSSHTransmit2
 450:            Exit Sub
 455:        End If
 
-460:        sftp.Upload()
-465:        sftp.SSHLogoff()
+            Try
+460:            sftp.Upload()
+            Finally
+465:            sftp.SSHLogoff()
+            End Try
 470:        lblSuccess.Visible = True
 475:        bolSSHGLobalFailure = False
 
