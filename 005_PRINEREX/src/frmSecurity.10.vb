@@ -28,9 +28,11 @@ Partial Public Class frmSecurity
                     ElseIf rdAccountPrompt.Checked = True Then
                         cmdturnonsecurityBRD.CommandText = "update tblpersistent2 set fldRequireDesktopLogin = False, fldDisableRecordDeletions = True, fldAllowDomainIDandPassword = False "
                         bolUsingWindowsAuth = False
+                        bolUsingUACSecurity = False
                     ElseIf rdWindowsAuth.Checked = True Then
                         cmdturnonsecurityBRD.CommandText = "update tblpersistent2 set fldRequireDesktopLogin = False, fldDisableRecordDeletions = True, fldAllowDomainIDandPassword = True "
                         bolUsingWindowsAuth = True
+                        bolUsingUACSecurity = False
                     ElseIf rdUACPrompt.Checked = True Then
                         cmdturnonsecurityBRD.CommandText = "update tblpersistent2 set fldRequireDesktopLogin = True, fldDisableRecordDeletions = True, fldAllowDomainIDandPassword = False"
                         bolUsingWindowsAuth = False
@@ -70,7 +72,8 @@ Partial Public Class frmSecurity
                         cmdGetGroupNumberBRD = New OleDb.OleDbCommand
                         cmdGetGroupNumberBRD.Connection = cnnhomebrd
                         cmdGetGroupNumberBRD.CommandText = "Select Max(fldgroupnumber) from tbldisablefeature"
-                        intmaxnumber = cmdGetGroupNumberBRD.ExecuteScalar
+                        Dim objMaxNumber As Object = cmdGetGroupNumberBRD.ExecuteScalar
+                        If Not IsDBNull(objMaxNumber) Then intmaxnumber = objMaxNumber
 
                         cmdturnonsecurityBRD.CommandText = "Insert into tbldisablefeature (fldgroupname, fldgroupnumber) VALUES " & _
                             "('Users', " & intmaxnumber + 1 & ")"
@@ -94,7 +97,9 @@ Partial Public Class frmSecurity
                     If rdAccountPrompt.Checked = True Or rdUACPrompt.Checked = True Then
                         cmdturnonsecurityBRD.CommandText = "Select count(fldUser) from ztblppsampledata"
                         intusercheck = cmdturnonsecurityBRD.ExecuteScalar
-                        If intusercheck <= 1 Then
+                        cmdturnonsecurityBRD.CommandText = "Select * from ztblppSampleData where fldUser = ?"
+                        cmdturnonsecurityBRD.Parameters.AddWithValue("@fldUser", Environment.UserName.ToString)
+                        If intusercheck <= 1 And cmdturnonsecurityBRD.ExecuteScalar Is Nothing Then
                             'Add user ID as windows profile name with password of password, and an admin role.
                             cmdturnonsecurityBRD.CommandText = "Insert into ztblppSampleData (fldUser, fldPassword, fldRole, fldGroup) VALUES (?, 'password', 'Admin', '1')"
                             cmdturnonsecurityBRD.Parameters.Clear()
@@ -107,7 +112,8 @@ Partial Public Class frmSecurity
                             UltraTabControl1.Tabs("Users").Visible = True
                             UltraTabControl1.SelectedTab = UltraTabControl1.Tabs("Users")
                         Else
-                            'do nothing there are already multiple users.
+                            cmdturnonsecurityBRD.Parameters.Clear()
+                            'do nothing there are already multiple users, or this user exists.
                         End If
                     End If
 
@@ -125,9 +131,11 @@ Partial Public Class frmSecurity
                     ElseIf rdAccountPrompt.Checked = True Then
                         cmdturnonsecurity.CommandText = "update tblpersistent2 set fldRequireDesktopLogin = 0, fldDisableRecordDeletions = 1, fldAllowDomainIDandPassword = 0 "
                         bolUsingWindowsAuth = False
+                        bolUsingUACSecurity = False
                     ElseIf rdWindowsAuth.Checked = True Then
                         cmdturnonsecurity.CommandText = "update tblpersistent2 set fldRequireDesktopLogin = 0, fldDisableRecordDeletions = 1, fldAllowDomainIDandPassword = 1 "
                         bolUsingWindowsAuth = True
+                        bolUsingUACSecurity = False
                     ElseIf rdUACPrompt.Checked = True Then
                         cmdturnonsecurity.CommandText = "update tblpersistent2 set fldRequireDesktopLogin = 1, fldDisableRecordDeletions = 1, fldAllowDomainIDandPassword = 0"
                         bolUsingWindowsAuth = False
@@ -166,7 +174,8 @@ Partial Public Class frmSecurity
                             Dim intmaxnumber As Long
                             cmdGetGroupNumber.CommandText = "Select Max(fldgroupnumber) from tbldisablefeature"
                             cmdGetGroupNumber.Connection = cnnhome
-                            intmaxnumber = cmdGetGroupNumber.ExecuteScalar
+                            Dim objMaxNumber As Object = cmdGetGroupNumber.ExecuteScalar
+                            If Not IsDBNull(objMaxNumber) Then intmaxnumber = objMaxNumber
 
                             cmdturnonsecurity.CommandText = "Insert into tbldisablefeature (fldgroupname, fldgroupnumber) VALUES " & _
                                 "('Users'," & intmaxnumber + 1 & ")"
@@ -187,7 +196,9 @@ Partial Public Class frmSecurity
                     If rdAccountPrompt.Checked = True Or rdUACPrompt.Checked = True Then
                         cmdturnonsecurity.CommandText = "Select count(fldUser) from ztblppsampledata"
                         intusercheck = cmdturnonsecurity.ExecuteScalar
-                        If intusercheck <= 1 Then
+                        cmdturnonsecurity.CommandText = "Select * from ztblppSampleData where fldUser = @fldUser"
+                        cmdturnonsecurity.Parameters.AddWithValue("@fldUser", Environment.UserName.ToString)
+                        If intusercheck <= 1 And cmdturnonsecurity.ExecuteScalar Is Nothing Then
                             cmdturnonsecurity.CommandText = "Insert into ztblppSampleData (fldUser, fldPassword, fldRole, fldGroup) VALUES (@fldUser, 'password', 'Admin', '1')"
                             cmdturnonsecurity.Parameters.Clear()
                             cmdturnonsecurity.Parameters.AddWithValue("@fldUser", Environment.UserName.ToString)
@@ -198,6 +209,7 @@ Partial Public Class frmSecurity
                             UltraTabControl1.Tabs("Users").Visible = True
                             UltraTabControl1.SelectedTab = UltraTabControl1.Tabs("Users")
                         Else
+                            cmdturnonsecurity.Parameters.Clear()
                             'Do nothing, there is already a user in here
                         End If
                     End If
