@@ -114,9 +114,12 @@ Partial Public Class frmSecurity
 
             StrOriginalrolename = UltraGrid1.Selected.Rows(0).Cells("fldgroupname").Value
 
-            ' InputBox returns an empty string when Cancel is pressed. That value goes through the
-            ' same duplicate check as a typed name.
+            ' InputBox returns an empty string when Cancel is pressed. An empty name ends the
+            ' rename without changes.
             strnewrolename = InputBox("Enter the Role Name", "Role Name", UltraGrid1.Selected.Rows(0).Cells("fldgroupname").Value)
+            If strnewrolename = "" Then
+                Exit Sub
+            End If
 
             ' The default text in the box is the current name, so accepting it unchanged matches
             ' its own row and is rejected as a duplicate. The check runs only against the rows
@@ -164,10 +167,9 @@ Partial Public Class frmSecurity
                         bolUpdateExistingUsersRole = True
                         Exit For
                     Else
-                        ' Cancel only skips updating the users. The role itself is still renamed
-                        ' below.
+                        ' Cancel ends the rename, so neither the role nor its users are changed.
                         bolUpdateExistingUsersRole = False
-                        Exit For
+                        Exit Sub
                     End If
                 End If
             Next
