@@ -133,6 +133,7 @@ Partial Public Class frmSecurity
 4200:       bolUserfromNETSecurity = False
 4205:
         Catch ex As Exception
+            bolUserfromNETSecurity = False
 4210:       MsgBox(strGlobalErrorString & vbCrLf & _
     "Procedure: PRINEREX.frmSecurity.UltraButton5_Click " & vbCrLf & _
     Err.Description & vbCrLf & _
