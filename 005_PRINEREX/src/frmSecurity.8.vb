@@ -22,7 +22,7 @@ Partial Public Class frmSecurity
 
 6090:   Try
 6095:
-6100:       strrole = ddroles.SelectedText
+6100:       strrole = ddroles.Text
 
 6105:       Select Case intDatabase
                 ' intDatabase picks the provider: 1 is OleDb on cnnhomebrd, 2 is SqlClient on
