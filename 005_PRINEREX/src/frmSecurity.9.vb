@@ -136,6 +136,8 @@ Partial Public Class frmSecurity
 
 7460:   Catch exception As System.Exception
             Dim exceptionHolder As System.Exception = exception
+            bolNetUserEdit = False
+            bolUserfromNETSecurity = False
 7465:       MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmSecurity.UltraButton9_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
 7470:   End Try
     End Sub
@@ -172,11 +174,25 @@ Partial Public Class frmSecurity
 
 7545:       Select Case intDatabase
                 ' UpdateData has already committed the grid's pending row deletion to its data
-                ' source. This call writes whatever changes dsSecurityUsers now holds, using the
-                ' commands built during the last edit.
+                ' source. The selected user's rows are loaded into dsSecurityUsers, marked as
+                ' deleted and written using commands built from that select.
                 Case Is = 1
+                    cmdSecurityBRD.CommandText = "select * from ztblppsampledata where usernumber = " & lngUserSourceSeq & ""
+                    dsSecurityUsers = New DataSet
+                    daSecurityBRD.Fill(dsSecurityUsers)
+                    cmdbuildersecuritybrd = New OleDb.OleDbCommandBuilder(daSecurityBRD)
+                    For Each drUser As DataRow In dsSecurityUsers.Tables(0).Rows
+                        drUser.Delete()
+                    Next
 7550:               daSecurityBRD.Update(dsSecurityUsers)
 7555:           Case Is = 2
+                    cmdSecurity.CommandText = "select * from ztblppsampledata where usernumber = " & lngUserSourceSeq & ""
+                    dsSecurityUsers = New DataSet
+                    daSecurity.Fill(dsSecurityUsers)
+                    cmdbuildersecurity = New SqlClient.SqlCommandBuilder(daSecurity)
+                    For Each drUser As DataRow In dsSecurityUsers.Tables(0).Rows
+                        drUser.Delete()
+                    Next
 7560:               daSecurity.Update(dsSecurityUsers)
 7565:       End Select
 
