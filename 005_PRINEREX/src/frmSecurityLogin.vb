@@ -69,6 +69,7 @@ Public Class frmSecurityLogin
                             intsteptofail = 135
                             If myrowCheckLogin.Item("fldrole") Is DBNull.Value Then
                                 intsteptofail = 140
+                                bolpwdmatches = True
                                 strRoleName = "non-admin"
                                 intsteptofail = 145
                                 Exit For
