@@ -45,8 +45,8 @@ Public Class frmServicePackUpdate
 ExitApp:
         Exit Sub
 ErrorHandler:
+        MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmServicePackUpdate.btnChooseFile_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & lngErl & vbNewLine & strGlobalErrorStringEnd)
         lngErl = 90
-        MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmServicePackUpdate.btnChooseFile_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
         lngErl = 95
     End Sub
 
@@ -91,8 +91,8 @@ ErrorHandler:
 ExitApp:
         Exit Sub
 ErrorHandler:
+        MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmServicePackUpdate.btnUpdate_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & lngErl & vbNewLine & strGlobalErrorStringEnd)
         lngErl = 190
-        MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmServicePackUpdate.btnUpdate_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
         lngErl = 195
         Resume ExitApp
     End Sub
@@ -108,8 +108,8 @@ ErrorHandler:
 ExitApp:
         Exit Sub
 ErrorHandler:
+        MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmServicePackUpdate.LinkLabel1_LinkClicked " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & lngErl & vbNewLine & strGlobalErrorStringEnd)
         lngErl = 215
-        MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmServicePackUpdate.LinkLabel1_LinkClicked " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
         lngErl = 220
         Resume ExitApp
     End Sub
@@ -125,8 +125,8 @@ ErrorHandler:
 ExitApp:
         Exit Sub
 ErrorHandler:
+        MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmServicePackUpdate.frmServicePackUpdate_Load " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & lngErl & vbNewLine & strGlobalErrorStringEnd)
         lngErl = 240
-        MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmServicePackUpdate.frmServicePackUpdate_Load " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
         lngErl = 245
         Resume ExitApp
     End Sub
@@ -142,8 +142,8 @@ ErrorHandler:
 ExitApp:
         Exit Sub
 ErrorHandler:
+        MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmServicePackUpdate.btnClose_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & lngErl & vbNewLine & strGlobalErrorStringEnd)
         lngErl = 265
-        MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmServicePackUpdate.btnClose_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
         lngErl = 270
         Resume ExitApp
     End Sub
