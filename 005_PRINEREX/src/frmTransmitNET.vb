@@ -569,6 +569,7 @@ Public Class frmTransmitNET
                     dstransmitbrd.Clear()
                     intLastStep = 925
                     dsmanualbrd.Clear()
+                    dsmanualall.Clear()
                     intLastStep = 930
                     cmdtransmitbrd.Connection = cnnhomebrd
                     intLastStep = 935
@@ -868,6 +869,7 @@ Public Class frmTransmitNET
                     dstransmitsql.Clear()
                     intLastStep = 1545
                     dsmanualsql.Clear()
+                    dsmanualallsql.Clear()
                     intLastStep = 1550
                     cmdtransmitsql.Connection = cnnhome
                     intLastStep = 1555
