@@ -157,6 +157,8 @@ Public Class frmUserReports
         Catch ex As Exception
 570:        MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PrineRex.frmUserRepors.Save_Click" & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
 
+        Finally
+            If objADORecordset.State <> ADODB.ObjectStateEnum.adStateClosed Then objADORecordset.Close()
         End Try
 580:    Me.Close()
 
