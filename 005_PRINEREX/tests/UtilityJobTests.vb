@@ -86,6 +86,28 @@ Public Class UtilityJobTests
     End Sub
 
     <Fact>
+    Public Sub TwoBatchesOfPaymentNoticesGetTwoLogNumbers()
+        Using account As New TestAccount(), screen As New Screen()
+            Environment.SetEnvironmentVariable("OUTLOOK_OUTBOX", Path.Combine(account.Folder, "Outbox"))
+            Try
+                Dim host As New BRCOM.HostForm("Sample", account.Folder)
+                Dim main = Start(host, New List(Of String))
+                ClickTile(host, "ACH Universal")
+                For Each payee In {"Sample Vendor", "Jane Employee"}
+                    account.Query("UPDATE tblMasterBoth SET Email_Status = 1 WHERE Description = '" & payee & "'")
+                    main.SendEmails()
+                Next
+                Dim logs = account.Query("SELECT Log FROM tblEmail_Log_Account ORDER BY sourceseq").Rows.Cast(Of DataRow).Select(Function(r) CInt(r("Log"))).ToArray()
+                Assert.Equal({100, 101}, logs)
+                Assert.Empty(screen.Messages)
+                host.Close()
+            Finally
+                Environment.SetEnvironmentVariable("OUTLOOK_OUTBOX", Nothing)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RestoreAttachesTheDatabaseOfABackup()
         Using account As New TestAccount(), screen As New Screen()
             'A backup of another account: its data file and log in a zip, as the backup utility writes them.
