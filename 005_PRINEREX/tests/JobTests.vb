@@ -190,6 +190,20 @@ Public Class JobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TheHostsChangeToAPeriodThatIsNotListedKeepsTheCurrentPeriod()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = OpenHome(host, "ACH Universal")
+            main.VB6UpdatePeriod(2)
+            main.VB6UpdatePeriod(999)
+            Assert.Equal(New Date(2024, 2, 29), PRINEREX.Module1.dtPeriodEnding)
+            Assert.Equal(2, PRINEREX.Module1.lngperiod)
+            Assert.Equal({"Reselect an ending period. DaldaLix #4001"}, screen.Messages.ToArray())
+            host.Close()
+        End Using
+    End Sub
+
     'The rows the report grid shows.
     Private Shared Function GridRows(host As Control) As DataTable
         Dim grid = Screen.Find(Of Infragistics.Win.UltraWinGrid.UltraGrid)(Screen.Find(Of PRINEREX.InteropUserControl)(host))
