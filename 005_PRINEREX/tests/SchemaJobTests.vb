@@ -32,6 +32,29 @@ Public Class SchemaJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AForceMatchRefusedForAReconciledPeriodLeavesTheAuditCounter()
+        Using account As New TestAccount(), screen As New Screen()
+            account.Query("UPDATE tblPeriods SET Reconciled = 1 WHERE Period = 1")
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = JobTests.OpenHome(host, "Bank Rec")
+            Screen.ClickTool(main, "MatchingWindowALL")
+            Dim matching = JobTests.OfType(host, "frmManualMatchingNET")
+            For Each grid In {Named(Of UltraGrid)(matching, "ugBankGrid"), Named(Of UltraGrid)(matching, "ugGLGrid")}
+                grid.Selected.Rows.Add(grid.Rows.Cast(Of UltraGridRow)().First(Function(r) CStr(r.Cells("Description").Value).EndsWith("ervice charge")))
+            Next
+            screen.Answers("You are about to create an out of balance match") = "OK"
+            Screen.WhenShown("frmForceMatch", Sub(f) Screen.Click(Screen.Member(f, "cmdOOBSave")))
+            Screen.Click(Screen.Member(matching, "cmdForceMatch"))
+            Screen.Pump(500)
+            'The match is refused, so the next audit number is still 3.
+            Assert.StartsWith("The system cannot complete this match as it would be in violation of a reconciled period.", screen.Messages.Last())
+            Assert.Equal(3, CInt(account.Query("SELECT Audit FROM tblAuditCounter").Rows(0)(0)))
+            Assert.Empty(account.Query("SELECT * FROM tblMasterBoth WHERE Audit = 3").Rows)
+            host.Close()
+        End Using
+    End Sub
+
     'A control and all the controls inside it.
     Private Shared Function Descend(c As Control) As IEnumerable(Of Control)
         Return {c}.Concat(c.Controls.Cast(Of Control)().SelectMany(Function(x) Descend(x)))
