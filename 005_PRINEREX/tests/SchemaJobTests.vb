@@ -55,6 +55,33 @@ Public Class SchemaJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AForceMatchOfABalancedSelectionIsSentToTheNormalMatch()
+        Using account As New TestAccount(), screen As New Screen()
+            account.Query("INSERT INTO tblMasterBoth (BankorGL, Date, CheckNumber, Amount, Description, RecordType, Audit, Period, PeriodMatch, fldStatus, ImportNo, Site, SiteAN, dtPeriod) VALUES " &
+                          "('B', '2024-01-25 00:00:00', 0, 0.10, 'Fee part', 3, 0, 1, 0, 'Unmatched', 1, 1, 'MAIN', '2024-01-31 00:00:00'), " &
+                          "('B', '2024-01-25 00:00:00', 0, 0.20, 'Fee part', 3, 0, 1, 0, 'Unmatched', 1, 1, 'MAIN', '2024-01-31 00:00:00'), " &
+                          "('G', '2024-01-25 00:00:00', 0, 0.30, 'Fee part', 3, 0, 1, 0, 'Unmatched', 2, 1, 'MAIN', '2024-01-31 00:00:00')")
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = JobTests.OpenHome(host, "Bank Rec")
+            Screen.ClickTool(main, "MatchingWindowALL")
+            Dim matching = JobTests.OfType(host, "frmManualMatchingNET")
+            For Each grid In {Named(Of UltraGrid)(matching, "ugBankGrid"), Named(Of UltraGrid)(matching, "ugGLGrid")}
+                For Each r In grid.Rows.Cast(Of UltraGridRow)().Where(Function(x) CStr(x.Cells("Description").Value) = "Fee part").ToList()
+                    grid.Selected.Rows.Add(r)
+                Next
+            Next
+            screen.Answers("You are about to create an out of balance match") = "OK"
+            Screen.WhenShown("frmForceMatch", Sub(f) Screen.Click(Screen.Member(f, "cmdOOBSave")))
+            Screen.Click(Screen.Member(matching, "cmdForceMatch"))
+            Screen.Pump(500)
+            'Bank 0.10 + 0.20 against G/L 0.30 is in balance: no offset record, no match.
+            Assert.StartsWith("The Out of Balance Matching is only for differences between Bank and GL Totals.", screen.Messages.Last())
+            Assert.Empty(account.Query("SELECT * FROM tblMasterBoth WHERE Audit = 3").Rows)
+            host.Close()
+        End Using
+    End Sub
+
     'A control and all the controls inside it.
     Private Shared Function Descend(c As Control) As IEnumerable(Of Control)
         Return {c}.Concat(c.Controls.Cast(Of Control)().SelectMany(Function(x) Descend(x)))
