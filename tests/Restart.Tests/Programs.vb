@@ -106,4 +106,22 @@ Public Class Programs
             StopAll(dir)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub FinishUpdateOfTheLibraryAloneRestartsTheHost()
+        'A folder without the library's .xml, .pdb and .tlb or the email program, and an update of the library alone.
+        Dim dir = NewAppFolder("FinishUpdateNET.exe", "BRCOM.exe")
+        Dim reports = Path.Combine(dir, "Reports")
+        Directory.CreateDirectory(reports)
+        File.Copy(Path.Combine(BuiltDir, "PRINEREX.dll"), Path.Combine(reports, "PRINEREX_201401.dll"))
+        Try
+            Dim update = Start(dir, "FinishUpdateNET.exe")
+            Assert.True(AnswerWindow("Update Complete", 60), "the update did not complete")
+            Assert.True(update.WaitForExit(60000), "FinishUpdateNET did not close itself")
+            Assert.True(File.Exists(Path.Combine(dir, "PRINEREX_orig.dll")))
+            Assert.True(WaitForFile(Path.Combine(dir, "BRCOM.log"), 30), "BRCOM.exe was not started")
+        Finally
+            StopAll(dir)
+        End Try
+    End Sub
 End Class
