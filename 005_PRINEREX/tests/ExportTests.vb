@@ -47,6 +47,25 @@ Public Class ExportTests
     End Sub
 
     <Fact>
+    Public Sub ClosingQuickPayWithACreditEnteredAndTheDebitClearedWarnsOfTheUnsavedAmount()
+        Using account As New TestAccount(), screen As New Screen()
+            screen.Answers("You have entered values") = "Yes"
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = JobTests.OpenHome(host, "ACH Universal")
+            'The first profile's debit cell emptied, a credit typed, then the dialog closed without creating transactions.
+            Screen.WhenShown("frmQuickPay", Sub(f)
+                                                Dim row = CType(Screen.Member(f, "ugQuickPay"), UltraGrid).Rows(0)
+                                                row.Cells("fldCEVCurrency6").Value = DBNull.Value
+                                                row.Cells("fldCEVCurrency7").Value = 25D
+                                                f.Close()
+                                            End Sub)
+            Screen.ClickTool(main, "QuickPay")
+            Assert.Equal({"You have entered values in one or more cells but not created transactions.  Do you wish to close the form?"}, screen.Messages)
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheQuickBooksOnlineListingExportsToXlsx()
         Using account As New TestAccount(), screen As New Screen()
             Directory.CreateDirectory(Path.Combine(account.Folder, "Reports"))
