@@ -147,6 +147,48 @@ Public Class UtilityJobTests
     End Sub
 
     <Fact>
+    Public Sub ADamagedBackupLeavesTheDatabaseItWouldReplaceAttached()
+        Using account As New TestAccount(), screen As New Screen()
+            'The server holds Acme; a backup of it whose log entry was damaged on the way (its stored bytes changed).
+            account.Query("SELECT 1")
+            File.Copy(Path.Combine(account.Folder, "SqlData", "Sample.mdf"), Path.Combine(account.Folder, "SqlData", "Acme.mdf"))
+            Dim backup = Path.Combine(account.Folder, "backup")
+            Directory.CreateDirectory(backup)
+            File.Copy(Path.Combine(account.Folder, "SqlData", "Sample.mdf"), Path.Combine(backup, "Acme.mdf"))
+            File.WriteAllText(Path.Combine(backup, "Acme_log.ldf"), "log of Acme")
+            Dim zip = Path.Combine(account.Folder, "Acme_20240131_120000.zip")
+            IO.Compression.ZipFile.CreateFromDirectory(backup, zip)
+            Dim bytes = File.ReadAllBytes(zip)
+            Dim header = Text.Encoding.ASCII.GetString(bytes).IndexOf("Acme_log.ldf") - 30
+            Dim data = header + 30 + BitConverter.ToUInt16(bytes, header + 26) + BitConverter.ToUInt16(bytes, header + 28)
+            bytes(data) = bytes(data) Xor CByte(&HFF)
+            File.WriteAllBytes(zip, bytes)
+
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = Start(host, New List(Of String))
+            ClickTile(host, "ACH Universal")
+            screen.Answers("System Administrator rights") = "sa"
+            screen.Answers("Please enter the password") = "pw"
+            screen.Answers("Completing the Restore process") = "OK"
+            Screen.WhenShown("frmRestore", Sub(f)
+                                        f.GetType().GetField("strSQLZipBackup", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, zip)
+                                        Screen.Click(Screen.Member(f, "UltraButton1"))
+                                    End Sub)
+            DirectCast(Screen.Member(main, "RestoreDatabaseToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+
+            Assert.Equal("Restore was not successful.", screen.Messages.Last())
+            Dim kept As New DataTable()
+            Using c As New SqlClient.SqlConnection("Data Source=127.0.0.1," & account.Port & ";Initial Catalog=Acme;User ID=sa;Password=pw;Pooling=false")
+                Using da As New SqlClient.SqlDataAdapter("SELECT fldABANumber FROM tblABANumbers2", c)
+                    da.Fill(kept)
+                End Using
+            End Using
+            Assert.Equal(3, kept.Rows.Count)
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheMatchingRulesAreSavedToTheAccountSettings()
         Using account As New TestAccount(), screen As New Screen()
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
