@@ -431,7 +431,7 @@ Public Class frmEditRecord
                             ' If period 6 has Month 02/28 and period 7 has Month 03/31, a date of
                             ' 02/10 gives 6 and 03/01 gives 7. Min(Period) picks the earliest
                             ' month only while Period numbers rise with Month.
-                            cmdCheckPeriodDateBRD.CommandText = "select Min(Period) as Period from tblperiods WHERE tblPeriods.Month >= " & "#" & dtperiodedit.ToString("MM/dd/yyyy") & "#"
+                            cmdCheckPeriodDateBRD.CommandText = "select Min(Period) as Period from tblperiods WHERE tblPeriods.Month >= " & "#" & dtperiodedit.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "#"
 600:
 
                             ' When no period has a Month on or after the date, ExecuteScalar
@@ -793,7 +793,7 @@ Public Class frmEditRecord
 1180:
                                 cmdCheckPeriodDateBRD.Connection = cnnhomebrd
 1185:
-                                cmdCheckPeriodDateBRD.CommandText = "select Min(Period) as Period from tblperiods WHERE tblPeriods.Month >= " & "#" & dtperiodedit.ToString("MM/dd/yyyy") & "#"
+                                cmdCheckPeriodDateBRD.CommandText = "select Min(Period) as Period from tblperiods WHERE tblPeriods.Month >= " & "#" & dtperiodedit.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "#"
 1190:
 
                                 lngperiodedit = cmdCheckPeriodDateBRD.ExecuteScalar
