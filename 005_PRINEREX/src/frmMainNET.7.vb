@@ -495,7 +495,6 @@ Partial Public Class frmMainNET
 3415:           Else
 3420:               UltraExplorerBar1.Visible = True
 3425:               SplitContainer1.Panel1Collapsed = False
-3430:               intSecondSplitter = Me.frmhomeACH2.SplitContainer1.SplitterDistance
 3435:               Me.frmhomeACH2.SplitContainer1.SplitterDistance = intSecondSplitter
 3440:           End If
 3445:       Else
