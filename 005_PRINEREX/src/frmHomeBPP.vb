@@ -860,7 +860,7 @@ Public Class frmHomeBPP
         Try
 1655:
             '------------------------------------------------------------------------CUSTOM CODE 273 STARTS HERE
-            If rsttblPersistent.Fields("CustomCode").Value = 273 Then
+            If Not IsDBNull(rsttblPersistent.Fields("CustomCode").Value) AndAlso rsttblPersistent.Fields("CustomCode").Value = 273 Then
 1660:
                 ' Installs where CustomCode is 273 are sent to the menu import, and BPPADDRECORD
                 ' is never raised for them.

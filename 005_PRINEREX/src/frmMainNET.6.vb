@@ -235,7 +235,7 @@ Partial Public Class frmMainNET
                 ' command is not raised.
                 Case "BPPADDRECORD"
 
-1350:               If rsttblPersistent.Fields("CustomCode").Value = 273 Then
+1350:               If Not IsDBNull(rsttblPersistent.Fields("CustomCode").Value) AndAlso rsttblPersistent.Fields("CustomCode").Value = 273 Then
 1355:                   MessageBox.Show("To add a record: off the top menu, select Import > Tran 073 File Format.", "Use Import > Tran 073 File Format")
                     Else
 

@@ -450,7 +450,7 @@ Public Class frmTransmitNET
             End If
             intLastStep = 715
             ' CustomCode 273 hides the instruction label. Its text is still built below.
-            If rsttblPersistent.Fields("CustomCode").Value = 273 Then
+            If Not IsDBNull(rsttblPersistent.Fields("CustomCode").Value) AndAlso rsttblPersistent.Fields("CustomCode").Value = 273 Then
                 intLastStep = 720
                 lblInstructions.Visible = False
                 intLastStep = 725
@@ -1688,7 +1688,7 @@ Public Class frmTransmitNET
             intLastStep = 3280
             ' The 245 path returns before the wait cursor and before CREATEACHFILE, so neither
             ' applies to it.
-            If rsttblPersistent.Fields("CustomCode").Value = 245 Then
+            If Not IsDBNull(rsttblPersistent.Fields("CustomCode").Value) AndAlso rsttblPersistent.Fields("CustomCode").Value = 245 Then
                 'this handles the Fidelity transfer on a custom code basis. If customcode is 245, then handle the transfer of data to fidelity FBO from pospay
                 intLastStep = 3285
                 RaiseEvent frmTransmitNET2(0, "FIDELITYTRANSMIT", "")
