@@ -15,7 +15,7 @@ Partial Public Class frmMainNET
 
 #Region "All Form events for frmMainNET"
 
-    ' Public Property Enabled As Boolean   (built once: the property is kept in frmMainNET.5.vb)
+    ' Public Property Enabled As Boolean   (built once: the property is kept in frmMainNET.InteropAndLoad.vb)
 
 #End Region
 
