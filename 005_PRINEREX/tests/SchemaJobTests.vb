@@ -9,20 +9,28 @@ Public Class SchemaJobTests
         Return DirectCast(Screen.Member(owner, name), T)
     End Function
 
+    'Opens the Bank Rec matching window, selects in both grids the rows that pick chooses, and force-matches them,
+    'answering OK to the out-of-balance prompt and saving the offset dialog.
+    Private Shared Sub ForceMatch(host As Control, screen As Screen, pick As Func(Of IEnumerable(Of UltraGridRow), IEnumerable(Of UltraGridRow)))
+        Dim main = JobTests.OpenHome(host, "Bank Rec")
+        Screen.ClickTool(main, "MatchingWindowALL")
+        Dim matching = JobTests.OfType(host, "frmManualMatchingNET")
+        For Each grid In {Named(Of UltraGrid)(matching, "ugBankGrid"), Named(Of UltraGrid)(matching, "ugGLGrid")}
+            For Each r In pick(grid.Rows.Cast(Of UltraGridRow)()).ToList()
+                grid.Selected.Rows.Add(r)
+            Next
+        Next
+        screen.Answers("You are about to create an out of balance match") = "OK"
+        Screen.WhenShown("frmForceMatch", Sub(f) Screen.Click(Screen.Member(f, "cmdOOBSave")))
+        Screen.Click(Screen.Member(matching, "cmdForceMatch"))
+        Screen.Pump(500)
+    End Sub
+
     <Fact>
     Public Sub AForceMatchOfAnOutOfBalancePairWritesItsOffsetRecord()
         Using account As New TestAccount(), screen As New Screen()
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            Dim main = JobTests.OpenHome(host, "Bank Rec")
-            Screen.ClickTool(main, "MatchingWindowALL")
-            Dim matching = JobTests.OfType(host, "frmManualMatchingNET")
-            For Each grid In {Named(Of UltraGrid)(matching, "ugBankGrid"), Named(Of UltraGrid)(matching, "ugGLGrid")}
-                grid.Selected.Rows.Add(grid.Rows.Cast(Of UltraGridRow)().First(Function(r) CStr(r.Cells("Description").Value).EndsWith("ervice charge")))
-            Next
-            screen.Answers("You are about to create an out of balance match") = "OK"
-            Screen.WhenShown("frmForceMatch", Sub(f) Screen.Click(Screen.Member(f, "cmdOOBSave")))
-            Screen.Click(Screen.Member(matching, "cmdForceMatch"))
-            Screen.Pump(500)
+            ForceMatch(host, screen, Function(rows) rows.Where(Function(r) CStr(r.Cells("Description").Value).EndsWith("ervice charge")).Take(1))
             'The pair and the offset (bank -12.00 against G/L -11.50) share the next audit number.
             Dim matched = account.Query("SELECT Amount, RecordType FROM tblMasterBoth WHERE Audit = 3 ORDER BY Amount")
             Assert.Equal({-12D, -11.5D, -0.5D}, matched.Rows.Cast(Of DataRow)().Select(Function(r) CDec(r("Amount"))).ToArray())
@@ -37,16 +45,7 @@ Public Class SchemaJobTests
         Using account As New TestAccount(), screen As New Screen()
             account.Query("UPDATE tblPeriods SET Reconciled = 1 WHERE Period = 1")
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            Dim main = JobTests.OpenHome(host, "Bank Rec")
-            Screen.ClickTool(main, "MatchingWindowALL")
-            Dim matching = JobTests.OfType(host, "frmManualMatchingNET")
-            For Each grid In {Named(Of UltraGrid)(matching, "ugBankGrid"), Named(Of UltraGrid)(matching, "ugGLGrid")}
-                grid.Selected.Rows.Add(grid.Rows.Cast(Of UltraGridRow)().First(Function(r) CStr(r.Cells("Description").Value).EndsWith("ervice charge")))
-            Next
-            screen.Answers("You are about to create an out of balance match") = "OK"
-            Screen.WhenShown("frmForceMatch", Sub(f) Screen.Click(Screen.Member(f, "cmdOOBSave")))
-            Screen.Click(Screen.Member(matching, "cmdForceMatch"))
-            Screen.Pump(500)
+            ForceMatch(host, screen, Function(rows) rows.Where(Function(r) CStr(r.Cells("Description").Value).EndsWith("ervice charge")).Take(1))
             'The match is refused, so the next audit number is still 3.
             Assert.StartsWith("The system cannot complete this match as it would be in violation of a reconciled period.", screen.Messages.Last())
             Assert.Equal(3, CInt(account.Query("SELECT Audit FROM tblAuditCounter").Rows(0)(0)))
@@ -63,18 +62,7 @@ Public Class SchemaJobTests
                           "('B', '2024-01-25 00:00:00', 0, 0.20, 'Fee part', 3, 0, 1, 0, 'Unmatched', 1, 1, 'MAIN', '2024-01-31 00:00:00'), " &
                           "('G', '2024-01-25 00:00:00', 0, 0.30, 'Fee part', 3, 0, 1, 0, 'Unmatched', 2, 1, 'MAIN', '2024-01-31 00:00:00')")
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            Dim main = JobTests.OpenHome(host, "Bank Rec")
-            Screen.ClickTool(main, "MatchingWindowALL")
-            Dim matching = JobTests.OfType(host, "frmManualMatchingNET")
-            For Each grid In {Named(Of UltraGrid)(matching, "ugBankGrid"), Named(Of UltraGrid)(matching, "ugGLGrid")}
-                For Each r In grid.Rows.Cast(Of UltraGridRow)().Where(Function(x) CStr(x.Cells("Description").Value) = "Fee part").ToList()
-                    grid.Selected.Rows.Add(r)
-                Next
-            Next
-            screen.Answers("You are about to create an out of balance match") = "OK"
-            Screen.WhenShown("frmForceMatch", Sub(f) Screen.Click(Screen.Member(f, "cmdOOBSave")))
-            Screen.Click(Screen.Member(matching, "cmdForceMatch"))
-            Screen.Pump(500)
+            ForceMatch(host, screen, Function(rows) rows.Where(Function(r) CStr(r.Cells("Description").Value) = "Fee part"))
             'Bank 0.10 + 0.20 against G/L 0.30 is in balance: no offset record, no match.
             Assert.StartsWith("The Out of Balance Matching is only for differences between Bank and GL Totals.", screen.Messages.Last())
             Assert.Empty(account.Query("SELECT * FROM tblMasterBoth WHERE Audit = 3").Rows)
