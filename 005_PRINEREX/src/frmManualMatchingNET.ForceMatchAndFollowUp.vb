@@ -176,6 +176,9 @@ Partial Class frmManualMatchingNET
                 End If
 
 6280:           cmdMatchBanktoGL_Click(sender, e)
+                ' A refused match leaves the flags set; the next plain match must not write an offset.
+                bolContinueForceMatch = False
+                bolImportingOffsetRecord = False
 6285:           bolPassingBankOnlyGF = False
 6290:           bolPassingGLOnlyGF = False
             Else

@@ -50,6 +50,9 @@ Public Class SchemaJobTests
             Assert.StartsWith("The system cannot complete this match as it would be in violation of a reconciled period.", screen.Messages.Last())
             Assert.Equal(3, CInt(account.Query("SELECT Audit FROM tblAuditCounter").Rows(0)(0)))
             Assert.Empty(account.Query("SELECT * FROM tblMasterBoth WHERE Audit = 3").Rows)
+            'A plain match of the same pair afterwards is no force match: it is refused as out of balance.
+            Screen.Click(Screen.Member(JobTests.OfType(host, "frmManualMatchingNET"), "cmdMatchBanktoGL"))
+            Assert.Equal("Bank and GL Amounts must net to zero before matching.", screen.Messages.Last())
             host.Close()
         End Using
     End Sub
