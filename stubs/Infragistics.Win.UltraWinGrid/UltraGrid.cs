@@ -434,17 +434,23 @@ namespace Infragistics.Win.UltraWinGrid
         {
             int i = IndexOfRow(row);
             if (i < 0 || i >= View.Rows.Count || View.Rows[i].Visible == !row.Hidden) return;
+            bool moved = false;
             syncing = true;
             try
             {
                 if (row.Hidden && View.CurrentCell?.RowIndex == i) View.CurrentCell = null;
                 var cm = View.BindingContext[binding];
+                // Mono will not hide the row at the currency position even with the binding suspended, so the
+                // position first moves to a row still shown.
+                for (int k = 0; row.Hidden && cm.Position == i && k < View.Rows.Count; k++)
+                    if (k != i && View.Rows[k].Visible) { cm.Position = k; moved = true; }
                 cm.SuspendBinding();
                 View.Rows[i].Visible = !row.Hidden;
                 cm.ResumeBinding();
             }
             catch (InvalidOperationException) { }
             finally { syncing = false; }
+            if (moved) PushSelection();
         }
 
         void ReapplyRowState()
