@@ -2,6 +2,7 @@ using System;
 using System.IO;
 using System.Security.Cryptography;
 using System.Security.Cryptography.X509Certificates;
+using System.Text;
 namespace App.Records
 {
     /// <summary>
@@ -218,9 +219,9 @@ namespace App.Records
         }
 
         /// <summary>
-        /// The password is never used: the key is written unencrypted. Returns the empty constant
-        /// when there is no match or the key is neither RSA nor DSA. Accessing PrivateKey throws if
-        /// the key is not exportable.
+        /// With a password the key is written encrypted (see ToPrivateKeyPem), without one in clear
+        /// PEM. Returns the empty constant when there is no match or the key is neither RSA nor DSA.
+        /// Accessing PrivateKey throws if the key is not exportable.
         /// </summary>
         public String ExportPrivateKeyPem(String name, String password)
         {
@@ -261,7 +262,7 @@ namespace App.Records
                     privateKeyInfo.aem.H.H = Oids.X;
                     privateKeyInfo.aen.nt = keyInfo.ru();
                     privateKeyInfo.aeo.r = false;
-                    return EncodingHelper2.uy(EncodingHelper2.t(privateKeyInfo.ru(), "RSA PRIVATE KEY"));
+                    return ToPrivateKeyPem(privateKeyInfo.ru(), "RSA PRIVATE KEY", password);
                 }
 
                 if (match.PrivateKey is DSA)
@@ -284,11 +285,62 @@ namespace App.Records
                     privateKeyInfo.aem.aev = dsaParameters;
                     privateKeyInfo.aen.nt = privateKey.ru();
                     privateKeyInfo.aeo.r = false;
-                    return EncodingHelper2.uy(EncodingHelper2.t(privateKeyInfo.ru(), "DSA PRIVATE KEY"));
+                    return ToPrivateKeyPem(privateKeyInfo.ru(), "DSA PRIVATE KEY", password);
                 }
             }
 
             return ProtocolConstants.Empty;
+        }
+
+        /// <summary>
+        /// With a password the key takes OpenSSL's traditional PEM encryption: AES-256-CBC under a
+        /// key made by MD5 over the password and the first 8 bytes of the random IV, named in the
+        /// Proc-Type and DEK-Info headers, as the library's key readers read it back.
+        /// </summary>
+        private static String ToPrivateKeyPem(byte[] der, String label, String password)
+        {
+            if (password == null || password.Length == 0)
+            {
+                return EncodingHelper2.uy(EncodingHelper2.t(der, label));
+            }
+
+            byte[] iv = new byte[16];
+            new RNGCryptoServiceProvider().GetBytes(iv);
+            byte[] pass = Encoding.UTF8.GetBytes(password);
+            byte[] key = new byte[32];
+            byte[] previous = new byte[0];
+            using (MD5 md5 = MD5.Create())
+            {
+                for (int filled = 0; filled < key.Length; filled += previous.Length)
+                {
+                    byte[] input = new byte[previous.Length + pass.Length + 8];
+                    Array.Copy(previous, input, previous.Length);
+                    Array.Copy(pass, 0, input, previous.Length, pass.Length);
+                    Array.Copy(iv, 0, input, previous.Length + pass.Length, 8);
+                    previous = md5.ComputeHash(input);
+                    Array.Copy(previous, 0, key, filled, previous.Length);
+                }
+            }
+
+            byte[] encrypted;
+            using (Rijndael aes = Rijndael.Create())
+            {
+                aes.Mode = CipherMode.CBC;
+                aes.Padding = PaddingMode.PKCS7;
+                using (ICryptoTransform transform = aes.CreateEncryptor(key, iv))
+                {
+                    encrypted = transform.TransformFinalBlock(der, 0, der.Length);
+                }
+            }
+
+            String body = Convert.ToBase64String(encrypted);
+            StringBuilder pem = new StringBuilder("-----BEGIN " + label + "-----\r\nProc-Type: 4,ENCRYPTED\r\nDEK-Info: AES-256-CBC," + BitConverter.ToString(iv).Replace("-", "") + "\r\n\r\n");
+            for (int index = 0; index < body.Length; index += 64)
+            {
+                pem.Append(body, index, Math.Min(64, body.Length - index)).Append("\r\n");
+            }
+
+            return pem.Append("-----END " + label + "-----\r\n").ToString();
         }
 
         public bool HasPrivateKey(String name)
