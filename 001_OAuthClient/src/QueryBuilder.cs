@@ -769,8 +769,8 @@ namespace OAuthClient
     private string FormatValue(string a, int b)
     {
       // The type codes match those in GetDataType: 3 is written as a bare true/false, 5 and 6 as
-      // quoted UTC date and date-time, and every other type as a quoted string with apostrophes
-      // escaped.
+      // quoted UTC date and date-time, and every other type as a quoted string with backslashes
+      // and apostrophes escaped.
       if (b == 3)
       {
         a = StringHelper.ToBool(a, false) ? "true" : "false"; // Running toString on false causes false to be capital.
@@ -778,7 +778,7 @@ namespace OAuthClient
       else if (b == 7 || b == 8 || b == 11)
       {
         // Enclose as a string.
-        a = "'" + a.Replace("'", "\\'") + "'";
+        a = "'" + a.Replace("\\", "\\\\").Replace("'", "\\'") + "'";
       }
       else if (b == 5)
       {
@@ -804,7 +804,7 @@ namespace OAuthClient
         }
         else
         {
-          a = "'" + a.Replace("'", "\\'") + "'"; // Need to escape apostrophes in string fields.
+          a = "'" + a.Replace("\\", "\\\\").Replace("'", "\\'") + "'"; // Need to escape backslashes and apostrophes in string fields.
         }
       }
 

@@ -116,6 +116,18 @@ namespace OAuthClient.Tests
 		}
 
 		[Fact]
+		public void SendsTheServiceABackslashInAFilterValueAsALiteralBackslash()
+		{
+			// A name ending in a backslash stays one quoted value: the service finds no such account.
+			DataTable accounts = new DataTable();
+			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(ConnectionString("qyprdStandInAccessToken01")))
+			using (QuickBooksOnlineDataAdapter adapter = new QuickBooksOnlineDataAdapter("SELECT * FROM Accounts WHERE Name = 'Checking\\'", connection))
+				adapter.Fill(accounts);
+
+			Assert.Equal(0, accounts.Rows.Count);
+		}
+
+		[Fact]
 		public void ReadsTheTransactionListReportByItsColumnTitles()
 		{
 			// The report table's schema goes to the connection's Location, a folder the program names with a
