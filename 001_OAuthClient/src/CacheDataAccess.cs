@@ -1184,10 +1184,9 @@ namespace OAuthClient
     {
       this.EnsureChangeSet();
       this.SubmitBatchIfNeeded();
-      // This path runs the builder's delete command and delete text, not an update.
-      System.Data.Common.DbCommand cmd = this.commandBuilder.GetDeleteCommand(row);
+      System.Data.Common.DbCommand cmd = this.commandBuilder.GetUpdateCommand(row);
       ParameterList<CacheParameter> parms = this.commandBuilder.GetResults();
-      this.ExecutePreparedCommand(cmd, this.commandBuilder.GetDeleteText(), parms);
+      this.ExecutePreparedCommand(cmd, this.commandBuilder.GetUpdateText(), parms);
     }
 
     private bool RecordExists(EvdeFen.Sql.IResultSet row)
