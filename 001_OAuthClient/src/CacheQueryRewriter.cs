@@ -283,7 +283,7 @@ namespace OAuthClient
 
 		/// <summary>
 		/// Shortens a column name to at most MaxColumnSize - 1 characters; -1 means no length
-		/// limit.
+		/// limit. The name returned is added to Structures, the table's list of used names.
 		/// </summary>
 		private static string TrimColumnName(ParameterList<string> Structures, string column, int MaxColumnSize, bool AllowSpecial)
 		{
@@ -345,6 +345,7 @@ namespace OAuthClient
 				}
 			}
 			
+			Structures.Add(text);
 			return text;
 		}
 
