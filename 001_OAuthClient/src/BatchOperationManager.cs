@@ -143,14 +143,6 @@ namespace OAuthClient {
 				Batches.Put(key, batch_group);
 			}
 
-			// Create batch query/result.
-			BatchItemResult qyt = new BatchItemResult(batch_query_parser, param);
-			batch_group.AddItem(qyt);
-			// Items are added to the flat result list in call order. Indexes from
-			// GetBatchAffectedRows, GetBatchError and ExecuteBatch follow that order, not the
-			// order in which groups are applied.
-			batch_result.Add(qyt);
-
 			// Execute the batch query against the temporary table.
 			DataStatementBase stmt = new LastResultCommand();
 			stmt.context = src;
@@ -164,6 +156,14 @@ namespace OAuthClient {
 			} finally {
 				stmt.Reset();
 			}
+
+			// Create batch query/result.
+			BatchItemResult qyt = new BatchItemResult(batch_query_parser, param);
+			batch_group.AddItem(qyt);
+			// Items are added to the flat result list in call order. Indexes from
+			// GetBatchAffectedRows, GetBatchError and ExecuteBatch follow that order, not the
+			// order in which groups are applied.
+			batch_result.Add(qyt);
 
 			// Append column to the batch group.
 			batch_group.IncrementExecutionCount();
