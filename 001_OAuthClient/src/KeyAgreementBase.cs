@@ -150,8 +150,8 @@ namespace OAuthClient
 			this.Generator = new BigNumber("2", 10);
 			if (useSmallGroup)
 			{
-				this.Prime = new BigNumber("ADFD5C434D5AD94D0A7A5C58678D02AE6B1FE7887373951C5AD5C061B28B673E9B61883E77E148D214F2ACB0F753FDE39B33419D82B073F3E7A04D341A269C5B", 16);
-				this.bitLength = 512;
+				this.Prime = new BigNumber(KeyAgreementBase.Prime1024, 16);
+				this.bitLength = 1024;
 			}
 			else
 			{
