@@ -7,7 +7,7 @@ namespace OAuthClient
 		{
 			Settings = context;
 			ValidateAuthSettings(true);
-			string txnId = Settings.GetInput("");
+			string txnId = Settings.GetInput("TxnId");
 			if (StringHelper.IsNullOrEmpty(txnId))
 			{
 				throw new CacheException("QBOnlineDownloadPDF","TxnId must be set");
