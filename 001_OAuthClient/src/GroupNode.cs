@@ -47,6 +47,7 @@ namespace OAuthClient
 					}
 				}
 			}
+			key = new ExpressionKey(this.GetName2(), this, grouped, null);
 		}
 
 		public SqlCollection<EvdeFen.Sql.SqlOrderSpec> GetOrderSpecs()
@@ -89,10 +90,6 @@ namespace OAuthClient
 		///
 		public override void ReplaceChild(INodeContainer oldColumn, INodeContainer newColumn)
 		{
-			// The key is created on demand, so Bind, Evaluate and the other key-backed calls throw
-			// until ReplaceChild has run once.
-			if (key == null)
-				key = new ExpressionKey(this.GetName2(), this, grouped, null);
 			key.ReplaceChild(oldColumn, newColumn);
 			// The sort spec moves to the replacement column, so a later RemoveOrderNode finds it
 			// under the new key.
