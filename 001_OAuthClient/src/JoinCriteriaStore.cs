@@ -62,13 +62,16 @@ namespace OAuthClient
 						ComparisonCondition clone = current.CloneAs(current.GetOwnerId(), current.GetScope());
 						clone.SetPosition(clone.GetPosition() - positionOffset);
 						merged.Replace(clone, trS2);
-						// When both sides are flagged, the secondary rows are appended to the
-						// primary list.
+						// When both sides are flagged, the secondary rows are appended to a copy of
+						// the primary list, so the store keeps its own rows.
 						if (secondary != null && trS2 == trS && secondary.ContainsKey(current))
 						{
 							FlaggedRowList trS3 = secondary.Get(current);
 							if (trS3.IsFlagged())
 							{
+								trS2 = new FlaggedRowList(true);
+								trS2.AddRange(trS);
+								merged.Replace(clone, trS2);
 								using (ItemEnumerator<IQueryChild> tMx = trS3.GetItems())
 								{
 									while (tMx.MoveNext())
