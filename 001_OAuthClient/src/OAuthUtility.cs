@@ -215,7 +215,7 @@ namespace OAuthClient
         if ("abcdefghijklmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZ0123456789-_.~".IndexOf(ch) >= 0)
           builder.Append(ch);
         else
-          builder.Append("%" + System.Convert.ToString(num > 0 ? num : num + 256, 16).ToUpper());
+          builder.Append("%" + num.ToString("X2"));
       }
       return builder.ToString();
     }

@@ -157,6 +157,28 @@ namespace OAuthClient.Tests
 		}
 
 		[Fact]
+		public void SendsTheReportsInputsPercentEncodedByteForByte()
+		{
+			// A list of accounts pasted one a line: each byte of the line break is sent as two hex digits.
+			string log = Path.GetTempFileName();
+			string location = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"));
+			Directory.CreateDirectory(location);
+			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(ConnectionString("qyprdStandInAccessToken01") + ";Location=\"" + location + "\\\";Logfile=" + log + ";Verbosity=2"))
+			{
+				QuickBooksOnlineCommand create = new QuickBooksOnlineCommand("CreateTransactionListReport", connection) { CommandType = CommandType.StoredProcedure };
+				create.Parameters.Add(new QuickBooksOnlineParameter("@ReportName", "AccountsReport"));
+				create.Parameters.Add(new QuickBooksOnlineParameter("@Account", "35,\r\n36"));
+				connection.Open();
+				create.ExecuteNonQuery();
+			}
+
+			string sent = File.ReadAllLines(log).First(l => l.Contains("GET ") && l.Contains("/reports/"));
+			File.Delete(log);
+			Directory.Delete(location, true);
+			Assert.Contains("account=35%2C%0D%0A36", sent);
+		}
+
+		[Fact]
 		public void GetsAnAccessTokenThroughTheConsentInABrowser()
 		{
 			// The "browser" follows the stand-in's consent page to the callback, which the provider listens on.
