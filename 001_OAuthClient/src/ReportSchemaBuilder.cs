@@ -184,7 +184,7 @@ namespace OAuthClient {
         string colType = columnsResult[0].GetValueAt("columntype", i).ToString();
 
         colName = GetUniqueName(columnNames, colName);
-        columnNames.Add(colName);
+        columnNames.Add(colName.ToLower());
         string type = "string";
 
         if (colType.Equals("Money"))
