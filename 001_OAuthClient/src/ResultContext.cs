@@ -54,9 +54,8 @@ namespace OAuthClient
 		public ItemList2<ResultRow> GetLastResults(string name) {
 			ItemList2<ResultRow> results = GetTableResults();
 			if(StringHelper.IsNullOrEmpty(name) == false && results != null && results.Count() > 0) {
-				// The name is compared with itself, so for any non-empty name this condition
-				// always holds.
-				if(!(name != null && name.Equals("") == false && StringHelper.EqualsIgnoreCase(name, name) == false)) {
+				// The rows are given only for the name of this context's table.
+				if(!(name != null && name.Equals("") == false && StringHelper.EqualsIgnoreCase(name, GetTableName()) == false)) {
 					int verbosity = connection.GetIntConnectionProperty("Verbosity", 1);
 					string logFile = connection.GetLogFile();
 					// Logs only at verbosity 5 or higher and when a log file is configured.
