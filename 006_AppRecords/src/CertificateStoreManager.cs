@@ -306,21 +306,7 @@ namespace App.Records
 
             byte[] iv = new byte[16];
             new RNGCryptoServiceProvider().GetBytes(iv);
-            byte[] pass = Encoding.UTF8.GetBytes(password);
-            byte[] key = new byte[32];
-            byte[] previous = new byte[0];
-            using (MD5 md5 = MD5.Create())
-            {
-                for (int filled = 0; filled < key.Length; filled += previous.Length)
-                {
-                    byte[] input = new byte[previous.Length + pass.Length + 8];
-                    Array.Copy(previous, input, previous.Length);
-                    Array.Copy(pass, 0, input, previous.Length, pass.Length);
-                    Array.Copy(iv, 0, input, previous.Length + pass.Length, 8);
-                    previous = md5.ComputeHash(input);
-                    Array.Copy(previous, 0, key, filled, previous.Length);
-                }
-            }
+            byte[] key = KeyFiles.PemKey(password, iv, 32);
 
             byte[] encrypted;
             using (Rijndael aes = Rijndael.Create())

@@ -85,6 +85,17 @@ namespace App.Records {
         case "AES-256-CBC": alg = Rijndael.Create(); keyLength = 32; break;
         default: throw new ProductException(280, "Unsupported PEM encryption " + cipher + ".");
       }
+      byte[] key = PemKey(password, iv, keyLength);
+      alg.Mode = CipherMode.CBC;
+      alg.Padding = PaddingMode.PKCS7;
+      try {
+        using (ICryptoTransform t = alg.CreateDecryptor(key, iv)) return t.TransformFinalBlock(data, 0, data.Length);
+      }
+      catch (CryptographicException) { throw WrongPassword(); }
+    }
+
+    /// <summary>EVP_BytesToKey (MD5, one round) over the password and the first 8 bytes of the IV.</summary>
+    internal static byte[] PemKey(string password, byte[] iv, int keyLength) {
       byte[] pass = Encoding.UTF8.GetBytes(password ?? "");
       byte[] key = new byte[keyLength];
       byte[] previous = new byte[0];
@@ -101,12 +112,7 @@ namespace App.Records {
           filled += n;
         }
       }
-      alg.Mode = CipherMode.CBC;
-      alg.Padding = PaddingMode.PKCS7;
-      try {
-        using (ICryptoTransform t = alg.CreateDecryptor(key, iv)) return t.TransformFinalBlock(data, 0, data.Length);
-      }
-      catch (CryptographicException) { throw WrongPassword(); }
+      return key;
     }
 
     /// <summary>The "openssh-key-v1" format, unencrypted only (encrypted ones need bcrypt-pbkdf).</summary>
