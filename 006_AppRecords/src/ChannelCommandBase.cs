@@ -286,12 +286,12 @@ namespace App.Records {
 					ExitStatus = packet.ReadInt();
 				}
 				else if (requestType.Equals("exit-signal")) {
-					// Skips the fields around the signal name and keeps only the signal name in
-					// ExitSignal.
-					packet.SkipField();
-					packet.ReadString();
+					// Keeps the signal name, the first field, in ExitSignal and skips the core-dumped
+					// flag, error message and language tag that follow it.
 					this.ExitSignal = packet.ReadString(EncodingHelper2.DefaultEncoding);
-					packet.SkipField();
+					packet.ReadBoolean();
+					packet.ReadString();
+					packet.ReadString();
 				}
 				else if (IsOpenSshCompatible() && requestType.Equals("keepalive@openssh.com")) {
 					// Keepalive requests from an OpenSSH-compatible server are answered as not
