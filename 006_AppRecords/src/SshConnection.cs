@@ -413,7 +413,7 @@ internal class SshConnection : SshTransport, ICloneable {
             int responseCount = request.ReadInt();
             // Each answer goes to the handler as "keyboard-interactive-N", starting at N = 1. The
             // first refusal ends the loop. A final call with the plain method name runs only when
-            // every answer was accepted.
+            // every answer was accepted or there were no answers.
             for (int index = 0; index < responseCount; index++) {
               String response = request.ReadString(EncodingHelper2.Utf8Charset);
               ForwardUserAuth(user, service,"keyboard-interactive-"+(index+1),response, accept, partialSuccess, methods);
@@ -421,7 +421,7 @@ internal class SshConnection : SshTransport, ICloneable {
                 break;
               }
             }
-            if (accept[0]) {
+            if (accept[0] || responseCount == 0) {
               ForwardUserAuth(user, service, "keyboard-interactive", ProtocolConstants.Empty, accept, partialSuccess, methods);
             }
           }
