@@ -1047,7 +1047,7 @@ namespace OAuthClient {
 			SchemaXmlBuilder sb = new SchemaXmlBuilder(columns.Length * 200);
 			SchemaXmlBuilder pseudo = new SchemaXmlBuilder();
 			sb.Append("");
-			sb.Append("  <rsb:info title=\"" + tableName + "\" description=\"" + table.GetRemark() + "\"" + stableProperties.ToString() + ">\r\n");
+			sb.Append("  <rsb:info title=\"" + tableName + "\" description=\"" + StringHelper.XmlEscape(table.GetRemark()) + "\"" + stableProperties.ToString() + ">\r\n");
 			foreach (EvdeFen.Sql.ColumnInfo ci in columns) {
 				bool isPseudoColumn = false;
 				try {
