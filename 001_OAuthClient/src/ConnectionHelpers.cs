@@ -1074,7 +1074,7 @@ namespace OAuthClient {
 						propVal = row.GetProperty(propName);
 					} catch (CacheException) {
 					}
-					sb.Append("  <rsb:set attr=\"").Append(propName).Append("\" value=\"").Append(propVal).Append("\" />\r\n");
+					sb.Append("  <rsb:set attr=\"").Append(propName).Append("\" value=\"").Append(StringHelper.XmlEscape(propVal)).Append("\" />\r\n");
 				}
 			}
 			
