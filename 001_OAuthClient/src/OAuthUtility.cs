@@ -309,10 +309,20 @@ namespace OAuthClient
         if (!StringHelper.IsNullOrEmpty(lightOAuth.LogFile()))
           LogWriter.Get(lightOAuth.LogFile()).Log(3, "[OAuth] Listening on: " + searchServer.GetPrefix() + ":" + searchServer.GetTimeout());
         lightOAuth.CallbackUrl(callbackUrl);
-        string url = OAuthUtility.RequestAccessToken(lightOAuth, context, true);
-        string oauthBrowserCommand = !StringHelper.IsNullOrEmpty(lightOAuth.Signature()) ? lightOAuth.Signature() : OAuthUtility.GetDefaultBrowserCommand();
-        if (!StringHelper.IsNullOrEmpty(oauthBrowserCommand))
-          OAuthUtility.OpenBrowser(oauthBrowserCommand, url);
+        string url;
+        string oauthBrowserCommand;
+        try
+        {
+          url = OAuthUtility.RequestAccessToken(lightOAuth, context, true);
+          oauthBrowserCommand = !StringHelper.IsNullOrEmpty(lightOAuth.Signature()) ? lightOAuth.Signature() : OAuthUtility.GetDefaultBrowserCommand();
+          if (!StringHelper.IsNullOrEmpty(oauthBrowserCommand))
+            OAuthUtility.OpenBrowser(oauthBrowserCommand, url);
+        }
+        catch
+        {
+          searchServer.StopListening();
+          throw;
+        }
         if (!StringHelper.IsNullOrEmpty(lightOAuth.LogFile()))
         {
           LogWriter.Get(lightOAuth.LogFile()).Log(3, "[OAuth] Browser Command: " + oauthBrowserCommand);

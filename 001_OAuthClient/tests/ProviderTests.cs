@@ -213,6 +213,30 @@ namespace OAuthClient.Tests
 		}
 
 		[Fact]
+		public void FreesTheCallbackPortWhenTheRequestTokenIsRefused()
+		{
+			// The request-token step fails after the provider started listening on the callback port.
+			TcpListener probe = new TcpListener(IPAddress.Loopback, 0);
+			probe.Start();
+			int callbackPort = ((IPEndPoint)probe.LocalEndpoint).Port;
+			probe.Stop();
+			string service = "http://127.0.0.1:" + standIn.Port;
+			string settings = ConnectionString("") + ";Other=\"BaseUrl=" + service + "\nAuthUrl=" + service + "/Connect/Begin\nOAuthRequestTokenUrl=" + service + "/oauth/v1/refused\nOAuthAccessTokenUrl=" + service
+				+ "/oauth/v1/get_access_token\nOAuthLaunchBrowserCmd=curl -s -L -o /dev/null\nOAuthCallbackTimeout=30\"";
+			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(settings))
+			{
+				QuickBooksOnlineCommand command = new QuickBooksOnlineCommand("GetOAuthAccessToken", connection) { CommandType = CommandType.StoredProcedure };
+				command.Parameters.Add(new QuickBooksOnlineParameter("@AuthMode", "APP"));
+				command.Parameters.Add(new QuickBooksOnlineParameter("@CallbackURL", "http://127.0.0.1:" + callbackPort + "/"));
+				Assert.ThrowsAny<Exception>(() => command.ExecuteReader());
+			}
+
+			TcpListener again = new TcpListener(IPAddress.Loopback, callbackPort);
+			again.Start();
+			again.Stop();
+		}
+
+		[Fact]
 		public void ReportsTheErrorTheServiceReturns()
 		{
 			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(ConnectionString("qyprdRevokedToken")))
