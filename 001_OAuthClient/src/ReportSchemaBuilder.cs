@@ -179,12 +179,14 @@ namespace OAuthClient {
       // create attributes from columns
       String attribute = "    ";
       NodeList<String> columnNames = new NodeList<String>();
+      NodeList<String> attrNames = new NodeList<String>();
       for (int i = 0; i < columnsResult[0].GetCount("columnname"); i++) {
         string colName = columnsResult[0].GetValueAt("columnname", i).ToString();
         string colType = columnsResult[0].GetValueAt("columntype", i).ToString();
 
         colName = GetUniqueName(columnNames, colName);
         columnNames.Add(colName.ToLower());
+        attrNames.Add(colName);
         string type = "string";
 
         if (colType.Equals("Money"))
@@ -524,7 +526,7 @@ namespace OAuthClient {
       schema.Append("  <rsb:call op=\"quickbooksonlineadoOnlineExecuteReport\">\r\n");
       int count = 0;
       for (int i = 0; i < columnsResult[0].GetCount("columnname"); i++) {
-        schema.Append("    <rsb:set attr=\"" + SecurityElement.Escape(columnsResult[0].GetValueAt("columnname", i).ToString()) + "\" value=\"[ColumnValue" + (count + 1) + " | def()]\" />\r\n");
+        schema.Append("    <rsb:set attr=\"" + SecurityElement.Escape(attrNames[i]) + "\" value=\"[ColumnValue" + (count + 1) + " | def()]\" />\r\n");
         count++;
       }
       schema.Append("    <rsb:push />\r\n");
