@@ -48,7 +48,7 @@ namespace OAuthClient
 			session = new HttpSession(connectionRow);
 			session.GetFromUrl(downloadUri);
 			string localFileName = Path.GetFileName(fileName ?? "");
-			StringHelper.G(Settings,session.GetResponseBytes(),downloadFolder + localFileName);
+			StringHelper.G(Settings,session.GetResponseBytes(),Path.Combine(downloadFolder ?? "",localFileName));
 			Settings.SetOutput("FileName",localFileName);
 			context.Push();
 		}
