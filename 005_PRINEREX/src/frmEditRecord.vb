@@ -352,12 +352,11 @@ Public Class frmEditRecord
 500:
                             chknumeditor.Enabled = True
 505:
-                            AmountEditor.Enabled = True
+                            AmountEditor.Enabled = Not bolUnmatchedfromRecPeriod
 510:
-                            ' This block runs after the reconciled-period check, so under AC with
-                            ' no ACH/PosPay transmission these settings replace the Enabled state
-                            ' chosen from bolUnmatchedfromRecPeriod.
-                            dtDateEdit.Enabled = True
+                            ' Amount and Date keep the lock of a reconciled-period record set
+                            ' above, since the AC save writes them without a period check.
+                            dtDateEdit.Enabled = Not bolUnmatchedfromRecPeriod
 515:
                             txtDescription.Enabled = True
 520:

@@ -233,6 +233,46 @@ Public Class ReportGridTests
         End Using
     End Sub
 
+    'Edit a Record (Bank Rec) on the All Records row whose Description is given: does what a person does in the dialog.
+    Private Shared Sub EditRecord(host As Control, main As PRINEREX.frmMainNET, description As String, edit As Action(Of Form))
+        Dim bar = CType(Screen.Member(main, "UltraExplorerBar1"), Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)
+        bar.PerformItemClick(bar.Groups("Bank Reconciliation").Items("BRReports"))
+        Screen.Pump(500)
+        CType(Screen.Member(Grid(host), "Combo1"), ComboBox).Text = "All Records"
+        CType(Screen.Member(Grid(host), "Combo2"), ComboBox).Text = "All Periods"
+        Screen.Click(Screen.Member(Grid(host), "cmdRun"))
+        Dim ug = CType(Screen.Member(Grid(host), "UltraGrid1"), UltraGrid)
+        ug.ActiveRow = ug.Rows.Cast(Of UltraGridRow)().First(Function(r) CStr(r.Cells("Description").Value) = description)
+        Screen.WhenShown("frmEditRecord", edit)
+        ClickItem(host, "BankRecEditToolStripMenuItem")
+    End Sub
+
+    <Fact>
+    Public Sub EditARecordOfAReconciledPeriodChangesNeitherItsAmountNorItsDate()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = JobTests.OpenHome(host, "Bank Rec")
+            PRINEREX.Module1.bolUnmatchedfromRecPeriod = True
+            Try
+                EditRecord(host, main, "Service charge", Sub(f)
+                                                              Dim amount = Screen.Member(f, "AmountEditor"), day = Screen.Member(f, "dtDateEdit")
+                                                              If amount.Enabled Then amount.Value = -99D
+                                                              If day.Enabled Then day.Value = New Date(2024, 3, 15)
+                                                              CType(Screen.Member(f, "txtDescription"), Control).Text = "Service charge, January"
+                                                              Screen.Click(Screen.Member(f, "cmdSave"))
+                                                          End Sub)
+            Finally
+                PRINEREX.Module1.bolUnmatchedfromRecPeriod = False
+            End Try
+            Dim row = account.Query("SELECT Amount, [Date], Period FROM tblMasterBoth WHERE Description = 'Service charge, January'").Rows(0)
+            Assert.Equal(-12D, CDec(row("Amount")))
+            Assert.Equal(New Date(2024, 1, 20), CDate(row("Date")))
+            Assert.Equal(1, CInt(row("Period")))
+            Assert.Empty(screen.Messages)
+            host.Close()
+        End Using
+    End Sub
+
     <Fact>
     Public Sub SecurityDeletesARoleWithoutMembers()
         Using account As New TestAccount(), screen As New Screen()
