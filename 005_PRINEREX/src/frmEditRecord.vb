@@ -317,9 +317,9 @@ Public Class frmEditRecord
                 ' it cannot be typed by hand when ForensicGL is on.
                 txtText5.Enabled = False
 445:
-                ' If the record's RecordType matches no item, SelectedIndex is -1 and this indexer
-                ' throws. The rest of Load, including the AC locks below, is then skipped.
-                txtText5.Text = ddCardType.Items(ddCardType.SelectedIndex).DisplayText
+                ' If the record's RecordType matches no item, SelectedIndex is -1 and Text5 keeps
+                ' the record's own value, so the rest of Load, including the AC locks below, runs.
+                If ddCardType.SelectedIndex <> -1 Then txtText5.Text = ddCardType.Items(ddCardType.SelectedIndex).DisplayText
 450:
 
             End If

@@ -274,6 +274,32 @@ Public Class ReportGridTests
     End Sub
 
     <Fact>
+    Public Sub EditARecordWhoseTypeIsNoCardTypeKeepsTheLocksOfATransmittedRecord()
+        Using account As New TestAccount(), screen As New Screen()
+            account.Query("UPDATE tblPersistent SET ForensicGL = 1") 'the card type list, which holds no type 1
+            Dim seq = CLng(account.Query("SELECT sourceseq FROM tblMasterBoth WHERE Description = 'Check 1002 City Utilities'").Rows(0)(0))
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            Dim main = JobTests.OpenHome(host, "Bank Rec")
+            PRINEREX.Module1.bolBPPTransmittedRecord = True
+            Try
+                EditRecord(host, main, "Check 1002 City Utilities", Sub(f)
+                                                                         Dim check = Screen.Member(f, "chknumeditor"), text = CType(Screen.Member(f, "txtDescription"), Control)
+                                                                         If check.Enabled Then check.Value = 7777
+                                                                         If text.Enabled Then text.Text = "City Utilities, changed"
+                                                                         Screen.Click(Screen.Member(f, "cmdSave"))
+                                                                     End Sub)
+            Finally
+                PRINEREX.Module1.bolBPPTransmittedRecord = False
+            End Try
+            Dim row = account.Query("SELECT CheckNumber, Description FROM tblMasterBoth WHERE sourceseq = " & seq).Rows(0)
+            Assert.Equal(1002, CInt(row("CheckNumber")))
+            Assert.Equal("Check 1002 City Utilities", row("Description"))
+            Assert.Empty(screen.Messages)
+            host.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SecurityDeletesARoleWithoutMembers()
         Using account As New TestAccount(), screen As New Screen()
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
