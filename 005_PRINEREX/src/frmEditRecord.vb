@@ -850,7 +850,9 @@ Public Class frmEditRecord
 1275:
                                 Catch ex As Exception
 1280:
-
+                                    ' Passed on to the outer Catch, which reports it and keeps the
+                                    ' form open with the edits, as the HO save's errors are.
+                                    Throw
                                 End Try
 1285:
 
