@@ -600,7 +600,10 @@ Public Class frmEditRecord
 865:
                             Else
 870:
-                                strUpdateDesk = "Update tblmasterboth set Amount = '" & dsEditRecord.Tables(0).Rows(0).Item("Amount") & "', [Date] = #" & dsEditRecord.Tables(0).Rows(0).Item("Date") & "#, Description = ?, CheckNumber = '" & dsEditRecord.Tables(0).Rows(0).Item("CheckNumber") & "', Period = " & lngperiodedit & ", dtperiod = #" & dtnewperioddate & "#, Site = '" & dsEditRecord.Tables(0).Rows(0).Item("Site") & "', Text1 = ?, Text2 = ?, Text3 = ?, userdesc = ?, Text4 = ?, Text5 = ?, fldlastmodify_date = #" & dsEditRecord.Tables(0).Rows(0).Item("fldlastmodify_date") & "#, fldlastmodify_UserName = ?, fldlastmodify_computername = ?, fldAbsoluteAmount = '" & dsEditRecord.Tables(0).Rows(0).Item("fldAbsoluteAmount") & "', SiteAN = ?, recordtype = '" & dsEditRecord.Tables(0).Rows(0).Item("recordtype") & "' WHERE sourceseq = " & lngEditSourceseq & ""
+                                ' The date editor is locked for a reconciled-period record: Period and dtperiod
+                                ' are written from the row (as loaded, or as set above for an open period),
+                                ' since dtnewperioddate is looked up only for an open period.
+                                strUpdateDesk = "Update tblmasterboth set Amount = '" & dsEditRecord.Tables(0).Rows(0).Item("Amount") & "', [Date] = #" & dsEditRecord.Tables(0).Rows(0).Item("Date") & "#, Description = ?, CheckNumber = '" & dsEditRecord.Tables(0).Rows(0).Item("CheckNumber") & "', Period = " & dsEditRecord.Tables(0).Rows(0).Item("Period") & ", dtperiod = #" & dsEditRecord.Tables(0).Rows(0).Item("dtperiod") & "#, Site = '" & dsEditRecord.Tables(0).Rows(0).Item("Site") & "', Text1 = ?, Text2 = ?, Text3 = ?, userdesc = ?, Text4 = ?, Text5 = ?, fldlastmodify_date = #" & dsEditRecord.Tables(0).Rows(0).Item("fldlastmodify_date") & "#, fldlastmodify_UserName = ?, fldlastmodify_computername = ?, fldAbsoluteAmount = '" & dsEditRecord.Tables(0).Rows(0).Item("fldAbsoluteAmount") & "', SiteAN = ?, recordtype = '" & dsEditRecord.Tables(0).Rows(0).Item("recordtype") & "' WHERE sourceseq = " & lngEditSourceseq & ""
 875:
                             End If
 
