@@ -130,9 +130,11 @@ Public Class frmChangePeriod
                 ' With an intDatabase other than 1 or 2 nothing is written, but dtPeriodEnding is
                 ' still set and the form closes.
                 Case 1
+                    cmdGetPeriodBRD.Connection = cnnhomebrd
 485:                cmdGetPeriodBRD.CommandText = "Update tbllngperiod set fldlngperiod = '" & intPeriod & "', fldmonth = #" & dtMonth.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "#"
 490:                cmdGetPeriodBRD.ExecuteNonQuery()
 495:            Case 2
+                    cmdGetPeriodSQL.Connection = cnnhome
 500:                If bolisnotUSdate Then
 505:                    cmdGetPeriodSQL.CommandText = "Update tbllngperiod set fldlngperiod = '" & intPeriod & "', fldMonth = convert(datetime,'" & FormatDateTime(dtPeriodEnding2, DateFormat.ShortDate) & "',103)"
 510:                Else

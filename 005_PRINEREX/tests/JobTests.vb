@@ -204,6 +204,31 @@ Public Class JobTests
         End Using
     End Sub
 
+    'The Change Current Period dialog, with the date picked and Save clicked.
+    Private Shared Sub ChangePeriod(ending As Date)
+        Using change As New PRINEREX.frmChangePeriod()
+            change.Show()
+            Screen.Pump(200)
+            DirectCast(Screen.Member(change, "DateTimePicker1"), DateTimePicker).Value = ending
+            Screen.Click(Screen.Member(change, "Button1"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ChangePeriodSavesTheChosenPeriodAsTheCurrentOne()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            OpenHome(host, "ACH Universal")
+            ChangePeriod(New Date(2024, 2, 29))
+            Assert.Empty(screen.Messages)
+            Dim saved = account.Query("SELECT fldlngperiod, fldMonth FROM tbllngperiod").Rows(0)
+            Assert.Equal(2, CInt(saved("fldlngperiod")))
+            Assert.Equal(New Date(2024, 2, 29), CDate(saved("fldMonth")))
+            Assert.Equal(New Date(2024, 2, 29), PRINEREX.Module1.dtPeriodEnding)
+            host.Close()
+        End Using
+    End Sub
+
     'The rows the report grid shows.
     Private Shared Function GridRows(host As Control) As DataTable
         Dim grid = Screen.Find(Of Infragistics.Win.UltraWinGrid.UltraGrid)(Screen.Find(Of PRINEREX.InteropUserControl)(host))
