@@ -13,7 +13,7 @@ Public Class frmChangePeriod
     ''' Checks the picked date against tblPeriods, then sets the current period and the three before
     ''' it. It takes the first period whose Month is on or after the picked date, and that Month
     ''' must equal the picked date, so only a stored period ending date is accepted. Earlier periods
-    ''' are the rows before the found one in recordset order. Each begins the day after the previous
+    ''' are the rows before the found one in Month order. Each begins the day after the previous
     ''' row's Month. Where rows run out, a period copies the dates of the later one. For example,
     ''' with rows Jan 31, Feb 28 and Mar 31, picking Mar 31 gives current Mar 1 to Mar 31 and minus
     ''' 1 Feb 1 to Feb 28. Minus 2 and minus 3 copy Feb 1 to Feb 28. Picking Jan 31 gives current
@@ -62,7 +62,7 @@ Public Class frmChangePeriod
 160:        If rstPeriods.State <> ADODB.ObjectStateEnum.adStateClosed Then
 165:            rstPeriods.Close()
 170:        End If
-175:        rstPeriods.Open("SELECT * FROM tblPeriods", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
+175:        rstPeriods.Open("SELECT * FROM tblPeriods ORDER BY tblPeriods.Month", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 180:        rstPeriods.Find("period=" & lngperiod, 0, ADODB.SearchDirectionEnum.adSearchForward)
 185:        If rstPeriods.EOF Then
                 ' Code runs on after this message, so lngperiod and dtMonth are still saved and

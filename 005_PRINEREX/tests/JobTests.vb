@@ -229,6 +229,23 @@ Public Class JobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ChangePeriodTakesThePeriodsBeforeTheChosenOneInDateOrder()
+        Using account As New TestAccount(), screen As New Screen()
+            'January's period stored after the others, as a period added later is.
+            account.Query("DELETE FROM tblPeriods WHERE Period = 1")
+            account.Query("INSERT INTO tblPeriods (Period, Month, Reconciled) VALUES (1, '2024-01-31 00:00:00', 0)")
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            OpenHome(host, "ACH Universal")
+            ChangePeriod(New Date(2024, 3, 31))
+            Assert.Equal(3, PRINEREX.Module1.lngperiod)
+            Assert.Equal(New Date(2024, 3, 1), PRINEREX.Module1.dtPeriodBeginning)
+            Assert.Equal({New Date(2024, 2, 1), New Date(2024, 2, 29)}, {PRINEREX.Module1.dtPeriodMinus1Beginning, PRINEREX.Module1.dtPeriodMinus1Ending})
+            Assert.Empty(screen.Messages)
+            host.Close()
+        End Using
+    End Sub
+
     'The rows the report grid shows.
     Private Shared Function GridRows(host As Control) As DataTable
         Dim grid = Screen.Find(Of Infragistics.Win.UltraWinGrid.UltraGrid)(Screen.Find(Of PRINEREX.InteropUserControl)(host))
