@@ -20,9 +20,10 @@ Partial Public Class frmMainNET
 
     ''' <summary>
     ''' Handles a sidebar click. It reads the bar's ActiveItem, not the event's item. The ACCTS
-    ''' group switches accounts and returns. ADVANCED runs its steps and then still dispatches on
-    ''' the item key. Every other group needs a loaded account first. The Erl() in the handler
-    ''' reports the last numbered line label reached, so the numeric labels must stay on the lines.
+    ''' group switches accounts and returns. ADVANCED runs its steps (unless its item ADVANCEDITEM,
+    ''' which runs them itself) and then still dispatches on the item key. Every other group needs
+    ''' a loaded account first. The Erl() in the handler reports the last numbered line label
+    ''' reached, so the numeric labels must stay on the lines.
     ''' </summary>
     Private Sub UltraExplorerBar1_ItemClick(ByVal sender As System.Object, ByVal e As Infragistics.Win.UltraWinExplorerBar.ItemEventArgs) Handles UltraExplorerBar1.ItemClick
         ' frmVideo2 must already exist. If it is Nothing, the whole click ends in the error
@@ -57,9 +58,10 @@ Partial Public Class frmMainNET
 765:                Me.Focus()
 770:                Exit Sub
                 ' No account check here. There is no Exit Sub, so the item key is dispatched below
-                ' as well.
+                ' as well; its ADVANCEDITEM runs the steps there, so they run here only for other items.
                 Case "ADVANCED"
 
+775:                If stritemkey <> "ADVANCEDITEM" Then
 780:                Select Case intglobalbrbafsetting
                         ' Any setting other than 1 or 2 runs no steps.
                         Case 1
@@ -76,6 +78,7 @@ Partial Public Class frmMainNET
                             End If
 
                     End Select
+                    End If
                 ' This check runs before the item-key dispatch, so no item outside ACCTS and
                 ' ADVANCED opens without a loaded account.
                 Case Else

@@ -81,4 +81,24 @@ Public Class WiringTests
             host.Close()
         End Using
     End Sub
+
+    <Fact>
+    Public Sub UseAnExistingAccountShowsTheHomeOnceAndListsTheAccounts()
+        Using account As New TestAccount(), screen As New Screen()
+            Dim host As New BRCOM.HostForm("Sample", account.Folder)
+            host.Show()
+            Screen.Pump(1500)
+            Dim main = Screen.Find(Of PRINEREX.frmMainNET)(host)
+            Dim homes = 0
+            AddHandler CType(Screen.Member(main, "SplitContainer1"), SplitContainer).Panel2.ControlAdded, Sub(s, e) If TypeOf e.Control Is PRINEREX.frmHomeACH Then homes += 1
+            Dim bar = CType(Screen.Member(main, "UltraExplorerBar1"), Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)
+            bar.PerformItemClick(bar.Groups("ADVANCED").Items("ADVANCEDITEM"))
+            Screen.Pump(500)
+            Assert.Equal(1, homes)
+            Assert.Equal("ACCTS", bar.Groups.Cast(Of Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarGroup)().Single().Key)
+            Assert.True(bar.Groups("ACCTS").Items.Exists("Sample"))
+            Assert.Empty(screen.Messages)
+            host.Close()
+        End Using
+    End Sub
 End Class
