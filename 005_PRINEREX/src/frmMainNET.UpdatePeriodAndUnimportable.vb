@@ -32,7 +32,7 @@ Partial Public Class frmMainNET
 20325:
             End If
 20330:
-            RSperiod.Open("SELECT * FROM tblPeriods", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
+            RSperiod.Open("SELECT * FROM tblPeriods ORDER BY tblPeriods.Month", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 20335:
             ' The recordset was just opened, so Find searches from the first row. lngperiod is
             ' set only once a row matches, so it keeps its old value when none does.

@@ -236,11 +236,14 @@ Public Class JobTests
             account.Query("DELETE FROM tblPeriods WHERE Period = 1")
             account.Query("INSERT INTO tblPeriods (Period, Month, Reconciled) VALUES (1, '2024-01-31 00:00:00', 0)")
             Dim host As New BRCOM.HostForm("Sample", account.Folder)
-            OpenHome(host, "ACH Universal")
+            Dim main = OpenHome(host, "ACH Universal")
             ChangePeriod(New Date(2024, 3, 31))
             Assert.Equal(3, PRINEREX.Module1.lngperiod)
             Assert.Equal(New Date(2024, 3, 1), PRINEREX.Module1.dtPeriodBeginning)
             Assert.Equal({New Date(2024, 2, 1), New Date(2024, 2, 29)}, {PRINEREX.Module1.dtPeriodMinus1Beginning, PRINEREX.Module1.dtPeriodMinus1Ending})
+            'The host's own change of period reads them in the same order.
+            main.VB6UpdatePeriod(2)
+            Assert.Equal(New Date(2024, 2, 1), PRINEREX.Module1.dtPeriodBeginning)
             Assert.Empty(screen.Messages)
             host.Close()
         End Using
