@@ -178,17 +178,24 @@ namespace OAuthClient.Tests
 			Assert.Contains("account=35%2C%0D%0A36", sent);
 		}
 
+		/// <summary>Settings that sign in through a "browser" following the stand-in's consent page to a free callback
+		/// port, with the request token asked of the stand-in's path under /oauth/v1/.</summary>
+		private string BrowserSignInSettings(string requestTokenPath, out int callbackPort)
+		{
+			TcpListener probe = new TcpListener(IPAddress.Loopback, 0);
+			probe.Start();
+			callbackPort = ((IPEndPoint)probe.LocalEndpoint).Port;
+			probe.Stop();
+			string service = "http://127.0.0.1:" + standIn.Port;
+			return ConnectionString("") + ";Other=\"BaseUrl=" + service + "\nAuthUrl=" + service + "/Connect/Begin\nOAuthRequestTokenUrl=" + service + "/oauth/v1/" + requestTokenPath + "\nOAuthAccessTokenUrl=" + service
+				+ "/oauth/v1/get_access_token\nOAuthLaunchBrowserCmd=curl -s -L -o /dev/null\nOAuthCallbackTimeout=30\"";
+		}
+
 		[Fact]
 		public void GetsAnAccessTokenThroughTheConsentInABrowser()
 		{
 			// The "browser" follows the stand-in's consent page to the callback, which the provider listens on.
-			TcpListener probe = new TcpListener(IPAddress.Loopback, 0);
-			probe.Start();
-			int callbackPort = ((IPEndPoint)probe.LocalEndpoint).Port;
-			probe.Stop();
-			string service = "http://127.0.0.1:" + standIn.Port;
-			string settings = ConnectionString("") + ";Other=\"BaseUrl=" + service + "\nAuthUrl=" + service + "/Connect/Begin\nOAuthRequestTokenUrl=" + service + "/oauth/v1/get_request_token\nOAuthAccessTokenUrl=" + service
-				+ "/oauth/v1/get_access_token\nOAuthLaunchBrowserCmd=curl -s -L -o /dev/null\nOAuthCallbackTimeout=30\"";
+			string settings = BrowserSignInSettings("get_request_token", out int callbackPort);
 			string token, secret;
 			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(settings))
 			{
@@ -216,13 +223,7 @@ namespace OAuthClient.Tests
 		public void FreesTheCallbackPortWhenTheRequestTokenIsRefused()
 		{
 			// The request-token step fails after the provider started listening on the callback port.
-			TcpListener probe = new TcpListener(IPAddress.Loopback, 0);
-			probe.Start();
-			int callbackPort = ((IPEndPoint)probe.LocalEndpoint).Port;
-			probe.Stop();
-			string service = "http://127.0.0.1:" + standIn.Port;
-			string settings = ConnectionString("") + ";Other=\"BaseUrl=" + service + "\nAuthUrl=" + service + "/Connect/Begin\nOAuthRequestTokenUrl=" + service + "/oauth/v1/refused\nOAuthAccessTokenUrl=" + service
-				+ "/oauth/v1/get_access_token\nOAuthLaunchBrowserCmd=curl -s -L -o /dev/null\nOAuthCallbackTimeout=30\"";
+			string settings = BrowserSignInSettings("refused", out int callbackPort);
 			using (QuickBooksOnlineConnection connection = new QuickBooksOnlineConnection(settings))
 			{
 				QuickBooksOnlineCommand command = new QuickBooksOnlineCommand("GetOAuthAccessToken", connection) { CommandType = CommandType.StoredProcedure };
